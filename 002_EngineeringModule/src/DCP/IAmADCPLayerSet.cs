@@ -1,0 +1,13 @@
+using EngineeringModule.LayerModels;
+
+namespace EngineeringModule.DCP
+{
+    public interface IAmADCPLayerSet : CymeFenLayerset<IAmADCPLayer>
+    {
+        /// <summary>
+        /// Tolerance used when adjacent layers are merged; its units follow the layer depths.
+        /// </summary>
+        double JoinLayersTolerance { get; set; }
+        void SaveChanges();
+    }
+}

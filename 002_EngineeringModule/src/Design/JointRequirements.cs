@@ -1,0 +1,8 @@
+namespace EngineeringModule.Design
+{
+    public interface JointRequirements
+    {
+        double MinimumSpacing { get; set; }
+        double MaximumSpacing { get; set; }
+    }
+}

@@ -1,0 +1,8 @@
+namespace EngineeringModule.Traffic
+{
+    public interface IAmAnEvaluationPoint
+    {
+        double x { get; set; }
+        double y { get; set; }
+    }
+}

@@ -1,0 +1,365 @@
+Imports SMS04.ApplicationAddIns.DataManagement
+Imports System.Data.OleDb
+Imports System.IO
+Imports System.Data.SqlClient
+Imports SMS04.ApplicationAddIns
+
+Namespace ApplicationAddIns.Standalone.DataManagement
+#If CONFIG = "Debug" Then
+''' <summary>
+''' Gives stand-alone add-ins database access and selection tracking without the host application.
+''' OpenDatabase must run before ConnectionString or any data call, because mDB stays Nothing until
+''' then. In the Debug configuration the debugger steps over this class.
+''' </summary>
+<System.Diagnostics.DebuggerStepThroughAttribute()> 
+#End If
+Public NotInheritable Class StandaloneAddInDataManagerDatabase
+    Implements IManageUpdatableAddInDataForStandaloneAddIns
+    Implements IManageSelections
+
+    Private mDB As StandaloneDatabase
+    Private mlog As ILogErrors
+    Private mSelectionManager As IManageSelections
+    Private mAddInsLoaded As IManageAddInsLoaded
+
+    ''' <summary>
+    ''' Selection keys compare case-insensitively, so "network" and "Network" name the same entry.
+    ''' </summary>
+    Private mSelections As New Dictionary(Of String, String)(StringComparer.CurrentCultureIgnoreCase)
+
+    Private mIsSharedSystemTables As Boolean = False
+
+    ''' <summary>
+    ''' Subclasses supply the provider-specific query and save for one connection string. That
+    ''' string is fixed at construction.
+    ''' </summary>
+    Public MustInherit Class StandaloneDatabase
+        Private mConnectString As String = ""
+        Public MustOverride Function OpenDataset(ByVal SelectSQL As String) As DataSet
+
+        Public MustOverride Sub Update(ByVal SelectSQL As String, ByVal DS As DataSet)
+        Public Sub New(ByVal ConnectString As String)
+            MyBase.New()
+            mConnectString = ConnectString
+        End Sub
+
+        Public ReadOnly Property connectionString() As String
+            Get
+                Return mConnectString
+            End Get
+        End Property
+    End Class
+
+    Friend Class Database_SQL_Server
+        Inherits StandaloneDatabase
+
+
+        Public Sub New(ByVal ConnectString As String)
+            MyBase.New(ConnectString)
+        End Sub
+
+
+        ''' <summary>
+        ''' Any failure, including a bad connection string or bad SQL, returns Nothing rather than
+        ''' throwing. The caller has to test for Nothing.
+        ''' </summary>
+        Public Overrides Function OpenDataset(ByVal SelectSQL As String) As DataSet
+            Using connection As New SqlConnection(Me.connectionString)
+                Try
+                    connection.Open()
+                    Dim command As New SqlCommand(SelectSQL, connection)
+                    Dim adapter As New SqlDataAdapter(command)
+                    ' AddWithKey loads primary key information with the rows, so a later Update
+                    ' can find each changed row by its key.
+                    adapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
+                    Dim ds As New DataSet
+                    ''argh. For some reason constraints can get violated 
+                    ''resulting in SMS crashing because VB doesn't seem to like
+                    ''handling dataset errors with try catch
+                    ds.EnforceConstraints = False
+                    adapter.Fill(ds)
+                    Return ds
+                Catch ex As Exception
+                    Return Nothing
+                Finally
+                    connection.Close()
+                End Try
+            End Using
+        End Function
+
+        Public Overrides Sub Update(ByVal SelectSQL As String, ByVal DS As DataSet)
+            Using connection As New SqlConnection(Me.connectionString)
+                Using adaptor As New SqlDataAdapter()
+                    ' The command builder generates the insert, update and delete commands from
+                    ' SelectSQL. That query must return the key or a unique column of one table,
+                    ' or the save fails.
+                    Dim myBuilder As New SqlCommandBuilder(adaptor)
+                    adaptor.MissingSchemaAction = MissingSchemaAction.AddWithKey
+
+                    ' Brackets let table and column names that contain spaces, such as "Work
+                    ' History", appear in the generated SQL.
+                    myBuilder.QuotePrefix = "["
+                    myBuilder.QuoteSuffix = "]"
+                    myBuilder.ConflictOption = ConflictOption.CompareRowVersion
+                    adaptor.SelectCommand = New SqlCommand(SelectSQL, connection)
+                    ' Only the first table of the dataset is saved. The adapter opens and closes
+                    ' the connection itself when it finds it closed.
+                    adaptor.Update(DS.Tables(0))
+                    ' Marks every row unchanged, so calling Update again sends nothing until the
+                    ' rows are edited.
+                    DS.Tables(0).AcceptChanges()
+                End Using
+            End Using
+        End Sub
+    End Class
+
+    Public Class DatabaseJET
+        Inherits StandaloneDatabase
+
+        Public Const JET_extension As String = "mdb"
+
+        Public Sub New(ByVal strConnect As String)
+            MyBase.New(strConnect)
+        End Sub
+
+
+        Public Overrides Function OpenDataset(ByVal SelectSQL As String) As System.Data.DataSet
+            Using connection As New OleDbConnection(Me.connectionString)
+                Try
+                    connection.Open()
+                    Dim command As New OleDbCommand(SelectSQL, connection)
+                    Dim adapter As New OleDbDataAdapter(command)
+                    adapter.MissingSchemaAction = MissingSchemaAction.AddWithKey
+                    Dim ds As New DataSet
+                    ''argh. For some reason constraints can get violated 
+                    ''resulting in SMS crashing because VB doesn't seem to like
+                    ''handling dataset errors with try catch
+                    ds.EnforceConstraints = False
+                    adapter.Fill(ds)
+                    Return ds
+                Catch ex As Exception
+                    Return Nothing
+                Finally
+                    connection.Close()
+                End Try
+            End Using
+        End Function
+
+        Public Overrides Sub Update(ByVal SelectSQL As String, ByVal DS As DataSet)
+            Using connection As New OleDbConnection(Me.connectionString)
+                Using adaptor As New OleDbDataAdapter()
+                    Dim myBuilder As New OleDbCommandBuilder(adaptor)
+                    adaptor.MissingSchemaAction = MissingSchemaAction.AddWithKey
+
+                    myBuilder.QuotePrefix = "["
+                    myBuilder.QuoteSuffix = "]"
+                    myBuilder.ConflictOption = ConflictOption.CompareRowVersion
+                    adaptor.SelectCommand = New OleDbCommand(SelectSQL, connection)
+                    adaptor.Update(DS.Tables(0))
+                    DS.Tables(0).AcceptChanges()
+                End Using
+            End Using
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' With no selection manager given, this instance tracks selections itself. With no
+    ''' AddInsLoaded given, a new empty AddInsLoaded is created.
+    ''' </summary>
+    Public Sub New(ByVal log As ILogErrors, Optional ByVal SelectionManager As IManageSelections = Nothing, Optional ByVal AddInsLoaded As IManageAddInsLoaded = Nothing)
+        MyBase.New()
+        mlog = log
+        If SelectionManager Is Nothing Then
+            SelectionManager = Me
+        End If
+        mSelectionManager = SelectionManager
+
+        If AddInsLoaded Is Nothing Then
+            AddInsLoaded = New AddInsLoaded
+        End If
+        mAddInsLoaded = AddInsLoaded
+
+    End Sub
+
+    Public ReadOnly Property ConnectionString() As String Implements IManageUpdatableAddInDataForStandaloneAddIns.ConnectionString
+        Get
+            Return mDB.connectionString
+        End Get
+    End Property
+
+    Protected ReadOnly Property AddInsLoaded() As IManageAddInsLoaded
+        Get
+            Return mAddInsLoaded
+        End Get
+    End Property
+
+
+    Public Event SessionChange As IHostSessionChanges.SessionChangeEventHandler Implements IHostSessionChanges.SessionChange
+
+    ''' <summary>
+    ''' A key that was never set reads as "". Every set raises SessionChange, even when the value is
+    ''' unchanged.
+    ''' </summary>
+    Public Property CurrentSelection(ByVal ClassUID As String) As String Implements IManageSelections.CurrentSelection
+        Get
+            If mSelections.ContainsKey(ClassUID) Then
+                Return mSelections(ClassUID)
+            Else
+                Return ""
+            End If
+
+        End Get
+        Set(ByVal value As String)
+            mSelections(ClassUID) = value
+            RaiseEvent SessionChange("", IHostDesktopAddIns.Action.UserFocusChange.ToString, ClassUID, value, "", "", "")
+        End Set
+    End Property
+
+    Protected Property CurrentNetworkUniqueID() As String
+        Get
+            Return CurrentSelection("Network")
+        End Get
+        Set(ByVal value As String)
+            CurrentSelection("Network") = value
+        End Set
+    End Property
+
+    Protected Property CurrentBranchUniqueID() As String
+        Get
+            Return CurrentSelection("Branch")
+        End Get
+        Set(ByVal value As String)
+            CurrentSelection("Branch") = value
+        End Set
+    End Property
+
+    Protected Property CurrentSectionUniqueID() As String
+        Get
+            Return CurrentSelection("Section")
+        End Get
+        Set(ByVal value As String)
+            CurrentSelection("Section") = value
+        End Set
+    End Property
+
+    Protected Function NewExternalPersistence(ByVal UID_AddIn As String) As StandalonePersistence Implements IManageUpdatableAddInDataForStandaloneAddIns.NewExternalPersistence
+        Return New StandalonePersistence(UID_AddIn, Me)
+    End Function
+
+    ''' <summary>
+    ''' Keeps the dataset and the SQL that filled it, so edits made through Datasource are saved
+    ''' with the same query. If the query fails, OpenDataset returns Nothing and construction
+    ''' throws.
+    ''' </summary>
+    Private Class UpdatableDataView
+        Implements IAmAnUpdatableAddInDataView
+        Private mDataview As DataView
+        Private mDB As StandaloneDatabase
+        Private mDataset As DataSet
+        Private mSQL As String
+        Private mTableName As String
+        Public Sub New(ByVal DB As StandaloneDatabase, ByVal SQL As String, ByVal TableName As String)
+            mDB = DB
+            mSQL = SQL
+            mTableName = TableName
+            mDataset = mDB.OpenDataset(SQL)
+            mDataview = mDataset.Tables(0).DefaultView
+        End Sub
+
+        Public ReadOnly Property Datasource() As DataView Implements IAmAnUpdatableAddInDataView.Datasource
+            Get
+                Return mDataview
+            End Get
+        End Property
+
+        Public Sub Update() Implements IAmAnUpdatableAddInDataView.Update
+            mDB.Update(mSQL, mDataset)
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' An empty Section table still gives True, because the probe returns an empty dataset and not
+    ''' Nothing. Only a failed query gives False.
+    ''' </summary>
+    Protected ReadOnly Property HasNBSData() As Boolean
+        Get
+            Try
+                Return mDB.OpenDataset("SELECT TOP 1 [Section].* From [Section]") IsNot Nothing
+            Catch ex As Exception
+                Return False
+            End Try
+
+        End Get
+    End Property
+
+    Private ReadOnly Property IsSharedSystemTables() As Boolean Implements IDescribeSystemTableData.IsSharedSystemTables
+        Get
+            Return mIsSharedSystemTables
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' For JET, an empty Filename gives an empty connection string and ignores ConnectString. Every
+    ''' later query then fails to open and returns Nothing.
+    ''' </summary>
+    Private Sub OpenDatabase(ByVal dbType As IManageUpdatableAddInDataForStandaloneAddIns.DatabaseType, ByVal Filename As String, ByVal ConnectString As String, ByVal IsSharedSystemTables As Boolean) Implements IManageUpdatableAddInDataForStandaloneAddIns.OpenDatabase
+        mIsSharedSystemTables = IsSharedSystemTables
+        If dbType = IManageUpdatableAddInDataForStandaloneAddIns.DatabaseType.JET Then
+            If Filename = "" Then 'memory?
+                mDB = New DatabaseJET("")
+            Else
+                mDB = New DatabaseJET(GetJETConnectString(Filename, ConnectString))
+            End If
+        Else
+            mDB = New Database_SQL_Server(ConnectString)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A non-empty ConnectString wins over the file. Otherwise the file must exist. Example:
+    ''' "C:\db\x.mdb" gives "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= C:\db\x.mdb;".
+    ''' </summary>
+    Public Shared Function GetJETConnectString(ByVal FullName As String, ByVal ConnectString As String) As String
+        If ConnectString <> "" Then
+            Return ConnectString
+        ElseIf File.Exists(FullName) Then
+            Return "Provider=Microsoft.Jet.OLEDB.4.0;Data Source= " & FullName & ";"
+        Else
+            Throw New Exception("File not found: " & FullName)
+        End If
+    End Function
+
+
+    Private Sub CreateDatabase(ByVal dbType As IManageUpdatableAddInDataForStandaloneAddIns.DatabaseType, ByVal NewDBName As String, ByRef Filename As String, ByRef ConnectString As String) Implements IManageUpdatableAddInDataForStandaloneAddIns.CreateDatabase
+
+    End Sub
+
+    Private Sub logError(ByVal Text As String, ByVal ex As System.Exception) Implements IManageUpdatableAddInData.logError
+        mlog.LogError(Text, ex)
+    End Sub
+
+    ''' <summary>
+    ''' The add-in and row arguments do not change the query. Every add-in reads the same database.
+    ''' </summary>
+    Private Function OpenDataset(ByVal SQL As String, ByVal UID_Addin As String, ByVal RowUID As String) As DataSet Implements IManageUpdatableAddInData.OpenDataset
+        Return mDB.OpenDataset(SQL)
+    End Function
+
+    Private Function OpenDataset(ByVal SQL As String, ByVal UID_Addin As String, ByVal UID_AddInSite As String, ByVal UID_AddInClassName As String, ByVal Owner_1 As String, ByVal Owner_2 As String, ByVal Owner_3 As String, ByVal Owner_4 As String) As DataSet Implements IManageUpdatableAddInData.OpenDataset
+        Return mDB.OpenDataset(SQL)
+    End Function
+
+    ''' <summary>
+    ''' TableName and the add-in and owner arguments do not affect what is read or saved.
+    ''' </summary>
+    Private Function UpdatableDatasource(ByVal SQL As String, ByVal TableName As String, ByVal UID_Addin As String, ByVal RowUID As String) As IAmAnUpdatableAddInDataView Implements IManageUpdatableAddInData.UpdatableDatasource
+        Return New UpdatableDataView(mDB, SQL, TableName)
+    End Function
+
+    Private Function UpdatableDatasource(ByVal SQL As String, ByVal TableName As String, ByVal UID_Addin As String, ByVal UID_AddInSite As String, ByVal UID_AddInClassName As String, ByVal Owner_1 As String, ByVal Owner_2 As String, ByVal Owner_3 As String, ByVal Owner_4 As String) As IAmAnUpdatableAddInDataView Implements IManageUpdatableAddInData.UpdatableDatasource
+        Return New UpdatableDataView(mDB, SQL, TableName)
+    End Function
+
+End Class
+End Namespace

@@ -1,0 +1,18 @@
+Namespace Graphs
+
+    Public Interface IDescribeAGraphFormat
+        ''' <summary>
+        ''' Values run 0 to 6 with no gaps. Keep explicit numbers when adding icons.
+        ''' </summary>
+        Enum IconType
+            Circle = 0
+            Diamond = 1
+            Plus = 2
+            Square = 3
+            Triangle = 4
+            UpsideDownTriangle = 5
+            X = 6
+        End Enum
+    End Interface
+
+End Namespace

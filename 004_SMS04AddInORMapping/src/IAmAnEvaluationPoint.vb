@@ -1,0 +1,12 @@
+Imports SMS04.ApplicationAddIns
+
+''' <summary>
+''' An owned evaluation point that can copy another point and delete itself.
+''' </summary>
+Public Interface IAmAnEvaluationPoint
+    Inherits IHaveAnOwner
+
+    Sub CopyFrom(source As IAmAnEvaluationPoint)
+    Sub DeletePoint()
+
+End Interface

@@ -1,0 +1,301 @@
+Option Explicit On
+Option Strict On
+
+Imports pcToolsCore
+Imports SMS04AddIn.ORMapping
+Imports SMS04.ApplicationAddIns
+Imports WelleRia.sharedstaticfunctions
+
+''' <summary>
+''' Keeps the core log evaluations for one project. The evaluation collection is not built until
+''' it is first used.
+''' </summary>
+Public Class OR_CoreLogManager
+    Implements IManageCoreLogs
+
+    Private mProject As IHaveCoreLog
+    Private mDataAdapter As IUpdateData
+    ''' <summary>
+    ''' Stays Nothing until the Collection property is first read. Members go through that
+    ''' property, so they never see Nothing.
+    ''' </summary>
+    Private mEvaluations As ICollectItems(Of CymeFenCoreLogEvaluation) = Nothing
+
+    Public Sub New(Project As IHaveCoreLog, DataAdapter As IUpdateData)
+        mProject = Project
+        mDataAdapter = DataAdapter
+    End Sub
+
+#Region " delete "
+    Public Sub DeleteEvaluation(Evaluation As IHaveFDR) Implements IManageCoreLogs.DeleteEvaluation
+        Collection.Delete(Evaluation, True)
+    End Sub
+#End Region
+
+#Region " Add "
+    ''' <summary>
+    ''' The evaluation is added first and only then linked to the FDR. SaveChanges must follow,
+    ''' or the link to the FDR is not written. The return value is the ID of the new evaluation.
+    ''' </summary>
+    Public Function AddEvaluationOrTestForFDR(currentProjectUID As String, EvaluationFDR As String) As String Implements IManageCoreLogs.AddEvaluationOrTestForFDR
+        Dim NewEval As CymeFenCoreLogEvaluation = Collection.AddNewItem("", True)
+
+        NewEval.UID_EvaluationFDR = EvaluationFDR
+        NewEval.SaveChanges()
+        Return NewEval.UniqueID
+    End Function
+#End Region
+
+#Region " Properties "
+    ''' <summary>
+    ''' Looks up an evaluation by its unique ID in this project's core log collection.
+    ''' </summary>
+    Public ReadOnly Property Evaluation(EvalUID As String) As IHaveFDR
+        Get
+            Return Collection.Item(EvalUID)
+        End Get
+    End Property
+
+    Private ReadOnly Property DataAdapter As IUpdateData
+        Get
+            Return mDataAdapter
+        End Get
+    End Property
+
+    Public ReadOnly Property All As IEnumerable(Of CymeFenCoreLogEvaluation) Implements IManageCoreLogs.All
+        Get
+            Return Collection.Members
+        End Get
+    End Property
+
+    Public ReadOnly Property Collection As ICollectItems(Of CymeFenCoreLogEvaluation) Implements IManageCoreLogs.Collection
+        Get
+            ' The owner is the project, so each project has its own core log evaluations.
+            If mEvaluations Is Nothing Then mEvaluations = New CoreLogEvaluations(mProject, DataAdapter)
+            Return mEvaluations
+        End Get
+    End Property
+
+#End Region
+
+
+End Class
+
+''' <summary>
+''' The Core_Log type given here sets the kind of evaluation this collection holds.
+''' </summary>
+Public Class CoreLogEvaluations
+    Inherits ORMappingLight.Evaluations(Of CoreLogEvaluation, CymeFenCoreLogEvaluation, IHaveCoreLog)
+
+    Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
+        MyBase.New(Owner, DataAdapter, Evaluation_Test_Types.Core_Log, "")
+    End Sub
+
+
+End Class
+
+''' <summary>
+''' One core log evaluation for an FDR. It holds a set of core logs, and each core log is a
+''' layer set.
+''' </summary>
+Public Class CoreLogEvaluation
+    Inherits ORMappingLight.Evaluation(Of IHaveCoreLog)
+    Implements CymeFenCoreLogEvaluation
+
+    Private mCoreLogs As ICollectItems(Of CymeFenCoreLog) = Nothing
+
+    Protected Overrides Sub InitializeCreateNewItemDefaultProperties()
+        MyBase.InitializeCreateNewItemDefaultProperties()
+    End Sub
+
+    ''' <summary>
+    ''' Returns the name of the same Core_Log value that CoreLogEvaluations passes to its base.
+    ''' The two must stay in step.
+    ''' </summary>
+    Protected Overrides ReadOnly Property EvaluationFilterName As String
+        Get
+            Return Evaluation_Test_Types.Core_Log.ToString
+        End Get
+    End Property
+
+
+    ''' <summary>
+    ''' Each new layer set is a new core log, added to this evaluation with an empty name.
+    ''' </summary>
+    Public Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet Implements CymeFenCoreLogEvaluation.NewLayerset
+        Return CoreLogs.AddNewItem("", True)
+    End Function
+
+
+    ''' <summary>
+    ''' Writes the flag only when it is False, so an FDR that is already marked is left
+    ''' untouched.
+    ''' </summary>
+    Public Sub VerifyToolSpecificBooleanIsSet()
+        If Not Me.FDR.SYS_FDRCoreLogSelected Then Me.FDR.SYS_FDRCoreLogSelected = True
+    End Sub
+
+    Public ReadOnly Property All As IEnumerable(Of CymeFenCoreLog) Implements CymeFenCoreLogEvaluation.All
+        Get
+            Return CoreLogs.Members
+        End Get
+    End Property
+
+    Public ReadOnly Property CoreLogs As ICollectItems(Of CymeFenCoreLog) Implements CymeFenCoreLogEvaluation.CoreLogs
+        Get
+            ' The owner is this evaluation, so each evaluation has its own core logs.
+            If mCoreLogs Is Nothing Then mCoreLogs = New CoreLogLayersets(Me, Me.DataAdapter)
+            Return mCoreLogs
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Gives the core logs to IHaveFDR callers as general layer sets.
+    ''' </summary>
+    Overloads ReadOnly Property Layersets As IEnumerable(Of pcToolsCore.CymeFenLayerSet) Implements pcToolsCore.IHaveFDR.Layersets
+        Get
+            Return Me.All
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Reading this count builds the core log collection if it does not exist yet.
+    ''' </summary>
+    Protected Overrides ReadOnly Property MemberCount As Integer
+        Get
+            Return CoreLogs.Count
+        End Get
+    End Property
+End Class
+
+Public Class CoreLogLayersets
+    Inherits pc07.ORMappingLight.Layersets(Of CoreLogLayerset, CymeFenCoreLog, CymeFenCoreLogEvaluation)
+
+    Public Sub New(owner As IHaveIdentity, dataAdapter As IUpdateData)
+        MyBase.New(owner, dataAdapter)
+    End Sub
+
+
+End Class
+
+''' <summary>
+''' One core log. Its layers are read in order of RelativeLayerNumber.
+''' </summary>
+Public Class CoreLogLayerset
+    Inherits pc07.ORMappingLight.LayerSet(Of CymeFenCoreLogEvaluation, CymeFenCoreLogLayer)
+    Implements CymeFenCoreLog
+
+    Private mLayers As ICollectItems(Of CymeFenCoreLogLayer) = Nothing
+
+    Protected Overrides Sub InitializeCreateNewItemDefaultProperties()
+        MyBase.InitializeCreateNewItemDefaultProperties()
+    End Sub
+
+    Protected Overrides Sub DeleteThisLayer(Layer As CymeFenLayer)
+        Me.LayersCollection.Delete(Layer, True)
+    End Sub
+
+    Public Overrides Function ToString() As String
+        Return Me.Name
+    End Function
+
+    Protected Overrides Sub PatternCalculation(Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), Scenario As CymeFenLayerSet, Pattern As pcToolsCore.CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+
+    End Sub
+
+    Protected Overrides Sub OnSYS_DirtyChange(OldDirty As Boolean, NewDirty As Boolean)
+
+    End Sub
+
+    Protected ReadOnly Overrides Property OrderedLayerMembers As IEnumerable(Of CymeFenCoreLogLayer)
+        Get
+            Return Me.All_Layers
+        End Get
+    End Property
+
+    Public ReadOnly Property All_Layers As IEnumerable(Of CymeFenCoreLogLayer) Implements CymeFenCoreLog.All_Layers
+        Get
+            ' Sorted ascending by RelativeLayerNumber. OrderBy is stable, so layers with the
+            ' same number keep their collection order.
+            Return Me.LayersCollection.Members.OrderBy(Function(x) x.RelativeLayerNumber)
+        End Get
+    End Property
+
+    Public ReadOnly Property LayersCollection As ICollectItems(Of CymeFenCoreLogLayer) Implements CymeFenCoreLog.LayersCollection
+        Get
+            If mLayers Is Nothing Then mLayers = New CoreLogLayers(Me, Me.DataAdapter)
+            Return mLayers
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property Layer(UID_Layer As String) As CymeFenLayer
+        Get
+            Return Me.LayersCollection.Item(UID_Layer)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' True only when the top layer, in RelativeLayerNumber order, is a Mat layer. With no
+    ''' layers it is False.
+    ''' </summary>
+    Protected Overrides ReadOnly Property IsMat As Boolean
+        Get
+            Dim firstLayer As pcToolsCore.CymeFenLayer = Me.OrderedLayerMembers.FirstOrDefault
+            If firstLayer Is Nothing Then Return False
+
+            Return firstLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Mat
+        End Get
+    End Property
+
+    Public Overrides Sub Delete()
+        ' Deletion goes through the owning evaluation's collection, so the core log leaves
+        ' that list as well.
+        Me.Owner.CoreLogs.Delete(Me, True)
+    End Sub
+
+    Public Overrides Sub Layers_Clear()
+        Me.LayersCollection.Clear()
+    End Sub
+
+    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UnAssigned) As CymeFenLayer
+        Return Me.LayersCollection.AddNewItem("", True)
+    End Function
+
+
+    Protected Overrides Sub RemoveItem(Layer As pcToolsCore.CymeFenLayer)
+        Me.LayersCollection.Delete(Layer, True)
+    End Sub
+
+
+End Class
+
+Public Class CoreLogLayers
+    Inherits pc07.ORMappingLight.Layers(Of CoreLogLayer, CymeFenCoreLogLayer, CymeFenCoreLog)
+
+    Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
+        MyBase.New(Owner, DataAdapter, "")
+    End Sub
+
+End Class
+
+Public Class CoreLogLayer
+    Inherits pc07.ORMappingLight.Layer(Of CymeFenCoreLog)
+    Implements CymeFenCoreLogLayer
+
+End Class
+
+Public Interface CymeFenCoreLog
+    Inherits IHaveIdentity, pcToolsCore.CymeFenLayerSet, SMS04AddIn.ORMapping.IHaveLayersThatCanReadWriteXML
+
+    ReadOnly Property All_Layers As IEnumerable(Of CymeFenCoreLogLayer)
+    ReadOnly Property LayersCollection As ICollectItems(Of CymeFenCoreLogLayer)
+
+End Interface
+
+Public Interface CymeFenCoreLogEvaluation
+    Inherits IHaveIdentity, SMS04AddIn.ORMapping.ISaveChanges, SMS04AddIn.ORMapping.IHaveCommonEvaluationFields, pcToolsCore.IHaveFDR, pcToolsCore.IAmAnEvaluation
+
+    ReadOnly Property All As IEnumerable(Of CymeFenCoreLog)
+    ReadOnly Property CoreLogs As ICollectItems(Of CymeFenCoreLog)
+
+End Interface

@@ -1,0 +1,9 @@
+Imports SMS04.ApplicationAddIns
+
+''' <summary>
+''' Controls are declared in the designer partial. Behaviour is attached by EditVehiclesFormBinding.
+''' </summary>
+Friend Class EditVehiclesForm
+
+
+End Class

@@ -1,0 +1,13 @@
+Imports pcToolsCore.StaticLibraryTypes
+
+Namespace pcToolsCore
+    ''' <summary>
+    ''' TrafficArea and UID_TrafficArea are both settable; AllowedTrafficArea is read-only.
+    ''' </summary>
+    Public Interface IHaveTrafficArea
+        Property UID_TrafficArea As String
+        Property TrafficArea As CymeFenTrafficAreaType
+        ReadOnly Property AllowedTrafficArea As IEnumerable(Of CymeFenTrafficAreaType)
+    End Interface
+
+End Namespace

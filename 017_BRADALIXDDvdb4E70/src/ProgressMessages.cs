@@ -1,0 +1,8 @@
+using BRADALIX.DD.Common;
+
+namespace BRADALIX.DD.vdb4E70
+{
+    public abstract class ProgressMessages : IRaiseProgressMessages
+    {
+    }
+}
