@@ -20,6 +20,15 @@ Namespace ApplicationAddIns
 #Region "Common properties"
         Dim WithEvents mHost As IHostDesktopAddIns
         Dim mDataPortal As IHaveSMSData
+
+        Public Interface IHaveADataPortal
+            ReadOnly Property DataPortal As IHaveSMSData
+        End Interface
+
+        Protected MustOverride ReadOnly Property Name() As String
+        Protected MustOverride ReadOnly Property Description() As String
+        Protected MustOverride ReadOnly Property Publisher() As String
+        Protected MustOverride ReadOnly Property SupportURL() As String
 #End Region
 
         Private mAddInUniqueID As String
@@ -928,7 +937,7 @@ Namespace ApplicationAddIns
             BumpMultipleBlanks = S
         End Function
 
-        Protected ReadOnly Property DataPortal As IHaveSMSData
+        Protected ReadOnly Property DataPortal As IHaveSMSData Implements IHaveADataPortal.DataPortal
             Get
                 Return mDataPortal
             End Get

@@ -9,5 +9,9 @@ Namespace ApplicationAddIns
         Protected Sub New()
         End Sub
 
+        Public MustOverride Sub OnFileOpened() Implements IAmAnAddInExtension.OnFileOpened
+        Public MustOverride Sub OnUnitSystemChange(ByVal NewSystemName As String) Implements IAmAnAddInExtension.OnUnitSystemChange
+        Public MustOverride Sub OnUserFocusChanged(ByVal ClassUniqueID As String, ByVal ItemUniqueID As String, ByVal UserText As String) Implements IAmAnAddInExtension.OnUserFocusChanged
+
     End Class
 End Namespace

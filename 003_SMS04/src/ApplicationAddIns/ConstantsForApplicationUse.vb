@@ -466,7 +466,7 @@ End Class
 ''' Tracks loaded add-ins keyed by full type name, ignoring case, with one entry per type.
 ''' </summary>
 Public Class AddInsLoaded
-    Implements Actions.IManageAddInsLoaded
+    Implements IManageAddInsLoaded
 
     Private mAddInsLoaded As New Generic.Dictionary(Of String, IAmAnAddin)(System.StringComparer.CurrentCultureIgnoreCase)
 
@@ -477,7 +477,7 @@ Public Class AddInsLoaded
         End Get
     End Property
 
-    Public Sub Shutdown(ByVal FullTypeName As String) Implements Actions.IManageAddInsLoaded.Shutdown
+    Public Sub Shutdown(ByVal FullTypeName As String) Implements IManageAddInsLoaded.Shutdown
         If mAddInsLoaded.ContainsKey(FullTypeName) Then
             ' Shutdown runs before removal, so if it throws, the entry stays in the list.
             mAddInsLoaded(FullTypeName).Shutdown()
@@ -486,7 +486,7 @@ Public Class AddInsLoaded
 
     End Sub
 
-    Public Sub Shutdown() Implements Actions.IManageAddInsLoaded.Shutdown
+    Public Sub Shutdown() Implements IManageAddInsLoaded.Shutdown
         For Each AnAddIn As IAmAnAddin In mAddInsLoaded.Values
             ' If any Shutdown throws, the remaining add-ins are not shut down and the list is not
             ' cleared.
@@ -495,13 +495,13 @@ Public Class AddInsLoaded
         mAddInsLoaded.Clear()
     End Sub
 
-    Public Sub FileOpened(ByVal CurrentInventoryIsReadWrite As Boolean) Implements Actions.IManageAddInsLoaded.FileOpened
+    Public Sub FileOpened(ByVal CurrentInventoryIsReadWrite As Boolean) Implements IManageAddInsLoaded.FileOpened
         For Each AnAddIn As IAmAnAddin In mAddInsLoaded.Values
             AnAddIn.FileOpened(CurrentInventoryIsReadWrite)
         Next
     End Sub
 
-    Public Sub AddInLoaded(ByVal AddIn As IAmAnAddin, ByVal Host As IHostDesktopAddIns, ByVal DataPortal As IHaveSMSData) Implements Actions.IManageAddInsLoaded.AddInLoaded
+    Public Sub AddInLoaded(ByVal AddIn As IAmAnAddin, ByVal Host As IHostDesktopAddIns, ByVal DataPortal As IHaveSMSData) Implements IManageAddInsLoaded.AddInLoaded
         ' The add-in is recorded before its AddInLoaded runs, so it can already be found by type
         ' name during that callback.
         AddInLoaded(AddIn)
@@ -509,7 +509,7 @@ Public Class AddInsLoaded
 
     End Sub
 
-    Public Sub AddInLoaded(ByVal AddIn As IAmAnAddin) Implements Actions.IManageAddInsLoaded.AddInLoaded
+    Public Sub AddInLoaded(ByVal AddIn As IAmAnAddin) Implements IManageAddInsLoaded.AddInLoaded
         Dim key As String = AddIn.GetType.FullName
         ' Adding a second instance of the same type replaces the first in the list. The earlier
         ' instance is not shut down here.
@@ -517,7 +517,7 @@ Public Class AddInsLoaded
 
     End Sub
 
-    Public Function GetAddInPointerByFullTypeName(ByVal FullTypeName As String) As IAmAnAddin Implements Actions.IManageAddInsLoaded.GetAddInPointerByFullTypeName
+    Public Function GetAddInPointerByFullTypeName(ByVal FullTypeName As String) As IAmAnAddin Implements IManageAddInsLoaded.GetAddInPointerByFullTypeName
         If mAddInsLoaded.ContainsKey(FullTypeName) Then
             Return mAddInsLoaded(FullTypeName)
         Else

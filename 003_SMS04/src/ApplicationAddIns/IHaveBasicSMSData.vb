@@ -20,6 +20,7 @@ Namespace ApplicationAddIns
         Sub Shutdown()
         Function AvailableInventoryDatasets() As ListItemMembers
         Function CurrentInventoryUID() As String
+        ReadOnly Property CurrentUserVisibleDatasetName() As String
 
     End Interface
 End Namespace

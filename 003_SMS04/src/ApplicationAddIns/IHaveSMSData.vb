@@ -52,6 +52,9 @@ Namespace ApplicationAddIns
         'Passes a database table row UID of the stringvalue table to the Data Portal.  Upon return the data portal will have replaced
         'the RowUID with the actual string.
         Function DecodeAddInData(ByVal stringToDecode As String) As String
+        ReadOnly Property Selections() As IManageSelections
+        ReadOnly Property ConnectionString() As String
+        Property ConfigurationPreferences(ByVal Name As String) As String
 
     End Interface
 
@@ -72,6 +75,7 @@ Namespace ApplicationAddIns
         'In the Old VB6 GUI, editing these numbers was more complex than it needed to be and was fundamentally interwoven into the regular
         'data object.  In NBSI DP All information tabularity has been removed from the classes.
         ReadOnly Property SystemTables() As SystemTableType
+        ReadOnly Property TimeSeriesData() As SeriesDataType
 
     End Interface
 End Namespace

@@ -21,6 +21,8 @@ Namespace ApplicationAddIns
                                             ) As DataManagement.IManageDatasetCollections
 
         Function GetRealPropertyData() As DataSet
+        ReadOnly Property ConditionMeasureExists(ByVal MeasureUniqueID As String) As Boolean
+        ReadOnly Property ConditionCategories(Optional ByVal MeasureUniqueID As String = "PCI") As DataSet
 
         Class SpecialDatasets
             Public Const DefaultLoadDefectCriteria As String = "DefaultLoadDefectCriteria"

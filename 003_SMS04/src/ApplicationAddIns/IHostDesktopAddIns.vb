@@ -261,7 +261,7 @@ Namespace ApplicationAddIns
             Public Const BatchImport As String = "BatchImport"
         End Class
 
-        Sub RegisterGIS_Tool_Item(ByVal Action As CymeFenGISClickAction)
+        Sub RegisterGIS_Tool_Item(ByVal Action As IAmAGISClickAction)
         Sub RegisterGIS_Marker_Source(ByVal SelectionClassUniqueID As String, ByVal FontColor As System.Drawing.Color, ByVal FillColor As System.Drawing.Color, ByVal PointStyle As PointStyles, ByVal FillStyle As FillStyles, ByVal DataSource As IManageGISMarkers)
         Sub ReqestGIS_Marker_Refresh(ByVal DataSource As IManageGISMarkers, Optional ByVal ForceOpen As Boolean = False)
 

@@ -1,5 +1,5 @@
 Imports SMS04
-Namespace Global.BRADALIX
+Namespace Global.SMS04
 ''' <summary>
 ''' Converts between the English force units (Starting, kips, PoundForce) and the metric ones
 ''' (MegaNewton to MilliNewton). Starting is named kilogram-force by Name and Symbol.

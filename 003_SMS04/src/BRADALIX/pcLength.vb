@@ -1,5 +1,5 @@
 Imports SMS04
-Namespace Global.BRADALIX
+Namespace Global.SMS04
 ''' <summary>
 ''' Converts lengths. The English group is Starting (feet), Inch, Mil, MileStatute and Yard; the
 ''' metric group is Kilometer to Micrometer. Meters are the base between the two groups.

@@ -1,5 +1,5 @@
 Imports SMS04
-Namespace Global.BRADALIX
+Namespace Global.SMS04
 ''' <summary>
 ''' Converts mass. The English group is Starting (ounce), PoundAvoirdupois, TonMetric and TonShort;
 ''' the metric group is Kilogram, Gram and Milligram. Grams are the base between the two groups.

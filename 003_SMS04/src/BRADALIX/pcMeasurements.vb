@@ -1,5 +1,5 @@
 Imports SMS04
-Namespace Global.BRADALIX
+Namespace Global.SMS04
 Public Module Main
     ''' <summary>
     ''' One instance is created when the module is first used and is shared by every caller for the

@@ -59,6 +59,14 @@ Namespace DW.DeskTop
         Sub Insert(ByVal Index As Integer, ByVal Item As CymeFenUserSelectableItem)
     End Interface
 
+    Public Interface CymeFenUserSelectableActionItem
+        Inherits CymeFenUserSelectableItem, IHaveADomainWorkFlowIdentity
+    End Interface
+
+    Public Interface IListActivityGroupDescriptors
+        Inherits IEnumerable(Of IDescribeAnActivityGroup)
+    End Interface
+
     Public Interface IDescribeAnActivityGroup
         Inherits ApplicationAddIns.IHaveIdentity
         ReadOnly Property Items() As IListUserSelectableItems

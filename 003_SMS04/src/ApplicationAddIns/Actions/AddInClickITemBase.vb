@@ -135,7 +135,7 @@ Public MustInherit Class AddInClickITemBase
         End Get
     End Property
 
-    Protected ReadOnly Property UniqueID() As String
+    Protected ReadOnly Property UniqueID() As String Implements IHaveIdentity.UniqueID
         Get
             Return mUniqueID
         End Get

@@ -130,6 +130,9 @@ Partial Public MustInherit Class DatasetCollection
         Return Create(AddTables(New DataSet), Name)
     End Function
 
+    Protected MustOverride Function Create(ByVal DS As DataSet, ByVal Name As String) As String
+    Protected MustOverride ReadOnly Property ExistingAddInRows As DataSet
+
     Private Function CreateString(ByVal Name As String) As String Implements IManageDatasetCollections.Create
         Return [Create](Name)
     End Function
@@ -719,6 +722,9 @@ End Class
 
 Public MustInherit Class PersistentDatasetManager
     Implements IManagePersistentDatasets
+    Protected MustOverride ReadOnly Property DatasetExists() As Boolean Implements IManagePersistentDatasets.DatasetExists
+    Protected MustOverride Sub Save(ByVal DS As DataSet) Implements IManagePersistentDatasets.Save
+    Protected MustOverride Function Open() As DataSet Implements IManagePersistentDatasets.Open
 
 End Class
 

@@ -232,6 +232,7 @@ Namespace ApplicationAddIns.GIS
             PresetRenderer
         End Enum
         Function Clone(ByVal KeyFieldName As String, ByVal Name As String) As IDescribeGISThemeData
+        ReadOnly Property Annotations() As IList(Of IAmAGISReportAnnotation)
     End Interface
 
     Public Interface IManageGISMarkers

@@ -213,7 +213,7 @@ Public Class GISThemeData
     ''' <summary>
     ''' Never Nothing, because the list is created with the instance. Callers add to it directly.
     ''' </summary>
-    Protected ReadOnly Property Annotations() As IList(Of IAmAGISReportAnnotation)
+    Protected ReadOnly Property Annotations() As IList(Of IAmAGISReportAnnotation) Implements IDescribeGISThemeData.Annotations
         Get
             Return mAnnotations
         End Get

@@ -17,6 +17,9 @@ End Namespace
 
 Namespace DW.User
 
+    Public MustInherit Class ReflectionViewDescriptor
+    End Class
+
     Public Interface CymeFenResponsesProxy
         ReadOnly Property Item() As DW.Identities.CymeFenStructuredIdentity
         ''' <summary>

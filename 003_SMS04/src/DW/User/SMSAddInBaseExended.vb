@@ -125,7 +125,7 @@ Public MustInherit Class SMSAddInBaseExended
 
 
 #End Region
-    Public Sub HostForm(f As Object, ViewUniqueID As String)
+    Public Sub HostForm(f As Object, ViewUniqueID As String) Implements IAmAnAddInController.HostForm
         Host.HostThisView(f, ViewUniqueID, DataPortal, True)
     End Sub
 
@@ -281,6 +281,38 @@ Public MustInherit Class SMSAddInBaseExended
     End Function
 
 
+    Private Function Add1(Optional BranchID As String = "", Optional BranchName As String = "", Optional BranchUseUID As String = "ROADWAY") As String Implements IManageBranches.Add
+        Return ExtendedInventoryMethods.CreateNewBranch(CurrentUID, BranchID, BranchName, BranchUseUID, True)
+    End Function
+
+    Private Function Add2() As String Implements IManageSections.Add
+        Return ExtendedInventoryMethods.CreateNewSection(CurrentUID, CurrentUID1)
+    End Function
+
+    Private Sub EditCurrent(ByRef ChangesMade As Boolean) Implements IManageNetworks.EditCurrent
+        EditNetwork(CurrentUID, ChangesMade)
+    End Sub
+
+    Private Sub EditCurrent1(ByRef ChangesMade As Boolean) Implements IManageBranches.EditCurrent
+        EditBranch(CurrentUID1, ChangesMade)
+    End Sub
+
+    Private Sub EditCurrent2(ByRef ChangesMade As Boolean) Implements IManageSections.EditCurrent
+        EditSection(CurrentUID2, ChangesMade)
+    End Sub
+
+    Private Sub DeleteCurrent(ByRef ChangesMade As Boolean) Implements IManageNetworks.DeleteCurrent
+        DeleteNetwork(CurrentUID, ChangesMade)
+    End Sub
+
+    Private Sub DeleteCurrent1(ByRef ChangesMade As Boolean) Implements IManageBranches.DeleteCurrent
+        DeleteBranch(CurrentUID1, ChangesMade)
+    End Sub
+
+    Private Sub DeleteCurrent2(ByRef ChangesMade As Boolean) Implements IManageSections.DeleteCurrent
+        DeleteSection(CurrentUID2, ChangesMade)
+    End Sub
+
     Private Function NetworkID(UID_Network As String) As String Implements IManageNetworks.NetworkID
         Return GetItemID("Network", "UID_NUniqueID", "NetworkID", UID_Network)
     End Function
@@ -352,6 +384,11 @@ Public MustInherit Class SMSAddInBaseExended
     End Function
     Private Function PIDs1() As IDictionary(Of String, String) Implements CymeFenLightWeightPavementInventory.PIDs
         Return PIDs()
+    End Function
+    Private Function PID(SectionUniqueID As String) As String Implements CymeFenLightWeightPavementInventory.PID
+        Dim PIDsList = PIDs()
+        If PIDsList.ContainsKey(SectionUniqueID) Then Return PIDsList(SectionUniqueID)
+        Return ""
     End Function
 
     ''' <summary>

@@ -59,6 +59,19 @@ Namespace ApplicationAddIns.Standalone.DataManagement
             End Set
         End Property
 
+        ''' <summary>
+        ''' Kept as the enum's number under the same "DatabaseType" key; an unset key reads as JET.
+        ''' </summary>
+        Private Property IManageStandaloneAddInUserPreferences_dbType As IManageUpdatableAddInDataForStandaloneAddIns.DatabaseType Implements IManageStandaloneAddInUserPreferences.dbType
+            Get
+                Return CType(Val(Preference(ModulePreferences.dbType)), IManageUpdatableAddInDataForStandaloneAddIns.DatabaseType)
+            End Get
+
+            Set(ByVal Value As IManageUpdatableAddInDataForStandaloneAddIns.DatabaseType)
+                Preference(ModulePreferences.dbType) = CInt(Value).ToString
+            End Set
+        End Property
+
         Private Property IManageStandaloneAddInUserPreferences_dbConnectString As String Implements IManageStandaloneAddInUserPreferences.dbConnectString
             Get
                 Return Preference(ModulePreferences.dbConnectString)

@@ -94,7 +94,7 @@ Namespace ApplicationAddIns.Standalone.DataManagement
             mDB = Nothing
         End Sub
 
-        Protected Overridable ReadOnly Property CurrentUserVisibleDatasetName() As String
+        Protected Overridable ReadOnly Property CurrentUserVisibleDatasetName() As String Implements IHaveBasicSMSData.CurrentUserVisibleDatasetName
             Get
                 ' The base class has no visible dataset and returns an empty string. Subclasses
                 ' override this.
@@ -160,7 +160,7 @@ Namespace ApplicationAddIns.Standalone.DataManagement
 
             End Property
 
-            Private ReadOnly Property ItemByClassUID(ByVal ClassUID As String, ByVal UID_Site As String, ByVal NameType As IManageDatasetCollections.CollectionNameTypes, Optional ByVal Owner_1 As String = "", Optional ByVal Owner_2 As String = "", Optional ByVal Owner_3 As String = "", Optional ByVal Owner_4 As String = "") As IManageDatasetCollections Implements IHaveInventoryAndSeriesAddInData.Item
+            Private ReadOnly Property ItemByClassUID(ByVal ClassUID As String, ByVal UID_Site As String, ByVal NameType As IManageDatasetCollections.CollectionNameTypes, Optional ByVal Owner_1 As String = "", Optional ByVal Owner_2 As String = "", Optional ByVal Owner_3 As String = "", Optional ByVal Owner_4 As String = "") As IManageDatasetCollections Implements IHaveInventoryAndSeriesAddInData.DatasetCollection
                 Get
                     ' A new collection is built on each access, with this object as its data
                     ' source, so no state carries over between calls.
@@ -269,7 +269,7 @@ Namespace ApplicationAddIns.Standalone.DataManagement
                 End Get
             End Property
 
-            Protected Overridable ReadOnly Property ConditionMeasureExists(ByVal MeasureUniqueID As String) As Boolean
+            Protected Overridable ReadOnly Property ConditionMeasureExists(ByVal MeasureUniqueID As String) As Boolean Implements IHaveSystemTableAddInData.ConditionMeasureExists
                 Get
                     ' This forwards to the built-in data, so it needs BuiltinAddInData to be
                     ' non-null.
@@ -336,7 +336,7 @@ Namespace ApplicationAddIns.Standalone.DataManagement
                 Return mAddInManager.ItemData(RowUID, Owner_1, Owner_2, Owner_3, Owner_4)
             End Function
 
-            Private ReadOnly Property ItemByClassUID(ByVal ClassUID As String, ByVal NameType As IManageDatasetCollections.CollectionNameTypes, Optional ByVal Owner_1 As String = "", Optional ByVal Owner_2 As String = "", Optional ByVal Owner_3 As String = "", Optional ByVal Owner_4 As String = "") As IManageDatasetCollections Implements IHaveSystemTableAddInData.Item
+            Private ReadOnly Property ItemByClassUID(ByVal ClassUID As String, ByVal NameType As IManageDatasetCollections.CollectionNameTypes, Optional ByVal Owner_1 As String = "", Optional ByVal Owner_2 As String = "", Optional ByVal Owner_3 As String = "", Optional ByVal Owner_4 As String = "") As IManageDatasetCollections Implements IHaveSystemTableAddInData.DatasetCollection
                 Get
                     ' Same as the inventory Item, but without a site. A new collection is built on
                     ' every access, over this object.
@@ -344,7 +344,7 @@ Namespace ApplicationAddIns.Standalone.DataManagement
                 End Get
             End Property
 
-            Protected ReadOnly Property ConditionCategories(Optional ByVal MeasureUniqueID As String = "PCI") As DataSet
+            Protected ReadOnly Property ConditionCategories(Optional ByVal MeasureUniqueID As String = "PCI") As DataSet Implements IHaveSystemTableAddInData.ConditionCategories
                 Get
                     ' Single quotes in the measure ID are doubled before the value is placed in
                     ' the literal, so "A'B" becomes 'A''B'. The default ID is "PCI".

@@ -12,8 +12,10 @@ Namespace ApplicationAddIns.Standalone.DataManagement
 ''' then. In the Debug configuration the debugger steps over this class.
 ''' </summary>
 <System.Diagnostics.DebuggerStepThroughAttribute()> 
-#End If
 Public NotInheritable Class StandaloneAddInDataManagerDatabase
+#Else
+Public NotInheritable Class StandaloneAddInDataManagerDatabase
+#End If
     Implements IManageUpdatableAddInDataForStandaloneAddIns
     Implements IManageSelections
 
@@ -215,7 +217,7 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
         End Set
     End Property
 
-    Protected Property CurrentNetworkUniqueID() As String
+    Protected Property CurrentNetworkUniqueID() As String Implements IManageSelections.CurrentNetworkUniqueID
         Get
             Return CurrentSelection("Network")
         End Get
@@ -224,7 +226,7 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
         End Set
     End Property
 
-    Protected Property CurrentBranchUniqueID() As String
+    Protected Property CurrentBranchUniqueID() As String Implements IManageSelections.CurrentBranchUniqueID
         Get
             Return CurrentSelection("Branch")
         End Get
@@ -233,7 +235,7 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
         End Set
     End Property
 
-    Protected Property CurrentSectionUniqueID() As String
+    Protected Property CurrentSectionUniqueID() As String Implements IManageSelections.CurrentSectionUniqueID
         Get
             Return CurrentSelection("Section")
         End Get

@@ -9,8 +9,10 @@ Namespace ApplicationAddIns.Standalone.DataManagement
 ''' tables directly. Every member that calls ThrowException fails until a subclass overrides it.
 ''' </summary>
 <System.Diagnostics.DebuggerStepThroughAttribute()> 
-#End If
 Public Class StandalonePersistence
+#Else
+Public Class StandalonePersistence
+#End If
     Inherits StandaloneAddInDataManager
     Implements IHaveSMSData, IHaveSMSData(Of IProvideSystemTableData, IProvidePavementData, IProvideTimeSeriesData), IProvidePavementData, IProvideSystemTableData, IProvideTimeSeriesData
 
@@ -27,7 +29,7 @@ Public Class StandalonePersistence
         mDB = DB
     End Sub
 
-    Protected Overridable ReadOnly Property ConnectionString() As String
+    Protected Overridable ReadOnly Property ConnectionString() As String Implements IHaveSMSData.ConnectionString
         Get
             Return mDB.ConnectionString
         End Get
@@ -80,7 +82,7 @@ Public Class StandalonePersistence
     End Function
 
 
-    Protected ReadOnly Property Selections() As IManageSelections
+    Protected ReadOnly Property Selections() As IManageSelections Implements IHaveSMSData.Selections
         Get
             Return mSelections
         End Get
