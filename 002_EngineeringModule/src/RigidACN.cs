@@ -1884,7 +1884,7 @@ namespace EngineeringModule
 		}
 
 
-		private static double Bessj0(double x)
+		internal static double Bessj0(double x)
 		{
 			double result = 0.0;
 
@@ -1922,7 +1922,7 @@ namespace EngineeringModule
 		}
 
 
-		private static double Bessj1(double x)
+		internal static double Bessj1(double x)
 		{
 			double result = 0.0;
 

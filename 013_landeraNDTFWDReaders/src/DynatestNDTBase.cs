@@ -1,6 +1,6 @@
 using System;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// Shared base for the Dynatest-style FWD layouts, adding nothing to ParserBase.

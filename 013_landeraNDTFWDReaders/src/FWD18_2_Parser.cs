@@ -1,7 +1,7 @@
 using System;
 using System.IO;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     public class FWD18_2_Parser : DynatestNDTBase
     {

@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// A station owns its drops; newNDTDrop and DeleteNDTDrop are the ways to add or remove them,

@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// A test reaches its stations through TestStations, which link each station by

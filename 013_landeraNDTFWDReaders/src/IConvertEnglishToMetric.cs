@@ -1,4 +1,4 @@
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// Converts imperial readings to the metric units used elsewhere, one value at a time.

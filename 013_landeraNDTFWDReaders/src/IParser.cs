@@ -1,4 +1,4 @@
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// Parsers are tried by Priority, and CanParse receives the first line already in upper case.

@@ -2,7 +2,7 @@ using System;
 using System.Linq;
 using System.IO;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// Detects files whose first line contains "M5". Parsing this layout produces no records.

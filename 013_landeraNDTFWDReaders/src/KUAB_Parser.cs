@@ -4,11 +4,11 @@ using System.Linq;
 using System.IO;
 using System.Text.RegularExpressions;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     public class KUAB_Parser : ParserBase
     {
-        public KUAB_Parser(IConvertEnglishToMetric Converter) : base("KUAB", ParserBase.parserPriority.Low, Converter) { }
+        public KUAB_Parser(IConvertEnglishToMetric Converter) : base("KUAB", parserPriority.Low, Converter) { }
         public override IParser clone() { return new KUAB_Parser(Converter); }
 
         public override bool CanParse(string UCaseFirstLine) { return UCaseFirstLine.Contains("IKUAB") | UCaseFirstLine.Contains("IFWD DATA FILE"); }

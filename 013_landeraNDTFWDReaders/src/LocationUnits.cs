@@ -1,4 +1,4 @@
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// Values are explicit and not contiguous: Miles, MilesExt and MilesFeet follow yards as 7, 8

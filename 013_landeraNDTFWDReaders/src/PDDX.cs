@@ -2,13 +2,13 @@ using System;
 using System.Collections.Generic;
 using System.IO;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     public class PDDX : ParserBase
     {
         #region Misc Constructors, Class Properties, and Class Methods
 
-        public PDDX(IConvertEnglishToMetric Converter) : base("PDDX", ParserBase.parserPriority.Low, Converter)
+        public PDDX(IConvertEnglishToMetric Converter) : base("PDDX", parserPriority.Low, Converter)
         { }
         public override IParser clone() { return new PDDX(Converter); }
         public override bool CanParse(string UCaseFirstLine) { return UCaseFirstLine.Contains("[Pavement Deflection Data Exchange File]".ToUpper()); }

@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// The units a distance may be expressed in: millimetres or inches.

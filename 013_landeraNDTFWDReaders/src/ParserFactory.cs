@@ -2,7 +2,7 @@ using System;
 
 using System.Collections.Generic;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     public class ParserFactory
     {
@@ -29,13 +29,13 @@ namespace landera.NDT_FWD_Readers
             if (Converter == null) { throw new Exception("IConvertEnglishToMetric Converter  Required"); }
             // Within one priority level, parsers are tried in the order added here. Reordering
             // these calls changes which reader wins when two accept the same first line.
-            AddParser(new FWD18_2_Parser(_Converter: Converter));
-            AddParser(new FWD18_3_Parser(_Converter: Converter));
-            AddParser(new FWD18_4_Parser(_Converter: Converter));
-            AddParser(new KUAB_Parser(_Converter: Converter));
-            AddParser(new PDDX(_Converter: Converter));
+            AddParser(new FWD18_2_Parser(Converter: Converter));
+            AddParser(new FWD18_3_Parser(Converter: Converter));
+            AddParser(new FWD18_4_Parser(Converter: Converter));
+            AddParser(new KUAB_Parser(Converter: Converter));
+            AddParser(new PDDX(Converter: Converter));
 
-            AddParser(new JILS_Parser(_Converter: Converter));
+            AddParser(new JILS_Parser(Converter: Converter));
 
 
 

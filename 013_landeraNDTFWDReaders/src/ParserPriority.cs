@@ -1,4 +1,4 @@
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// hight priority for PlainText to exclude any other format

@@ -1,4 +1,4 @@
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     /// <summary>
     /// unita' sforzo applicato alla piastra (kPa, psi)

@@ -1,7 +1,7 @@
 using System;
 using System.Linq;
 
-namespace landera.NDT_FWD_Readers
+namespace pc07.NDT_FWD_Readers
 {
     public static class StringExtension
     {

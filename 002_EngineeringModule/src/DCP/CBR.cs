@@ -32,7 +32,7 @@ namespace EngineeringModule.DCP
             Double HammerFactor;
 
 
-            if (HammerType == Hammer.Types.Lb8)
+            if (HammerType == Hammer.Types.Large)
             {
                 HammerFactor = 1.0;
             }

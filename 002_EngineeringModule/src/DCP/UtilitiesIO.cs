@@ -27,7 +27,7 @@ namespace EngineeringModule.DCP
             return ParseFile(Name, lines, _Parser, Factory);
         }
 
-        public static IAmADCPTest ParseFile(string Name, IList<string> lines, EngineeringModule.IO.IParser parser, ICreateTestsAndLayerSets Factory)
+        public static IAmADCPTest ParseFile(string Name, IList<string> lines, IParser parser, ICreateTestsAndLayerSets Factory)
         {
             // Returns null when the parser rejects the lines or when parsing produces no test.
             if (parser.CanParse(lines))

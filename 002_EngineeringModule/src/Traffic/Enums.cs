@@ -42,7 +42,8 @@ namespace EngineeringModule.Traffic
         A = 0,
         B = 1,
         C = 2,
-        D = 3
+        D = 3,
+        ONE_HUNDRED_PASS_LONGITUDINALLY = 4
     }
 
     public enum SubgradeCategory

@@ -791,7 +791,7 @@ namespace EngineeringModule.Traffic
 
                     ishape[j] = (int)atire.Shape;
 
-                    if (atire.Shape == Shape.Circle)
+                    if (atire.Shape == Shape.Ellipse)
                     {
                         if (fixTirePressTemp == 0)
                             ta[j] = Math.Sqrt(tl[j] / (tp[j] * pi * ratio));
@@ -858,7 +858,7 @@ namespace EngineeringModule.Traffic
 
                 ishape[j] = (int)atire.Shape;
 
-                if (atire.Shape == Shape.Circle)
+                if (atire.Shape == Shape.Ellipse)
                 {
                     if (fixTirePressTemp == 0)
                         ta[j] = Math.Sqrt(tl[j] / (tp[j] * pi * ratio));
@@ -952,7 +952,7 @@ namespace EngineeringModule.Traffic
 
                     ishape[j] = (int)atire.Shape;
 
-                    if (atire.Shape == Shape.Circle)
+                    if (atire.Shape == Shape.Ellipse)
                     {
                         if (fixTirePressTemp == 0)
                             ta[j] = Math.Sqrt(tl[j] / (tp[j] * pi * ratio));
@@ -1015,7 +1015,7 @@ namespace EngineeringModule.Traffic
 
                 ishape[j] = (int) atire.Shape;
 
-                if (atire.Shape == Shape.Circle)
+                if (atire.Shape == Shape.Ellipse)
                 {
                     if (fixTirePressTemp == 0)
                         ta[j] = Math.Sqrt(tl[j] / (tp[j] * pi * ratio));
@@ -1050,7 +1050,7 @@ namespace EngineeringModule.Traffic
         }
 
         [Obsolete("Sizes are obsolete and result from FORTRAN style arrays. please use Lists instead because they have a builtin size.")]
-        internal static double PassCoverageRatio(Vehicle myVehicle, double grossweight, FacilityType ifacilitytype, PavementType ipavementtype, double sigma, double thickness, double[] cpr1, double step)
+        internal static double PassCoverageRatio(IAmAnEMVehicle myVehicle, double grossweight, FacilityType ifacilitytype, PavementType ipavementtype, double sigma, double thickness, double[] cpr1, double step)
         {
             double pcr_min = 1.0E+38;
             double[] pcr = new double[201];
@@ -1131,7 +1131,7 @@ namespace EngineeringModule.Traffic
         }
 
         [Obsolete]
-        internal static double StdPassCoverageRatio(Vehicle myVehicle, FacilityType ifacilitytype, AirfieldTrafficArea itrafficarea, PavementType ipavementtype)
+        internal static double StdPassCoverageRatio(IAmAnEMVehicle myVehicle, FacilityType ifacilitytype, AirfieldTrafficArea itrafficarea, PavementType ipavementtype)
         {
             // The maximum vehicle load is used as gross weight. Thickness 0 leaves the print
             // widths unchanged.
@@ -1145,7 +1145,7 @@ namespace EngineeringModule.Traffic
         }
 
         [Obsolete]
-        internal static double PassCoverageRatioWanderwidth(Vehicle myVehicle, FacilityType ifacilitytype, int itrafficarea, PavementType ipavementtype, double wanderwidth)
+        internal static double PassCoverageRatioWanderwidth(IAmAnEMVehicle myVehicle, FacilityType ifacilitytype, int itrafficarea, PavementType ipavementtype, double wanderwidth)
         {
             double gw = myVehicle.MaxLoad; /* from the AC use the maximum gear weight as control gear weight */
             double thick = 0.0;	/* inch */

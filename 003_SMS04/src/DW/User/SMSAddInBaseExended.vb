@@ -298,7 +298,7 @@ Public MustInherit Class SMSAddInBaseExended
     End Sub
 
     Private Sub EditCurrent2(ByRef ChangesMade As Boolean) Implements IManageSections.EditCurrent
-        EditSection(CurrentUID2, ChangesMade)
+        EditSection(SectionCurrentUID, ChangesMade)
     End Sub
 
     Private Sub DeleteCurrent(ByRef ChangesMade As Boolean) Implements IManageNetworks.DeleteCurrent
@@ -310,7 +310,7 @@ Public MustInherit Class SMSAddInBaseExended
     End Sub
 
     Private Sub DeleteCurrent2(ByRef ChangesMade As Boolean) Implements IManageSections.DeleteCurrent
-        DeleteSection(CurrentUID2, ChangesMade)
+        DeleteSection(SectionCurrentUID, ChangesMade)
     End Sub
 
     Private Function NetworkID(UID_Network As String) As String Implements IManageNetworks.NetworkID
@@ -361,7 +361,7 @@ Public MustInherit Class SMSAddInBaseExended
         End Set
     End Property
 
-    Private Property CurrentUID2 As String Implements IManageSections.CurrentUID
+    Protected Property SectionCurrentUID As String Implements IManageSections.CurrentUID
         Get
             Return DataPortal.Selections.CurrentSectionUniqueID
         End Get
@@ -385,7 +385,7 @@ Public MustInherit Class SMSAddInBaseExended
     Private Function PIDs1() As IDictionary(Of String, String) Implements CymeFenLightWeightPavementInventory.PIDs
         Return PIDs()
     End Function
-    Private Function PID(SectionUniqueID As String) As String Implements CymeFenLightWeightPavementInventory.PID
+    Protected Function PID(SectionUniqueID As String) As String Implements CymeFenLightWeightPavementInventory.PID
         Dim PIDsList = PIDs()
         If PIDsList.ContainsKey(SectionUniqueID) Then Return PIDsList(SectionUniqueID)
         Return ""
