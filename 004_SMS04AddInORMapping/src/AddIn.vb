@@ -236,6 +236,12 @@ Public MustInherit Class AddIn
         End Get
     End Property
 
+    Private ReadOnly Property CymeFenDataContext_Inventory() As SMS04.DW.User.CymeFenLightWeightPavementInventory Implements CymeFenDataContext.Inventory
+        Get
+            Return Inventory
+        End Get
+    End Property
+
     Private ReadOnly Property DatabaseName() As String Implements CymeFenDataContext.DatabaseName
         Get
             Return DataPortal.CurrentUserVisibleDatasetName
@@ -433,7 +439,7 @@ Public MustInherit Class AddIn
         End Get
     End Property
 
-    Protected Property ConfigurationPreference(ByVal Name As String) As String
+    Protected Property ConfigurationPreference(ByVal Name As String) As String Implements IHaveSharedTools.ConfigurationPreference
         Get
             ' When this flag is False, reads return the default and writes are dropped without
             ' touching the database. It starts True in every new SessionState.
@@ -513,7 +519,7 @@ Public MustInherit Class AddIn
     ''' <returns>DataSet containing requested information</returns>
     ''' <remarks>Function filters out any characters introduced by the MultiLineSQL macro
     ''' used during development.</remarks>
-    Public Function OpenDataset(ByVal SQL As String) As Data.DataSet
+    Public Function OpenDataset(ByVal SQL As String) As Data.DataSet Implements IUpdateData.OpenDataset
         ' This matches the literal characters quote, space, ampersand, space, vbCrLf, space,
         ' ampersand, space, quote. It does not match a real line break, so actual CR/LF
         ' characters pass through unchanged.
@@ -548,7 +554,7 @@ Public MustInherit Class AddIn
 
     End Sub
 
-    Private Property PreferenceData(Name As String) As String Implements IUpdateData.PreferenceValue
+    Private Property PreferenceData(Name As String) As String Implements IUpdateData.Preference
         Get
             Return Preference(Name)
         End Get

@@ -51,6 +51,7 @@ Public Interface CymeFenDataContext
     ReadOnly Property UnitsText() As IManageUIUnitText
     ReadOnly Property SMS() As IHaveSharedTools
     ReadOnly Property Vehicles() As IManageVehicles
+    ReadOnly Property Inventory() As SMS04.DW.User.CymeFenLightWeightPavementInventory
 
     ''' <summary>
     ''' Key names that share names with the ContingencyMode and ErrorBlinkMode properties.

@@ -11,6 +11,25 @@ Public Interface CymeFenGearTire
     'converted from this readonly calculated value when tire is saved to database
     ReadOnly Property uCalculatedContactAreaForTire() As Double
 
+    Property IsNoseGearTire() As Boolean
+    Property X() As Length
+    Property Y() As Length
+    Property UseInAcn() As Boolean
+    Property UseInBeta() As Boolean
+    Property UseInEswl() As Boolean
+    Property UseInLed() As Boolean
+    Property UseInPcr() As Boolean
+    Property UseInStress() As Boolean
+    Property TireNumber() As Integer
+    Property FixType() As String
+    Property PercentLoad() As Double
+    Property PressureForTire() As Pressure
+    Property ContactAreaForTire() As Area
+    Property ShapeRatioForTire() As Double
+    Property ShapeType() As Integer
+    Property uX() As Double
+    Property uY() As Double
+
     Sub CopyFrom(source As CymeFenGearTire, bogieUIDMapping As Dictionary(Of String, String))
     ''' <summary>
     ''' In GearTire, deleting also renumbers the vehicle's remaining tires.

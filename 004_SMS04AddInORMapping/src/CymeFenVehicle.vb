@@ -8,6 +8,15 @@ Public Interface CymeFenVehicle
     Inherits IHaveIdentity, IHaveAName
 
     ReadOnly Property InitialCustomState() As Boolean
+    Property IsAircraft() As Boolean
+    Property IsCustom() As Boolean
+    Property StandardLoadValue() As Mass
+    Property MinimumLoadValue() As Mass
+    Property MaximumLoadValue() As Mass
+    Property SurfaceThicknessNumber() As String
+    Property BaseThicknessNumber() As String
+    ReadOnly Property GearTireList() As IEnumerable(Of CymeFenGearTire)
+    ReadOnly Property EvaluationPointList() As IEnumerable(Of IAmAnEvaluationPoint)
 
     Sub EvaluationPointEdited()
     Sub GearTireEdited()

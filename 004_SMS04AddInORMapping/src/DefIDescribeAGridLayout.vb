@@ -21,7 +21,7 @@ Public Class DefIDescribeAGridLayout
 		mColsFrozen = ColsFrozen
 	End Sub
 	Private mHeaderHeight As Integer
-	Protected Overridable Property HeaderHeight As Integer
+	Protected Overridable Property HeaderHeight As Integer Implements IDescribeAGridLayout.HeaderHeight
 		Get
 			Return mHeaderHeight
 		End Get
@@ -39,7 +39,7 @@ Public Class DefIDescribeAGridLayout
 	End Function
 
 	Private mFont As System.Drawing.Font
-	Protected Overridable Property Font As Font
+	Protected Overridable Property Font As Font Implements IDescribeAGridLayout.Font
 		Get
 			Return mFont
 		End Get
@@ -49,7 +49,7 @@ Public Class DefIDescribeAGridLayout
 	End Property
 
 	Private mHorizontalLineColor As Color
-	Protected Overridable Property HorizontalLineColor As Color
+	Protected Overridable Property HorizontalLineColor As Color Implements IDescribeAGridLayout.HorizontalLineColor
 		Get
 			Return mHorizontalLineColor
 		End Get
@@ -59,7 +59,7 @@ Public Class DefIDescribeAGridLayout
 	End Property
 
 	Private mRowHeight As Integer
-	Protected Overridable Property RowHeight As Integer
+	Protected Overridable Property RowHeight As Integer Implements IDescribeAGridLayout.RowHeight
 		Get
 			Return mRowHeight
 		End Get
@@ -69,7 +69,7 @@ Public Class DefIDescribeAGridLayout
 	End Property
 
 	Private mVerticalLineColor As Color
-	Protected Overridable Property VerticalLineColor As Color
+	Protected Overridable Property VerticalLineColor As Color Implements IDescribeAGridLayout.VerticalLineColor
 		Get
 			Return mVerticalLineColor
 		End Get
@@ -88,7 +88,7 @@ Public Class DefIDescribeAGridLayout
 		End Set
 	End Property
 	Private mColsFrozen As Integer
-	Protected Overridable Property ColsFrozen As Integer
+	Protected Overridable Property ColsFrozen As Integer Implements IDescribeAGridLayout.ColsFrozen
 		Get
 			Return mColsFrozen
 		End Get

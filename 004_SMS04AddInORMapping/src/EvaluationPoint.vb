@@ -58,7 +58,7 @@ Public Class EvaluationPoint
     ''' x coordinate
     ''' </summary>
     ''' <remarks>This is an aastm563 Length object</remarks>
-    Public Property X() As Length
+    Public Property X() As Length Implements IAmAnEvaluationPoint.X
         Get
             ' The column holds English units, so True marks the raw number as English.
             Return New Length(DoubleValue("xCoordinate", "X"), True)
@@ -73,7 +73,7 @@ Public Class EvaluationPoint
     ''' y coordinate
     ''' </summary>
     ''' <remarks>This is an aastm563 Length object</remarks>
-    Public Property Y() As Length
+    Public Property Y() As Length Implements IAmAnEvaluationPoint.Y
         Get
             Return New Length(DoubleValue("yCoordinate", "Y"), True)
         End Get
@@ -106,7 +106,7 @@ Public Class EvaluationPoint
     ''' <summary>
     ''' z Coordinate
     ''' </summary>
-    Public Property z() As Length
+    Public Property z() As Length Implements IAmAnEvaluationPoint.z
         Get
             Return New Length(DoubleValue("zCoordinate", "z"), True)
         End Get

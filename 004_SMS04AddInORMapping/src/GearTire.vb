@@ -39,7 +39,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property ContactAreaForTire() As Area
+    Public Property ContactAreaForTire() As Area Implements CymeFenGearTire.ContactAreaForTire
         Get
             ' True marks the stored value as English, which matches the setter writing
             ' EnglishValue.
@@ -50,7 +50,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property FixType() As String
+    Public Property FixType() As String Implements CymeFenGearTire.FixType
         Get
             Dim R As String
             ' The stored flag has only two states, so any FixType that is not pressure reads
@@ -73,7 +73,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property IsNoseGearTire() As Boolean
+    Public Property IsNoseGearTire() As Boolean Implements CymeFenGearTire.IsNoseGearTire
         Get
             Return BooleanValue("NoseGearTire", "IsNoseGearTire")
         End Get
@@ -91,7 +91,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property PercentLoad() As Double
+    Public Property PercentLoad() As Double Implements CymeFenGearTire.PercentLoad
         Get
             Return DoubleValue("PercentOfLoad", "PercentLoad")
         End Get
@@ -103,7 +103,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property PressureForTire() As Pressure
+    Public Property PressureForTire() As Pressure Implements CymeFenGearTire.PressureForTire
         Get
             Return New Pressure(DoubleValue("Pressure", "PressureForTire"), True)
         End Get
@@ -112,7 +112,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property ShapeRatioForTire() As Double
+    Public Property ShapeRatioForTire() As Double Implements CymeFenGearTire.ShapeRatioForTire
         Get
             Return DoubleValue("Shape", "ShapeRatioForTire")
         End Get
@@ -121,7 +121,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property ShapeType() As Integer
+    Public Property ShapeType() As Integer Implements CymeFenGearTire.ShapeType
         Get
             Return IntegerValue("ShapeType", "ShapeType")
         End Get
@@ -130,7 +130,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInAcn() As Boolean
+    Public Property UseInAcn() As Boolean Implements CymeFenGearTire.UseInAcn
         Get
             Return BooleanValue("UseForAcn", "UseInAcn")
         End Get
@@ -139,7 +139,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInBeta() As Boolean
+    Public Property UseInBeta() As Boolean Implements CymeFenGearTire.UseInBeta
         Get
             Return BooleanValue("UseForBeta", "UseInBeta")
         End Get
@@ -148,7 +148,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInEswl() As Boolean
+    Public Property UseInEswl() As Boolean Implements CymeFenGearTire.UseInEswl
         Get
             Return BooleanValue("UseForEswl", "UseInEswl")
         End Get
@@ -157,7 +157,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInLed() As Boolean
+    Public Property UseInLed() As Boolean Implements CymeFenGearTire.UseInLed
         Get
             Return BooleanValue("UseForLed", "UseInLed")
         End Get
@@ -166,7 +166,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInPcr() As Boolean
+    Public Property UseInPcr() As Boolean Implements CymeFenGearTire.UseInPcr
         Get
             Return BooleanValue("UseForPcr", "UseInPcr")
         End Get
@@ -175,7 +175,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInStress() As Boolean
+    Public Property UseInStress() As Boolean Implements CymeFenGearTire.UseInStress
         Get
             Return BooleanValue("UseForStress", "UseInStress")
         End Get
@@ -184,7 +184,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property X() As Length
+    Public Property X() As Length Implements CymeFenGearTire.X
         Get
             Return New Length(DoubleValue("xCoordinate", "X"), True)
         End Get
@@ -193,7 +193,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property Y() As Length
+    Public Property Y() As Length Implements CymeFenGearTire.Y
         Get
             Return New Length(DoubleValue("yCoordinate", "Y"), True)
         End Get
@@ -211,7 +211,7 @@ Public Class GearTire
         End Get
     End Property
 
-    Public Property uX() As Double
+    Public Property uX() As Double Implements CymeFenGearTire.uX
         Get
             Return X(EnglishUnitsSelected)
         End Get
@@ -220,7 +220,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property uY() As Double
+    Public Property uY() As Double Implements CymeFenGearTire.uY
         Get
             Return Y(EnglishUnitsSelected)
         End Get
@@ -269,7 +269,7 @@ Public Class GearTire
         End Get
     End Property
 
-    Public Property TireNumber() As Integer
+    Public Property TireNumber() As Integer Implements CymeFenGearTire.TireNumber
         Get
             Return IntegerValue("Number", "TireNumber")
         End Get

@@ -6,6 +6,10 @@ Imports SMS04.ApplicationAddIns
 Public Interface IAmAnEvaluationPoint
     Inherits IHaveAnOwner
 
+    Property X() As Length
+    Property Y() As Length
+    Property z() As Length
+
     Sub CopyFrom(source As IAmAnEvaluationPoint)
     Sub DeletePoint()
 

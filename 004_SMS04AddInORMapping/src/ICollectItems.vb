@@ -19,7 +19,11 @@ End Interface
 ''' </summary>
 Public Interface ICollectItems(Of Out InstanceInterfaceType As IHaveIdentity)
     Inherits System.Collections.Generic.IEnumerable(Of InstanceInterfaceType),
-                ICollectItems, IHaveACollectionOwner
+                ICollectItems, IHaveACollectionOwner, IHaveStandardIDsOnItemStuff(Of InstanceInterfaceType)
+
+    ReadOnly Property Count() As Integer
+    ReadOnly Property Members() As IEnumerable(Of InstanceInterfaceType)
+    ReadOnly Property MembersForUI() As ComponentModel.IBindingList
 
     Function MembersForUIWitInvokeHelper(helper As CymeFenBindingListInvokeHelper) As ComponentModel.IBindingList
     ''' <summary>

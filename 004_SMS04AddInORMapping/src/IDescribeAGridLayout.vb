@@ -5,6 +5,12 @@ Public Interface IDescribeAGridLayout
 
     Property WrapColumns() As Boolean
     Function Columns() As IList(Of IDescribeAGridColumn)
+    ReadOnly Property HeaderHeight() As Integer
+    ReadOnly Property RowHeight() As Integer
+    ReadOnly Property VerticalLineColor() As Color
+    ReadOnly Property HorizontalLineColor() As Color
+    ReadOnly Property Font() As Font
+    ReadOnly Property ColsFrozen() As Integer
 
     ''' <summary>
     ''' Keeps layout details in the DataTable's ExtendedProperties, so they travel with the table

@@ -7,6 +7,8 @@ Imports SMS04.ApplicationAddIns
 Public Interface IHaveObjectSelfAwareness
   Inherits IHaveIdentity
   Sub ValidateSchema(ds As DataSet)
+  ReadOnly Property tblName() As String
+  ReadOnly Property UniqueIDFieldName() As String
   Sub SetDeleted()
 End Interface
 

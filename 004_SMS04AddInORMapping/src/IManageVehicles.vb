@@ -29,6 +29,7 @@ Public Interface IManageVehicles
   Sub UpdateUserDefinedVehicle(VehicleToEdit As CymeFenVehicle)
 
   Sub UpdateStandardVehicles()
+  Sub CalculateEvaluationPoints(Vehicle As CymeFenVehicle)
   ''' <summary>
   ''' Vehicles move between the standard and custom sets in either direction.
   ''' </summary>

@@ -248,11 +248,11 @@ Friend Class MassConverter
 
 #Region " IConvertUnits(of pcMassUnits) Implementation "
     Public Function ConvertToMetric(ByVal value As Double) As Double Implements IConvertUnits(Of pcMassUnits).ConvertToMetric
-        Return Measurements().Mass.Convert(pcMassUnits.PoundsAvoirdupois, pcMassUnits.Kg, value)
+        Return Measurements().Mass.Convert(pcMassUnits.PoundAvoirdupois, pcMassUnits.Kilogram, value)
     End Function
 
     Public Function ConvertToEnglish(ByVal value As Double) As Double Implements IConvertUnits(Of pcMassUnits).ConvertToEnglish
-        Return Measurements().Mass.Convert(pcMassUnits.Kg, pcMassUnits.PoundsAvoirdupois, value)
+        Return Measurements().Mass.Convert(pcMassUnits.Kilogram, pcMassUnits.PoundAvoirdupois, value)
     End Function
 
     Public Function Convert(ByVal sourceUnit As pcMassUnits, ByVal destUnit As pcMassUnits, ByVal value As Double) As Double Implements IConvertUnits(Of pcMassUnits).Convert
@@ -261,13 +261,13 @@ Friend Class MassConverter
 
     Public ReadOnly Property BaseMetricUnit() As pcMassUnits Implements IConvertUnits(Of pcMassUnits).BaseMetricUnit
         Get
-            Return pcMassUnits.Kg
+            Return pcMassUnits.Kilogram
         End Get
     End Property
 
     Public ReadOnly Property BaseEnglishUnit() As pcMassUnits Implements IConvertUnits(Of pcMassUnits).BaseEnglishUnit
         Get
-            Return pcMassUnits.PoundsAvoirdupois
+            Return pcMassUnits.PoundAvoirdupois
         End Get
     End Property
 #End Region
@@ -279,7 +279,7 @@ End Class
 ''' </summary>
 ''' <remarks>
 ''' for universality all values are
-''' stored in the metric units of "pcMassUnits.Kg"
+''' stored in the metric units of "pcMassUnits.Kilogram"
 ''' </remarks>
 Public NotInheritable Class Mass
     Inherits Measurement(Of pcMassUnits, Mass)
@@ -368,11 +368,11 @@ Friend Class LengthConverter
 
 #Region " IConvertUnits(of pcLengthUnits) Implementation "
     Public Function ConvertToMetric(ByVal value As Double) As Double Implements IConvertUnits(Of pcLengthUnits).ConvertToMetric
-        Return Measurements().Length.Convert(pcLengthUnits.inches, pcLengthUnits.Millimeters, value)
+        Return Measurements().Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, value)
     End Function
 
     Public Function ConvertToEnglish(ByVal value As Double) As Double Implements IConvertUnits(Of pcLengthUnits).ConvertToEnglish
-        Return Measurements().Length.Convert(pcLengthUnits.Millimeters, pcLengthUnits.inches, value)
+        Return Measurements().Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, value)
     End Function
 
     Public Function Convert(ByVal sourceUnit As pcLengthUnits, ByVal destUnit As pcLengthUnits, ByVal value As Double) As Double Implements IConvertUnits(Of pcLengthUnits).Convert
@@ -381,13 +381,13 @@ Friend Class LengthConverter
 
     Public ReadOnly Property BaseMetricUnit() As pcLengthUnits Implements IConvertUnits(Of pcLengthUnits).BaseMetricUnit
         Get
-            Return pcLengthUnits.Millimeters
+            Return pcLengthUnits.Millimeter
         End Get
     End Property
 
     Public ReadOnly Property BaseEnglishUnit() As pcLengthUnits Implements IConvertUnits(Of pcLengthUnits).BaseEnglishUnit
         Get
-            Return pcLengthUnits.inches
+            Return pcLengthUnits.Inch
         End Get
     End Property
 #End Region
@@ -399,7 +399,7 @@ End Class
 ''' </summary>
 ''' <remarks>
 ''' for universality all values are
-''' stored in the metric units of "pcLengthUnits.Millimeters"
+''' stored in the metric units of "pcLengthUnits.Millimeter"
 ''' </remarks>
 Public NotInheritable Class Length
     Inherits Measurement(Of pcLengthUnits, Length)
@@ -435,7 +435,7 @@ Public NotInheritable Class Length
         Get
             ' Feet is not the English base unit, so it converts from millimeters instead of
             ' using EnglishValue.
-            Return Converter.Convert(pcLengthUnits.Millimeters, pcLengthUnits.Feet, MetricValue)
+            Return Converter.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Foot, MetricValue)
         End Get
     End Property
 
@@ -447,7 +447,7 @@ Public NotInheritable Class Length
 
     Public ReadOnly Property Meters() As Double
         Get
-            Return Converter.Convert(pcLengthUnits.Millimeters, pcLengthUnits.Meters, MetricValue)
+            Return Converter.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Meter, MetricValue)
         End Get
     End Property
 #End Region
@@ -479,30 +479,30 @@ Friend Class PressureConverter
 #Region " IConvertUnits(of pcPressureUnits) Implementation "
     ''' <summary>
     ''' SMS04 uses fixed base units for all measurement types
-    ''' pcPressureUnits.MPa is the base unit for pressure in the metric unit system
+    ''' pcPressureUnits.MegaPascal is the base unit for pressure in the metric unit system
     ''' </summary>
     Public ReadOnly Property BaseMetricUnit() As pcPressureUnits Implements IConvertUnits(Of pcPressureUnits).BaseMetricUnit
         Get
-            Return pcPressureUnits.MPa
+            Return pcPressureUnits.MegaPascal
         End Get
     End Property
 
     ''' <summary>
     ''' SMS04 uses fixed base units for all measurement types
-    ''' pcPressureUnits.PSI is the base unit for pressure in the English unit system
+    ''' pcPressureUnits.PoundForcePerSquareInch is the base unit for pressure in the English unit system
     ''' </summary>
     Public ReadOnly Property BaseEnglishUnit() As pcPressureUnits Implements IConvertUnits(Of pcPressureUnits).BaseEnglishUnit
         Get
-            Return pcPressureUnits.PSI
+            Return pcPressureUnits.PoundForcePerSquareInch
         End Get
     End Property
 
     Public Function ConvertToMetric(ByVal value As Double) As Double Implements IConvertUnits(Of pcPressureUnits).ConvertToMetric
-        Return Measurements().Pressure.Convert(pcPressureUnits.PSI, pcPressureUnits.MPa, value)
+        Return Measurements().Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, value)
     End Function
 
     Public Function ConvertToEnglish(ByVal value As Double) As Double Implements IConvertUnits(Of pcPressureUnits).ConvertToEnglish
-        Return Measurements().Pressure.Convert(pcPressureUnits.MPa, pcPressureUnits.PSI, value)
+        Return Measurements().Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundForcePerSquareInch, value)
     End Function
 
     Public Function Convert(ByVal sourceUnit As pcPressureUnits, ByVal destUnit As pcPressureUnits, ByVal value As Double) As Double Implements IConvertUnits(Of pcPressureUnits).Convert
@@ -541,22 +541,22 @@ Friend Class AreaConverter
 
     Public ReadOnly Property BaseMetricUnit() As pcAreaUnits Implements IConvertUnits(Of pcAreaUnits).BaseMetricUnit
         Get
-            Return pcAreaUnits.SquareMeters
+            Return pcAreaUnits.SquareMeter
         End Get
     End Property
 
     Public ReadOnly Property BaseEnglishUnit() As pcAreaUnits Implements IConvertUnits(Of pcAreaUnits).BaseEnglishUnit
         Get
-            Return pcAreaUnits.SquareInches
+            Return pcAreaUnits.SquareInch
         End Get
     End Property
 
     Public Function ConvertToMetric(ByVal value As Double) As Double Implements IConvertUnits(Of pcAreaUnits).ConvertToMetric
-        Return Measurements().Area.Convert(pcAreaUnits.SquareInches, pcAreaUnits.SquareMeters, value)
+        Return Measurements().Area.Convert(pcAreaUnits.SquareInch, pcAreaUnits.SquareMeter, value)
     End Function
 
     Public Function ConvertToEnglish(ByVal value As Double) As Double Implements IConvertUnits(Of pcAreaUnits).ConvertToEnglish
-        Return Measurements().Area.Convert(pcAreaUnits.SquareMeters, pcAreaUnits.SquareInches, value)
+        Return Measurements().Area.Convert(pcAreaUnits.SquareMeter, pcAreaUnits.SquareInch, value)
     End Function
 
     Public Function Convert(ByVal sourceUnit As pcAreaUnits, ByVal destUnit As pcAreaUnits, ByVal value As Double) As Double Implements IConvertUnits(Of pcAreaUnits).Convert
@@ -571,7 +571,7 @@ End Class
 ''' </summary>
 ''' <remarks>
 ''' for universality all values are
-''' stored in the metric units of "pcAreaUnits.SquareMeters"
+''' stored in the metric units of "pcAreaUnits.SquareMeter"
 ''' </remarks>
 Public NotInheritable Class Area
     Inherits Measurement(Of pcAreaUnits, Area)
@@ -619,7 +619,7 @@ Public NotInheritable Class Area
         Get
             ' Square millimeters go through the converter because only the base metric unit is
             ' stored.
-            Return Converter.Convert(pcAreaUnits.SquareMeters, pcAreaUnits.SquareMillimeters, MetricValue)
+            Return Converter.Convert(pcAreaUnits.SquareMeter, pcAreaUnits.SquareMillimeter, MetricValue)
         End Get
     End Property
 
@@ -628,7 +628,7 @@ Public NotInheritable Class Area
     ''' </summary>
     Public ReadOnly Property SquareFeet() As Double
         Get
-            Return Converter.Convert(pcAreaUnits.SquareMeters, pcAreaUnits.SquareFeet, MetricValue)
+            Return Converter.Convert(pcAreaUnits.SquareMeter, pcAreaUnits.SquareFoot, MetricValue)
         End Get
     End Property
 

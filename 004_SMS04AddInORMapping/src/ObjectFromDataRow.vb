@@ -18,7 +18,7 @@ Public MustInherit Class ObjectFromDataRow
     ''' </summary>
     Private mDataAdapter As IUpdateData
 
-    Protected Property ObjectRow As System.Data.DataRow
+    Protected Property ObjectRow As System.Data.DataRow Implements IHaveADataRow.ObjectRow
     ''' <summary>
     ''' Leaves ObjectRow unset. Field reads then return the null defaults, but RowState and
     ''' HasChanges need a row from SetObjectRow first.
@@ -180,10 +180,10 @@ Public MustInherit Class ObjectFromDataRow
     ''' </summary>
     Protected Property engFarenheight2Celsius(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Temperature.Convert(pcTemperatureUnits.pcFarenheight, pcTemperatureUnits.pcCelsius, DoubleValue(whichone))
+            Return Main.Measurements.Temperature.Convert(pcTemperatureUnits.Fahrenheit, pcTemperatureUnits.Celsius, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Temperature.Convert(pcTemperatureUnits.pcCelsius, pcTemperatureUnits.pcFarenheight, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Temperature.Convert(pcTemperatureUnits.Celsius, pcTemperatureUnits.Fahrenheit, value)
         End Set
     End Property
 
@@ -212,27 +212,27 @@ Public MustInherit Class ObjectFromDataRow
         Get
             ' Reads through GetField rather than DoubleValue, so a column not holding a Double
             ' converts as 0.
-            Return Main.Measurements.Length.Convert(pcLengthUnits.pcInch, pcLengthUnits.pcMillimeter, Me.GetField(Of Double)(WhichOne))
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, Me.GetField(Of Double)(WhichOne))
         End Get
         Set(ByVal value As Double)
-            Me.SetField(WhichOne, Main.Measurements.Length.Convert(pcLengthUnits.pcMillimeter, pcLengthUnits.pcInch, value), PropertyName)
+            Me.SetField(WhichOne, Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, value), PropertyName)
         End Set
     End Property
 
     Protected Property engPoundsPerCubicInch2KiloPascalsPerMillimeter(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.pcPoundsPerCubicInch, pcSoilReactionUnits.pcKiloPascalsPerMillimeter, DoubleValue(whichone))
+            Return Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.PoundsPerCubicInch, pcSoilReactionUnits.KiloPascalsPerMillimeter, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.pcKiloPascalsPerMillimeter, pcSoilReactionUnits.pcPoundsPerCubicInch, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.KiloPascalsPerMillimeter, pcSoilReactionUnits.PoundsPerCubicInch, value)
         End Set
     End Property
     Protected Property engPoundAvoirdupois2Kilogram(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Mass.Convert(pcMassUnits.pcPound, pcMassUnits.pcKilogram, DoubleValue(whichone))
+            Return Main.Measurements.Mass.Convert(pcMassUnits.PoundAvoirdupois, pcMassUnits.Kilogram, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.mass.convert(pcMassUnits.pcKilogram, pcMassUnits.pcPound, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.mass.convert(pcMassUnits.Kilogram, pcMassUnits.PoundAvoirdupois, value)
         End Set
     End Property
 
@@ -371,38 +371,38 @@ Public MustInherit Class ObjectFromDataRow
 
     Protected Property PoundsPerCubicInch2KiloPascalsPerMillimeter(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.pcPoundsPerCubicInch, pcSoilReactionUnits.pcKiloPascalsPerMillimeter, DoubleValue(whichone))
+            Return Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.PoundsPerCubicInch, pcSoilReactionUnits.KiloPascalsPerMillimeter, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.pcKiloPascalsPerMillimeter, pcSoilReactionUnits.pcPoundsPerCubicInch, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.KiloPascalsPerMillimeter, pcSoilReactionUnits.PoundsPerCubicInch, value)
         End Set
     End Property
 
     Protected Property PoundForcePerSquareInch2MegaPascal(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Pressure.Convert(pcPressureUnits.pcPoundForcePerSquareInch, pcPressureUnits.pcMegaPascal, DoubleValue(whichone))
+            Return Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Pressure.Convert(pcPressureUnits.pcMegaPascal, pcPressureUnits.pcPoundForcePerSquareInch, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundForcePerSquareInch, value)
         End Set
     End Property
 
     Protected Property PoundsPerCubicFoot2KilogramsPerCubicMeter(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.DryWeight.Convert(pcDryWeightUnits.pcPoundsPerCubicFoot, pcDryWeightUnits.pcKilogramsPerCubicMeter, DoubleValue(whichone))
+            Return Main.Measurements.DryWeight.Convert(pcDryWeightUnits.PoundsPerCubicFoot, pcDryWeightUnits.KilogramsPerCubicMeter, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.DryWeight.Convert(pcDryWeightUnits.pcKilogramsPerCubicMeter, pcDryWeightUnits.pcPoundsPerCubicFoot, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.DryWeight.Convert(pcDryWeightUnits.KilogramsPerCubicMeter, pcDryWeightUnits.PoundsPerCubicFoot, value)
         End Set
     End Property
 
 
     Protected Property engPoundForce2Newton(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Force.Convert(pcForceUnits.pcPoundForce, pcForceUnits.pcNewton, DoubleValue(whichone))
+            Return Main.Measurements.Force.Convert(pcForceUnits.PoundForce, pcForceUnits.Newton, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Force.Convert(pcForceUnits.pcNewton, pcForceUnits.pcPoundForce, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Force.Convert(pcForceUnits.Newton, pcForceUnits.PoundForce, value)
         End Set
     End Property
 
@@ -425,11 +425,11 @@ Public MustInherit Class ObjectFromDataRow
 
     Protected Property engPoundForce2KiloNewton(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            ' Converts from pcKiloPoundForce to pcNewton; the setter converts back.
-            Return Main.Measurements.Force.Convert(pcForceUnits.pcKiloPoundForce, pcForceUnits.pcNewton, DoubleValue(whichone))
+            ' Converts from kips to Newton; the setter converts back.
+            Return Main.Measurements.Force.Convert(pcForceUnits.kips, pcForceUnits.Newton, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Force.Convert(pcForceUnits.pcNewton, pcForceUnits.pcKiloPoundForce, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Force.Convert(pcForceUnits.Newton, pcForceUnits.kips, value)
         End Set
     End Property
 
@@ -452,10 +452,10 @@ Public MustInherit Class ObjectFromDataRow
 
     Protected Property engMil2Micrometer(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Length.Convert(pcLengthUnits.pcMil, pcLengthUnits.pcMicrometer, DoubleValue(whichone))
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Mil, pcLengthUnits.Micrometer, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Length.Convert(pcLengthUnits.pcMicrometer, pcLengthUnits.pcMil, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Length.Convert(pcLengthUnits.Micrometer, pcLengthUnits.Mil, value)
         End Set
     End Property
     Protected Property uMil2Micrometer(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double

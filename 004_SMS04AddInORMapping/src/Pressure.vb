@@ -10,10 +10,10 @@ Public Class Pressure
 #Region " member variables "
     Private _MPa As Double
     Private Shared Function PSIToMPa(psi As Double) As Double
-        Return Measurements().Pressure.Convert(pcPressureUnits.PSI, pcPressureUnits.MPa, psi)
+        Return Measurements().Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, psi)
     End Function
     Private Shared Function MPaToPSI(mpa As Double) As Double
-        Return Measurements().Pressure.Convert(pcPressureUnits.MPa, pcPressureUnits.PSI, mpa)
+        Return Measurements().Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundForcePerSquareInch, mpa)
     End Function
 #End Region
 
@@ -25,7 +25,7 @@ Public Class Pressure
         _MPa = mpaValue
     End Sub
     Public Sub New(value As Double, units As pcPressureUnits)
-        _MPa = Measurements().Pressure.Convert(units, pcPressureUnits.MPa, value)
+        _MPa = Measurements().Pressure.Convert(units, pcPressureUnits.MegaPascal, value)
     End Sub
 
     ''' <summary>
@@ -53,7 +53,7 @@ Public Class Pressure
     End Property
     Default Public Overloads ReadOnly Property Value(units As pcPressureUnits) As Double
         Get
-            Return Measurements().Pressure.Convert(pcPressureUnits.MPa, units, MPa)
+            Return Measurements().Pressure.Convert(pcPressureUnits.MegaPascal, units, MPa)
         End Get
     End Property
     Default Public Overloads ReadOnly Property Value(IsEnglish As Boolean) As Double

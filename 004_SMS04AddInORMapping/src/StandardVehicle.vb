@@ -144,7 +144,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Surface thickness group code
     ''' </summary>
-    Public Property SurfaceThicknessNumber() As String
+    Public Property SurfaceThicknessNumber() As String Implements CymeFenVehicle.SurfaceThicknessNumber
         Get
             ' The stored value is a Double, so the string reflects that. For example, a stored
             ' 3 returns "3" and 2.5 returns "2.5".
@@ -181,7 +181,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Is this a custom vehicle?
     ''' </summary>
-    Public Property IsCustom() As Boolean
+    Public Property IsCustom() As Boolean Implements CymeFenVehicle.IsCustom
         Get
             Return BooleanValue("Custom", "IsCustom")
         End Get
@@ -196,7 +196,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Is this an Aircraft?
     ''' </summary>
-    Public Property IsAircraft() As Boolean
+    Public Property IsAircraft() As Boolean Implements CymeFenVehicle.IsAircraft
         Get
             Return BooleanValue("Aircraft", "IsAircraft")
         End Get
@@ -226,7 +226,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Base thickness group code
     ''' </summary>
-    Public Property BaseThicknessNumber() As String
+    Public Property BaseThicknessNumber() As String Implements CymeFenVehicle.BaseThicknessNumber
         Get
             Return IntegerValue("BaseThicknessGroupNumber", "BaseThicknessNumber").ToString
         End Get
@@ -249,7 +249,7 @@ Public MustInherit Class StandardVehicle
     ''' <remarks>Standard stores as English because these values do not change as
     ''' a result of the Units selection
     ''' </remarks>
-    Public Property StandardLoadValue() As Mass
+    Public Property StandardLoadValue() As Mass Implements CymeFenVehicle.StandardLoadValue
         Get
             Return New Mass(DoubleValue("StandardLoad", "StandardLoadValue"), True)
         End Get
@@ -266,7 +266,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Minimum weight of loaded vehicle
     ''' </summary>
-    Public Property MinimumLoadValue() As Mass
+    Public Property MinimumLoadValue() As Mass Implements CymeFenVehicle.MinimumLoadValue
         Get
             Return New Mass(DoubleValue("MinimumLoad", "MinimumLoadValue"), True)
         End Get
@@ -281,7 +281,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Maximum weight of loaded vehicle
     ''' </summary>
-    Public Property MaximumLoadValue() As Mass
+    Public Property MaximumLoadValue() As Mass Implements CymeFenVehicle.MaximumLoadValue
         Get
             Return New Mass(DoubleValue("MaximumLoad", "MaximumLoadValue"), True)
         End Get
@@ -510,7 +510,7 @@ Public MustInherit Class StandardVehicle
         SetDirty()
     End Sub
 
-    Public ReadOnly Property GearTireList() As IEnumerable(Of CymeFenGearTire)
+    Public ReadOnly Property GearTireList() As IEnumerable(Of CymeFenGearTire) Implements CymeFenVehicle.GearTireList
         Get
             Dim list As New List(Of CymeFenGearTire)
             Dim dt = DatasetForVehicle.Tables("GearTires")
@@ -526,7 +526,7 @@ Public MustInherit Class StandardVehicle
     End Property
 
 
-    Public ReadOnly Property EvaluationPointList() As IEnumerable(Of IAmAnEvaluationPoint)
+    Public ReadOnly Property EvaluationPointList() As IEnumerable(Of IAmAnEvaluationPoint) Implements CymeFenVehicle.EvaluationPointList
         Get
             Dim list As New List(Of IAmAnEvaluationPoint)
             Dim dt = DatasetForVehicle.Tables("EvaluationPoints")

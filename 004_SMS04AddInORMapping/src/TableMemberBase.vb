@@ -201,14 +201,14 @@ Public MustInherit Class TableMemberBase(Of OwnerType)
     Protected Property AreaValue(fldArea As String) As Double
         Get
             If IsEnglishUnitsUser Then
-                Return Main.Measurements.Area.Convert(pcAreaUnits.SquareFeet, pcAreaUnits.SquareMeters, DoubleValue(fldArea))
+                Return Main.Measurements.Area.Convert(pcAreaUnits.SquareFoot, pcAreaUnits.SquareMeter, DoubleValue(fldArea))
             Else
                 Return DoubleValue(fldArea)
             End If
         End Get
         Set(value As Double)
             If IsEnglishUnitsUser Then
-                DoubleValue(fldArea) = Main.Measurements.Area.Convert(pcAreaUnits.SquareMeters, pcAreaUnits.SquareFeet, value)
+                DoubleValue(fldArea) = Main.Measurements.Area.Convert(pcAreaUnits.SquareMeter, pcAreaUnits.SquareFoot, value)
             Else
                 DoubleValue(fldArea) = value
             End If
@@ -221,14 +221,14 @@ Public MustInherit Class TableMemberBase(Of OwnerType)
     Protected Property LinearValue(fldArea As String) As Double
         Get
             If IsEnglishUnitsUser Then
-                Return Main.Measurements.Length.Convert(pcLengthUnits.Feet, pcLengthUnits.Meters, DoubleValue(fldArea))
+                Return Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, DoubleValue(fldArea))
             Else
                 Return DoubleValue(fldArea)
             End If
         End Get
         Set(value As Double)
             If IsEnglishUnitsUser Then
-                DoubleValue(fldArea) = Main.Measurements.Length.Convert(pcLengthUnits.Meters, pcLengthUnits.Feet, value)
+                DoubleValue(fldArea) = Main.Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Foot, value)
             Else
                 DoubleValue(fldArea) = value
             End If

@@ -49,9 +49,9 @@ Public Class Units
             If IsEnglishUnitsUser Then
                 ' Inches and millimeters match the base units of LengthConverter, in which Length
                 ' values are stored.
-                Return Measurements.Length.Symbol(pcLengthUnits.inches)
+                Return Measurements.Length.Symbol(pcLengthUnits.Inch)
             Else
-                Return Measurements.Length.Symbol(pcLengthUnits.Millimeters)
+                Return Measurements.Length.Symbol(pcLengthUnits.Millimeter)
             End If
         End Get
     End Property
@@ -62,9 +62,9 @@ Public Class Units
     Public ReadOnly Property Load() As String Implements IManageUIUnitText.Load
         Get
             If IsEnglishUnitsUser Then
-                Return Measurements.Mass.Symbol(pcMassUnits.PoundsAvoirdupois)
+                Return Measurements.Mass.Symbol(pcMassUnits.PoundAvoirdupois)
             Else
-                Return Measurements.Mass.Symbol(pcMassUnits.Kg)
+                Return Measurements.Mass.Symbol(pcMassUnits.Kilogram)
             End If
         End Get
     End Property
@@ -74,9 +74,9 @@ Public Class Units
     Public ReadOnly Property DryWeight() As String Implements IManageUIUnitText.DryWeight
         Get
             If IsEnglishUnitsUser Then
-                Return Measurements.DryWeight.Symbol(pcDryWeightUnits.Pcf)
+                Return Measurements.DryWeight.Symbol(pcDryWeightUnits.PoundsPerCubicFoot)
             Else
-                Return Measurements.DryWeight.Symbol(pcDryWeightUnits.Kgm3)
+                Return Measurements.DryWeight.Symbol(pcDryWeightUnits.KilogramsPerCubicMeter)
             End If
         End Get
     End Property
@@ -86,7 +86,7 @@ Public Class Units
     Public ReadOnly Property KValue() As String Implements IManageUIUnitText.KValue
         Get
             If IsEnglishUnitsUser Then
-                Return Measurements.SoilReaction.Symbol(pcSoilReactionUnits.pciPerInch)
+                Return Measurements.SoilReaction.Symbol(pcSoilReactionUnits.PoundsPerCubicInch)
             Else
                 ' The metric k-value symbol is a fixed literal rather than taken from
                 ' Measurements.
@@ -101,9 +101,9 @@ Public Class Units
     Public ReadOnly Property BearingCapacity() As String Implements IManageUIUnitText.BearingCapacity
         Get
             If IsEnglishUnitsUser Then
-                Return Measurements.Pressure.Symbol(pcPressureUnits.PSI)
+                Return Measurements.Pressure.Symbol(pcPressureUnits.PoundForcePerSquareInch)
             Else
-                Return Measurements.Pressure.Symbol(pcPressureUnits.MPa)
+                Return Measurements.Pressure.Symbol(pcPressureUnits.MegaPascal)
             End If
         End Get
     End Property
@@ -111,9 +111,9 @@ Public Class Units
     Public ReadOnly Property Modulus() As String Implements IManageUIUnitText.Modulus
         Get
             If IsEnglishUnitsUser Then
-                Return Measurements.Pressure.Symbol(pcPressureUnits.PSI)
+                Return Measurements.Pressure.Symbol(pcPressureUnits.PoundForcePerSquareInch)
             Else
-                Return Measurements.Pressure.Symbol(pcPressureUnits.MPa)
+                Return Measurements.Pressure.Symbol(pcPressureUnits.MegaPascal)
             End If
         End Get
     End Property
@@ -123,9 +123,9 @@ Public Class Units
     Public ReadOnly Property Thickness() As String Implements IManageUIUnitText.Thickness
         Get
             If IsEnglishUnitsUser Then
-                Return Measurements.Length.Symbol(pcLengthUnits.inches)
+                Return Measurements.Length.Symbol(pcLengthUnits.Inch)
             Else
-                Return Measurements.Length.Symbol(pcLengthUnits.Millimeters)
+                Return Measurements.Length.Symbol(pcLengthUnits.Millimeter)
             End If
         End Get
     End Property
@@ -133,9 +133,9 @@ Public Class Units
     Public ReadOnly Property Penetration() As String Implements IManageUIUnitText.Penetration
         Get
             If IsEnglishUnitsUser Then
-                Return Measurements.Length.Symbol(pcLengthUnits.inches)
+                Return Measurements.Length.Symbol(pcLengthUnits.Inch)
             Else
-                Return Measurements.Length.Symbol(pcLengthUnits.Millimeters)
+                Return Measurements.Length.Symbol(pcLengthUnits.Millimeter)
             End If
         End Get
     End Property
@@ -143,9 +143,9 @@ Public Class Units
     Public ReadOnly Property Depth() As String Implements IManageUIUnitText.Depth
         Get
             If IsEnglishUnitsUser Then
-                Return Measurements.Length.Symbol(pcLengthUnits.inches)
+                Return Measurements.Length.Symbol(pcLengthUnits.Inch)
             Else
-                Return Measurements.Length.Symbol(pcLengthUnits.Millimeters)
+                Return Measurements.Length.Symbol(pcLengthUnits.Millimeter)
             End If
         End Get
     End Property
@@ -154,9 +154,9 @@ Public Class Units
         Get
             If IsEnglishUnitsUser Then
                 ' Altitude uses the MSL length units, unlike thickness, depth and penetration.
-                Return Measurements.Length.Symbol(pcLengthUnits.FeetMSL)
+                Return Measurements.Length.Symbol(pcLengthUnits.Foot)
             Else
-                Return Measurements.Length.Symbol(pcLengthUnits.MetersMSL)
+                Return Measurements.Length.Symbol(pcLengthUnits.Meter)
             End If
         End Get
     End Property
@@ -176,9 +176,9 @@ Public Class Units
             If IsEnglishUnitsUser Then
                 ' English area is square inches while metric is square meters, matching the base
                 ' units of AreaConverter.
-                Return Measurements.Area.Symbol(pcAreaUnits.SquareInches)
+                Return Measurements.Area.Symbol(pcAreaUnits.SquareInch)
             Else
-                Return Measurements.Area.Symbol(pcAreaUnits.SquareMeters)
+                Return Measurements.Area.Symbol(pcAreaUnits.SquareMeter)
             End If
         End Get
     End Property

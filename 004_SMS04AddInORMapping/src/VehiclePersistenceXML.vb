@@ -90,6 +90,7 @@ Public MustInherit Class VehiclePersistenceXML
 
     Protected MustOverride Function UserDefinedVehicleCreate(ByVal Row As System.Data.DataRow) As CymeFenVehicle
     Protected MustOverride Sub VehicleCalculateACNSlopeIntercept(Vehicle As CymeFenVehicle)
+    Protected MustOverride Sub CalculateEvaluationPoints(Vehicle As CymeFenVehicle) Implements IManageVehicles.CalculateEvaluationPoints
 
     ''' <summary>
     ''' Returns the Base Schema without data for Airports into a dataset to ensure valid format

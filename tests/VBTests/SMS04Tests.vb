@@ -1,4 +1,3 @@
-Imports BRADALIX
 Imports SMS04
 Imports SMS04.ApplicationAddIns.DataManagement
 Imports SMS04.ApplicationAddIns.Standalone

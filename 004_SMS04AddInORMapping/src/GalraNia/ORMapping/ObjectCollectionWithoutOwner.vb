@@ -1,11 +1,11 @@
 Imports SMS04AddIn.ORMapping
-Imports BRADALIX.ApplicationAddIns
+Imports SMS04.ApplicationAddIns
 Imports System.Data.OleDb
 Imports System.Collections.Generic
 Imports System.ComponentModel
 Imports System.Data.SqlClient
 
-Namespace Global.GalraNia.ORMapping
+Namespace Global.SMS04AddIn.ORMapping
     ''' <summary>The collection object that manages all of the data for foreign and join tables, plus links to the primary table for the parent class.
     ''' </summary>
     ''' <typeparam name="MemberType">The member type that manages the general functionality</typeparam>
@@ -366,7 +366,7 @@ Namespace Global.GalraNia.ORMapping
         ''' <summary>adds a new Item to the appropriate database and collection.</summary>
         ''' <param name="NewName">The name to be given to the new CustomItem.</param>
         ''' <returns>The new CustomItem.</returns>
-        Public Function AddNewItem(Optional NewName As String = "", Optional Save As Boolean = True) As InstanceInterfaceType
+        Public Function AddNewItem(Optional NewName As String = "", Optional Save As Boolean = True) As InstanceInterfaceType Implements ICollectItems(Of InstanceInterfaceType).AddNewItem
             Return AddItem(NewItemInMemoryOnly(NewName), Save)
         End Function
 
@@ -414,7 +414,7 @@ Namespace Global.GalraNia.ORMapping
 
 #Region  "===================== Clear ====================="
 
-        Public Sub Clear()
+        Public Sub Clear() Implements ICollectItems.Clear
             ' Keys are copied first because DeleteAnItem changes the dictionary during the loop.
             For Each UniqueID As String In mDictionary.Keys.ToArray
                 DeleteAnItem(UniqueID)
@@ -422,11 +422,11 @@ Namespace Global.GalraNia.ORMapping
             SaveChanges()
         End Sub
 
-        Public Sub ClearConcrete()
+        Public Sub ClearConcrete() Implements ICollectItems.ClearConcrete
             Clear(True, False)
         End Sub
 
-        Public Sub ClearPending()
+        Public Sub ClearPending() Implements ICollectItems.ClearPending
             Clear(False, True)
         End Sub
 

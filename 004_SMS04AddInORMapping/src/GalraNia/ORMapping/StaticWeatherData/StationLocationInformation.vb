@@ -1,5 +1,5 @@
 Imports SMS04AddIn.ORMapping
-Namespace Global.GalraNia.ORMapping.StaticWeatherData
+Namespace StaticWeatherData
 ''' <summary>
 ''' This record is immutable: every value is set once in the constructor and only read afterward.
 ''' </summary>

@@ -1,5 +1,5 @@
 Imports SMS04AddIn.ORMapping
-Namespace Global.GalraNia.ORMapping.pcSchema.SystemTables
+Namespace pcSchema.SystemTables
 
 ''' <summary>
 ''' SystemTable ClassAttribute for the class WorldT mapping to pcPavement company database table WorldT
