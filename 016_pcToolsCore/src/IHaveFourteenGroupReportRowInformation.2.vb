@@ -1,5 +1,5 @@
 Namespace pcToolsCore
-    Public Interface IHaveFourteenGroupReportRowInformation
+    Partial Public Interface IHaveFourteenGroupReportRowInformation
         ReadOnly Property GroupCapacityColumnName As String
         ReadOnly Property GroupRatingColumnName As String
         ReadOnly Property uGroupLowestWeight As Double

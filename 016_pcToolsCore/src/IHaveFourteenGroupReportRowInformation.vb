@@ -5,7 +5,7 @@ Imports EngineeringModule
 Imports pcToolsCore.StaticLibraryTypes
 
 Namespace pcToolsCore
-    Public Interface IHaveFourteenGroupReportRowInformation
+    Partial Public Interface IHaveFourteenGroupReportRowInformation
         ''' <summary>
         ''' Called to fill the fourteen group column values into reportrow
         ''' </summary>

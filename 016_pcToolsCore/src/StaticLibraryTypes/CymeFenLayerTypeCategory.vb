@@ -5,6 +5,13 @@ Namespace pcToolsCore.StaticLibraryTypes
     ''' </summary>
     Public Interface CymeFenLayerTypeCategory : Inherits SMS04.ApplicationAddIns.IHaveAreadonlyName
 
+        ''' <summary>
+        ''' CategoryNumber orders the categories from top to bottom; CategoryID is the category's
+        ''' enumeration.
+        ''' </summary>
+        ReadOnly Property CategoryNumber As UInt16
+        ReadOnly Property CategoryID As Integer
+
         Function AllowLayerTypeChange(layerTypeToChange As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs) As Boolean
 
         ''' <summary>

@@ -381,6 +381,7 @@ Public NotInheritable Class DepthOfCompactionTypes
                      "15 - ArmyClassIVA", "16 - ArmyClassIVB", "17 - ArmyClassIVC", "18 - ArmyClassV"
                     mArmyClassTypes.Add(i)
                 Case "21 - NavyC130", "22 - NavyC141C17", "23 - NavyC5A", "20 - NavyP3", "24 - NavyPrimary", "25 - NavySecondary", "19 - NavySingle"
+                    mNavyClassTypes.Add(i)
                 Case "26 - RoadsStructural"
                     mRoadClassTypes.Add(i)
                 Case "27 - RoadsNonStructural"

@@ -15,6 +15,10 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' from IList.
         ''' </summary>
         Default ReadOnly Property Item(UniqueID As String) As ItemType
+        ''' <summary>
+        ''' UniqueID and Name of every item, for choice lists.
+        ''' </summary>
+        ReadOnly Property Names As ListItemMembers
 #End Region
 
     End Interface

@@ -231,7 +231,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' 500000 psi is about 3447 MPa, at roughly 0.006895 MPa per psi.
         ''' </summary>
         Protected Function PSIToMPa(ByVal psi As Double) As Double
-            Return SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.Pounds_per_square_inch, SMS04.pcPressureUnits.MegaPascal, psi)
+            Return SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.PoundForcePerSquareInch, SMS04.pcPressureUnits.MegaPascal, psi)
         End Function
 
         ''' <summary>
@@ -265,7 +265,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' </summary>
         Default Public ReadOnly Property DefaultValueForDefaultModulusPreference(ByVal material As CymeFenMaterialType) As Pressure
             Get
-                Return New Pressure(DefaultValueInPSIForDefaultModulusPreference(material), SMS04.pcPressureUnits.Pounds_per_square_inch)
+                Return New Pressure(DefaultValueInPSIForDefaultModulusPreference(material), SMS04.pcPressureUnits.PoundForcePerSquareInch)
             End Get
         End Property
         ''' <summary>

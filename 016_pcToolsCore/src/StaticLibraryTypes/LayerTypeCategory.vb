@@ -39,7 +39,7 @@ Namespace pcToolsCore.StaticLibraryTypes
 #End Region
 #Region "Protected Properties"
 
-      Protected ReadOnly Property CategoryNumber() As UInt16
+      Protected ReadOnly Property CategoryNumber() As UInt16 Implements CymeFenLayerTypeCategory.CategoryNumber
          Get
             Return mCategoryNumber
          End Get
@@ -65,7 +65,7 @@ Namespace pcToolsCore.StaticLibraryTypes
       ''' Recomputed from UniqueID on every access. It is the key used for all layerSet queries in
       ''' this class.
       ''' </summary>
-      Protected ReadOnly Property CategoryID() As Integer
+      Protected ReadOnly Property CategoryID() As Integer Implements CymeFenLayerTypeCategory.CategoryID
          Get
             Return CInt(LayerTypeCategories.DBUID2Id(UniqueID))
          End Get

@@ -1914,9 +1914,9 @@ Namespace pcToolsCore.StaticLibraryTypes
                            , UniqueID:=Bedrock.UniqueID _
                            , Description:=Bedrock.Description _
                            , DefKValue:=-1.0 _
-                           , DefModulus:=SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.T_2F2_DIVIDED_BY_L2, SMS04.pcPressureUnits.T_2_MASS_DIVIDED_BY_L_T2, 1000000) _
-                           , MinModulus:=SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.T_2F2_DIVIDED_BY_L2, SMS04.pcPressureUnits.T_2_MASS_DIVIDED_BY_L_T2, 1000000) _
-                           , MaxModulus:=SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.T_2F2_DIVIDED_BY_L2, SMS04.pcPressureUnits.T_2_MASS_DIVIDED_BY_L_T2, 1000000) _
+                           , DefModulus:=SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.PoundForcePerSquareInch, SMS04.pcPressureUnits.MegaPascal, 1000000) _
+                           , MinModulus:=SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.PoundForcePerSquareInch, SMS04.pcPressureUnits.MegaPascal, 1000000) _
+                           , MaxModulus:=SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.PoundForcePerSquareInch, SMS04.pcPressureUnits.MegaPascal, 1000000) _
                            , DefPoissonsRatio:=0.5 _
                            , DefBond:=1.0 _
                            , DefDryWeight:=0.0 _

@@ -3,7 +3,7 @@ Imports pcStaticLibrary.Types
 Imports pcStaticLibrary.Types.LayerTypes
 Imports pcStaticLibrary.Types.LayerTypeCategories
 Namespace pcToolsCore.StaticLibraryTypes
-Public NotInheritable Class LayerTypes
+Partial Public NotInheritable Class LayerTypes
 #Region "Properties"
     Private Shared mLayerTypesList As List(Of LayerType) = New List(Of LayerType)
     Private Shared mLayerTypesByUID As Dictionary(Of String, LayerType) = Nothing
@@ -261,7 +261,7 @@ Public NotInheritable Class LayerTypes
         ' With no layer above, the nullable comparison yields Nothing and the test fails. An
         ' asphalt overlay above on a flexible surface also admits rigid-flagged candidates, as
         ' long as they are not overlays.
-        If (AboveLayerType?.TypeID = pcStaticLibrary.Types.LayerTypes.Asphalt_Overlay.ID And SurfaceCategory = StaticLibraryTypes.SurfaceCategoryUIDs.DCPTypeCategory.Flexible.ToString()) = True Then
+        If (AboveLayerType?.TypeID = LayerTypes.Asphalt_Overlay.ID And SurfaceCategory = StaticLibraryTypes.SurfaceCategoryUIDs.DCPTypeCategory.Flexible.ToString()) = True Then
             AcAboveOverlay = StaticLibraryTypes.SurfaceCategoryUIDs.DCPTypeCategory.FlexibleOrRigid
         End If
         ' CurrentLayerType is dereferenced for every candidate, so it must not be Nothing. If the
@@ -389,5 +389,12 @@ Public NotInheritable Class LayerTypes
     Public Shared Function IsNotSentToFortranLE(typeID As LayerTypes.TypeIDs) As Boolean
         Return IsGeoOrBedrockOrMat(typeID) Or typeID = LayerTypes.TypeIDs.UNKNOWN
     End Function
+    Partial Public Class Natural_Subgrade
+        ''' <summary>
+        ''' Default modulus in MPa (15000 psi) whatever the material, the value the constructor
+        ''' passes as DefModulus.
+        ''' </summary>
+        Private Const naturalSubgradeDefaultModulus As Double = 103.4214
+    End Class
 End Class
 End Namespace

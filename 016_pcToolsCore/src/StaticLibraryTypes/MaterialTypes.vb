@@ -373,10 +373,10 @@ Namespace pcToolsCore.StaticLibraryTypes
                 ' Converted from 120 lb/ft³ and 30000 psi when the shared list is built, so these
                 ' values depend on the conversion factors in Measurements.
                 MyBase.New(TypeIDs.SAND, "Sand", True, 1, 1,
-                    Measurements.DryWeight.Convert(pcDryWeightUnits.lb_per_cu_ft, pcDryWeightUnits.kN_per_m3 _
+                    Measurements.DryWeight.Convert(pcDryWeightUnits.PoundsPerCubicFoot, pcDryWeightUnits.KilogramsPerCubicMeter _
                         , 120), 10,
-                           Measurements.Pressure.Convert(pcPressureUnits.psi,
-                                                    pcPressureUnits.kPa, 30000))
+                           Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch,
+                                                    pcPressureUnits.MegaPascal, 30000))
             End Sub
         End Class
 
@@ -386,10 +386,10 @@ Namespace pcToolsCore.StaticLibraryTypes
                 ' Converted from 100 lb/ft³ and 30000 psi when the shared list is built. Moisture
                 ' is 8, where SAND uses 10.
                 MyBase.New(TypeIDs.CORAL, "Coral", True, 1, 1,
-                           Measurements.DryWeight.Convert(pcDryWeightUnits.lb_per_cu_ft, pcDryWeightUnits.kN_per_m3,
+                           Measurements.DryWeight.Convert(pcDryWeightUnits.PoundsPerCubicFoot, pcDryWeightUnits.KilogramsPerCubicMeter,
                                                           100),
-                           8, Measurements.Pressure.Convert(pcPressureUnits.psi,
-                                                    pcPressureUnits.kPa, 30000))
+                           8, Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch,
+                                                    pcPressureUnits.MegaPascal, 30000))
             End Sub
         End Class
         Private Class TURF
@@ -503,7 +503,7 @@ Namespace pcToolsCore.StaticLibraryTypes
             Get
                 If mMaterialTypesByUID Is Nothing Then
                     mMaterialTypesByUID = New Dictionary(Of String, CymeFenMaterialType)
-                    For Each item In mMaterialTypes
+                    For Each item As CymeFenMaterialType In mMaterialTypes
                         mMaterialTypesByUID.Add(item.UniqueID, item)
                     Next
                 End If
@@ -518,7 +518,7 @@ Namespace pcToolsCore.StaticLibraryTypes
             Get
                 If mMaterialTypesByTypeID Is Nothing Then
                     mMaterialTypesByTypeID = New Dictionary(Of TypeIDs, CymeFenMaterialType)
-                    For Each item In mMaterialTypes
+                    For Each item As CymeFenMaterialType In mMaterialTypes
                         mMaterialTypesByTypeID.Add(item.TypeID, item)
                     Next
                 End If

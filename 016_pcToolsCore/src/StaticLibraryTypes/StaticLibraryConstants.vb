@@ -363,19 +363,19 @@ Namespace pcToolsCore.StaticLibraryTypes
         Public Shared Function ConvertTrafficAreaUIDtoTrafficAreaType(ByVal UID_TrafficArea As String) As CymeFenTrafficAreaType
             Select Case UID_TrafficArea
                 Case "0-A-RunwayEndsPrimaryTaxiways"
-                    Return TrafficAreaTypes.TrafficAreaA
+                    Return pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA
                 Case "1-B-ParkingAreasAprons"
-                    Return TrafficAreaTypes.TrafficAreaB
+                    Return pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaB
                 Case "2-C-RnyInsideScndTaxiHanger"
-                    Return TrafficAreaTypes.TrafficAreaC
+                    Return pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaC
                 Case "3-D-RnwyEdgesOverruns"
-                    Return TrafficAreaTypes.TrafficAreaD
+                    Return pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaD
                 Case "0 - area roads"
-                    Return TrafficAreaTypes.TrafficAreaR
+                    Return pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaR
                 Case "1 - area parking"
-                    Return TrafficAreaTypes.TrafficAreaP
+                    Return pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaP
                 Case Else
-                    Return TrafficAreaTypes.TrafficAreaA 'Good enough
+                    Return pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA 'Good enough
             End Select
         End Function
 

@@ -24,6 +24,11 @@ Public Interface CymeFenTableColumn
 
     ReadOnly Property ColumnType As CymeFenTableColumn.SupportedColumnTypes
 End Interface
+''' <summary>
+''' The columns of one table, in the order they are declared.
+''' </summary>
+Public Interface IHaveTableColumns : Inherits IEnumerable(Of CymeFenTableColumn)
+End Interface
 Public Interface CymeFenForeignKeyConstraint
     ReadOnly Property TableName As String
     ReadOnly Property ColumnName As String
