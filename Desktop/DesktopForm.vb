@@ -98,8 +98,10 @@ Public Class DesktopForm
     Public Sub LoadAddIns()
         If mAddInsLoadedOnce Then Exit Sub
         mAddInsLoadedOnce = True
-        Dim Created As Boolean
-        Dim List As DataSet = AddInsSchema.AddInsForAddInManager(Created)
+        Dim Created As Boolean, Folder As String = Preferences.smsAddInDirectory
+        If Folder = "" Then Folder = IO.Path.Combine(ExecutingDirectory, "addins")
+        IO.Directory.CreateDirectory(Folder)
+        Dim List As DataSet = AddInsSchema.AddInsForAddInManager(Created, smsAddInDLLPath:=Folder)
         For Each Row As DataRow In List.Tables(0).Rows
             Dim FullTypeName As String = ""
             Try
@@ -187,11 +189,11 @@ Public Class DesktopForm
     Public Sub PerformAction(WhichOne As String, InputParameters As IList(Of KV), ByRef outputParameters As IList(Of KV), Optional DatasetData As DataSet = Nothing) Implements IHostDesktopAddIns.PerformAction
         Select Case WhichOne
             Case PerformActionNames.CreateNewNetwork
-                outputParameters = New List(Of KV) From {New KV("UID_NUniqueID", AddInventoryRow("Network", "UID_NUniqueID", InputParameters))}
+                outputParameters = New List(Of KV) From {New KV("UID_NUniqueID", AddInventoryRow("Network", "UID_NUniqueID", "", "", InputParameters))}
             Case PerformActionNames.CreateNewBranch
-                outputParameters = New List(Of KV) From {New KV("UID_BUniqueID", AddInventoryRow("Branch", "UID_BUniqueID", InputParameters))}
+                outputParameters = New List(Of KV) From {New KV("UID_BUniqueID", AddInventoryRow("Branch", "UID_BUniqueID", "UID_NUniqueID", "UID_BNUniqueID", InputParameters))}
             Case PerformActionNames.CreateNewSection
-                outputParameters = New List(Of KV) From {New KV("UID_SUniqueID", AddInventoryRow("Section", "UID_SUniqueID", InputParameters))}
+                outputParameters = New List(Of KV) From {New KV("UID_SUniqueID", AddInventoryRow("Section", "UID_SUniqueID", "UID_BUniqueID", "UID_SBUniqueID", InputParameters))}
             Case PerformActionNames.SyncToSectionByUID
                 DesktopController.DataManager.CurrentSelection("Section") = InputParameters(0).Value
             Case Else
@@ -202,16 +204,17 @@ Public Class DesktopForm
     End Sub
 
     ''' <summary>
-    ''' Adds a row to an inventory table: the parameters whose names are its columns, a new unique ID;
-    ''' the new item becomes the current selection of its class.
+    ''' Adds a row to an inventory table: the parameters whose names are its columns, the parent's unique ID
+    ''' (ParentParameter) in its ParentField, a new unique ID; the new item becomes the current selection of its class.
     ''' </summary>
-    Private Function AddInventoryRow(Table As String, UIDField As String, Values As IList(Of KV)) As String
+    Private Function AddInventoryRow(Table As String, UIDField As String, ParentParameter As String, ParentField As String, Values As IList(Of KV)) As String
         Dim View = DesktopController.DataManager.UpdatableDatasource("SELECT * FROM [" & Table & "] WHERE 1 = 0", Table, "", "")
         Dim Row As DataRowView = View.Datasource.AddNew
         Dim UID As String = Guid.NewGuid.ToString("N")
         Row(UIDField) = UID
         For Each Value As KV In Values
             Dim Column = View.Datasource.Table.Columns(Value.Key)
+            If Value.Key = ParentParameter Then Row(ParentField) = Value.Value
             If Column IsNot Nothing AndAlso Value.Value <> "" Then Row(Value.Key) = Convert.ChangeType(Value.Value, Column.DataType)
         Next
         Row.EndEdit()

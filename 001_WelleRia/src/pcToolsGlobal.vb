@@ -32,6 +32,25 @@ Public Module Structures
         Public Const LE_JEDI As Integer = 4
     End Class
 
+    ''' <summary>
+    ''' Codes of strBackCalcPavementData: the pavement type (as the surface categories, flexible 0
+    ''' and rigid 1), the k model of a rigid pavement (none chosen) and the layered elastic model
+    ''' (as EMAnalysisPavementModel).
+    ''' </summary>
+    Public Enum PAVEMENT_TYPE
+        K_FLEXIBLE = 0
+        K_RIGID = 1
+    End Enum
+
+    Public Enum KMODEL_TYPE
+        K_UNDEFINED = 0
+    End Enum
+
+    Public Enum PAVEMENT_MODEL
+        PM_CHEV2004 = EMAnalysisPavementModel.LE
+        PM_YULEAM = EMAnalysisPavementModel.LE_YULEA
+    End Enum
+
 
     ''' <summary>
     ''' Flexible, AASHTO 1993 Design

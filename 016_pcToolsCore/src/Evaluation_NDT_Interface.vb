@@ -45,4 +45,32 @@ Namespace pcToolsCore
         ReadOnly Property EstimatedSubgradeModulus As Double
     End Interface
 
+    Public Interface IAmAnNDTFWDSensor
+        Inherits IAmAnNDTFWDSensorRaw,
+            IHaveIdentity,
+            IHaveAnOwner,
+            IHaveAName
+    End Interface
+
+    Public Interface IAmAnNDTFWDStation
+        Inherits IAmAnNDTFWDStationRaw,
+            IHaveIdentity,
+            IHaveAnOwner,
+            IHaveAName
+    End Interface
+
+    Public Interface IAmAnNDTFWDDropDeflection
+        Inherits IAmAnNDTFWDDropDeflectionRaw,
+            IHaveIdentity,
+            IHaveAnOwner,
+            IHaveAName
+    End Interface
+
+    Public Interface IAmAnNDTFWDTestStation
+        Inherits IAmAnNDTFWDTestStationRaw,
+            IHaveIdentity,
+            IHaveAnOwner,
+            IHaveAName
+    End Interface
+
 End Namespace

@@ -189,7 +189,7 @@ Namespace Fortran
      ) As Double
             Try
 
-                Dim vehicles() As Byte = GetVehicleArray(InVehicles)
+                Dim vehicles() As Byte = Utility.GetVehicleArray(InVehicles)
 
                 pcFORTRAN.RTNs.P7EMMIXEDTRAFFICRIGID(InNumberOfVehicles, vehicles(0), InGrossWeights(0) _
                                                      , InPasses(0), InPavementUse, InRigidCriteria, InTrafficArea _
@@ -198,7 +198,7 @@ Namespace Fortran
                                                          , OutPassesControllingVehicle, OutThickness(0), OutAllowablePasses(0) _
                                                          , OutEquivalentPasses(0), OutPercentLife(0))
 
-                Return AdjustMixedTrafficResults(InNumberOfVehicles, InTrafficArea, InPasses, OutThickness, OutAllowablePasses, OutPercentLife, OutEquivalentPasses)
+                Return Utility.AdjustMixedTrafficResults(InNumberOfVehicles, InTrafficArea, InPasses, OutThickness, OutAllowablePasses, OutPercentLife, OutEquivalentPasses)
 
             Catch ex As Exception
                 Logging.LogError(Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & Reflection.MethodBase.GetCurrentMethod().Name, ex)

@@ -46,7 +46,7 @@ Namespace Fortran
 
             Try
 
-                Dim vehicles() As Byte = GetVehicleArray(InVehicles)
+                Dim vehicles() As Byte = Utility.GetVehicleArray(InVehicles)
 
                 ' The native return passes straight through; OutJointSpacing and OutDamages are
                 ' written through their references.
@@ -97,7 +97,7 @@ Namespace Fortran
 
             Try
 
-                Dim vehicles() As Byte = GetVehicleArray(InVehicles)
+                Dim vehicles() As Byte = Utility.GetVehicleArray(InVehicles)
 
                 'Call the Fortran Routine to Calculate
                 Dim AllowableGrossLoad As Double = pcFORTRAN.RTNs.P7EMGETRIGIDALLOWABLEGROSSLOADCDF(InNumberOfVehicles, InNumberOfSeasons, vehicles(0), InFixWeights(0), _
@@ -254,7 +254,7 @@ Namespace Fortran
 
             Try
 
-                Dim vehicles() As Byte = GetVehicleArray(InVehicles)
+                Dim vehicles() As Byte = Utility.GetVehicleArray(InVehicles)
 
                 ' The adjusted shares are sent in place of InPasses; the native return is the
                 ' total allowable passes.

@@ -78,7 +78,7 @@ Namespace Fortran
      ) As Double
             Try
 
-                Dim vehicles() As Byte = GetVehicleArray(InVehicles)
+                Dim vehicles() As Byte = Utility.GetVehicleArray(InVehicles)
 
                 pcFORTRAN.RTNs.P7EMMIXEDTRAFFICUNSURFACED(InNumberOfVehicles, vehicles(0), InGrossWeights(0), InPasses(0) _
                                                           , InPavementUse, InFlexibleCriteria, IntrafficArea _
@@ -86,7 +86,7 @@ Namespace Fortran
                                                           , OutPassesControllingVehicle, OutThickness(0), OutAllowablePasses(0) _
                                                           , OutEquivalentPasses(0), OutPercentLife(0))
 
-                Return AdjustMixedTrafficResults(InNumberOfVehicles, IntrafficArea, InPasses, OutThickness, OutAllowablePasses, OutPercentLife, OutEquivalentPasses)
+                Return Utility.AdjustMixedTrafficResults(InNumberOfVehicles, IntrafficArea, InPasses, OutThickness, OutAllowablePasses, OutPercentLife, OutEquivalentPasses)
 
             Catch ex As Exception
                 Logging.LogError(Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & Reflection.MethodBase.GetCurrentMethod().Name, ex)
@@ -119,7 +119,7 @@ Namespace Fortran
      ) As Double
             Try
 
-                Dim vehicles() As Byte = GetVehicleArray(InVehicles)
+                Dim vehicles() As Byte = Utility.GetVehicleArray(InVehicles)
 
                 pcFORTRAN.RTNs.P7EMMIXEDTRAFFICMATS(InNumberOfVehicles, vehicles(0), InGrossWeights(0), InPasses(0) _
                                                           , InPavementUse, InFlexibleCriteria, IntrafficArea _
@@ -127,7 +127,7 @@ Namespace Fortran
                                                           , OutPassesControllingVehicle, OutThickness(0), OutAllowablePasses(0) _
                                                           , OutEquivalentPasses(0), OutPercentLife(0))
 
-                Return AdjustMixedTrafficResults(InNumberOfVehicles, IntrafficArea, InPasses, OutThickness, OutAllowablePasses, OutPercentLife, OutEquivalentPasses)
+                Return Utility.AdjustMixedTrafficResults(InNumberOfVehicles, IntrafficArea, InPasses, OutThickness, OutAllowablePasses, OutPercentLife, OutEquivalentPasses)
 
             Catch ex As Exception
                 Logging.LogError(Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & Reflection.MethodBase.GetCurrentMethod().Name, ex)

@@ -2,7 +2,7 @@ Option Explicit On
 Option Strict On
 
 Imports WelleRia.Fortran.Structures
-Imports pcFORTRAN
+Imports WelleRia.pcFORTRAN
 Imports System
 
 Namespace Fortran

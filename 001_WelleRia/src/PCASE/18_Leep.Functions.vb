@@ -15,7 +15,7 @@ Public NotInheritable Class Leep
     ''' Results are cleared before anything runs, so a failed run leaves the scenario without
     ''' results. A SystemException is logged and swallowed, and the caller is not told.
     ''' </summary>
-    Public Shared Sub Calculation(Vehicles As IDictionary(Of String, ORM.CymeFenVehicle), Scenario As CymeFenLEEP_LayerSet, Pattern As CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+    Public Shared Sub Calculation(Vehicles As IDictionary(Of String, ORM.CymeFenVehicle), Scenario As IAmALEEP_LayerSet, Pattern As CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
         Scenario.ClearResults()
         Try
             Dim MyCalc As IDoAPE_LEEPCalculations = New LEEPCalculationHelper(Scenario, Pattern, Vehicles)
@@ -74,9 +74,9 @@ Public NotInheritable Class Leep
         Try
             Dim GotToIt As IntPtr
             Select Case calcMethod
-                Case EngineeringModule.LayeredElasticSystemImplementations.SEPX
+                Case EngineeringModule.LayeredElasticSystemImplementations.BELBEVIO5
                     pcFORTRAN.RTNs.P7EMWES5LAYEREDELASTICSYSTEM(vehData, grossWeight.PoundsAvoirdupois, pavData, InDepths.Length, calcDepths, UnmanagedCalcPoints)
-                Case EngineeringModule.LayeredElasticSystemImplementations.eLEA
+                Case EngineeringModule.LayeredElasticSystemImplementations.YULEA
                     pcFORTRAN.RTNs.P7EMYULEALAYEREDELASTICSYSTEM(vehData, grossWeight.PoundsAvoirdupois, pavData, InDepths.Length, calcDepths, UnmanagedCalcPoints)
                 Case EngineeringModule.LayeredElasticSystemImplementations.BISAR
                     pcFORTRAN.RTNs.P7EMBISARLAYEREDELASTICSYSTEM(vehData, grossWeight.PoundsAvoirdupois, pavData, InDepths.Length, calcDepths, UnmanagedCalcPoints)

@@ -129,7 +129,7 @@ Namespace PCASE
           layer.engFrostEffectiveK = 0.0
         End If
 
-        If layer.MaterialTypeID = StaticLibraryTypes.MaterialTypes.TypeIDs.PCC Or layer.MaterialTypeID = StaticLibraryTypes.MaterialTypes.TypeIDs.Aggregate Then
+        If layer.MaterialTypeID = StaticLibraryTypes.MaterialTypes.TypeIDs.PCC Or layer.MaterialTypeID = StaticLibraryTypes.MaterialTypes.TypeIDs.BASCA Then
           engEffectiveThickness += layer.engThickness
         End If
       Next
@@ -234,9 +234,9 @@ Namespace PCASE
       flexStrengthTimesThickness = 0
       For Each layer As IAmAnAPE_Layer In LayerModel.OrderedLayers
         Select Case layer.LayerTypeID
-          Case StaticLibraryTypes.LayerTypes.TypeIDs.TreatedRigid, StaticLibraryTypes.LayerTypes.TypeIDs.ExistingRigid, StaticLibraryTypes.LayerTypes.TypeIDs.CRC,
-            StaticLibraryTypes.LayerTypes.TypeIDs.FRC, StaticLibraryTypes.LayerTypes.TypeIDs.CFR1, StaticLibraryTypes.LayerTypes.TypeIDs.UBase,
-            StaticLibraryTypes.LayerTypes.TypeIDs.LBase, StaticLibraryTypes.LayerTypes.TypeIDs.NewRigid, StaticLibraryTypes.LayerTypes.TypeIDs.TreatedUBase
+          Case StaticLibraryTypes.LayerTypes.TypeIDs.PCCBS, StaticLibraryTypes.LayerTypes.TypeIDs.PCCR,
+            StaticLibraryTypes.LayerTypes.TypeIDs.PCCRC, StaticLibraryTypes.LayerTypes.TypeIDs.PCCP, StaticLibraryTypes.LayerTypes.TypeIDs.PCCUBOV,
+            StaticLibraryTypes.LayerTypes.TypeIDs.PCCPBOV, StaticLibraryTypes.LayerTypes.TypeIDs.PCC, StaticLibraryTypes.LayerTypes.TypeIDs.PCCFBOV
             flexStrengthTimesThickness += (layer.FlexStrength * (layer.Thickness))
             pccThickness += layer.Thickness
         End Select

@@ -1,6 +1,6 @@
 Imports WelleRia.APELEEPShared
 Imports WelleRia.PCASE.Enumerations
-Imports pcFORTRAN
+Imports WelleRia.pcFORTRAN
 
 Namespace PCASE
     ''' <summary>

@@ -1,6 +1,6 @@
 Imports WelleRia.APELEEPShared
 Imports WelleRia.PCASE.Enumerations
-Imports pcFORTRAN
+Imports WelleRia.pcFORTRAN
 
 
 Namespace PCASE
@@ -67,9 +67,9 @@ Namespace PCASE
         Protected Overrides Function OnCalculateResultForOneTrafficItem(trafficItem As Tuple(Of String, Double, Double)) As pcToolsCore.IAmALEEP_or_APE_Result
             'reduce total pass level - based on PCASE 4 implementation
             If CType(LayerModel, pcToolsCore.IHaveAnFDR).FDR.SYS_FDRUseCategory =
-                pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.HARD_SURFACED And
+                pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield And
                 mAnalysisData.EVALUATIONPASSES > 10000 Then
-                ' Applies only under the HARD_SURFACED use category. E.g. 25,000 passes become
+                ' Applies only to airfields. E.g. 25,000 passes become
                 ' 10,000, while 8,000 stays unchanged.
                 mAnalysisData.EVALUATIONPASSES = 10000
                 mReducedPassLevels = True

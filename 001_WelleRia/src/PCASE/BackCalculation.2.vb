@@ -7,6 +7,9 @@ Partial Public NotInheritable Class BackCalculation
         Partial Public Class BasinWrapper
             Implements pcToolsCore.IAmALEEP_NDT
 
+            Private ReadOnly _results As CalculationResults
+            Private ReadOnly _basin As pcToolsCore.IAmALEEP_NDT
+
             ''' <summary>
             ''' Holds references only, no copies. Results supplies the shared deflection, RMSE and
             ''' layer lists that are filtered per basin; Basin is the stored record that every other
@@ -175,7 +178,7 @@ Partial Public NotInheritable Class BackCalculation
             ''' gives an empty sequence. Offsets 0, 12, 8 come back as 0, 8, 12, and equal offsets
             ''' keep their list order.
             ''' </summary>
-            Public Function BackCalculationDeflsByIteration(ByVal iteration As Integer) As IEnumerable(Of pcToolsCore.IAmALEEP_BackCalculationDefl)
+            Public Function BackCalculationDeflsByIteration(ByVal iteration As Integer) As IEnumerable(Of pcToolsCore.IAmALEEP_BackCalculationDefl) Implements pcToolsCore.IAmALEEP_NDT.BackCalculationDeflsByIteration
                 Dim defls = BackCalculationDefls.Where(Function(defl) defl.Iteration = iteration)
 
                 Return From defl2 In defls

@@ -128,7 +128,7 @@ Partial Public NotInheritable Class BackCalculation
         Return results
     End Function
 
-    Public Class CalculationResults
+    Partial Public Class CalculationResults
         Inherits List(Of pcToolsCore.IAmALEEP_NDT)
 
         Public DeflectionList As New List(Of pcToolsCore.IAmALEEP_BackCalculationDefl)
@@ -746,7 +746,7 @@ Partial Public NotInheritable Class BackCalculation
             '----------------
             BackCalcData.Layers(i).LayerType = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.InLieuOfBedrock_Q
             '----------------
-            BackCalcData.Layers(i).MaterialType = pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.Geologic
+            BackCalcData.Layers(i).MaterialType = pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.BEDROCK
             BackCalcData.NumberOfLayers += 1
         End If
 
@@ -905,6 +905,25 @@ Partial Public NotInheritable Class BackCalculation
 
     End Function
 
+    ''' <summary>
+    ''' One basin for the solver: plate radius, drop load and the drop's deflections, paired with
+    ''' the sensors in offset order. Deflections go over divided by 1000, as for the depth to
+    ''' bedrock; computed deflections come back multiplied by 1000.
+    ''' </summary>
+    Friend Shared Function GetFWD(engLoadPlateRadius As Double, SensorData As List(Of pc07.NDT_FWD_Readers.IAmAnNDTFWDSensorRaw),
+                                  Deflections As List(Of pc07.NDT_FWD_Readers.IAmAnNDTFWDDropDeflectionRaw), engLoad As Double) As Structures.strFWD
+        Dim FWD As New Structures.strFWD(1)
+        FWD.Radius = engLoadPlateRadius
+        FWD.Force = engLoad
+        FWD.NumberOfSensors = Math.Min(SensorData.Count, Deflections.Count)
+        For iSensor As Integer = 0 To FWD.NumberOfSensors - 1
+            FWD.Sensors(iSensor).Offset = SensorData(iSensor).engXOffset
+            FWD.Sensors(iSensor).Deflection = Deflections(iSensor).engDeflValue / 1000.0
+        Next
+        If Deflections.Count > 0 Then FWD.ID = Deflections(0).UID_DeflectionDropID
+        Return FWD
+    End Function
+
 #Region "Filters & Constants"
 
     Friend Shared Function CopyBackCalcEvaluationData(ByVal leepLayerModel As pcToolsCore.CymeFenLayerSet) As Structures.StrBackCalcAnalysisData
@@ -932,7 +951,7 @@ Partial Public NotInheritable Class BackCalculation
             Dim bcLimit As pcToolsCore.IHaveLayerSetProperties.BackCalcLimits? = leepLayerModel.BackCalcCurrentLimits
             If Not bcLimit.HasValue Then
                 ' An unset limit choice is treated as Both.
-                bcLimit = pcToolsCore.IHaveLayerSetProperties.BackCalcLimits.Both
+                bcLimit = pcToolsCore.IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli
             End If
 
             '----------------
@@ -941,13 +960,13 @@ Partial Public NotInheritable Class BackCalculation
             'RMSECheckModulus---ComboBox to activate or deactivate the Modulus or Deflection check
             'And/Or----use both
             Select Case bcLimit.Value
-                Case pcToolsCore.IHaveLayerSetProperties.BackCalcLimits.None
+                Case pcToolsCore.IHaveLayerSetProperties.BackCalcLimits.Basin
                     .RMSECheckModuli = 0
                     .RMSEAndOr = 0
-                Case pcToolsCore.IHaveLayerSetProperties.BackCalcLimits.Deflection
+                Case pcToolsCore.IHaveLayerSetProperties.BackCalcLimits.BasinAndModuli
                     .RMSECheckModuli = 1
                     .RMSEAndOr = 0
-                Case pcToolsCore.IHaveLayerSetProperties.BackCalcLimits.Both
+                Case pcToolsCore.IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli
                     .RMSECheckModuli = 1
                     .RMSEAndOr = 1
             End Select

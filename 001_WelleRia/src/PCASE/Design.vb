@@ -73,7 +73,7 @@ Namespace PCASE
             FacilitytypeID = Design.FDR.SYS_FDRUseCategory
             Dim VehicleData() As Structures.strVehicleData
 
-            If (PavementType = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.FlexibleShoulder Or PavementType = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.RigidShoulder) Then
+            If (PavementType = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible Or PavementType = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid) Then
                 VehicleArray = DefaultAirfieldShoulderVehicle(NumberVehicles, CEnum)
             Else
                 Dim VehicleCollection As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle)
@@ -128,7 +128,7 @@ Namespace PCASE
 
         ''' <summary>
         ''' Picks the native default routine by pavement type and turns its structure into new
-        ''' layers. The unsurfaced routine also serves Unsurfaced_Shoulder, and the mat and
+        ''' layers. The unsurfaced routine also serves UnsurfacedStabilized, and the mat and
         ''' unsurfaced calls take no traffic area. Any type outside the three groups gives an empty
         ''' list.
         ''' </summary>
@@ -136,17 +136,17 @@ Namespace PCASE
             ' set layer set properties from fortran memory
             L.engWanderWidth = pcFORTRAN.RTNs.P7EMGETSTANDARDWANDERWIDTH(L.FDR.SYS_FDRUseCategory, Enumerations.GetTrafficAreaEnumeration(L.UID_TrafficArea))
             Select Case PavementType
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Flexible, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_AC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.FlexibleShoulder
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Flexible, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible
                     Dim pavementStructure As New Structures.strDesignFlexiblePavement(0)
                     ' InType carries the pavement type enumeration into the native routine;
-                    ' AC_OL_Over_AC overrides it with 0 below.
+                    ' ACOverlayOverAC overrides it with 0 below.
                     pavementStructure.InType = CInt(PavementType)
                     Select Case PavementType
                         Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Flexible
                             pcFORTRAN.RTNs.P7EMGETDEFAULTFLEXIBLEPAVEMENTSTRUCTURE(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
-                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.FlexibleShoulder
+                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible
                             pcFORTRAN.RTNs.P7EMGETDEFAULTFLEXIBLESHOULDERPAVEMENTSTRUCTURE(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
-                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_AC
+                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC
                             pavementStructure.InType = 0
                             ' To leverage the change made to address ticket 13556 the InType value of zero was used to indicate a flexible pavement in the dll
                             pcFORTRAN.RTNs.P7EMGETDEFAULTFLEXIBLEPAVEMENTSTRUCTUREACOVERAC(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
@@ -155,29 +155,29 @@ Namespace PCASE
 
                     Return ReturnLayerListFlexible(L, PavementType, SeasonSet, pavementStructure)
 
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Rigid, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_PCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_Over_AC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_OL_Over_PCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.RigidShoulder
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Rigid, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid
                     Dim pavementStructure As New Structures.strDesignRigidPavement(0)
                     Select Case PavementType
                         Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Rigid
                             pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTURE(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
-                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.RigidShoulder
+                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid
                             pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDSHOULDERPAVEMENTSTRUCTURE(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
-                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_OL_Over_PCC
+                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC
                             pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTUREPCCOVERAC(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
-                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_Over_AC
+                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC
                             pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTUREPCCOVERPCC(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
-                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_PCC
+                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC
                             pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTUREACOVERPCC(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
                     End Select
 
                     Return ReturnLayerListRigid(L, PavementType, SeasonSet, pavementStructure)
 
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Mat_Surfaced, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced_Shoulder
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Mat, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.UnsurfacedStabilized
                     Dim pavementStructure As New Structures.strDesignUnsurfacedPavement(0)
                     Select Case PavementType
-                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Mat_Surfaced
+                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Mat
                             pcFORTRAN.RTNs.P7EMGETDEFAULTMATSURFACEDPAVEMENTSTRUCTURE(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, ConsiderDrainage)
-                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced_Shoulder
+                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.UnsurfacedStabilized
                             pcFORTRAN.RTNs.P7EMGETDEFAULTUNSURFACEDPAVEMENTSTRUCTURE(Service, FacilityType, vehicleNumber, ByteArray(0), pavementStructure, ConsiderDrainage)
                     End Select
 
@@ -216,13 +216,13 @@ Namespace PCASE
         ''' <summary>
         ''' In overlay structures, existing layers that are neither overlay nor natural subgrade get
         ''' the native constructible minimum thickness, replacing the default minimum just copied.
-        ''' In PCC_OL_Over_PCC, PCC layers keep their default.
+        ''' In PCCOverlayOverPCC, PCC layers keep their default.
         ''' </summary>
         Private Shared Sub SetConstructableThicknessBelowOverlay(layer As pcToolsCore.CymeFenDesignLayer, PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs)
             If pcToolsCore.StaticLibraryTypes.PavementStructureType.IsOverlayStructure(PavementType) Then
                 If Not (layer.LayerType.IsOverlay Or layer.LayerType.IsNaturalSubgrade) Then
-                    ' Skips only a PCC layer in a PCC_OL_Over_PCC structure.
-                    If Not (PavementType = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_OL_Over_PCC) Or Not (layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC) Then
+                    ' Skips only a PCC layer in a PCCOverlayOverPCC structure.
+                    If Not (PavementType = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC) Or Not (layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC) Then
                         layer.engMinimumThickness = pcFORTRAN.RTNs.P7EMGETCONSTRUCTIBLEMINIMUMTHICKNESS(CInt(layer.LayerTypeID))
                     End If
                 End If
@@ -429,8 +429,8 @@ Namespace PCASE
 
         ''' <summary>
         ''' A flag of 0 or below, or exactly 2, switches analysis off. Otherwise every layer is
-        ''' analyzed, except in overlay structures, where only New_AC, Existing_AC_Unsealed,
-        ''' Concrete_Base and Existing_AC_Sealed are. Overlay is judged from layerSet's
+        ''' analyzed, except in overlay structures, where only ACOV, PCCFBOV,
+        ''' PCCPBOV and PCCUBOV are. Overlay is judged from layerSet's
         ''' PavementStructureType.
         ''' </summary>
         Private Shared Sub CopyLayerAnalyze(layerSet As pcToolsCore.CymeFenDesignLayerset, layer As pcToolsCore.CymeFenDesignLayer, layerCalculate As Int32)
@@ -439,10 +439,10 @@ Namespace PCASE
                     .Analyze = False
                 Else
                     If pcToolsCore.StaticLibraryTypes.PavementStructureType.IsOverlayStructure(layerSet.PavementStructureType) Then
-                        If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.New_AC Or
-                           layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Existing_AC_Unsealed Or
-                           layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Concrete_Base Or
-                           layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Existing_AC_Sealed Then
+                        If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.ACOV Or
+                           layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCFBOV Or
+                           layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCPBOV Or
+                           layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCUBOV Then
                             .Analyze = True
                         Else
                             .Analyze = False
@@ -455,8 +455,8 @@ Namespace PCASE
             End With
         End Sub
         ''' <summary>
-        ''' Default bond by layer type: Existing_AC_Unsealed fully bonded, Concrete_Base partially,
-        ''' Existing_AC_Sealed unbonded. PCC is partially bonded when it is the first layer of the
+        ''' Default bond by layer type: PCCFBOV fully bonded, PCCPBOV partially,
+        ''' PCCUBOV unbonded. PCC is partially bonded when it is the first layer of the
         ''' set and fully otherwise, and every other type is fully bonded.
         ''' </summary>
         Private Shared Sub CopyLayeredElasticLayerDefaults(ByVal layerSet As pcToolsCore.CymeFenDesignLayerset, ByVal layer As pcToolsCore.CymeFenDesignLayer, ByVal strLayer As Structures.strDesignLELayer, SeasonSet As pcToolsCore.CymeFenSeasonSet)
@@ -474,11 +474,11 @@ Namespace PCASE
             layer.CrCb = 0
             SetLoadTransferPercentToDefault(layerSet, layer)
             Dim DefaultBond As Double
-            If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Existing_AC_Unsealed Then
+            If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCFBOV Then
                 DefaultBond = pcToolsCore.StaticLibraryTypes.EMBondTypes.FullyBondedBondValue
-            ElseIf layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Concrete_Base Then
+            ElseIf layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCPBOV Then
                 DefaultBond = pcToolsCore.StaticLibraryTypes.EMBondTypes.PartiallyBondedBondValue
-            ElseIf layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Existing_AC_Sealed Then
+            ElseIf layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCUBOV Then
                 DefaultBond = pcToolsCore.StaticLibraryTypes.EMBondTypes.UnbondedBondValue
             ElseIf layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC Then
                 ' Relies on the layer already being in layerSet; the list builders add it through
@@ -553,17 +553,17 @@ Namespace PCASE
 
         ''' <summary>
         ''' Recomputes one layer's defaults from the traffic, choosing the routine by surface type.
-        ''' Every type not listed, Unsurfaced_Shoulder included, gets layered-elastic defaults.
+        ''' Every type not listed, UnsurfacedStabilized included, gets layered-elastic defaults.
         ''' </summary>
         Public Shared Sub SetDefaultValues(ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal layerSet As pcToolsCore.CymeFenDesignLayerset, ByVal layer As pcToolsCore.CymeFenDesignLayer, ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Traffic As List(Of pcToolsCore.CymeFenTrafficItem), ByVal Service As Int32, ByVal LayerType As Int32, ByVal SurfaceType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet)
             Select Case SurfaceType
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Flexible, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_AC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.FlexibleShoulder
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Flexible, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible
                     Dim flexibleLayer As Structures.strDesignFlexiblePavementLayer = GetLayerDefaultsFlexible(TrafficArea, NumberVehicles, Vehicles, Traffic, Service, LayerType)
                     CopyFlexibleLayerDefaults(layerSet, layer, flexibleLayer, SeasonSet)
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Rigid, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_PCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_Over_AC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_OL_Over_PCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.RigidShoulder
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Rigid, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid
                     Dim rigidLayer As Structures.strDesignRigidPavementLayer = GetLayerDefaultsRigid(TrafficArea, NumberVehicles, Vehicles, Traffic, Service, LayerType)
                     CopyRigidLayerDefaults(layerSet, layer, rigidLayer, SeasonSet)
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Mat_Surfaced
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Mat
                     Dim matLayer As Structures.strDesignMatPavementLayer = GetLayerDefaultsMat(TrafficArea, NumberVehicles, Vehicles, Traffic, Service, LayerType)
                     CopyMatLayerDefaults(layer, matLayer, SeasonSet)
                 Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced
@@ -718,7 +718,7 @@ Namespace PCASE
 
         ''' <summary>
         ''' Uses the fixed shoulder vehicle and traffic: load 10,000 with 5,000 equivalent passes.
-        ''' Only FlexibleShoulder and RigidShoulder are designed; any other type leaves the layers
+        ''' Only ShouldersFlexible and ShouldersRigid are designed; any other type leaves the layers
         ''' untouched.
         ''' </summary>
         Public Shared Sub ReCalculateDesign_AirfieldShoulder(ByVal UseFrost As Boolean, ByVal FrostPenetration As Double, ByVal Design As pcToolsCore.CymeFenDesign, ByVal L As pcToolsCore.CymeFenDesignLayerset, ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue), ByVal MeanAnnualTemperature As Double, ByVal StdDevMeanAnnualFreezingDegreeDay As Double, ByVal MeanAnnualFreezingDegreeDay As Double, ByVal MeanLengthFreezingSeason As Double, ByVal StdDevMeanLengthFreezingSeason As Double)
@@ -732,17 +732,17 @@ Namespace PCASE
             Call DefaultAirfieldShoulderTraffic(Load, EquivalentPasses)
 
             Select Case L.PavementTypeDesignOrEvaluation
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.FlexibleShoulder
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible
                     FlexibleDesign(Vehicle, Load, EquivalentPasses, UseFrost, Design, FrostPenetration, True, LayerArray, SeasonalValues, L)
 
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.RigidShoulder
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid
                     RigidDesign(Vehicle, Load, EquivalentPasses, UseFrost, Design, True, FrostPenetration, LayerArray, SeasonalValues, MeanAnnualTemperature, StdDevMeanAnnualFreezingDegreeDay, MeanAnnualFreezingDegreeDay, MeanLengthFreezingSeason, StdDevMeanLengthFreezingSeason, L)
             End Select
         End Sub
 
         ''' <summary>
         ''' Load and passes come from the controlling traffic when one is set, otherwise from the
-        ''' first traffic item, which must then exist. Unsurfaced_Shoulder and the two airfield
+        ''' first traffic item, which must then exist. UnsurfacedStabilized and the two airfield
         ''' shoulder types are not designed here.
         ''' </summary>
         Public Shared Sub ReCalculateDesign_CBR_k(ByVal ControllingVehicle As SMS04AddIn.ORMapping.CymeFenVehicle, ByVal UseFrost As Boolean, ByVal FrostPenetration As Double, ByVal TrafficPattern As pcToolsCore.CymeFenTrafficPattern, ByVal Design As pcToolsCore.CymeFenDesign, ByVal L As pcToolsCore.CymeFenDesignLayerset, ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue), ByVal MeanAnnualTemperature As Double, ByVal StdDevMeanAnnualFreezingDegreeDay As Double, ByVal MeanAnnualFreezingDegreeDay As Double, ByVal MeanLengthFreezingSeason As Double, ByVal StdDevMeanLengthFreezingSeason As Double)
@@ -762,18 +762,18 @@ Namespace PCASE
             End If
 
             Select Case L.PavementTypeDesignOrEvaluation
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Flexible, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_AC
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Flexible, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC
                     FlexibleDesign(Vehicle, Load, EquivalentPasses, UseFrost, Design, FrostPenetration, False, LayerArray, SeasonalValues, L)
 
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Mat_Surfaced
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Mat
                     MATDesign(Vehicle, Load, EquivalentPasses, Design, LayerArray, L)
 
                 Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced
                     UnsurfacedDesign(Vehicle, Load, EquivalentPasses, Design, LayerArray, L)
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Rigid, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_PCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_Over_AC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_OL_Over_PCC
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Rigid, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC
                     RigidDesign(Vehicle, Load, EquivalentPasses, UseFrost, Design, False, FrostPenetration, LayerArray, SeasonalValues, MeanAnnualTemperature, StdDevMeanAnnualFreezingDegreeDay, MeanAnnualFreezingDegreeDay, MeanLengthFreezingSeason, StdDevMeanLengthFreezingSeason, L)
 
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced_Shoulder
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.UnsurfacedStabilized
             End Select
         End Sub
 
@@ -1116,14 +1116,14 @@ Namespace PCASE
             LEDPavement.numLayers = LayerArray.Count
 
             LEDPavement.numSeasons = SeasonSet.SeasonItems.Count
-            LEDPavement.idpav = If(Layerset.IsFlexible Or Layerset.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_PCC, 0, 1)
+            LEDPavement.idpav = If(Layerset.IsFlexible Or Layerset.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC, 0, 1)
             ' Find returns Nothing when no layer is marked Analyze, so at least one analyzed layer
             ' is required before this line.
             LEDPavement.idxlayer = LayerArray.Find(Function(x) x.Analyze).LayerNumber + 1
             LEDPavement.idxtoplayer = 1
             ' The natural subgrade is left out of the bottom index. Five layers ending in natural
             ' subgrade give 4; five layers ending in anything else give 5.
-            If (bottomLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Natural_Subgrade) Then
+            If (bottomLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG) Then
                 LEDPavement.idxbottomlayer = LayerArray.Count - 1
             Else
                 LEDPavement.idxbottomlayer = LayerArray.Count
@@ -1409,12 +1409,12 @@ Namespace PCASE
         End Sub
 
         ''' <summary>
-        ''' Only layers of type RigidPavementDrainageLayer are fixed here. Other types that
+        ''' Only layers of type DRA are fixed here. Other types that
         ''' IsDrainage accepts keep their Analyze flag.
         ''' </summary>
         Private Shared Sub TurnOffComputeForDrainageLayer(ByRef Layers As List(Of pcToolsCore.CymeFenDesignLayer), Design As pcToolsCore.CymeFenDesign)
             For Each dl As pcToolsCore.CymeFenDesignLayer In Layers
-                If dl.LayerType.TypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.RigidPavementDrainageLayer Then
+                If dl.LayerType.TypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.DRA Then
                     dl.Analyze = False
                     dl.engThickness = Design.engDrainageLayerThickness
                 End If
@@ -1425,7 +1425,7 @@ Namespace PCASE
         ''' and 2 give 4. Other layers ignore designThickness and take max(calculated, minimum).
         ''' </summary>
         Private Shared Function SelectThickness(ByVal layer As pcToolsCore.CymeFenDesignLayer, ByVal calculatedThickness As Double, ByVal designThickness As Double) As Double
-            If layer.LayerType.TypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.RigidPavementDrainageLayer Then
+            If layer.LayerType.TypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.DRA Then
                 Return Math.Max(Math.Max(calculatedThickness, designThickness), layer.engMinimumThickness)
             Else
                 Return Math.Max(calculatedThickness, layer.engMinimumThickness)
@@ -1437,11 +1437,11 @@ Namespace PCASE
         ''' written, so a rejected result leaves every layer as it was. The second pass writes.
         ''' </summary>
         Private Shared Function CopyLayerThicknessesAfterCalculate(Of FortranResultStructType As Structure)(Design As pcToolsCore.CymeFenDesign, LayerSet As pcToolsCore.CymeFenDesignLayerset, UseFrost As Boolean, ResultsNonFrost() As FortranResultStructType, ResultsRSS() As FortranResultStructType, ResultsLSFP() As FortranResultStructType, IDExtractor As Func(Of FortranResultStructType, String), ThicknessExtractor As Func(Of FortranResultStructType, Double), RSSThicknessExtractor As Func(Of FortranResultStructType, Double), LSFPThicknessExtractor As Func(Of FortranResultStructType, Double), MinThicknessExtractor As Func(Of FortranResultStructType, Double)) As Boolean
-            Dim AnomalousAnalyze As Boolean = ((LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_PCC) Or (LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_AC) Or (LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_Over_AC))
-            Dim AnomalousOverlay As Boolean = (LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_OL_Over_PCC)
+            Dim AnomalousAnalyze As Boolean = ((LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC) Or (LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC) Or (LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC))
+            Dim AnomalousOverlay As Boolean = (LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC)
             For Each thisLayer As pcToolsCore.CymeFenDesignLayer In LayerSet.OrderedLayers
-                ' For AC_OL_Over_PCC, AC_OL_Over_AC and PCC_Over_AC, only overlay layers take
-                ' results. For every other pavement type, PCC_OL_Over_PCC included, every layer
+                ' For ACOverlayOverPCC, ACOverlayOverAC and PCCOverlayOverAC, only overlay layers take
+                ' results. For every other pavement type, PCCOverlayOverPCC included, every layer
                 ' qualifies.
                 If (AnomalousAnalyze And thisLayer.LayerType.IsOverlay) Or (AnomalousOverlay And (thisLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC Or thisLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Overlay_Rigid_Pavement)) Or (Not AnomalousAnalyze) Then
                     Dim ExtractedLayer = GetMatchingFortranResultLayerByUID(thisLayer, ResultsNonFrost, IDExtractor)
@@ -1467,10 +1467,10 @@ Namespace PCASE
                     ExtractedLayer = GetMatchingFortranResultLayerByUID(thisLayer, ResultsNonFrost, IDExtractor)
                     ' For road designs only, a positive minimum from the native result replaces
                     ' the stored minimum, whether or not the layer is analyzed.
-                    If Design.FDR.SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Road AndAlso MinThicknessExtractor.Invoke(ExtractedLayer) > 0 Then thisLayer.engMinimumThickness = MinThicknessExtractor.Invoke(ExtractedLayer)
+                    If Design.FDR.SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking AndAlso MinThicknessExtractor.Invoke(ExtractedLayer) > 0 Then thisLayer.engMinimumThickness = MinThicknessExtractor.Invoke(ExtractedLayer)
                     If thisLayer.Analyze And IDExtractor.Invoke(ExtractedLayer) = thisLayer.UniqueID Then
-                        If LayerSet.UID_DesignType = "8 - AC overlay Over AC" And thisLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.New_AC Then  'All AC on AC overlay designs need have the full minimum thickness of asphalt.  CRREL theory is being abandands on the basis that it is too cumbersome in the field and applying full new AC thickness over AC confuses construction crews.
-                            Dim ExistingAC As pcToolsCore.CymeFenLayer = (From Lyr As pcToolsCore.CymeFenLayer In LayerSet.OrderedLayers Where Lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Surface_AC Select Lyr).FirstOrDefault
+                        If LayerSet.UID_DesignType = "8 - AC overlay Over AC" And thisLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.ACOV Then  'All AC on AC overlay designs need have the full minimum thickness of asphalt.  CRREL theory is being abandands on the basis that it is too cumbersome in the field and applying full new AC thickness over AC confuses construction crews.
+                            Dim ExistingAC As pcToolsCore.CymeFenLayer = (From Lyr As pcToolsCore.CymeFenLayer In LayerSet.OrderedLayers Where Lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC Select Lyr).FirstOrDefault
                             Dim RequiredThickness As Double
                             If ExistingAC IsNot Nothing Then
                                 ' For example, a minimum of 5 with an existing surface AC of 2
@@ -1629,11 +1629,11 @@ Namespace PCASE
             End Try
 
             Select Case LayerSet.PavementTypeDesignOrEvaluation
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.AC_OL_Over_PCC
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC
                     'AcOverlayOverPcc  No Code Change needed
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_Over_AC
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC
                     'PccOverAc  No Code Change needed
-                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCC_OL_Over_PCC
+                Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC
             End Select
 
             ' The rigid result carries all three thicknesses in one array, so the same array is
@@ -1734,12 +1734,12 @@ Namespace PCASE
                     ' result, and never below the layer minimum.
                     If thisLayer.Analyze And DirectCast(thisLayer, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID = ExtractedLayer.ID Then .engThickness = Math.Max(thisLayer.engMinimumThickness, ExtractedLayer.InThickness)
                     ' TA7-10 - Extracted Minimum Thickness is not served currently by Airfield.
-                    If Design.FDR.SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Road AndAlso ExtractedLayer.MiminumThickness > 0 Then thisLayer.engMinimumThickness = ExtractedLayer.MiminumThickness
+                    If Design.FDR.SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking AndAlso ExtractedLayer.MiminumThickness > 0 Then thisLayer.engMinimumThickness = ExtractedLayer.MiminumThickness
 
                     ' The required aggregate CBR is rounded to a whole number and clamped to
                     ' 0–100. Math.Round rounds half to even by default, so 42.5 becomes 42 and
                     ' 43.5 becomes 44.
-                    If .LayerType.TypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.NaturalSubgradeAggregate Then
+                    If .LayerType.TypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.UNS Then
                         .CBR = Math.Round(DesignResult.MinimumAggregateSurfaceCBRRequired, 0)
                         If .CBR > 100 Then
                             .CBR = 100
@@ -1816,13 +1816,13 @@ Namespace PCASE
                         ' and is raised to 1.
                         If .LayerNumber = 2 And thisLayer.Analyze = False Then
                             Dim layerTypeID As pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs = .LayerTypeID
-                            If layerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Dense_Graded_Aggregate Or
+                            If layerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.BASE Or
                                layerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.NaturalDense Or
                                layerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Natural_Sandy_Gravel Or
                                layerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Natural_Gravel_and_Sand Or
                                layerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Sand Or
                                pcToolsCore.StaticLibraryTypes.LayerTypes.IsDrainage(layerTypeID) Or
-                               layerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Stabilized_Material Then
+                               layerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.STAB Then
                                 .CBR = Math.Max(Math.Round(DesignResult.MinimumAggregateSurfaceCBRRequired, 0), 1)
                             End If
                         End If
@@ -2045,12 +2045,12 @@ Namespace PCASE
 
         ' Legacy Functions
         Friend Class JointInfo
-            Inherits EngineeringModule.Design.JointRequirements
+            Implements EngineeringModule.Design.JointRequirements
 
             Private mMinimumSpacing As Double = 0
             Private mMaximumSpacing As Double = 0
 
-            Public Property MinimumSpacing As Double
+            Public Property MinimumSpacing As Double Implements EngineeringModule.Design.JointRequirements.MinimumSpacing
                 Get
                     Return mMinimumSpacing
                 End Get
@@ -2058,7 +2058,7 @@ Namespace PCASE
                     mMinimumSpacing = value
                 End Set
             End Property
-            Public Property MaximumSpacing As Double
+            Public Property MaximumSpacing As Double Implements EngineeringModule.Design.JointRequirements.MaximumSpacing
                 Get
                     Return mMaximumSpacing
                 End Get
@@ -2070,13 +2070,13 @@ Namespace PCASE
 
 
         Friend Class DowelInfo
-            Inherits EngineeringModule.Design.DowelsRequirements
+            Implements EngineeringModule.Design.DowelsRequirements
             Private mMinimumLength As Double = 0
             Private mMaximumSpacing As Double = 0
             Private mMinimumDiameter As Double = 0
             Private mMaximumDiameter As Double = 0
 
-            Public Property MinimumLength As Double
+            Public Property MinimumLength As Double Implements EngineeringModule.Design.DowelsRequirements.MinimumLength
                 Get
                     Return mMinimumLength
                 End Get
@@ -2084,7 +2084,7 @@ Namespace PCASE
                     mMinimumLength = value
                 End Set
             End Property
-            Public Property MaximumSpacing As Double
+            Public Property MaximumSpacing As Double Implements EngineeringModule.Design.DowelsRequirements.MaximumSpacing
                 Get
                     Return mMaximumSpacing
                 End Get
@@ -2092,7 +2092,7 @@ Namespace PCASE
                     mMaximumSpacing = value
                 End Set
             End Property
-            Public Property MinimumDiameter As Double
+            Public Property MinimumDiameter As Double Implements EngineeringModule.Design.DowelsRequirements.MinimumDiameter
                 Get
                     Return mMinimumDiameter
                 End Get
@@ -2100,7 +2100,7 @@ Namespace PCASE
                     mMinimumDiameter = value
                 End Set
             End Property
-            Public Property MaximumDiameter As Double
+            Public Property MaximumDiameter As Double Implements EngineeringModule.Design.DowelsRequirements.MaximumDiameter
                 Get
                     Return mMaximumDiameter
                 End Get

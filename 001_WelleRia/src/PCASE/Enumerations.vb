@@ -38,25 +38,25 @@ Public NotInheritable Class Enumerations
         ' The codes do not follow the TypeIDs order. The calculation expects these exact numbers,
         ' so change none of them.
         Select Case mt
-            Case MaterialTypes.TypeIDs.AggregateSubgrade
+            Case MaterialTypes.TypeIDs.SAND
                 Return 19
             Case MaterialTypes.TypeIDs.AggregateSurface
                 Return 7
-            Case MaterialTypes.TypeIDs.Aggregate_Crushed
+            Case MaterialTypes.TypeIDs.UCS
                 Return 8
-            Case MaterialTypes.TypeIDs.Aggregate_Uncrushed
+            Case MaterialTypes.TypeIDs.BASCA
                 Return 9
             Case MaterialTypes.TypeIDs.Asphalt_Tender
                 Return 18
-            Case MaterialTypes.TypeIDs.Bituminous_Pavement
+            Case MaterialTypes.TypeIDs.AC
                 Return 3
             Case MaterialTypes.TypeIDs.Bituminous_Surface
                 Return 4
-            Case MaterialTypes.TypeIDs.Cement_StabilizedBase
+            Case MaterialTypes.TypeIDs.PCCGW, MaterialTypes.TypeIDs.PCCGC
                 Return 5
-            Case MaterialTypes.TypeIDs.Cement_StabilizedSubbase
+            Case MaterialTypes.TypeIDs.PCCML, MaterialTypes.TypeIDs.PCCSC
                 Return 14
-            Case MaterialTypes.TypeIDs.ConcretePavement
+            Case MaterialTypes.TypeIDs.PCC
                 Return 0
             Case MaterialTypes.TypeIDs.ConcreteSurface
                 Return 1
@@ -64,28 +64,28 @@ Public NotInheritable Class Enumerations
                 Return 2
             Case MaterialTypes.TypeIDs.FoamedAsphalt_Subbase
                 Return 6
-            Case MaterialTypes.TypeIDs.LeanConcreteBase
+            Case MaterialTypes.TypeIDs.LEANCONCRETE
                 Return 10
             Case MaterialTypes.TypeIDs.LeanConcreteSubbase
                 Return 11
-            Case MaterialTypes.TypeIDs.LimeFlyAsh_StabilizedBase
+            Case MaterialTypes.TypeIDs.FLYSC
                 Return 12
-            Case MaterialTypes.TypeIDs.LimeFlyAsh_StabilizedSubbase
+            Case MaterialTypes.TypeIDs.FLYML
                 Return 13
-            Case MaterialTypes.TypeIDs.LimeStabilizedSubgrade
+            Case MaterialTypes.TypeIDs.LIMEML, MaterialTypes.TypeIDs.LIMESC
                 Return 15
             Case MaterialTypes.TypeIDs.MillingStrategies
                 Return 16
-            Case MaterialTypes.TypeIDs.NonStabilizedSubgrade
+            Case MaterialTypes.TypeIDs.COHCUT, MaterialTypes.TypeIDs.COHFILL, MaterialTypes.TypeIDs.COHLCUT, MaterialTypes.TypeIDs.COHLFILL
                 Return 17
             Case MaterialTypes.TypeIDs.RHMaterial
                 Return 20
-            Case MaterialTypes.TypeIDs.StabilizedBase
+            Case MaterialTypes.TypeIDs.ACALLBIT, MaterialTypes.TypeIDs.ACG
                 Return 21
-            Case MaterialTypes.TypeIDs.StabilizedSubbase
+            Case MaterialTypes.TypeIDs.ACS
                 Return 22
-            Case MaterialTypes.TypeIDs.Unspecified
-                ' Unspecified gets 99, but a TypeID not listed here falls to 1, the same code as
+            Case MaterialTypes.TypeIDs.UNKNOWN
+                ' UNKNOWN gets 99, but a TypeID not listed here falls to 1, the same code as
                 ' ConcreteSurface.
                 Return 99
             Case Else
@@ -134,18 +134,18 @@ Public NotInheritable Class Enumerations
         ' These numbers differ from GetPavementSurfaceCategoryEnumeration: the concrete types give
         ' 2 here, while "Rigid" gives 1 there.
         Select Case structuretype
-            Case PavementStructureType.IDs.Bituminous_Pavement, _
-                PavementStructureType.IDs.Bituminous_Surface, PavementStructureType.IDs.FoamedAsphalt_Subbase
+            Case MaterialTypes.TypeIDs.AC, _
+                MaterialTypes.TypeIDs.Bituminous_Surface, MaterialTypes.TypeIDs.FoamedAsphalt_Subbase
                 Return 0
-            Case PavementStructureType.IDs.Aggregate_Crushed, _
-                PavementStructureType.IDs.Aggregate_Uncrushed, _
-                        PavementStructureType.IDs.Cement_StabilizedBase, _
-                        PavementStructureType.IDs.Cement_StabilizedSubbase, _
-                        PavementStructureType.IDs.LeanConcreteBase
+            Case MaterialTypes.TypeIDs.UCS, _
+                MaterialTypes.TypeIDs.BASCA, _
+                        MaterialTypes.TypeIDs.PCCGW, _
+                        MaterialTypes.TypeIDs.PCCML, _
+                        MaterialTypes.TypeIDs.LEANCONCRETE
                 Return 1
-            Case PavementStructureType.IDs.ConcretePavement, _
-                    PavementStructureType.IDs.ConcreteSurface, _
-                PavementStructureType.IDs.CrackedConcreteBase
+            Case MaterialTypes.TypeIDs.PCC, _
+                    MaterialTypes.TypeIDs.ConcreteSurface, _
+                MaterialTypes.TypeIDs.CrackedConcreteBase
                 Return 2
             ' Any type not listed above, including one the string does not convert to, gives 3.
             Case Else

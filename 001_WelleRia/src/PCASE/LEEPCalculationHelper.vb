@@ -390,7 +390,7 @@ Namespace PCASE
             If LayerModel.IsRigid And mFirstVehicleInPattern Then
                 'set the k value, report it on the layer - for display on the treeview - hack
                 'first non-geogrid, non-geotextile layer
-                Dim subbaseLayer As pcToolsCore.CymeFenLayer = LayerModel.OrderedLayers.Where(Function(l) l.MaterialTypeID <> pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.Geogrid And l.MaterialTypeID <> pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.Geotextile).FirstOrDefault()
+                Dim subbaseLayer As pcToolsCore.CymeFenLayer = LayerModel.OrderedLayers.Where(Function(l) l.MaterialTypeID <> pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.Geogrid And l.MaterialTypeID <> pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.NA).FirstOrDefault()
                 If Not subbaseLayer Is Nothing Then
                     subbaseLayer.engEffectiveK = evaluationData.EffectiveK
                     subbaseLayer.engFrostEffectiveK = evaluationData.EffectiveKFrost
@@ -423,7 +423,7 @@ Namespace PCASE
 			Next
 			If rigidCounter = 0 Then
 				Return 0
-			ElseIf surfaceLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Geogrid Or surfaceLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Geotextile Then
+			ElseIf surfaceLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Geogrid Or surfaceLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.GEO Then
 				'Surface flexible, with geotextile placed above rigid other than guide
 				If pcToolsCore.StaticLibraryTypes.LayerTypes.IsPCC(secondLayer.LayerTypeID) Then
 					'Surface flexible, with geotextile placed above rigid other than guide (surface rigid)

@@ -127,7 +127,7 @@ Public NotInheritable Class TrafficPatterns
         Dim AllowablePasses() As Double = New Double(VehicleCount) {}
         Dim EquivalentPasses() As Double = New Double(VehicleCount) {}
         Dim PercentLife() As Double = New Double(VehicleCount) {}
-        Dim Vehicles2() As pcToolsCore.Structures.strVehicleData = New pcToolsCore.Structures.strVehicleData(VehicleCount) {}
+        Dim Vehicles2() As Structures.strVehicleData = New Structures.strVehicleData(VehicleCount) {}
 
         Dim n As Integer = 0
         For Each TI As pcToolsCore.CymeFenTrafficItem In TrafficPattern.TrafficCollection.Members
@@ -225,7 +225,7 @@ Public NotInheritable Class TrafficPatterns
     ''' </summary>
     Friend Shared Function GetMixedTrafficFlexible(ByRef Index As Integer, ByVal WanderWidth As Double, ByVal SubgradeStrength As Double, ByVal PavementUseCategory As Integer,
                                       ByVal TrafficArea As Integer, ByVal PavementSurfaceCategory As Integer, ByRef InPattern As pcToolsCore.CymeFenTrafficPattern,
-                                      ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double, ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As pcToolsCore.Structures.strVehicleData) As Double
+                                      ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double, ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData) As Double
         Try
             ' This is the count of all traffic items, including items skipped for an unknown
             ' vehicle. It is not the number of slots actually filled.
@@ -255,7 +255,7 @@ Public NotInheritable Class TrafficPatterns
     ''' </summary>
     Friend Shared Function GetMixedTrafficUnsurfaced(ByRef Index As Integer, ByVal WanderWidth As Double, ByVal SubgradeStrength As Double, ByVal PavementUseCategory As Integer, ByVal TrafficArea As Integer, ByVal PavementSurfaceCategory As Integer,
         ByRef InPattern As pcToolsCore.CymeFenTrafficPattern, ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double,
-         ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As pcToolsCore.Structures.strVehicleData, ByVal isUnsurfacedMat As Boolean) As Double
+         ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData, ByVal isUnsurfacedMat As Boolean) As Double
         Try
             Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count
             Dim engSubgradeStrength As Double
@@ -290,7 +290,7 @@ Public NotInheritable Class TrafficPatterns
     Friend Shared Function GetMixedTrafficMats(ByRef Index As Integer, ByVal WanderWidth As Double, ByVal SubgradeStrength As Double,
                                                 ByVal PavementUseCategory As Integer, ByVal TrafficArea As Integer, ByVal PavementSurfaceCategory As Integer,
                                                     ByRef InPattern As pcToolsCore.CymeFenTrafficPattern, ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double,
-                                                        ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As pcToolsCore.Structures.strVehicleData) As Double
+                                                        ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData) As Double
         Try
             Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count
             Dim engSubgradeStrength As Double
@@ -333,7 +333,7 @@ Public NotInheritable Class TrafficPatterns
     Friend Shared Function GetMixedTrafficRigid(ByRef Index As Integer, ByVal LoadTransfer As Double,
                                                 ByVal WanderWidth As Double, ByVal SubgradeStrength As Double, ByVal PavementUseCategory As Integer, ByVal PavementSurfaceCategory As Integer, ByVal TrafficArea As Integer, ByVal UID_RigidCriteria As String, ByRef InPattern As pcToolsCore.CymeFenTrafficPattern, ByRef InGrossWeights() As Double,
                                                 ByRef InPasses() As Double, ByRef OutThickness() As Double, ByRef OutAllowablePasses() As Double,
-                                                ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As pcToolsCore.Structures.strVehicleData) As Double
+                                                ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData) As Double
         Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count
         Dim engThickness As Double
         Dim PCCModulus As Double = 4000000.0

@@ -25,9 +25,9 @@ Public NotInheritable Class Utilities
     Friend Shared Function IsBaseLayer(ByVal Layer As pcToolsCore.CymeFenDesignLayer) As Boolean
         IsBaseLayer = False
         Dim lt = Layer.LayerTypeID
-        If lt = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoStabilizedBase_Bit_Chemical _
-        OrElse lt = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoStabilizedBaseBitChemical2 _
-        OrElse lt = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoPCC_Pavement Then
+        If lt = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.STAB _
+        OrElse lt = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.HQSTAB _
+        OrElse lt = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC Then
             Return True
         End If
     End Function
@@ -157,7 +157,7 @@ Public NotInheritable Class Utilities
             For Each pLayer In pLayerSet.OrderedLayers
                 'Look for a mat layer or a rock layer
                 Select Case pLayer.LayerTypeID
-                    Case pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoMatSupportedByUnboundMaterial, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoNaturalRock
+                    Case pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.MAT, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK
                         ' The test reads Thickness, while the later steps read and set
                         ' engThickness.
                         If pLayer.Thickness = 0 Then
@@ -173,7 +173,7 @@ Public NotInheritable Class Utilities
                 'First set all of the mat and rocklayer thickness to 0
                 For Each pLayer In pLayerSet.OrderedLayers
                     Select Case pLayer.LayerTypeID
-                        Case pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoMatSupportedByUnboundMaterial, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoNaturalRock
+                        Case pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.MAT, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK
                             pLayer.engThickness = 0
                     End Select
                 Next
@@ -189,8 +189,8 @@ Public NotInheritable Class Utilities
 
             For Each pLayer In pLayerSet.OrderedLayers
                 Select Case pLayer.LayerTypeID
-                    Case pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoMatSupportedByUnboundMaterial, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoNaturalRock
-                        If pLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.asoNaturalRock And pLayer.engThickness > 0 Then
+                    Case pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.MAT, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK
+                        If pLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK And pLayer.engThickness > 0 Then
                             'If this is a rock layer then take its depth out of the overall depth
                             previousDepth = previousDepth - pLayer.engThickness
                         Else

@@ -1,5 +1,5 @@
 Imports System.Reflection
-Imports WelleRia.Enumerations
+Imports WelleRia.PCASE.Enumerations
 Imports pcToolsCore.StaticLibraryTypes
 Imports pcToolsCore.ApplicationRules.ThickNess
 Imports pcToolsCore.ApplicationRules

@@ -11,6 +11,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' </summary>
         ReadOnly Property CategoryNumber As UInt16
         ReadOnly Property CategoryID As Integer
+        ReadOnly Property IsSubgrade As Boolean
 
         Function AllowLayerTypeChange(layerTypeToChange As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs) As Boolean
 

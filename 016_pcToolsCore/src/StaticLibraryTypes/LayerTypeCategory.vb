@@ -71,7 +71,7 @@ Namespace pcToolsCore.StaticLibraryTypes
          End Get
       End Property
 
-      Protected ReadOnly Property IsSubgrade() As Boolean
+      Protected ReadOnly Property IsSubgrade() As Boolean Implements CymeFenLayerTypeCategory.IsSubgrade
          Get
             Return mIsSubgrade
          End Get

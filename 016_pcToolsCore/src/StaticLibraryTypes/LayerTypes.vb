@@ -339,6 +339,20 @@ Partial Public NotInheritable Class LayerTypes
         SUBBASE_DRAINAGE = 37
         SUBBASE_SEPARATION = 38
         SUBBASE_GEOTEXTILE = 39
+        ''' <summary>
+        ''' Layer types that the engine wrapper (WelleRia) names and no layer type class here stands
+        ''' for.
+        ''' </summary>
+        BondBreaker = 40
+        Geogrid = 41
+        InLieuOfBedrock_Q = 42
+        YULEEP_BaseCourse = 43
+        YULEEP_Subgrade = 44
+        Overlay_Rigid_Pavement = 45
+        NaturalDense = 46
+        Natural_Gravel_and_Sand = 47
+        Natural_Sandy_Gravel = 48
+        Sand = 49
         UNKNOWN = 99
     End Enum
 #End Region

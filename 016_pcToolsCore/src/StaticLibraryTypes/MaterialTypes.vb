@@ -53,6 +53,19 @@ Namespace pcToolsCore.StaticLibraryTypes
             CORAL = 31
             TURF = 32
             BEDROCK = 33
+            ''' <summary>
+            ''' Materials of the frost calculation (WelleRia) that no material class here stands for.
+            ''' </summary>
+            AggregateSurface = 34
+            Asphalt_Tender = 35
+            Bituminous_Surface = 36
+            ConcreteSurface = 37
+            CrackedConcreteBase = 38
+            FoamedAsphalt_Subbase = 39
+            LeanConcreteSubbase = 40
+            MillingStrategies = 41
+            RHMaterial = 42
+            Geogrid = 43
             UNKNOWN = 99
         End Enum
         'Workaround for Enumerations not working in SMS well.

@@ -333,8 +333,31 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
     End Function
 
 
+    ''' <summary>
+    ''' SQL Server only: creates NewDBName on the server that ConnectString names, runs the embedded
+    ''' Schema.sql in it batch by batch (split at GO lines), and hands back the new database's
+    ''' connection string. Jet databases can't be created here.
+    ''' </summary>
     Private Sub CreateDatabase(ByVal dbType As IManageUpdatableAddInDataForStandaloneAddIns.DatabaseType, ByVal NewDBName As String, ByRef Filename As String, ByRef ConnectString As String) Implements IManageUpdatableAddInDataForStandaloneAddIns.CreateDatabase
-
+        If dbType <> IManageUpdatableAddInDataForStandaloneAddIns.DatabaseType.SQL_Server Then Exit Sub
+        Dim Builder As New SqlConnectionStringBuilder(ConnectString) With {.InitialCatalog = "master"}
+        Using connection As New SqlConnection(Builder.ConnectionString)
+            connection.Open()
+            Call New SqlCommand("CREATE DATABASE [" & NewDBName.Replace("]", "]]") & "]", connection).ExecuteNonQuery()
+        End Using
+        Builder.InitialCatalog = NewDBName
+        Dim Script As String
+        Using Reader As New StreamReader(GetType(StandaloneAddInDataManagerDatabase).Assembly.GetManifestResourceStream("Schema.sql"))
+            Script = Reader.ReadToEnd
+        End Using
+        Using connection As New SqlConnection(Builder.ConnectionString)
+            connection.Open()
+            For Each Batch In System.Text.RegularExpressions.Regex.Split(Script, "^\s*GO\s*$", System.Text.RegularExpressions.RegexOptions.Multiline Or System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+                If Batch.Trim <> "" Then Call New SqlCommand(Batch, connection).ExecuteNonQuery()
+            Next
+        End Using
+        ConnectString = Builder.ConnectionString
+        Filename = NewDBName
     End Sub
 
     Private Sub logError(ByVal Text As String, ByVal ex As System.Exception) Implements IManageUpdatableAddInData.logError
