@@ -1,3 +1,5 @@
+Imports BRADALIX.DD.Common
+Imports BRADALIX.DD.vdb4E70
 Imports SMS04.ApplicationAddIns
 Imports SMS04.ApplicationAddIns.Actions
 Imports SMS04.ApplicationAddIns.GIS
@@ -33,10 +35,14 @@ Public Class DesktopForm
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&New database...", Nothing, Sub() NewDatabase(AskName("New database name", ""))) With {.Name = MainMenuItems.FileNew})
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&Open database...", Nothing, Sub() OpenDatabase(AskName("Database name", Preferences.LastOpenDatabase))) With {.Name = MainMenuItems.FileOpen})
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&Connect...", Nothing, Sub() Connect(AskName("SQL Server connection string", ServerConnectString()))) With {.Name = MainMenuItems.Connect})
+        FileMenu.DropDownItems.Add(New ToolStripMenuItem("New database from .e70 file...", Nothing, Sub() RequestApplicationAction(IHostDesktopAddIns.pmtActions.FileNewE70Import)))
+        FileMenu.DropDownItems.Add(New ToolStripMenuItem("Export to .e70 file...", Nothing, Sub() RequestApplicationAction(IHostDesktopAddIns.pmtActions.E70Export)))
         FileMenu.DropDownItems.Add(New ToolStripSeparator)
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("E&xit", Nothing, Sub() Close()) With {.Name = "Exit"})
         mMenu.Items.AddRange(New ToolStripItem() {FileMenu, mAddInsMenu})
         MainMenuStrip = mMenu
+        RegisterApplicationAction(IHostDesktopAddIns.pmtActions.E70Export, Sub(File) ExportE70(If(File <> "", File, AskFile("Export to", True))))
+        RegisterApplicationAction(IHostDesktopAddIns.pmtActions.FileNewE70Import, Sub(File) NewDatabaseFromE70(If(File <> "", File, AskFile("Import from", False)), AskName("New database name", "")))
         mStatus.Items.Add(mStatusText)
         Controls.Add(mMenu)
         Controls.Add(mStatus)
@@ -455,6 +461,44 @@ Public Class DesktopForm
 
     Public Sub Register_ReportViewerReport(Report As IAmAddInAction, SummaryItems As IList(Of IAmAddInAction), DetailItems As IList(Of IAmAddInAction), Definition As DataSet) Implements IHostDesktopAddIns.Register_ReportViewerReport
     End Sub
+#End Region
+
+#Region ".e70 exchange files"
+    ''' <summary>Writes the open database's tables into an .e70 file (pmtActions.E70Export).</summary>
+    Public Sub ExportE70(E70File As String)
+        If E70File = "" Then Exit Sub
+        If IO.File.Exists(E70File) Then IO.File.Delete(E70File)
+        Dim Export As IExportE70Tables = New ExportE70Tables("", E70File, IO.Path.GetTempPath, CType(DesktopController.DataManager, IHelpProcessExportData))
+        Export.MakeExportFile(IHostDesktopAddIns.pmtActions.E70Export, New StatusProgress(Me))
+    End Sub
+
+    ''' <summary>Creates a new database and moves an .e70 file's tables into it (pmtActions.FileNewE70Import).</summary>
+    Public Sub NewDatabaseFromE70(E70File As String, Name As String)
+        If E70File = "" OrElse Name = "" Then Exit Sub
+        NewDatabase(Name)
+        Dim Import As IImportE70Tables = New ImportE70Tables(False, "", E70File, IO.Path.GetTempPath, CType(DesktopController.DataManager, IHelpProcessImportData))
+        Import.ImportE70Data(IHostDesktopAddIns.pmtActions.FileNewE70Import, New StatusProgress(Me))
+        mLoaded.FileOpened(True)
+    End Sub
+
+    Private Function AskFile(Caption As String, Save As Boolean) As String
+        Using Dlg As FileDialog = If(Save, CType(New SaveFileDialog, FileDialog), New OpenFileDialog)
+            Dlg.Title = Caption
+            Dlg.Filter = "Exchange files (*.e70)|*.e70"
+            Return If(Dlg.ShowDialog(Me) = DialogResult.OK, Dlg.FileName, "")
+        End Using
+    End Function
+
+    Private Class StatusProgress
+        Inherits ProgressMessages
+        Private ReadOnly mDesk As DesktopForm
+        Public Sub New(Desk As DesktopForm)
+            mDesk = Desk
+        End Sub
+        Public Overrides Sub RaiseBusyIncrement(BusyToken As String, Message As String)
+            mDesk.mStatusText.Text = Message
+        End Sub
+    End Class
 #End Region
 
 End Class

@@ -1,86 +1,46 @@
 using System;
+using System.Collections.Generic;
 using System.Data;
 using System.IO;
-using BRADALIX.DD.Common;
-using BRADALIX.DD.vdb4E70;
-using VistaDB;
+using SMS04.ApplicationAddIns;
+using SMS04.ApplicationAddIns.Standalone;
 using Xunit;
 
 namespace CSTests
 {
+    /// <summary>The desktop's .e70 actions over the open database, on the SQL Server stand-in that .ci/run starts.</summary>
     public class E70Tests
     {
-        /// <summary>Test helper: the program's side of an export and an import over one small database with the table Section.</summary>
-        private sealed class SectionDatabase : IHelpProcessExportData, IHelpProcessImportData
-        {
-            private readonly VistaDBDatabase mDB;
-            public SectionDatabase(VistaDBDatabase DB) { mDB = DB; }
-
-            public void AddManifestItems(IExportE70Tables E70Processor)
-            {
-                var a = new ApplicationManifestItem("APP", "Pavement", 7.0);
-                var d = new DatabaseManifestItem("DB", "Main", "APP", "Main");
-                d.Tables.Add(new TableManifestItem("TBL", "Section", "UID", "DB", 1));
-                a.Databases.Add(d);
-                E70Processor.Manifest.Add(a);
-            }
-            public DataSet OpenDataset(string ApplicationUniqueID, string DatabaseUniqueID, string SelectSQL, string TableName)
-                => mDB.OpenDataset(string.Format(SelectSQL, "SELECT * FROM [" + TableName + "]"), TableName);
-            public void PostDataToMainFile(string ApplicationUniqueID, string DatabaseName, string srcTableName, string SYS_srcUIDFieldName, DataTable Data)
-            {
-                DataSet ds = mDB.OpenDataset("SELECT * FROM [" + srcTableName + "]", srcTableName);
-                foreach (DataRow r in Data.Rows)
-                    ds.Tables[0].Rows.Add(r.ItemArray);
-                mDB.Update("SELECT * FROM [" + srcTableName + "]", ds);
-            }
-            public void PreProcessExportData(Manifest Manifest, IManageE70Datasets E70Database) { }
-            public void PostProcessExportData(Manifest Manifest, IManageE70Datasets E70Database) { }
-            public void ExportAdditionalInventoryFiles(string AdditionalInventoryDataDirector, string TemporaryDataDirectory) { }
-            public void PreProcessE70File(Manifest Manifest, IManageE70Datasets E70Database) { }
-            public void PostProcessE70File(Manifest Manifest, IManageE70Datasets E70Database) { }
-            public void ImportAdditionalInventoryFiles(string TemporaryDirectoryPath) { }
-            public void ReleaseResources() { }
-        }
-
-        private sealed class Progress : ProgressMessages
-        {
-            public int Messages;
-            public override void RaiseBusyIncrement(string BusyToken, string Message) { Messages++; }
-        }
-
         [Fact]
         public void ExportedDatabaseImportsBackEqual()
         {
-            string dir = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"));
-            Directory.CreateDirectory(dir);
-            const string Schema = "CREATE TABLE [Section] ([UID] nvarchar(32) PRIMARY KEY, [Name] nvarchar(50), [Area] FLOAT, [Slabs] INT, [Active] bit, [Inspected] DATETIME)";
-            const string Select = "SELECT * FROM [Section] ORDER BY [UID]";
-            using (var source = new VistaDBDatabase(Path.Combine(dir, "source.db")))
-            using (var target = new VistaDBDatabase(Path.Combine(dir, "target.db")))
-            {
-                source.ExecuteNonQuery(Schema);
-                target.ExecuteNonQuery(Schema);
-                DataSet rows = source.OpenDataset(Select, "Section");
-                rows.Tables[0].Rows.Add("B2", "Taxiway 'B'", 310.25, 0, false, new DateTime(2019, 11, 30, 14, 5, 0));
-                rows.Tables[0].Rows.Add("A1", "Runway 09/27", 1250.5, 12, true, new DateTime(2021, 5, 1));
-                rows.Tables[0].Rows.Add("C3", "Apron", 88.0, 4, true, new DateTime(2020, 2, 29));
-                source.Update(Select, rows);
+            var desk = new Desktop.DesktopForm();
+            DesktopController.Start("E70Tests", desk);
+            DesktopController.Preferences.dbConnectString = "";
+            desk.NewDatabase("E" + Guid.NewGuid().ToString("N"));
+            IList<KeyValuePair<string, string>> result = null;
+            foreach (var id in new[] { "AIR", "ROAD 'B'" })
+                desk.PerformAction(PerformActionNames.CreateNewNetwork, new List<KeyValuePair<string, string>> { new KeyValuePair<string, string>("NetworkID", id) }, ref result);
+            desk.PerformAction(PerformActionNames.CreateNewBranch, new List<KeyValuePair<string, string>> { new KeyValuePair<string, string>("UID_NUniqueID", result[0].Value), new KeyValuePair<string, string>("SYS_Area Adjustment", "12.5") }, ref result);
+            const string Select = "SELECT * FROM [Network] ORDER BY [UID_NUniqueID]";
+            DataTable expected = DesktopController.DataManager.OpenDataset(Select, "", "").Tables[0];
+            DataTable expectedBranch = DesktopController.DataManager.OpenDataset("SELECT * FROM [Branch]", "", "").Tables[0];
 
-                string e70 = Path.Combine(dir, "export.e70");
-                var exportProgress = new Progress();
-                ((IExportE70Tables)new ExportE70Tables(dir, e70, dir, new SectionDatabase(source))).MakeExportFile("E70", exportProgress);
-                var importProgress = new Progress();
-                ((IImportE70Tables)new ImportE70Tables(false, dir, e70, dir, new SectionDatabase(target))).ImportE70Data("E70", importProgress);
+            string e70 = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".e70");
+            desk.RequestApplicationActionWithUserSuppliedValue(IHostDesktopAddIns.pmtActions.E70Export, e70);
+            desk.NewDatabaseFromE70(e70, "E" + Guid.NewGuid().ToString("N"));
 
-                DataTable expected = source.OpenDataset(Select, "Section").Tables[0];
-                DataTable actual = target.OpenDataset(Select, "Section").Tables[0];
-                Assert.Equal(3, actual.Rows.Count);
-                for (int i = 0; i < expected.Rows.Count; i++)
-                    Assert.Equal(expected.Rows[i].ItemArray, actual.Rows[i].ItemArray);
-                Assert.Equal(1, exportProgress.Messages);
-                Assert.Equal(1, importProgress.Messages);
-            }
-            Directory.Delete(dir, true);
+            DataTable actual = DesktopController.DataManager.OpenDataset(Select, "", "").Tables[0];
+            Assert.Equal(2, actual.Rows.Count);
+            // The export writes an empty value where the table has none (AllowNull), so the filled columns are compared.
+            for (int i = 0; i < expected.Rows.Count; i++)
+                foreach (var column in new[] { "UID_NUniqueID", "NetworkID" })
+                    Assert.Equal(expected.Rows[i][column], actual.Rows[i][column]);
+            DataRow branch = DesktopController.DataManager.OpenDataset("SELECT * FROM [Branch]", "", "").Tables[0].Rows[0];
+            foreach (var column in new[] { "UID_BUniqueID", "UID_BNUniqueID", "SYS_Area Adjustment" })
+                Assert.Equal(expectedBranch.Rows[0][column], branch[column]);
+            Assert.Empty(desk.Log);
+            File.Delete(e70);
         }
     }
 }

@@ -3,6 +3,7 @@ Imports System.Data.OleDb
 Imports System.IO
 Imports System.Data.SqlClient
 Imports SMS04.ApplicationAddIns
+Imports BRADALIX.DD.Common
 
 Namespace ApplicationAddIns.Standalone.DataManagement
 #If CONFIG = "Debug" Then
@@ -18,6 +19,7 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
 #End If
     Implements IManageUpdatableAddInDataForStandaloneAddIns
     Implements IManageSelections
+    Implements IHelpProcessExportData, IHelpProcessImportData
 
     Private mDB As StandaloneDatabase
     Private mlog As ILogErrors
@@ -346,10 +348,7 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
             Call New SqlCommand("CREATE DATABASE [" & NewDBName.Replace("]", "]]") & "]", connection).ExecuteNonQuery()
         End Using
         Builder.InitialCatalog = NewDBName
-        Dim Script As String
-        Using Reader As New StreamReader(GetType(StandaloneAddInDataManagerDatabase).Assembly.GetManifestResourceStream("Schema.sql"))
-            Script = Reader.ReadToEnd
-        End Using
+        Dim Script As String = SchemaScript()
         Using connection As New SqlConnection(Builder.ConnectionString)
             connection.Open()
             For Each Batch In System.Text.RegularExpressions.Regex.Split(Script, "^\s*GO\s*$", System.Text.RegularExpressions.RegexOptions.Multiline Or System.Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -385,6 +384,64 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
     Private Function UpdatableDatasource(ByVal SQL As String, ByVal TableName As String, ByVal UID_Addin As String, ByVal UID_AddInSite As String, ByVal UID_AddInClassName As String, ByVal Owner_1 As String, ByVal Owner_2 As String, ByVal Owner_3 As String, ByVal Owner_4 As String) As IAmAnUpdatableAddInDataView Implements IManageUpdatableAddInData.UpdatableDatasource
         Return New UpdatableDataView(mDB, SQL, TableName)
     End Function
+
+#Region "The open database's tables in and out of .e70 exchange files (BRADALIX.DD.vdb4E70)"
+    Private Shared Function SchemaScript() As String
+        Using Reader As New StreamReader(GetType(StandaloneAddInDataManagerDatabase).Assembly.GetManifestResourceStream("Schema.sql"))
+            Return Reader.ReadToEnd
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' One application and one database, the open one, with every table of the schema that has a key:
+    ''' the export pages through each table by that key.
+    ''' </summary>
+    Private Sub AddManifestItems(ByVal E70Processor As IExportE70Tables) Implements IHelpProcessExportData.AddManifestItems
+        Dim Name As String = New SqlConnectionStringBuilder(ConnectionString).InitialCatalog
+        Dim Application As New ApplicationManifestItem("SMS04", "SMS04", 1)
+        Dim Database As New DatabaseManifestItem(Name, Name, Application.ApplicationUniqueID, Name)
+        For Each Table As System.Text.RegularExpressions.Match In System.Text.RegularExpressions.Regex.Matches(SchemaScript, "CREATE TABLE \[([^\]]+)\] \(([\s\S]*?)\n\);")
+            Dim Key = System.Text.RegularExpressions.Regex.Match(Table.Groups(2).Value, "\[([^\]]+)\][^,\n]*PRIMARY KEY")
+            If Key.Success Then Database.Tables.Add(New TableManifestItem(Table.Groups(1).Value, Table.Groups(1).Value, Key.Groups(1).Value, Name, Database.Tables.Count + 1))
+        Next
+        Application.Databases.Add(Database)
+        E70Processor.Manifest.Add(Application)
+    End Sub
+
+    Private Function OpenDataset(ByVal ApplicationUniqueID As String, ByVal DatabaseUniqueID As String, ByVal SelectSQL As String, ByVal TableName As String) As DataSet Implements IHelpProcessExportData.OpenDataset
+        Dim Result As DataSet = mDB.OpenDataset(String.Format(SelectSQL, "SELECT * FROM [" & TableName & "]"))
+        Result.Tables(0).TableName = TableName
+        Return Result
+    End Function
+
+    ''' <summary>
+    ''' Adds the rows of a page of an .e70 table to the table of the same name, column by column name.
+    ''' </summary>
+    Private Sub PostDataToMainFile(ByVal ApplicationUniqueID As String, ByVal DatabaseName As String, ByVal srcTableName As String, ByVal SYS_srcUIDFieldName As String, ByVal Data As DataTable) Implements IHelpProcessImportData.PostDataToMainFile
+        Dim SQL As String = "SELECT * FROM [" & srcTableName & "] WHERE 1 = 0"
+        Dim DS As DataSet = mDB.OpenDataset(SQL)
+        For Each Source As DataRow In Data.Rows
+            Dim Row As DataRow = DS.Tables(0).NewRow
+            For Each Column As DataColumn In Data.Columns
+                If DS.Tables(0).Columns.Contains(Column.ColumnName) Then Row(Column.ColumnName) = Source(Column)
+            Next
+            DS.Tables(0).Rows.Add(Row)
+        Next
+        mDB.Update(SQL, DS)
+    End Sub
+
+    Private Sub PreProcessExportData(ByVal Manifest As Manifest, ByVal E70Database As IManageE70Datasets) Implements IHelpProcessExportData.PreProcessExportData, IHelpProcessExportData.PostProcessExportData, IHelpProcessImportData.PreProcessE70File, IHelpProcessImportData.PostProcessE70File
+    End Sub
+
+    Private Sub ExportAdditionalInventoryFiles(ByVal AdditionalInventoryDataDirector As String, ByVal TemporaryDataDirectory As String) Implements IHelpProcessExportData.ExportAdditionalInventoryFiles
+    End Sub
+
+    Private Sub ImportAdditionalInventoryFiles(ByVal TemporaryDirectoryPath As String) Implements IHelpProcessImportData.ImportAdditionalInventoryFiles
+    End Sub
+
+    Private Sub ReleaseResources() Implements IHelpProcessExportData.ReleaseResources, IHelpProcessImportData.ReleaseResources
+    End Sub
+#End Region
 
 End Class
 End Namespace
