@@ -54,9 +54,9 @@ Public MustInherit Class BindingHelperForm(Of ControllerType As FormControllerBa
             ' This is read again on every call, so it follows the add-in's current unit
             ' choice: inches for English units, microns otherwise.
             If EnglishUnitsSelected Then
-                Return Main.Measurements.Length.Symbol(pcLengthUnits.Inches)
+                Return Main.Measurements.Length.Symbol(pcLengthUnits.Inch)
             Else
-                Return Main.Measurements.Length.Symbol(pcLengthUnits.Microns)
+                Return Main.Measurements.Length.Symbol(pcLengthUnits.Micrometer)
             End If
 
         End Get

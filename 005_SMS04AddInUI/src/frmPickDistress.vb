@@ -38,7 +38,7 @@ Public Class frmPickDistress
         Dim bDistressCode As Boolean = False
         ' The chosen list must hold at least one entry, or indexing it fails before any button is
         ' filled.
-        If DistressCodesToShow(0).Distress_Code = 1 Then
+        If DistressCodesToShow(0).IDNum = 1 Then
             bDistressCode = True
         End If
 
@@ -53,9 +53,9 @@ Public Class frmPickDistress
             If i < DistressCodesToShow.Count Then
                 Dim Distress As ORMapping.Distress_Code = DistressCodesToShow(i)
                 With Buttons(i)
-                    .Text = Distress.Distress_Code.ToString & " " & Distress.Short_Description
+                    .Text = Distress.IDNum.ToString & " " & Distress.Short_Description
                     ' The click handler reads the code back from Tag.
-                    .Tag = Distress.Distress_Code
+                    .Tag = Distress.IDNum
                 End With
             Else
                 Buttons(i).Visible = False

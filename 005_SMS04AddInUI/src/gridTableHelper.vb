@@ -406,8 +406,8 @@ Public Class gridTableHelperDataGridView : Inherits gridTableHelper
             Dim ctlRowHeight As Integer = .RowTemplate.Height
             Dim ToRet As New DefIDescribeAGridLayout(ctlColHeaderHeight, ctlRowHeight, .GridColor.Name, .GridColor.Name, .ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.True, 0, .Font.Name, .Font.SizeInPoints, .Font.Style)
             For Each dgcol As DataGridViewColumn In mGrid.Columns
-                ' Sort settings are not read from the grid: 0 and Unspecified are always saved.
-                ToRet.Columns.Add(New DefIDescribeAGridColumn(dgcol.Name, dgcol.HeaderText, dgcol.Width, dgcol.Visible, dgcol.DisplayIndex, 0, IDescribeAGridColumn.SortDirectionEnum.Unspecified))
+                ' Sort settings are not read from the grid: 0 and None are always saved.
+                ToRet.Columns.Add(New DefIDescribeAGridColumn(dgcol.Name, dgcol.HeaderText, dgcol.Width, dgcol.Visible, dgcol.DisplayIndex, 0, IDescribeAGridColumn.SortDirectionEnum.None))
             Next
             Return ToRet
         End With

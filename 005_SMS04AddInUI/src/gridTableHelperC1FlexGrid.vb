@@ -61,7 +61,7 @@ Public Class gridTableHelperC1FlexGrid
             Dim headerHeight As Integer = If(row0 Is Nothing, 0, row0.HeightDisplay)
             Dim L = New DefIDescribeAGridLayout(headerHeight, .Rows.DefaultSize, .Styles.Normal.Border.Color.Name, .Styles.Normal.Border.Color.Name, .Styles("Fixed").WordWrap, 0, .Styles.Normal.Font.Name, .Styles.Normal.Font.SizeInPoints, .Styles.Normal.Font.Style)
             For Each C As Column In .Cols
-                L.Columns.Add(New DefIDescribeAGridColumn(C.Name, C.Caption, C.WidthDisplay, C.Visible, C.Index, 0, IDescribeAGridColumn.SortDirectionEnum.Nothing))
+                L.Columns.Add(New DefIDescribeAGridColumn(C.Name, C.Caption, C.WidthDisplay, C.Visible, C.Index, 0, IDescribeAGridColumn.SortDirectionEnum.None))
             Next
             Return L
         End With
