@@ -17,6 +17,10 @@ Public Interface CymeFenVehicle
     Property BaseThicknessNumber() As String
     ReadOnly Property GearTireList() As IEnumerable(Of CymeFenGearTire)
     ReadOnly Property EvaluationPointList() As IEnumerable(Of IAmAnEvaluationPoint)
+    ReadOnly Property PassToCoverageRatios() As List(Of Tuple(Of String, String, Double))
+    Property CommentsValue() As String
+    ReadOnly Property GearTires() As DataView
+    ReadOnly Property EvaluationPoints() As DataView
 
     Sub EvaluationPointEdited()
     Sub GearTireEdited()

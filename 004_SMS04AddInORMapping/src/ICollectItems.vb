@@ -40,6 +40,7 @@ Public Interface ICollectItems(Of Out InstanceInterfaceType As IHaveIdentity)
     ''' </summary>
     Function AddItem(NewItem As IHaveIdentity, Optional ByVal Save As Boolean = True) As InstanceInterfaceType
     Function AddNewItem(Optional ByVal NewName As String = "", Optional ByVal Save As Boolean = True) As InstanceInterfaceType
+    ReadOnly Property NamesPartNumberOrder() As IList(Of ListItem)
 
 
 

@@ -129,7 +129,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Comments for this vehicle
     ''' </summary>
-    Public Property CommentsValue() As String
+    Public Property CommentsValue() As String Implements CymeFenVehicle.CommentsValue
         Get
             Return Me("Comments", "CommentsValue")
         End Get
@@ -368,7 +368,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' View containing the table of gear tires for this vehicle
     ''' </summary>
-    Public ReadOnly Property GearTires() As DataView
+    Public ReadOnly Property GearTires() As DataView Implements CymeFenVehicle.GearTires
         Get
             If (mGearTires Is Nothing) Then
                 ' The view is built once. Its filter uses the UniqueID at first access, and
@@ -407,7 +407,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' View containing the table of evaluation points for this vehicle
     ''' </summary>
-    Public ReadOnly Property EvaluationPoints() As DataView
+    Public ReadOnly Property EvaluationPoints() As DataView Implements CymeFenVehicle.EvaluationPoints
         Get
             If (mEvaluationPoints Is Nothing) Then
                 mEvaluationPoints = New DataView(DatasetForVehicle.Tables("EvaluationPoints"), String.Format("{0}='{1}'", "VehicleId", UniqueID), "", DataViewRowState.CurrentRows)
@@ -509,6 +509,16 @@ Public MustInherit Class StandardVehicle
         Next
         SetDirty()
     End Sub
+
+    ''' <summary>
+    ''' Area, surface and ratio for each traffic area; the engine computes them in the add-in's
+    ''' vehicles, and a vehicle without it has none.
+    ''' </summary>
+    Public Overridable ReadOnly Property PassToCoverageRatios() As List(Of Tuple(Of String, String, Double)) Implements CymeFenVehicle.PassToCoverageRatios
+        Get
+            Return New List(Of Tuple(Of String, String, Double))
+        End Get
+    End Property
 
     Public ReadOnly Property GearTireList() As IEnumerable(Of CymeFenGearTire) Implements CymeFenVehicle.GearTireList
         Get

@@ -44,7 +44,7 @@ Friend Class DCPLayerSets
 
             If Not Layersets_Hash.Contains(SourceUID) Then
                 Dim SourceLayersetUID As String = AllowNull.StringValue(Row.Item("_IUniqueID"))
-                Dim EvaluationUID As String = helper.EvaluationUIDFromInspection(Evaluation_Test_Types.DCP, SourceLayersetUID)
+                Dim EvaluationUID As String = helper.EvaluationUIDFromInspection(Evaluation_Test_Types.DCPTest, SourceLayersetUID)
                 ' An empty result means no imported DCP evaluation owns this model, so the row is
                 ' skipped and gets no layer set.
                 If EvaluationUID <> "" Then
@@ -57,10 +57,10 @@ Friend Class DCPLayerSets
                         ' PreventNulls put there.
                         Select Case AllowNull.StringValue(Row.Item("PavementType"))
                             Case "Pavement Type: Rigid"
-                                .Item("UID_SurfaceType") = StaticLibraryTypes.LayerTypes.TypeIDs.PortlandCementConcrete
+                                .Item("UID_SurfaceType") = StaticLibraryTypes.LayerTypes.TypeIDs.PCC
                                 .Item("UID_SurfaceTypeCategory") = StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
                             Case "Pavement Type: Flexible"
-                                .Item("UID_SurfaceType") = StaticLibraryTypes.LayerTypes.TypeIDs.AsphaltConcrete
+                                .Item("UID_SurfaceType") = StaticLibraryTypes.LayerTypes.TypeIDs.AC
                                 .Item("UID_SurfaceTypeCategory") = StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
                         End Select
                         For Each temprow As DataRow In SourceProjectData.Rows
@@ -82,13 +82,13 @@ Friend Class DCPLayerSets
         Next
         ' Layer sets are written before the second pass, so every UID_Final assigned below refers
         ' to a row that already exists in the destination.
-        helper.Destination.UpdateDestinationData(Layersets, "Evaluation_LayerSet")
+        helper.Destination.UpdateDestinationData(Layersets, "Evaluation_LayerSet", "")
 
         'Now that all new Layersets exist, map the Final UID to each Inspection 
         Dim Inspections As System.Data.DataSet = Nothing
         ' Only evaluations already in the destination get linked.
-        Dim InspectionsUIDs As HashSet(Of String) = Me.ExistingEvaluationDestinationItems(Evaluation_Test_Types.DCP, helper, Inspections)
-        Dim AllDestinationDcpEvaluation As System.Data.DataSet = helper.Destination.OpenDataSet("SELECT * FROM Evaluation WHERE SYS_EvaluationType = '" & Evaluation_Test_Types.DCP.ToString & "'")
+        Dim InspectionsUIDs As HashSet(Of String) = Me.ExistingEvaluationDestinationItems(Evaluation_Test_Types.DCPTest, helper, Inspections)
+        Dim AllDestinationDcpEvaluation As System.Data.DataSet = helper.Destination.OpenDataSet("SELECT * FROM Evaluation WHERE SYS_EvaluationType = '" & Evaluation_Test_Types.DCPTest.ToString & "'")
         For Each Row As System.Data.DataRow In SourceProjectData.Rows
             Dim RepresentativeModel As Boolean = AllowNull.BooleanValue(Row.Item("RepresentativeModel"))
             Dim LayersetUID As String = AllowNull.StringValue(Row.Item("_StructUniqueID"))
@@ -111,7 +111,7 @@ Friend Class DCPLayerSets
         StandardWriteToDBProgressReport(Progress, MaxRows)
         ' All evaluation changes are saved in one update after every source row has been
         ' processed.
-        helper.Destination.UpdateDestinationData(AllDestinationDcpEvaluation, "Evaluation")
+        helper.Destination.UpdateDestinationData(AllDestinationDcpEvaluation, "Evaluation", "")
 
 
     End Sub

@@ -60,7 +60,7 @@ Friend Class DCPLayers
                 Layers.Tables(0).Rows.Add(NewRecord)
             End If
         Next
-        helper.Destination.UpdateDestinationData(Layers, Me.NewTableName)
+        helper.Destination.UpdateDestinationData(Layers, Me.NewTableName, "")
     End Sub
 
     ''' <summary>
@@ -118,12 +118,12 @@ Friend Class DCPLayers
             Dim kValue As Double = 0
             Dim CBR As Double = 0
             Dim cbrk As Double = AllowNull.DoubleValue(Row.Item("CBRK"))
-            ' Code 1 converts CBRK from pcPCA to pcKg_cm2 soil reaction units and stores it as
-            ' KValue with CBR 0. Any other code, including a blank one read through IntegerValue,
+            ' Code 1 converts CBRK from PoundsPerCubicInch to KiloPascalsPerMillimeter and stores it
+            ' as KValue with CBR 0. Any other code, including a blank one read through IntegerValue,
             ' stores CBRK as CBR with KValue 0.
             Select Case AllowNull.IntegerValue(Row.Item("PavementTypeCode"))
                 Case 1
-                    kValue = SMS04.Main.Measurements().SoilReaction.Convert(SMS04.pcSoilReactionUnits.pcPCA, SMS04.pcSoilReactionUnits.pcKg_cm2, cbrk)
+                    kValue = SMS04.Main.Measurements().SoilReaction.Convert(SMS04.pcSoilReactionUnits.PoundsPerCubicInch, SMS04.pcSoilReactionUnits.KiloPascalsPerMillimeter, cbrk)
                     CBR = 0
                 Case Else
                     kValue = 0
@@ -222,58 +222,58 @@ Friend Class DCPLayers
 
         ' Unbound
         If MaterialType = "Unbound Aggregate" Or MaterialType = "Unbound Subbase" Then
-            Id = MaterialTypes.TypeIDs.UnboundAggregate
+            Id = MaterialTypes.TypeIDs.BASCA
         ElseIf MaterialType = "Unbound Crushed Stone" Then
-            Id = MaterialTypes.TypeIDs.UnboundCrushedStone
+            Id = MaterialTypes.TypeIDs.UCS
 
             ' AC Stab
         ElseIf MaterialType = "AC Stab-All Bituminous" Then
-            Id = MaterialTypes.TypeIDs.ACStabilizedSoil
+            Id = MaterialTypes.TypeIDs.ACALLBIT
         ElseIf MaterialType = "AC Stab-GW,GP,GM,GC" Then
-            Id = MaterialTypes.TypeIDs.ACStabilizedUnified
+            Id = MaterialTypes.TypeIDs.ACG
         ElseIf MaterialType = "AC Stab-SW,SP,SM,SC" Then
-            Id = MaterialTypes.TypeIDs.ACStabilizedSand
+            Id = MaterialTypes.TypeIDs.ACS
 
             ' PCC Stab
         ElseIf MaterialType = "PCC Stab-GW,GP,SW,SP" Then
-            Id = MaterialTypes.TypeIDs.PCCStabilizedHighQuality
+            Id = MaterialTypes.TypeIDs.PCCGW
         ElseIf MaterialType = "PCC Stab-GC,GM" Then
-            Id = MaterialTypes.TypeIDs.PCCStabilizedSandyGravel
+            Id = MaterialTypes.TypeIDs.PCCGC
         ElseIf MaterialType = "PCC Stab-ML,MH,CL,CHX" Then
-            Id = MaterialTypes.TypeIDs.PCCStabilizedSiltClay
+            Id = MaterialTypes.TypeIDs.PCCML
         ElseIf MaterialType = "PCC Stab-SC,SMX" Then
-            Id = MaterialTypes.TypeIDs.PCCStabilizedSandSubbase
+            Id = MaterialTypes.TypeIDs.PCCSC
 
             ' Subgrades
         ElseIf MaterialType = "Cohesive Cut" Or MaterialType = "Natural Subgrade" Or MaterialType = "Comp Subgrade" Then
-            Id = MaterialTypes.TypeIDs.CohesiveCut
+            Id = MaterialTypes.TypeIDs.COHCUT
         ElseIf MaterialType = "Cohesive Fill" Then
-            Id = MaterialTypes.TypeIDs.CohesiveFill
+            Id = MaterialTypes.TypeIDs.COHFILL
         ElseIf MaterialType = "Cohesionless Cut" Then
-            Id = MaterialTypes.TypeIDs.CohesionlessCut
+            Id = MaterialTypes.TypeIDs.COHLCUT
         ElseIf MaterialType = "Cohesionless Fill" Then
-            Id = MaterialTypes.TypeIDs.CohesionlessFill
+            Id = MaterialTypes.TypeIDs.COHLFILL
 
             ' Old pcPave types
         ElseIf MaterialType = "Light" Then
-            Id = MaterialTypes.TypeIDs.Light_pcPave
+            Id = MaterialTypes.TypeIDs.LMAT
         ElseIf MaterialType = "Medium" Then
-            Id = MaterialTypes.TypeIDs.Medium_pcPave
+            Id = MaterialTypes.TypeIDs.MMAT
         ElseIf MaterialType = "Heavy" Then
-            Id = MaterialTypes.TypeIDs.Heavy_pcPave
+            Id = MaterialTypes.TypeIDs.HMAT
 
             ' Try to guess from the Layer Description
         ElseIf MaterialType = "" Then
             If LayerDescription = "PCC" Or LayerDescription = "PCC Unbonded OV" Or LayerDescription = "PCC Fully Bond OV" Or LayerDescription = "PCC Partial Bond OV" Or LayerDescription = "PCC Base Slab" _
                Or LayerDescription = "PCC Unbonded Ov" Or LayerDescription = "PCC Fully Bond Ov" Or LayerDescription = "PCC Partial Bond Ov" Then
 
-                Id = MaterialTypes.TypeIDs.PortlandCementConcrete
+                Id = MaterialTypes.TypeIDs.PCC
             ElseIf LayerDescription = "Asphalt" Or LayerDescription = "AC Overlay" Then
-                Id = MaterialTypes.TypeIDs.Asphalt
+                Id = MaterialTypes.TypeIDs.AC
             ElseIf LayerDescription = "Base" Then
-                Id = MaterialTypes.TypeIDs.UnboundAggregate
+                Id = MaterialTypes.TypeIDs.BASCA
             ElseIf LayerDescription = "Natural Subgrade" Then
-                Id = MaterialTypes.TypeIDs.CohesiveCut
+                Id = MaterialTypes.TypeIDs.COHCUT
 
             End If
         End If

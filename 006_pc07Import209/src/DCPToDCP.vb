@@ -288,7 +288,7 @@ Class DCPTest
     Inherits DCPTestBase
 
     Sub New()
-        MyBase.New("dcp_DCPTests", "DCPTest", "_DUniqueID", "UID_DCPTestID", "pavement_Inspections", "_IUniqueID", "UID_DCPTestIDDCP_Evaluation", "DCP Tests", Evaluation_Test_Types.DCP)
+        MyBase.New("dcp_DCPTests", "DCPTest", "_DUniqueID", "UID_DCPTestID", "pavement_Inspections", "_IUniqueID", "UID_DCPTestIDDCP_Evaluation", "DCP Tests", Evaluation_Test_Types.DCPTest)
         Add(New FieldMapping("ZeroBlowReading", "ZeroBlowReading", FieldMapping.UnitConversions.None))
         Add(New FieldMapping("TestNumber", "TestNumber", FieldMapping.UnitConversions.None))
         Add(New FieldMapping("TestName", "TestName", FieldMapping.UnitConversions.None))

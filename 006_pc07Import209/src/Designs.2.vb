@@ -83,11 +83,11 @@ Class designs_Layers
     Public Overrides Sub MapFieldValues(newRow As DataRow, oldRow As DataRow, helper As IAmAnImportContext)
         MyBase.MapFieldValues(newRow, oldRow, helper)
         ' This runs after the base mapping, so it overrides the mapped Analyze value. It can only
-        ' switch Analyze off, for layers of type None or geotextile layers, and never switches it
+        ' switch Analyze off, for layers of type UNKNOWN or geotextile layers, and never switches it
         ' on.
         If AllowNull.BooleanValue(newRow("Analyze")) Then
             Dim LayerTypeId = StaticLibraryTypes.LayerTypes.DBUID2Id(AllowNull.StringValue(newRow("UID_LayerType")))
-            If LayerTypeId = StaticLibraryTypes.LayerTypes.TypeIDs.None OrElse StaticLibraryTypes.LayerTypes.IsGeotextile(LayerTypeId) Then
+            If LayerTypeId = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN OrElse StaticLibraryTypes.LayerTypes.IsGeotextile(LayerTypeId) Then
                 newRow("Analyze") = False
             End If
         End If

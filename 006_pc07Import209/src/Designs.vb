@@ -109,7 +109,7 @@ Friend Class designs_Design
         JoinDrainage(helper)
 
         Dim dt As DataTable = helper.srcImportData.Tables(designs_Design.SourceTableName)
-        SetEvaluationType(dt, Evaluation_Test_Types.TestType_EvalSingleEvaluation)
+        SetEvaluationType(dt, Evaluation_Test_Types.Design)
 
         MyBase.MapData(helper, Progress)
     End Sub

@@ -14,7 +14,7 @@ Public Class ImportContext
     Private mHistoricalDesignProjectUID As String = ""
 
     Private mDefaultValues As IDictionary(Of String, String)
-    Public ReadOnly Property DefaultValue(WhichOne As String) As String
+    Public ReadOnly Property DefaultValue(WhichOne As String) As String Implements IAmAnImportContext.DefaultValue
         Get
             ' A missing key yields an empty string rather than an exception.
             If mDefaultValues.ContainsKey(WhichOne) Then
@@ -195,7 +195,7 @@ Public Class ImportContext
         End With
     End Sub
 
-    Public Function EvaluationUIDFromInspection(WhichType As pc07.Import209.Evaluation_Test_Types, INSPUniqueID As String) As String Implements IAmAnImportContext.EvaluationUIDFromInspection
+    Public Function EvaluationUIDFromInspection(WhichType As Evaluation_Test_Types, INSPUniqueID As String) As String Implements IAmAnImportContext.EvaluationUIDFromInspection
         ' An unknown inspection yields an empty string instead of an exception.
         If Not mInspections.ContainsKey(INSPUniqueID) Then Return ""
 
@@ -214,7 +214,7 @@ Public Class ImportContext
 
     End Function
 
-    Public Function ProjectUIDsCreated() As HashSet(Of String)
+    Public Function ProjectUIDsCreated() As HashSet(Of String) Implements IAmAnImportContext.ProjectUIDsCreated
         Dim lclReturn As New HashSet(Of String)
 
         ' determine ProjectUIDs created for importing all this stuff
@@ -237,7 +237,7 @@ Public Class ImportContext
 
 
 
-    Private Function FeatureDataRecordUIDFromINSPUniqueID(INSPUniqueID As String, ByRef ProjectUID As String, EvalType As pc07.Import209.Evaluation_Test_Types, Optional EvalFrequ As Integer = 0, Optional RigidOrFlex As String = "", Optional PavementUse As Integer = 0, Optional TrafficArea As Integer = 0, Optional Condition As Integer = 0, Optional FailureSCI As Double = 0, Optional SCI As Double = 0, Optional Cb As Double = 0, Optional Cr As Double = 0, Optional DesignAirTemp As Double = 0, Optional EvidenceOfFrost As Boolean = False) As String Implements IAmAnImportContext.FeatureDataRecordUIDFromINSPUniqueID
+    Private Function FeatureDataRecordUIDFromINSPUniqueID(INSPUniqueID As String, ByRef ProjectUID As String, EvalType As Evaluation_Test_Types, Optional EvalFrequ As Integer = 0, Optional RigidOrFlex As String = "", Optional PavementUse As Integer = 0, Optional TrafficArea As Integer = 0, Optional Condition As Integer = 0, Optional FailureSCI As Double = 0, Optional SCI As Double = 0, Optional Cb As Double = 0, Optional Cr As Double = 0, Optional DesignAirTemp As Double = 0, Optional EvidenceOfFrost As Boolean = False) As String Implements IAmAnImportContext.FeatureDataRecordUIDFromINSPUniqueID
         ' first run - must cover every Inspection referred to by a child table
         ' must make note of each Inspection for which we need to evaluate period of records
         Dim lclFDRUID As String = mInspections.FeatureDataRecordUIDFromINSPUniqueID(INSPUniqueID, ProjectUID)
@@ -251,9 +251,9 @@ Public Class ImportContext
         Return lclFDRUID
     End Function
 
-    Private Function AddFeatureDataRecordWithNoInspection(ProjectUID As String, EvalType As Import209.Evaluation_Test_Types, PavementUse As Integer) As String Implements IAmAnImportContext.AddFeatureDataRecordWithNoInspection
+    Private Function AddFeatureDataRecordWithNoInspection(ProjectUID As String, EvalType As Evaluation_Test_Types, PavementUse As Integer) As String Implements IAmAnImportContext.AddFeatureDataRecordWithNoInspection
         ' An empty UID from FDR_Create skips setting usage and is returned unchanged.
-        Dim lclFDRUID As String = Destination.FDR_Create(ProjectUID)
+        Dim lclFDRUID As String = Destination.FDR_Create(ProjectUID, "", "", "")
         If lclFDRUID <> "" Then Destination.FeatureDataRecordSetUsage(ProjectUID, lclFDRUID, EvalType, 0, "", PavementUse)
         Return lclFDRUID
     End Function

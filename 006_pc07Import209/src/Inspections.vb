@@ -138,7 +138,7 @@ Public Class Inspections
     ''' An unknown date returns a fresh empty list that is not stored, so adding to it has no
     ''' effect.
     ''' </summary>
-    Private Default ReadOnly Property InspectionsByDate(ByVal InspectionDate As DateTime) As List(Of Inspection)
+    Private ReadOnly Property InspectionsByDate(ByVal InspectionDate As DateTime) As List(Of Inspection)
         Get
             If mInspectionsByDate.ContainsKey(InspectionDate) Then
                 Return mInspectionsByDate(InspectionDate)

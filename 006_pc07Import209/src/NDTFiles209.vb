@@ -154,7 +154,7 @@ Friend Class NDTFiles209
         MapLoadPlateRadius(helper)
         Me.OwnerAndTypeFields(helper)
         Dim tbl As DataTable = helper.srcImportData.Tables("basin_NDTFiles")
-        Me.SetEvaluationType(tbl, Evaluation_Test_Types.NDTFWD)
+        Me.SetEvaluationType(tbl, Evaluation_Test_Types.NDTFWDFile)
 
         MyBase.MapData(helper, Progress)
 

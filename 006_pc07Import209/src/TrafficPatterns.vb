@@ -478,7 +478,7 @@ Friend Class TrafficPatterns
     ''' <summary>
     ''' Points each project's default traffic pattern at that project's own copy.
     ''' </summary>
-    Friend Overrides Sub AdjustProjectDefaults(helper As IAmAnImportContext, Inspections As pc07.Inspections)
+    Friend Overrides Sub AdjustProjectDefaults(helper As IAmAnImportContext, Inspections As Inspections)
         MyBase.AdjustProjectDefaults(helper, Inspections)
         Dim destinationDataSet As DataSet
         Dim destinationTable As DataTable

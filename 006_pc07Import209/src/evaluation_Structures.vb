@@ -266,11 +266,11 @@ Public Class evaluation_Structures
                 If AnalysisType = 0 Then 'LEEP
                     processLEEPLayerSetRecord(helper, _StructUniqueID, row, INSPUniqueID, existingLEEPLayersets, existingLEEPLayerRows, DepthFrostPenetration, EvidenceOfFrost, designAirTemperature, designPaveTemp,
                                               JointDeflectionRatio, LoadTransfer, RigidOrFlex, EvalFrequency)
-                    helper.FeatureDataRecordUIDFromINSPUniqueID(INSPUniqueID, NewLayerUniqueID, Evaluation_Test_Types.BackCalc, EvalFrequency, RigidOrFlex, EvalType, TrafficArea, Condition, FailureSCI, SCI, Cb, Cr, designAirTemperature, EvidenceOfFrost)
+                    helper.FeatureDataRecordUIDFromINSPUniqueID(INSPUniqueID, NewLayerUniqueID, Evaluation_Test_Types.LEEP, EvalFrequency, RigidOrFlex, EvalType, TrafficArea, Condition, FailureSCI, SCI, Cb, Cr, designAirTemperature, EvidenceOfFrost)
                 Else
                     ProcessAPELayerSetRecord(helper, _StructUniqueID, row, INSPUniqueID, existingAPELayersets, existingAPELayerRows, DepthFrostPenetration, EvidenceOfFrost,
                                              RigidCriteria, RigidOrFlex)
-                    helper.FeatureDataRecordUIDFromINSPUniqueID(INSPUniqueID, NewLayerUniqueID, Evaluation_Test_Types.Inspection, EvalFrequency, RigidOrFlex, EvalType, TrafficArea, Condition, FailureSCI, SCI, Cb, Cr, designAirTemperature, EvidenceOfFrost)
+                    helper.FeatureDataRecordUIDFromINSPUniqueID(INSPUniqueID, NewLayerUniqueID, Evaluation_Test_Types.APE, EvalFrequency, RigidOrFlex, EvalType, TrafficArea, Condition, FailureSCI, SCI, Cb, Cr, designAirTemperature, EvidenceOfFrost)
                 End If
             End If
         Next
@@ -282,8 +282,8 @@ Public Class evaluation_Structures
         ' The BackCalc evaluations are loaded into existingLEEPEvalrows and the Inspection
         ' evaluations into existingAPEEvalrows. Each DataSet must stay with its own type when
         ' updated and saved below.
-        Dim existingAPEEvals As HashSet(Of String) = ExistingEvaluationDestinationItems(Evaluation_Test_Types.BackCalc, helper, existingLEEPEvalrows)
-        Dim existingInspEvals As HashSet(Of String) = ExistingEvaluationDestinationItems(Evaluation_Test_Types.Inspection, helper, existingAPEEvalrows)
+        Dim existingAPEEvals As HashSet(Of String) = ExistingEvaluationDestinationItems(Evaluation_Test_Types.LEEP, helper, existingLEEPEvalrows)
+        Dim existingInspEvals As HashSet(Of String) = ExistingEvaluationDestinationItems(Evaluation_Test_Types.APE, helper, existingAPEEvalrows)
 
 
         Dim projDT As DataTable = helper.srcImportData.Tables("evaluation_Project")
@@ -298,9 +298,9 @@ Public Class evaluation_Structures
         Next
 
         ' The evaluation type is set on every loaded row just before that DataSet is saved.
-        SetEvaluationType(existingLEEPEvalrows.Tables(0), Evaluation_Test_Types.BackCalc)
+        SetEvaluationType(existingLEEPEvalrows.Tables(0), Evaluation_Test_Types.LEEP)
         helper.Destination.UpdateDestinationData(existingLEEPEvalrows, "Evaluation", "UID_Evaluation")
-        SetEvaluationType(existingAPEEvalrows.Tables(0), Evaluation_Test_Types.Inspection)
+        SetEvaluationType(existingAPEEvalrows.Tables(0), Evaluation_Test_Types.APE)
         helper.Destination.UpdateDestinationData(existingAPEEvalrows, "Evaluation", "UID_Evaluation")
 
     End Sub
@@ -328,7 +328,7 @@ Public Class evaluation_Structures
     Private Sub processLEEPLayerSetRecord(helper As IAmAnImportContext, _StructUniqueID As String, row As DataRow, INSPUniqueID As String, existingLEEP As HashSet(Of String), existingRows As DataSet,
                                          DepthFrostPenetration As Double, EvidenceOfFrost As Boolean, DesignAirTemp As Double, DesignPavementTemp As Double,
                                           JointDeflectionRatio As Double, LoadTransfer As Double, RigidOrFlex As String, EvalFrequency As Double)
-        Dim EvaluationUID As String = helper.EvaluationUIDFromInspection(Evaluation_Test_Types.BackCalc, INSPUniqueID)
+        Dim EvaluationUID As String = helper.EvaluationUIDFromInspection(Evaluation_Test_Types.LEEP, INSPUniqueID)
         Dim projectUID As String = helper.ProjectUID(INSPUniqueID)
         If EvaluationUID <> "" Then
             If Not existingLEEP.Contains(_StructUniqueID) Then
@@ -345,7 +345,7 @@ Public Class evaluation_Structures
                     ' The design pavement temperature is converted back to Fahrenheit for the
                     ' modulus routine. Its result, in psi, is converted to MPa before it is
                     ' stored.
-                    .Item("Modulus") = Measurements.Pressure.Convert(pcPressureUnits.PoundsPerSquareInch, pcPressureUnits.MPa, WelleRia.pcFORTRAN.RTNs.P7EMCALCULATEACMODULUSFROMMEANTEMPERATURE(Measurements.Temperature.Convert(pcTemperatureUnits.Starting, pcTemperatureUnits.Fahrenheit, DesignPavementTemp), EvalFrequency))
+                    .Item("Modulus") = Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, WelleRia.pcFORTRAN.RTNs.P7EMCALCULATEACMODULUSFROMMEANTEMPERATURE(Measurements.Temperature.Convert(pcTemperatureUnits.Starting, pcTemperatureUnits.Fahrenheit, DesignPavementTemp), EvalFrequency))
 
                     .Item("UID_TrafficMode") = "0 - UseDefaultFromPattern"
 
@@ -353,10 +353,10 @@ Public Class evaluation_Structures
                     ' set the surface type. Any other text leaves those columns as PreventNulls
                     ' left them.
                     If RigidOrFlex = "Pavement Type: Rigid" Then
-                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PortlandCementConcrete
+                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC
                         .Item("UID_SurfaceTypeCategory") = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
                     ElseIf RigidOrFlex = "Pavement Type: Flexible" Then
-                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AsphaltConcrete
+                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC
                         .Item("UID_SurfaceTypeCategory") = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
                     End If
                     ' Frost depth is written only when there is evidence of frost.
@@ -412,7 +412,7 @@ Public Class evaluation_Structures
     ''' </summary>
     Private Sub ProcessAPELayerSetRecord(helper As IAmAnImportContext, _StructUniqueID As String, row As DataRow, INSPUniqueID As String, existingAPE As HashSet(Of String), existingRows As DataSet,
                                          DepthFrostPenetration As Double, EvidenceOfFrost As Boolean, RigidCriteria As Integer, RigidOrFlex As String)
-        Dim EvaluationUID As String = helper.EvaluationUIDFromInspection(Evaluation_Test_Types.Inspection, INSPUniqueID)
+        Dim EvaluationUID As String = helper.EvaluationUIDFromInspection(Evaluation_Test_Types.APE, INSPUniqueID)
         Dim projectUID As String = helper.ProjectUIDFromInspection(INSPUniqueID)
 
         If EvaluationUID <> "" Then
@@ -426,13 +426,13 @@ Public Class evaluation_Structures
                     .Item("UID_LayerSetEvaluation") = EvaluationUID
                     If RigidOrFlex = "Pavement Type: Rigid" Then
                         .Item("UID_SurfaceTypeCategory") = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
-                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PortlandCementConcrete
+                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC
                     ElseIf RigidOrFlex = "Pavement Type: Flexible" Then
                         .Item("UID_SurfaceTypeCategory") = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
-                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AsphaltConcrete
+                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC
                     Else 'Unsurfaced
                         .Item("UID_SurfaceTypeCategory") = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory
-                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Unsurfaced
+                        .Item("UID_SurfaceType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.UNS
                     End If
 
                     .Item("UID_TrafficMode") = "0 - UseDefaultFromPattern"

@@ -86,8 +86,8 @@ Class evaluation_layers
 
             .Item("_LUniqueID") = Utilities.MakeUniqueID
 
-            .Item("UID_LayerType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SubGrade_Unknown
-            .Item("UID_MaterialType") = pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.CohesiveFill
+            .Item("UID_LayerType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG
+            .Item("UID_MaterialType") = pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.COHFILL
             .Item("UID_FrostCode") = "0-NFS"
 
             .Item("MaterialTypeNew") = "Cohesive Fill"
@@ -152,7 +152,7 @@ Class evaluation_layers
                 IsSubgrade = False
             End If
             Dim LayerType As String = AllowNull.StringValue(D("UID_LayerType"))
-            If LayerType = pcToolsCore.StaticLibraryTypes.LayerTypes.Id2DBUID(pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SubGrade_Unknown) Or LayerType = pcToolsCore.StaticLibraryTypes.LayerTypes.Id2DBUID(pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SubGrade_Compacted) Then
+            If LayerType = pcToolsCore.StaticLibraryTypes.LayerTypes.Id2DBUID(pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG) Or LayerType = pcToolsCore.StaticLibraryTypes.LayerTypes.Id2DBUID(pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.CSUBG) Then
                 IsSubgrade = True
             Else
                 IsSubgrade = False
@@ -200,7 +200,7 @@ Class evaluation_layers
             ' other code keeps it as CBR, with K zero. Layers whose structure is not found keep a
             ' null PavementTypeCode.
             If AllowNull.IntegerValue(R("PavementTypeCode")) = 1 Then
-                K = Main.Measurements.SoilReaction.Convert(inputUnitEquate:=pcSoilReactionUnits.CBR, outputUnitEquate:=pcSoilReactionUnits.K, inputvalue:=cbrk)
+                K = Main.Measurements.SoilReaction.Convert(FromUnits:=pcSoilReactionUnits.PoundsPerCubicInch, ToUnits:=pcSoilReactionUnits.KiloPascalsPerMillimeter, Value:=cbrk)
                 CBR = 0.0
             Else
                 K = 0.0
@@ -443,7 +443,7 @@ Class evaluation_layers
     End Sub
     Private Function convertEffectiveKValue(dr As DataRow, fieldname As String) As Double
         ' The stored value is read as a CBR and returned as K.
-        Dim K As Double = Main.Measurements.SoilReaction.Convert(inputUnitEquate:=pcSoilReactionUnits.CBR, outputUnitEquate:=pcSoilReactionUnits.K, inputvalue:=AllowNull.DoubleValue(dr(fieldname)))
+        Dim K As Double = Main.Measurements.SoilReaction.Convert(FromUnits:=pcSoilReactionUnits.PoundsPerCubicInch, ToUnits:=pcSoilReactionUnits.KiloPascalsPerMillimeter, Value:=AllowNull.DoubleValue(dr(fieldname)))
         Return K
     End Function
     Private Sub FixEffectiveK(Helper As IAmAnImportContext)

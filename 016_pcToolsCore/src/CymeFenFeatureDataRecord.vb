@@ -34,6 +34,8 @@ Namespace pcToolsCore
             Flexible = 1
             Unsurfaced = 2
             UNKNOWN = 3
+            [Structure] = 4
+            Composite = 5
         End Enum
 
         ReadOnly Property AllowChanges() As Boolean

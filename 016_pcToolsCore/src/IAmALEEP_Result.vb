@@ -4,11 +4,11 @@ Imports SMS04AddIn.ORMapping
 
 Namespace pcToolsCore
     ''' <summary>
-    ''' One LEEP evaluation result row. It carries the same quantities as IAmALEEP_or_APE_Result but
-    ''' is a contract of its own, so a result class can implement both.
+    ''' One LEEP evaluation result row: an IAmALEEP_or_APE_Result whose quantities are declared
+    ''' again, so a result class implements both.
     ''' </summary>
     Public Interface IAmALEEP_Result
-        Inherits IHaveIdentity, IHaveAnOwner, INotifyPropertyChanging, INotifyPropertyChanged, ISaveChanges
+        Inherits IHaveIdentity, IHaveAnOwner, INotifyPropertyChanging, INotifyPropertyChanged, ISaveChanges, IAmALEEP_or_APE_Result
 
         Property UID_Vehicle As String
         Property UID_Scenario As String

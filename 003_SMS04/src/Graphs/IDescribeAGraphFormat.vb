@@ -2,7 +2,7 @@ Namespace Graphs
 
     Public Interface IDescribeAGraphFormat
         ''' <summary>
-        ''' Values run 0 to 6 with no gaps. Keep explicit numbers when adding icons.
+        ''' Values run 0 to 7 with no gaps. Keep explicit numbers when adding icons.
         ''' </summary>
         Enum IconType
             Circle = 0
@@ -12,7 +12,12 @@ Namespace Graphs
             Triangle = 4
             UpsideDownTriangle = 5
             X = 6
+            Star = 7
         End Enum
+        Property SetColor As Color
+        Property Icon As IconType
+        ReadOnly Property XAxis As IDescribeAGraphAxis
+        ReadOnly Property YAxis As IDescribeAGraphAxis
     End Interface
 
 End Namespace

@@ -14,6 +14,8 @@ Namespace pcToolsCore.StaticLibraryTypes
         ReadOnly Property DefaultDryUnitWeight As Double
         ReadOnly Property DefaultMoistureContent As Double
         ReadOnly Property DefaultModulus As Double
+        ReadOnly Property IsAsphalt As Boolean
+        ReadOnly Property IsPCC As Boolean
     End Interface
 
     Public Interface CymeFenTrafficAreaType : Inherits IHaveAreadonlyName

@@ -340,8 +340,8 @@ Partial Public NotInheritable Class LayerTypes
         SUBBASE_SEPARATION = 38
         SUBBASE_GEOTEXTILE = 39
         ''' <summary>
-        ''' Layer types that the engine wrapper (WelleRia) names and no layer type class here stands
-        ''' for.
+        ''' Layer types that the engine wrapper (WelleRia) or the design layer sets name and no layer
+        ''' type class here stands for.
         ''' </summary>
         BondBreaker = 40
         Geogrid = 41
@@ -353,6 +353,16 @@ Partial Public NotInheritable Class LayerTypes
         Natural_Gravel_and_Sand = 47
         Natural_Sandy_Gravel = 48
         Sand = 49
+        ''' <summary>
+        ''' Layer types that the LEEP layers (pc07) name and no layer type class here stands for.
+        ''' </summary>
+        Boundary = 50
+        INS = 51
+        Existing_PCC = 50
+        Existing_AC = 51
+        HMA_Recycled = 52
+        Crushed_Layer = 53
+        Cementitious_Recycled = 54
         UNKNOWN = 99
     End Enum
 #End Region

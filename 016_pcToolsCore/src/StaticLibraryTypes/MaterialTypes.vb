@@ -66,6 +66,10 @@ Namespace pcToolsCore.StaticLibraryTypes
             MillingStrategies = 41
             RHMaterial = 42
             Geogrid = 43
+            ''' <summary>
+            ''' A material that the APE layer sets (pc07) name and no material class here stands for.
+            ''' </summary>
+            COM = 44
             UNKNOWN = 99
         End Enum
         'Workaround for Enumerations not working in SMS well.
@@ -154,13 +158,13 @@ Namespace pcToolsCore.StaticLibraryTypes
             Public Overrides Function ToString() As String
                 Return Description
             End Function
-            ReadOnly Property IsAsphalt As Boolean
+            ReadOnly Property IsAsphalt As Boolean Implements CymeFenMaterialType.IsAsphalt
                 Get
                     ' Counts the stabilized AC kinds as asphalt, as well as plain AC.
                     Return {TypeIDs.AC, TypeIDs.ACALLBIT, TypeIDs.ACG, TypeIDs.ACS}.Any(Function(tid) mTypeID = tid)
                 End Get
             End Property
-            ReadOnly Property IsPCC As Boolean
+            ReadOnly Property IsPCC As Boolean Implements CymeFenMaterialType.IsPCC
                 Get
                     ' LEANCONCRETE is in neither this list nor the asphalt list, so it is neither
                     ' PCC nor asphalt.

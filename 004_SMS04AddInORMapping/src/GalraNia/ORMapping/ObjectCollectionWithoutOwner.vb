@@ -485,7 +485,7 @@ Namespace Global.SMS04AddIn.ORMapping
         End Property
 
 
-        Public ReadOnly Property NamesPartNumberOrder As IList(Of ListItem)
+        Public ReadOnly Property NamesPartNumberOrder As IList(Of ListItem) Implements ICollectItems(Of InstanceInterfaceType).NamesPartNumberOrder
             Get
                 Dim Retval As ListItemMembers = GetList()
 

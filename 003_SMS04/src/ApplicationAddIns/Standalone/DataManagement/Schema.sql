@@ -116,6 +116,14 @@ CREATE TABLE [Measures] (
     [SYS_Selected] BIT
 );
 
+CREATE TABLE [Distress Codes] (
+    [Distress Code] INT NOT NULL PRIMARY KEY,
+    [Short Description] NVARCHAR(MAX),
+    [UID_Domain Unit] NVARCHAR(255),
+    [UID_SurfaceCategory] NVARCHAR(255),
+    [UID_UseCategory] NVARCHAR(255)
+);
+
 CREATE TABLE [Measure Categories] (
     [UID_MCUniqueID] NVARCHAR(255) NOT NULL PRIMARY KEY,
     [UID_MCMeasureUniqueId] NVARCHAR(255),
@@ -353,7 +361,13 @@ CREATE TABLE [FeatureDataRecords] (
     [PCICategory] NVARCHAR(MAX),
     [LoadDistress] FLOAT,
     [UID_FDRTrafficPattern] NVARCHAR(255),
-    [UID_FDRTrafficControlling] NVARCHAR(255)
+    [UID_FDRTrafficControlling] NVARCHAR(255),
+    [SCIOverlay] FLOAT,
+    [Cb] FLOAT,
+    [Cr] FLOAT,
+    [SCIEvaluation] FLOAT,
+    [EvidenceOfFrostDamage] BIT,
+    [AnalysisLoadFrequency] NVARCHAR(MAX)
 );
 
 CREATE TABLE [Evaluation] (
@@ -371,7 +385,39 @@ CREATE TABLE [Evaluation] (
     [FileName] NVARCHAR(MAX),
     [LoadPlateRadius] FLOAT,
     [DrainageCalculatedLayerThickness] FLOAT,
-    [UID_DesignType] NVARCHAR(255)
+    [UID_DesignType] NVARCHAR(255),
+    [CalcFactRigidOverlayCb] FLOAT,
+    [CalcFactRigidOverlayCr] FLOAT,
+    [DesignStormIndex] FLOAT,
+    [DrainageLayerThickness] FLOAT,
+    [DrainageMinimumThickness] FLOAT,
+    [EffectiveK] FLOAT,
+    [EffectivePorosity] FLOAT,
+    [EnableDrainagePathCalculations] INT,
+    [FrostEffectiveK] FLOAT,
+    [InfiltrationCoefficient] FLOAT,
+    [Information] NVARCHAR(MAX),
+    [LengthOfDrainagePath] FLOAT,
+    [LengthOfSlope] FLOAT,
+    [LengthofTransverseSlope] FLOAT,
+    [PercentLongitudinalSlope] FLOAT,
+    [PercentSlopeOfDrainagePath] FLOAT,
+    [PercentTransverseSlope] FLOAT,
+    [PermeabilityOfDrainageMaterial] FLOAT,
+    [Recalculate] BIT,
+    [ReducedSubgradeEffectiveK] FLOAT,
+    [SYS_AirfieldDesignType] NVARCHAR(MAX),
+    [StructuralConditionIndex] FLOAT,
+    [TimeFor85PercentDrainage] FLOAT,
+    [UID_DSGNSSVUniqueID] NVARCHAR(255),
+    [UID_DesignOverlayType] NVARCHAR(255),
+    [UID_SEASNSETUniqueID] NVARCHAR(255),
+    [WanderWidth] FLOAT,
+    [Data] NVARCHAR(MAX),
+    [HiddenDrops] NVARCHAR(MAX),
+    [SoftwareVersion] FLOAT,
+    [TestName] NVARCHAR(MAX),
+    [TestType] NVARCHAR(MAX)
 );
 
 CREATE TABLE [Evaluation_LayerSet] (
@@ -473,7 +519,15 @@ CREATE TABLE [Evaluation_LayerSet] (
     [CalcFactRigidOverlayCb] FLOAT,
     [CalcFactRigidOverlayCr] FLOAT,
     [ACNPCN] FLOAT,
-    [EquivalentPCCThickness] FLOAT
+    [EquivalentPCCThickness] FLOAT,
+    [AASHTO_ESALs] FLOAT,
+    [FrostLimitedSubgradePrep] FLOAT,
+    [FrostReducedSubgradePrep] FLOAT,
+    [SYS_DepthOfCompactionClass] NVARCHAR(255),
+    [SYS_SubgradeDamageResults] NVARCHAR(MAX),
+    [SYS_SurfaceDamageResults] NVARCHAR(MAX),
+    [UID_SeasonSet] NVARCHAR(255),
+    [UseDrainage] BIT
 );
 
 CREATE TABLE [Evaluation_Layer] (
@@ -547,7 +601,10 @@ CREATE TABLE [Evaluation_Layer] (
     [Depth] BIT,
     [CrCb] FLOAT,
     [LoadTransfer] FLOAT,
-    [Slip] INT
+    [Slip] INT,
+    [CompactionString] NVARCHAR(MAX),
+    [DepthOfCompaction] FLOAT,
+    [DepthOfCompactionPercent] FLOAT
 );
 
 CREATE TABLE [Evaluation_Results] (
@@ -755,11 +812,11 @@ CREATE TABLE [NDTStation] (
     [SurfaceTemp] FLOAT,
     [PavementTemp] FLOAT,
     [Lane] NVARCHAR(MAX),
-    [Condition] FLOAT,
+    [Condition] NVARCHAR(MAX),
     [TestDate] NVARCHAR(MAX),
     [TestTime] NVARCHAR(MAX),
-    [Latitude] FLOAT,
-    [Longitude] FLOAT,
+    [Latitude] NVARCHAR(MAX),
+    [Longitude] NVARCHAR(MAX),
     [StationDMI] FLOAT
 );
 
