@@ -174,7 +174,7 @@ Public Class LayersetRules
             Case LayerTypes.Aluminum_Mat.ID : GetAddThisItem = False
             Case LayerTypes.Asphalt_Overlay.ID : GetAddThisItem = False
             Case LayerTypes.PCC_Fully_Bonded_Overlay.ID, LayerTypes.PCC_Partially_Bonded_Overlay.ID, LayerTypes.PCC_Unbonded_Overlay.ID
-                If ID <> PavementStructureType.IDs.NewRigidOverlay3 Then GetAddThisItem = False
+                If ID <> PavementStructureType.IDs.PCCOverlayOverPCC Then GetAddThisItem = False
             Case LayerTypes.PCC_Base_Slab.ID, LayerTypes.PCC_Prestressed_Concrete.ID, LayerTypes.PCC_Reinforced_Concrete.ID, LayerTypes.PCC_Roller_Compacted.ID, LayerTypes.Portland_Cement_Concrete.ID
                 ' ID 2 and any ID above 10 still allow these slab types.
                 If ID = 0 OrElse ID = 1 OrElse (ID >= 3 AndAlso ID <= 10) Then GetAddThisItem = False
@@ -201,7 +201,7 @@ Public Class LayersetRules
                 Case LayerTypes.Aluminum_Mat.ID : GetAddThisItem = False
                 Case LayerTypes.Asphalt_Overlay.ID : GetAddThisItem = False
                 Case LayerTypes.PCC_Fully_Bonded_Overlay.ID, LayerTypes.PCC_Partially_Bonded_Overlay.ID, LayerTypes.PCC_Unbonded_Overlay.ID
-                    If ID <> PavementStructureType.IDs.NewRigidOverlay3 Then GetAddThisItem = False
+                    If ID <> PavementStructureType.IDs.PCCOverlayOverPCC Then GetAddThisItem = False
                 Case LayerTypes.PCC_Base_Slab.ID, LayerTypes.PCC_Prestressed_Concrete.ID, LayerTypes.PCC_Reinforced_Concrete.ID, LayerTypes.PCC_Roller_Compacted.ID, LayerTypes.Portland_Cement_Concrete.ID
                     If ID = 0 OrElse ID = 1 OrElse (ID >= 3 AndAlso ID <= 10) Then GetAddThisItem = False
                 Case LayerTypes.Asphalt_Concrete.ID

@@ -13,10 +13,10 @@ Public MustInherit Class APEOrLEEPLayersetBase(Of OwnerType As IAmAnEvaluation, 
     Implements IAmAnAPE_Or_LEEP_LayerSet
 
 
-    Public MustOverride ReadOnly Property ResultMembers As IEnumerable(Of ResultType) Implements IAmAnAPE_Or_LEEP_LayerSet.ResultMembers
-    Public MustOverride ReadOnly Property ResultMembersOrdered As IEnumerable(Of ResultType) Implements IAmAnAPE_Or_LEEP_LayerSet.ResultMembersOrdered
+    Public MustOverride ReadOnly Property ResultMembers As IEnumerable(Of ResultType)
+    Public MustOverride ReadOnly Property ResultMembersOrdered As IEnumerable(Of ResultType)
 
-    Protected MustOverride ReadOnly Property ResultsForReadWriteXML As SMS04AddIn.ORMapping.IReadWriteXML
+    Protected MustOverride ReadOnly Property ResultsForReadWriteXML As SMS04AddIn.ORMapping.IReadWriteXML Implements SMS04AddIn.ORMapping.IHaveResultsThatCanReadWriteXML.ResultsCollectionForReadWriteXML
 
 
     Protected Overrides Sub LEEP_Or_APE_Or_Design_Layerset_Initialize(ByVal Count As Integer, ByVal Owner As pcToolsCore.IHaveFDR, ByVal NewLayerset As pcToolsCore.CymeFenLayerSet)
@@ -32,6 +32,16 @@ Public MustInherit Class APEOrLEEPLayersetBase(Of OwnerType As IAmAnEvaluation, 
             CalculateThawWeakenedSeasonFromWeatherStation()
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' The thaw-weakened season is the project's freezing season, which starts out as the frost
+    ''' station's average; a season the user set on this layer set is kept.
+    ''' </summary>
+    Public Sub CalculateThawWeakenedSeasonFromWeatherStation() Implements IAmAnAPE_Or_LEEP_LayerSet.CalculateThawWeakenedSeasonFromWeatherStation
+        If UserDefinedThawWeakenedSeason Then Return
+        ThawSeasonStartMonth = Owner.ProjectProperties.FreezingSeasonStartMonth
+        ThawSeasonEndMonth = Owner.ProjectProperties.FreezingSeasonEndMonth
     End Sub
 
     ReadOnly Property FeatureDataRecord As CymeFenFeatureDataRecord Implements IAmAnAPE_Or_LEEP_LayerSet.FeatureDataRecord

@@ -94,4 +94,16 @@ Public Class FourteenGroupReportRowInformation
         End Get
     End Property
 
+    ''' <summary>
+    ''' A group's description holds no results to fill in: the layer model's
+    ''' AddFourteenGroupReportResultsRows fills the rows from its results and these descriptions.
+    ''' </summary>
+    Private Sub FillInFourteenGroupReportResults(reportRow As DataRow, vehicleToGroupColumnsAndTotalPassesDictionary As IDictionary(Of String, IHaveFourteenGroupReportRowInformation), frostResults As Boolean) Implements pcToolsCore.IHaveFourteenGroupReportRowInformation.FillInFourteenGroupReportResults
+        Throw New NotSupportedException("A fourteen group row description holds no results.")
+    End Sub
+
+    Private Sub FillInFourteenGroupReportResults(reportRow As DataRow, vehicleToGroupColumnsAndTotalPassesDictionary As IDictionary(Of String, IHaveFourteenGroupReportRowInformation)) Implements pcToolsCore.IHaveFourteenGroupReportRowInformation.FillInFourteenGroupReportResults
+        FillInFourteenGroupReportResults(reportRow, vehicleToGroupColumnsAndTotalPassesDictionary, False)
+    End Sub
+
 End Class

@@ -29,7 +29,7 @@ Public Class OR_APE_LEEP_Manager
 
     Public Function EvaluationUID2EvaluationUID(ByVal UID_Location As String, ByVal WhichTypeOut As Evaluation_Test_Types) As String Implements IManageAPE_LEEP.EvaluationUID2EvaluationUID
         Select Case WhichTypeOut
-            Case Evaluation_Test_Types.apeForRigidSurfaceTest
+            Case Evaluation_Test_Types.APE
                 ' Returns the first evaluation found at the location. An empty string means
                 ' none was found or the type is neither APE nor LEEP.
                 For Each Eval As IAmAnAPEEvaluation In APEEvaluations
@@ -39,7 +39,7 @@ Public Class OR_APE_LEEP_Manager
                         Return Eval.UniqueID
                     End If
                 Next
-            Case Evaluation_Test_Types.leepForFlexibleSurfaceTest
+            Case Evaluation_Test_Types.LEEP
                 For Each Eval As IAmALEEPEvaluation In LEEPEvaluations
                     If Eval.FDR.UID_LocationUniqueID = UID_Location Then
                         Return Eval.UniqueID
@@ -53,7 +53,7 @@ Public Class OR_APE_LEEP_Manager
     Public Function EvaluationsList(ByVal WhichOne As Evaluation_Test_Types, ByVal LocationUID As String) As ListItemMembers  Implements IManageAPE_LEEP.EvaluationsList
         Dim li As New ListItemMembers
         Select Case WhichOne
-            Case Evaluation_Test_Types.apeForRigidSurfaceTest
+            Case Evaluation_Test_Types.APE
                 For Each Eval As IAmAnAPEEvaluation In APEEvaluations
                     If Eval.FDR.UID_LocationUniqueID = LocationUID Then
                         ' Keyed by evaluation UID, with the inspection date shown in the
@@ -61,7 +61,7 @@ Public Class OR_APE_LEEP_Manager
                         li.Add(Eval.UniqueID, Eval.InspectionDateToUse.ToShortDateString)
                     End If
                 Next
-            Case Evaluation_Test_Types.leepForFlexibleSurfaceTest
+            Case Evaluation_Test_Types.LEEP
                 For Each Eval As IAmALEEPEvaluation In LEEPEvaluations
                     If Eval.FDR.UID_LocationUniqueID = LocationUID Then
                         li.Add(Eval.UniqueID, Eval.InspectionDateToUse.ToShortDateString)
@@ -73,7 +73,7 @@ Public Class OR_APE_LEEP_Manager
     End Function
     Public Function EvaluationsStatus(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As CymeFenFeatureDataRecord) As String Implements IManageAPE_LEEP.EvaluationsStatus
         Select Case WhichOne
-            Case Evaluation_Test_Types.apeForRigidSurfaceTest
+            Case Evaluation_Test_Types.APE
                 Dim Evaluation As IAmAnAPEEvaluation = Nothing
                 ' Evaluations with no FDR compare as Nothing and are skipped. Only the first
                 ' evaluation for the feature is considered.
@@ -104,7 +104,7 @@ Public Class OR_APE_LEEP_Manager
                 Else
                     Return "no evaluation"
                 End If
-            Case Evaluation_Test_Types.leepForFlexibleSurfaceTest
+            Case Evaluation_Test_Types.LEEP
                 ' The LEEP status needs the feature to be flexible or rigid. The APE branch
                 ' has no such check and goes straight to the lookup.
                 If Not (FDR.IsFlexibleSurface Or FDR.IsRigidSurface) Then
@@ -138,7 +138,7 @@ Public Class OR_APE_LEEP_Manager
     End Function
     Public Function EvaluationsCount(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As CymeFenFeatureDataRecord) As Integer Implements IManageAPE_LEEP.EvaluationsCount
         Select Case WhichOne
-        Case Evaluation_Test_Types.apeForRigidSurfaceTest
+        Case Evaluation_Test_Types.APE
                 ' The count is the number of layer sets in the first matching evaluation, not
                 ' the number of evaluations.
                 Dim EVAL As IAmAnAPEEvaluation = APEEvaluations.Where(Function(e) e.FDR?.UniqueID = FDR.UniqueID).FirstOrDefault()
@@ -147,7 +147,7 @@ Public Class OR_APE_LEEP_Manager
                 Else
                     Return EVAL.LayerSets.Count
                 End If
-        Case Evaluation_Test_Types.leepForFlexibleSurfaceTest
+        Case Evaluation_Test_Types.LEEP
                 Dim EVAL As IAmALEEPEvaluation = LEEPEvaluations.Where(Function(e) e.FDR?.UniqueID = FDR.UniqueID).FirstOrDefault()
                 If EVAL Is Nothing Then
                     Return 0
@@ -164,12 +164,12 @@ Public Class OR_APE_LEEP_Manager
     ''' </summary>
     Public Sub DeleteEvaluation(ByVal FDR As CymeFenFeatureDataRecord, ByVal WhichType As Evaluation_Test_Types, ByVal Evaluation As IHaveFDR) Implements IManageAPE_LEEP.DeleteEvaluation
         Select Case WhichType
-            Case Evaluation_Test_Types.apeForRigidSurfaceTest
+            Case Evaluation_Test_Types.APE
             APEEvaluationsCollection.Delete(Evaluation, True)
             ' Clears the feature's APE selection so it no longer shows an APE evaluation after
             ' the delete.
             FDR.SYS_FDRAPESelected = False
-            Case Evaluation_Test_Types.leepForFlexibleSurfaceTest
+            Case Evaluation_Test_Types.LEEP
                 LEEPEvaluationsCollection.Delete(Evaluation, True)
                 ' Clears the feature's LEEP selection after the delete.
                 FDR.SYS_FDRLEEPSelected = False
@@ -177,14 +177,14 @@ Public Class OR_APE_LEEP_Manager
     End Sub
     Public Function AddEvaluationOrTestForFDR(ByVal currentProjectUID As String, ByVal whichone As Evaluation_Test_Types, ByVal EvaluationFDR As String) As String Implements IManageAPE_LEEP.AddEvaluationOrTestForFDR
         Select Case whichone
-            Case Evaluation_Test_Types.apeForRigidSurfaceTest
+            Case Evaluation_Test_Types.APE
                 Dim NewAPE As IAmAnAPEEvaluation = APEEvaluationsCollection.AddNewItem()
                 NewAPE.UID_EvaluationFDR = EvaluationFDR
                 ' Changes are saved before the UID is handed back, so the caller gets the UID
                 ' of a saved item.
                 NewAPE.SaveChanges()
                 Return NewAPE.UniqueID
-            Case Evaluation_Test_Types.leepForFlexibleSurfaceTest
+            Case Evaluation_Test_Types.LEEP
                 Dim NewLeep As IAmALEEPEvaluation = LEEPEvaluationsCollection.AddNewItem()
                 NewLeep.UID_EvaluationFDR = EvaluationFDR
                 NewLeep.SaveChanges()
@@ -199,9 +199,9 @@ Public Class OR_APE_LEEP_Manager
     Public ReadOnly Property Evaluation(ByVal whichone As Evaluation_Test_Types, ByVal EvalUID As String) As IHaveFDR Implements IManageAPE_LEEP.Evaluation
         Get
             Select Case whichone
-                Case Evaluation_Test_Types.apeForRigidSurfaceTest
+                Case Evaluation_Test_Types.APE
                     Return APEEvaluationsCollection.Item(EvalUID)
-                Case Evaluation_Test_Types.leepForFlexibleSurfaceTest
+                Case Evaluation_Test_Types.LEEP
                     Return LEEPEvaluationsCollection.Item(EvalUID)
                 Case Else
             End Select
@@ -417,13 +417,13 @@ Public Class OR_APE_LEEP_Manager
         ' in both APE and LEEP evaluations. Any other property reaches every LEEP layer set
         ' with a feature, frost or not, and no APE layer set.
         Select Case whichProperty
-            Case IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.ProjectFrostLocation, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.ProjectFrostMonths
+            Case IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FrostStateOrStation, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FreezingSeason
                 For Each eval As IAmAnAPEEvaluation In APEEvaluations
                     For Each ls As IAmAnAPE_LayerSet In eval.LayerSets
                         ' Layer sets with no feature are skipped in every branch.
                         If ls.FDR IsNot Nothing Then
                             If ls.FDR.EvidenceOfFrostDamage Then
-                                If whichProperty = IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.ProjectFrostLocation Then
+                                If whichProperty = IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FrostStateOrStation Then
                                     ls.ProjectFrostLocationChanged(locationExists, ErrorLoggingKey)
                                 Else
                                     ls.ProjectFrostMonthsChanged()
@@ -436,7 +436,7 @@ Public Class OR_APE_LEEP_Manager
                     For Each ls As IAmALEEP_LayerSet In eval.LayerSets
                         If ls.FDR IsNot Nothing Then
                             If ls.FDR.EvidenceOfFrostDamage Then
-                                If whichProperty = IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.ProjectFrostLocation Then
+                                If whichProperty = IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FrostStateOrStation Then
                                     ls.ProjectFrostLocationChanged(locationExists, ErrorLoggingKey)
                                 Else
                                     ls.ProjectFrostMonthsChanged()

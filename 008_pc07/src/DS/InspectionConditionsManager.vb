@@ -27,7 +27,7 @@ Namespace DS
         End Sub
 
         Public Function PostConditions(FDR As pcToolsCore.CymeFenFeatureDataRecord,
-                                       ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String
+                                       ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String Implements pcToolsCore.IManageInspectionConditions.PostConditions
             ' The record's DefaultDate serves as the inspection date, the same date used to find a
             ' matching inspection.
             Return PostConditions(FDR.DefaultDate, FDR, ConditionValues)
@@ -35,7 +35,7 @@ Namespace DS
 
         Public Function PostConditions(InspectionDate As Date,
                                FDRObject As pcToolsCore.CymeFenFeatureDataRecord,
-                                      ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String
+                                      ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String Implements pcToolsCore.IManageInspectionConditions.PostConditions
             Dim UID_SUniqueID As String = ""
             Dim UID_INSPUniqueID As String = ""
 

@@ -12,15 +12,18 @@ Namespace DS
 
     Public Sub New(ByVal row As DataRow, ByVal Units As SMS04AddIn.ORMapping.IManageUnitsUserSelection, Optional ByVal initialCustomState As Boolean = False)
       MyBase.New(row, Units, initialCustomState)
+      mUnits = Units
     End Sub
+
+    Private ReadOnly mUnits As SMS04AddIn.ORMapping.IManageUnitsUserSelection
 
 
     Public Overloads Property Name() As String Implements EngineeringModule.Traffic.IAmAnEMVehicle.Name
       Get
-        Return VehicleName
+        Return MyBase.Name
       End Get
       Set(ByVal Value As String)
-        VehicleName = Value
+        MyBase.Name = Value
       End Set
     End Property
 
@@ -121,14 +124,26 @@ Namespace DS
       Get
         ' Returns a new list on each call, so adding or removing entries does not change
         ' GearTireList or EvaluationPointList.
-        Return (From pTRD As EngineeringModule.Traffic.CymeFenTire In GearTireList Select pTRD).ToList
+        Return (From pTRD As SMS04AddIn.ORMapping.IHaveADataRow In GearTireList Select CType(New DataContracts.Vehicles.GearTire(pTRD.ObjectRow, Me, mUnits), EngineeringModule.Traffic.CymeFenTire)).ToList
       End Get
     End Property
     Public ReadOnly Property EvaluationPoints() As List(Of EngineeringModule.Traffic.IAmAnEvaluationPoint) Implements EngineeringModule.Traffic.IAmAnEMVehicle.EvaluationPoints
       Get
-        Return (From pEVP As EngineeringModule.Traffic.IAmAnEvaluationPoint In EvaluationPointList Select pEVP).ToList
+        Return (From pEVP As SMS04AddIn.ORMapping.IHaveADataRow In EvaluationPointList Select CType(New EvaluationPoint(pEVP.ObjectRow, mUnits), EngineeringModule.Traffic.IAmAnEvaluationPoint)).ToList
       End Get
     End Property
+
+    ''' <summary>
+    ''' The engine's new tire and evaluation point are new rows of this vehicle, seen through the
+    ''' engine's interfaces.
+    ''' </summary>
+    Public Function AddNewTire() As EngineeringModule.Traffic.CymeFenTire Implements EngineeringModule.Traffic.IAmAnEMVehicle.AddNewTire
+      Return New DataContracts.Vehicles.GearTire(CType(NewGearTire(), SMS04AddIn.ORMapping.IHaveADataRow).ObjectRow, Me, mUnits)
+    End Function
+
+    Public Function AddNewEvaluationPoint() As EngineeringModule.Traffic.IAmAnEvaluationPoint Implements EngineeringModule.Traffic.IAmAnEMVehicle.AddNewEvaluationPoint
+      Return New EvaluationPoint(CType(NewEvaluationPoint(), SMS04AddIn.ORMapping.IHaveADataRow).ObjectRow, mUnits)
+    End Function
 
 
     Public Overrides ReadOnly Property PassToCoverageRatios() As System.Collections.Generic.List(Of System.Tuple(Of String, String, Double))
@@ -182,7 +197,7 @@ Public Class UserDefinedVehicle
 
   Public Overloads Sub SaveChanges(ByVal AddIn As SMS04AddIn.ORMapping.IPersistVehicles)
     ' The whole DatasetForVehicle is saved under the base UniqueID.
-    AddIn.SaveUserDefinedVehicle(MyBase.UniqueID, DatasetForVehicle)
+    AddIn.SaveUserDefinedVehicle(MyBase.UniqueID, CType(Me, SMS04AddIn.ORMapping.CymeFenVehicle).DatasetForVehicle)
   End Sub
 
 #End Region

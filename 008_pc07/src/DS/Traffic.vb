@@ -88,7 +88,7 @@ Public Class TrafficItem
 
 #Region " Data Properties "
 
-    Public ReadOnly Property Vehicle() As SMS04AddIn.ORMapping.CymeFenVehicle
+    Public ReadOnly Property Vehicle() As SMS04AddIn.ORMapping.CymeFenVehicle Implements pcToolsCore.CymeFenTrafficItem.Vehicle
         Get
             ' The vehicle is looked up by UID_Vehicle on every access, so VehicleName, Comments,
             ' SurfaceThickness and Custom all follow the current UID_Vehicle.
@@ -125,7 +125,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property ApplyInPeriod() As Integer
+    Public Property ApplyInPeriod() As Integer Implements pcToolsCore.CymeFenTrafficItem.ApplyInPeriod
         Get
             Return IntegerValue("ApplyInPeriod", "ApplyInPeriod")
         End Get
@@ -134,7 +134,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property StartInPeriod() As Double
+    Public Property StartInPeriod() As Double Implements pcToolsCore.CymeFenTrafficItem.StartInPeriod
         Get
             Return DoubleValue("StartInPeriod", "StartInPeriod")
         End Get
@@ -143,7 +143,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property StopInPeriod() As Double
+    Public Property StopInPeriod() As Double Implements pcToolsCore.CymeFenTrafficItem.StopInPeriod
         Get
             Return DoubleValue("StopInPeriod", "StopInPeriod")
         End Get
@@ -152,7 +152,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property GrowthRate() As Double
+    Public Property GrowthRate() As Double Implements pcToolsCore.CymeFenTrafficItem.GrowthRate
         Get
             Return DoubleValue("GrowthRate", "GrowthRate")
         End Get
@@ -161,7 +161,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property TotalPasses() As Double
+    Public Property TotalPasses() As Double Implements pcToolsCore.CymeFenTrafficItem.TotalPasses
         Get
             Return DoubleValue("TotalPasses", "TotalPasses")
         End Get
@@ -179,7 +179,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property UID_TRFCUniqueID() As String
+    Public Property UID_TRFCUniqueID() As String Implements pcToolsCore.CymeFenTrafficItem.UID_TRFCUniqueID
         Get
             Return StringValue("UID_TRFCUniqueID", "UID_TRFCUniqueID")
         End Get
@@ -188,7 +188,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property UID_TRFCPTRNUniqueID() As String
+    Public Property UID_TRFCPTRNUniqueID() As String Implements pcToolsCore.CymeFenTrafficItem.UID_TRFCPTRNUniqueID
         Get
             Return StringValue("UID_TRFCPTRNUniqueID", "UID_TRFCPTRNUniqueID")
         End Get
@@ -239,8 +239,8 @@ Public Class TrafficItem
             ' nothing.
             If EnglishUnitsSelected = True Then
                 ' ** pcToolsCore uses Kilograms and SMS uses Pounds. ** 
-                E = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.pcPounds, _
-                        SMS04.pcMassUnits.pcKilograms, R)
+                E = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.PoundAvoirdupois, _
+                        SMS04.pcMassUnits.Kilogram, R)
                 x = Math.Round(E, 0)
             Else
                 x = Math.Round(R, 0)
@@ -257,7 +257,7 @@ Public Class TrafficItem
 
 #Region " Load "
 
-    Public Property Load() As Double
+    Public Property Load() As Double Implements pcToolsCore.CymeFenTrafficItem.Load
         Get
             Load = DoubleValue("Load", "Load")
         End Get
@@ -266,16 +266,16 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Overloads Property engLoad() As Double
+    Public Overloads Property engLoad() As Double Implements pcToolsCore.CymeFenTrafficItem.engLoad
         Get
             ' engLoad reads Load converted from pounds to kilograms, and its setter applies the
             ' reverse conversion.
-            engLoad = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.pcPounds, _
-                                SMS04.pcMassUnits.pcKilograms, Load)
+            engLoad = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.PoundAvoirdupois, _
+                                SMS04.pcMassUnits.Kilogram, Load)
         End Get
         Set(ByVal Value As Double)
-            Load = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.pcKilograms, _
-                                SMS04.pcMassUnits.pcPounds, Value)
+            Load = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.Kilogram, _
+                                SMS04.pcMassUnits.PoundAvoirdupois, Value)
         End Set
     End Property
 
@@ -329,7 +329,7 @@ Public Class TrafficItem
     ''' 10,000,000 for an airfield and 1 to 30,000,000 for a roadway. The parameter hides the Passes
     ''' property, so only the argument is checked.
     ''' </summary>
-    Public Function ValidatePasses(ByVal Passes As Double, ByVal IsAirfield As Boolean) As String
+    Public Function ValidatePasses(ByVal Passes As Double, ByVal IsAirfield As Boolean) As String Implements pcToolsCore.CymeFenTrafficItem.ValidatePasses
 
 
         Dim RetVal As String
@@ -347,7 +347,7 @@ Public Class TrafficItem
         Return RetVal
     End Function
 
-    Public Function ValidateLoad(ByVal Load As Double) As String
+    Public Function ValidateLoad(ByVal Load As Double) As String Implements pcToolsCore.CymeFenTrafficItem.ValidateLoad
 
         Dim Min As Double
         Dim Max As Double

@@ -16,7 +16,7 @@ Public Class TrafficPattern
 
 #Region " AutoGen"
 
-    Public Property UID_SRCpattern As String
+    Public Property UID_SRCpattern As String Implements CymeFenTrafficPattern.UID_SRCpattern
         Get
             Return StringValue("UID_SRCpattern")
         End Get
@@ -24,7 +24,7 @@ Public Class TrafficPattern
             StringValue("UID_SRCpattern") = value
         End Set
     End Property
-    Public Property SYS_AllowChanges As Boolean
+    Public Property SYS_AllowChanges As Boolean Implements CymeFenTrafficPattern.SYS_AllowChanges
         Get
             Return BooleanValue("SYS_AllowChanges")
         End Get
@@ -32,7 +32,7 @@ Public Class TrafficPattern
             BooleanValue("SYS_AllowChanges") = value
         End Set
     End Property
-    Public Property SYS_AllowHeaderChanges As Boolean
+    Public Property SYS_AllowHeaderChanges As Boolean Implements CymeFenTrafficPattern.SYS_AllowHeaderChanges
         Get
             Return BooleanValue("SYS_AllowHeaderChanges")
         End Get
@@ -74,7 +74,7 @@ Public Class TrafficPattern
     ''' Codes are normalised the same way as the use category, so UpdateLoadTransfer can compare
     ''' against "Rigid".
     ''' </summary>
-    Public Property UID_TPPavementSurfaceCategory As String
+    Public Property UID_TPPavementSurfaceCategory As String Implements CymeFenTrafficPattern.UID_TPPavementSurfaceCategory, CymeFenTrafficPattern.UID_TPPavementType
         Get
             Dim result = StringValue("UID_TPPavementSurfaceCategory")
             Select Case result
@@ -103,7 +103,7 @@ Public Class TrafficPattern
             StringValue("UID_TPPatternType") = value
         End Set
     End Property
-    Public Property UID_TPDesignPeriodType As String
+    Public Property UID_TPDesignPeriodType As String Implements CymeFenTrafficPattern.UID_TPDesignPeriodType
         Get
             Return StringValue("UID_TPDesignPeriodType")
         End Get
@@ -111,7 +111,7 @@ Public Class TrafficPattern
             StringValue("UID_TPDesignPeriodType") = value
         End Set
     End Property
-    Public Property SYS_UseInDesign As Boolean
+    Public Property SYS_UseInDesign As Boolean Implements CymeFenTrafficPattern.SYS_UseInDesign
         Get
             Return BooleanValue("SYS_UseInDesign")
         End Get
@@ -119,7 +119,7 @@ Public Class TrafficPattern
             BooleanValue("SYS_UseInDesign") = value
         End Set
     End Property
-    Public Property SYS_UseInEvaluation As Boolean
+    Public Property SYS_UseInEvaluation As Boolean Implements CymeFenTrafficPattern.SYS_UseInEvaluation
         Get
             Return BooleanValue("SYS_UseInEvaluation")
         End Get
@@ -127,7 +127,7 @@ Public Class TrafficPattern
             BooleanValue("SYS_UseInEvaluation") = value
         End Set
     End Property
-    Public Property UID_TPSubgradeCategory As String
+    Public Property UID_TPSubgradeCategory As String Implements CymeFenTrafficPattern.UID_TPSubgradeCategory
         Get
             Return StringValue("UID_TPSubgradeCategory")
         End Get
@@ -135,7 +135,7 @@ Public Class TrafficPattern
             StringValue("UID_TPSubgradeCategory") = value
         End Set
     End Property
-    Public Property UID_TPTrafficArea As String
+    Public Property UID_TPTrafficArea As String Implements CymeFenTrafficPattern.UID_TPTrafficArea
         Get
             Return StringValue("UID_TPTrafficArea")
         End Get
@@ -148,7 +148,7 @@ Public Class TrafficPattern
             UpdateWanderWidth()
         End Set
     End Property
-    Public Property PatternName As String
+    Public Property PatternName As String Implements CymeFenTrafficPattern.PatternName
         Get
             Return StringValue("PatternName")
         End Get
@@ -156,7 +156,7 @@ Public Class TrafficPattern
             StringValue("PatternName") = value
         End Set
     End Property
-    Public Property EquivalentPasses As Double
+    Public Property EquivalentPasses As Double Implements CymeFenTrafficPattern.EquivalentPasses
         Get
             Return DoubleValue("EquivalentPasses")
         End Get
@@ -164,7 +164,7 @@ Public Class TrafficPattern
             DoubleValue("EquivalentPasses") = value
         End Set
     End Property
-    Public Property Load As Double
+    Public Property Load As Double Implements CymeFenTrafficPattern.Load
         Get
             Return DoubleValue("Load")
         End Get
@@ -172,7 +172,7 @@ Public Class TrafficPattern
             DoubleValue("Load") = value
         End Set
     End Property
-    Public Property UID_VehicleId As String
+    Public Property UID_VehicleId As String Implements CymeFenTrafficPattern.UID_VehicleId
         Get
             Return StringValue("UID_VehicleId")
         End Get
@@ -180,7 +180,7 @@ Public Class TrafficPattern
             StringValue("UID_VehicleId") = value
         End Set
     End Property
-    Public Property VehicleName As String
+    Public Property VehicleName As String Implements CymeFenTrafficPattern.VehicleName
         Get
             Return StringValue("VehicleName")
         End Get
@@ -189,7 +189,7 @@ Public Class TrafficPattern
             StringValue("VehicleName") = Left(value, 35)
         End Set
     End Property
-    Public Property AutoDetect As Boolean
+    Public Property AutoDetect As Boolean Implements CymeFenTrafficPattern.AutoDetect
         Get
             Return BooleanValue("AutoDetect")
         End Get
@@ -205,7 +205,7 @@ Public Class TrafficPattern
             StringValue("UID_TPControllingTraffic") = value
         End Set
     End Property
-    Public Property Passes As Double
+    Public Property Passes As Double Implements CymeFenTrafficPattern.Passes
         Get
             Return DoubleValue("Passes")
         End Get
@@ -213,7 +213,7 @@ Public Class TrafficPattern
             DoubleValue("Passes") = value
         End Set
     End Property
-    Public Property DesignPeriods As Integer
+    Public Property DesignPeriods As Integer Implements CymeFenTrafficPattern.DesignPeriods
         Get
             Return IntegerValue("DesignPeriods")
         End Get
@@ -221,7 +221,7 @@ Public Class TrafficPattern
             IntegerValue("DesignPeriods") = value
         End Set
     End Property
-    Public Property LoadTransfer As Double
+    Public Property LoadTransfer As Double Implements CymeFenTrafficPattern.LoadTransfer
         Get
             Return DoubleValue("LoadTransfer")
         End Get
@@ -229,7 +229,7 @@ Public Class TrafficPattern
             DoubleValue("LoadTransfer") = value
         End Set
     End Property
-    Public Property WanderWidth As Double
+    Public Property WanderWidth As Double Implements CymeFenTrafficPattern.WanderWidth
         Get
             Return DoubleValue("WanderWidth")
         End Get
@@ -272,7 +272,7 @@ Public Class TrafficPattern
                                                                  Optional UID_TPTrafficArea As String = "") As OnTheFlyTrafficPatternResults Implements CymeFenTrafficPattern.CalculateControllingTrafficForDesignLayerSet
         Return PCASE.TrafficPatterns.CalculateControllingForDesignLayerSet(D, L, Me, Vehicles, UID_TPSubgradeCategory, UID_TPTrafficArea)
     End Function
-    Public Function CalculateControllingTraffic() As Double
+    Public Function CalculateControllingTraffic() As Double Implements CymeFenTrafficPattern.CalculateControllingTraffic
         ' Both derived values are recomputed on every call, so any LoadTransfer or WanderWidth
         ' entered by hand is overwritten here.
         UpdateLoadTransfer()  'This property is usually set only when switch between rigid and flexible
@@ -280,7 +280,7 @@ Public Class TrafficPattern
         Return PCASE.TrafficPatterns.CalculateControllingForTrafficPatternEdit(Me, Vehicles)
     End Function
 
-    Function GetVehiclesForChooseControlling() As List(Of pcToolsCore.VehicleListItems)
+    Function GetVehiclesForChooseControlling() As List(Of pcToolsCore.VehicleListItems) Implements CymeFenTrafficPattern.GetVehiclesForChooseControlling
         Dim myUID = UniqueID
         Dim dictVehicles = Vehicles()
 
@@ -325,7 +325,7 @@ Public Class TrafficPattern
     End Function
 
 
-    Function GetVehicleListItems() As List(Of pcToolsCore.VehicleListItems)
+    Function GetVehicleListItems() As List(Of pcToolsCore.VehicleListItems) Implements CymeFenTrafficPattern.GetVehicleListItems
         Dim myUID = UniqueID
 
 
@@ -480,14 +480,14 @@ Public Class TrafficPattern
         Dim dt = ds.Tables("TrafficPatterns")
         Dim tp As New TrafficPattern
 
-        tp.Initialize(Nothing, DSU,
+        CType(tp, InstanceInterfaceTypeWithInitialize).Initialize(Nothing, DSU,
                       dt.Rows(0),
                       "TrafficPatterns", "UID_PTRNUniqueID", "PatternName", False, "")
 
         dt = ds.Tables("Traffic")
         For Each r As DataRow In dt.Rows
             Dim ti As New TrafficItem
-            ti.Initialize(tp, DSU,
+            CType(ti, InstanceInterfaceTypeWithInitialize).Initialize(tp, DSU,
                           r,
                           "Traffic", "UID_TRFCUniqueID", "", False, "")
             tp.TrafficCollection.AddItem(ti, False)
@@ -521,11 +521,11 @@ Public Class TrafficPattern
         ' the output table. Items with no entry in the results get 0.
         For Each t As TrafficItem In TrafficCollection.Members
             If Not ds.Tables.Contains("Traffic") Then
-                dtTraffic = t.ObjectRow.Table.Clone
+                dtTraffic = CType(t, IHaveADataRow).ObjectRow.Table.Clone
                 dtTraffic.TableName = "Traffic"
                 ds.Tables.Add(dtTraffic)
             End If
-            Dim drTraffic = t.ObjectRow
+            Dim drTraffic = CType(t, IHaveADataRow).ObjectRow
             If Equiv.ContainsKey(t.UniqueID) Then
                 drTraffic("EquivalentPasses") = Equiv(t.UniqueID)
             Else
@@ -588,10 +588,10 @@ Public Class TrafficPattern
         Get
             ' Load is stored in kilograms. The pound value is rounded to 2 places on read but
             ' stored unrounded on write, e.g. 1000 kg reads as 2204.62 lb.
-            Return Math.Round(SMS04.Main.Measurements().Mass.Convert(SMS04.pcMassUnits.Kilograms, SMS04.pcMassUnits.Pounds, Load), 2)
+            Return Math.Round(SMS04.Main.Measurements().Mass.Convert(SMS04.pcMassUnits.Kilogram, SMS04.pcMassUnits.PoundAvoirdupois, Load), 2)
         End Get
         Set(value As Double)
-            Load = SMS04.Main.Measurements().Mass.Convert(SMS04.pcMassUnits.Pounds, SMS04.pcMassUnits.Kilograms, value)
+            Load = SMS04.Main.Measurements().Mass.Convert(SMS04.pcMassUnits.PoundAvoirdupois, SMS04.pcMassUnits.Kilogram, value)
         End Set
     End Property
 
@@ -609,10 +609,10 @@ Public Class TrafficPattern
     ''' </summary>
     Public Property engWanderWidth As Double Implements CymeFenTrafficPattern.engWanderWidth
         Get
-            Return SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Centimeters, SMS04.pcLengthUnits.Inches, WanderWidth)
+            Return SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Millimeter, SMS04.pcLengthUnits.Inch, WanderWidth * 10)
         End Get
         Set(value As Double)
-            WanderWidth = SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Inches, SMS04.pcLengthUnits.Centimeters, value)
+            WanderWidth = SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Inch, SMS04.pcLengthUnits.Millimeter, value) / 10
         End Set
     End Property
 
@@ -623,14 +623,14 @@ Public Class TrafficPattern
     Public Property uWanderWidth As Double Implements CymeFenTrafficPattern.uWanderWidth
         Get
             If DataAdapter.IsEnglishUnitsUser Then
-                Return Math.Round(SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Centimeters, SMS04.pcLengthUnits.Inches, WanderWidth), 2)
+                Return Math.Round(SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Millimeter, SMS04.pcLengthUnits.Inch, WanderWidth * 10), 2)
             Else
                 Return Math.Round(WanderWidth, 0)
             End If
         End Get
         Set(value As Double)
             If DataAdapter.IsEnglishUnitsUser Then
-                WanderWidth = SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Inches, SMS04.pcLengthUnits.Centimeters, value)
+                WanderWidth = SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Inch, SMS04.pcLengthUnits.Millimeter, value) / 10
             Else
                 WanderWidth = value
             End If
@@ -640,9 +640,9 @@ Public Class TrafficPattern
     Public ReadOnly Property uLoadText As String Implements CymeFenTrafficPattern.uLoadText
         Get
             If DataAdapter.IsEnglishUnitsUser Then
-                Return SMS04.Main.Measurements().Mass.Symbol(SMS04.pcMassUnits.Pounds)
+                Return SMS04.Main.Measurements().Mass.Symbol(SMS04.pcMassUnits.PoundAvoirdupois)
             Else
-                Return SMS04.Main.Measurements().Mass.Symbol(SMS04.pcMassUnits.Kilograms)
+                Return SMS04.Main.Measurements().Mass.Symbol(SMS04.pcMassUnits.Kilogram)
             End If
         End Get
     End Property

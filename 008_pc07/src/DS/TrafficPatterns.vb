@@ -37,7 +37,7 @@ Namespace DS
         ''' Returns a blank first entry, then the owner's patterns as uid and name. An empty
         ''' LimitToTheseUses lists every use; otherwise only the one exact category given matches.
         ''' </summary>
-        Function PatternList(Optional LimitToTheseUses As String = "") As SMS04.ApplicationAddIns.ListItemMembers
+        Function PatternList(Optional LimitToTheseUses As String = "") As SMS04.ApplicationAddIns.ListItemMembers Implements ICollectTrafficPatterns.PatternList
             Dim projectuid As String = Me.Owner.UniqueID
             Dim strSQL As String = String.Format("SELECT * FROM {0}", "TrafficPatterns")
             strSQL = strSQL + String.Format(" where [{0}] = '{1}'", "UID_PTRNProjectUniqueID", EscapeSql(projectuid))
@@ -66,14 +66,14 @@ Namespace DS
         ''' Only the Airfield and Roadway/Parking category strings are matched; for any other
         ''' useCategory the list is empty.
         ''' </summary>
-        Function PatternsByUseCategory(ByVal useCategory As CymeFenFeatureDataRecord.PavementUseCategories) As IList(Of ListItem)
+        Function PatternsByUseCategory(ByVal useCategory As CymeFenFeatureDataRecord.PavementUseCategories) As IList(Of ListItem) Implements ICollectTrafficPatterns.PatternsByUseCategory
             Dim returnVal As New List(Of ListItem)
             Dim r As ListItem
             For Each r In Me.PatternsCollection.NamesPartNumberOrder
                 Dim p As CymeFenTrafficPattern = Me(r.UniqueID)
                 If p.UID_TPPavementUseCategory = "Airfield" And useCategory = CymeFenFeatureDataRecord.PavementUseCategories.AirField Then
                     returnVal.Add(New ListItem(p.UniqueID, p.PatternName, ""))
-                ElseIf p.UID_TPPavementUseCategory = "Roadway/Parking" And useCategory = CymeFenFeatureDataRecord.PavementUseCategories.RoadAndParking Then
+                ElseIf p.UID_TPPavementUseCategory = "Roadway/Parking" And useCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking Then
                     returnVal.Add(New ListItem(p.UniqueID, p.PatternName, ""))
                 End If
             Next
@@ -95,7 +95,7 @@ Namespace DS
             End Get
         End Property
 
-        Public Function PatternsFromRemoteDatabase(ByVal RemoteDatabaseUID As String) As DataSet
+        Public Function PatternsFromRemoteDatabase(ByVal RemoteDatabaseUID As String) As DataSet Implements ICollectTrafficPatterns.PatternsFromRemoteDatabase
             Return mpcAddin.GetSpecialDataset("TrafficPatternsFromRemoteDatabase", "", Me.Parameters("RemoteDatabaseUID", RemoteDatabaseUID))
         End Function
 
@@ -124,7 +124,7 @@ Namespace DS
         ''' Each read calls GetSpecialDataset again and nothing is cached, so every copy step
         ''' fetches its own dataset.
         ''' </summary>
-        Public ReadOnly Property StandardPatterns As DataSet
+        Public ReadOnly Property StandardPatterns As DataSet Implements ICollectTrafficPatterns.StandardPatterns
             Get
                 Dim retv As DataSet
                 retv = Me.mpcAddin.GetSpecialDataset("TrafficStandardPatterns", "", Nothing)
@@ -143,22 +143,22 @@ Namespace DS
         ''' <summary>
         ''' ByRef lets the routine write back into the caller's variable.
         ''' </summary>
-        Public Function GetStandardSubgradeStrengthCategoryValue(ByRef PavementType As Integer, ByVal SubgradeStrength As Double) As Double
+        Public Function GetStandardSubgradeStrengthCategoryValue(ByRef PavementType As Integer, ByVal SubgradeStrength As Double) As Double Implements ICollectTrafficPatterns.GetStandardSubgradeStrengthCategoryValue
             Return WelleRia.pcFORTRAN.RTNs.P7EMGETSTANDARDSUBGRADESTRENGTHCATEGORYVALUE(PavementType, SubgradeStrength)
         End Function
 
-        Public Function GetValueStandardSubgradeCategory(ByRef PavementType As Integer, ByRef SubgradeCategory As Integer) As Double
+        Public Function GetValueStandardSubgradeCategory(ByRef PavementType As Integer, ByRef SubgradeCategory As Integer) As Double Implements ICollectTrafficPatterns.GetValueStandardSubgradeCategory
             Dim retv = WelleRia.pcFORTRAN.RTNs.P7EMGETVALUESTANDARDSUBGRADECATEGORY(PavementType, SubgradeCategory)
             Return retv
 
         End Function
 
-        Public Function GetOffsetStepPassCoverageRatioInches(ByRef inPavementUse As Integer) As Double
+        Public Function GetOffsetStepPassCoverageRatioInches(ByRef inPavementUse As Integer) As Double Implements ICollectTrafficPatterns.GetOffsetStepPassCoverageRatioInches
             Dim retv = WelleRia.pcFORTRAN.RTNs.P7EMOFFSETSTEPPASSCOVERAGERATIO(inPavementUse)
             Return retv
         End Function
 
-        Public Function GetStandardSubgradeStrengthCategory(ByRef PavementType As Integer, ByVal SubgradeStrength As Double) As Integer
+        Public Function GetStandardSubgradeStrengthCategory(ByRef PavementType As Integer, ByVal SubgradeStrength As Double) As Integer Implements ICollectTrafficPatterns.GetStandardSubgradeStrengthCategory
             Return WelleRia.pcFORTRAN.RTNs.P7EMGETSTANDARDSUBGRADESTRENGTHCATEGORY(PavementType, SubgradeStrength)
         End Function
 
@@ -206,19 +206,19 @@ Namespace DS
                 Dim allowheaderchanges As Boolean
                 Dim allowchanges As Boolean
                 Dim copySuffix As String = ""
-                ' ReferenceCopy and EditableCopy names get a suffix before being made unique.
-                ' GrandFatheredPattern keeps the standard name and allows no changes. Any other
+                ' OnlyTrafficIsReadonly and ReadWriteCopy names get a suffix before being made unique.
+                ' ReadOnlyCopy keeps the standard name and allows no changes. Any other
                 ' mode also allows no changes and adds no suffix.
                 Select Case CopyMode
-                    Case CymeFenTrafficPattern.StandardCopyModes.ReferenceCopy
+                    Case CymeFenTrafficPattern.StandardCopyModes.OnlyTrafficIsReadonly
                         allowheaderchanges = False
                         allowchanges = True
                         copySuffix = "-Copy"
-                    Case CymeFenTrafficPattern.StandardCopyModes.GrandFatheredPattern
+                    Case CymeFenTrafficPattern.StandardCopyModes.ReadOnlyCopy
                         allowheaderchanges = False
                         allowchanges = False
                         copySuffix = ""
-                    Case CymeFenTrafficPattern.StandardCopyModes.EditableCopy
+                    Case CymeFenTrafficPattern.StandardCopyModes.ReadWriteCopy
                         allowheaderchanges = True
                         allowchanges = True
                         copySuffix = "-Editable Copy"
@@ -299,7 +299,7 @@ Namespace DS
         ''' controlling vehicle is chosen. An exception ends the batch the same way: uids already
         ''' added are returned and the refresh is skipped.
         ''' </summary>
-        Public Function ImportDataFromAnotherDatabase(uids As IList(Of String), dataSetUID As String, ErrorLoggingKey As Object) As List(Of String)
+        Public Function ImportDataFromAnotherDatabase(uids As IList(Of String), dataSetUID As String, ErrorLoggingKey As Object) As List(Of String) Implements ICollectTrafficPatterns.ImportDataFromAnotherDatabase
 
             Dim projectOwner As IHaveTraffic = Me.Owner
             Dim projectuid As String = Me.Owner.UniqueID
@@ -524,7 +524,7 @@ Namespace DS
         ''' Saves a pattern with default header values. Controlling traffic and vehicle stay empty
         ''' because the pattern has no traffic yet.
         ''' </summary>
-        Public Function newTrafficPattern(PatternName As String, UID_TPPavementUseCategory As String) As CymeFenTrafficPattern
+        Public Function newTrafficPattern(PatternName As String, UID_TPPavementUseCategory As String) As CymeFenTrafficPattern Implements ICollectTrafficPatterns.newTrafficPattern
             Dim retv As CymeFenTrafficPattern
             retv = Me.Owner.Traffic.PatternsCollection.AddNewItem("", True)
 

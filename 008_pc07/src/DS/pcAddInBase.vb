@@ -12,7 +12,7 @@ Namespace DS
 Public Class pcAddInBase
     Inherits SMS04AddIn.ORMapping.AddIn
     Implements ORMapping.IGetStaticData, IAmDaldaraDataContextWithoutProjects, CymeFenUserProfile, IManageClimate,
-        IHaveDropLists, ORMapping.IPersistVehicles
+        IHaveDropLists, ORMapping.IPersistVehicles, ExtendedEvaluatorMethods, DesignerMethods
 
     Protected mPersistence As pc07.Import209.XMLorSQLData
     Friend mInspectionConditions As pcToolsCore.IManageInspectionConditions = Nothing
@@ -24,7 +24,7 @@ Public Class pcAddInBase
     Public Sub New()
 
         ' The add-in registers under this letter code and does not subscribe to the menu item.
-        MyBase.New(sLetterCode:="PCASE7", sSMSAddInPassword:="", bSubscribeToMenuItem:=False)
+        MyBase.New(addInUniqueID:="PCASE7", addToMenu:=False)
 
         ' The static library is loaded only once, when it still needs initialization, so later
         ' instances reuse it.
@@ -58,11 +58,11 @@ Public Class pcAddInBase
     End Property
 
 
-    Public Function GetFrostClimateData() As DataSet
+    Public Function GetFrostClimateData() As DataSet Implements ORMapping.IGetStaticData.GetFrostClimateData
         Return GetSpecialDataset("WeatherData", "", Nothing)
 
     End Function
-    Public Function GetDrainageData() As System.Data.DataSet
+    Public Function GetDrainageData() As System.Data.DataSet Implements ORMapping.IGetStaticData.GetDrainageData
         Return GetSpecialDataset("DrainageData", "", Nothing)
     End Function
 
@@ -305,7 +305,7 @@ Public Class pcAddInBase
     ''' </summary>
     Public Property DefaultModulus(preferenceID As String, defaultValue As ORMapping.Pressure) As ORMapping.Pressure Implements CymeFenUserProfile.DefaultModulus
         Get
-            Return New ORMapping.Pressure(RawPreferenceDouble(preferenceID, defaultValue.MPa), SMS04.pcPressureUnits.pcPressureUnits_MPa)
+            Return New ORMapping.Pressure(RawPreferenceDouble(preferenceID, defaultValue.MPa), SMS04.pcPressureUnits.MegaPascal)
         End Get
         Set(value As ORMapping.Pressure)
             Preference(preferenceID) = value.MPa.ToString
@@ -667,7 +667,7 @@ Public Class pcAddInBase
     '
     Public Function Celsius2Fahrenheit(C As Double) As Double Implements IManageClimate.Celsius2Fahrenheit ' this is now wrapped by the temperature class conversion
         ' 100 °C gives 212 °F.
-        Return ORMapping.Utilities.Measurements.Temperature.Convert(SMS04.pcTemperatureUnits.pcTemperatureUnits_C, SMS04.pcTemperatureUnits.pcTemperatureUnits_F, C)
+        Return ORMapping.Utilities.Measurements.Temperature.Convert(SMS04.pcTemperatureUnits.Celsius, SMS04.pcTemperatureUnits.Fahrenheit, C)
     End Function
 
     Protected Overrides Sub OnAddInLoaded()
@@ -811,7 +811,7 @@ Public Class pcAddInBase
 
     End Function
 
-    Public Function GetUserDefinedVehicleUIDs() As DataSet
+    Public Function GetUserDefinedVehicleUIDs() As DataSet Implements ORMapping.IPersistVehicles.GetUserDefinedVehicleUIDs
         Return GetSpecialDataset("P7UserDefinedVehicleUIDs", "", Nothing)
     End Function
     Private Sub DeleteUserDefinedVechicle(UniqueID As String) Implements ORMapping.IPersistVehicles.DeleteUserDefinedVechicle
@@ -835,7 +835,7 @@ Public Class pcAddInBase
     '   Permission to edit the standard vehicles
     '
     Private mVehicleEditorPermissions As DataSet = Nothing
-    Public ReadOnly Property UserCanEditStandardVehicles As Boolean
+    Public ReadOnly Property UserCanEditStandardVehicles As Boolean Implements ORMapping.IPersistVehicles.UserCanEditStandardVehicles
         Get
             ' The permission dataset is fetched once and cached. If the fetch returns Nothing,
             ' nothing is cached and the next read tries again.
@@ -914,7 +914,7 @@ Public Class pcAddInBase
         DSPortalClient.SetSpecialDataset(UniqueID, ds, "P7UserDefinedVehicle")
     End Sub
 
-    Public Function SaveStandardVehicles() As Boolean
+    Public Function SaveStandardVehicles() As Boolean Implements ORMapping.IPersistVehicles.SaveStandardVehicles
 
 
         ' Any exception from the portal is turned into a False result rather than passed on.
@@ -942,7 +942,7 @@ Public Class pcAddInBase
     ''' Every option value is turned into a string with ToString, so a Nothing value throws. This
     ''' conversion runs before the portal check.
     ''' </summary>
-    Public Function GetSpecialDataset(whichType As String, WhichOne As String, Options As IList(Of KeyValuePair(Of String, Object))) As DataSet Implements ORMapping.IGetStaticData.GetSpecialDataset
+    Public Function GetSpecialDataset(whichType As String, WhichOne As String, Options As IList(Of KeyValuePair(Of String, Object))) As DataSet
 
         Dim opts As New ListItemMembers
         If Options IsNot Nothing Then
@@ -984,7 +984,7 @@ Public Class pcAddInBase
     Private ReadOnly Property SectionsInEvaluation(UID_EvaluationProjectUID As String) As DataSet
         Get
             Dim sql = SectionsInEvaluationSQL(UID_EvaluationProjectUID)
-            Return OpenData(sql)
+            Return OpenDataset(sql)
         End Get
     End Property
     ''' <summary>
@@ -1021,7 +1021,7 @@ Public Class pcAddInBase
         End If
     End Sub
 
-    Public Sub PreventNullsInRow(R As DataRow) Implements ExtendedEvaluatorMethods.PreventNullsInRow
+    Public Sub PreventNullsInRow(R As DataRow) Implements ExtendedEvaluatorMethods.PreventNullsInRow, ORMapping.IPersistVehicles.PreventNullsInRow
         ORMapping.Utilities.PreventNulls(R)
     End Sub
 

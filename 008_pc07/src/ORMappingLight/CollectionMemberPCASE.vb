@@ -470,7 +470,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Protected Property FlexStrengthValue() As Double Implements pcToolsCore.IHaveModulus.FlexStrengthValue
+        Protected Property FlexStrengthValue() As Double
             Get
                 Return DoubleValue("FlexStrength", "FlexStrengthValue")
             End Get
@@ -479,7 +479,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Protected Property engFlexStrengthValue() As Double Implements pcToolsCore.IHaveModulus.engFlexStrengthValue
+        Protected Property engFlexStrengthValue() As Double
             Get
                 ' The English flexural strength is already rounded to whole psi here, so every
                 ' reader of engFlexStrengthValue sees whole numbers, not only the u property.
@@ -490,7 +490,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Protected Property uFlexStrengthValue() As Double Implements pcToolsCore.IHaveModulus.uFlexStrengthValue
+        Protected Property uFlexStrengthValue() As Double
             Get
                 If CType(DataAdapter, SMS04AddIn.ORMapping.IManageUnitsUserSelection).IsEnglishUnitsUser = True Then
                     Return Math.Round(engFlexStrengthValue, 0)
@@ -509,7 +509,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Private Property engModulus() As Double Implements IHaveModulus.engModulus
+        Protected Property engModulusValue() As Double Implements IHaveModulus.engModulus
             Get
                 Return PoundForcePerSquareInch2MegaPascal("Modulus", "engModulusValue")
             End Get
@@ -518,7 +518,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Private Property uModulus() As Double Implements pcToolsCore.IHaveModulus.uModulus
+        Protected Property uModulusValue() As Double Implements pcToolsCore.IHaveModulus.uModulus
             Get
                 Return uPoundForcePerSquareInch2MegaPascal("Modulus", "uModulusValue")
             End Get
@@ -530,14 +530,14 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Protected ReadOnly Property uModulusFlexText() As String
+        Protected ReadOnly Property uModulusFlexText() As String Implements IHaveModulus.uModulusFlexText
             Get
                 Return DataContext.UnitsText.Modulus
             End Get
         End Property
 
 #Region "SubgradeLike ModulusValue"
-        Private Property ModulusValue() As Double Implements pcToolsCore.IHaveModulus.Modulus
+        Protected Property ModulusValue() As Double Implements pcToolsCore.IHaveModulus.Modulus
             Get
                 Return DoubleValue("Modulus", "ModulusValue")
             End Get
@@ -550,7 +550,7 @@ Namespace ORMappingLight
 #Region "SHARED Properties from multiple layersets"
 
 
-        Public Property uPCCOVModulus() As Double Implements pcToolsCore.IHavePCCOVFlexStrength.uPCCOVModulus
+        Public Property uPCCOVModulus() As Double Implements IHaveModulus.uPCCOVModulus
             Get
                 Return uPoundForcePerSquareInch2MegaPascal("PCCOVModulus", "uPCCOVModulus")
             End Get
@@ -559,15 +559,15 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public ReadOnly Property engPCCOVModulus() As Double Implements pcToolsCore.IHavePCCOVFlexStrength.engPCCOVModulus
+        Public ReadOnly Property engPCCOVModulus() As Double Implements IHaveModulus.engPCCOVModulus
             Get
                 ' The stored modulus is in MPa. 1 MPa reads as about 145.04 psi.
-                Return Measurements.Pressure.Convert(pcPressureUnits.MPa, pcPressureUnits.psi, PCCOVModulus)
+                Return Measurements.Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundForcePerSquareInch, PCCOVModulus)
             End Get
 
         End Property
 
-        Public Property PCCOVModulus() As Double Implements pcToolsCore.IHavePCCOVFlexStrength.PCCOVModulus
+        Public Property PCCOVModulus() As Double Implements IHaveModulus.PCCOVModulus
             Get
                 Return DoubleValue("PCCOVModulus", "PCCOVModulus")
             End Get
@@ -635,7 +635,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Protected Property uPCCOVFlexStrength() As Double
+        Protected Property uPCCOVFlexStrength() As Double Implements IHavePCCOVFlexStrength.uPCCOVFlexStrength
             Get
                 Return uPoundForcePerSquareInch2MegaPascal("PCCOVFlexStrength", "uPCCOVFlexStrength")
             End Get
@@ -697,7 +697,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Protected Property UID_EvaluationFDR() As String
+        Protected Property UID_EvaluationFDR() As String Implements IHaveCommonEvaluationFields.UID_EvaluationFDR
             Get
                 Return StringValue("UID_EvaluationFDR", "UID_EvaluationFDR")
             End Get
@@ -731,10 +731,10 @@ Namespace ORMappingLight
             Get
                 ' Area is stored in square metres. 10 sqm reads as about 107.64 sqft, and the
                 ' setter converts back before storing.
-                Return Measurements.Area.Convert(pcAreaUnits.sqm, pcAreaUnits.sqft, DoubleValue(FieldName, "engArea"))
+                Return Measurements.Area.Convert(pcAreaUnits.SquareMeter, pcAreaUnits.SquareFoot, DoubleValue(FieldName, "engArea"))
             End Get
             Set(ByVal value As Double)
-                DoubleValue(FieldName, "engArea") = Measurements.Area.Convert(pcAreaUnits.sqft, pcAreaUnits.sqm, value)
+                DoubleValue(FieldName, "engArea") = Measurements.Area.Convert(pcAreaUnits.SquareFoot, pcAreaUnits.SquareMeter, value)
             End Set
         End Property
 
@@ -742,10 +742,10 @@ Namespace ORMappingLight
             Get
                 ' Length is stored in metres. 3 m reads as about 9.84 ft, and the setter converts
                 ' back before storing.
-                Return Measurements.Length.Convert(pcLengthUnits.m, pcLengthUnits.ft, DoubleValue(FieldName, "engLength"))
+                Return Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Foot, DoubleValue(FieldName, "engLength"))
             End Get
             Set(ByVal value As Double)
-                DoubleValue(FieldName, "engLength") = Measurements.Length.Convert(pcLengthUnits.ft, pcLengthUnits.m, value)
+                DoubleValue(FieldName, "engLength") = Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, value)
             End Set
         End Property
 
@@ -837,7 +837,7 @@ Namespace ORMappingLight
         ''' <value></value>
         ''' <returns>1-12</returns>
         ''' <remarks></remarks>
-        <FieldIs("ThawSeasonStartMonth")> Public Property ThawSeasonEndMonth() As Integer
+        <FieldIs("ThawSeasonStartMonth")> Public Property ThawSeasonEndMonth() As Integer Implements IHaveFrostData.ThawSeasonEndMonth
             Get
                 Dim outp As Integer
                 ' The month is stored as text. An empty or non-numeric value falls back to the
@@ -858,7 +858,7 @@ Namespace ORMappingLight
         ''' <value></value>
         ''' <returns>1-12</returns>
         ''' <remarks></remarks>
-        <FieldIs("ThawSeasonStartMonth")> Public Property ThawSeasonStartMonth() As Integer
+        <FieldIs("ThawSeasonStartMonth")> Public Property ThawSeasonStartMonth() As Integer Implements IHaveFrostData.ThawSeasonStartMonth
             Get
                 Dim outp As Integer
                 ' Same rule as the end month, defaulting to 1. With both defaults the thaw season
@@ -874,14 +874,14 @@ Namespace ORMappingLight
                 Me.StringValue("ThawSeasonStart", "ThawSeasonStartMonth") = value.ToString
             End Set
         End Property
-        Public ReadOnly Property ThawSeasonStartMonthName() As String
+        Public ReadOnly Property ThawSeasonStartMonthName() As String Implements IHaveFrostData.ThawSeasonStartMonthName
             Get
                 ' Stored months are one based and Months is zero based, hence the -1. A stored
                 ' month outside 1 to 12 makes this index out of range.
                 Return pcAddInBase.Months(Me.ThawSeasonStartMonth - 1)
             End Get
         End Property
-        Public ReadOnly Property ThawSeasonEndMonthName() As String
+        Public ReadOnly Property ThawSeasonEndMonthName() As String Implements IHaveFrostData.ThawSeasonEndMonthName
             Get
                 Return pcAddInBase.Months(Me.ThawSeasonEndMonth - 1)
             End Get
@@ -889,7 +889,7 @@ Namespace ORMappingLight
 
 #Region "Normal Season Properties"
 
-        Public ReadOnly Property NormalSeasonStartMonth() As Integer
+        Public ReadOnly Property NormalSeasonStartMonth() As Integer Implements IHaveFrostData.NormalSeasonStartMonth
             Get
                 ' The normal season starts the month after thaw ends, wrapping 12 to 1. For
                 ' example, thaw ending in April (4) gives 5, and thaw ending in December gives
@@ -902,7 +902,7 @@ Namespace ORMappingLight
             End Get
         End Property
 
-        Public ReadOnly Property NormalSeasonEndMonth() As Integer
+        Public ReadOnly Property NormalSeasonEndMonth() As Integer Implements IHaveFrostData.NormalSeasonEndMonth
             Get
                 ' The normal season ends the month before thaw starts, wrapping 0 to 12. For
                 ' example, thaw starting in February gives 1, and thaw starting in January gives
@@ -915,13 +915,13 @@ Namespace ORMappingLight
             End Get
         End Property
 
-        Public ReadOnly Property NormalSeasonStartMonthName() As String
+        Public ReadOnly Property NormalSeasonStartMonthName() As String Implements IHaveFrostData.NormalSeasonStartMonthName
             Get
                 Return pcAddInBase.Months(Me.NormalSeasonStartMonth - 1)
             End Get
         End Property
 
-        Public ReadOnly Property NormalSeasonEndMonthName() As String
+        Public ReadOnly Property NormalSeasonEndMonthName() As String Implements IHaveFrostData.NormalSeasonEndMonthName
             Get
                 Return pcAddInBase.Months(Me.NormalSeasonEndMonth - 1)
             End Get
@@ -935,7 +935,7 @@ Namespace ORMappingLight
         ''' <returns>the stored depth of frost in millimeters</returns>
         ''' <remarks>
         ''' </remarks>
-        <FieldIs("DefaultDepthOfFrost")> Public Property DefaultDepthOfFrost() As Double
+        <FieldIs("DefaultDepthOfFrost")> Public Property DefaultDepthOfFrost() As Double Implements IHaveFrostData.DefaultDepthOfFrost
             Get
                 Return DoubleValue("DefaultDepthOfFrost", "DefaultDepthOfFrost")
             End Get
@@ -944,7 +944,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uDefaultDepthOfFrost() As Double
+        Public Property uDefaultDepthOfFrost() As Double Implements IHaveFrostData.uDefaultDepthOfFrost
             Get
                 If CType(DataAdapter, SMS04AddIn.ORMapping.IManageUnitsUserSelection).IsEnglishUnitsUser = True Then
                     ' Both branches convert through uInch2Millimeter; only the rounding differs.
@@ -960,10 +960,10 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public ReadOnly Property engDefaultDepthOfFrost() As Double
+        Public ReadOnly Property engDefaultDepthOfFrost() As Double Implements IHaveFrostData.engDefaultDepthOfFrost
             Get
                 ' The stored depth is in millimetres, so 254 mm reads as 10 in.
-                Return Measurements.Length.Convert(pcLengthUnits.mm, pcLengthUnits.i, DefaultDepthOfFrost)
+                Return Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, DefaultDepthOfFrost)
             End Get
         End Property
 
@@ -973,7 +973,7 @@ Namespace ORMappingLight
         ''' <summary>
         ''' This property indicates whether the pavement section has a user defined depth of frost penetration.
         ''' </summary>
-        Public Overridable Property UserDefinedDepthOfFrost() As Boolean
+        Public Overridable Property UserDefinedDepthOfFrost() As Boolean Implements IHaveFrostData.UserDefinedDepthOfFrost
             Get
                 Return BooleanValue("UserDefinedDepthOfFrost", "UserDefinedDepthOfFrost")
             End Get
@@ -988,7 +988,7 @@ Namespace ORMappingLight
         ''' <summary>
         ''' This property indicates whether the pavement section has a user defined thaw weakened season.
         ''' </summary>
-        Public Property UserDefinedThawWeakenedSeason() As Boolean
+        Public Property UserDefinedThawWeakenedSeason() As Boolean Implements IHaveFrostData.UserDefinedThawWeakenedSeason
             Get
                 Return BooleanValue("UserDefinedThawWeakenedSeason", "UserDefinedThawWeakenedSeason")
             End Get
@@ -1007,7 +1007,7 @@ Namespace ORMappingLight
         ''' <value></value>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        <FieldIs("EvidenceOfFrostDamage")> Public Property EvidenceOfFrostDamage() As Boolean
+        <FieldIs("EvidenceOfFrostDamage")> Public Property EvidenceOfFrostDamage() As Boolean Implements IHaveEvidenceOfFrost.EvidenceOfFrostDamage
             Get
                 Return BooleanValue("EvidenceOfFrostDamage", "EvidenceOfFrostDamage")
             End Get
@@ -1076,9 +1076,9 @@ Namespace ORMappingLight
                 If CType(DataAdapter, SMS04AddIn.ORMapping.IManageUnitsUserSelection).IsEnglishUnitsUser = True Then
                     ' The unit symbol follows the same English/metric choice as
                     ' uDefaultDepthOfFrost, so labels and values agree.
-                    Return Measurements.Length.Symbol(pcLengthUnits.i)
+                    Return Measurements.Length.Symbol(pcLengthUnits.Inch)
                 Else
-                    Return Measurements.Length.Symbol(pcLengthUnits.mm)
+                    Return Measurements.Length.Symbol(pcLengthUnits.Millimeter)
                 End If
             End Get
         End Property
@@ -1315,7 +1315,7 @@ Namespace ORMappingLight
 #End Region
 
 
-        <FieldIs("Comments")> Public Property Comments() As String
+        <FieldIs("Comments")> Public Property Comments() As String Implements IHaveCommentAndExtendedData.Comments
             Get
                 Return Me.StringValue("Comments", "Comments")
             End Get
@@ -1324,7 +1324,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        <FieldIs("XMLtabularData")> Public Property XMLtabularData() As String
+        <FieldIs("XMLtabularData")> Public Property XMLtabularData() As String Implements IHaveCommentAndExtendedData.XMLtabularData
             'XML serializes all information into a single field
             Get
                 Return StringValue("XMLtabularData", "XMLtabularData")

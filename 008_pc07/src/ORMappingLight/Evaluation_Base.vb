@@ -229,7 +229,7 @@ Namespace ORMappingLight
         ''' PavementType is passed ByRef and on to the owner, so the caller's variable may come back
         ''' changed.
         ''' </summary>
-        Public Function GetStandardSubgradeStrengthCategory(ByRef PavementType As Integer, ByVal SubgradeStrength As Double) As Integer
+        Public Function GetStandardSubgradeStrengthCategory(ByRef PavementType As Integer, ByVal SubgradeStrength As Double) As Integer Implements IAmAnEvaluation.GetStandardSubgradeStrengthCategory
             Return Owner.GetStandardSubgradeStrengthCategory(PavementType, SubgradeStrength)
         End Function
         ''' <summary>
@@ -249,7 +249,7 @@ Namespace ORMappingLight
         ''' Layersets are cleared before they are marked dirty, so the dirty mark applies to the set
         ''' left after the design type changes.
         ''' </summary>
-        Public Property UID_DesignType() As String Implements IAmAnEvaluation.UID_DesignType
+        Public Property UID_DesignType() As String
             Get
                 Return StringValue("UID_DesignType")
             End Get
@@ -272,7 +272,7 @@ Namespace ORMappingLight
                 Return FDR.UID_LocationUniqueID = "UNASSIGNED"
             End Get
         End Property
-        Protected MustOverride ReadOnly Property MemberCount As Integer
+        Protected MustOverride ReadOnly Property MemberCount As Integer Implements IAmAnEvaluation.MemberCount
         Protected MustOverride ReadOnly Property EvaluationFilterName As String
         Public ReadOnly Property EvaluationType As String Implements IAmAnEvaluation.EvaluationType
             Get
@@ -304,12 +304,12 @@ Namespace ORMappingLight
         ''' The cast throws InvalidCastException if Owner does not implement IHaveSeasonSets.
         ''' AllYear relies on the same cast.
         ''' </summary>
-        Protected ReadOnly Property SeasonUIDs As HashSet(Of String)
+        Protected ReadOnly Property SeasonUIDs As HashSet(Of String) Implements IAmAnEvaluation.SeasonUIDs
             Get
                 Return CType(Owner, IHaveSeasonSets).SeasonSets.SeasonSetsCollection.SeasonUIDs
             End Get
         End Property
-        Public ReadOnly Property AllYear As CymeFenSeasonSet Implements IHaveSeasonSets.AllYear
+        Public ReadOnly Property AllYear As CymeFenSeasonSet Implements IAmAnEvaluation.AllYear
             Get
                 Return CType(Owner, IHaveSeasonSets).SeasonSets.SeasonSetsCollection.AllYear
             End Get
@@ -370,6 +370,15 @@ Namespace ORMappingLight
                 Return Owner
             End Get
         End Property
+
+        ''' <summary>
+        ''' An evaluation drains as its project does: the project's drainage station.
+        ''' </summary>
+        Public ReadOnly Property Drainage As SMS04AddIn.ORMapping.StaticDrainageData.DrainageStationInformation Implements IHaveDrainageInformation.Drainage
+            Get
+                Return Owner.Drainage
+            End Get
+        End Property
 #End Region
 
 #Region "IHaveInspectionDate Interface"
@@ -391,7 +400,7 @@ Namespace ORMappingLight
             StringValue("SYS_EvaluationType") = EvaluationFilterName
         End Sub
 
-        Function TrafficArea_BySection(SectionName As String, ProjDefault As String, ErrorLoggingKey As Object) As String Implements IAmAnEvaluation.TrafficArea_BySection
+        Function TrafficArea_BySection(SectionName As String, ProjDefault As String, ErrorLoggingKey As Object) As String
             Return TrafficArea_BySectionInternal(SectionName, ProjDefault, ErrorLoggingKey)
         End Function
         ''' <summary>

@@ -22,21 +22,21 @@ Namespace ORMappingLight
                 Case UID_Airfield
                     Return pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield
                 Case UID_RoadParking
-                    Return pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.HighwayRoad
+                    Return pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
                 Case Else
                     Return pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield
             End Select
         End Function
 
         ''' <summary>
-        ''' Categories other than Airfield and HighwayRoad give Nothing, not a default code, so
+        ''' Categories other than Airfield and Roadway_Parking give Nothing, not a default code, so
         ''' callers must handle a missing code.
         ''' </summary>
         Public Shared Function UseCategory2UseCategoryUID(Use As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories) As String
             Select Case Use
                 Case pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield
                     Return UID_Airfield
-                Case pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.HighwayRoad
+                Case pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
                     Return UID_RoadParking
                 Case Else
                     Return Nothing
@@ -44,14 +44,14 @@ Namespace ORMappingLight
         End Function
 
         ''' <summary>
-        ''' Any category without a text of its own is written as "Flexible". PAVEMENT_NAME_UNKNOWN
-        ''' therefore goes out as "Flexible" and comes back as PavementFlexible.
+        ''' Any category without a text of its own is written as "Flexible". UNKNOWN
+        ''' therefore goes out as "Flexible" and comes back as Flexible.
         ''' </summary>
         Public Shared Function SurfaceOrStructureCategory2SurfaceOrStructurecategoryUID(SurfaceCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories) As String
             Select Case SurfaceCategory
-                Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.PavementRigid
+                Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                     Return UID_Rigid
-                Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.PavementFlexible
+                Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                     Return UID_Flexible
                 Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
                     Return uid_Unsurfaced
@@ -61,19 +61,19 @@ Namespace ORMappingLight
         End Function
 
         ''' <summary>
-        ''' Unmatched text gives PAVEMENT_NAME_UNKNOWN rather than a default. This is the opposite
+        ''' Unmatched text gives UNKNOWN rather than a default. This is the opposite
         ''' policy from the use-category reader above.
         ''' </summary>
         Public Shared Function SurfaceOrStructureCategoryUID2SurfaceOrStructureCategory(CategoryUID As String) As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories
             Select CategoryUID
                 Case UID_Rigid
-                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.PavementRigid
+                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                 Case UID_Flexible
-                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.PavementFlexible
+                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                 Case uid_Unsurfaced
                     Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
                 Case Else
-                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.PAVEMENT_NAME_UNKNOWN
+                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN
             End Select
         End Function
 

@@ -15,7 +15,7 @@ Public Class LEEPBackCalculationDefls
 	Public Sub New(ByVal Owner As IHaveIdentity, ByVal DataAdapter As IUpdateData)
 		MyBase.New(Owner, DataAdapter, "LEEP_BackCalculationDefl",
 				   "UID_LEEPBackCalculationDefl",
-				   OwnerFieldName:="UID_LEEPNDT")
+				   NameFieldName:="", OwnerFieldName:="UID_LEEPNDT")
 	End Sub
 
 End Class
@@ -203,10 +203,10 @@ Public Class LEEPBackCalculationDefl
 		Get
 			' _Offset is in mils, the unit converted from here; at 1000 mils per inch a stored
 			' 1500 reads as 1.5.
-			Return Measurements.Length.Convert(pcLengthUnits.Mils, pcLengthUnits.Inches, _Offset)
+			Return Measurements.Length.Convert(pcLengthUnits.Mil, pcLengthUnits.Inch, _Offset)
 		End Get
 		Set(ByVal value As Double)
-			_Offset = Measurements.Length.Convert(pcLengthUnits.Inches, pcLengthUnits.Mils, value)
+			_Offset = Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Mil, value)
 		End Set
 	End Property
 

@@ -13,7 +13,7 @@ Public Class LEEPBackCalculationRMSEs
 	Public Sub New(ByVal Owner As IHaveIdentity, ByVal DataAdapter As IUpdateData)
 		MyBase.New(Owner, DataAdapter, "LEEP_BackCalculationRMSE",
 				   "UID_LEEPBackCalculationRMSE",
-				   OwnerFieldName:="UID_LEEPNDT")
+				   NameFieldName:="", OwnerFieldName:="UID_LEEPNDT")
 	End Sub
 
 End Class

@@ -24,7 +24,7 @@ Namespace ORMappingLight
             mLEEP_BackCalculationDefls = Nothing
         End Sub
 
-        Public Property DepthOfBedrock As Double
+        Public Property DepthOfBedrock As Double Implements IAmALEEP_NDT.DepthOfBedrock
             Get
                 Return MyBase.DoubleValue("DepthOfBedrock", "DepthOfBedrock")
             End Get
@@ -85,7 +85,7 @@ Namespace ORMappingLight
         ''' is Nothing when the drop row is missing, the file is not loaded, or the station or drop
         ''' is not in that file.
         ''' </summary>
-        Public ReadOnly Property Drop As NDT_FWD_Readers.IAmAnNDTFWDDropRaw
+        Public ReadOnly Property Drop As NDT_FWD_Readers.IAmAnNDTFWDDropRaw Implements IAmALEEP_NDT.Drop
             Get
 
                 Dim UID_Drop As String = UID_NDTDrop
@@ -119,7 +119,7 @@ Namespace ORMappingLight
             End Get
         End Property
 
-        Public Shadows Property SortIndex As Integer
+        Public Shadows Property SortIndex As Integer Implements IAmALEEP_NDT.SortIndex
             Get
                 Return MyBase.IntegerValue("SortIndex", "SortIndex")
             End Get
@@ -132,7 +132,7 @@ Namespace ORMappingLight
         ''' This reads and writes the same DepthOfBedrock column as DepthOfBedrock, through the base
         ''' inch-to-millimeter conversion.
         ''' </summary>
-        Public Shadows Property uDepthOfBedrock As Double
+        Public Shadows Property uDepthOfBedrock As Double Implements IAmALEEP_NDT.uDepthOfBedrock
             Get
                 Return MyBase.uInch2Millimeter("DepthOfBedrock", "uDepthOfBedrock")
             End Get
@@ -260,7 +260,7 @@ Namespace ORMappingLight
         End Property
 #End Region
 
-        Public Shadows Property ActiveBasin As Boolean
+        Public Shadows Property ActiveBasin As Boolean Implements IAmALEEP_NDT.ActiveBasin
             Get
                 Return MyBase.BooleanValue("ActiveBasin", "ActiveBasin")
             End Get
@@ -269,7 +269,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Shadows Property BasinError As Double
+        Public Shadows Property BasinError As Double Implements IAmALEEP_NDT.BasinError
             Get
                 Return MyBase.DoubleValue("BasinError", "BasinError")
             End Get
@@ -278,7 +278,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Shadows Property ModulusError As Double
+        Public Shadows Property ModulusError As Double Implements IAmALEEP_NDT.ModulusError
             Get
                 Return MyBase.DoubleValue("ModulusError", "ModulusError")
             End Get
@@ -287,7 +287,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Shadows Property RepBasin As Boolean
+        Public Shadows Property RepBasin As Boolean Implements IAmALEEP_NDT.RepBasin
             Get
                 Return MyBase.BooleanValue("RepBasin", "RepBasin")
             End Get
@@ -296,7 +296,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Shadows Property StationDMI As Double
+        Public Shadows Property StationDMI As Double Implements IAmALEEP_NDT.StationDMI
             Get
                 Dim res = MyBase.DoubleValue("StationDMI", "StationDMI")
                 ' A value of zero or less counts as unset, and the StationName column is used
@@ -312,7 +312,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Shadows Property TotalIterations As Integer
+        Public Shadows Property TotalIterations As Integer Implements IAmALEEP_NDT.TotalIterations
             Get
                 Return MyBase.IntegerValue("TotalIterations", "TotalIterations")
             End Get
@@ -321,7 +321,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Shadows Property DropNumber As Integer
+        Public Shadows Property DropNumber As Integer Implements IAmALEEP_NDT.DropNumber
             Get
                 Return MyBase.IntegerValue("DropNumber", "DropNumber")
             End Get
@@ -330,7 +330,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Shadows Property HitLimit As Boolean
+        Public Shadows Property HitLimit As Boolean Implements IAmALEEP_NDT.HitLimit
             Get
                 Return MyBase.BooleanValue("HitLimit", "HitLimit")
             End Get
@@ -343,12 +343,12 @@ Namespace ORMappingLight
         ''' The getter and setter apply opposite conversions, so a value that is set reads back the
         ''' same apart from rounding.
         ''' </summary>
-        Public Shadows Property engDepthOfBedrock As Double
+        Public Shadows Property engDepthOfBedrock As Double Implements IAmALEEP_NDT.engDepthOfBedrock
             Get
-                Return SMS04.Main.Measurements.Length.Convert(SMS04.pcLengthUnits.English, SMS04.pcLengthUnits.SI, DepthOfBedrock)
+                Return SMS04.Main.Measurements.Length.Convert(SMS04.pcLengthUnits.Millimeter, SMS04.pcLengthUnits.Inch, DepthOfBedrock)
             End Get
             Set(value As Double)
-                DepthOfBedrock = SMS04.Main.Measurements.Length.Convert(SMS04.pcLengthUnits.SI, SMS04.pcLengthUnits.English, value)
+                DepthOfBedrock = SMS04.Main.Measurements.Length.Convert(SMS04.pcLengthUnits.Inch, SMS04.pcLengthUnits.Millimeter, value)
             End Set
         End Property
 
@@ -357,7 +357,7 @@ Namespace ORMappingLight
         ''' none match. It changes the deflections it returns: a negative Offset is replaced by the
         ''' sensor's XOffset.
         ''' </summary>
-        Public Function BackCalculationDeflsByIteration(iteration As Integer) As IEnumerable(Of IAmALEEP_BackCalculationDefl)
+        Public Function BackCalculationDeflsByIteration(iteration As Integer) As IEnumerable(Of IAmALEEP_BackCalculationDefl) Implements IAmALEEP_NDT.BackCalculationDeflsByIteration
             Dim result As New List(Of IAmALEEP_BackCalculationDefl)
             For Each defl As IAmALEEP_BackCalculationDefl In BackCalculationDefls
                 If defl.Iteration = iteration Then

@@ -13,7 +13,7 @@ Public Class LEEPNDTS
 	Public Sub New(ByVal Owner As IHaveIdentity, ByVal DataAdapter As IUpdateData)
 		MyBase.New(Owner, DataAdapter, "LEEP_NDT", _
 				   "UID_LEEPNDT", _
-				   OwnerFieldName:="UID_LEEPNDTLayerset")
+				   NameFieldName:="", OwnerFieldName:="UID_LEEPNDTLayerset")
 
 	End Sub
 

@@ -13,7 +13,7 @@ Namespace ORMappingLight
         ''' type's default material, not the layer's current material. Pass UID_MaterialType
         ''' explicitly to get the layer's own material, as SetModulusToDefault does.
         ''' </summary>
-        Public Function GetDefaultModulusInMPa(Optional layerTypeValue As pcToolsCore.StaticLibraryTypes.LayerType = Nothing, Optional materialTypeUID As String = Nothing) As Double
+        Public Function GetDefaultModulusInMPa(Optional layerTypeValue As pcToolsCore.StaticLibraryTypes.LayerType = Nothing, Optional materialTypeUID As String = Nothing) As Double Implements pcToolsCore.CymeFenLayer.GetDefaultModulusInMPa
             If layerTypeValue Is Nothing Then layerTypeValue = LayerType
             If materialTypeUID Is Nothing Then materialTypeUID = layerTypeValue.UID_DefaultMaterialType
             Return GetDefaultModulusInMPaImplementation(layerTypeValue, materialTypeUID)
@@ -22,7 +22,7 @@ Namespace ORMappingLight
         ''' <summary>
         ''' In MPa
         ''' </summary>
-        Public Overridable Function GetDefaultPCCFlexStrengthInMPa() As Double
+        Public Overridable Function GetDefaultPCCFlexStrengthInMPa() As Double Implements CymeFenLayer.GetDefaultPCCFlexStrengthInMPa
             Return New SMS04AddIn.ORMapping.Pressure(650.0, True).MPa
         End Function
 
@@ -30,7 +30,7 @@ Namespace ORMappingLight
             Return layerTypeValue.DefModulus(materialTypeUID)
         End Function
 
-        Public Sub SetModulusToDefault()
+        Public Sub SetModulusToDefault() Implements CymeFenLayer.SetModulusToDefault
             ' This goes through the Modulus setter, so with a season selected only that season's
             ' record changes. The layer above is notified.
             Modulus = GetDefaultModulusInMPa(LayerType, UID_MaterialType)
@@ -165,7 +165,7 @@ Namespace ORMappingLight
         ''' second A and C, then adds B. An empty set deletes every record. The layer is saved only
         ''' when something was deleted or added.
         ''' </summary>
-        Public Sub VerifySeasonalValues(SeasonUIDs As HashSet(Of String))
+        Public Sub VerifySeasonalValues(SeasonUIDs As HashSet(Of String)) Implements CymeFenLayer.VerifySeasonalValues
             Dim todelete As New List(Of pcToolsCore.CymeFenSeasonalValue)
             Dim missing As New List(Of String)
             Dim existingAndOk As New HashSet(Of String)
@@ -207,8 +207,8 @@ Namespace ORMappingLight
             SetDefaultValues(seasonset, ErrorLoggingKey)
         End Sub
 
-        Private mUID_Season As String '-- The uid of the season
-        Private mCurrentSeasonalValues As pcToolsCore.CymeFenSeasonalValue
+        Protected mUID_Season As String '-- The uid of the season
+        Protected mCurrentSeasonalValues As pcToolsCore.CymeFenSeasonalValue
 
         Private mSeasonalValues As SeasonalValues = Nothing
 
@@ -249,7 +249,7 @@ Namespace ORMappingLight
                 Return SeasonalValuesCollection.Members
             End Get
         End Property
-        Protected Friend ReadOnly Property SeasonalValuesCollection As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.CymeFenSeasonalValue)
+        Protected Friend ReadOnly Property SeasonalValuesCollection As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.CymeFenSeasonalValue) Implements CymeFenLayer.SeasonalValuesCollection
             Get
                 If mSeasonalValues Is Nothing Then
                     ' Created on first access and kept afterwards. All seasonal reads and writes
@@ -275,6 +275,8 @@ Namespace ORMappingLight
         Protected Delegate Function PropertyChangeCompareFunc(Of T)(fOldValue As T, fNewValue As T, ByVal intCompareParameter As Integer, boolCompareParameter As Boolean) As Boolean
         Protected Delegate Sub PropertySetter(Of T)(newValue As T)
         Protected Delegate Function PropertyGetter(Of T)() As T
+        Protected Delegate Sub PropertySetterWithName(Of T)(whichOne As String, newValue As T)
+        Protected Delegate Function PropertyGetterWithName(Of T)(whichOne As String) As T
 
         ''' <summary>
         ''' Central change detector: nothing is written, raised or marked dirty unless compareFunc
@@ -416,7 +418,7 @@ Namespace ORMappingLight
         ''' <summary>
         ''' Is this controlling?
         ''' </summary>
-        Public ReadOnly Property Result_ControllingResult() As Boolean
+        Public ReadOnly Property Result_ControllingResult() As Boolean Implements CymeFenLayer.Result_ControllingResult
             Get
                 Return (Owner.UID_ControllingLayer = UniqueID)
             End Get
@@ -426,7 +428,7 @@ Namespace ORMappingLight
         ''' Is this the frost controlling layer?
         ''' </summary>
         ''' <remarks>Sect 52</remarks>
-        Public ReadOnly Property Result_FrostControllingResult() As Boolean
+        Public ReadOnly Property Result_FrostControllingResult() As Boolean Implements CymeFenLayer.Result_FrostControllingResult
             Get
                 Return (Owner.UID_FrostControllingLayer = UniqueID)
             End Get
@@ -436,7 +438,7 @@ Namespace ORMappingLight
         ''' A stored flag, independent of Result_ControllingResult, which compares the owner's
         ''' controlling-layer UID on every read. Nothing here keeps the two in step.
         ''' </summary>
-        Public Property LayerResultIsControllingLayer() As Boolean
+        Public Property LayerResultIsControllingLayer() As Boolean Implements CymeFenLayer.LayerResultIsControllingLayer
             Get
                 Return BooleanValue("LayerResultIsControllingLayer")
             End Get
@@ -445,7 +447,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultIsControllingLayerFrost() As Boolean
+        Public Property LayerResultIsControllingLayerFrost() As Boolean Implements CymeFenLayer.LayerResultIsControllingLayerFrost
             Get
                 Return BooleanValue("LayerResultIsControllingLayerFrost")
             End Get
@@ -475,7 +477,7 @@ Namespace ORMappingLight
 
         Private Sub FixInvalidBedrockModulusValue()
             If LayerTypeID = LayerTypes.TypeIDs.Bedrock And Modulus <= 0.0 Then
-                Modulus = Main.Measurements.Pressure.Convert(pcPressureUnits.pcEnglish_Pounds, pcPressureUnits.pcMetric_kN2, 1000.0 * 1000.0)
+                Modulus = Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, 1000.0 * 1000.0)
             End If
 
         End Sub
@@ -485,7 +487,7 @@ Namespace ORMappingLight
         ''' override applies, then the layer field when no season is selected, otherwise the current
         ''' seasonal record. engModulus and uModulus use the same order.
         ''' </summary>
-        Protected Property Modulus() As Double
+        Protected Property Modulus() As Double Implements CymeFenLayer.Modulus
             Get
                 FixInvalidBedrockModulusValue()
                 If OverrideAnalysisZeroModulusValue Then
@@ -514,7 +516,7 @@ Namespace ORMappingLight
 
             End Set
         End Property
-        Protected Property engModulus() As Double
+        Protected Property engModulus() As Double Implements pcToolsCore.CymeFenLayer.engModulus, EngineeringModule.LayerModels.CymeFenLayer.engModulus
             Get
                 FixInvalidBedrockModulusValue()
                 If OverrideAnalysisZeroModulusValue Then
@@ -581,7 +583,7 @@ Namespace ORMappingLight
             Dim mValue As Double
             Dim value As Double
             If CType(DataAdapter, SMS04AddIn.ORMapping.IManageUnitsUserSelection).IsEnglishUnitsUser Then
-                mValue = Main.Measurements.Pressure.Convert(pcPressureUnits.pcEnglish_Pounds, pcPressureUnits.pcMetric_kN2, uValue)
+                mValue = Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, uValue)
             Else
                 mValue = uValue
             End If
@@ -589,7 +591,7 @@ Namespace ORMappingLight
             mValue = validator(mValue)
 
             If CType(DataAdapter, SMS04AddIn.ORMapping.IManageUnitsUserSelection).IsEnglishUnitsUser Then
-                value = Main.Measurements.Pressure.Convert(pcPressureUnits.pcMetric_kN2, pcPressureUnits.pcEnglish_Pounds, mValue)
+                value = Main.Measurements.Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundForcePerSquareInch, mValue)
             Else
                 value = mValue
             End If
@@ -774,7 +776,7 @@ Namespace ORMappingLight
 
         End Sub
 
-        Public Property MoistureContent() As Double
+        Public Property MoistureContent() As Double Implements CymeFenLayer.MoistureContent
             Get
                 Return DoubleValue("MoistureContent")
             End Get
@@ -797,7 +799,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property DryWeight() As Double
+        Public Property DryWeight() As Double Implements CymeFenLayer.DryWeight
             Get
                 Return DryWeightValue
             End Get
@@ -808,7 +810,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engDryWeight() As Double
+        Public Property engDryWeight() As Double Implements CymeFenLayer.engDryWeight
             Get
                 Return engDryWeightValue
             End Get
@@ -828,7 +830,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engFlexStrength() As Double
+        Public Property engFlexStrength() As Double Implements CymeFenLayer.engFlexStrength
             Get
                 Return engFlexStrengthValue
             End Get
@@ -838,7 +840,7 @@ Namespace ORMappingLight
                                                                                End Sub, value, 2)
             End Set
         End Property
-        Public Property uFlexStrength() As Double
+        Public Property uFlexStrength() As Double Implements CymeFenLayer.uFlexStrength
             Get
                 Return uFlexStrengthValue
             End Get
@@ -848,7 +850,7 @@ Namespace ORMappingLight
                                                                              End Sub, value, 2)
             End Set
         End Property
-        Public Property FlexStrength() As Double
+        Public Property FlexStrength() As Double Implements CymeFenLayer.FlexStrength
             Get
                 Return FlexStrengthValue
             End Get
@@ -894,7 +896,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property MinModulus() As Double
+        Public Property MinModulus() As Double Implements CymeFenLayer.MinModulus
             Get
                 Return DoubleValue("MinModulus")
             End Get
@@ -903,7 +905,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engMinModulus() As Double
+        Public Property engMinModulus() As Double Implements CymeFenLayer.engMinModulus
             Get
                 Return PoundForcePerSquareInch2MegaPascal("MinModulus")
             End Get
@@ -915,7 +917,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property MaxModulus() As Double
+        Public Property MaxModulus() As Double Implements CymeFenLayer.MaxModulus
             Get
                 Return DoubleValue("MaxModulus")
             End Get
@@ -923,7 +925,7 @@ Namespace ORMappingLight
                 DoubleValue("MaxModulus") = value
             End Set
         End Property
-        Public Property engMaxModulus() As Double
+        Public Property engMaxModulus() As Double Implements CymeFenLayer.engMaxModulus
             Get
                 Return PoundForcePerSquareInch2MegaPascal("MaxModulus")
             End Get
@@ -954,7 +956,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uBackCalcModulus() As Double
+        Public Property uBackCalcModulus() As Double Implements CymeFenLayer.uBackCalcModulus
             Get
                 Return uBackCalcValue
             End Get
@@ -962,7 +964,7 @@ Namespace ORMappingLight
                 uBackCalcValue = value
             End Set
         End Property
-        Public Property BackCalcModulus() As Double
+        Public Property BackCalcModulus() As Double Implements CymeFenLayer.BackCalcModulus
             Get
                 Return DoubleValue("BackCalcModulus")
             End Get
@@ -975,7 +977,7 @@ Namespace ORMappingLight
 
             End Set
         End Property
-        Public Property engBackCalcModulus() As Double
+        Public Property engBackCalcModulus() As Double Implements CymeFenLayer.engBackCalcModulus
             Get
                 Return PoundForcePerSquareInch2MegaPascal("BackCalcModulus")
             End Get
@@ -984,7 +986,7 @@ Namespace ORMappingLight
                 If AnalysisMode = "BackCalc" Then engModulus = engBackCalcModulus
             End Set
         End Property
-        Public Property uMinModulus() As Double
+        Public Property uMinModulus() As Double Implements CymeFenLayer.uMinModulus
             Get
 
                 Return uPoundForcePerSquareInch2MegaPascal("MinModulus")
@@ -1005,7 +1007,7 @@ Namespace ORMappingLight
                 uPoundForcePerSquareInch2MegaPascal("MinModulus") = value
             End Set
         End Property
-        Public Property uMaxModulus() As Double
+        Public Property uMaxModulus() As Double Implements CymeFenLayer.uMaxModulus
             Get
                 Return uPoundForcePerSquareInch2MegaPascal("MaxModulus")
             End Get
@@ -1022,7 +1024,7 @@ Namespace ORMappingLight
                 uPoundForcePerSquareInch2MegaPascal("MaxModulus") = value
             End Set
         End Property
-        Public Property uSeedModulus() As Double
+        Public Property uSeedModulus() As Double Implements CymeFenLayer.uSeedModulus
             Get
                 Return uPoundForcePerSquareInch2MegaPascal("SeedModulus")
             End Get
@@ -1107,7 +1109,7 @@ Namespace ORMappingLight
                 Return mCurrentSeasonalValues Is Nothing
             End Get
         End Property
-        Public Property CBR() As Double
+        Public Property CBR() As Double Implements pcToolsCore.CymeFenLayer.CBR, EngineeringModule.LayerModels.CymeFenLayer.CBR
             Get
                 If SeasonalDataDoesNotExist Then
                     Return DoubleValue("CBR")
@@ -1133,7 +1135,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engKValue() As Double
+        Public Property engKValue() As Double Implements pcToolsCore.CymeFenLayer.engKValue, EngineeringModule.LayerModels.CymeFenLayer.engKValue
             Get
                 If SeasonalDataDoesNotExist Then
                     Return engPoundsPerCubicInch2KiloPascalsPerMillimeter("KValue")
@@ -1157,7 +1159,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uKValue() As Double
+        Public Property uKValue() As Double Implements CymeFenLayer.uKValue
             Get
                 If SeasonalDataDoesNotExist Then
                     Return uPoundsPerCubicInch2KiloPascalsPerMillimeter("KValue")
@@ -1177,7 +1179,7 @@ Namespace ORMappingLight
                 End If
             End Set
         End Property
-        Public Property KValue() As Double
+        Public Property KValue() As Double Implements CymeFenLayer.KValue
             Get
                 If SeasonalDataDoesNotExist Then
                     Return KValueValue
@@ -1259,7 +1261,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engFrostEffectiveK() As Double
+        Public Property engFrostEffectiveK() As Double Implements CymeFenLayer.engFrostEffectiveK
             Get
                 Return engPoundsPerCubicInch2KiloPascalsPerMillimeter("FrostEffectiveK")
             End Get
@@ -1278,7 +1280,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property FrostEffectiveK() As Double
+        Public Property FrostEffectiveK() As Double Implements CymeFenLayer.FrostEffectiveK
             Get
                 Return FrostEffectiveKValue
             End Get
@@ -1345,7 +1347,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Protected ReadOnly Property LayerNumber() As Integer
+        Protected ReadOnly Property LayerNumber() As Integer Implements CymeFenLayer.LayerNumber
             Get
                 ' This is the absolute position in the whole layer set, taken from the owner, not
                 ' LayerPositionInCategory.
@@ -1353,7 +1355,7 @@ Namespace ORMappingLight
             End Get
         End Property
 
-        Private Property EngineeringLayerNumber() As Integer Implements EngineeringModule.LayerModels.CymeFenLayer.LayerNumber
+        Protected Property LayerNumberForEngineering() As Integer Implements EngineeringModule.LayerModels.CymeFenLayer.LayerNumber
             Get
                 Return LayerNumber
             End Get
@@ -1364,7 +1366,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property Thickness() As Double Implements pcToolsCore.CymeFenLayer.Thickness
+        Public Property Thickness() As Double Implements pcToolsCore.CymeFenLayer.Thickness, EngineeringModule.LayerModels.CymeFenLayer.Thickness
             Get
                 Return Me("Thickness")
             End Get
@@ -1377,7 +1379,7 @@ Namespace ORMappingLight
                                                                             End Sub, value, 2, "uThickness")
             End Set
         End Property
-        Public Property engThickness() As Double
+        Public Property engThickness() As Double Implements CymeFenLayer.engThickness
             Get
                 Return engThicknessLikeValue("Thickness")
             End Get
@@ -1388,10 +1390,15 @@ Namespace ORMappingLight
                                                                                              End Sub, value, 2, "uThickness")
             End Set
         End Property
-        Public ReadOnly Property uThickness() As Double Implements pcToolsCore.CymeFenLayer.uThickness
+        Public Property uThickness() As Double Implements pcToolsCore.CymeFenLayer.uThickness
             Get
                 Return uThicknessLikeValue("Thickness")
             End Get
+            Set(ByVal value As Double)
+                ' The change in the user's units goes to OnUThicknessValueChanged once it is stored.
+                Dim uDeltaThickness As Double = value - uThicknessLikeValue("Thickness")
+                If UpdateDoublePropertyIfChanged(Function() uThicknessLikeValue("Thickness"), Sub(newValue As Double) uThicknessLikeValue("Thickness") = newValue, value, 2, "uThickness") Then OnUThicknessValueChanged(uDeltaThickness)
+            End Set
         End Property
 
         Protected Overridable Sub OnUThicknessValueChanged(ByVal uDeltaThickness As Double)
@@ -1423,7 +1430,7 @@ Namespace ORMappingLight
             Return InputEngModulus 'none reference layers, dont do anything
         End Function
 
-        Public Property LayerResultPseudoThickness() As Double
+        Public Property LayerResultPseudoThickness() As Double Implements CymeFenLayer.LayerResultPseudoThickness
             Get
                 Return LayerResultPseudothicknessValue
             End Get
@@ -1431,7 +1438,7 @@ Namespace ORMappingLight
                 LayerResultPseudothicknessValue = value
             End Set
         End Property
-        Public Property uLayerResultPseudoThickness() As Double
+        Public Property uLayerResultPseudoThickness() As Double Implements CymeFenLayer.uLayerResultPseudoThickness
             Get
                 Return uLayerResultPseudothicknessValue
             End Get
@@ -1439,7 +1446,7 @@ Namespace ORMappingLight
                 uLayerResultPseudothicknessValue = value
             End Set
         End Property
-        Public Property engLayerResultPseudoThickness() As Double
+        Public Property engLayerResultPseudoThickness() As Double Implements CymeFenLayer.engLayerResultPseudoThickness
             Get
                 Return engLayerResultPseudothicknessValue
             End Get
@@ -1451,7 +1458,7 @@ Namespace ORMappingLight
         ''' <summary>
         ''' This displays in the results view and is the computed CBR
         ''' </summary>
-        Public Property LayerResultCBR() As Double
+        Public Property LayerResultCBR() As Double Implements CymeFenLayer.LayerResultCBR
             Get
                 Return LayerResultCBRValue
             End Get
@@ -1460,7 +1467,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultAllowableLoad() As Double
+        Public Property LayerResultAllowableLoad() As Double Implements CymeFenLayer.LayerResultAllowableLoad
             Get
                 Return LayerResultAllowableLoadValue
             End Get
@@ -1468,7 +1475,7 @@ Namespace ORMappingLight
                 LayerResultAllowableLoadValue = value
             End Set
         End Property
-        Public Property uLayerResultAllowableLoad() As Double
+        Public Property uLayerResultAllowableLoad() As Double Implements CymeFenLayer.uLayerResultAllowableLoad
             Get
                 Return uLayerResultAllowableLoadValue
             End Get
@@ -1476,7 +1483,7 @@ Namespace ORMappingLight
                 uLayerResultAllowableLoadValue = value
             End Set
         End Property
-        Public Property engLayerResultAllowableLoad() As Double
+        Public Property engLayerResultAllowableLoad() As Double Implements CymeFenLayer.engLayerResultAllowableLoad
             Get
                 Return engLayerResultAllowableLoadValue
             End Get
@@ -1485,7 +1492,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultAllowablePasses() As Double
+        Public Property LayerResultAllowablePasses() As Double Implements CymeFenLayer.LayerResultAllowablePasses
             Get
                 Return LayerResultAllowablePassesValue
             End Get
@@ -1530,7 +1537,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultMinimumThickness() As Double
+        Public Property LayerResultMinimumThickness() As Double Implements CymeFenLayer.LayerResultMinimumThickness
             Get
                 Return LayerResultMinimumThicknessValue
             End Get
@@ -1538,7 +1545,7 @@ Namespace ORMappingLight
                 LayerResultMinimumThicknessValue = value
             End Set
         End Property
-        Public Property uLayerResultMinimumThickness() As Double
+        Public Property uLayerResultMinimumThickness() As Double Implements CymeFenLayer.uLayerResultMinimumThickness
             Get
                 Return uLayerResultMinimumThicknessValue
             End Get
@@ -1546,7 +1553,7 @@ Namespace ORMappingLight
                 uLayerResultMinimumThicknessValue = value
             End Set
         End Property
-        Public Property engLayerResultMinimumThickness() As Double
+        Public Property engLayerResultMinimumThickness() As Double Implements CymeFenLayer.engLayerResultMinimumThickness
             Get
                 Return engLayerResultMinimumThicknessValue
             End Get
@@ -1554,7 +1561,7 @@ Namespace ORMappingLight
                 engLayerResultMinimumThicknessValue = value
             End Set
         End Property
-        Public Property LayerResultEquivalencyFactor() As Double
+        Public Property LayerResultEquivalencyFactor() As Double Implements CymeFenLayer.LayerResultEquivalencyFactor
             Get
                 Return LayerResultEquivalencyFactorValue
             End Get
@@ -1563,7 +1570,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultExtraBase() As Double
+        Public Property LayerResultExtraBase() As Double Implements CymeFenLayer.LayerResultExtraBase
             Get
                 Return LayerResultExtraBaseValue
             End Get
@@ -1571,7 +1578,7 @@ Namespace ORMappingLight
                 LayerResultExtraBaseValue = value
             End Set
         End Property
-        Public Property uLayerResultExtraBase() As Double
+        Public Property uLayerResultExtraBase() As Double Implements CymeFenLayer.uLayerResultExtraBase
             Get
                 Return uLayerResultExtraBaseValue
             End Get
@@ -1579,7 +1586,7 @@ Namespace ORMappingLight
                 uLayerResultExtraBaseValue = value
             End Set
         End Property
-        Public Property engLayerResultExtraBase() As Double
+        Public Property engLayerResultExtraBase() As Double Implements CymeFenLayer.engLayerResultExtraBase
             Get
                 Return engLayerResultExtraBaseValue
             End Get
@@ -1587,7 +1594,7 @@ Namespace ORMappingLight
                 engLayerResultExtraBaseValue = value
             End Set
         End Property
-        Public Property LayerResultExtraAsphalt() As Double
+        Public Property LayerResultExtraAsphalt() As Double Implements CymeFenLayer.LayerResultExtraAsphalt
             Get
                 Return LayerResultExtraAsphaltValue
             End Get
@@ -1595,7 +1602,7 @@ Namespace ORMappingLight
                 LayerResultExtraAsphaltValue = value
             End Set
         End Property
-        Public Property uLayerResultExtraAsphalt() As Double
+        Public Property uLayerResultExtraAsphalt() As Double Implements CymeFenLayer.uLayerResultExtraAsphalt
             Get
                 Return uLayerResultExtraAsphaltValue
             End Get
@@ -1603,7 +1610,7 @@ Namespace ORMappingLight
                 uLayerResultExtraAsphaltValue = value
             End Set
         End Property
-        Public Property engLayerResultExtraAsphalt() As Double
+        Public Property engLayerResultExtraAsphalt() As Double Implements CymeFenLayer.engLayerResultExtraAsphalt
             Get
                 Return engLayerResultExtraAsphaltValue
             End Get
@@ -1612,7 +1619,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerPositionInCategory() As Integer
+        Public Property LayerPositionInCategory() As Integer Implements CymeFenLayer.LayerPositionInCategory
             Get
                 Return IntegerValue("LayerNumber")
             End Get
@@ -1665,15 +1672,15 @@ Namespace ORMappingLight
         '''  End Select
         ''' return true
         ''' </summary>
-        Protected Overridable ReadOnly Property IsNonCohesiveSoil() As Boolean
+        Protected Overridable ReadOnly Property IsNonCohesiveSoil() As Boolean Implements CymeFenLayer.IsNonCohesiveSoil
             Get
-                ' Only lime-stabilized or Portland-cement-stabilized soil in an aggregate, soil or
-                ' virtual soil layer returns False. Every other combination, including all other
-                ' layer types, returns True.
+                ' Only cohesive cut or fill in a natural, modified or compacted subgrade layer
+                ' returns False. Every other combination, including all other layer types, returns
+                ' True.
                 Select Case LayerTypeID
-                    Case LayerTypes.TypeIDs.Aggregate, LayerTypes.TypeIDs.Soil, LayerTypes.TypeIDs.VirtualSoil
+                    Case LayerTypes.TypeIDs.SUBG, LayerTypes.TypeIDs.MSUBG, LayerTypes.TypeIDs.CSUBG
                         Select Case MaterialTypeID
-                            Case StaticLibraryTypes.MaterialTypes.TypeIDs.LimeStabilizedSoil, StaticLibraryTypes.MaterialTypes.TypeIDs.PortlandCementStabilizedSoil
+                            Case StaticLibraryTypes.MaterialTypes.TypeIDs.COHCUT, StaticLibraryTypes.MaterialTypes.TypeIDs.COHFILL
                                 Return False
                             Case Else
                         End Select

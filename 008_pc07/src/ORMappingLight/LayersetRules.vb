@@ -21,6 +21,26 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     Public Sub New()
     End Sub
 
+    Protected MustOverride Sub DeleteThisLayer(Layer As CymeFenLayer)
+    Protected MustOverride Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As CymeFenLayer Implements IHaveLayerSetProperties.AddNewItemLayersetSpecific
+    Protected MustOverride Sub RemoveItem(Layer As CymeFenLayer) Implements IHaveLayerSetProperties.RemoveItem
+    Public MustOverride Sub Layers_Clear() Implements CymeFenLayerSet.Layers_Clear, EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).ClearLayers
+    Protected MustOverride ReadOnly Property OrderedLayerMembers As IEnumerable(Of MemberType)
+    Default Protected MustOverride ReadOnly Property Layer(UID_Layer As String) As CymeFenLayer Implements IHaveLayerSetProperties.Layer
+    Protected MustOverride ReadOnly Property IsMat As Boolean
+    Public MustOverride Function Copy() As CymeFenLayerSet Implements CymeFenLayerSet.Copy
+    Public MustOverride Sub Delete() Implements CymeFenLayerSet.Delete
+    Protected MustOverride Sub PatternCalculation(Vehicles As IDictionary(Of String, CymeFenVehicle), Scenario As CymeFenLayerSet, Pattern As CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+    Protected MustOverride Sub OnSYS_DirtyChange(OldDirty As Boolean, NewDirty As Boolean)
+
+    ''' <summary>
+    ''' The engineering routine that APE and LEEP evaluations register finds the controlling
+    ''' vehicle of the pattern for this layer set's subgrade strength.
+    ''' </summary>
+    Protected Overridable Function CalculateControllingVehicle(L As CymeFenLayerSet, TP As CymeFenTrafficPattern, subgradeStrength As Double, Vehicles As IDictionary(Of String, CymeFenVehicle)) As OnTheFlyTrafficPatternResults
+        Return IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.CalculateControllingVehicle(L, TP, subgradeStrength, Vehicles)
+    End Function
+
     '-----------------------------------------------------------------------------------------------------------
     'Initialize a new layerset from the project defaults
     '-----------------------------------------------------------------------------------------------------------
@@ -73,13 +93,13 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Function
 
 
-    Public ReadOnly Property LocationName As String Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).LocationName
+    Public ReadOnly Property LocationName As String Implements CymeFenLayerSet.LocationName
         Get
             Return FDR.LocationName
         End Get
     End Property
 
-    Public ReadOnly Property LocationNameBySectionID As String Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).LocationNameBySectionID
+    Public ReadOnly Property LocationNameBySectionID As String Implements CymeFenLayerSet.LocationNameBySectionID
         Get
             Return FDR.LocationNameBySectionID
         End Get
@@ -116,8 +136,8 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Every layer is cast to CymeFenDesignLayer, so this overload only works for layersets whose
     ''' layers are design layers. The cast throws otherwise.
     ''' </summary>
-    Public Sub VerifySeasonalValues(SeasonUIDs As HashSet(Of String))
-        For Each Layer In OrderedLayers
+    Public Sub VerifySeasonalValues(SeasonUIDs As HashSet(Of String)) Implements CymeFenLayerSet.VerifySeasonalValues
+        For Each Layer As CymeFenLayer In OrderedLayers
             CType(Layer, CymeFenDesignLayer).VerifySeasonalValues(SeasonUIDs)
         Next
     End Sub
@@ -126,7 +146,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         ' Uses the season UIDs of the owning evaluation, and the owner must be an IAmAnEvaluation.
         VerifySeasonalValues(CType(Owner, IAmAnEvaluation).SeasonUIDs)
     End Sub
-    Public ReadOnly Property DrainageCalculatedLayerThickness() As Double Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).DrainageCalculatedLayerThickness
+    Public ReadOnly Property DrainageCalculatedLayerThickness() As Double Implements CymeFenLayerSet.DrainageCalculatedLayerThickness
         Get
             Return Owner.DrainageCalculatedLayerThickness
         End Get
@@ -136,11 +156,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Returns the strength of the first SG layer: CBR for flexible or unsurfaced, k for rigid. It
     ''' returns 0 when there is no SG layer or no surface category is set.
     ''' </summary>
-    Public Function GetSubgradeStrength() As Double
+    Public Function GetSubgradeStrength() As Double Implements CymeFenLayerSet.GetSubgradeStrength
         GetSubgradeStrength = 0
-        For Each Layer In OrderedLayers
+        For Each Layer As CymeFenLayer In OrderedLayers
             With Layer
-                If .LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._21_SG Then
+                If .LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then
                     If IsFlexible Or IsUnsurfaced Then
                         GetSubgradeStrength = Layer.CBR
                     ElseIf IsRigid Then
@@ -155,11 +175,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Copies every layer into the rigid pavement structure, zero-based and in order, and lets the
     ''' engineering routine compute an effective k per layer.
     ''' </summary>
-    Public Sub GetEffectiveKValues()
+    Public Sub GetEffectiveKValues() Implements CymeFenLayerSet.GetEffectiveKValues
         Dim APERigidPavement As New WelleRia.Structures.strAPERigidPavement(1)
         Dim LayerCtr As Integer
 
-        For Each Layer In OrderedLayerMembers
+        For Each Layer As MemberType In OrderedLayerMembers
             With APERigidPavement
                 .Layers(LayerCtr) = New WelleRia.Structures.strAPERigidLayer
                 .Layers(LayerCtr).THICKNESS = Layer.engThickness
@@ -222,7 +242,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             Return mLayersetRules
         End Get
     End Property
-    Public Sub LimitUserActions()
+    Public Sub LimitUserActions() Implements CymeFenLayerSet.LimitUserActions
         ' Have the layer rules decide the current action controls
         LayersetRules().LimitUserActions()
     End Sub
@@ -232,14 +252,14 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' The pavement type comes from the layerset itself when it carries one, otherwise from the
     ''' owner. It is NA when neither does.
     ''' </summary>
-    Public ReadOnly Property PavementStructureType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs
+    Public ReadOnly Property PavementStructureType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs Implements CymeFenLayerSet.PavementStructureType
         Get
             If TypeOf Me Is IHaveDesignTypeAndPavementType Then
                 Return CType(Me, IHaveDesignTypeAndPavementType).PavementTypeDesignOrEvaluation
             ElseIf TypeOf Owner Is IHaveDesignTypeAndPavementType Then
                 Return CType(Owner, IHaveDesignTypeAndPavementType).PavementTypeDesignOrEvaluation
             Else
-                Return StaticLibraryTypes.PavementStructureType.IDs.NA
+                Return StaticLibraryTypes.PavementStructureType.IDs.Unknown
             End If
         End Get
     End Property
@@ -297,7 +317,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 Dim plateradius = uniquefiles.First.engLoadPlateRadius()
                 Dim sensors As List(Of IAmAnNDTFWDSensorRaw)
                 sensors = uniquefiles.First.Sensors.ToList()
-                CalculationResults = WelleRia.PCASE.BackCalculation.BackCalculation((plateradius),
+                CalculationResults = WelleRia.PCASE.BackCalculation.CalculatePerformAndDo((plateradius),
                                                                                           sensors, CType(Me, CymeFenLayerSet),
                                                                                           NDTs(),
                                                                                           CalculateRMSEsAndIterate, Progress)
@@ -315,11 +335,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                     Dim filedropinfo = filedropinfoFiles.Where(Function(d_ndt) d_ndt.Item1.Station.File Is ndtFile).Select(Function(d_ndt2) d_ndt2.Item2)
 
                     If CalculationResults Is Nothing Then
-                        CalculationResults = WelleRia.PCASE.BackCalculation.BackCalculation(plateradius, sensors, CType(Me, CymeFenLayerSet),
+                        CalculationResults = WelleRia.PCASE.BackCalculation.CalculatePerformAndDo(plateradius, sensors, CType(Me, CymeFenLayerSet),
                                                                                                   filedropinfo,
                                                                                                   CalculateRMSEsAndIterate, Progress)
                     Else
-                        Dim currentCalculationResults = WelleRia.PCASE.BackCalculation.BackCalculation(plateradius, sensors, CType(Me, CymeFenLayerSet),
+                        Dim currentCalculationResults = WelleRia.PCASE.BackCalculation.CalculatePerformAndDo(plateradius, sensors, CType(Me, CymeFenLayerSet),
                                                                                                              filedropinfo,
                                                                                                              CalculateRMSEsAndIterate, Progress)
                         ' Results from later files are appended to the first file's results,
@@ -388,7 +408,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Replaces all NDT links of this layerset with the given drops and saves at once. An empty
     ''' list leaves the layerset with no NDTs.
     ''' </summary>
-    Public Sub SaveLEEP_NDTs(drops As List(Of IAmAnNDTFWDDropRaw))
+    Public Sub SaveLEEP_NDTs(drops As List(Of IAmAnNDTFWDDropRaw)) Implements CymeFenLayerSet.SaveLEEP_NDTs
         ' Clear out any previous FWD for this layerset
         ' Replace it with NDT data for this layerset
         NDTsCollection.Clear()
@@ -450,7 +470,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Each deflection row is attached to its NDT by UID_LEEPNDT. Rows whose NDT is not in this
     ''' layerset are skipped.
     ''' </summary>
-    Public Sub CreateLEEP_BackCalculationDefl(BackCalculationDeflectionList As List(Of IAmALEEP_BackCalculationDefl))
+    Public Sub CreateLEEP_BackCalculationDefl(BackCalculationDeflectionList As List(Of IAmALEEP_BackCalculationDefl)) Implements CymeFenLayerSet.CreateLEEP_BackCalculationDefl
         Dim LEEP_BackCalculationDeflCollection As ICollectItems(Of IAmALEEP_BackCalculationDefl)
         Dim LEEP_NDT As IAmALEEP_NDT
         Dim LEEP_NDTsByUID As Dictionary(Of String, IAmALEEP_NDT)
@@ -468,7 +488,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Back-calculated layers are attached to their NDT by UID_LEEPNDT. Layers for NDTs outside
     ''' this layerset are skipped.
     ''' </summary>
-    Public Sub CreateLEEP_BackCalculationLayer(BackCalculationLayers As List(Of IAmALEEP_BackCalculationLayer))
+    Public Sub CreateLEEP_BackCalculationLayer(BackCalculationLayers As List(Of IAmALEEP_BackCalculationLayer)) Implements CymeFenLayerSet.CreateLEEP_BackCalculationLayer
         Dim LEEP_BackCalculationLayerCollection As ICollectItems(Of IAmALEEP_BackCalculationLayer)
         Dim LEEP_NDT As IAmALEEP_NDT
 
@@ -487,7 +507,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' RMSE rows are attached to their NDT by UID_LEEPNDT. Rows for unknown NDTs are skipped.
     ''' </summary>
-    Public Sub CreateLEEP_BackCalculationRMSE(BackCalculationrmse As List(Of IAmALEEP_BackCalculationRMSE))
+    Public Sub CreateLEEP_BackCalculationRMSE(BackCalculationrmse As List(Of IAmALEEP_BackCalculationRMSE)) Implements CymeFenLayerSet.CreateLEEP_BackCalculationRMSE
         Dim LEEP_BackCalculationRMSECollection As ICollectItems(Of IAmALEEP_BackCalculationRMSE)
         Dim LEEP_NDT As IAmALEEP_NDT
         Dim LEEP_NDTsByUID As Dictionary(Of String, IAmALEEP_NDT)
@@ -503,13 +523,13 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             End If
         Next
     End Sub
-    Public ReadOnly Property EvaluationType As String Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).EvaluationType
+    Public ReadOnly Property EvaluationType As String Implements IHaveLayersetContext.EvaluationType
         Get
             Return Owner.EvaluationType
         End Get
     End Property
 
-    Public Property Name As String Implements CymeFenLayerSet.Name, EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).Name
+    Public Overridable Property Name As String Implements CymeFenLayerSet.Name, EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).Name
         Get
             Return MyBase.Name
         End Get
@@ -518,10 +538,10 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Function AddNewLayer() As EngineeringMemberType
+    Public Function AddNewLayer() As EngineeringMemberType Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).AddNewLayer
         ' Adds a layer of the NULL type with no defaults applied. The caller sets the type and
         ' values.
-        Return CType(CObj(AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs._99_NULL)), EngineeringMemberType)
+        Return CType(CObj(AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN)), EngineeringMemberType)
     End Function
 
 #Region "Add new layers on the fly"
@@ -551,7 +571,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         LayersetRules.AfterNewLayerCreated(OrderedLayers, LayerType, Layer)
         ' Load transfer layers end with thickness -1. This is set after the rules run, so they do
         ' not overwrite it.
-        If Layer.LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs._28_LoadTransfer Then
+        If Layer.LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK Then
             Layer.engThickness = -1
         End If
         Return Layer
@@ -561,7 +581,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Does nothing when the layer has no layer type. Values from the type replace whatever the
     ''' layer held.
     ''' </summary>
-    Public Overridable Sub InitializeNewLayerFromLayerTypeDefaults(NewLayer As CymeFenLayer, IsDesign As Boolean) Implements CymeFenLayerSet.InitializeNewLayerFromLayerTypeDefaults
+    Public Overridable Sub InitializeNewLayerFromLayerTypeDefaults(NewLayer As CymeFenLayer, IsDesign As Boolean)
         If NewLayer.LayerType IsNot Nothing Then
             With NewLayer.LayerType
                 NewLayer.KValue = .DefaultKValue
@@ -608,7 +628,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         ChangedLayer.Modulus = ChangedLayer.GetDefaultModulusInMPa(NewLayerType, Nothing)
         ' Only these bound or concrete-type layers get their flex strength reset to the default
         ' PCC flex strength. Others keep their current value.
-        If LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs._2_PCC OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs._8_AATB OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs._5_AB OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs._24_LTB OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs._22_PCCO OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs._3_NB Then
+        If LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCC OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCBS OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCFBOV OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCP OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCRC OrElse LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCUBOV Then
             ChangedLayer.FlexStrength = ChangedLayer.GetDefaultPCCFlexStrengthInMPa()
         End If
         ChangedLayer.SeedModulus = ChangedLayer.GetDefaultModulusInMPa(NewLayerType, Nothing)
@@ -642,7 +662,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             Else
                 ' The top layer alone decides the category. FAC or FB gives flexible, any PCC type
                 ' gives rigid, and everything else gives unsurfaced.
-                If SurfaceLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._0_FAC Or SurfaceLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._1_FB Then
+                If SurfaceLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.AC Or SurfaceLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.ACOV Then
                     SetFlexible()
                 ElseIf StaticLibraryTypes.LayerTypes.IsPCC(SurfaceLayer.LayerTypeID) Then
                     SetRigid()
@@ -677,7 +697,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             ' -1 means no flex strength was passed, and the layerset's own engFlexStrengthValue is
             ' used instead.
             If topLayerFlexStrength <> -1 Then
-                GetAASHTOEsals = WelleRia.pcFORTRAN.RTNs.P7EMESTIMATEAASHTOESALSRIGID(NumberVehicles, VehicleArray(0), Passes, Measurements.Pressure.Convert(pcPressureUnits.PoundsPerSquareInch, pcPressureUnits.MegaPascal, topLayerFlexStrength), SubgradeCBROrK)
+                GetAASHTOEsals = WelleRia.pcFORTRAN.RTNs.P7EMESTIMATEAASHTOESALSRIGID(NumberVehicles, VehicleArray(0), Passes, Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, topLayerFlexStrength), SubgradeCBROrK)
             Else
                 GetAASHTOEsals = WelleRia.pcFORTRAN.RTNs.P7EMESTIMATEAASHTOESALSRIGID(NumberVehicles, VehicleArray(0), Passes, engFlexStrengthValue, SubgradeCBROrK)
             End If
@@ -690,17 +710,17 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' </summary>
     Public Function GetAASHTOEsalsFlexibleForOneVehicle(vehicleUID As String, grossWeight As Double, passes As Double, SubgradeCBR As Double) As Double
         Dim vehicle As WelleRia.Structures.strVehicleData
-        Dim Weight As Double = Measurements.Mass.Convert(pcMassUnits.Kilograms, pcMassUnits.Pounds, grossWeight)
+        Dim Weight As Double = Measurements.Mass.Convert(pcMassUnits.Kilogram, pcMassUnits.PoundAvoirdupois, grossWeight)
         vehicle = WelleRia.Common.GetVehicleStructure(Vehicles(vehicleUID), False)
         Return WelleRia.pcFORTRAN.RTNs.P7EMESTIMATEAASHTOESALSFLEXIBLEVEHICLE(vehicle, Weight, passes, SubgradeCBR)
     End Function
 
     Public Function GetAASHTOEsalsRigidForOneVehicle(vehicleUID As String, grossWeight As Double, passes As Double, SubgradeK As Double, topLayerFlexStrength As Double) As Double
         Dim vehicle As WelleRia.Structures.strVehicleData
-        Dim Weight As Double = Measurements.Mass.Convert(pcMassUnits.Kilograms, pcMassUnits.Pounds, grossWeight)
+        Dim Weight As Double = Measurements.Mass.Convert(pcMassUnits.Kilogram, pcMassUnits.PoundAvoirdupois, grossWeight)
         ' The subgrade k is taken in MPa/m and passed in pci.
-        Dim SK As Double = Measurements.SoilReaction.Convert(pcSoilReactionUnits.MegaPascalPerMeter, pcSoilReactionUnits.PoundsForceperCubicInch, SubgradeK)
-        Dim FS As Double = Measurements.Pressure.Convert(pcPressureUnits.PoundsPerSquareInch, pcPressureUnits.MegaPascal, topLayerFlexStrength)
+        Dim SK As Double = Measurements.SoilReaction.Convert(pcSoilReactionUnits.KiloPascalsPerMillimeter, pcSoilReactionUnits.PoundsPerCubicInch, SubgradeK)
+        Dim FS As Double = Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, topLayerFlexStrength)
         vehicle = WelleRia.Common.GetVehicleStructure(Vehicles(vehicleUID), False)
         Return WelleRia.pcFORTRAN.RTNs.P7EMESTIMATEAASHTOESALSRIGIDVEHICLE(vehicle, Weight, passes, SK, FS)
     End Function
@@ -767,15 +787,15 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             Dim NewLayer As CymeFenLayer = Nothing
             ' Load transfer layers are carried over only into LEEP or design layersets. Other
             ' targets skip them, and NewLayer stays Nothing.
-            If SourceLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._28_LoadTransfer Then
+            If SourceLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK Then
                 If TypeOf Me Is IAmALEEP_LayerSet Or TypeOf Me Is CymeFenDesignLayerset Then
                     ' The layer is created as NULL and its type is assigned afterwards. Type
                     ' defaults are then applied by InitializeNewLayerFromLayerTypeDefaults and
                     ' overwritten by the source values below.
-                    NewLayer = AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs._99_NULL)
+                    NewLayer = AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN)
                 End If
             Else
-                NewLayer = AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs._99_NULL)
+                NewLayer = AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN)
             End If
             If NewLayer IsNot Nothing Then
                 With NewLayer
@@ -848,7 +868,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         ' layer's category ID is 2 or more. If the layerset is empty, the lifted comparison yields
         ' Nothing, which If treats as False, so nothing is added.
         If Not (SurfaceLayer?.LayerType.Category.CategoryID < 2) Then
-            Dim NewLayerObj = AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs._99_NULL)
+            Dim NewLayerObj = AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN)
             NewLayerObj.LayerTypeID = defaultSurfaceLayerTypeIDForSurfaceCategory(UID_SurfaceTypeCategory)
             NewLayerObj.UID_MaterialType = NewLayerObj.LayerType.UID_DefaultMaterialType
             Me.InitializeNewLayerFromLayerTypeDefaults(NewLayerObj, False)
@@ -864,7 +884,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
     End Sub
 
-    Public ReadOnly Property LayersetName() As String Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).LayersetName
+    Public ReadOnly Property LayersetName() As String Implements CymeFenLayerSet.LayersetName
         Get
             Return MyBase.Name
         End Get
@@ -873,10 +893,10 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Converts the depth in inches to millimetres. For example, 30 in gives 762 mm.
     ''' </summary>
-    Protected Overridable Function DepthOfFrostBasedOnWeatherStation(ErrorLoggingKey As Object) As Double
+    Protected Overridable Function DepthOfFrostBasedOnWeatherStation(ErrorLoggingKey As Object) As Double Implements IHaveLayerSetProperties.DepthOfFrostBasedOnWeatherStation
         Return engDepthOfFrostBasedOnWeatherStation(ErrorLoggingKey) * 25.4
     End Function
-    Protected Overridable Function uDepthOfFrostBasedOnWeatherStation(ErrorLoggingKey As Object) As Double
+    Protected Overridable Function uDepthOfFrostBasedOnWeatherStation(ErrorLoggingKey As Object) As Double Implements IHaveLayerSetProperties.uDepthOfFrostBasedOnWeatherStation
         If DataAdapter.IsEnglishUnitsUser Then
             Return engDepthOfFrostBasedOnWeatherStation(ErrorLoggingKey)
         Else
@@ -887,7 +907,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Uses the frost data of the project properties, not the frost station fields of this
     ''' layerset. On any failure the error is logged and 0 is returned.
     ''' </summary>
-    Protected Overridable Function engDepthOfFrostBasedOnWeatherStation(ErrorLoggingKey As Object) As Double
+    Protected Overridable Function engDepthOfFrostBasedOnWeatherStation(ErrorLoggingKey As Object) As Double Implements IHaveLayerSetProperties.engDepthOfFrostBasedOnWeatherStation
         Try
 
             'the frost station of the project is used as the source of the frost data
@@ -910,7 +930,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Returns the test date of the first FWD test evaluation of this feature data record. It
     ''' returns the default Date value when there is none.
     ''' </summary>
-    Public Function getNDTTestDate() As Date Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).getNDTTestDate
+    Public Function getNDTTestDate() As Date Implements IHaveLayerSetProperties.getNDTTestDate
         Dim ndatafdr = CType(FDR, IHaveIdentity).UniqueID
         Dim EvalTestDate = NDTTestDate(ndatafdr, UniqueID)
         If EvalTestDate.Tables(0).Rows.Count > 0 Then
@@ -943,7 +963,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Uses the test date of the first distinct FWD file linked through the NDT drops. When there
     ''' are no NDTs, the default built on the previous line is returned.
     ''' </summary>
-    Public Function getFiveDayMeanDate() As Date Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).getFiveDayMeanDate
+    Public Function getFiveDayMeanDate() As Date Implements IHaveLayerSetProperties.getFiveDayMeanDate
         Dim EvalTestDate As New DateTime(1900, 1, 1)
         Dim DropNumber As IAmAnNDTFWDFileRaw = NDTs.Select(Function(ndt) ndt.Drop?.Station.File).Distinct.FirstOrDefault
         If DropNumber IsNot Nothing Then
@@ -980,16 +1000,16 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' The unit label follows the user's unit system: mils for English, microns for metric.
     ''' </summary>
-    Public ReadOnly Property uDeflectionText As String
+    Public ReadOnly Property uDeflectionText As String Implements CymeFenLayerSet.uDeflectionText
         Get
             If DataAdapter.IsEnglishUnitsUser Then
-                Return Measurements.Length.Symbol(pcLengthUnits.Mils)
+                Return Measurements.Length.Symbol(pcLengthUnits.Mil)
             Else
-                Return Measurements.Length.Symbol(pcLengthUnits.Microns)
+                Return Measurements.Length.Symbol(pcLengthUnits.Micrometer)
             End If
         End Get
     End Property
-    Public ReadOnly Property UID_ServiceCode As String Implements CymeFenLayerSet.UID_ServiceCode, IHaveSCICrCb.UID_ServiceCode
+    Public ReadOnly Property UID_ServiceCode As String Implements CymeFenLayerSet.UID_ServiceCode
         Get
             ' Always read from the owner, so the layerset never holds its own service code.
             Return (Owner().UID_ServiceCode)  'always pull from project record
@@ -1008,7 +1028,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             SYS_Dirty = True
         End Set
     End Property
-    Public Function Area_BySection(SectionName As String, ProjDefault As String, ErrorLoggingKey As Object) As String Implements CymeFenLayerSet.Area_BySection, EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).Area_BySection
+    Public Function Area_BySection(SectionName As String, ProjDefault As String, ErrorLoggingKey As Object) As String Implements CymeFenLayerSet.Area_BySection
         Return Area_BySectionInternal(SectionName, ProjDefault, ErrorLoggingKey)
     End Function
 
@@ -1035,13 +1055,13 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 ' 0.
                 If IsRigid Then
                     If type.Equals("LEEP") Then
-                        SubgradeValue = WelleRia.PCASE.Utilities.KValueFromModulus(New Pressure(lyr.Modulus, pcPressureUnits.PoundsPerSquareInch))
+                        SubgradeValue = WelleRia.PCASE.Utilities.KValueFromModulus(New Pressure(lyr.Modulus, pcPressureUnits.PoundForcePerSquareInch))
                     Else
                         SubgradeValue = lyr.engKValue
                     End If
                 Else
                     If type.Equals("LEEP") Then
-                        SubgradeValue = WelleRia.PCASE.Utilities.CBRFromModulus(New Pressure(lyr.Modulus, pcPressureUnits.PoundsPerSquareInch))
+                        SubgradeValue = WelleRia.PCASE.Utilities.CBRFromModulus(New Pressure(lyr.Modulus, pcPressureUnits.PoundForcePerSquareInch))
                     Else
                         SubgradeValue = lyr.CBR
                     End If
@@ -1213,7 +1233,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(DesignPavementTemp, 0)
             Else
-                Return Math.Round((Measurements.Temperature.Convert(pcTemperatureUnits.Fahrenheight, pcTemperatureUnits.Celsius, DesignPavementTemp)), 0)
+                Return Math.Round((Measurements.Temperature.Convert(pcTemperatureUnits.Fahrenheit, pcTemperatureUnits.Celsius, DesignPavementTemp)), 0)
             End If
         End Get
 
@@ -1236,7 +1256,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     Public ReadOnly Property uDesignAirTempText() As String Implements CymeFenLayerSet.uDesignAirTempText
         Get
             If DataAdapter.IsEnglishUnitsUser Then
-                Return Measurements.Temperature.Symbol(pcTemperatureUnits.Fahrenheight)
+                Return Measurements.Temperature.Symbol(pcTemperatureUnits.Fahrenheit)
             Else
                 Return Measurements.Temperature.Symbol(pcTemperatureUnits.Celsius)
             End If
@@ -1253,7 +1273,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 BooleanValue("UseNDT", "UseNDT") = value
                 SYS_Dirty = True
             End If
-            For Each layer In OrderedLayers()
+            For Each layer As CymeFenLayer In OrderedLayers()
                 layer.OnUseBackcalcChanged()
             Next
         End Set
@@ -1307,7 +1327,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Sums the English-unit thickness of all asphalt layers. It is 0 when there are none.
     ''' </summary>
-    Public ReadOnly Property engACLayerThickness As Double
+    Public ReadOnly Property engACLayerThickness As Double Implements IHaveLayerSetProperties.engACLayerThickness
         Get
             Return OrderedLayers.Where(Function(layer) layer.IsAsphalt).Select(Function(layer) layer.engThickness).Sum
         End Get
@@ -1317,7 +1337,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         If DataAdapter.IsEnglishUnitsUser Then
             Return Math.Round(agl, 0)
         Else
-            Return Math.Round(Measurements.Mass.Convert(pcMassUnits.Pounds, pcMassUnits.Kilograms, agl), 0)
+            Return Math.Round(Measurements.Mass.Convert(pcMassUnits.PoundAvoirdupois, pcMassUnits.Kilogram, agl), 0)
         End If
     End Function
     Public Function uLayerMinThickness(minThickness As Double) As Double Implements CymeFenLayerSet.uLayerMinThickness
@@ -1326,21 +1346,21 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         Else
             ' English values keep two decimals in inches. Metric values are converted to
             ' centimetres and kept to one decimal. For example, 2.5 in gives 6.4 cm.
-            Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inches, pcLengthUnits.Centimeters, minThickness)), 1)
+            Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, minThickness) / 10), 1)
         End If
     End Function
     Public Function uPseudothickness(pseudothickness As Double) As Double Implements CymeFenLayerSet.uPseudothickness
         If DataAdapter.IsEnglishUnitsUser Then
             Return Math.Round(pseudothickness, 2)
         Else
-            Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inches, pcLengthUnits.Centimeters, pseudothickness)), 1)
+            Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, pseudothickness) / 10), 1)
         End If
     End Function
     Public Function uExtraBase(extraBase As Double) As Double Implements CymeFenLayerSet.uExtraBase
         If DataAdapter.IsEnglishUnitsUser Then
             Return Math.Round(extraBase, 2)
         Else
-            Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inches, pcLengthUnits.Centimeters, extraBase)), 1)
+            Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, extraBase) / 10), 1)
         End If
 
     End Function
@@ -1348,7 +1368,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         If DataAdapter.IsEnglishUnitsUser Then
             Return Math.Round(extraAsphault, 2)
         Else
-            Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inches, pcLengthUnits.Centimeters, extraAsphault)), 1)
+            Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, extraAsphault) / 10), 1)
         End If
     End Function
     Public Overloads Property uPCCOVModulus As Double
@@ -1467,29 +1487,29 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
             Select Case RMSELimitsString
                 Case "1|0|0"
-                    Return IHaveLayerSetProperties.BackCalcLimits.UseModulusValuesRMSE
+                    Return IHaveLayerSetProperties.BackCalcLimits.Basin
                 Case "1|1|0"
-                    Return IHaveLayerSetProperties.BackCalcLimits.UseDeflectionBasinRMSE
+                    Return IHaveLayerSetProperties.BackCalcLimits.BasinAndModuli
                 Case "1|1|1"
-                    Return IHaveLayerSetProperties.BackCalcLimits.UseBothRMSE
+                    Return IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli
                 Case Else
-                    Return IHaveLayerSetProperties.BackCalcLimits.UseBothRMSE
+                    Return IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli
             End Select
         End Get
         Set(ByVal value As IHaveLayerSetProperties.BackCalcLimits)
             ' An enum value not listed below writes an empty string, which then reads back as the
             ' project default.
             Dim newvalue As String = ""
-            '            1|1|0  =  only deflection error limit 
-            '            1|0|0  =  only modulus error limit 
-            '            1|1|1  =  both modulus and deflection error limits 
+            '            1|0|0  =  only the deflection basin error limit 
+            '            1|1|0  =  both the deflection basin and the modulus error limits 
+            '            1|1|1  =  either the deflection basin or the modulus error limit 
 
             Select Case value
-                Case IHaveLayerSetProperties.BackCalcLimits.UseModulusValuesRMSE
+                Case IHaveLayerSetProperties.BackCalcLimits.Basin
                     newvalue = "1|0|0"
-                Case IHaveLayerSetProperties.BackCalcLimits.UseDeflectionBasinRMSE
+                Case IHaveLayerSetProperties.BackCalcLimits.BasinAndModuli
                     newvalue = "1|1|0"
-                Case IHaveLayerSetProperties.BackCalcLimits.UseBothRMSE
+                Case IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli
                     newvalue = "1|1|1"
             End Select
 
@@ -1524,11 +1544,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             Dim myLimit As String = StringValue("SYS_HistoryRMSELimits", "BackCalcPreviousLimits")
             Select Case myLimit
                 Case "1|0|0"
-                    Return IHaveLayerSetProperties.BackCalcLimits.UseModulusValuesRMSE
+                    Return IHaveLayerSetProperties.BackCalcLimits.Basin
                 Case "1|1|0"
-                    Return IHaveLayerSetProperties.BackCalcLimits.UseDeflectionBasinRMSE
+                    Return IHaveLayerSetProperties.BackCalcLimits.BasinAndModuli
                 Case "1|1|1"
-                    Return IHaveLayerSetProperties.BackCalcLimits.UseBothRMSE
+                    Return IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli
                 Case Else
                     Return BackCalcCurrentLimits
             End Select
@@ -1537,11 +1557,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         Set(ByVal value As IHaveLayerSetProperties.BackCalcLimits)
             Dim newvalue As String = ""
             Select Case value
-                Case IHaveLayerSetProperties.BackCalcLimits.UseModulusValuesRMSE
+                Case IHaveLayerSetProperties.BackCalcLimits.Basin
                     newvalue = "1|0|0"
-                Case IHaveLayerSetProperties.BackCalcLimits.UseDeflectionBasinRMSE
+                Case IHaveLayerSetProperties.BackCalcLimits.BasinAndModuli
                     newvalue = "1|1|0"
-                Case IHaveLayerSetProperties.BackCalcLimits.UseBothRMSE
+                Case IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli
                     newvalue = "1|1|1"
             End Select
             StringValue("SYS_HistoryRMSELimits", "BackCalcPreviousLimits") = newvalue
@@ -1680,15 +1700,15 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Using
     End Sub
 
-    Protected Sub CalculationResultInformation_Clear()
+    Protected Sub CalculationResultInformation_Clear() Implements IHaveLayerSetProperties.CalculationResultInformation_Clear
         calculationResultInformationDS = Nothing
     End Sub
-    Protected ReadOnly Property CalculationResultInformationMessage_Count() As Integer
+    Protected ReadOnly Property CalculationResultInformationMessage_Count() As Integer Implements IHaveLayerSetProperties.CalculationResultInformationMessage_Count
         Get
             Return calculationResultInformationDS.Tables(0).Rows.Count
         End Get
     End Property
-    Protected Sub CalculationResultInformationMessage_Add(messageType As String, messageValue As String)
+    Protected Sub CalculationResultInformationMessage_Add(messageType As String, messageValue As String) Implements IHaveLayerSetProperties.CalculationResultInformationMessage_Add
         ' Every message is persisted to the stored XML right away, so messages survive without a
         ' separate save.
         Dim table As DataTable = calculationResultInformationDS.Tables(0)
@@ -1809,28 +1829,43 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Get
     End Property
 
+    ''' <summary>
+    ''' The section record and the inspection date are those of the owning evaluation.
+    ''' </summary>
+    Public ReadOnly Property FDR As CymeFenFeatureDataRecord Implements IHaveAnFDR.FDR
+        Get
+            Return Owner.FDR
+        End Get
+    End Property
+
+    Public ReadOnly Property InspectionDateToUse As Date Implements IHaveAnInspectionDate.InspectionDateToUse
+        Get
+            Return Owner.InspectionDateToUse
+        End Get
+    End Property
+
 
     ''' <summary>
     ''' Get or set the layerset modulus in English units
     ''' </summary>
     Private Overloads Property engModulus As Double Implements IHaveModulus.engModulus
         Get
-            Return MyBase.engModulus
+            Return MyBase.engModulusValue
         End Get
         Set(ByVal value As Double)
             'IMPORTANT! english and metric rounding have different comparer scales for English 0 digits but 2 digits for metric.
-            Dim oldvalue = MyBase.engModulus
+            Dim oldvalue = MyBase.engModulusValue
             'the layerset is made dirty only if there is a real change
             If DataAdapter.IsEnglishUnitsUser Then
                 ' Both old and new values are rounded before comparing. For example, in English
                 ' units 100.4 and 100.2 both round to 100, so no dirty flag is raised.
                 If Math.Round(oldvalue, 0) <> Math.Round(value, 0) Then
-                    MyBase.engModulus = value
+                    MyBase.engModulusValue = value
                     SYS_Dirty = True
                 End If
             Else
                 If Math.Round(oldvalue, 2) <> Math.Round(value, 2) Then
-                    MyBase.engModulus = value
+                    MyBase.engModulusValue = value
                     SYS_Dirty = True
                 End If
             End If
@@ -1843,21 +1878,21 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' </summary>
     Private Overloads Property uModulus As Double Implements IHaveModulus.uModulus
         Get
-            Return MyBase.uModulus
+            Return MyBase.uModulusValue
         End Get
         Set(ByVal value As Double)
             'IMPORTANT! english and metric rounding have different comparer scales for English 0 digits but 2 digits for metric. 
             value = Math.Abs(value)
-            Dim oldvalue = MyBase.uModulus
+            Dim oldvalue = MyBase.uModulusValue
             'the layerset is made dirty only if there is a real change
             If DataAdapter.IsEnglishUnitsUser Then
                 If oldvalue <> Math.Round(value, 0) Then
-                    MyBase.uModulus = value
+                    MyBase.uModulusValue = value
                     SYS_Dirty = True
                 End If
             Else
                 If oldvalue <> Math.Round(value, 2) Then
-                    MyBase.uModulus = value
+                    MyBase.uModulusValue = value
                     SYS_Dirty = True
                 End If
             End If
@@ -1869,20 +1904,20 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' </summary>
     Private Overloads Property Modulus As Double Implements IHaveModulus.Modulus
         Get
-            Return MyBase.Modulus
+            Return MyBase.ModulusValue
         End Get
         Set(ByVal value As Double)
             'IMPORTANT! english and metric rounding have different comparer scales for English 0 digits but 2 digits for metric.
-            Dim oldvalue = MyBase.Modulus
+            Dim oldvalue = MyBase.ModulusValue
             'the layerset is made dirty only if there is a real change
             If DataAdapter.IsEnglishUnitsUser Then
                 If Math.Round(oldvalue, 0) <> Math.Round(value, 0) Then
-                    MyBase.Modulus = value
+                    MyBase.ModulusValue = value
                     SYS_Dirty = True
                 End If
             Else
                 If Math.Round(oldvalue, 2) <> Math.Round(value, 2) Then
-                    MyBase.Modulus = value
+                    MyBase.ModulusValue = value
                     SYS_Dirty = True
                 End If
             End If
@@ -1920,7 +1955,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Unique identifer  of the state or province. Used as the source of frost data.
     ''' </summary>
-    Public Overloads Property UID_FrostStateOrCountry As String Implements IHaveFrostData.UID_FrostStateOrCountry, CymeFenLayerSet.UID_FrostStateOrCountry
+    Public Overloads Property UID_FrostStateOrCountry As String Implements IHaveFrostData.UID_FrostStateOrCountry
         Get
             Return MyBase.UID_FrostStateOrCountry
         End Get
@@ -1933,7 +1968,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Unique identifier for the weather station used as the source of frost data.
     ''' </summary>
-    Public Overloads Property UID_FrostWeatherStation As String Implements IHaveFrostData.UID_FrostWeatherStation, CymeFenLayerSet.UID_FrostWeatherStation
+    Public Overloads Property UID_FrostWeatherStation As String Implements IHaveFrostData.UID_FrostWeatherStation
         Get
             Return MyBase.UID_FrostWeatherStation
         End Get
@@ -2009,7 +2044,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Function ControllingResultsFromLayerModel(TP As CymeFenTrafficPattern) As OnTheFlyTrafficPatternResults Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).ControllingResultsFromLayerModel
+    Public Function ControllingResultsFromLayerModel(TP As CymeFenTrafficPattern) As OnTheFlyTrafficPatternResults Implements pcToolsCore.IHaveTraffic.ControllingResultsFromLayerModel
         Dim SubgradeValue As Double
         Dim thisvalue As Double = 0.0
         ' Effective k values are refreshed first, so the comparison below uses current values.
@@ -2019,7 +2054,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         ' the effective k is used and the walk stops.
         If IsRigid And EvaluationType = "APE" Then ' since k can change in HMA...
             For Each lyr In OrderedLayers
-                If lyr.MaterialType.TypeID <> StaticLibraryTypes.MaterialTypes.TypeIDs._19_CC Then
+                If lyr.MaterialType.TypeID <> StaticLibraryTypes.MaterialTypes.TypeIDs.PCC Then
                     If lyr.KValue < lyr.EffectiveK Then
                         thisvalue = lyr.engKValue
                     Else
@@ -2051,7 +2086,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         Dim Results = ControllingResultsFromLayerModel(pattern)
         controllingVehicleUID = Results.UID_VehicleId
         ' Load is returned in kilograms and converted to pounds for the caller.
-        engControllingVehicleLoad = SMS04AddIn.ORMapping.Units.Measurements.Mass.Convert(pcMassUnits.Kilograms, pcMassUnits.Pounds, Results.Load)
+        engControllingVehicleLoad = SMS04AddIn.ORMapping.Units.Measurements.Mass.Convert(pcMassUnits.Kilogram, pcMassUnits.PoundAvoirdupois, Results.Load)
         equivalentPasses = Results.EquivalentPasses
     End Sub
 
@@ -2063,7 +2098,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <param name="engControllingVehicleLoad">controlling vehicle gross weight</param>
     ''' <param name="equivalentPasses">equivalent passes by controlling vehicle</param>
     Public Sub GetControllingVehicleForEvaluation(pattern As CymeFenTrafficPattern, ByRef controllingVehicleUID As String,
-                                  ByRef engControllingVehicleLoad As Double, ByRef equivalentPasses As Double)
+                                  ByRef engControllingVehicleLoad As Double, ByRef equivalentPasses As Double) Implements pcToolsCore.IHaveTraffic.GetControllingVehicleForEvaluation
         '== == == == == == == == == == == == 
         'The coding convention is this:
 
@@ -2137,7 +2172,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Select
     End Sub
 
-    Public Sub Percentprogress(ByRef PercentProgress As Double, numberEntires As Integer, vehicleName As String, engLoad As Double, passes As Double, Progress As IProgress(Of Tuple(Of String, Integer)))
+    Public Sub Percentprogress(ByRef PercentProgress As Double, numberEntires As Integer, vehicleName As String, engLoad As Double, passes As Double, Progress As IProgress(Of Tuple(Of String, Integer))) Implements pcToolsCore.IHaveTraffic.Percentprogress
         ' Each entry adds an equal share of 80 percent. For example, 4 entries add 20 each. The
         ' load is shown in the user's mass unit.
         PercentProgress += 80 / numberEntires
@@ -2145,7 +2180,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         If DataAdapter.IsEnglishUnitsUser Then
             vehicleload = engLoad
         Else
-            vehicleload = SMS04AddIn.ORMapping.Units.Measurements.Mass.Convert(pcMassUnits.Pounds, pcMassUnits.Kilograms, engLoad)
+            vehicleload = SMS04AddIn.ORMapping.Units.Measurements.Mass.Convert(pcMassUnits.PoundAvoirdupois, pcMassUnits.Kilogram, engLoad)
         End If
 
 
@@ -2336,7 +2371,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             SMS.LogErrorToUser("Evaluation Calculation ", ErrorLoggingKey, ex)
         End Try
     End Sub
-    Protected ReadOnly Property IsRigid As Boolean
+    Protected ReadOnly Property IsRigid As Boolean Implements IHaveSurfaceCategory.IsRigid
         Get
             ' The three surface checks compare against the stored category. When the category is
             ' blank, none of them is true.
@@ -2346,13 +2381,13 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
 
-    Protected ReadOnly Property BasicStructureType As StaticLibraryTypes.PavementStructureType.IDs
+    Protected ReadOnly Property BasicStructureType As StaticLibraryTypes.PavementStructureType.IDs Implements IHaveSurfaceCategory.BasicStructureType
         Get
             ' Anything not rigid or flexible, including a blank category, is reported as
             ' unsurfaced.
-            If IsRigid Then Return StaticLibraryTypes.PavementStructureType.IDs._1_RIGID
-            If IsFlexible Then Return StaticLibraryTypes.PavementStructureType.IDs._0_FLEXIBLE
-            Return StaticLibraryTypes.PavementStructureType.IDs._4_UNSURFACED
+            If IsRigid Then Return StaticLibraryTypes.PavementStructureType.IDs.Rigid
+            If IsFlexible Then Return StaticLibraryTypes.PavementStructureType.IDs.Flexible
+            Return StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced
         End Get
     End Property
     ''' <summary>
@@ -2368,24 +2403,24 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         ' the new surface type.
         LimitUserActions()
     End Sub
-    Protected Sub SetFlexible()
+    Protected Sub SetFlexible() Implements IHaveSurfaceCategory.SetFlexible
         setSurfaceCategoryUID(StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory)
     End Sub
 
-    Protected Sub SetRigid()
+    Protected Sub SetRigid() Implements IHaveSurfaceCategory.SetRigid
         setSurfaceCategoryUID(StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory)
     End Sub
 
-    Protected Sub SetUnsurfaced()
+    Protected Sub SetUnsurfaced() Implements IHaveSurfaceCategory.SetUnSurfaced
         setSurfaceCategoryUID(StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory)
     End Sub
 
-    Protected ReadOnly Property IsFlexible As Boolean
+    Protected ReadOnly Property IsFlexible As Boolean Implements IHaveSurfaceCategory.IsFlexible
         Get
             Return UID_SurfaceTypeCategory = StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
         End Get
     End Property
-    Protected ReadOnly Property IsUnsurfaced As Boolean
+    Protected ReadOnly Property IsUnsurfaced As Boolean Implements IHaveSurfaceCategory.IsUnsurfaced
         Get
             Return UID_SurfaceTypeCategory = StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory
         End Get
@@ -2405,7 +2440,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 If existingLayer.LayerType.Category.CategoryID = StaticLibraryTypes.LayerTypeCategories.CategoryOverlay.ID Then
                     Select Case uidNewCategory
                         Case StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
-                            If existingLayer.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs._1_FB Then layersToDelete.Add(existingLayer)
+                            If existingLayer.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.ACOV Then layersToDelete.Add(existingLayer)
                         Case StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
                             ' no rigid overlays
                         Case StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory
@@ -2427,7 +2462,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 ' it is FB and the new category is flexible. In either case the surface layers are
                 ' left as they are.
                 IsSurfaceSet = SurfaceLayer.LayerType.Category.CategoryID >= 2
-                IsSurfaceSet = IsSurfaceSet Or (SurfaceLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._1_FB AndAlso uidNewCategory = StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory)
+                IsSurfaceSet = IsSurfaceSet Or (SurfaceLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.ACOV AndAlso uidNewCategory = StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory)
             End If
 
             If IsSurfaceSet = False Then
@@ -2471,22 +2506,22 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         ' PCC is a surface layer for flexible but a subgrade layer for rigid
         If uidSurfaceCategory = StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory Then
             ' For the rigid category, any AATB layer anywhere in the stack also counts as a match.
-            Return OrderedLayers.Where(Function(l) l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._8_AATB).Count > 0
+            Return OrderedLayers.Where(Function(l) l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCBS).Count > 0
         End If
         Return False
     End Function
     Private Function surfaceLayerMatchesCategory(l As CymeFenLayer, uidSurfaceCategory As String) As Boolean
         Select Case uidSurfaceCategory
             Case StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
-                Return l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._0_FAC
+                Return l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.AC
             Case StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
-                Return (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._2_PCC) Or
-                       (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._24_LTB) Or
-                       (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._23_PCCR) Or
-                       (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._22_PCCO)
+                Return (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCC) Or
+                       (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCP) Or
+                       (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCR) Or
+                       (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCRC)
             Case StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory
-                Return (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._6_GB) Or
-                       (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._7_MB)
+                Return (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.UNS) Or
+                       (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.MAT)
             Case Else
                 Return False
         End Select
@@ -2499,13 +2534,13 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     Private Function defaultSurfaceLayerTypeIDForSurfaceCategory(uidSurfaceCategory As String) As StaticLibraryTypes.LayerTypes.TypeIDs
         Select Case uidSurfaceCategory
             Case StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
-                Return StaticLibraryTypes.LayerTypes.TypeIDs._0_FAC
+                Return StaticLibraryTypes.LayerTypes.TypeIDs.AC
             Case StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
-                Return StaticLibraryTypes.LayerTypes.TypeIDs._2_PCC
+                Return StaticLibraryTypes.LayerTypes.TypeIDs.PCC
             Case StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory
-                Return StaticLibraryTypes.LayerTypes.TypeIDs._6_GB
+                Return StaticLibraryTypes.LayerTypes.TypeIDs.UNS
             Case Else
-                Return StaticLibraryTypes.LayerTypes.TypeIDs._99_NULL
+                Return StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN
         End Select
     End Function
     Private Sub deleteSurfaceLayersThatDontMatchSurfaceCategory(uidSurfaceCategory As String)
@@ -2523,7 +2558,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Unique identifier of the layerset surface type.
     ''' </summary>
-    Public Property UID_SurfaceType As String Implements IHaveDesignTypeAndPavementType.UID_SurfaceType, IHaveSCICrCb.UID_SurfaceType
+    Public Property UID_SurfaceType As String Implements IHaveSurfaceCategory.UID_SurfaceType
         Get
             Return StringValue("UID_SurfaceType", "UID_SurfaceType")
         End Get
@@ -2531,7 +2566,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             StringValue("UID_SurfaceType", "UID_SurfaceType") = value
         End Set
     End Property
-    Public Overridable Property UID_SurfaceTypeCategory As String
+    Public Overridable Property UID_SurfaceTypeCategory As String Implements IHaveSurfaceCategory.UID_SurfaceTypeCategory
         Get
             Return StringValue("UID_SurfaceTypeCategory", "UID_SurfaceTypeCategory")
         End Get
@@ -2551,7 +2586,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Assigning the current value does nothing. Any other value goes through
     ''' UID_SurfaceTypeCategory, which restructures the layers.
     ''' </summary>
-    Public WriteOnly Property UID_SurfaceTypeCategoryWithSurfaceChange() As String
+    Public WriteOnly Property UID_SurfaceTypeCategoryWithSurfaceChange() As String Implements IHaveSurfaceCategory.UID_SurfaceTypeCategoryWithSurfaceChange
         Set(value As String)
             ' Sets the surface category and updates the layers accordingly
             If value = UID_SurfaceTypeCategory Then Exit Property
@@ -2654,12 +2689,12 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
     'this property only concerns if the top most layer is AC
-    Public ReadOnly Property TopSurfaceLayerIsAsphalt As Boolean
+    Public ReadOnly Property TopSurfaceLayerIsAsphalt As Boolean Implements CymeFenLayerSet.TopSurfaceLayerIsAsphalt
         Get
             Dim l = OrderedLayers.FirstOrDefault
             If l Is Nothing Then Return False
             ' Only FAC or FB on top counts. An empty layerset returns False.
-            Return ((l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._0_FAC) Or (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._1_FB))
+            Return ((l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.AC) Or (l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.ACOV))
         End Get
     End Property
 
@@ -2804,16 +2839,16 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             Case "DALDARA" : CreateEvaluationLayers_DALDARA(defaultFlexStrength)
             Case "AAC" : CreateEvaluationLayers_AAC(defaultFlexStrength)
             Case "GR" : If AllowUnsurfaced Then CreateEvaluationLayers_GR(defaultFlexStrength) Else CreateEvaluationLayers_Default(defaultFlexStrength)
-            Case StaticLibraryTypes.LayerTypes.TypeIDs._25_ST.ToString : If AllowUnsurfaced Then CreateEvaluationLayers_ST(defaultFlexStrength) Else CreateEvaluationLayers_Default(defaultFlexStrength)
-            Case StaticLibraryTypes.LayerTypes.TypeIDs._7_MB.ToString : If AllowUnsurfaced Then CreateEvaluationLayers_MAT(defaultFlexStrength) Else CreateEvaluationLayers_Default(defaultFlexStrength)
+            Case StaticLibraryTypes.LayerTypes.TypeIDs.ST.ToString : If AllowUnsurfaced Then CreateEvaluationLayers_ST(defaultFlexStrength) Else CreateEvaluationLayers_Default(defaultFlexStrength)
+            Case StaticLibraryTypes.LayerTypes.TypeIDs.MAT.ToString : If AllowUnsurfaced Then CreateEvaluationLayers_MAT(defaultFlexStrength) Else CreateEvaluationLayers_Default(defaultFlexStrength)
             Case Else
                 ' An unsurfaced request that is not allowed matches none of these branches, so no
                 ' layers are created.
-                If SurfaceCategory = StaticLibraryTypes.PavementStructureType.IDs._4_UNSURFACED And AllowUnsurfaced Then ' ST-Unpaved
+                If SurfaceCategory = StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced And AllowUnsurfaced Then ' ST-Unpaved
                     CreateEvaluationLayers_GR(defaultFlexStrength)
-                ElseIf SurfaceCategory = StaticLibraryTypes.PavementStructureType.IDs._1_RIGID Then
+                ElseIf SurfaceCategory = StaticLibraryTypes.PavementStructureType.IDs.Rigid Then
                     CreateEvaluationLayers_Default(defaultFlexStrength, True)
-                ElseIf SurfaceCategory = StaticLibraryTypes.PavementStructureType.IDs._0_FLEXIBLE Then
+                ElseIf SurfaceCategory = StaticLibraryTypes.PavementStructureType.IDs.Flexible Then
                     CreateEvaluationLayers_Default(defaultFlexStrength, False)
                 End If
 
@@ -2827,7 +2862,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                                                 defaultFlexStrength As Double) As CymeFenLayer
         ' Created as NULL and retyped afterwards, so the defaults below come from the final layer
         ' type.
-        Dim layer = AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs._99_NULL)
+        Dim layer = AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN)
         layer.LayerTypeID = layerTypeID
         layer.LayerPositionInCategory = layerPositionInCategory
         SetEvaluationLayerDefaults(layer, defaultFlexStrength)
@@ -2857,47 +2892,47 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Sub
     Private Sub CreateEvaluationLayers_DALDARA(defaultFlexStrength As Double)
         'surface course
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._1_FB, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.ACOV, 0, defaultFlexStrength)
         ' The AATB layer starts at CBR 100.
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._8_AATB, 0, defaultFlexStrength).CBR = 100
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._10_SB, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._21_SG, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.PCCBS, 0, defaultFlexStrength).CBR = 100
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.BASE, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.SUBG, 0, defaultFlexStrength)
     End Sub
 
     Private Sub CreateEvaluationLayers_AAC(defaultFlexStrength As Double)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._1_FB, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._0_FAC, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._10_SB, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._21_SG, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.ACOV, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.AC, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.BASE, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.SUBG, 0, defaultFlexStrength)
     End Sub
 
     Private Sub CreateEvaluationLayers_GR(defaultFlexStrength As Double)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._6_GB, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._21_SG, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.UNS, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.SUBG, 0, defaultFlexStrength)
     End Sub
 
     Private Sub CreateEvaluationLayers_MAT(defaultFlexStrength As Double)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._7_MB, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._18_LM, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._21_SG, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.MAT, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.SBASE, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.SUBG, 0, defaultFlexStrength)
     End Sub
 
     Private Sub CreateEvaluationLayers_ST(defaultFlexStrength As Double)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._25_ST, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._0_FAC, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._10_SB, 0, defaultFlexStrength)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._21_SG, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.ST, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.AC, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.BASE, 0, defaultFlexStrength)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.SUBG, 0, defaultFlexStrength)
     End Sub
 
     Private Sub CreateEvaluationLayers_Default(defaultFlexStrength As Double, Optional IsPCC As Boolean = False)
         If IsPCC Then
-            AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._2_PCC, 0, defaultFlexStrength)
+            AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.PCC, 0, defaultFlexStrength)
         Else
-            AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._0_FAC, 0, defaultFlexStrength)
+            AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.AC, 0, defaultFlexStrength)
         End If
         ' Subbase and subgrade get zero flex strength regardless of the caller's value.
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._10_SB, 0, 0)
-        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs._21_SG, 0, 0)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.BASE, 0, 0)
+        AddEvaluationLayerOfType(StaticLibraryTypes.LayerTypes.TypeIDs.SUBG, 0, 0)
     End Sub
 
     Protected Overridable Sub OnAfterInitialLayersCreated(SurfaceLayerTypeID As String, AllowUnsurfaced As Boolean, defaultFlexStrength As Double,
@@ -2960,7 +2995,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         ' become 0, 1 and 2. Categories are matched by reference.
         For Each category In StaticLibraryTypes.pcStaticLibrary.Types.LayerTypeCategories
             Dim i = 0
-            For Each layer In OrderedLayers.Where(Function(l) l.LayerType.Category Is category).OrderBy(Function(l) l.LayerPositionInCategory).ToList
+            For Each layer As CymeFenLayer In OrderedLayers.Where(Function(l) l.LayerType.Category Is category).OrderBy(Function(l) l.LayerPositionInCategory).ToList
                 layer.LayerPositionInCategory = i
                 i += 1
             Next
@@ -3010,14 +3045,14 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' </summary>
     Public Function NumberOfLayersInCategory(CategoryID As Integer) As Integer Implements CymeFenLayerSet.NumberOfLayersInCategory
         Dim n = 0
-        For Each layer In OrderedLayers()
+        For Each layer As CymeFenLayer In OrderedLayers()
             If layer.LayerType.Category.CategoryID = CategoryID Then n += 1
         Next
         Return n
     End Function
     Public Function LayerTypeList(Optional CategoryID As Integer = -1) As IList(Of StaticLibraryTypes.LayerType) Implements CymeFenLayerSet.LayerTypeList
         LayerTypeList = New List(Of StaticLibraryTypes.LayerType)
-        For Each layer In OrderedLayers()
+        For Each layer As CymeFenLayer In OrderedLayers()
             ' A CategoryID of -1 lists every layer type. Each type appears once, in first-seen
             ' order.
             If layer.LayerType.Category.CategoryID = CategoryID Or CategoryID = -1 Then
@@ -3035,6 +3070,12 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         ' layer not in this layerset.
         Return OrderedLayers.SkipWhile(Function(l) l IsNot myLayer).Skip(1).FirstOrDefault
     End Function
+    ''' <summary>
+    ''' The F-factor and pass-to-coverage tables' column names, which their forms show.
+    ''' </summary>
+    Private Const fFactorsLoadColumn As String = "Load"
+    Private Const fFactorsFFactorColumn As String = "FFactor"
+    Private Const pcrRatioColumn As String = "Pass to Coverage Ratio"
     Private Function createNewFFactorsDataSet() As DataSet
         Dim ds = New DataSet
         With ds.Tables.Add("F Factors")
@@ -3076,9 +3117,9 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             ' Last throws when there are no layers. The result is the last SG layer if one exists,
             ' otherwise the bottom layer.
             Dim s = OrderedLayers.Last()
-            If s IsNot Nothing AndAlso s.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs._21_SG Then
+            If s IsNot Nothing AndAlso s.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then
                 For Each lyr In OrderedLayers
-                    If lyr.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._21_SG Then s = lyr
+                    If lyr.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then s = lyr
                 Next
             End If
             Return s
@@ -3101,7 +3142,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
         ' The subgrade k is passed in metric and converted to pci for the F-factor routine. The
         ' routine returns the F-factor and the coverage.
-        Dim FFactors = WelleRia.Fortran.Rigid.FFactor(vehicleStruct, passes, FacilityType, TrafficArea, SMS04AddIn.ORMapping.Units.Measurements.SoilReaction.Convert(pcSoilReactionUnits.MegaPascalPerMeter, pcSoilReactionUnits.PoundsForceperCubicInch, subgradeKValue))
+        Dim FFactors = WelleRia.Fortran.Rigid.FFactor(vehicleStruct, passes, FacilityType, TrafficArea, SMS04AddIn.ORMapping.Units.Measurements.SoilReaction.Convert(pcSoilReactionUnits.KiloPascalsPerMillimeter, pcSoilReactionUnits.PoundsPerCubicInch, subgradeKValue))
 
         Dim row As DataRow
         row = fFactorsTable.NewRow()
@@ -3125,7 +3166,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 Dim subgradeModulus = OnGetLESubgradeModulusForFFactor(subgrade)
                 ' For layered elastic, k is derived from the subgrade modulus in pci and converted
                 ' to MPa/m, so both branches return metric k.
-                kValue = SMS04AddIn.ORMapping.Units.Measurements.SoilReaction.Convert(pcSoilReactionUnits.PoundsForceperCubicInch, pcSoilReactionUnits.MegaPascalPerMeter, WelleRia.PCASE.Utilities.KValueFromModulus(subgradeModulus))
+                kValue = SMS04AddIn.ORMapping.Units.Measurements.SoilReaction.Convert(pcSoilReactionUnits.PoundsPerCubicInch, pcSoilReactionUnits.KiloPascalsPerMillimeter, WelleRia.PCASE.Utilities.KValueFromModulus(subgradeModulus))
             Else
                 kValue = subgrade.KValue
             End If
@@ -3140,7 +3181,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <param name="subgradeLayer"></param>
     Protected Overridable Function OnGetLESubgradeModulusForFFactor(subgradeLayer As CymeFenLayer) As Pressure
         ' Default constant implemenation
-        Return New Pressure(subgradeLayer.Modulus, pcPressureUnits.PoundsPerSquareInch)
+        Return New Pressure(subgradeLayer.Modulus, pcPressureUnits.PoundForcePerSquareInch)
     End Function
 
     ''' <summary>
@@ -3193,7 +3234,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         row("Coverage") = passes / PCR
         pcrTable.Rows.Add(row)
     End Sub
-    Protected Overridable Function PassToCoverageRatioAndCoverage(pattern As CymeFenTrafficPattern, uidTrafficArea As String) As DataSet
+    Protected Overridable Function PassToCoverageRatioAndCoverage(pattern As CymeFenTrafficPattern, uidTrafficArea As String) As DataSet Implements pcToolsCore.IHaveTraffic.PassToCoverageRatioAndCoverage
         Dim ds As DataSet = createNewPassToCoverageRatioAndCoveragesDataSet()
         Dim tbl As DataTable = ds.Tables(0)
         For Each trafficItem In pattern.TrafficCollection
@@ -3203,7 +3244,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         tbl.AcceptChanges()
         Return ds
     End Function
-    Protected Overridable Function PassToCoverageRatioAndCoverage(vehicle As CymeFenVehicle, passes As Double, uidTrafficArea As String) As DataSet
+    Protected Overridable Function PassToCoverageRatioAndCoverage(vehicle As CymeFenVehicle, passes As Double, uidTrafficArea As String) As DataSet Implements pcToolsCore.IHaveTraffic.PassToCoverageRatioAndCoverage
         Dim ds As DataSet = createNewPassToCoverageRatioAndCoveragesDataSet()
         Dim tbl As DataTable = ds.Tables(0)
         addVehicleEntryToPCRTable(vehicle, passes, uidTrafficArea, tbl)
@@ -3231,23 +3272,23 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
         ' Only layers with CC material take part. Any other material returns False with zero
         ' thickness.
-        If whichLayer.MaterialTypeID = StaticLibraryTypes.MaterialTypes.TypeIDs._19_CC Then
+        If whichLayer.MaterialTypeID = StaticLibraryTypes.MaterialTypes.TypeIDs.PCC Then
             'include the actual PCC layer and (if exists) the layer below (when bonded pcc) 
-            If whichLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._5_AB Then
+            If whichLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCFBOV Then
                 adjLayer = LayerBelow(whichLayer)
-                If adjLayer IsNot Nothing AndAlso adjLayer.MaterialTypeID = StaticLibraryTypes.MaterialTypes.TypeIDs._19_CC Then
+                If adjLayer IsNot Nothing AndAlso adjLayer.MaterialTypeID = StaticLibraryTypes.MaterialTypes.TypeIDs.PCC Then
                     isPartOfPCCPlusLayer = True
                     PCCPlusTHK = whichLayer.engThickness + adjLayer.engThickness
                 End If
             Else
                 ' TB and NB layers are never part of a bonded block.
-                If (whichLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._4_TB) Or (whichLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._3_NB) Then
+                If (whichLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCPBOV) Or (whichLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCUBOV) Then
                     Return New Tuple(Of Boolean, Double)(isPartOfPCCPlusLayer, PCCPlusTHK)
                 Else
                     adjLayer = LayerAbove(whichLayer)
                     If adjLayer IsNot Nothing Then
                         ''include the actual PCC layer and (if exists) the layer above (when bonded pcc) 
-                        If adjLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._5_AB Then
+                        If adjLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.PCCFBOV Then
                             isPartOfPCCPlusLayer = True
                             PCCPlusTHK = whichLayer.engThickness + adjLayer.engThickness
                         End If
@@ -3273,7 +3314,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' become frost design subgrade layers, a missing natural subgrade is added or converted from the lowest subgrade
     ''' layer, and the layers below the natural subgrade (except load transfer layers) are removed.
     ''' </summary>
-    Public Sub UpdateSubgradeLayersIfNeeded() Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).UpdateSubgradeLayersIfNeeded
+    Public Sub UpdateSubgradeLayersIfNeeded() Implements CymeFenLayerSet.UpdateSubgradeLayersIfNeeded
         ' Walks the layers top to bottom with 1-based positions to locate the natural subgrade,
         ' the lowest layer of any subgrade type and the lowest layer other than a load transfer
         ' layer. The later steps use these positions to decide what to convert, add or delete.
@@ -3285,23 +3326,23 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         Dim layerAtLastSubgradeLevel As CymeFenLayer = Nothing
         Dim firstPositionToDelete As Integer
         ' Categorize the layers
-        For Each layer In OrderedLayers
+        For Each layer As CymeFenLayer In OrderedLayers
             Select Case layer.LayerTypeID
-                Case StaticLibraryTypes.LayerTypes.TypeIDs._21_SG
+                Case StaticLibraryTypes.LayerTypes.TypeIDs.SUBG
                     subgradeLayersCount += 1
                     subgradeIsAtLevel = positionCounter
                     lastSubgradeIsAtLevel = positionCounter
                     layerAtLastSubgradeLevel = layer
                     lastLayerIsAtLevel = positionCounter
 
-                Case StaticLibraryTypes.LayerTypes.TypeIDs._29_FBCSG, StaticLibraryTypes.LayerTypes.TypeIDs._26_FDSG, StaticLibraryTypes.LayerTypes.TypeIDs._27_FDSGE
+                Case StaticLibraryTypes.LayerTypes.TypeIDs.CSUBG, StaticLibraryTypes.LayerTypes.TypeIDs.MSUBG, StaticLibraryTypes.LayerTypes.TypeIDs.SSUBG
                     lastSubgradeIsAtLevel = positionCounter
                     layerAtLastSubgradeLevel = layer
                     lastLayerIsAtLevel = positionCounter
 
                 ' Load transfer layers are skipped here, so a load transfer layer under the
                 ' subgrade never counts as the bottom of the structure and is never deleted below.
-                Case StaticLibraryTypes.LayerTypes.TypeIDs._28_LoadTransfer
+                Case StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK
                 Case Else
                     lastLayerIsAtLevel = positionCounter
             End Select
@@ -3323,23 +3364,23 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 If lastSubgradeIsAtLevel = lastLayerIsAtLevel Then
                     ' No natural subgrade, but a frost design or similar subgrade layer is lowest.
                     ' Only its type changes and nothing is deleted.
-                    layerAtLastSubgradeLevel.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._21_SG
+                    layerAtLastSubgradeLevel.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG
                 Else
                     ' The lowest subgrade-type layer has other layers beneath it. It becomes the
                     ' natural subgrade and everything below it, except load transfer layers, is
                     ' deleted.
-                    layerAtLastSubgradeLevel.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._21_SG
+                    layerAtLastSubgradeLevel.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG
                     firstPositionToDelete = lastSubgradeIsAtLevel
                 End If
             ElseIf subgradeLayersCount = 0 And lastSubgradeIsAtLevel = 0 Then
                 ' No subgrade layer at all, add one
-                AddNewLayer(StaticLibraryTypes.LayerTypes.Id2DBUID(StaticLibraryTypes.LayerTypes.TypeIDs._21_SG), StaticLibraryTypes.MaterialTypes.Id2DBUID(StaticLibraryTypes.MaterialTypes.TypeIDs._14_CL), False, "", "", Nothing, CymeFenFeatureDataRecord.PavementUseCategories.Airfield, "", "")
+                AddNewLayer(StaticLibraryTypes.LayerTypes.Id2DBUID(StaticLibraryTypes.LayerTypes.TypeIDs.SUBG), StaticLibraryTypes.MaterialTypes.Id2DBUID(StaticLibraryTypes.MaterialTypes.TypeIDs.COHCUT), False, "", "", Nothing, CymeFenFeatureDataRecord.PavementUseCategories.Airfield, "", "")
             Else
                 ' More than one natural subgrade layer: only the lowest one stays a natural subgrade
                 positionCounter = 1
-                For Each layer In OrderedLayers
-                    If layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._21_SG And positionCounter < subgradeIsAtLevel Then
-                        layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._26_FDSG
+                For Each layer As CymeFenLayer In OrderedLayers
+                    If layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG And positionCounter < subgradeIsAtLevel Then
+                        layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.MSUBG
                     End If
                     positionCounter += 1
                 Next
@@ -3356,10 +3397,10 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             ' while it is being enumerated.
             Dim ListofBases As New List(Of CymeFenLayer)
             positionCounter = 1
-            For Each layer In OrderedLayers
+            For Each layer As CymeFenLayer In OrderedLayers
                 ' Positions are recounted from 1 here because the type changes above do not move
                 ' any layer.
-                If positionCounter > firstPositionToDelete And Not (layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs._28_LoadTransfer) Then
+                If positionCounter > firstPositionToDelete And Not (layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK) Then
                     ListofBases.Add(layer)
                 End If
                 positionCounter += 1
@@ -3374,7 +3415,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Returns a value that determines if the control should be editable.
     ''' </summary>
-    Public ReadOnly Property LayersetIsRigid As Boolean Implements CymeFenLayerSet.LayersetIsRigid, IAmAnLayerSet.LayersetIsRigid
+    Public ReadOnly Property LayersetIsRigid As Boolean Implements CymeFenLayerSet.LayersetIsRigid
         Get
             Return IsRigid
         End Get
@@ -3384,7 +3425,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Returns a value that determines if the control should be visible.
     ''' </summary>
-    Public ReadOnly Property LayersetIsUnsurOrfMat() As Boolean Implements CymeFenLayerSet.LayersetIsUnsurOrfMat, IAmAnLayerSet.LayersetIsUnsurOrfMat
+    Public ReadOnly Property LayersetIsUnsurOrfMat() As Boolean Implements CymeFenLayerSet.LayersetIsUnsurOrfMat
         Get
             Return IsUnsurfaced
         End Get
@@ -3392,7 +3433,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Returns a value that determines if the control should be visible.
     ''' </summary>
-    Public ReadOnly Property LayersetIsMat() As Boolean Implements IAmAnLayerSet.LayersetIsMat, CymeFenLayerSet.LayersetIsMat
+    Public ReadOnly Property LayersetIsMat() As Boolean Implements CymeFenLayerSet.LayersetIsMat
         Get
             Return IsMat
         End Get
@@ -3401,7 +3442,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Determines if the layerset supports a bedrock layer.
     ''' </summary>
-    Public Overridable ReadOnly Property LayersetSupportsBedrockLayer As Boolean Implements IAmAnLayerSet.LayersetSupportsBedrockLayer, CymeFenLayerSet.LayersetSupportsBedrockLayer
+    Public Overridable ReadOnly Property LayersetSupportsBedrockLayer As Boolean Implements CymeFenLayerSet.LayersetSupportsBedrockLayer
         Get
             '  layerset of a given type will override to return true if the bedrock layer is supported
             Return False
@@ -3411,7 +3452,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Collection of layers for the reading and writing of XML data.
     ''' </summary>
-    Protected Overridable ReadOnly Property LayersCollectionForReadWriteXML() As IReadWriteXML
+    Protected Overridable ReadOnly Property LayersCollectionForReadWriteXML() As IReadWriteXML Implements IHaveLayersThatCanReadWriteXML.LayersCollectionForReadWriteXML
         Get
             ' Layersets without XML-enabled layers return Nothing.
             Return Nothing

@@ -51,10 +51,10 @@ Namespace ORMappingLight
         ''' </summary>
         Public Property engModulus As Double Implements IAmALEEP_BackCalculationLayer.engModulus
             Get
-                Return MyBase.engModulus
+                Return MyBase.engModulusValue
             End Get
             Set(value As Double)
-                MyBase.engModulus = value
+                MyBase.engModulusValue = value
             End Set
         End Property
 
@@ -105,10 +105,10 @@ Namespace ORMappingLight
 
         Public Property Modulus As Double Implements IAmALEEP_BackCalculationLayer.Modulus
             Get
-                Return MyBase.Modulus
+                Return MyBase.ModulusValue
             End Get
             Set(value As Double)
-                MyBase.Modulus = value
+                MyBase.ModulusValue = value
             End Set
         End Property
 
@@ -132,10 +132,10 @@ Namespace ORMappingLight
 
         Public Property uModulus As Double Implements IAmALEEP_BackCalculationLayer.uModulus
             Get
-                Return MyBase.uModulus
+                Return MyBase.uModulusValue
             End Get
             Set(value As Double)
-                MyBase.uModulus = value
+                MyBase.uModulusValue = value
             End Set
         End Property
 
@@ -257,28 +257,28 @@ Namespace ORMappingLight
         ''' </summary>
         Public Overloads Property Modulus As Double Implements CymeFenSeasonalValue.Modulus
             Get
-                Return MyBase.Modulus
+                Return MyBase.ModulusValue
             End Get
             Set(value As Double)
-                MyBase.Modulus = value
+                MyBase.ModulusValue = value
             End Set
         End Property
 
         Public Overloads Property engModulus As Double Implements CymeFenSeasonalValue.engModulus
             Get
-                Return MyBase.engModulus
+                Return MyBase.engModulusValue
             End Get
             Set(value As Double)
-                MyBase.engModulus = value
+                MyBase.engModulusValue = value
             End Set
         End Property
 
         Public Overloads Property uModulus As Double Implements CymeFenSeasonalValue.uModulus
             Get
-                Return MyBase.uModulus
+                Return MyBase.uModulusValue
             End Get
             Set(value As Double)
-                MyBase.uModulus = value
+                MyBase.uModulusValue = value
             End Set
         End Property
 

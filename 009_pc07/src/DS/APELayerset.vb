@@ -140,7 +140,7 @@ Public Class APELayerset
         evaluation.SaveChanges()
     End Sub
 
-    Protected Overrides Property Name As String
+    Public Overrides Property Name As String
         Get
             Return MyBase.Name
         End Get
@@ -159,7 +159,7 @@ Public Class APELayerset
         IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.APE_Calculation(Vehicles, Me, Pattern, Progress)
     End Sub
 
-    Public Function Get_Results_ByVehicle(ByVal UID_Vehicle As String, ByVal UID_Traffic As String) As System.Collections.Generic.List(Of pcToolsCore.IAmAnAPE_Result)
+    Public Function Get_Results_ByVehicle(ByVal UID_Vehicle As String, ByVal UID_Traffic As String) As System.Collections.Generic.List(Of pcToolsCore.IAmAnAPE_Result) Implements pcToolsCore.IAmAnAPE_LayerSet.Get_Results_ByVehicle
         Dim resultsList As New List(Of pcToolsCore.IAmAnAPE_Result)
         For Each res As pcToolsCore.IAmAnAPE_Result In ResultMembersOrdered
             If res.UID_Vehicle = UID_Vehicle AndAlso res.UID_Scenario = UniqueID Then resultsList.Add(res)
@@ -178,7 +178,7 @@ Public Class APELayerset
     ''' </summary>
     Protected Function KValueIsMeaningfulForLayer(ByVal layer As pcToolsCore.IAmAnAPE_Layer) As Boolean Implements pcToolsCore.IAmAnAPE_LayerSet.KValueIsMeaningfulForLayer
         If layer.MaterialTypeID = pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.COM Or
-                layer.MaterialTypeID = pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.SAN Then
+                layer.MaterialTypeID = pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.SAND Then
             Return False
         End If
 
@@ -186,8 +186,8 @@ Public Class APELayerset
             Return False
         End If
 
-        If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.B_CTB _
-            Or layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.BaseDr Then
+        If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.HQSTAB _
+            Or layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.DRA Then
             Dim previousLyr As pcToolsCore.IAmAnAPE_Layer = Nothing
             For Each mLyr As pcToolsCore.IAmAnAPE_Layer In MyBase.OrderedLayers
                 If mLyr Is layer Then Exit For
@@ -217,7 +217,7 @@ Public Class APELayerset
         End If
     End Sub
 
-    Public Property UID_FrostControllingLayer As String
+    Public Property UID_FrostControllingLayer As String Implements pcToolsCore.IAmAnAPE_LayerSet.UID_FrostControllingLayer
         Get
             Return StringValue("UID_FrostControllingLayer", "UID_FrostControllingLayer")
         End Get
@@ -226,7 +226,7 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public Property SYS_ControllingTrafficData As String
+    Public Property SYS_ControllingTrafficData As String Implements pcToolsCore.IAmAnAPE_LayerSet.SYS_ControllingTrafficData
         Get
             Return StringValue("SYS_ControllingTrafficData", "SYS_ControllingTrafficData")
         End Get
@@ -251,7 +251,7 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public Property SYS_DrainageSummary As String
+    Public Property SYS_DrainageSummary As String Implements pcToolsCore.IAmAnAPE_LayerSet.SYS_DrainageSummary
         Get
             Return StringValue("SYS_DrainageSummary", "SYS_DrainageSummary")
         End Get
@@ -260,7 +260,7 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public Property EquivalentPCCThickness As Double
+    Public Property EquivalentPCCThickness As Double Implements pcToolsCore.IAmAnAPE_LayerSet.EquivalentPCCThickness
         Get
             Return DoubleValue("EquivalentPCCThickness", "EquivalentPCCThickness")
         End Get
@@ -269,7 +269,7 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public Property engEquivalentPCCThickness As Double
+    Public Property engEquivalentPCCThickness As Double Implements pcToolsCore.IAmAnAPE_LayerSet.engEquivalentPCCThickness
         Get
             Return engThicknessLikeValue("EquivalentPCCThickness")
         End Get
@@ -278,7 +278,7 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public Property uEquivalentPCCThickness As Double
+    Public Property uEquivalentPCCThickness As Double Implements pcToolsCore.IAmAnAPE_LayerSet.uEquivalentPCCThickness
         Get
             Return uThicknessLikeValue("EquivalentPCCThickness")
         End Get
@@ -287,7 +287,7 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public Property WeightedPCCFlexStrength As Double
+    Public Property WeightedPCCFlexStrength As Double Implements pcToolsCore.IAmAnAPE_LayerSet.WeightedPCCFlexStrength
         Get
             Return DoubleValue("WeightedPCCFlexStrength", "WeightedPCCFlexStrength")
         End Get
@@ -296,7 +296,7 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public Property engWeightedPCCFlexStrength As Double
+    Public Property engWeightedPCCFlexStrength As Double Implements pcToolsCore.IAmAnAPE_LayerSet.engWeightedPCCFlexStrength
         Get
             Return PoundForcePerSquareInch2MegaPascal("WeightedPCCFlexStrength", "engWeightedPCCFlexStrength")
         End Get
@@ -305,7 +305,7 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public Property uWeightedPCCFlexStrength As Double
+    Public Property uWeightedPCCFlexStrength As Double Implements pcToolsCore.IAmAnAPE_LayerSet.uWeightedPCCFlexStrength
         Get
             Return uPoundForcePerSquareInch2MegaPascal("WeightedPCCFlexStrength", "uWeightedPCCFlexStrength")
         End Get
@@ -314,13 +314,13 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public ReadOnly Property APEControllingTraffic As pcToolsCore.CymeFenTrafficPattern
+    Public ReadOnly Property APEControllingTraffic As pcToolsCore.CymeFenTrafficPattern Implements pcToolsCore.IAmAnAPE_LayerSet.APEControllingTraffic
         Get
             Return TrafficPattern.Deserialize(SYS_ControllingTrafficData, DataAdapter)
         End Get
     End Property
 
-    Public Sub SetAPEControllingTraffic(ByVal TP As pcToolsCore.CymeFenTrafficPattern, ByVal Results As pcToolsCore.OnTheFlyTrafficPatternResults)
+    Public Sub SetAPEControllingTraffic(ByVal TP As pcToolsCore.CymeFenTrafficPattern, ByVal Results As pcToolsCore.OnTheFlyTrafficPatternResults) Implements pcToolsCore.IAmAnAPE_LayerSet.SetAPEControllingTraffic
         Dim serializedTraffic As String = TP.SerializeTraffic(Results)
         SYS_ControllingTrafficData = serializedTraffic
     End Sub
@@ -348,7 +348,7 @@ Public Class APELayerset
     End Sub
 
     'Overridden for the sake of deterministic sorting.
-    Protected Overrides ReadOnly Property OrderedLayerMembers As IEnumerable(Of pcToolsCore.IAmAnAPE_Layer)
+    Protected Overrides ReadOnly Property OrderedLayerMembers As IEnumerable(Of pcToolsCore.IAmAnAPE_Layer) Implements pcToolsCore.IAmAnAPE_LayerSet.OrderedLayers
         Get
             ' ToList takes a snapshot, so later changes to the collection do not reorder a list
             ' already returned.
@@ -356,7 +356,7 @@ Public Class APELayerset
         End Get
     End Property
 
-    Public ReadOnly Property OrderedLayers As IEnumerable(Of pcToolsCore.CymeFenLayer) Implements pcToolsCore.IAmAnEvaluationLayerAndResultSet(Of pcToolsCore.IAmAnAPEEvaluation, pcToolsCore.IAmAnAPE_Layer, pcToolsCore.IAmAnAPE_Result).OrderedLayers, pcToolsCore.CymeFenLayerSet.OrderedLayers
+    Public ReadOnly Property OrderedLayers As IEnumerable(Of pcToolsCore.CymeFenLayer) Implements pcToolsCore.CymeFenLayerSet.OrderedLayers
         Get
             Dim l As New List(Of pcToolsCore.CymeFenLayer)
             ' Sorted by LayerNumber and copied into a new list each call. Changing the returned
@@ -383,7 +383,7 @@ Public Class APELayerset
 #Region "Collection"
 
 #Region "APE Layers"
-    Friend ReadOnly Property LayersCollection As ICollectItems(Of pcToolsCore.IAmAnAPE_Layer)
+    Friend ReadOnly Property LayersCollection As ICollectItems(Of pcToolsCore.IAmAnAPE_Layer) Implements pcToolsCore.IAmAnAPE_LayerSet.LayersCollection
         Get
             Return LayersCollectionObject
         End Get
@@ -421,13 +421,13 @@ Public Class APELayerset
     'without any collections at all, with the collections added back in by the
     'concrete classes.  As the APELayerset loses its PCARC roots, I expect more 
     'and more asymmetry between APE and PCARC.  00:23 08-06-2012
-    Public Overrides ReadOnly Property ResultMembers As IEnumerable(Of pcToolsCore.IAmAnAPE_Result)
+    Public Overrides ReadOnly Property ResultMembers As IEnumerable(Of pcToolsCore.IAmAnAPE_Result) Implements pcToolsCore.IAmAnAPE_LayerSet.Results
         Get
             Return ResultsCollection.Members
         End Get
     End Property
 
-    Public Overrides ReadOnly Property ResultMembersOrdered As System.Collections.Generic.IEnumerable(Of pcToolsCore.IAmAnAPE_Result)
+    Public Overrides ReadOnly Property ResultMembersOrdered As System.Collections.Generic.IEnumerable(Of pcToolsCore.IAmAnAPE_Result) Implements pcToolsCore.IAmAnAPE_LayerSet.ResultsOrdered
         Get
             ' Ascending order, and the query is deferred. It is re-run on every enumeration and
             ' reflects later changes to the collection.
@@ -484,9 +484,9 @@ Public Class APELayerset
             ' layers the deeper one carries the PCC properties.
             For Each lyr As pcToolsCore.IAmAnAPE_Layer In OrderedLayerMembers
                 Select Case lyr.LayerTypeID
-                    Case pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.P_CC,
-                         pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.ConcRein, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Conc_2,
-                         pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.CC, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.RPlain_CC
+                    Case pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC,
+                         pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCR, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCRC,
+                         pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCP, pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCBS
                         l = lyr
                 End Select
             Next lyr
@@ -599,20 +599,20 @@ Public Class APELayerset
                 Case pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategoryBase.ID, pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategoryDrainage.ID, pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySeparation.ID
                     ' A SteelFiberedPCC layer never becomes the base boundary, even though its
                     ' category matches.
-                    If lyr.LayerTypeID <> pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SteelFiberedPCC Then
+                    If lyr.LayerTypeID <> pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCBS Then
                         idxForBase = catIdx
                     End If
                 Case pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySubbase.ID, pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySubbaseDrainage.ID,
                      pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySubbaseSeparation.ID, pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySubgrade.ID
                     ' The SG layer itself never becomes the subbase boundary; only the layers
                     ' above it do.
-                    If lyr.LayerTypeID <> pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SG Then
+                    If lyr.LayerTypeID <> pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then
                         idxForSubbase = catIdx
                     End If
             End Select
             ' One BaseDr or B_CTB layer anywhere in the model suppresses the "Base" pseudo row and
             ' the whole base calculation table.
-            If lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.BaseDr OrElse lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.B_CTB Then
+            If lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.DRA OrElse lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.HQSTAB Then
 
                 haveStabilizedBase = True
             End If
@@ -742,7 +742,7 @@ Public Class APELayerset
         If lastIdxAboveBase >= 0 And haveStabilizedBase = False Then
             Dim idx As Integer = 0
             For Each lyr As pcToolsCore.CymeFenLayer In MyBase.OrderedLayers
-                If lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Asphalt Then
+                If lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC Then
                     Dim layerUID As String = lyr.UniqueID
                     For Each r As DataRow In structureTable.Rows
                         ' Unlike getLayerAndStructureRow, every matching row adds a calculation
@@ -847,7 +847,7 @@ Public Class APELayerset
 
         Dim minThickness As Double = engRowThicknessToCurrentUnits(structureRow, "MinThickness")
         Dim asLayerThickness As Double
-        If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Asphalt Then
+        If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC Then
             Dim pseudoAsphaltThickness As Double = engRowThicknessToCurrentUnits(structureRow, "PseudoAsphaltThickness")
 
             If pseudoAsphaltThickness >= minThickness Then
@@ -861,7 +861,7 @@ Public Class APELayerset
         End If
         Dim extra As Double
         Dim ef As Double
-        If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Asphalt Then
+        If layer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC Then
             extra = engRowThicknessToCurrentUnits(structureRow, "ExtraAsphault")
             ' Asphalt takes its extra straight from ExtraAsphault with a fixed factor of 2.3.
             ' Other layers use thickness above the minimum times the row's EquivalencyFactor.
@@ -896,7 +896,7 @@ Public Class APELayerset
     Public Overrides ReadOnly Property SubGradeStrengthCategory As String Implements pcToolsCore.IAmAnAPE_LayerSet.SubGradeStrengthCategory
         Get
             ' Only the first SG layer is classified. A model with no SG layer reports "Unknown".
-            Dim l As pcToolsCore.CymeFenLayer = MyBase.OrderedLayers.Where(Function(m) m.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SG).FirstOrDefault()
+            Dim l As pcToolsCore.CymeFenLayer = MyBase.OrderedLayers.Where(Function(m) m.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).FirstOrDefault()
             If l Is Nothing Then Return "Unknown"
 
             ' Rigid models classify by engKValue and others by CBR. Lower bounds are strict except

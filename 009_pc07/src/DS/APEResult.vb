@@ -28,7 +28,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         Next
     End Sub
 
-    Public Property AC_Overlay() As Double Implements IAmALEEP_or_APE_Result.AC_Overlay, IAmAnAPE_Result.AC_Overlay
+    Public Property AC_Overlay() As Double Implements IAmALEEP_or_APE_Result.AC_Overlay
         Get
             Return Me.DoubleValue("AC_Overlay", "AC_Overlay")
         End Get
@@ -37,7 +37,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property ACN() As Double Implements IAmALEEP_or_APE_Result.ACN, IAmAnAPE_Result.ACN
+    Public Property ACN() As Double Implements IAmALEEP_or_APE_Result.ACN
         Get
             ' The setter keeps the full value but the getter rounds to one decimal, so 12.36 reads
             ' back as 12.4. Math.Round rounds midpoints to even by default, so 12.25 gives 12.2.
@@ -67,7 +67,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property MissionACNPCN_Frost() As Double Implements IAmALEEP_or_APE_Result.MissionACNPCN_Frost, IAmAnAPE_Result.MissionACNPCN_Frost
+    Public Property MissionACNPCN_Frost() As Double Implements IAmALEEP_or_APE_Result.MissionACNPCN_Frost
         Get
             Return Me.DoubleValue("MissionACNPCN_Frost", "MissionACNPCN_Frost")
         End Get
@@ -88,7 +88,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property LayerResultsXML() As String Implements IAmALEEP_or_APE_Result.LayerResultsXML, IAmAnAPE_Result.LayerResultsXML
+    Public Property LayerResultsXML() As String Implements IAmAnAPE_Result.LayerResultsXML
         Get
             ' The first key is "XMLtabularData", not the property name. The key and the name must
             ' be changed separately.
@@ -108,7 +108,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property controllingID() As String Implements IAmALEEP_or_APE_Result.controllingID, IAmAnAPE_Result.controllingID
+    Public Property controllingID() As String Implements IAmALEEP_or_APE_Result.controllingID
         Get
             Return Me.StringValue("controllingID", "controllingID")
         End Get
@@ -117,7 +117,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property engAC_Overlay() As Double Implements IAmALEEP_or_APE_Result.engAC_Overlay, IAmAnAPE_Result.engAC_Overlay
+    Public Property engAC_Overlay() As Double Implements IAmALEEP_or_APE_Result.engAC_Overlay
         Get
             ' engAC_Overlay, uAC_Overlay and AC_Overlay all pass the key "AC_Overlay". A change to
             ' that key must be made in all three. At 25.4 mm per inch, 2 in corresponds to 50.8
@@ -129,7 +129,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property AGL() As Double Implements IAmALEEP_or_APE_Result.AGL, IAmAnAPE_Result.AGL
+    Public Property AGL() As Double Implements IAmALEEP_or_APE_Result.AGL
         Get
             ' The AGL family (AGL, engAGL, uAGL, Frost_AGL, engFrost_AGL, uFrost_AGL) and the
             ' EvaluationLoad family pass straight through to base-class values. No row key is
@@ -141,7 +141,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property engAGL() As Double Implements IAmALEEP_or_APE_Result.engAGL, IAmAnAPE_Result.engAGL
+    Public Property engAGL() As Double Implements IAmALEEP_or_APE_Result.engAGL
         Get
             Return MyBase.engAGLValue
         End Get
@@ -159,7 +159,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property engEvaluationLoad() As Double Implements IAmALEEP_or_APE_Result.engEvaluationLoad, IAmAnAPE_Result.engEvaluationLoad
+    Public Property engEvaluationLoad() As Double Implements IAmALEEP_or_APE_Result.engEvaluationLoad
         Get
             Return MyBase.engEvaluationLoadValue
         End Get
@@ -168,7 +168,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property engFrost_AGL() As Double Implements IAmALEEP_or_APE_Result.engFrost_AGL, IAmAnAPE_Result.engFrost_AGL
+    Public Property engFrost_AGL() As Double Implements IAmALEEP_or_APE_Result.engFrost_AGL
         Get
             Return MyBase.engFrost_AGLValue
         End Get
@@ -211,7 +211,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property engFrost_AC_Overlay() As Double Implements IAmALEEP_or_APE_Result.engFrost_AC_Overlay, IAmAnAPE_Result.engFrost_AC_Overlay
+    Public Property engFrost_AC_Overlay() As Double Implements IAmALEEP_or_APE_Result.engFrost_AC_Overlay
         Get
             ' This uses the same key as Frost_AC_Overlay and uFrostAC_Overlay. The u-form's
             ' property name has no underscore after Frost.
@@ -222,7 +222,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property engPCC_Fully_Bonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.engPCC_Fully_Bonded_Overlay, IAmAnAPE_Result.engPCC_Fully_Bonded_Overlay
+    Public Property engPCC_Fully_Bonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.engPCC_Fully_Bonded_Overlay
         Get
             ' This uses the same key as PCC_Fully_Bonded_Overlay and uPCC_Fully_Bonded_Overlay.
             Return Me.Inch2Millimeter("PCC_Fully_Bonded_Overlay", "engPCC_Fully_Bonded_Overlay")
@@ -232,7 +232,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property engPCC_Partially_Bonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.engPCC_Partially_Bonded_Overlay, IAmAnAPE_Result.engPCC_Partially_Bonded_Overlay
+    Public Property engPCC_Partially_Bonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.engPCC_Partially_Bonded_Overlay
         Get
             ' This uses the same key as PCC_Partially_Bonded_Overlay and
             ' uPCC_Partially_Bonded_Overlay.
@@ -243,7 +243,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property engPCC_Unbonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.engPCC_Unbonded_Overlay, IAmAnAPE_Result.engPCC_Unbonded_Overlay
+    Public Property engPCC_Unbonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.engPCC_Unbonded_Overlay
         Get
             ' This uses the same key as PCC_Unbonded_Overlay and uPCC_Unbonded_Overlay.
             Return Me.Inch2Millimeter("PCC_Unbonded_Overlay", "engPCC_Unbonded_Overlay")
@@ -253,7 +253,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property EvaluationLoad() As Double Implements IAmALEEP_or_APE_Result.EvaluationLoad, IAmAnAPE_Result.EvaluationLoad
+    Public Property EvaluationLoad() As Double Implements IAmALEEP_or_APE_Result.EvaluationLoad
         Get
             Return MyBase.EvaluationLoadValue
         End Get
@@ -284,7 +284,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property Frost_AC_Overlay() As Double Implements IAmALEEP_or_APE_Result.Frost_AC_Overlay, IAmAnAPE_Result.Frost_AC_Overlay
+    Public Property Frost_AC_Overlay() As Double Implements IAmALEEP_or_APE_Result.Frost_AC_Overlay
         Get
             Return Me.DoubleValue("Frost_AC_Overlay", "Frost_AC_Overlay")
         End Get
@@ -293,7 +293,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property Frost_ACN() As Double Implements IAmALEEP_or_APE_Result.Frost_ACN, IAmAnAPE_Result.Frost_ACN
+    Public Property Frost_ACN() As Double Implements IAmALEEP_or_APE_Result.Frost_ACN
         Get
             Return Me.DoubleValue("Frost_ACN", "Frost_ACN")
         End Get
@@ -302,7 +302,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property Frost_AGL() As Double Implements IAmALEEP_or_APE_Result.Frost_AGL, IAmAnAPE_Result.Frost_AGL
+    Public Property Frost_AGL() As Double Implements IAmALEEP_or_APE_Result.Frost_AGL
         Get
             Return MyBase.Frost_AGLValue
         End Get
@@ -350,7 +350,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property Frost_PCN() As Double Implements IAmALEEP_or_APE_Result.Frost_PCN, IAmAnAPE_Result.Frost_PCN
+    Public Property Frost_PCN() As Double Implements IAmALEEP_or_APE_Result.Frost_PCN
         Get
             Return Me.DoubleValue("Frost_PCN", "Frost_PCN")
         End Get
@@ -359,7 +359,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property Frost_PCNString() As String Implements IAmALEEP_or_APE_Result.Frost_PCNString, IAmAnAPE_Result.Frost_PCNString
+    Public Property Frost_PCNString() As String Implements IAmALEEP_or_APE_Result.Frost_PCNString
         Get
             Return Me.StringValue("Frost_PCNString", "Frost_PCNString")
         End Get
@@ -377,7 +377,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property frostControllingID() As String Implements IAmALEEP_or_APE_Result.frostControllingID, IAmAnAPE_Result.frostControllingID
+    Public Property frostControllingID() As String Implements IAmALEEP_or_APE_Result.frostControllingID
         Get
             Return Me.StringValue("frostControllingID", "frostControllingID")
         End Get
@@ -399,7 +399,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property PCC_Fully_Bonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.PCC_Fully_Bonded_Overlay, IAmAnAPE_Result.PCC_Fully_Bonded_Overlay
+    Public Property PCC_Fully_Bonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.PCC_Fully_Bonded_Overlay
         Get
             Return Me.DoubleValue("PCC_Fully_Bonded_Overlay", "PCC_Fully_Bonded_Overlay")
         End Get
@@ -408,7 +408,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property PCC_Partially_Bonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.PCC_Partially_Bonded_Overlay, IAmAnAPE_Result.PCC_Partially_Bonded_Overlay
+    Public Property PCC_Partially_Bonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.PCC_Partially_Bonded_Overlay
         Get
             Return Me.DoubleValue("PCC_Partially_Bonded_Overlay", "PCC_Partially_Bonded_Overlay")
         End Get
@@ -417,7 +417,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
         End Set
     End Property
 
-    Public Property PCC_Unbonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.PCC_Unbonded_Overlay, IAmAnAPE_Result.PCC_Unbonded_Overlay
+    Public Property PCC_Unbonded_Overlay() As Double Implements IAmALEEP_or_APE_Result.PCC_Unbonded_Overlay
         Get
             Return Me.DoubleValue("PCC_Unbonded_Overlay", "PCC_Unbonded_Overlay")
         End Get
@@ -553,7 +553,7 @@ Public Class APEResult : Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of I
     ''' <summary>
     ''' This uses the same key as Owner. Check both before changing the key.
     ''' </summary>
-    Public Property UID_Scenario() As String Implements IAmALEEP_or_APE_Result.UID_Scenario, IAmAnAPE_Result.UID_Scenario
+    Public Property UID_Scenario() As String Implements IAmALEEP_or_APE_Result.UID_Scenario
         Get
             Return Me.StringValue("UID_EvaluationResultsLayerset", "UID_Scenario")
         End Get
@@ -635,6 +635,16 @@ End Class
 Public Class APELayers : Inherits pc07.ORMappingLight.Layers(Of APELayer, IAmAnAPE_Layer, IAmAnAPE_LayerSet)
     Public Sub New(ByVal Owner As SMS04.ApplicationAddIns.IHaveIdentity, ByVal DataAdapter As SMS04AddIn.ORMapping.IUpdateData)
         MyBase.New(Owner, DataAdapter, "")
+    End Sub
+End Class
+
+''' <summary>
+''' The results of one APE layer set: Evaluation_Results rows owned through
+''' UID_EvaluationResultsLayerset.
+''' </summary>
+Public Class APEResults : Inherits SMS04AddIn.ORMapping.ObjectCollectionWithOWner(Of APEResult, IAmAnAPE_Result, IAmAnAPE_LayerSet)
+    Public Sub New(ByVal Owner As SMS04.ApplicationAddIns.IHaveIdentity, ByVal DataAdapter As SMS04AddIn.ORMapping.IUpdateData)
+        MyBase.New(Owner, DataAdapter, "Evaluation_Results", "UID_EvaluationResults", "", "UID_EvaluationResultsLayerset", "", "")
     End Sub
 End Class
 

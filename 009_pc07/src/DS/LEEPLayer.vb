@@ -2,7 +2,6 @@ Imports pcToolsCore.StaticLibraryTypes
 Imports SMS04
 Imports SMS04AddIn.AddIn
 Imports SMS04AddIn.ORMapping
-Imports pc07.IHaveAPE_LEEPEngineering
 
 Namespace DS
 
@@ -50,13 +49,13 @@ Namespace DS
             Limit = True
         End Sub
 
-        Property Limit As Boolean
+        Property Limit As Boolean Implements pcToolsCore.IAmALEEP_Layer.Limit
             Get
                 ' Geo and Bedrock never report a limit, whatever is stored.
                 If LayerTypes.IsGeoOrBedrock(LayerTypeID) Then
                     Return False ' Always False
                 Else
-                    Return BooleanValue
+                    Return BooleanValue("Limit")
                 End If
             End Get
             Set(ByVal value As Boolean)
@@ -64,7 +63,7 @@ Namespace DS
                 If Not LayerTypes.IsGeoOrBedrock(LayerTypeID) Then
                     ' Limit, Subgrade and Surface all read and write through the same BooleanValue
                     ' accessor.
-                    BooleanValue = value
+                    BooleanValue("Limit") = value
                     ' Reconcile Modulus
                     uSeedModulus = uSeedModulus
                     ' This is raised after the seed is reassigned, so listeners see the limit
@@ -74,12 +73,12 @@ Namespace DS
             End Set
         End Property
 
-        Property ModulusError As Double
+        Property ModulusError As Double Implements pcToolsCore.IAmALEEP_Layer.ModulusError
             Get
-                Return DoubleValue
+                Return DoubleValue("ModulusError")
             End Get
             Set(ByVal value As Double)
-                DoubleValue = value
+                DoubleValue("ModulusError") = value
             End Set
         End Property
 
@@ -89,18 +88,18 @@ Namespace DS
 
             ' Modulus itself changes only when the layer set is not using NDT and this is not the
             ' subgrade.
-            If Not Owner.UseNDT And Not (LayerTypeID = LayerTypes.TypeIDs.Subgrade) Then
+            If Not Owner.UseNDT And Not (LayerTypeID = LayerTypes.TypeIDs.SUBG) Then
                 Modulus = DefaultModulus
             End If
         End Sub
 
-        Protected ReadOnly Property CanBeEvaluatedAsSubgrade As Boolean
+        Protected ReadOnly Property CanBeEvaluatedAsSubgrade As Boolean Implements pcToolsCore.IAmALEEP_Layer.CanBeEvaluatedAsSubgrade
             Get
                 ' A layer with no type cannot be evaluated as subgrade.
                 If LayerType Is Nothing Then Return False
                 Select Case LayerType.TypeID
                     Case LayerTypes.TypeIDs.PCC, LayerTypes.TypeIDs.Bedrock, LayerTypes.TypeIDs.Boundary,
-                         LayerTypes.TypeIDs.INS, LayerTypes.TypeIDs.Geo, LayerTypes.TypeIDs.Subbase
+                         LayerTypes.TypeIDs.INS, LayerTypes.TypeIDs.Geo, LayerTypes.TypeIDs.SBASE
                         Return True
                 End Select
 
@@ -109,24 +108,24 @@ Namespace DS
         End Property
 
         Protected Overrides Function CalculateEn1Modulus(ByVal InputEngModulus As Double) As Double
-            Return EngineeringModule.Rtns.CalculateEnLayeredElasticModulus(Me, InputEngModulus)
+            Return IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.CalculateEnLayeredElasticModulus(Me, InputEngModulus)
         End Function
 
-        Property Subgrade As Boolean
+        Property Subgrade As Boolean Implements pcToolsCore.IAmALEEP_Layer.Subgrade
             Get
-                Return BooleanValue
+                Return BooleanValue("Subgrade")
             End Get
             Set(ByVal value As Boolean)
-                BooleanValue = value
+                BooleanValue("Subgrade") = value
             End Set
         End Property
 
-        Property Surface As Boolean
+        Property Surface As Boolean Implements pcToolsCore.IAmALEEP_Layer.Surface
             Get
-                Return BooleanValue
+                Return BooleanValue("Surface")
             End Get
             Set(ByVal value As Boolean)
-                BooleanValue = value
+                BooleanValue("Surface") = value
             End Set
         End Property
 
@@ -341,8 +340,8 @@ Namespace DS
             Get
                 ' Modulus is wrapped as a psi pressure. The result is in pci per inch, which is
                 ' the unit KValueFromModulus converts from.
-                Dim engModulus = New Pressure(Modulus, pcPressureUnits.psi)
-                Return EngineeringModule.Rtns.KValueFromModulus(engModulus)
+                Dim engModulus = New Pressure(Modulus, pcPressureUnits.PoundForcePerSquareInch)
+                Return IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.KValueFromModulus(engModulus)
             End Get
 
         End Property
@@ -353,7 +352,7 @@ Namespace DS
 
                 Dim kValue As Double = engKValueFromModulus
                 ' This converts from pci per inch to MN/m per m.
-                Return SMS04AddIn.ORMapping.Units.Measurements.SoilReaction.Convert(pcSoilReactionUnits.pciPerInch, pcSoilReactionUnits.MNPerMeterPerM, kValue)
+                Return SMS04AddIn.ORMapping.Units.Measurements.SoilReaction.Convert(pcSoilReactionUnits.PoundsPerCubicInch, pcSoilReactionUnits.KiloPascalsPerMillimeter, kValue)
 
             End Get
 
@@ -363,8 +362,8 @@ Namespace DS
 
             Get
                 ' This uses the same psi interpretation of Modulus as the k-value properties.
-                Dim engModulus = New Pressure(Me.Modulus, pcPressureUnits.psi)
-                Dim cbr As Double = EngineeringModule.Rtns.CBRValueFromModulus(engModulus)
+                Dim engModulus = New Pressure(Me.Modulus, pcPressureUnits.PoundForcePerSquareInch)
+                Dim cbr As Double = IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.CBRValueFromModulus(engModulus)
                 Return cbr
             End Get
 

@@ -87,6 +87,8 @@ Public Class LEEPLayerSets
 
     End Sub
 
+    Private Const LEEPLayerModelNDTsTag As String = "LEEPLayerModelNDTs"
+
     Protected Overrides ReadOnly Property XMLChildElementTags As HashSet(Of String)
         Get
             Dim tags As HashSet(Of String) = MyBase.XMLChildElementTags

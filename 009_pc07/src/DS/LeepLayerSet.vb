@@ -11,7 +11,6 @@ Imports SMS04.ApplicationAddIns
 Imports SMS04AddIn.ORMapping
 Imports SMS04.General
 
-Imports EngineeringModule.LayerModels
 Imports SMS04AddIn.ORMapping.ModelsInterfaces
 
 Imports pc07.NDT_FWD_Readers
@@ -83,7 +82,7 @@ Public Class LEEPLayerSet
 
 #Region "Layer related"
 
-    Public Overrides Sub InitializeNewLayerFromLayerTypeDefaults(NewLayer As CymeFenLayer, IsDesign As Boolean) Implements IAmALEEP_LayerSet.InitializeNewLayerFromLayerTypeDefaults
+    Public Overrides Sub InitializeNewLayerFromLayerTypeDefaults(NewLayer As CymeFenLayer, IsDesign As Boolean)
         MyBase.InitializeNewLayerFromLayerTypeDefaults(NewLayer, IsDesign)
         If NewLayer.IsPCC Then NewLayer.FlexStrength = NewLayer.GetDefaultPCCFlexStrengthInMPa
 
@@ -109,7 +108,7 @@ Public Class LEEPLayerSet
         Return IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.CalculateACModulusFromMeanTempBackCalculation(Layer, fiveDay, surfaceTemp, InLoadFrequency)
     End Function
 
-    Protected Overrides Function CalculateControllingVehicle(L As CymeFenLayerSet, TP As CymeFenTrafficPattern, subgradeStrength As Double, Vehicles As IDictionary(Of String, CymeFenVehicle)) As OnTheFlyTrafficPatternResults Implements IAmALEEP_LayerSet.CalculateControllingVehicle
+    Protected Overrides Function CalculateControllingVehicle(L As CymeFenLayerSet, TP As CymeFenTrafficPattern, subgradeStrength As Double, Vehicles As IDictionary(Of String, CymeFenVehicle)) As OnTheFlyTrafficPatternResults
         Return IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.CalculateControllingVehicle(Me, TP, subgradeStrength, Vehicles)
     End Function
 
@@ -182,7 +181,7 @@ Public Class LEEPLayerSet
         IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.LEEP_Calculation(Vehicles, Me, Pattern, Progress)
     End Sub
 
-    Public Function Get_Results_ByScenario(UID_Vehicle As String, UID_Traffic As String) As List(Of IAmALEEP_or_APE_Result)
+    Public Function Get_Results_ByScenario(UID_Vehicle As String, UID_Traffic As String) As List(Of IAmALEEP_or_APE_Result) Implements IAmALEEP_LayerSet.Get_Results_ByScenario
         Dim RGot As New List(Of IAmALEEP_or_APE_Result)
         For Each R As IAmALEEP_or_APE_Result In ResultMembersOrdered
             If R.UID_Vehicle = UID_Vehicle AndAlso R.Owner = UniqueID Then
@@ -207,7 +206,7 @@ Public Class LEEPLayerSet
             MyBase.StringValue("SYS_ControllingTrafficData", "SYS_ControllingTrafficData") = value
         End Set
     End Property
-    Public Property SYS_DrainageSummary As String
+    Public Property SYS_DrainageSummary As String Implements IAmALEEP_LayerSet.SYS_DrainageSummary
         Get
             Return MyBase.StringValue("SYS_DrainageSummary", "SYS_DrainageSummary")
         End Get
@@ -256,7 +255,7 @@ Public Class LEEPLayerSet
     End Sub
 
 #Region "ordered Layer(s)"
-    Protected Overrides ReadOnly Property OrderedLayerMembers() As IEnumerable(Of IAmALEEP_Layer)
+    Protected Overrides ReadOnly Property OrderedLayerMembers() As IEnumerable(Of IAmALEEP_Layer) Implements IAmALEEP_LayerSet.OrderedLayers
         Get
             ' ToList returns a snapshot, so layers added or renumbered later do not appear in it.
             Return LayersCollection.Members.OrderBy(Function(f) f.RelativeLayerNumber).ToList
@@ -310,12 +309,12 @@ Public Class LEEPLayerSet
     End Property
 
 #Region "Results"
-    Public Overrides ReadOnly Property ResultMembers() As IEnumerable(Of IAmALEEP_Result)
+    Public Overrides ReadOnly Property ResultMembers() As IEnumerable(Of IAmALEEP_Result) Implements IAmALEEP_LayerSet.Results
         Get
             Return ResultsCollection.Members
         End Get
     End Property
-    Public Overrides ReadOnly Property ResultMembersOrdered() As IEnumerable(Of IAmALEEP_Result)
+    Public Overrides ReadOnly Property ResultMembersOrdered() As IEnumerable(Of IAmALEEP_Result) Implements IAmALEEP_LayerSet.ResultsOrdered
         Get
             ' Ascending by load, then by passes. This is re-evaluated on each enumeration.
             Return ResultMembers.OrderBy(Function(r) r.uEvaluationLoad).ThenBy(Function(r) r.TotalPasses)
@@ -446,32 +445,32 @@ Public Class LEEPLayerSet
         End Set
     End Property
 
-    Public ReadOnly Property uBedrock240Text() As Double
+    Public ReadOnly Property uBedrock240Text() As Double Implements IAmALEEP_LayerSet.uBedrock240Text
         Get
             Dim out As Double
             If DataAdapter.IsEnglishUnitsUser Then
                 out = 240
             Else
                 ' 240 inches is about 6096 mm for metric users.
-                out = SMS04.Main.Measurements().Length.Convert(pcLengthUnits.Inches, pcLengthUnits.mm, 240)
+                out = SMS04.Main.Measurements().Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, 240)
             End If
             Return out
         End Get
     End Property
 
-    Public ReadOnly Property uDepthOfBedrockText As String
+    Public ReadOnly Property uDepthOfBedrockText As String Implements IAmALEEP_LayerSet.uDepthOfBedrockText
         Get
             Dim units As String
             If DataAdapter.IsEnglishUnitsUser Then
-                units = SMS04.Main.Measurements().Length.Symbol(pcLengthUnits.Inches)
+                units = SMS04.Main.Measurements().Length.Symbol(pcLengthUnits.Inch)
             Else
-                units = SMS04.Main.Measurements().Length.Symbol(pcLengthUnits.mm)
+                units = SMS04.Main.Measurements().Length.Symbol(pcLengthUnits.Millimeter)
             End If
             Return units
         End Get
     End Property
 
-    Private ReadOnly Property Interface_NDTs() As IEnumerable(Of IAmALEEP_NDT) Implements pcToolsCore.IHaveLayerSetProperties(Of IAmALEEP_NDT).NDTs
+    Private ReadOnly Property Interface_NDTs() As IEnumerable(Of IAmALEEP_NDT) Implements pcToolsCore.IHaveLayerSetProperties.NDTs
         Get
             Return Me.NDTs
         End Get
@@ -722,7 +721,7 @@ Public Class LEEPLayerSet
                 For Each l As IAmALEEP_Layer In OrderedLayers
                     If (surfaceCategory = SurfaceCategoryUIDs.FlexSurfaceCategory And IsAC(l.LayerTypeID)) OrElse
                        (surfaceCategory = SurfaceCategoryUIDs.RigidSurfaceCategory And IsPCC(l.LayerTypeID)) OrElse
-                       (surfaceCategory = SurfaceCategoryUIDs.UnsurfacedSurfaceCategory And IsUnsurfaced(l.LayerTypeID)) Then
+                       (surfaceCategory = SurfaceCategoryUIDs.UnsurfacedSurfaceCategory And LayerTypes.IsUnsurfaced(l.LayerTypeID)) Then
                         l.Surface = True
                         bHasSurface = True
                         Exit For
@@ -767,7 +766,7 @@ Public Class LEEPLayerSet
         End Set
     End Property
 
-    Public Overrides Property UID_ThawModulusReductionMethod As String
+    Public Overrides Property UID_ThawModulusReductionMethod As String Implements IAmALEEP_LayerSet.UID_ThawModulusReductionMethod
         Get
             Dim val As String = StringValue("UID_ThawModulusReductionMethod", "UID_ThawModulusReductionMethod")
             ' An empty stored value reads as UseModulusReductionFactors.
@@ -835,7 +834,7 @@ Public Class LEEPLayerSet
         Dim bedrockLayer As CymeFenLayer = OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = LayerTypeCategories.CategoryBedrock.ID).FirstOrDefault
         If bedrockLayer Is Nothing Then
             ' Bedrock goes in with zero thickness and an engineering modulus of 1,000,000.
-            AddEvaluationLayerOfType(TypeIDs.EM_Bedrock_AASHTOBOnly, 0, 0.0).engModulus = 1000000
+            AddEvaluationLayerOfType(TypeIDs.BEDROCK, 0, 0.0).engModulus = 1000000
         End If
     End Sub
 
@@ -848,11 +847,11 @@ Public Class LEEPLayerSet
     Private Sub setSubgradeDepthToBedrock()
         'first set bedrock to 240, but if there is anything other than a subgrade layer on the bedrock
         'set depth to bedrock to 240 - the depths of those other layers
-        Dim sg As CymeFenLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = TypeIDs.EM_Subgrade).LastOrDefault
+        Dim sg As CymeFenLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = TypeIDs.SUBG).LastOrDefault
         If sg IsNot Nothing Then
             Dim NonbedrockThickness As Double = 0
             For Each l As CymeFenLayer In OrderedLayers
-                If l.LayerTypeID <> TypeIDs.EM_Subgrade Then
+                If l.LayerTypeID <> TypeIDs.SUBG Then
                     NonbedrockThickness += l.engThickness
                 End If
             Next
@@ -880,7 +879,7 @@ Public Class LEEPLayerSet
     Public Overrides ReadOnly Property SubGradeStrengthCategory As String
         Get
             Dim sBR As String
-            Dim oSubgradeLayer As CymeFenLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = LayerTypes.TypeIDs.EM_Subgrade).FirstOrDefault()
+            Dim oSubgradeLayer As CymeFenLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = LayerTypes.TypeIDs.SUBG).FirstOrDefault()
             If oSubgradeLayer Is Nothing Then
                 sBR = "Unknown"
             Else

@@ -36,7 +36,7 @@ Namespace DS
         ''' latter two through a conversion. Setting any one of them changes what the other two
         ''' return.
         ''' </summary>
-        Public Property AC_Overlay As Double Implements IAmALEEP_Result.AC_Overlay
+        Public Property AC_Overlay As Double Implements IAmALEEP_Result.AC_Overlay, IAmALEEP_or_APE_Result.AC_Overlay
             Get
                 Return DoubleValue("AC_Overlay")
             End Get
@@ -58,7 +58,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property ACNPCN As Double Implements IAmALEEP_Result.ACNPCN
+        Public Property ACNPCN As Double Implements IAmALEEP_Result.ACNPCN, IAmALEEP_or_APE_Result.ACNPCN
             Get
                 Return DoubleValue("ACNPCN")
             End Get
@@ -69,7 +69,7 @@ Namespace DS
 
         ' Compared to ACNPCN, the value in column MissionACNPCN does not factor in Frost.
         ' (ACNPCN is computed for Legacy Reasons Only.)
-        Public Property MissionACNPCN As Double Implements IAmALEEP_Result.MissionACNPCN
+        Public Property MissionACNPCN As Double Implements IAmALEEP_Result.MissionACNPCN, IAmALEEP_or_APE_Result.MissionACNPCN
             Get
                 Return DoubleValue("MissionACNPCN")
             End Get
@@ -79,7 +79,7 @@ Namespace DS
         End Property
 
 
-        Public Property MissionACNPCN_Frost As Double Implements IAmALEEP_Result.MissionACNPCN_Frost
+        Public Property MissionACNPCN_Frost As Double Implements IAmALEEP_Result.MissionACNPCN_Frost, IAmALEEP_or_APE_Result.MissionACNPCN_Frost
           Get
             Return DoubleValue("MissionACNPCN_Frost")
           End Get
@@ -112,7 +112,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property engAC_Overlay As Double Implements IAmALEEP_Result.engAC_Overlay
+        Public Property engAC_Overlay As Double Implements IAmALEEP_Result.engAC_Overlay, IAmALEEP_or_APE_Result.engAC_Overlay
             Get
                 Return Inch2Millimeter("AC_Overlay")
             End Get
@@ -146,7 +146,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property engPCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.engPCC_Fully_Bonded_Overlay
+        Public Property engPCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.engPCC_Fully_Bonded_Overlay, IAmALEEP_or_APE_Result.engPCC_Fully_Bonded_Overlay
             Get
                 Return Inch2Millimeter("PCC_Fully_Bonded_Overlay")
             End Get
@@ -155,7 +155,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property engPCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.engPCC_Partially_Bonded_Overlay
+        Public Property engPCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.engPCC_Partially_Bonded_Overlay, IAmALEEP_or_APE_Result.engPCC_Partially_Bonded_Overlay
             Get
                 Return Inch2Millimeter("PCC_Partially_Bonded_Overlay")
             End Get
@@ -164,7 +164,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property engPCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.engPCC_Unbonded_Overlay
+        Public Property engPCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.engPCC_Unbonded_Overlay, IAmALEEP_or_APE_Result.engPCC_Unbonded_Overlay
             Get
                 Return Inch2Millimeter("PCC_Unbonded_Overlay")
             End Get
@@ -215,7 +215,7 @@ Namespace DS
         ''' row, not copied by CopyValuesTo, and starts as an empty string on every new instance.
         ''' </summary>
         Private mFrostText As String = ""
-        Public Property uFrostText As String Implements IAmALEEP_Result.uFrostText
+        Public Property uFrostText As String Implements IAmALEEP_Result.uFrostText, IAmALEEP_or_APE_Result.uFrostText
             Get
                 Return mFrostText
             End Get
@@ -237,7 +237,7 @@ Namespace DS
         ''' Same rounding as AllowablePasses: 99.999 reads back as 100, while the column keeps
         ''' 99.999.
         ''' </summary>
-        Public Property Frost_AllowablePasses As Double Implements IAmALEEP_Result.Frost_AllowablePasses
+        Public Property Frost_AllowablePasses As Double Implements IAmALEEP_Result.Frost_AllowablePasses, IAmALEEP_or_APE_Result.Frost_AllowablePasses
             Get
                 'We might have allowable aircraft passes that are 1 off (99.999), so round up
                 Return Math.Round(DoubleValue("Frost_AllowablePasses"), 0)
@@ -247,7 +247,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property Frost_Damage As Double Implements IAmALEEP_Result.Frost_Damage
+        Public Property Frost_Damage As Double Implements IAmALEEP_Result.Frost_Damage, IAmALEEP_or_APE_Result.Frost_Damage
             Get
                 Return DoubleValue("Frost_Damage")
             End Get
@@ -256,7 +256,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property LifeUsed As Double Implements IAmALEEP_Result.LifeUsed
+        Public Property LifeUsed As Double Implements IAmALEEP_Result.LifeUsed, IAmALEEP_or_APE_Result.LifeUsed
             Get
                 Return DoubleValue("LifeUsed")
             End Get
@@ -279,7 +279,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property PCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.PCC_Fully_Bonded_Overlay
+        Public Property PCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.PCC_Fully_Bonded_Overlay, IAmALEEP_or_APE_Result.PCC_Fully_Bonded_Overlay
             Get
                 Return DoubleValue("PCC_Fully_Bonded_Overlay")
             End Get
@@ -288,7 +288,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property PCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.PCC_Partially_Bonded_Overlay
+        Public Property PCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.PCC_Partially_Bonded_Overlay, IAmALEEP_or_APE_Result.PCC_Partially_Bonded_Overlay
             Get
                 Return DoubleValue("PCC_Partially_Bonded_Overlay")
             End Get
@@ -297,7 +297,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property PCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.PCC_Unbonded_Overlay
+        Public Property PCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.PCC_Unbonded_Overlay, IAmALEEP_or_APE_Result.PCC_Unbonded_Overlay
             Get
                 Return DoubleValue("PCC_Unbonded_Overlay")
             End Get
@@ -341,7 +341,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property uAC_Overlay As Double Implements IAmALEEP_Result.uAC_Overlay
+        Public Property uAC_Overlay As Double Implements IAmALEEP_Result.uAC_Overlay, IAmALEEP_or_APE_Result.uAC_Overlay
             Get
                 Return uInch2Millimeter("AC_Overlay")
             End Get
@@ -397,7 +397,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property uPCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.uPCC_Fully_Bonded_Overlay
+        Public Property uPCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.uPCC_Fully_Bonded_Overlay, IAmALEEP_or_APE_Result.uPCC_Fully_Bonded_Overlay
             Get
                 Return uInch2Millimeter("PCC_Fully_Bonded_Overlay")
             End Get
@@ -406,7 +406,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property uPCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.uPCC_Partially_Bonded_Overlay
+        Public Property uPCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.uPCC_Partially_Bonded_Overlay, IAmALEEP_or_APE_Result.uPCC_Partially_Bonded_Overlay
             Get
                 Return uInch2Millimeter("PCC_Partially_Bonded_Overlay")
             End Get
@@ -415,7 +415,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property uPCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.uPCC_Unbonded_Overlay
+        Public Property uPCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.uPCC_Unbonded_Overlay, IAmALEEP_or_APE_Result.uPCC_Unbonded_Overlay
             Get
                 Return uInch2Millimeter("PCC_Unbonded_Overlay")
             End Get
@@ -472,7 +472,7 @@ Namespace DS
         ''' column. The first two use the same Inch2Millimeter conversion and so return the same
         ''' number.
         ''' </summary>
-        Public Property Frost_AC_Overlay As Double Implements IAmALEEP_Result.Frost_AC_Overlay
+        Public Property Frost_AC_Overlay As Double Implements IAmALEEP_Result.Frost_AC_Overlay, IAmALEEP_or_APE_Result.Frost_AC_Overlay
             Get
                 Return Inch2Millimeter("Frost_AC_Overlay")
             End Get
@@ -486,7 +486,7 @@ Namespace DS
         ''' Frost PCC overlay columns end in _AC rather than _Overlay, so the property name does not
         ''' match the column name.
         ''' </summary>
-        Public Property Frost_PCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.Frost_PCC_Unbonded_Overlay
+        Public Property Frost_PCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.Frost_PCC_Unbonded_Overlay, IAmALEEP_or_APE_Result.Frost_PCC_Unbonded_Overlay
             Get
                 Return Inch2Millimeter("Frost_PCC_Unbonded_AC")
             End Get
@@ -499,7 +499,7 @@ Namespace DS
         ''' This plain property reads the stored Frost_PCC_Partially_Bonded_AC value without
         ''' conversion. Frost_PCC_Unbonded_Overlay goes through Inch2Millimeter instead.
         ''' </summary>
-        Public Property Frost_PCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.Frost_PCC_Partially_Bonded_Overlay
+        Public Property Frost_PCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.Frost_PCC_Partially_Bonded_Overlay, IAmALEEP_or_APE_Result.Frost_PCC_Partially_Bonded_Overlay
             Get
                 Return DoubleValue("Frost_PCC_Partially_Bonded_AC")
             End Get
@@ -512,7 +512,7 @@ Namespace DS
         ''' Reads Frost_PCC_Fully_Bonded_AC without conversion. engFrost_PCC_Fully_Bonded_Overlay
         ''' and uFrost_PCC_Fully_Bonded_Overlay convert the same column.
         ''' </summary>
-        Public Property Frost_PCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.Frost_PCC_Fully_Bonded_Overlay
+        Public Property Frost_PCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.Frost_PCC_Fully_Bonded_Overlay, IAmALEEP_or_APE_Result.Frost_PCC_Fully_Bonded_Overlay
             Get
                 Return DoubleValue("Frost_PCC_Fully_Bonded_AC")
             End Get
@@ -521,7 +521,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property uFrost_PCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.uFrost_PCC_Partially_Bonded_Overlay
+        Public Property uFrost_PCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.uFrost_PCC_Partially_Bonded_Overlay, IAmALEEP_or_APE_Result.uFrost_PCC_Partially_Bonded_Overlay
             Get
                 Return uInch2Millimeter("Frost_PCC_Partially_Bonded_AC")
             End Get
@@ -530,7 +530,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property uFrost_PCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.uFrost_PCC_Fully_Bonded_Overlay
+        Public Property uFrost_PCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.uFrost_PCC_Fully_Bonded_Overlay, IAmALEEP_or_APE_Result.uFrost_PCC_Fully_Bonded_Overlay
             Get
                 Return uInch2Millimeter("Frost_PCC_Fully_Bonded_AC")
             End Get
@@ -539,7 +539,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property engFrost_PCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.engFrost_PCC_Fully_Bonded_Overlay
+        Public Property engFrost_PCC_Fully_Bonded_Overlay As Double Implements IAmALEEP_Result.engFrost_PCC_Fully_Bonded_Overlay, IAmALEEP_or_APE_Result.engFrost_PCC_Fully_Bonded_Overlay
             Get
                 Return Inch2Millimeter("Frost_PCC_Fully_Bonded_AC")
             End Get
@@ -548,7 +548,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property uFrost_PCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.uFrost_PCC_Unbonded_Overlay
+        Public Property uFrost_PCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.uFrost_PCC_Unbonded_Overlay, IAmALEEP_or_APE_Result.uFrost_PCC_Unbonded_Overlay
             Get
                 Return uInch2Millimeter("Frost_PCC_Unbonded_AC")
             End Get
@@ -557,7 +557,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property engFrost_PCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.engFrost_PCC_Unbonded_Overlay
+        Public Property engFrost_PCC_Unbonded_Overlay As Double Implements IAmALEEP_Result.engFrost_PCC_Unbonded_Overlay, IAmALEEP_or_APE_Result.engFrost_PCC_Unbonded_Overlay
             Get
                 Return Inch2Millimeter("Frost_PCC_Unbonded_AC")
             End Get
@@ -570,7 +570,7 @@ Namespace DS
         ' uACNPCN, uMissionACNPCN, and uMissionACNPCN_Frost are meant to mitigate the effect on the
         ' displayed values of ICAO rounding, i.e., of the decimal part changing lexicographically
         ' as an integer is incremented.
-        Public ReadOnly Property uACNPCN As Double Implements IAmALEEP_Result.uACNPCN
+        Public ReadOnly Property uACNPCN As Double Implements IAmALEEP_Result.uACNPCN, IAmALEEP_or_APE_Result.uACNPCN
             Get
                 ' Read-only and recomputed from ACNPCN on every read, so a change to ACNPCN shows
                 ' up here at once. To change the displayed value, set ACNPCN.
@@ -582,7 +582,7 @@ Namespace DS
         ''' Recomputed from MissionACNPCN on every read. It has no setter, so MissionACNPCN is the
         ''' only way to change it.
         ''' </summary>
-        Public ReadOnly Property uMissionACNPCN As Double Implements IAmALEEP_Result.uMissionACNPCN
+        Public ReadOnly Property uMissionACNPCN As Double Implements IAmALEEP_Result.uMissionACNPCN, IAmALEEP_or_APE_Result.uMissionACNPCN
             Get
                 Return OR_APE_LEEP_Manager.RoundedBoundedACNPCNValueForUI(Me.MissionACNPCN)
             End Get
@@ -592,13 +592,13 @@ Namespace DS
         ''' Recomputed from MissionACNPCN_Frost on every read, using the same UI rounding and
         ''' bounding as uMissionACNPCN.
         ''' </summary>
-        Public ReadOnly Property uMissionACNPCN_Frost As Double Implements IAmALEEP_Result.uMissionACNPCN_Frost
+        Public ReadOnly Property uMissionACNPCN_Frost As Double Implements IAmALEEP_Result.uMissionACNPCN_Frost, IAmALEEP_or_APE_Result.uMissionACNPCN_Frost
             Get
                 Return OR_APE_LEEP_Manager.RoundedBoundedACNPCNValueForUI(Me.MissionACNPCN_Frost)
             End Get
         End Property
 
-        Public Property uFrostAC_Overlay As Double Implements IAmALEEP_Result.uFrostAC_Overlay
+        Public Property uFrostAC_Overlay As Double Implements IAmALEEP_Result.uFrostAC_Overlay, IAmALEEP_or_APE_Result.uFrostAC_Overlay
             Get
                 Return uInch2Millimeter("Frost_AC_Overlay")
             End Get
@@ -608,7 +608,7 @@ Namespace DS
         End Property
 
 
-        Public Property engFrost_AC_Overlay As Double Implements IAmALEEP_Result.engFrost_AC_Overlay
+        Public Property engFrost_AC_Overlay As Double Implements IAmALEEP_Result.engFrost_AC_Overlay, IAmALEEP_or_APE_Result.engFrost_AC_Overlay
             Get
                 Return Inch2Millimeter("Frost_AC_Overlay")
             End Get
@@ -639,7 +639,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property engFrost_PCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.engFrost_PCC_Partially_Bonded_Overlay
+        Public Property engFrost_PCC_Partially_Bonded_Overlay As Double Implements IAmALEEP_Result.engFrost_PCC_Partially_Bonded_Overlay, IAmALEEP_or_APE_Result.engFrost_PCC_Partially_Bonded_Overlay
             Get
                 Return Inch2Millimeter("Frost_PCC_Partially_Bonded_AC")
             End Get
@@ -658,6 +658,19 @@ Namespace DS
         ''' </summary>
         Sub New(Owner As SMS04.ApplicationAddIns.IHaveIdentity, DataAdapter As SMS04AddIn.ORMapping.IUpdateData)
             MyBase.New(Owner, DataAdapter, "")
+        End Sub
+
+    End Class
+
+    ''' <summary>
+    ''' The results of one LEEP layer set: Evaluation_Results rows owned through
+    ''' UID_EvaluationResultsLayerset.
+    ''' </summary>
+    Public Class LEEPResults
+        Inherits SMS04AddIn.ORMapping.ObjectCollectionWithOWner(Of LEEPResult, IAmALEEP_Result, IAmALEEP_LayerSet)
+
+        Sub New(Owner As SMS04.ApplicationAddIns.IHaveIdentity, DataAdapter As SMS04AddIn.ORMapping.IUpdateData)
+            MyBase.New(Owner, DataAdapter, "Evaluation_Results", "UID_EvaluationResults", "", "UID_EvaluationResultsLayerset", "", "")
         End Sub
 
     End Class

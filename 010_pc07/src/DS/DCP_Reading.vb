@@ -202,7 +202,7 @@ Namespace DS
     Public ReadOnly Property engDepth As Double Implements IAmADCPReading.engDepth
       Get
         ' Not rounded here; uDepth rounds the English value to 2 places.
-        Return SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.unLenInch, SMS04.pcLengthUnits.unLenMillimeter, Me.Depth)
+        Return SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Inch, SMS04.pcLengthUnits.Millimeter, Me.Depth)
       End Get
     End Property
     Public ReadOnly Property uDepth As Double Implements IAmADCPReading.uDepth

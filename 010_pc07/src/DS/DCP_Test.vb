@@ -82,18 +82,18 @@ Public Class DCP_Test
 
     Public Property Altitude As Double Implements IAmADCPTest.Altitude
         Get
-            Return DoubleValue
+            Return DoubleValue("Altitude")
         End Get
         Set(value As Double)
-            DoubleValue = value
+            DoubleValue("Altitude") = value
         End Set
     End Property
     Public Property engAltitude As Double Implements IAmADCPTest.engAltitude
         Get
-            Return Main.Measurements.Length.Convert(pcLengthUnits.Feet, pcLengthUnits.Meter, Me.Altitude)
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, Me.Altitude)
         End Get
         Set(value As Double)
-            Me.Altitude = Main.Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Feet, value)
+            Me.Altitude = Main.Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Foot, value)
         End Set
     End Property
 
@@ -103,19 +103,19 @@ Public Class DCP_Test
 
     Public Property Latitude As Double Implements IAmADCPTest.Latitude
         Get
-            Return DoubleValue
+            Return DoubleValue("Latitude")
         End Get
         Set(value As Double)
-            DoubleValue = value
+            DoubleValue("Latitude") = value
         End Set
     End Property
 
     Public Property Longitude As Double Implements IAmADCPTest.Longitude
         Get
-            Return DoubleValue
+            Return DoubleValue("Longitude")
         End Get
         Set(value As Double)
-            DoubleValue = value
+            DoubleValue("Longitude") = value
         End Set
     End Property
 
@@ -239,10 +239,10 @@ Public Class DCP_Test
 
     Public Property StartDepth As Double Implements IAmADCPTest.StartDepth, DCP.IAmADCPTest.StartDepth
         Get
-            Return DoubleValue
+            Return DoubleValue("StartDepth")
         End Get
         Set(value As Double)
-            DoubleValue = value
+            DoubleValue("StartDepth") = value
         End Set
     End Property
 
@@ -252,7 +252,7 @@ Public Class DCP_Test
             ' The stored value is used only when it lies above zero and no deeper than StartDepth
             ' + ZeroBlowReading; otherwise that sum is returned. For example, with start 0 and a
             ' zero-blow reading of 30, a stored 0 or 50 both return 30.
-            Dim myDepth As Double = DoubleValue
+            Dim myDepth As Double = DoubleValue("SurfaceDepth")
             Dim myReading As Double = StartDepth + ZeroBlowReading
 
             If myDepth > 0 And myDepth <= myReading Then
@@ -263,7 +263,7 @@ Public Class DCP_Test
 
         End Get
         Set(value As Double)
-            DoubleValue = value
+            DoubleValue("SurfaceDepth") = value
         End Set
     End Property
 
@@ -325,19 +325,19 @@ Public Class DCP_Test
 
     Public Property TestDate As String Implements IAmADCPTest.TestDate, DCP.IAmADCPTest.Date
         Get
-            Return StringValue
+            Return StringValue("TestDate")
         End Get
         Set(value As String)
-            StringValue = value
+            StringValue("TestDate") = value
         End Set
     End Property
 
     Public Property TestName As String Implements IAmADCPTest.TestName, DCP.IAmADCPTest.Name
         Get
-            Return StringValue
+            Return StringValue("TestName")
         End Get
         Set(value As String)
-            StringValue = value
+            StringValue("TestName") = value
             ' Resetting the number to 0 makes the next read derive it again from the new name.
             TestNumber = 0
         End Set
@@ -346,7 +346,7 @@ Public Class DCP_Test
     Public Property TestNumber As Integer Implements IAmADCPTest.TestNumber, DCP.IAmADCPTest.Number
         Get
             'Issue 9663 - used to regex a test number based on the existing name or a starting number.
-            Dim iTestNumber As Integer = IntegerValue
+            Dim iTestNumber As Integer = IntegerValue("TestNumber")
             ' A stored 0 means "not yet derived".
             If iTestNumber = 0 Then
                 ' First look at the end of the name and grab the number
@@ -361,13 +361,13 @@ Public Class DCP_Test
                     iTestNumber = -1
                 End If
 
-                IntegerValue = iTestNumber
+                IntegerValue("TestNumber") = iTestNumber
             End If
 
             Return iTestNumber
         End Get
         Set(value As Integer)
-            IntegerValue = value
+            IntegerValue("TestNumber") = value
         End Set
     End Property
 
@@ -391,43 +391,43 @@ Public Class DCP_Test
 
     Public ReadOnly Property UID_DCPTestID As String Implements IAmADCPTest.UID_DCPTestID
         Get
-            Return StringValue
+            Return StringValue("UID_DCPTestID")
         End Get
     End Property
 
     Public Property UID_DCPTestIDDCP_Evaluation As String Implements IAmADCPTest.UID_DCPTestIDDCP_Evaluation
         Get
-            Return StringValue
+            Return StringValue("UID_DCPTestIDDCP_Evaluation")
         End Get
         Set(value As String)
-            StringValue = value
+            StringValue("UID_DCPTestIDDCP_Evaluation") = value
         End Set
     End Property
 
     Public Property UID_HammerSize As String Implements IAmADCPTest.UID_HammerSize
         Get
-            Return StringValue
+            Return StringValue("UID_HammerSize")
         End Get
         Set(value As String)
-            StringValue = value
+            StringValue("UID_HammerSize") = value
         End Set
     End Property
 
     Public Property UID_SoilCorrelation As String Implements IAmADCPTest.UID_SoilCorrelation
         Get
-            Return StringValue
+            Return StringValue("UID_SoilCorrelation")
         End Get
         Set(value As String)
-            StringValue = value
+            StringValue("UID_SoilCorrelation") = value
         End Set
     End Property
 
     Public Property UID_SurfaceTypeID As String Implements IAmADCPTest.UID_SurfaceTypeID
         Get
-            Return StringValue
+            Return StringValue("UID_SurfaceTypeID")
         End Get
         Set(value As String)
-            StringValue = value
+            StringValue("UID_SurfaceTypeID") = value
         End Set
     End Property
 
@@ -524,10 +524,10 @@ Public Class DCP_Test
 
     Public Property RepresentativeTest As Boolean Implements IAmADCPTest.RepresentativeTest
         Get
-            Return BooleanValue
+            Return BooleanValue("RepresentativeTest")
         End Get
         Set(value As Boolean)
-            BooleanValue = value
+            BooleanValue("RepresentativeTest") = value
         End Set
     End Property
 

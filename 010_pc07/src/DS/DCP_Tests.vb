@@ -54,11 +54,11 @@ Namespace DS
 		Inherits ORMappingLight.EvaluationsWithLayerModels(Of DCP_LayerSetEvaluation, IAmADCPLayerModelEvaluation, IHaveDCP)
 
 		Public Sub New(owner As IHaveIdentity, dataAdapter As IUpdateData)
-			MyBase.New(owner, dataAdapter, Evaluation_Test_Types.DCPLayerModel, "")
+			MyBase.New(owner, dataAdapter, Evaluation_Test_Types.DCPLayerSet, "")
 		End Sub
 
 		Protected Overrides Function XMLReadEntityRowShouldBeSkipped(entityRow As DataRow, resultsCollection As ICollectXMLReadResults) As Boolean
-			Dim matchingMember As IAmADCPLayerModelEvaluation = MyBase.MemberWithMatchingEvaluationTypeAndFDRUID(entityRow, Evaluation_Test_Types.DCPLayerModel)
+			Dim matchingMember As IAmADCPLayerModelEvaluation = MyBase.MemberWithMatchingEvaluationTypeAndFDRUID(entityRow, Evaluation_Test_Types.DCPLayerSet)
 			If matchingMember IsNot Nothing Then
 				Dim owner As pcToolsCore.CymeFenFeatureDataRecord = matchingMember.FDR
 				If owner Is Nothing Then
@@ -76,8 +76,8 @@ Namespace DS
 		Inherits ORMappingLight.Evaluation(Of IHaveProjectProperties)
 		Implements IHaveFDR
 
-		Protected MustOverride Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet
-		Protected MustOverride Sub VerifyToolSpecificBooleanIsSet()
+		Protected MustOverride Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet Implements IHaveFDR.NewLayerset
+		Protected MustOverride Sub VerifyToolSpecificBooleanIsSet() Implements IHaveFDR.VerifyToolSpecificBooleanIsSet
 		Public ReadOnly Property Layersets As IEnumerable(Of CymeFenLayerSet) Implements IHaveFDR.Layersets
 			Get
 				Throw New NotImplementedException()
@@ -119,9 +119,19 @@ Namespace DS
 				Return mDCPTests
 			End Get
 		End Property
+		Public ReadOnly Property DCP_Tests As IEnumerable(Of IAmADCPTest) Implements IAmADCPTestEvaluation.DCP_Tests
+			Get
+				Return DCP_TestsCollection.Members
+			End Get
+		End Property
+		Protected Overrides ReadOnly Property MemberCount As Integer
+			Get
+				Return DCP_Tests.Count
+			End Get
+		End Property
 		Public ReadOnly Property UID_DCPEvaluationID As String Implements IAmADCPTestEvaluation.UID_DCPEvaluationID
 			Get
-				Return StringValue(NameOf(IAmNew.UID_Evaluation), NameOf(UID_DCPEvaluationID))
+				Return StringValue("UID_Evaluation", NameOf(UID_DCPEvaluationID))
 			End Get
 		End Property
 
@@ -138,7 +148,7 @@ Namespace DS
 		'''	parse the stream to create DCP_Tests and new DCP_Layersets that are children of
 		'''	this DCP_TestEvaluation. Give the newly created test pre-defined name Name 
 		''' </summary>
-		Public Function Parse(Name As String, stream As IO.Stream) As IEnumerable(Of IAmADCPTest) Implements ICreateTestsAndLayerSets.Parse, IAmADCPTestEvaluation.Parse
+		Public Function Parse(Name As String, stream As IO.Stream) As IEnumerable(Of IAmADCPTest) Implements IAmADCPTestEvaluation.Parse
 			If Not stream.CanRead Then Return Nothing
 			Dim S As New List(Of String)
 			Using Rdr As New IO.StreamReader(stream)
@@ -164,7 +174,14 @@ Namespace DS
 			If MultipleTests Then result.Add(UtilitiesIO.ParseFile(fileName, Buffer, Me))
 			Return result
 		End Function
-		Public Function CreateLayerSet(LayerSetName As String) As IAmADCPLayerSet Implements ICreateTestsAndLayerSets.CreateLayerSet
+		''' <summary>
+		''' The parser fills the readings of the test made here: a new, saved DCP test of this
+		''' evaluation under the given name.
+		''' </summary>
+		Public Function CreateTest(TestName As String) As EngineeringModule.DCP.IAmADCPTest Implements ICreateTestsAndLayerSets.CreateTest
+			Return DCP_TestsCollection.AddNewItem(TestName, True)
+		End Function
+		Public Function CreateLayerSet(LayerSetName As String) As EngineeringModule.DCP.IAmADCPLayerSet Implements ICreateTestsAndLayerSets.CreateLayerSet
 			Throw New NotImplementedException()
 		End Function
 
@@ -183,7 +200,7 @@ Namespace DS
 
 		Public ReadOnly Property UID_DCPEvaluationID As String Implements IAmADCPLayerModelEvaluation.UID_DCPEvaluationID
 			Get
-				Return StringValue(NameOf(IAmNew.UID_Evaluation), NameOf(UID_DCPEvaluationID))
+				Return StringValue("UID_Evaluation", NameOf(UID_DCPEvaluationID))
 			End Get
 		End Property
 		Protected Overrides Sub InitializeCreateNewItemDefaultProperties()
@@ -191,7 +208,7 @@ Namespace DS
 		End Sub
 		Protected Overrides ReadOnly Property EvaluationFilterName As String
 			Get
-				Return [Enum].GetName(GetType(Evaluation_Test_Types), Evaluation_Test_Types.DCPLayerModel)
+				Return [Enum].GetName(GetType(Evaluation_Test_Types), Evaluation_Test_Types.DCPLayerSet)
 			End Get
 		End Property
 		Private mDCPLayersets As DCPLayerSets = Nothing

@@ -21,7 +21,7 @@ Namespace DS
             LayersCollection.Delete(Layer, True)
         End Sub
 
-        Public Overloads Property JoinLayersTolerance As Double
+        Public Overloads Property JoinLayersTolerance As Double Implements EngineeringModule.DCP.IAmADCPLayerSet.JoinLayersTolerance
             Get
                 Return _JoinTolerance
             End Get
@@ -72,7 +72,7 @@ Namespace DS
             Me.SYS_Dirty = True
             ' Layers are copied in their ordered sequence, so the copy keeps the source's layer
             ' order.
-            For Each layer In ls.OrderedLayers
+            For Each layer As IAmADCPLayer In ls.OrderedLayers
                 Me.LayersCollection.CopyAndAddNewItem("", layer)
             Next
         End Sub
@@ -105,9 +105,9 @@ Namespace DS
                 ' More than one test uses the list overload and exactly one uses the single-test
                 ' overload. With no tests, First throws, and the catch below logs it.
                 If DCPTests.Count > 1 Then
-                    EngineeringModule.DCP.LayerSet.RecalculateManualLayerCBRs(DCPTests.Cast(Of EngineeringModule.DCP.IAmADCPTest).ToList, DCPLayerset, pAverageID)
+                    EngineeringModule.DCP.LayerSet.RecalculateManualLayerCBRs(DCPTests.Cast(Of EngineeringModule.DCP.IAmADCPTest).ToList, CType(DCPLayerset, EngineeringModule.DCP.IAmADCPLayerSet), pAverageID)
                 Else
-                    EngineeringModule.DCP.LayerSet.RecalculateManualLayerCBRs(DCPTests.Cast(Of EngineeringModule.DCP.IAmADCPTest).First, DCPLayerset, pAverageID)
+                    EngineeringModule.DCP.LayerSet.RecalculateManualLayerCBRs(DCPTests.Cast(Of EngineeringModule.DCP.IAmADCPTest).First, CType(DCPLayerset, EngineeringModule.DCP.IAmADCPLayerSet), pAverageID)
                 End If
 
             Catch ex As Exception
@@ -122,7 +122,7 @@ Namespace DS
         Private Sub ClearSurfaceStrengths(DCPLayerset As IAmADCPLayerSet)
             ' Only surface or overlay layers whose type is in the Control CBR range category are
             ' cleared. Other layers keep their calculated values.
-            For Each mLayer In DCPLayerset.LayersCollection.Where(Function(l) (l.IsSurface Or l.IsOverlay) And l.LayerType.CBRRangeCategory = LayerTypes.CBRRangeCategory.Control)
+            For Each mLayer In DCPLayerset.LayersCollection.Where(Function(l) (l.IsSurface Or l.IsOverlay) And l.LayerType.CBRRangeCategory = LayerTypes.CBRRangeCategory.CBRNotApplicable)
                 mLayer.CBR = -1.0#
                 mLayer.BearingCapacity = -1.0#
                 mLayer.KValue = -1.0#
@@ -224,33 +224,33 @@ Namespace DS
         End Function
 
         ''' <summary>
-        ''' Checks run in a fixed order, so the last layer always becomes Subgrade, even when it is
+        ''' Checks run in a fixed order, so the last layer always becomes subgrade, even when it is
         ''' also the first layer. After that the first layer is handled, then the second layer of a
-        ''' surfaced set, and any other layer falls to DTB_Stab. Any category other than "Flexible"
+        ''' surfaced set, and any other layer falls to a stabilized base. Any category other than "Flexible"
         ''' or "Rigid" counts as unsurfaced here.
         ''' </summary>
         Protected Function GetDefaultLayerTypeUID(SurfaceCategoryUID As String, IsFirstLayer As Boolean, IsSecondLayer As Boolean, IsLastLayer As Boolean, HasSurface As Boolean) As String Implements IAmADCPLayerSet.GetDefaultLayerTypeUID
             Dim expectedLayerTypeId As String
-            Dim RigidSurfaceCategory As Boolean = SurfaceCategoryUID = "Flexible"
-            Dim FlexibleSurfaceCategory As Boolean = SurfaceCategoryUID = "Rigid"
+            Dim RigidSurfaceCategory As Boolean = SurfaceCategoryUID = "Rigid"
+            Dim FlexibleSurfaceCategory As Boolean = SurfaceCategoryUID = "Flexible"
             Dim UnsurfacedCategory As Boolean = Not RigidSurfaceCategory And Not FlexibleSurfaceCategory
             If IsLastLayer Then
-                expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.Subgrade)
+                expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.SUBG)
             ElseIf IsFirstLayer And UnsurfacedCategory Then
-                expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.NewExisting_Other)
+                expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.UNS)
             ElseIf IsFirstLayer And HasSurface Then
                 If FlexibleSurfaceCategory Then
-                    expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.AC_NewExisting)
+                    expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.AC)
                 ElseIf RigidSurfaceCategory Then
-                    expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.PC_New)
+                    expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.PCC)
                 Else
-                    expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.NewExisting_Other)
+                    expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.UNS)
                 End If
             ElseIf (IsFirstLayer And Not HasSurface) Or (IsSecondLayer And HasSurface) Then
                 'If this is a 1st layer with no surface present.
-                expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.DTB_Granular)
+                expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.BASE)
             Else
-                expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.DTB_Stab)
+                expectedLayerTypeId = LayerTypes.Id2DBUID(LayerTypes.TypeIDs.STAB)
             End If
             Return expectedLayerTypeId
         End Function
@@ -301,10 +301,10 @@ Namespace DS
 
         Public Property ACCriteria As Integer Implements IAmADCPLayerSet.ACCriteria
             Get
-                Return Me.IntegerValue(NameOf(DS.IAmADCPLayerModelEvaluation.ACCriteria), "ACCriteria")
+                Return Me.IntegerValue("ACCriteria", "ACCriteria")
             End Get
             Set(value As Integer)
-                Me.IntegerValue(NameOf(DS.IAmADCPLayerModelEvaluation.ACCriteria), "ACCriteria") = value
+                Me.IntegerValue("ACCriteria", "ACCriteria") = value
             End Set
         End Property
 
@@ -341,7 +341,7 @@ Namespace DS
             End Get
         End Property
 
-        Protected Overrides ReadOnly Property OrderedLayerMembers As IEnumerable(Of IAmADCPLayer)
+        Protected Overrides ReadOnly Property OrderedLayerMembers As IEnumerable(Of IAmADCPLayer) Implements IAmADCPLayerSet.OrderedLayers
             Get
                 ' Ordered by RelativeLayerNumber, not by depth.
                 Return LayersCollection.Members.OrderBy(Function(f) f.RelativeLayerNumber)
@@ -356,28 +356,28 @@ Namespace DS
 
         Public Property Method As String Implements IAmADCPLayerSet.Method
             Get
-                Return Me.StringValue(NameOf(IAmADCPLayerModelEvaluation.Method), "Method")
+                Return Me.StringValue("Method", "Method")
             End Get
             Set(value As String)
-                Me.StringValue(NameOf(IAmADCPLayerModelEvaluation.Method), "Method") = value
+                Me.StringValue("Method", "Method") = value
             End Set
         End Property
 
         Public Property PavementType As String Implements IAmADCPLayerSet.PavementType
             Get
-                Return Me.StringValue(NameOf(IAmADCPLayerModelEvaluation.UID_SurfaceTypeCategory), "PavementType")
+                Return Me.StringValue("UID_SurfaceTypeCategory", "PavementType")
             End Get
             Set(value As String)
-                Me.StringValue(NameOf(IAmADCPLayerModelEvaluation.UID_SurfaceTypeCategory), "PavementType") = value
+                Me.StringValue("UID_SurfaceTypeCategory", "PavementType") = value
             End Set
         End Property
 
         Public Property PavementTypeCode As Integer Implements IAmADCPLayerSet.PavementTypeCode
             Get
-                Return Me.IntegerValue(NameOf(IAmADCPLayerModelEvaluation.PavementTypeCode), "PavementTypeCode")
+                Return Me.IntegerValue("PavementTypeCode", "PavementTypeCode")
             End Get
             Set(value As Integer)
-                Me.IntegerValue(NameOf(IAmADCPLayerModelEvaluation.PavementTypeCode), "PavementTypeCode") = value
+                Me.IntegerValue("PavementTypeCode", "PavementTypeCode") = value
             End Set
         End Property
 
@@ -399,37 +399,37 @@ Namespace DS
 
         Public Property SortIndex As Integer Implements IAmADCPLayerSet.SortIndex
             Get
-                Return Me.IntegerValue(NameOf(IAmADCPLayerModelEvaluation.SortIndex), "SortIndex")
+                Return Me.IntegerValue("SortIndex", "SortIndex")
             End Get
             Set(value As Integer)
-                Me.IntegerValue(NameOf(IAmADCPLayerModelEvaluation.SortIndex), "SortIndex") = value
+                Me.IntegerValue("SortIndex", "SortIndex") = value
             End Set
         End Property
 
         Public Property Source As String Implements IAmADCPLayerSet.Source
             Get
-                Return Me.StringValue(NameOf(IAmADCPLayerModelEvaluation.Source), "Source")
+                Return Me.StringValue("Source", "Source")
             End Get
             Set(value As String)
-                Me.StringValue(NameOf(IAmADCPLayerModelEvaluation.Source), "Source") = value
+                Me.StringValue("Source", "Source") = value
             End Set
         End Property
 
         Public Property StartingDepth As Double Implements IAmADCPLayerSet.StartingDepth
             Get
-                Return Me.DoubleValue(NameOf(IAmADCPLayerModelEvaluation.StartingDepth), "StartingDepth")
+                Return Me.DoubleValue("StartingDepth", "StartingDepth")
             End Get
             Set(value As Double)
-                Me.DoubleValue(NameOf(IAmADCPLayerModelEvaluation.StartingDepth), "StartingDepth") = value
+                Me.DoubleValue("StartingDepth", "StartingDepth") = value
             End Set
         End Property
 
         Public Property UID_ACCriteriaID As String Implements IAmADCPLayerSet.UID_ACCriteriaID
             Get
-                Return Me.StringValue(NameOf(IAmADCPLayerModelEvaluation.UID_ACCriteriaID), "UID_ACCriteriaID")
+                Return Me.StringValue("UID_ACCriteriaID", "UID_ACCriteriaID")
             End Get
             Set(value As String)
-                Me.StringValue(NameOf(IAmADCPLayerModelEvaluation.UID_ACCriteriaID), "UID_ACCriteriaID") = value
+                Me.StringValue("UID_ACCriteriaID", "UID_ACCriteriaID") = value
             End Set
         End Property
 
