@@ -11,7 +11,7 @@ Public Class NDTFile
     Get
       ' The filter is the enum member's name, so renaming NDT_FWD changes which evaluations
       ' match.
-      Return Evaluation_Test_Types.NDT_FWD.ToString
+      Return Evaluation_Test_Types.NDTFWDFile.ToString
     End Get
   End Property
 
@@ -22,7 +22,7 @@ Public Class NDTFile
   Public Overrides Function ToString() As String
     Return String.Format("{0} ({1})", FileName, TestDate.ToShortDateString)
   End Function
-  Public ReadOnly Property DisplayName As String
+  Public ReadOnly Property DisplayName As String Implements IAmAnNDTFWDFile.DisplayName
     Get
       Return Me.ToString
     End Get
@@ -107,7 +107,7 @@ Public Class NDTFile
     End Set
   End Property
 
-  Public Property FileName As String
+  Public Property FileName As String Implements IAmAnNDTFWDFile.FileName, NDT_FWD_Readers.IAmAnNDTFWDFileRaw.FileName
     Get
       Return Me.StringValue("FileName", "FileName")
     End Get
@@ -123,7 +123,7 @@ Public Class NDTFile
       Me.DoubleValue("LoadPlateRadius", "LoadPlateRadius") = value
     End Set
   End Property
-  Public ReadOnly Property NDTSensors_Count As Integer
+  Public ReadOnly Property NDTSensors_Count As Integer Implements NDT_FWD_Readers.IAmAnNDTFWDFileRaw.NDTSensors_Count
     Get
       ' The sensors are copied into a new list on every read, so the cost grows with the sensor
       ' count.
@@ -192,7 +192,7 @@ Public Class NDTFile
     End Get
   End Property
 
-  Public ReadOnly Property Stations() As System.Collections.Generic.IEnumerable(Of NDT_FWD_Readers.IAmAnNDTFWDStationRaw)
+  Public ReadOnly Property Stations() As System.Collections.Generic.IEnumerable(Of NDT_FWD_Readers.IAmAnNDTFWDStationRaw) Implements NDT_FWD_Readers.IAmAnNDTFWDFileRaw.Stations
     Get
       Return Me.StationsCollection.Members
     End Get
@@ -214,7 +214,7 @@ Public Class NDTFile
     End Set
   End Property
 
-  Public Property TestDate As Date
+  Public Property TestDate As Date Implements IAmAnNDTFWDFile.TestDate, NDT_FWD_Readers.IAmAnNDTFWDFileRaw.TestDate
     Get
       Return Me.DateValue("TestDate", "TestDate")
     End Get
@@ -222,7 +222,7 @@ Public Class NDTFile
       Me.DateValue("TestDate", "TestDate") = value
     End Set
   End Property
-  Public ReadOnly Property UID_NDTFileID As String
+  Public ReadOnly Property UID_NDTFileID As String Implements NDT_FWD_Readers.IAmAnNDTFWDFileRaw.UID_NDTFileID
     Get
       Return Me.StringValue("UID_Evaluation", "UID_NDTFileID")
     End Get
@@ -256,7 +256,7 @@ Public Class NDTFile
     End Set
   End Property
 
-  Public Property uLoadPlateRadius As Double
+  Public Property uLoadPlateRadius As Double Implements IAmAnNDTFWDFile.uLoadPlateRadius, NDT_FWD_Readers.IAmAnNDTFWDFileRaw.uLoadPlateRadius
     Get
       Return Me.uInch2Millimeter("LoadPlateRadius", "uLoadPlateRadius")
     End Get
@@ -267,7 +267,7 @@ Public Class NDTFile
   ''' <summary>
   ''' The label follows the same IsEnglishUnitsUser flag that the user-unit lengths use.
   ''' </summary>
-  Public ReadOnly Property LoadPlateUnits As String
+  Public ReadOnly Property LoadPlateUnits As String Implements NDT_FWD_Readers.IAmAnNDTFWDFileRaw.LoadPlateUnits
     Get
       If Me.DataAdapter.IsEnglishUnitsUser Then
         Return "in"
@@ -301,6 +301,38 @@ Public Class NDTFile
 
 
 End Class
+''' <summary>
+''' A project's NDT/FWD files: its Evaluation rows of type NDTFWDFile, named by FileName. Each
+''' file's sensors and stations travel with it in XML.
+''' </summary>
+Public Class NDTFiles
+  Inherits Evaluations(Of NDTFile, IAmAnNDTFWDFile, IHaveNDTFWD)
+  Private Const NDTSensorsTag As String = "NDTSensors"
+  Private Const NDTStationsTag As String = "NDTStations"
+
+  Public Sub New(ByVal Owner As SMS04.ApplicationAddIns.IHaveIdentity, _
+                 ByVal DataAdapter As SMS04AddIn.ORMapping.IUpdateData)
+    MyBase.New(Owner, DataAdapter, Evaluation_Test_Types.NDTFWDFile, "FileName")
+  End Sub
+  Protected Overrides ReadOnly Property XMLChildElementTags As System.Collections.Generic.HashSet(Of String)
+    Get
+      ' Sensors come first, so the deflections read with the stations find their sensors.
+      Dim Result As System.Collections.Generic.HashSet(Of String) = MyBase.XMLChildElementTags
+      Result.Add(NDTSensorsTag)
+      Result.Add(NDTStationsTag)
+      Return Result
+    End Get
+  End Property
+  Protected Overrides ReadOnly Property XMLChildElementTagToCollectionFunction As _
+    Dictionary(Of String, Func(Of IAmAnNDTFWDFile, SMS04AddIn.ORMapping.IReadWriteXML))
+    Get
+      Dim Result As Dictionary(Of String, Func(Of IAmAnNDTFWDFile, SMS04AddIn.ORMapping.IReadWriteXML)) = MyBase.XMLChildElementTagToCollectionFunction
+      Result.Add(NDTSensorsTag, Function(memb) (DirectCast(memb, NDTFile).SensorsForReadWriteXML))
+      Result.Add(NDTStationsTag, Function(memb) (DirectCast(memb, NDTFile).StationsCollectionForReadWriteXML))
+      Return Result
+    End Get
+  End Property
+End Class
 Public Class NDTSensors
   Inherits ObjectCollectionWithOWner(Of NDTSensor, IAmAnNDTFWDSensor, IAmAnNDTFWDFile)
   Public Sub New(ByVal Owner As SMS04.ApplicationAddIns.IHaveIdentity, _
@@ -320,12 +352,12 @@ Public Class NDTSensor
   Inherits CollectionMember(Of IAmAnNDTFWDFile)
   Implements IAmAnNDTFWDSensor
 
-  Public ReadOnly Property DistanceText As String
+  Public ReadOnly Property DistanceText As String Implements NDT_FWD_Readers.IAmAnNDTFWDSensorRaw.DistanceText
     Get
       If Me.DataAdapter.IsEnglishUnitsUser Then
-        Return SMS04.Main.Measurements.Length.Symbol(SMS04.pcLengthUnits.engInch)
+        Return SMS04.Main.Measurements.Length.Symbol(SMS04.pcLengthUnits.Inch)
       Else
-        Return SMS04.Main.Measurements.Length.Symbol(SMS04.pcLengthUnits.engMillimeter)
+        Return SMS04.Main.Measurements.Length.Symbol(SMS04.pcLengthUnits.Millimeter)
       End If
     End Get
   End Property
@@ -502,7 +534,7 @@ Public Class NDTStation
   End Property
 
 
-  Public ReadOnly Property DropMembers As System.Collections.Generic.IEnumerable(Of NDT_FWD_Readers.IAmAnNDTFWDDropRaw)
+  Public ReadOnly Property DropMembers As System.Collections.Generic.IEnumerable(Of NDT_FWD_Readers.IAmAnNDTFWDDropRaw) Implements NDT_FWD_Readers.IAmAnNDTFWDStationRaw.Drops
     Get
       Return Drops.Members
     End Get
@@ -523,7 +555,7 @@ Public Class NDTStation
 
   Private mDrops As NDTDrops = Nothing
 
-  Public ReadOnly Property File As NDT_FWD_Readers.IAmAnNDTFWDFileRaw
+  Public ReadOnly Property File As NDT_FWD_Readers.IAmAnNDTFWDFileRaw Implements NDT_FWD_Readers.IAmAnNDTFWDStationRaw.File
     Get
       ' This throws InvalidCastException if the owner object is not an IAmAnNDTFWDFile.
       Return DirectCast(Me.OwnerObject, IAmAnNDTFWDFile)
@@ -556,7 +588,7 @@ Public Class NDTStation
       Me.StringValue("Longitude", "Longitude") = value
     End Set
   End Property
-  Public ReadOnly Property NDTDrops_Count As Integer
+  Public ReadOnly Property NDTDrops_Count As Integer Implements NDT_FWD_Readers.IAmAnNDTFWDStationRaw.NDTDrops_Count
     Get
       ' The drops are copied into a new list on every read.
       Return CType(Me.DropMembers, System.Collections.Generic.IEnumerable(Of NDT_FWD_Readers.IAmAnNDTFWDDropRaw)).ToList.Count

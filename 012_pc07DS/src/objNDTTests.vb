@@ -11,8 +11,8 @@ Public Class NDTDrops
     Inherits ObjectCollectionWithOWner(Of NDTDrop, IAmAnNDTFWDDrop, IAmAnNDTFWDStation)
     Public Sub New(Owner As SMS04.ApplicationAddIns.IHaveIdentity, DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, _
-                ChildElementName:="NDTDrop", childKeyPropertyName:="UID_DropID", childSortOrderPropertyName:="", _
-                ownerKey:="UID_StationID", ownerChildTableSortOrderPropertyName:="", ownerPartentKeyPropertyNameInRowEntity:="")
+                CollectionTableName:="NDTDrop", UID_FieldName:="UID_DropID", NameFieldName:="", _
+                OwnerFieldName:="UID_StationID", FilterFieldName:="", FilterFieldValue:="")
     End Sub
 
     Const DropDeflectionsTag As String = "DropDeflections"
@@ -89,37 +89,37 @@ Public Class NDTDrop
 
     Private Property DropNumber() As Integer Implements NDT_FWD_Readers.IAmAnNDTFWDDropRaw.DropNumber
         Get
-            Return Me.IntegerValue(FieldName:="DropNumber", nickname:="DropNumber")
+            Return Me.IntegerValue(WhichOne:="DropNumber", PropertyName:="DropNumber")
         End Get
         Set(value As Integer)
-            Me.IntegerValue(FieldName:="DropNumber", nickname:="DropNumber") = value
+            Me.IntegerValue(WhichOne:="DropNumber", PropertyName:="DropNumber") = value
         End Set
     End Property
 
     Private Property LoadValue() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDDropRaw.LoadValue
         Get
-            Return Me.DoubleValue(FieldName:="LoadValue", nickname:="LoadValue")
+            Return Me.DoubleValue(WhichOne:="LoadValue", PropertyName:="LoadValue")
         End Get
         Set(value As Double)
-            Me.DoubleValue(FieldName:="LoadValue", nickname:="LoadValue") = value
+            Me.DoubleValue(WhichOne:="LoadValue", PropertyName:="LoadValue") = value
         End Set
     End Property
 
     Private Property Owner() As String Implements SMS04.ApplicationAddIns.IHaveAnOwner.Owner
         Get
-            Return Me.StringValue(FieldName:="UID_StationID", Nickname:="OwnerUID")
+            Return Me.StringValue(WhichOne:="UID_StationID", PropertyName:="OwnerUID")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="UID_StationID", Nickname:="OwnerUID") = value
+            Me.StringValue(WhichOne:="UID_StationID", PropertyName:="OwnerUID") = value
         End Set
     End Property
 
     Private Property RepresentativeBasin() As Boolean Implements NDT_FWD_Readers.IAmAnNDTFWDDropRaw.RepresentativeBasin
         Get
-            Return Me.BooleanValue(FieldName:="RepresentativeBasin", nickname:="RepresentativeBasin")
+            Return Me.BooleanValue(WhichOne:="RepresentativeBasin", PropertyName:="RepresentativeBasin")
         End Get
         Set(value As Boolean)
-            Me.BooleanValue(FieldName:="RepresentativeBasin", nickname:="RepresentativeBasin") = value
+            Me.BooleanValue(WhichOne:="RepresentativeBasin", PropertyName:="RepresentativeBasin") = value
         End Set
     End Property
 
@@ -131,10 +131,10 @@ Public Class NDTDrop
 
     Private Property UID_DropID() As String Implements NDT_FWD_Readers.IAmAnNDTFWDDropRaw.UID_DropID
         Get
-            Return Me.StringValue(FieldName:="UID_DropID", Nickname:="UID_DropID")
+            Return Me.StringValue(WhichOne:="UID_DropID", PropertyName:="UID_DropID")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="UID_DropID", Nickname:="UID_DropID") = value
+            Me.StringValue(WhichOne:="UID_DropID", PropertyName:="UID_DropID") = value
         End Set
     End Property
     ''' <summary>
@@ -155,30 +155,30 @@ Public Class NDTDrop
     ''' </summary>
     Private Property uLoadValue() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDDropRaw.uLoadValue
         Get
-            Return Me.uPoundForce2KiloNewton(FieldName:="LoadValue", nickname:="uLoadValue")
+            Return Me.uPoundForce2KiloNewton(WhichOne:="LoadValue", PropertyName:="uLoadValue")
         End Get
         Set(value As Double)
-            Me.uPoundForce2KiloNewton(FieldName:="LoadValue", nickname:="uLoadValue") = value
+            Me.uPoundForce2KiloNewton(WhichOne:="LoadValue", PropertyName:="uLoadValue") = value
         End Set
     End Property
 
     Public Property engLoadValue() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDDropRaw.engLoadValue
         Get
-            Return Me.engPoundForce2KiloNewton(FieldName:="LoadValue", nickname:="engLoadValue")
+            Return Me.engPoundForce2KiloNewton(WhichOne:="LoadValue", PropertyName:="engLoadValue")
         End Get
         Set(value As Double)
-            Me.engPoundForce2KiloNewton(FieldName:="LoadValue", nickname:="engLoadValue") = value
+            Me.engPoundForce2KiloNewton(WhichOne:="LoadValue", PropertyName:="engLoadValue") = value
         End Set
     End Property
 
 
-    Public ReadOnly Property engEstimatedSubgradeModulus() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDDropRaw.engEstimatedSubgradeModulus
+    Public ReadOnly Property engEstimatedSubgradeModulus() As Double Implements IAmAnNDTFWDDrop.engEstimatedSubgradeModulus
         Get
             Return EstimatedSubgradeModulusEngCalculation()
         End Get
     End Property
 
-    Public ReadOnly Property uEstimatedSubgradeModulus() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDDropRaw.uEstimatedSubgradeModulus
+    Public ReadOnly Property uEstimatedSubgradeModulus() As Double Implements IAmAnNDTFWDDrop.uEstimatedSubgradeModulus
         Get
             Dim result As Double
             ' CType throws InvalidCastException if the data adapter does not implement
@@ -192,12 +192,12 @@ Public Class NDTDrop
         End Get
     End Property
 
-    Public ReadOnly Property EstimatedSubgradeModulus() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDDropRaw.EstimatedSubgradeModulus
+    Public ReadOnly Property EstimatedSubgradeModulus() As Double Implements IAmAnNDTFWDDrop.EstimatedSubgradeModulus
         Get
             Dim resultEng As Double = EstimatedSubgradeModulusEngCalculation()
             Dim result As Double
             ' The engineering calculation is treated as psi here. A 0 result converts to 0 kPa.
-            result = SMS04AddIn.ORMapping.Units.Measurements.Pressure.Convert(SMS04.pcPressureUnits.PoundsPerSquareInch, SMS04.pcPressureUnits.kiloPascal, resultEng)
+            result = SMS04AddIn.ORMapping.Units.Measurements.Pressure.Convert(SMS04.pcPressureUnits.PoundForcePerSquareInch, SMS04.pcPressureUnits.KiloPascal, resultEng)
             Return result
         End Get
     End Property
@@ -240,8 +240,8 @@ Public Class NDTDropDeflections
     Inherits ObjectCollectionWithOWner(Of NDTDropDeflection, IAmAnNDTFWDDropDeflection, IAmAnNDTFWDDrop)
     Public Sub New(Owner As SMS04.ApplicationAddIns.IHaveIdentity, DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, _
-                ChildElementName:="NDTDropDeflection", childKeyPropertyName:="UID_DeflectionID", childSortOrderPropertyName:="", _
-                ownerKey:="UID_DeflectionDropID", ownerChildTableSortOrderPropertyName:="", ownerPartentKeyPropertyNameInRowEntity:="")
+                CollectionTableName:="NDTDropDeflection", UID_FieldName:="UID_DeflectionID", NameFieldName:="", _
+                OwnerFieldName:="UID_DeflectionDropID", FilterFieldName:="", FilterFieldValue:="")
     End Sub
 
 End Class
@@ -265,18 +265,18 @@ Public Class NDTDropDeflection
     End Property
     Private Property DeflNumber() As Integer Implements NDT_FWD_Readers.IAmAnNDTFWDDropDeflectionRaw.DeflNumber
         Get
-            Return Me.IntegerValue(FieldName:="DeflNumber", nickname:="DeflNumber")
+            Return Me.IntegerValue(WhichOne:="DeflNumber", PropertyName:="DeflNumber")
         End Get
         Set(value As Integer)
-            Me.IntegerValue(FieldName:="DeflNumber", nickname:="DeflNumber") = value
+            Me.IntegerValue(WhichOne:="DeflNumber", PropertyName:="DeflNumber") = value
         End Set
     End Property
     Private Property DeflValue() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDDropDeflectionRaw.DeflValue
         Get
-            Return Me.DoubleValue(FieldName:="DeflValue", nickname:="DeflValue")
+            Return Me.DoubleValue(WhichOne:="DeflValue", PropertyName:="DeflValue")
         End Get
         Set(value As Double)
-            Me.DoubleValue(FieldName:="DeflValue", nickname:="DeflValue") = value
+            Me.DoubleValue(WhichOne:="DeflValue", PropertyName:="DeflValue") = value
         End Set
     End Property
 
@@ -286,27 +286,27 @@ Public Class NDTDropDeflection
     ''' </summary>
     Private Property engDeflValue() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDDropDeflectionRaw.engDeflValue
         Get
-            Return Me.engMil2Micrometer(FieldName:="DeflValue", nickname:="engDeflValue")
+            Return Me.engMil2Micrometer(WhichOne:="DeflValue", PropertyName:="engDeflValue")
         End Get
         Set(value As Double)
-            Me.engMil2Micrometer(FieldName:="DeflValue", nickname:="engDeflValue") = value
+            Me.engMil2Micrometer(WhichOne:="DeflValue", PropertyName:="engDeflValue") = value
         End Set
     End Property
     Private Property Owner() As String Implements SMS04.ApplicationAddIns.IHaveAnOwner.Owner
         Get
-            Return Me.StringValue(FieldName:="UID_DeflectionDropID", Nickname:="OwnerUID")
+            Return Me.StringValue(WhichOne:="UID_DeflectionDropID", PropertyName:="OwnerUID")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="UID_DeflectionDropID", Nickname:="OwnerUID") = value
+            Me.StringValue(WhichOne:="UID_DeflectionDropID", PropertyName:="OwnerUID") = value
         End Set
     End Property
 
     Private Property uDeflValue() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDDropDeflectionRaw.uDeflValue
         Get
-            Return Me.uMil2Micrometer(FieldName:="DeflValue", nickname:="uDeflValue")
+            Return Me.uMil2Micrometer(WhichOne:="DeflValue", PropertyName:="uDeflValue")
         End Get
         Set(value As Double)
-            Me.uMil2Micrometer(FieldName:="DeflValue", nickname:="uDeflValue") = value
+            Me.uMil2Micrometer(WhichOne:="DeflValue", PropertyName:="uDeflValue") = value
         End Set
     End Property
 
@@ -325,20 +325,20 @@ Public Class NDTDropDeflection
 
     Private Property UID_DeflectionID() As String Implements NDT_FWD_Readers.IAmAnNDTFWDDropDeflectionRaw.UID_DeflectionID
         Get
-            Return Me.StringValue(FieldName:="UID_DeflectionID", Nickname:="UID_DeflectionID")
+            Return Me.StringValue(WhichOne:="UID_DeflectionID", PropertyName:="UID_DeflectionID")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="UID_DeflectionID", Nickname:="UID_DeflectionID") = value
+            Me.StringValue(WhichOne:="UID_DeflectionID", PropertyName:="UID_DeflectionID") = value
         End Set
     End Property
 
 
     Private Property UID_DeflectionSensorID() As String Implements NDT_FWD_Readers.IAmAnNDTFWDDropDeflectionRaw.UID_DeflectionSensorID
         Get
-            Return Me.StringValue(FieldName:="UID_DeflectionSensorID", Nickname:="UID_DeflectionSensorID")
+            Return Me.StringValue(WhichOne:="UID_DeflectionSensorID", PropertyName:="UID_DeflectionSensorID")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="UID_DeflectionSensorID", Nickname:="UID_DeflectionSensorID") = value
+            Me.StringValue(WhichOne:="UID_DeflectionSensorID", PropertyName:="UID_DeflectionSensorID") = value
         End Set
     End Property
 
@@ -350,7 +350,7 @@ End Class
 Public Class NDTTests
     Inherits Evaluations(Of NDTTest, IAmAnNDTFWDTest, IHaveNDTFWD)
     Public Sub New(Owner As SMS04.ApplicationAddIns.IHaveIdentity, DataAdapter As IUpdateData)
-        MyBase.New(Owner, DataAdapter, evaluationTestType:=Evaluation_Test_Types.NDT_FWD_Data_Evaluation, nameField:="TestName")
+        MyBase.New(Owner, DataAdapter, TestType:=Evaluation_Test_Types.NDTFWDTest, NameFieldName:="TestName")
     End Sub
 
     ''' <summary>
@@ -362,7 +362,7 @@ Public Class NDTTests
 
         ' One FDR can have only one NDTTest assigned to it
         Const group As String = "NDT File Assignment"
-        Dim obj As IAmAnNDTFWDTest = Me.MemberWithMatchingEvaluationTypeAndFDRUID(entityRow, Evaluation_Test_Types.NDT_FWD_Data_Evaluation)
+        Dim obj As IAmAnNDTFWDTest = Me.MemberWithMatchingEvaluationTypeAndFDRUID(entityRow, Evaluation_Test_Types.NDTFWDTest)
         If obj IsNot Nothing Then
             Dim fdr As CymeFenFeatureDataRecord = CType(obj, IHaveAnFDR).FDR
             If fdr Is Nothing Then
@@ -432,7 +432,7 @@ Public Class NDTTest
 
     Protected Overrides ReadOnly Property EvaluationFilterName() As String
         Get
-            Return Evaluation_Test_Types.NDT_FWD_Data_Evaluation.ToString()
+            Return Evaluation_Test_Types.NDTFWDTest.ToString()
         End Get
     End Property
 
@@ -441,11 +441,11 @@ Public Class NDTTest
         Return Me.TestName
     End Function
 
-    Public Sub Save()
+    Public Sub Save() Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.Save
         Me.SaveChanges()
     End Sub
 
-    Public Function hasLEEP_NDTFWD() As Boolean
+    Public Function hasLEEP_NDTFWD() As Boolean Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.hasLEEP_NDTFWD
 
         ' The inner joins mean a test counts only if at least one of its test stations points at
         ' an existing NDTStation row.
@@ -475,7 +475,7 @@ Public Class NDTTest
 
     End Function
 
-    Public Function Station(UID_TestStationStationID As String) As NDT_FWD_Readers.IAmAnNDTFWDStationRaw
+    Public Function Station(UID_TestStationStationID As String) As NDT_FWD_Readers.IAmAnNDTFWDStationRaw Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.Station
 
         ' Files are searched in order and the first file holding the station wins. Nothing is
         ' returned if none does.
@@ -488,10 +488,10 @@ Public Class NDTTest
 
     Private Property Comments() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.Comments
         Get
-            Return Me.StringValue(FieldName:="Comments", Nickname:="Comments")
+            Return Me.StringValue(WhichOne:="Comments", PropertyName:="Comments")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="Comments", Nickname:="Comments") = value
+            Me.StringValue(WhichOne:="Comments", PropertyName:="Comments") = value
         End Set
     End Property
     Private ReadOnly Property NDTStations() As IEnumerable(Of NDT_FWD_Readers.IAmAnNDTFWDStationRaw) Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.NDTStations
@@ -534,37 +534,37 @@ Public Class NDTTest
     ''' </summary>
     Private Property Owner() As String Implements SMS04.ApplicationAddIns.IHaveAnOwner.Owner
         Get
-            Return Me.StringValue(FieldName:="UID_EvaluationProject", Nickname:="OwnerString")
+            Return Me.StringValue(WhichOne:="UID_EvaluationProject", PropertyName:="OwnerString")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="UID_EvaluationProject", Nickname:="OwnerString") = value
+            Me.StringValue(WhichOne:="UID_EvaluationProject", PropertyName:="OwnerString") = value
         End Set
     End Property
 
     Private Property SoftwareVersion() As Double Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.SoftwareVersion
         Get
-            Return Me.DoubleValue(FieldName:="SoftwareVersion", nickname:="SoftwareVersion")
+            Return Me.DoubleValue(WhichOne:="SoftwareVersion", PropertyName:="SoftwareVersion")
         End Get
         Set(value As Double)
-            Me.DoubleValue(FieldName:="SoftwareVersion", nickname:="SoftwareVersion") = value
+            Me.DoubleValue(WhichOne:="SoftwareVersion", PropertyName:="SoftwareVersion") = value
         End Set
     End Property
 
     Private Property TestDate() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.TestDate
         Get
-            Return Me.StringValue(FieldName:="TestDate", nickname:="TestDate")
+            Return Me.StringValue(WhichOne:="TestDate", PropertyName:="TestDate")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="TestDate", nickname:="TestDate") = value
+            Me.StringValue(WhichOne:="TestDate", PropertyName:="TestDate") = value
         End Set
     End Property
 
-    Private Property TestName() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.TestName
+    Private Property TestName() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.TestName, IAmAnNDTFWDTest.TestName
         Get
-            Return Me.StringValue(FieldName:="TestName", nickname:="TestName")
+            Return Me.StringValue(WhichOne:="TestName", PropertyName:="TestName")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="TestName", nickname:="TestName") = value
+            Me.StringValue(WhichOne:="TestName", PropertyName:="TestName") = value
         End Set
     End Property
 
@@ -600,19 +600,19 @@ Public Class NDTTest
 
     Private Property TestType() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.TestType
         Get
-            Return Me.StringValue(FieldName:="TestType", nickname:="TestType")
+            Return Me.StringValue(WhichOne:="TestType", PropertyName:="TestType")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="TestType", nickname:="TestType") = value
+            Me.StringValue(WhichOne:="TestType", PropertyName:="TestType") = value
         End Set
     End Property
 
     Private Property UID_NDTTestFDRUniqueID() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.UID_NDTTestFDRUniqueID
         Get
-            Return Me.StringValue(FieldName:="UID_EvaluationFDR", Nickname:="UID_NDTTestFDRUniqueID")
+            Return Me.StringValue(WhichOne:="UID_EvaluationFDR", PropertyName:="UID_NDTTestFDRUniqueID")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="UID_EvaluationFDR", Nickname:="UID_NDTTestFDRUniqueID") = value
+            Me.StringValue(WhichOne:="UID_EvaluationFDR", PropertyName:="UID_NDTTestFDRUniqueID") = value
         End Set
     End Property
 
@@ -637,19 +637,19 @@ Public Class NDTTest
 
     Private Property UID_NDTTestID() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.UID_NDTTestID
         Get
-            Return Me.StringValue(FieldName:="UID_Evaluation", Nickname:="UID_NDTTestID")
+            Return Me.StringValue(WhichOne:="UID_Evaluation", PropertyName:="UID_NDTTestID")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="UID_Evaluation", Nickname:="UID_NDTTestID") = value
+            Me.StringValue(WhichOne:="UID_Evaluation", PropertyName:="UID_NDTTestID") = value
         End Set
     End Property
 
     Private Property UID_NDTTestProjectUID() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.UID_NDTTestProjectUID
         Get
-            Return Me.StringValue(FieldName:="UID_EvaluationProject", Nickname:="UID_NDTTestProjectUID")
+            Return Me.StringValue(WhichOne:="UID_EvaluationProject", PropertyName:="UID_NDTTestProjectUID")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="UID_EvaluationProject", Nickname:="UID_NDTTestProjectUID") = value
+            Me.StringValue(WhichOne:="UID_EvaluationProject", PropertyName:="UID_NDTTestProjectUID") = value
         End Set
     End Property
 
@@ -658,10 +658,10 @@ Public Class NDTTest
     ''' </summary>
     Private Property HiddenStationsDrops() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.HiddenStationsDrops
         Get
-            Return Me.StringValue(FieldName:="HiddenDrops", Nickname:="HiddenStationsDrops")
+            Return Me.StringValue(WhichOne:="HiddenDrops", PropertyName:="HiddenStationsDrops")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="HiddenDrops", Nickname:="HiddenStationsDrops") = value
+            Me.StringValue(WhichOne:="HiddenDrops", PropertyName:="HiddenStationsDrops") = value
             ' The field must be set before saving, or the old value would be written.
             Me.SaveChanges()
         End Set
@@ -669,10 +669,10 @@ Public Class NDTTest
 
     Private Property XMLtabularData() As String Implements NDT_FWD_Readers.IAmAnNDTFWDTestRaw.XMLtabularData
         Get
-            Return Me.StringValue(FieldName:="XMLtabularData", Nickname:="XMLtabularData")
+            Return Me.StringValue(WhichOne:="XMLtabularData", PropertyName:="XMLtabularData")
         End Get
         Set(value As String)
-            Me.StringValue(FieldName:="XMLtabularData", Nickname:="XMLtabularData") = value
+            Me.StringValue(WhichOne:="XMLtabularData", PropertyName:="XMLtabularData") = value
         End Set
     End Property
 
@@ -684,8 +684,8 @@ Public Class NDTTestStations
     Inherits ObjectCollectionWithOWner(Of NDTTestStation, IAmAnNDTFWDTestStation, IAmAnNDTFWDTest)
     Public Sub New(Owner As SMS04.ApplicationAddIns.IHaveIdentity, DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, _
-                ChildElementName:="NDTTestStation", childKeyPropertyName:="UID_TestStationID", childSortOrderPropertyName:="", _
-                ownerKey:="UID_TestStationTestID", ownerChildTableSortOrderPropertyName:="", ownerPartentKeyPropertyNameInRowEntity:="")
+                CollectionTableName:="NDTTestStation", UID_FieldName:="UID_TestStationID", NameFieldName:="", _
+                OwnerFieldName:="UID_TestStationTestID", FilterFieldName:="", FilterFieldValue:="")
     End Sub
 
     Protected Overrides ReadOnly Property XMLDeleteMembersNotRead() As Boolean

@@ -1,9 +1,9 @@
-Imports landera.ORMappingLight
+Imports pc07.ORMappingLight
 Imports SMS04.ApplicationAddIns
 Imports SMS04AddIn.ORMapping
 Imports pcToolsCore
 
-Namespace landera.DS
+Namespace pc07.DS
 Public Class DesignLayers
     Inherits Layers(Of DesignLayer, CymeFenDesignLayer, CymeFenDesignLayerset)
     

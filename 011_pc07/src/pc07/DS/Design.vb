@@ -27,7 +27,7 @@ Public Class Design
         ' category is set through it.
         UID_EvaluationFDR = Owner.FDRNew.UniqueID
         ' UpdateWanderWidth reads this use category, so this line must come first.
-        FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Undefined
+        FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN
 
         ' Without owner drainage data, the storm index keeps whatever the record already holds.
         If Not Owner.Drainage Is Nothing Then
@@ -44,14 +44,14 @@ Public Class Design
         PermeabilityOfDrainageMaterial = 0
     End Sub
 
-    Public ReadOnly Property TrafficAreaName() As String
+    Public ReadOnly Property TrafficAreaName() As String Implements IHaveDesignPropertyNames.TrafficAreaName
         Get
             ' The FDR must implement IHaveTrafficArea, or the cast throws InvalidCastException.
             Return CType(FDR, IHaveTrafficArea).TrafficArea.Name
         End Get
     End Property
 
-    Public ReadOnly Property DesignTypeName() As String
+    Public ReadOnly Property DesignTypeName() As String Implements IHaveDesignPropertyNames.DesignTypeName
         Get
             Return FDR.SYS_FDRUseCategory.ToString
         End Get
@@ -65,23 +65,23 @@ Public Class Design
         End Get
     End Property
 
-    Public ReadOnly Property EvidenceOfFrost() As Boolean
+    Public ReadOnly Property EvidenceOfFrost() As Boolean Implements CymeFenDesign.EvidenceOfFrost
         Get
             Return Owner.EvidenceOfFrost
         End Get
     End Property
 
-    Public ReadOnly Property AccountForDrainage As Boolean
+    Public ReadOnly Property AccountForDrainage As Boolean Implements CymeFenDesign.AccountForDrainage
         Get
             Return Owner.AccountForDrainage
         End Get
     End Property
 
-    Public Function TrafficPatternForLayerSet(ByVal UID As String) As CymeFenTrafficPattern
+    Public Function TrafficPatternForLayerSet(ByVal UID As String) As CymeFenTrafficPattern Implements CymeFenDesign.TrafficPatternForLayerSet
         Return Owner.Traffic.PatternsCollection.Item(UID)
     End Function
 
-    Public Overloads Sub UpdateWanderWidth(ByVal UID_TrafficArea As String)
+    Public Overloads Sub UpdateWanderWidth(ByVal UID_TrafficArea As String) Implements CymeFenDesign.UpdateWanderWidth
         UpdateWanderWidth(Me, UID_TrafficArea)
     End Sub
 
@@ -134,7 +134,7 @@ Public Class Design
         End Get
     End Property
 
-    Public Property SYS_AirfieldDesignType() As String
+    Public Property SYS_AirfieldDesignType() As String Implements CymeFenDesign.SYS_AirfieldDesignType
         Get
             Return MyBase.StringValue("SYS_AirfieldDesignType", "SYS_AirfieldDesignType")
         End Get
@@ -144,7 +144,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property UID_DSGNSSVUniqueID() As String
+    Public Property UID_DSGNSSVUniqueID() As String Implements CymeFenDesign.UID_DSGNSSVUniqueID
         Get
             Return MyBase.StringValue("UID_DSGNSSVUniqueID", "UID_DSGNSSVUniqueID")
         End Get
@@ -160,7 +160,7 @@ Public Class Design
         End Get
     End Property
 
-    Public Property UID_DesignOverlayType() As String
+    Public Property UID_DesignOverlayType() As String Implements CymeFenDesign.UID_DesignOverlayType
         Get
             Return MyBase.StringValue("UID_DesignOverlayType", "UID_DesignOverlayType")
         End Get
@@ -170,7 +170,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property Name() As String
+    Public Property Name() As String Implements CymeFenDesign.Name
         Get
             Return MyBase.StringValue("Name", "Name")
         End Get
@@ -181,7 +181,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property Information() As String
+    Public Property Information() As String Implements CymeFenDesign.Information
         Get
             Return MyBase.StringValue("Information", "Information")
         End Get
@@ -190,7 +190,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property EffectiveK() As Double
+    Public Property EffectiveK() As Double Implements CymeFenDesign.EffectiveK
         Get
             Return MyBase.DoubleValue("EffectiveK", "EffectiveK")
         End Get
@@ -198,7 +198,7 @@ Public Class Design
             MyBase.DoubleValue("EffectiveK", "EffectiveK") = Value
         End Set
     End Property
-    Public Property engEffectiveK() As Double
+    Public Property engEffectiveK() As Double Implements CymeFenDesign.engEffectiveK
         Get
             Return MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("EffectiveK", "engEffectiveK")
         End Get
@@ -210,7 +210,7 @@ Public Class Design
     ''' English users see whole units, metric users two decimals. The setter stores the value as
     ''' entered, unrounded.
     ''' </summary>
-    Public Property uEffectiveK() As Double
+    Public Property uEffectiveK() As Double Implements CymeFenDesign.uEffectiveK
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engEffectiveK, 0)
@@ -227,7 +227,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property FrostEffectiveK() As Double
+    Public Property FrostEffectiveK() As Double Implements CymeFenDesign.FrostEffectiveK
         Get
             Return MyBase.DoubleValue("FrostEffectiveK", "FrostEffectiveK")
         End Get
@@ -235,7 +235,7 @@ Public Class Design
             MyBase.DoubleValue("FrostEffectiveK", "FrostEffectiveK") = Value
         End Set
     End Property
-    Public Property engFrostEffectiveK() As Double
+    Public Property engFrostEffectiveK() As Double Implements CymeFenDesign.engFrostEffectiveK
         Get
             Return MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("FrostEffectiveK", "engFrostEffectiveK")
         End Get
@@ -243,7 +243,7 @@ Public Class Design
             MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("FrostEffectiveK", "engFrostEffectiveK") = Value
         End Set
     End Property
-    Public Property uFrostEffectiveK() As Double
+    Public Property uFrostEffectiveK() As Double Implements CymeFenDesign.uFrostEffectiveK
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engFrostEffectiveK, 0)
@@ -260,7 +260,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property ReducedSubgradeEffectiveK() As Double
+    Public Property ReducedSubgradeEffectiveK() As Double Implements CymeFenDesign.ReducedSubgradeEffectiveK
         Get
             Return MyBase.DoubleValue("ReducedSubgradeEffectiveK", "ReducedSubgradeEffectiveK")
         End Get
@@ -268,7 +268,7 @@ Public Class Design
             MyBase.DoubleValue("ReducedSubgradeEffectiveK", "ReducedSubgradeEffectiveK") = Value
         End Set
     End Property
-    Public Property engReducedSubgradeEffectiveK() As Double
+    Public Property engReducedSubgradeEffectiveK() As Double Implements CymeFenDesign.engReducedSubgradeEffectiveK
         Get
             Return MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("ReducedSubgradeEffectiveK", "engReducedSubgradeEffectiveK")
         End Get
@@ -276,7 +276,7 @@ Public Class Design
             MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("ReducedSubgradeEffectiveK", "engReducedSubgradeEffectiveK") = Value
         End Set
     End Property
-    Public Property uReducedSubgradeEffectiveK() As Double
+    Public Property uReducedSubgradeEffectiveK() As Double Implements CymeFenDesign.uReducedSubgradeEffectiveK
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engReducedSubgradeEffectiveK, 0)
@@ -293,7 +293,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property DesignStormIndex() As Double
+    Public Property DesignStormIndex() As Double Implements CymeFenDesign.DesignStormIndex
         Get
             Return MyBase.DoubleValue("DesignStormIndex", "DesignStormIndex")
         End Get
@@ -302,19 +302,19 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engDesignStormIndex() As Double
+    Public Property engDesignStormIndex() As Double Implements CymeFenDesign.engDesignStormIndex
         Get
             ' Stored in millimeters and shown in inches, at 25.4 mm per inch.
-            Return Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsMillimeter, pcLengthUnits.pcLengthUnitsInch, DesignStormIndex)
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, DesignStormIndex)
         End Get
         Set(ByVal Value As Double)
-            DesignStormIndex = Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsInch, pcLengthUnits.pcLengthUnitsMillimeter, Value)
+            DesignStormIndex = Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, Value)
         End Set
     End Property
     ''' <summary>
     ''' English users see inches to two decimals, metric users whole millimeters.
     ''' </summary>
-    Public Property uDesignStormIndex() As Double
+    Public Property uDesignStormIndex() As Double Implements CymeFenDesign.uDesignStormIndex
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engDesignStormIndex, 2)
@@ -333,10 +333,10 @@ Public Class Design
     ''' <summary>
     ''' The lower bound is 1 mm, shown to English users as about 0.039 in.
     ''' </summary>
-    Public ReadOnly Property uDesignStormIndexMinimum() As Double
+    Public ReadOnly Property uDesignStormIndexMinimum() As Double Implements CymeFenDesign.uDesignStormIndexMinimum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
-                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsMillimeter, pcLengthUnits.pcLengthUnitsInch, 1)
+                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, 1)
             Else
                 Return 1
             End If
@@ -345,18 +345,18 @@ Public Class Design
     ''' <summary>
     ''' The upper bound is 3000 mm, about 118.11 in for English users.
     ''' </summary>
-    Public ReadOnly Property uDesignStormIndexMaximum() As Double
+    Public ReadOnly Property uDesignStormIndexMaximum() As Double Implements CymeFenDesign.uDesignStormIndexMaximum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Dim MaximumCoverSoilPercentM As Double = 3000
-                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsMillimeter, pcLengthUnits.pcLengthUnitsInch, MaximumCoverSoilPercentM)
+                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, MaximumCoverSoilPercentM)
             Else
                 Return 3000
             End If
         End Get
     End Property
 
-    Public Property LengthOfDrainagePath() As Double
+    Public Property LengthOfDrainagePath() As Double Implements CymeFenDesign.LengthOfDrainagePath
         Get
             Return MyBase.DoubleValue("LengthOfDrainagePath", "LengthOfDrainagePath")
         End Get
@@ -365,7 +365,7 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engLengthOfDrainagePath() As Double
+    Public Property engLengthOfDrainagePath() As Double Implements CymeFenDesign.engLengthOfDrainagePath
         Get
             Return MyBase.engLength("LengthOfDrainagePath")
         End Get
@@ -373,7 +373,7 @@ Public Class Design
             MyBase.engLength("LengthOfDrainagePath") = Value
         End Set
     End Property
-    Public Property uLengthOfDrainagePath() As Double
+    Public Property uLengthOfDrainagePath() As Double Implements CymeFenDesign.uLengthOfDrainagePath
         Get
             Return MyBase.uLength("LengthOfDrainagePath")
         End Get
@@ -384,26 +384,26 @@ Public Class Design
     ''' <summary>
     ''' The bounds are defined in feet. Metric users get 5 ft as 1.524 m and 1500 ft as 457.2 m.
     ''' </summary>
-    Public ReadOnly Property uLengthOfDrainagePathMinimum() As Double
+    Public ReadOnly Property uLengthOfDrainagePathMinimum() As Double Implements CymeFenDesign.uLengthOfDrainagePathMinimum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 5
             Else
-                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsFeet, pcLengthUnits.pcLengthUnitsMeter, 5)
+                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, 5)
             End If
         End Get
     End Property
-    Public ReadOnly Property uLengthOfDrainagePathMaximum() As Double
+    Public ReadOnly Property uLengthOfDrainagePathMaximum() As Double Implements CymeFenDesign.uLengthOfDrainagePathMaximum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 1500
             Else
-                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsFeet, pcLengthUnits.pcLengthUnitsMeter, 1500)
+                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, 1500)
             End If
         End Get
     End Property
 
-    Public Property LengthofTransverseSlope() As Double
+    Public Property LengthofTransverseSlope() As Double Implements CymeFenDesign.LengthofTransverseSlope
         Get
             Return MyBase.DoubleValue("LengthofTransverseSlope", "LengthofTransverseSlope")
         End Get
@@ -415,20 +415,20 @@ Public Class Design
     ''' <summary>
     ''' Stored in meters and shown in feet.
     ''' </summary>
-    Public Property engLengthofTransverseSlope() As Double
+    Public Property engLengthofTransverseSlope() As Double Implements CymeFenDesign.engLengthofTransverseSlope
         Get
-            Return Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsMeter, pcLengthUnits.pcLengthUnitsFeet, LengthofTransverseSlope)
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Foot, LengthofTransverseSlope)
         End Get
         Set(ByVal Value As Double)
             ' This writes the stored value directly rather than through LengthofTransverseSlope,
             ' so this path does not mark layer sets dirty.
-            MyBase.DoubleValue("LengthofTransverseSlope", "engLengthofTransverseSlope") = Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsFeet, pcLengthUnits.pcLengthUnitsMeter, Value)
+            MyBase.DoubleValue("LengthofTransverseSlope", "engLengthofTransverseSlope") = Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, Value)
         End Set
     End Property
     ''' <summary>
     ''' The English value is not rounded; the metric value is rounded to one decimal.
     ''' </summary>
-    Public Property uLengthofTransverseSlope() As Double
+    Public Property uLengthofTransverseSlope() As Double Implements CymeFenDesign.uLengthofTransverseSlope
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return engLengthofTransverseSlope
@@ -447,26 +447,26 @@ Public Class Design
     ''' <summary>
     ''' The bounds are 5 to 1000 ft, or 1.524 to 304.8 m for metric users.
     ''' </summary>
-    Public ReadOnly Property uLengthOfTransverseSlopeMinimum() As Double
+    Public ReadOnly Property uLengthOfTransverseSlopeMinimum() As Double Implements CymeFenDesign.uLengthOfTransverseSlopeMinimum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 5
             Else
-                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsFeet, pcLengthUnits.pcLengthUnitsMeter, 5)
+                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, 5)
             End If
         End Get
     End Property
-    Public ReadOnly Property uLengthOfTransverseSlopeMaximum() As Double
+    Public ReadOnly Property uLengthOfTransverseSlopeMaximum() As Double Implements CymeFenDesign.uLengthOfTransverseSlopeMaximum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 1000
             Else
-                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsFeet, pcLengthUnits.pcLengthUnitsMeter, 1000)
+                Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, 1000)
             End If
         End Get
     End Property
 
-    Public Property DrainageLayerThickness() As Double
+    Public Property DrainageLayerThickness() As Double Implements CymeFenDesign.DrainageLayerThickness
         Get
             Return MyBase.DoubleValue("DrainageLayerThickness", "DrainageLayerThickness")
         End Get
@@ -478,18 +478,18 @@ Public Class Design
     ''' <summary>
     ''' Stored in millimeters; inches are derived at 25.4 mm per inch.
     ''' </summary>
-    Public Property engDrainageLayerThickness() As Double
+    Public Property engDrainageLayerThickness() As Double Implements CymeFenDesign.engDrainageLayerThickness
         Get
-            Return Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsMillimeter, pcLengthUnits.pcLengthUnitsInch, DrainageLayerThickness)
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, DrainageLayerThickness)
         End Get
         Set(ByVal Value As Double)
-            DrainageLayerThickness = Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsInch, pcLengthUnits.pcLengthUnitsMillimeter, Value)
+            DrainageLayerThickness = Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, Value)
         End Set
     End Property
     ''' <summary>
     ''' English users see two decimals, metric users whole millimeters.
     ''' </summary>
-    Public Property uDrainageLayerThickness() As Double
+    Public Property uDrainageLayerThickness() As Double Implements CymeFenDesign.uDrainageLayerThickness
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engDrainageLayerThickness, 2)
@@ -510,16 +510,16 @@ Public Class Design
     ''' The calculated thickness uses the same millimeter storage and inch view as the entered
     ''' thickness.
     ''' </summary>
-    Public Property engDrainageCalculatedLayerThickness() As Double
+    Public Property engDrainageCalculatedLayerThickness() As Double Implements CymeFenDesign.engDrainageCalculatedLayerThickness
         Get
-            Return Main.Measurements().Length.Convert(pcLengthUnits.pcLengthUnitsMillimeter, pcLengthUnits.pcLengthUnitsInch, DrainageCalculatedLayerThickness)
+            Return Main.Measurements().Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, DrainageCalculatedLayerThickness)
         End Get
         Set(ByVal Value As Double)
-            DrainageCalculatedLayerThickness = Main.Measurements().Length.Convert(pcLengthUnits.pcLengthUnitsInch, pcLengthUnits.pcLengthUnitsMillimeter, Value)
+            DrainageCalculatedLayerThickness = Main.Measurements().Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, Value)
         End Set
     End Property
 
-    Public Property uDrainageCalculatedLayerThickness() As Double
+    Public Property uDrainageCalculatedLayerThickness() As Double Implements CymeFenDesign.uDrainageCalculatedLayerThickness
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engDrainageCalculatedLayerThickness, 2)
@@ -536,7 +536,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property DrainageMinimumThickness() As Double
+    Public Property DrainageMinimumThickness() As Double Implements CymeFenDesign.DrainageMinimumThickness
         Get
             Return MyBase.DoubleValue("DrainageMinimumThickness", "DrainageMinimumThickness")
         End Get
@@ -545,7 +545,7 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engDrainageMinimumThickness() As Double
+    Public Property engDrainageMinimumThickness() As Double Implements CymeFenDesign.engDrainageMinimumThickness
         Get
             Return MyBase.Inch2Millimeter("DrainageMinimumThickness", "engDrainageMinimumThickness")
         End Get
@@ -556,7 +556,7 @@ Public Class Design
     ''' <summary>
     ''' English users see two decimals, metric users whole millimeters.
     ''' </summary>
-    Public Property uDrainageMinimumThickness() As Double
+    Public Property uDrainageMinimumThickness() As Double Implements CymeFenDesign.uDrainageMinimumThickness
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engDrainageMinimumThickness, 2)
@@ -573,7 +573,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property LengthOfSlope() As Double
+    Public Property LengthOfSlope() As Double Implements CymeFenDesign.LengthOfSlope
         Get
             Return MyBase.DoubleValue("LengthOfSlope", "LengthOfSlope")
         End Get
@@ -582,18 +582,18 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engLengthOfSlope() As Double
+    Public Property engLengthOfSlope() As Double Implements CymeFenDesign.engLengthOfSlope
         Get
-            Return Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsMeter, pcLengthUnits.pcLengthUnitsFeet, LengthOfSlope)
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Foot, LengthOfSlope)
         End Get
         Set(ByVal Value As Double)
-            LengthOfSlope = Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsFeet, pcLengthUnits.pcLengthUnitsMeter, Value)
+            LengthOfSlope = Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, Value)
         End Set
     End Property
     ''' <summary>
     ''' The English value is not rounded; the metric value is rounded to one decimal.
     ''' </summary>
-    Public Property uLengthOfSlope() As Double
+    Public Property uLengthOfSlope() As Double Implements CymeFenDesign.uLengthOfSlope
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return engLengthOfSlope
@@ -610,7 +610,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property PermeabilityOfDrainageMaterial() As Double
+    Public Property PermeabilityOfDrainageMaterial() As Double Implements CymeFenDesign.PermeabilityOfDrainageMaterial
         Get
             Return MyBase.DoubleValue("PermeabilityOfDrainageMaterial", "PermeabilityOfDrainageMaterial")
         End Get
@@ -622,15 +622,15 @@ Public Class Design
     ''' <summary>
     ''' Stored in the metric form and shown to English users using the feet-to-meters length factor.
     ''' </summary>
-    Public Property engPermeabilityOfDrainageMaterial() As Double
+    Public Property engPermeabilityOfDrainageMaterial() As Double Implements CymeFenDesign.engPermeabilityOfDrainageMaterial
         Get
-            Return Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsMeter, pcLengthUnits.pcLengthUnitsFeet, PermeabilityOfDrainageMaterial)
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Foot, PermeabilityOfDrainageMaterial)
         End Get
         Set(ByVal Value As Double)
-            PermeabilityOfDrainageMaterial = Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsFeet, pcLengthUnits.pcLengthUnitsMeter, Value)
+            PermeabilityOfDrainageMaterial = Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, Value)
         End Set
     End Property
-    Public Property uPermeabilityOfDrainageMaterial() As Double
+    Public Property uPermeabilityOfDrainageMaterial() As Double Implements CymeFenDesign.uPermeabilityOfDrainageMaterial
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engPermeabilityOfDrainageMaterial, 0)
@@ -650,21 +650,21 @@ Public Class Design
     ''' The bounds are 100 to 7000 in English units. Metric users get them rounded to one decimal:
     ''' 30.5 and 2133.6.
     ''' </summary>
-    Protected ReadOnly Property uPermeabilityOfDrainageMaterialMinimum() As Double
+    Protected ReadOnly Property uPermeabilityOfDrainageMaterialMinimum() As Double Implements CymeFenDesign.uPermeabilityOfDrainageMaterialMinimum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 100
             Else
-                Return Math.Round(Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsFeet, pcLengthUnits.pcLengthUnitsMeter, 100), 1)
+                Return Math.Round(Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, 100), 1)
             End If
         End Get
     End Property
-    Protected ReadOnly Property uPermeabilityOfDrainageMaterialMaximum() As Double
+    Protected ReadOnly Property uPermeabilityOfDrainageMaterialMaximum() As Double Implements CymeFenDesign.uPermeabilityOfDrainageMaterialMaximum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 7000
             Else
-                Return Math.Round(Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsFeet, pcLengthUnits.pcLengthUnitsMeter, 7000), 1)
+                Return Math.Round(Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, 7000), 1)
             End If
         End Get
     End Property
@@ -672,7 +672,7 @@ Public Class Design
     ''' <summary>
     ''' Stored in millimeters. UpdateWanderWidth sets it through engWanderWidth in inches.
     ''' </summary>
-    Public Property WanderWidth() As Double
+    Public Property WanderWidth() As Double Implements CymeFenDesign.WanderWidth
         Get
             Return MyBase.DoubleValue("WanderWidth", "WanderWidth")
         End Get
@@ -681,18 +681,18 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engWanderWidth() As Double
+    Public Property engWanderWidth() As Double Implements CymeFenDesign.engWanderWidth
         Get
-            Return Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsMillimeter, pcLengthUnits.pcLengthUnitsInch, WanderWidth)
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, WanderWidth)
         End Get
         Set(ByVal Value As Double)
-            WanderWidth = Main.Measurements.Length.Convert(pcLengthUnits.pcLengthUnitsInch, pcLengthUnits.pcLengthUnitsMillimeter, Value)
+            WanderWidth = Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, Value)
         End Set
     End Property
     ''' <summary>
     ''' English users see whole inches, metric users one decimal of millimeters.
     ''' </summary>
-    Public Property uWanderWidth() As Double
+    Public Property uWanderWidth() As Double Implements CymeFenDesign.uWanderWidth
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engWanderWidth, 0)
@@ -713,7 +713,7 @@ Public Class Design
     ''' PCI and load distress live on the feature data record, not on the evaluation row. Changing
     ''' them still dirties this design's layer sets.
     ''' </summary>
-    Public Property PCI() As Double
+    Public Property PCI() As Double Implements CymeFenDesign.PCI
         Get
             Return FDR.PCI
         End Get
@@ -722,7 +722,7 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property LoadDistress() As Double
+    Public Property LoadDistress() As Double Implements CymeFenDesign.LoadDistress
         Get
             Return FDR.LoadDistress
         End Get
@@ -732,7 +732,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property StructuralConditionIndex() As Double
+    Public Property StructuralConditionIndex() As Double Implements CymeFenDesign.StructuralConditionIndex
         Get
             Return MyBase.DoubleValue("StructuralConditionIndex", "StructuralConditionIndex")
         End Get
@@ -742,7 +742,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property Recalculate() As Boolean
+    Public Property Recalculate() As Boolean Implements CymeFenDesign.Recalculate
         Get
             Return MyBase.BooleanValue("Recalculate", "Recalculate")
         End Get
@@ -756,7 +756,7 @@ Public Class Design
     ''' The stored column names differ from the property names, so the first argument names the
     ''' column and the second the property.
     ''' </summary>
-    Public Property DefaultRigidOverlayCSubB() As Double
+    Public Property DefaultRigidOverlayCSubB() As Double Implements CymeFenDesign.DefaultRigidOverlayCSubB
         Get
             Return MyBase.DoubleValue("CalcFactRigidOverlayCb", "DefaultRigidOverlayCSubB")
         End Get
@@ -764,7 +764,7 @@ Public Class Design
             MyBase.DoubleValue("CalcFactRigidOverlayCb", "DefaultRigidOverlayCSubB") = Value
         End Set
     End Property
-    Public Property DefaultRigidOverlayCSubR() As Double
+    Public Property DefaultRigidOverlayCSubR() As Double Implements CymeFenDesign.DefaultRigidOverlayCSubR
         Get
             Return MyBase.DoubleValue("CalcFactRigidOverlayCr", "DefaultRigidOverlayCSubR")
         End Get
@@ -773,7 +773,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property EffectivePorosity() As Double
+    Public Property EffectivePorosity() As Double Implements CymeFenDesign.EffectivePorosity
         Get
             Return MyBase.DoubleValue("EffectivePorosity", "EffectivePorosity")
         End Get
@@ -785,18 +785,18 @@ Public Class Design
     ''' <summary>
     ''' Porosity bounds are fractions from 0.1 to 0.5 and are the same in both unit systems.
     ''' </summary>
-    Public ReadOnly Property EffectivePorosityMinimum() As Double
+    Public ReadOnly Property EffectivePorosityMinimum() As Double Implements CymeFenDesign.EffectivePorosityMinimum
         Get
             Return 0.1
         End Get
     End Property
-    Public ReadOnly Property EffectivePorosityMaximum() As Double
+    Public ReadOnly Property EffectivePorosityMaximum() As Double Implements CymeFenDesign.EffectivePorosityMaximum
         Get
             Return 0.5
         End Get
     End Property
 
-    Public Property PercentSlopeOfDrainagePath() As Double
+    Public Property PercentSlopeOfDrainagePath() As Double Implements CymeFenDesign.PercentSlopeOfDrainagePath
         Get
             Return MyBase.DoubleValue("PercentSlopeOfDrainagePath", "PercentSlopeOfDrainagePath")
         End Get
@@ -809,18 +809,18 @@ Public Class Design
     ''' Slope percentages need no unit conversion. The drainage-path slope must be at least 0.1
     ''' percent, while the transverse and longitudinal slopes may be zero.
     ''' </summary>
-    Public ReadOnly Property PercentSlopeOfDrainagePathMinimum() As Double
+    Public ReadOnly Property PercentSlopeOfDrainagePathMinimum() As Double Implements CymeFenDesign.PercentSlopeOfDrainagePathMinimum
         Get
             Return 0.1
         End Get
     End Property
-    Public ReadOnly Property PercentSlopeOfDrainagePathMaximum() As Double
+    Public ReadOnly Property PercentSlopeOfDrainagePathMaximum() As Double Implements CymeFenDesign.PercentSlopeOfDrainagePathMaximum
         Get
             Return 10
         End Get
     End Property
 
-    Public Property InfiltrationCoefficient() As Double
+    Public Property InfiltrationCoefficient() As Double Implements CymeFenDesign.InfiltrationCoefficient
         Get
             Return MyBase.DoubleValue("InfiltrationCoefficient", "InfiltrationCoefficient")
         End Get
@@ -832,12 +832,12 @@ Public Class Design
     ''' <summary>
     ''' The infiltration coefficient is a fraction from 0.1 to 0.9 in either unit system.
     ''' </summary>
-    Public ReadOnly Property InfiltrationCoefficientMinimum() As Double
+    Public ReadOnly Property InfiltrationCoefficientMinimum() As Double Implements CymeFenDesign.InfiltrationCoefficientMinimum
         Get
             Return 0.1
         End Get
     End Property
-    Public ReadOnly Property InfiltrationCoefficientMaximum() As Double
+    Public ReadOnly Property InfiltrationCoefficientMaximum() As Double Implements CymeFenDesign.InfiltrationCoefficientMaximum
         Get
             Return 0.9
         End Get
@@ -846,7 +846,7 @@ Public Class Design
     ''' <summary>
     ''' This integer flag is set to 1 for new designs.
     ''' </summary>
-    Public Property EnableDrainagePathCalculations() As Integer
+    Public Property EnableDrainagePathCalculations() As Integer Implements CymeFenDesign.EnableDrainagePathCalculations
         Get
             Return MyBase.IntegerValue("EnableDrainagePathCalculations", "EnableDrainagePathCalculations")
         End Get
@@ -856,7 +856,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property PercentTransverseSlope() As Double
+    Public Property PercentTransverseSlope() As Double Implements CymeFenDesign.PercentTransverseSlope
         Get
             Return MyBase.DoubleValue("PercentTransverseSlope", "PercentTransverseSlope")
         End Get
@@ -865,18 +865,18 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public ReadOnly Property PercentTransverseSlopeMinimum() As Double
+    Public ReadOnly Property PercentTransverseSlopeMinimum() As Double Implements CymeFenDesign.PercentTransverseSlopeMinimum
         Get
             Return 0
         End Get
     End Property
-    Public ReadOnly Property PercentTransverseSlopeMaximum() As Double
+    Public ReadOnly Property PercentTransverseSlopeMaximum() As Double Implements CymeFenDesign.PercentTransverseSlopeMaximum
         Get
             Return 10
         End Get
     End Property
 
-    Public Property PercentLongitudinalSlope() As Double
+    Public Property PercentLongitudinalSlope() As Double Implements CymeFenDesign.PercentLongitudinalSlope
         Get
             Return MyBase.DoubleValue("PercentLongitudinalSlope", "PercentLongitudinalSlope")
         End Get
@@ -885,12 +885,12 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public ReadOnly Property PercentLongitudinalSlopeMinimum() As Double
+    Public ReadOnly Property PercentLongitudinalSlopeMinimum() As Double Implements CymeFenDesign.PercentLongitudinalSlopeMinimum
         Get
             Return 0
         End Get
     End Property
-    Public ReadOnly Property PercentLongitudinalSlopeMaximum() As Double
+    Public ReadOnly Property PercentLongitudinalSlopeMaximum() As Double Implements CymeFenDesign.PercentLongitudinalSlopeMaximum
         Get
             Return 10
         End Get
@@ -899,7 +899,7 @@ Public Class Design
     ''' <summary>
     ''' Reads are rounded to two decimals, while writes keep full precision.
     ''' </summary>
-    Public Property TimeFor85PercentDrainage() As Double
+    Public Property TimeFor85PercentDrainage() As Double Implements CymeFenDesign.TimeFor85PercentDrainage
         Get
             Return Math.Round(MyBase.DoubleValue("TimeFor85PercentDrainage", "TimeFor85PercentDrainage"), 2)
         End Get
@@ -911,11 +911,27 @@ Public Class Design
 
 #End Region ' Properties
 
-    Public ReadOnly Property Layersets() As IEnumerable(Of CymeFenDesignLayerset)
+    Public ReadOnly Property Layersets() As IEnumerable(Of CymeFenDesignLayerset) Implements CymeFenDesign.Layersets
         Get
             Return LayersetsCollection.Members
         End Get
     End Property
+
+    Private ReadOnly Property FDRLayersets() As IEnumerable(Of CymeFenLayerSet) Implements IHaveFDR.Layersets
+        Get
+            Return Layersets
+        End Get
+    End Property
+
+    Private Function NewLayerset(Optional ByVal newName As String = "") As CymeFenLayerSet Implements IHaveFDR.NewLayerset
+        Return LayersetsCollection.AddNewItem(newName, True)
+    End Function
+
+    ''' <summary>
+    ''' The feature data record keeps no selection flag for designs, so there is nothing to set.
+    ''' </summary>
+    Private Sub VerifyToolSpecificBooleanIsSet() Implements IHaveFDR.VerifyToolSpecificBooleanIsSet
+    End Sub
 
     ''' <summary>
     ''' Counting enumerates the layer-set collection.
@@ -940,7 +956,7 @@ Public Class Design
     ''' <summary>
     ''' Built lazily on first access and cached until RefreshLayerSets clears it.
     ''' </summary>
-    Friend ReadOnly Property LayersetsCollection() As ORMapping.ICollectItems(Of CymeFenDesignLayerset)
+    Friend ReadOnly Property LayersetsCollection() As ORMapping.ICollectItems(Of CymeFenDesignLayerset) Implements CymeFenDesign.LayersetsCollection
         Get
             If mDesignLayersets Is Nothing Then
                 mDesignLayersets = New DesignLayerSets(Me, DataAdapter)
@@ -982,7 +998,7 @@ Public Class Design
     ''' Creates a layer set, sets its compaction class and default structure, saves it, then
     ''' finishes setup. Later steps read what the earlier ones wrote, so keep the order.
     ''' </summary>
-    Public Function AddLayerModel(ByVal Name As String, ByVal PavementStructureType As String, ByVal AnalysisTypeUID As String, ByVal TrafficAreaUID As String, ByVal UID_TrafficPattern As String, ByVal UseDrainage As Boolean, ByVal FacilityType As Integer) As CymeFenDesignLayerset
+    Public Function AddLayerModel(ByVal Name As String, ByVal PavementStructureType As String, ByVal AnalysisTypeUID As String, ByVal TrafficAreaUID As String, ByVal UID_TrafficPattern As String, ByVal UseDrainage As Boolean, ByVal FacilityType As Integer) As CymeFenDesignLayerset Implements CymeFenDesign.AddLayerModel
         Dim newLayerModel As CymeFenDesignLayerset = LayersetsCollection.AddNewItem(Name, True)
 
         Dim newset As DesignLayerSet = DirectCast(newLayerModel, DesignLayerSet)
@@ -1201,7 +1217,7 @@ Public Class Design
             ElseIf DesignLayer.LayerType.Category.CategoryID = StaticLibraryTypes.LayerTypeCategories.CategorySeparation.ID Then
                 DesignLayer.Analyze = False
 
-            ElseIf StaticLibraryTypes.LayerTypes.IsGeotextile(DesignLayer.LayerType.TypeID) Or DesignLayer.LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Geosynthetic Then
+            ElseIf StaticLibraryTypes.LayerTypes.IsGeotextile(DesignLayer.LayerType.TypeID) Or DesignLayer.LayerType.TypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Geogrid Then
                 DesignLayer.Analyze = False
 
             End If
@@ -1280,32 +1296,32 @@ Public Class Design
     ''' Returns the inch or millimeter symbol to match the thickness values the u* properties
     ''' return.
     ''' </summary>
-    Public ReadOnly Property uDrainageLayerThicknessUnits() As String
+    Public ReadOnly Property uDrainageLayerThicknessUnits() As String Implements CymeFenDesign.uDrainageLayerThicknessUnits
         Get
             If DataAdapter.IsEnglishUnitsUser Then
-                Return Main.Measurements().Length.Symbol(pcLengthUnits.pcLengthUnitsInch)
+                Return Main.Measurements().Length.Symbol(pcLengthUnits.Inch)
             Else
-                Return Main.Measurements().Length.Symbol(pcLengthUnits.pcLengthUnitsMillimeter)
+                Return Main.Measurements().Length.Symbol(pcLengthUnits.Millimeter)
             End If
         End Get
     End Property
 
-    Public ReadOnly Property FootMeterUnit() As String
+    Public ReadOnly Property FootMeterUnit() As String Implements CymeFenDesign.FootMeterUnit
         Get
             If DataAdapter.IsEnglishUnitsUser Then
-                Return Main.Measurements().Length.Symbol(pcLengthUnits.pcLengthUnitsFeet)
+                Return Main.Measurements().Length.Symbol(pcLengthUnits.Foot)
             Else
-                Return Main.Measurements().Length.Symbol(pcLengthUnits.pcLengthUnitsMeter)
+                Return Main.Measurements().Length.Symbol(pcLengthUnits.Meter)
             End If
         End Get
     End Property
 
-    Public ReadOnly Property InchMillimeterUnit() As String
+    Public ReadOnly Property InchMillimeterUnit() As String Implements CymeFenDesign.InchMillimeterUnit
         Get
             If DataAdapter.IsEnglishUnitsUser Then
-                Return Main.Measurements().Length.Symbol(pcLengthUnits.pcLengthUnitsInch)
+                Return Main.Measurements().Length.Symbol(pcLengthUnits.Inch)
             Else
-                Return Main.Measurements().Length.Symbol(pcLengthUnits.pcLengthUnitsMillimeter)
+                Return Main.Measurements().Length.Symbol(pcLengthUnits.Millimeter)
             End If
         End Get
     End Property

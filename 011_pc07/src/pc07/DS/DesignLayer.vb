@@ -90,10 +90,10 @@ Public Class DesignLayer
         Me.Bond = LT.DefBond
 
         ' And binds tighter than Or here, so this reads as Cementitious_Recycled Or
-        ' (Unbound_Select_Material And Analyze). Both operands are always evaluated because Or and
+        ' (SELFIL And Analyze). Both operands are always evaluated because Or and
         ' And do not short-circuit. Either way a matching layer ends with Analyze = False, so it
         ' does not act as an interlayer.
-        If LT.TypeID = LayerTypes.TypeIDs.Cementitious_Recycled Or LT.TypeID = LayerTypes.TypeIDs.Unbound_Select_Material And Me.Analyze Then
+        If LT.TypeID = LayerTypes.TypeIDs.Cementitious_Recycled Or LT.TypeID = LayerTypes.TypeIDs.SELFIL And Me.Analyze Then
             ' select material and cementitious recycled shouldn't be analyzed by default otherwise they act as interlayers
             Me.Analyze = False
         End If
@@ -130,7 +130,7 @@ Public Class DesignLayer
             ' layer) Or natural subgrade. Any of the three makes the layer use the traffic-based
             ' minimum instead of the constructable one. All operands are evaluated, so LayerType
             ' must be set.
-            If Me.IsOverlay Or pavementStructureType = PavementStructureType.IDs.RubblizedPCC_Roadway And _
+            If Me.IsOverlay Or pavementStructureType = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC And _
             Me.LayerType.TypeID = LayerTypes.TypeIDs.PCC Or Me.LayerType.IsNaturalSubgrade Then
                 Return False
             Else
@@ -155,8 +155,8 @@ Public Class DesignLayer
         ' type alone. Traffic, CBR and compaction inputs are ignored on that path.
         If Me.UseMinimumConstructableThickness(pavementStructureType) Then
             Return WelleRia.pcFORTRAN.RTNs.P7EMGETCONSTRUCTIBLEMINIMUMTHICKNESS(LayerType.TypeID)
-        ElseIf pavementStructureType <> pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Separated_Shoulder And _
-        pavementStructureType <> pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.WrappedUnpavedShoulder Then
+        ElseIf pavementStructureType <> pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid And _
+        pavementStructureType <> pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible Then
             Dim vehicle7 As Structures.strVehicleData
             vehicle7 = Common.GetVehicleStructure(vehicle, False)
             Return WelleRia.pcFORTRAN.RTNs.P7EMGETMINIMUMLAYERTHICKNESSAIRFIELDS( _
@@ -360,7 +360,7 @@ Public Class DesignLayer
 
             ' if subgrade on a lct pavement, if going to or from a coare to a fine or vice versa and the modulus 
             ' hasn't been set previous, reset the modulus
-            If LayerTypeID = LayerTypes.TypeIDs.Natural_Subgrade AndAlso _
+            If LayerTypeID = LayerTypes.TypeIDs.SUBG AndAlso _
             Not String.IsNullOrEmpty(oldValue) AndAlso _
             CType(Owner, IHaveDesignTypeAndPavementType).UID_DSAnalysisTypeCode = "LE_CalculationModel" Then
                 Dim OldMatType As CymeFenMaterialType = StaticLibraryTypes.MaterialTypes.ItemByUID(oldValue)
@@ -379,7 +379,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property UID_LYFrostType() As String
+    Public Property UID_LYFrostType() As String Implements CymeFenDesignLayer.UID_LYFrostType
         Get
             Return StringValue( _
       "UID_LYFrostType", _
@@ -727,10 +727,10 @@ Public Class DesignLayer
     Public Property engFlexuralStrength() As Double Implements CymeFenDesignLayer.engFlexuralStrength
         Get
             ' Stored in MPa and converted to psi on each read.
-            Return Main.Measurements.Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundsPerSquareInch, Me.FlexuralStrength)
+            Return Main.Measurements.Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundForcePerSquareInch, Me.FlexuralStrength)
         End Get
         Set(value As Double)
-            Me.FlexuralStrength = Main.Measurements.Pressure.Convert(pcPressureUnits.PoundsPerSquareInch, pcPressureUnits.MegaPascal, value)
+            Me.FlexuralStrength = Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, value)
         End Set
     End Property
     Public Property uFlexuralStrength() As Double Implements CymeFenDesignLayer.uFlexuralStrength

@@ -80,7 +80,7 @@ Namespace pc07.DS
                 ' Changing the traffic area of a rigid, rigid overlay or expedient rigid roadway
                 ' resets the top layer's load transfer to its default. This needs at least one
                 ' layer, because Item(0) is read.
-                If Me.OrderedLayersList.Count > 0 AndAlso ((Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid_Overlay Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Expedient_Rigid) And Owner.FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway) Then
+                If Me.OrderedLayersList.Count > 0 AndAlso ((Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC) And Owner.FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking) Then
                     WelleRia.PCASE.Design.SetLoadTransferPercentToDefault(Me, Me.OrderedLayersList.Item(0))
                 End If
                 MarkDesignLayersetDirty()
@@ -177,10 +177,10 @@ Namespace pc07.DS
             Get
                 ' The getter and setter apply opposite conversions, so setting a value and then
                 ' reading it back returns the same value up to floating-point rounding.
-                Return Main.Measurements.Length.Convert(pcLengthUnits.inches, pcLengthUnits.feet, Me.WanderWidth)
+                Return Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Foot, Me.WanderWidth)
             End Get
             Set(value As Double)
-                Me.WanderWidth = Main.Measurements.Length.Convert(pcLengthUnits.feet, pcLengthUnits.inches, value)
+                Me.WanderWidth = Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Inch, value)
                 MarkDesignLayersetDirty()
             End Set
         End Property
@@ -469,7 +469,7 @@ Namespace pc07.DS
                 If String.IsNullOrEmpty(Me.UID_DSAnalysisTypeCode) Then
                     Return ""
                 Else
-                    Return StaticLibraryTypes.EMDesignPavementCalculationModelTypes.List(Me.UID_DSAnalysisTypeCode).Description
+                    Return StaticLibraryTypes.EMDesignPavementCalculationModelTypes.List(Me.UID_DSAnalysisTypeCode).Name
                 End If
             End Get
         End Property
@@ -501,10 +501,10 @@ Namespace pc07.DS
         Public Property engFrostLimitedSubgradePrep() As Double _
             Implements CymeFenDesignLayerset.engFrostLimitedSubgradePrep
             Get
-                Return Main.Measurements.Length.Convert(pcLengthUnits.inches, pcLengthUnits.feet, Me.FrostLimitedSubgradePrep)
+                Return Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Foot, Me.FrostLimitedSubgradePrep)
             End Get
             Set(value As Double)
-                Me.FrostLimitedSubgradePrep = Main.Measurements.Length.Convert(pcLengthUnits.feet, pcLengthUnits.inches, value)
+                Me.FrostLimitedSubgradePrep = Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Inch, value)
             End Set
         End Property
         Public Property uFrostLimitedSubgradePrep() As Double _
@@ -538,10 +538,10 @@ Namespace pc07.DS
         Public Property engFrostReducedSubgradePrep() As Double _
         Implements CymeFenDesignLayerset.engFrostReducedSubgradePrep
             Get
-                Return Main.Measurements.Length.Convert(pcLengthUnits.inches, pcLengthUnits.feet, Me.FrostReducedSubgradePrep)
+                Return Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Foot, Me.FrostReducedSubgradePrep)
             End Get
             Set(value As Double)
-                Me.FrostReducedSubgradePrep = Main.Measurements.Length.Convert(pcLengthUnits.feet, pcLengthUnits.inches, value)
+                Me.FrostReducedSubgradePrep = Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Inch, value)
             End Set
         End Property
         Public Property uFrostReducedSubgradePrep() As Double _
@@ -649,27 +649,27 @@ Namespace pc07.DS
                 If StaticLibraryTypes.LayerTypes.IsGeoOrMat(newLayerTypeID) Or _
                     StaticLibraryTypes.LayerTypes.IsDrainage(newLayerTypeID) Or _
                     StaticLibraryTypes.LayerTypes.IsSeparation(newLayerTypeID) Or _
-                    newLayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade Then
+                    newLayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then
                     l.Analyze = False
                 ElseIf newLayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Bedrock Then
                     l.Analyze = False
                     ' Adding bedrock sets Bond to 1 on the last subgrade layer. It also replaces a
                     ' negative subgrade thickness with an engThickness of 240.
                     Dim subgradeLayer As CymeFenLayer = (From dLayer As CymeFenLayer In Me.OrderedLayers
-                                                      Where dLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade).Last
+                                                      Where dLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).Last
                     If subgradeLayer IsNot Nothing Then
                         subgradeLayer.Bond = 1
                         If subgradeLayer.Thickness < 0 Then
                             subgradeLayer.engThickness = 240
                         End If
                     End If
-                ElseIf Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid_Overlay Then
-                    If newLayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.DBM And newLayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.BrickPavers Then
+                ElseIf Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid Then
+                    If newLayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.PCC And newLayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.PCCR Then
                         l.Analyze = False
                     End If
-                ElseIf Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Flexible Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Flexible_mat Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Full_Depth Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Composite Then
+                ElseIf Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Flexible Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Mat Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible Then
                     l.Analyze = True
-                ElseIf Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Flexible_Overlay_of_Flexible Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Bonded_Concrete_overlay_of_Existing_Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Flexible_Overlay Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Expedient_Rigid Then
+                ElseIf Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC Then
                     l.Analyze = False
                 End If
             End If
@@ -734,7 +734,7 @@ Namespace pc07.DS
             ' use 80.
             If isLayeredElastic Then
                 Dim subgradeModulusMPa As Double = CType(l, DesignLayer).MinimumModulusAcrossSeasons
-                Dim subgradeModulus As New Pressure(subgradeModulusMPa, pcPressureUnits.MPa)
+                Dim subgradeModulus As New Pressure(subgradeModulusMPa, pcPressureUnits.MegaPascal)
                 Return WelleRia.PCASE.Utilities.CBRFromModulus(subgradeModulus)
             ElseIf (CType(Me, IHaveSurfaceCategory).IsFlexible) Then
                 Return l.CBR
@@ -752,7 +752,7 @@ Namespace pc07.DS
         ''' <param name="pavementtype">Flexible, Rigid, or Composite (moot for Air Force)</param>
         ''' <param name="PavementUseCategory">Airfield or Roadway</param>
         ''' <remarks></remarks>
-        Public Overridable Sub CalculateMinimumThicknesses(ServiceType As String, TrafficPattern As CymeFenTrafficPattern, compactionTrafficUID As String, pavementtype As String, PavementUseCategory As CymeFenFeatureDataRecord.PavementUseCategories, Optional topLayerFlexStrength As Double = -1)
+        Public Overridable Sub CalculateMinimumThicknesses(ServiceType As String, TrafficPattern As CymeFenTrafficPattern, compactionTrafficUID As String, pavementtype As String, PavementUseCategory As CymeFenFeatureDataRecord.PavementUseCategories, Optional topLayerFlexStrength As Double = -1) Implements CymeFenDesignLayerset.CalculateMinimumThicknesses
             ' Assigns minimum thicknesses for airfield or roadway use. A negative
             ' engMinimumThickness marks a user-entered minimum and is never touched. Computed
             ' minimums only ever raise engThickness, never lower it.
@@ -783,12 +783,12 @@ Namespace pc07.DS
             ' layer sets modSubbase. The subgrade strength is CBR for flexible surfaces and k
             ' otherwise. It stays 0 when there is no subgrade layer.
             For Each design_layer As CymeFenLayer In OrderedLayers
-                If design_layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade Then
+                If design_layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then
                     subgradeMaterialType = design_layer.MaterialTypeID
                     If subgradeIsLayeredElastic Then
                         Dim subgrade As DesignLayer = design_layer
                         Dim subgradeModulusMPa As Double = subgrade.MinimumModulusAcrossSeasons
-                        Dim subgradeModulus As New Pressure(subgradeModulusMPa, pcPressureUnits.MPa)
+                        Dim subgradeModulus As New Pressure(subgradeModulusMPa, pcPressureUnits.MegaPascal)
                         If CType(Me, IHaveSurfaceCategory).IsFlexible Then
                             subgradeStrength = WelleRia.PCASE.Utilities.CBRFromModulus(subgradeModulus)
                         Else
@@ -830,7 +830,7 @@ Namespace pc07.DS
                 ' Composite and rigid overlay structures take the shoulder branch, which needs no
                 ' traffic pattern or vehicle. Every other airfield structure needs a traffic
                 ' pattern with a controlling vehicle.
-                If Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Composite And Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid_Overlay Then
+                If Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible And Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid Then
                     Dim TotalVehicles As Integer = TrafficPattern.TrafficCollection.Members.Count
                     'set all depths to 0 so the fortran code will have a thickess to work with  even if the
                     ' user entered thickness has been exceeded.
@@ -1048,23 +1048,23 @@ Namespace pc07.DS
         ''' <summary>
         ''' Sets analyze field for layers.
         ''' </summary>
-        Public Sub SetAnalyze()
-            ' Only overlay structures are changed. Bonded, expedient rigid and
-            ' flexible-over-flexible analyze only the overlay layers. Flexible_Overlay analyzes
-            ' only DBM layers. Every other type keeps its current Analyze flags.
+        Public Sub SetAnalyze() Implements CymeFenDesignLayerset.SetAnalyze
+            ' Only overlay structures are changed. PCC over PCC, PCC over AC and
+            ' AC over AC analyze only the overlay layers. AC over PCC analyzes
+            ' only PCC layers. Every other type keeps its current Analyze flags.
             Dim PavementTypeDesignOrEvaluation = Me.PavementTypeDesignOrEvaluation
             For Each layer As CymeFenDesignLayer In Me.OrderedLayers
                 Select Case PavementTypeDesignOrEvaluation
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Bonded_Concrete_overlay_of_Existing_Rigid, _
-                         StaticLibraryTypes.PavementStructureType.IDs.Expedient_Rigid, _
-                         StaticLibraryTypes.PavementStructureType.IDs.Flexible_Overlay_of_Flexible
+                    Case StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC, _
+                         StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC, _
+                         StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC
                         If layer.IsOverlay = False Then
                             layer.Analyze = False
                         Else
                             layer.Analyze = True
                         End If
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Flexible_Overlay
-                        If layer.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.DBM Then
+                    Case StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC
+                        If layer.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.PCC Then
                             layer.Analyze = False
                         Else
                             layer.Analyze = True
@@ -1101,7 +1101,7 @@ Namespace pc07.DS
         ''' Returns the subgrade strength in eng units: CBR or k depending on the model and pavement
         ''' type. It returns 0 when nothing matches.
         ''' </summary>
-        Public Function engGetSubgradeStrength() As Double
+        Public Function engGetSubgradeStrength() As Double Implements CymeFenDesignLayerset.engGetSubgradeStrength
             Dim meng_SubgradeStrength As Double
 
             If UID_DSAnalysisTypeCode = "K_CalculationModel" Then
@@ -1124,37 +1124,37 @@ Namespace pc07.DS
             Else
                 ' Non-k models read from the first subgrade layer, so one must exist. Pavement
                 ' types not listed below leave the strength at 0.
-                Dim subgrade As CymeFenDesignLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade).FirstOrDefault
+                Dim subgrade As CymeFenDesignLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).FirstOrDefault
 
                 Select Case Me.PavementTypeDesignOrEvaluation
                     Case StaticLibraryTypes.PavementStructureType.IDs.Flexible
                         meng_SubgradeStrength = subgrade.CBR
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Full_Depth
+                    Case StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced
                         meng_SubgradeStrength = subgrade.CBR
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Flexible_Overlay_of_Flexible
+                    Case StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC
                         meng_SubgradeStrength = subgrade.CBR
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Bonded_Concrete_overlay_of_Existing_Rigid
+                    Case StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC
                         meng_SubgradeStrength = subgrade.engKValue
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Flexible_mat
+                    Case StaticLibraryTypes.PavementStructureType.IDs.Mat
                         meng_SubgradeStrength = subgrade.CBR
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Flexible_Overlay
+                    Case StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC
                         meng_SubgradeStrength = subgrade.engKValue
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Expedient_Rigid
+                    Case StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC
                         meng_SubgradeStrength = subgrade.engKValue
                     Case StaticLibraryTypes.PavementStructureType.IDs.Rigid
                         meng_SubgradeStrength = subgrade.engKValue
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Composite
+                    Case StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible
                         meng_SubgradeStrength = subgrade.CBR
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Rigid_Overlay
+                    Case StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid
                         meng_SubgradeStrength = subgrade.engKValue
-                    Case StaticLibraryTypes.PavementStructureType.IDs.Warm_Mix_AC_AoR
+                    Case StaticLibraryTypes.PavementStructureType.IDs.UnsurfacedStabilized
                         meng_SubgradeStrength = subgrade.CBR
                 End Select
             End If
             engGetSubgradeStrength = meng_SubgradeStrength
         End Function
 
-        Public Function CalculateControllingVehicleForLayerSet() As pcToolsCore.OnTheFlyTrafficPatternResults
+        Public Function CalculateControllingVehicleForLayerSet() As pcToolsCore.OnTheFlyTrafficPatternResults Implements CymeFenDesignLayerset.CalculateControllingVehicleForLayerSet
             Return CalculateControllingForDesignLayerSet(Owner, Me, Me.TrafficPattern, Me.Vehicles)
         End Function
 
@@ -1168,22 +1168,22 @@ Namespace pc07.DS
             Dim layerType As StaticLibraryTypes.LayerTypes.TypeIDs = firstLayer.LayerTypeID
             Dim threshold As Double
             ' The threshold is the top layer's thickness under the preferred frost solution.
-            ' Infeasible falls to the Else branch, so it is reported back as
-            ' Both_solutions_yield_the_same_thickness with the plain thickness.
-            If PreferredFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.Remove_and_replace_frost_susceptible_material Then
+            ' NoSelectedFrostSolution falls to the Else branch, so it is reported back as
+            ' NonFrost with the plain thickness.
+            If PreferredFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration Then
                 threshold = firstLayer.engLimitedSubgradePenetrationThickness
-                chosenFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.Remove_and_replace_frost_susceptible_material
-            ElseIf PreferredFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.Thicken_nonfrost_susceptible_material Then
+                chosenFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
+            ElseIf PreferredFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength Then
                 threshold = firstLayer.engReducedSubgradeStrengthThickness
-                chosenFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.Thicken_nonfrost_susceptible_material
+                chosenFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
             Else
                 threshold = firstLayer.engThickness
-                chosenFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.Both_solutions_yield_the_same_thickness
+                chosenFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost
             End If
             ' The joint and dowel outputs are assigned only for these top-layer types. For any
             ' other top layer the ByRef limits keep whatever the caller passed in, while
             ' chosenFrostSolution is always set.
-            If layerType = StaticLibraryTypes.LayerTypes.TypeIDs.DBM Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.BTB Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.DGB Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.HMA_Overlay Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.BTB_PCC Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.TFB Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.BrickPavers Then
+            If layerType = StaticLibraryTypes.LayerTypes.TypeIDs.PCC Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.PCCUBOV Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.PCCPBOV Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.PCCFBOV Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.PCCRC Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.PCCP Or layerType = StaticLibraryTypes.LayerTypes.TypeIDs.PCCR Then
                 WelleRia.PCASE.Design.GetPCCJointAndDowelRequirements(firstLayer, threshold, minimumJointSpacing, maximumJointSpacing, minimumDowelLength, maximumDowelSpacing, minimumDowelDiameter, maximumDowelDiameter)
             End If
         End Sub
@@ -1195,7 +1195,7 @@ Namespace pc07.DS
             If Not Me.EvidenceOfFrostProject Then
                 Return False
             Else
-                Select Case LayersCollection.Where(Function(f) f.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade).First.UID_LYFrostType
+                Select Case LayersCollection.Where(Function(f) f.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).First.UID_LYFrostType
                     Case "4-F1", "5-F2", "6-F3F4"
                         Return True
                     Case Else
@@ -1221,7 +1221,7 @@ Namespace pc07.DS
                     Dim designSum As Double = 0
 
                     For Each design_layer As CymeFenDesignLayer In Me.OrderedLayers
-                        If design_layer.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade Then
+                        If design_layer.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then
                             If design_layer.ReducedSubgradeStrengthThickness > 0 Then
                                 reducedStrengthSum += design_layer.ReducedSubgradeStrengthThickness
                             End If
@@ -1244,28 +1244,28 @@ Namespace pc07.DS
                         ' thickness. This test must stay ahead of the comparison below, or the tie
                         ' would be reported as thickening.
                         If reducedStrengthSum = designSum And limitedPenetrationSum = designSum Then
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.Both_solutions_yield_the_same_thickness
+                            Return CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost
                         ElseIf reducedStrengthSum <= limitedPenetrationSum Then
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.Thicken_nonfrost_susceptible_material
+                            Return CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
                         Else
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.Remove_and_replace_frost_susceptible_material
+                            Return CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
                         End If
                     ElseIf reducedStrengthSum >= designSum Then
-                        Return CymeFenDesignLayerset.PossibleFrostSolutions.Thicken_nonfrost_susceptible_material
+                        Return CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
                     ElseIf limitedPenetrationSum >= designSum Then
-                        Return CymeFenDesignLayerset.PossibleFrostSolutions.Remove_and_replace_frost_susceptible_material
+                        Return CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
                     Else
                         ' Both sums are below the design total. If neither method produced any
                         ' thickness the result is Infeasible; otherwise the plain design thickness
                         ' is used.
                         If limitedPenetrationSum = 0 AndAlso reducedStrengthSum = 0 Then
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.Infeasible
+                            Return CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution
                         Else
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.Both_solutions_yield_the_same_thickness
+                            Return CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost
                         End If
                     End If
                 Else
-                    Return CymeFenDesignLayerset.PossibleFrostSolutions.Infeasible
+                    Return CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution
                 End If
             End Get
         End Property
@@ -1278,7 +1278,7 @@ Namespace pc07.DS
         Public ReadOnly Property CompactionTrafficClassMatchesProjectService As Boolean Implements CymeFenDesignLayerset.CompactionTrafficClassMatchesProjectService
             Get
                 Dim oFDR As CymeFenDesign = Owner
-                If oFDR.FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway Then
+                If oFDR.FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking Then
                     Return True
                 Else
                     Dim compactionClasses As IEnumerable(Of StaticLibraryTypes.CymeFenDepthOfCompactionType)
@@ -1328,7 +1328,7 @@ Namespace pc07.DS
         Private Sub recalculateOnceCBRK(controllingVehicle As CymeFenVehicle, useFrost As Boolean, engFrostPenetration As Double, seasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue), trafficPattern As CymeFenTrafficPattern, _
                                    meanAnnualTemperature As Double, stdDevMeanAnnualFreezingDegreeDay As Double, meanAnnualFreezingDegreeDay As Double, _
                                    meanLengthFreezingSeason As Double, stdDevMeanLengthFreezingSeason As Double)
-            If Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid_Overlay Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Composite Then
+            If Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible Then
                 RecalculateDesign_AirfieldShoulder(useFrost, engFrostPenetration, Owner, Me, seasonalValues, meanAnnualTemperature, stdDevMeanAnnualFreezingDegreeDay, meanAnnualFreezingDegreeDay, meanLengthFreezingSeason, stdDevMeanLengthFreezingSeason)
             Else
                 ReCalculateDesign_CBR_k(controllingVehicle, useFrost, engFrostPenetration, trafficPattern, Owner, Me, seasonalValues, meanAnnualTemperature, stdDevMeanAnnualFreezingDegreeDay, meanAnnualFreezingDegreeDay, meanLengthFreezingSeason, stdDevMeanLengthFreezingSeason)
@@ -1387,7 +1387,7 @@ Namespace pc07.DS
         ''' from the resulting layers. Rigid overlay and composite run without a traffic pattern;
         ''' every other type throws ArgumentException when the pattern is missing or empty.
         ''' </summary>
-        Public Sub Calculate(progress As IProgress(Of Tuple(Of String, Integer)), ErrorLoggingKey As Object)
+        Public Sub Calculate(progress As IProgress(Of Tuple(Of String, Integer)), ErrorLoggingKey As Object) Implements CymeFenDesignLayerset.Calculate
             Dim D As CymeFenDesign = Owner
             Dim TrafficPattern As CymeFenTrafficPattern = Nothing
 
@@ -1423,7 +1423,7 @@ Namespace pc07.DS
                 CalculationResultInformationMessage_Add("Information", "Frost design thicknesses were requested but no frost-susceptible layers were identified.  RSS and LSFP results will therefore be the same as non-frost.")
             End If
 
-            If Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Flexible_Overlay Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Expedient_Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid_Overlay Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Bonded_Concrete_overlay_of_Existing_Rigid Then
+            If Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC Then
                 Dim firstPCCLayer As CymeFenDesignLayer = (From layer As CymeFenDesignLayer In Me.OrderedLayersList _
                                                        Where CType(layer, CymeFenLayer).IsPCC).FirstOrDefault
                 If firstPCCLayer IsNot Nothing Then
@@ -1435,7 +1435,7 @@ Namespace pc07.DS
                 End If
             End If
             'verify the traffic pattern exists
-            If Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid_Overlay And Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Composite Then
+            If Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid And Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible Then
                 TrafficPattern = Me.TrafficPattern
                 If TrafficPattern Is Nothing Then Throw New ArgumentException("Can't calculate because there is no traffic pattern for the layer model")
                 If TrafficPattern.TrafficCollection.Members.Count = 0 Then Throw New ArgumentException("Can't calculate because the traffic pattern for the layer model has no traffic")
@@ -1456,7 +1456,7 @@ Namespace pc07.DS
                             End If
                         Next
                     Next
-                    If Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid_Overlay And Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Composite Then
+                    If Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid And Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible Then
                         Dim controllingVehicle As CymeFenVehicle = Nothing
                         If progress IsNot Nothing Then progress.Report(New Tuple(Of String, Integer)("Calculating controlling vehicle", 10))
                         Try
@@ -1516,9 +1516,9 @@ Namespace pc07.DS
             ' structures share one code, full-depth, mat and warm-mix share another, and
             ' everything else gets 0.
             Select Case Me.PavementStructureType
-                Case StaticLibraryTypes.PavementStructureType.IDs.Rigid, StaticLibraryTypes.PavementStructureType.IDs.Expedient_Rigid, StaticLibraryTypes.PavementStructureType.IDs.Flexible_Overlay, StaticLibraryTypes.PavementStructureType.IDs.Rigid_Overlay
+                Case StaticLibraryTypes.PavementStructureType.IDs.Rigid, StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC, StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC, StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid
                     PVDAT.PavementType = 1
-                Case StaticLibraryTypes.PavementStructureType.IDs.Full_Depth, StaticLibraryTypes.PavementStructureType.IDs.Flexible_mat, StaticLibraryTypes.PavementStructureType.IDs.Warm_Mix_AC_AoR
+                Case StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced, StaticLibraryTypes.PavementStructureType.IDs.Mat, StaticLibraryTypes.PavementStructureType.IDs.UnsurfacedStabilized
                     PVDAT.PavementType = 4
                 Case Else
                     PVDAT.PavementType = 0
@@ -1543,11 +1543,11 @@ Namespace pc07.DS
                 ' preferred frost solution. Infeasible and any unlisted value use the plain
                 ' thickness.
                 Select Case PreferredFrostSolution
-                    Case CymeFenDesignLayerset.PossibleFrostSolutions.Both_solutions_yield_the_same_thickness, CymeFenDesignLayerset.PossibleFrostSolutions.Infeasible
+                    Case CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost, CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution
                         pvdat_lyr.Thickness = layer.engThickness
-                    Case CymeFenDesignLayerset.PossibleFrostSolutions.Thicken_nonfrost_susceptible_material
+                    Case CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
                         pvdat_lyr.Thickness = layer.engReducedSubgradeStrengthThickness
-                    Case CymeFenDesignLayerset.PossibleFrostSolutions.Remove_and_replace_frost_susceptible_material
+                    Case CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
                         pvdat_lyr.Thickness = layer.engLimitedSubgradePenetrationThickness
                     Case Else
                         pvdat_lyr.Thickness = layer.engThickness
@@ -1581,7 +1581,7 @@ Namespace pc07.DS
                         engFrostLimitedSubgradePrep = WelleRia.pcFORTRAN.RTNs.P7EMAIRFIELDFROSTSUBGRADEPREPARATIONDEPTH(CInt(Me.TrafficArea.Enumeration), engDepthOfFrostPenetration, LimitedSubgradePenetrationThickness)
                         engFrostReducedSubgradePrep = WelleRia.pcFORTRAN.RTNs.P7EMAIRFIELDFROSTSUBGRADEPREPARATIONDEPTH(CInt(Me.TrafficArea.Enumeration), engDepthOfFrostPenetration, ReducedSubgradeStrengthThickness)
                     End If
-                Case CymeFenFeatureDataRecord.PavementUseCategories.Roadway
+                Case CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
                     WelleRia.pcFORTRAN.RTNs.P7EMROADPAVEMENTLAYERSPERCENTCOMPACTION(engrESals, PVDAT)
 
                     If Owner.ProjectProperties.EvidenceOfFrost And SubgradePreparationIsRelevant Then
@@ -1661,7 +1661,7 @@ Namespace pc07.DS
         ''' Switches every layer to the season with this number and returns True if any layer
         ''' changed. An unknown number sets every layer's season UID to the empty string.
         ''' </summary>
-        Public Function SelectSeasonByNumber(ByVal WhichOne As Integer) As Boolean
+        Public Function SelectSeasonByNumber(ByVal WhichOne As Integer) As Boolean Implements CymeFenDesignLayerset.SelectSeasonByNumber
             Dim Result As Boolean = False
             Dim uid_season As String = GetSeasonUIDByNumber(WhichOne)
 
@@ -1678,7 +1678,7 @@ Namespace pc07.DS
         ''' <summary>
         ''' Returns an empty string when there is no season set or no season has this number.
         ''' </summary>
-        Public Function GetSeasonUIDByNumber(ByVal Whichone As Integer) As String
+        Public Function GetSeasonUIDByNumber(ByVal Whichone As Integer) As String Implements CymeFenDesignLayerset.GetSeasonUIDByNumber
             Dim NewUid As String = ""
 
             Dim currentSeasonSet As CymeFenSeasonSet = Me.SeasonSet
@@ -1700,7 +1700,7 @@ Namespace pc07.DS
         ''' Surface category enumerations above 1 are collapsed to 0, so the standard-category
         ''' routine only ever receives 0 or 1.
         ''' </summary>
-        Public Function UID_SubgradeCategory() As String
+        Public Function UID_SubgradeCategory() As String Implements CymeFenDesignLayerset.UID_SubgradeCategory
             Dim pvth As Integer = WelleRia.PCASE.Enumerations.GetPavementSurfaceCategoryEnumeration(UID_SurfaceTypeCategory)
             If pvth > 1 Then pvth = 0
             Return WelleRia.PCASE.Enumerations.GetSubgradeCategoryText(WelleRia.pcFORTRAN.RTNs.P7EMGETSTANDARDSUBGRADESTRENGTHCATEGORY(pvth, engGetSubgradeStrength()))
@@ -1808,10 +1808,10 @@ Namespace pc07.DS
 
         Public Property engDepthOfFrostPenetration As Double Implements CymeFenDesignLayerset.engDepthOfFrostPenetration
             Get
-                Return Main.Measurements.Length.Convert(pcLengthUnits.inches, pcLengthUnits.feet, Me.DepthOfFrostPenetration)
+                Return Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Foot, Me.DepthOfFrostPenetration)
             End Get
             Set(value As Double)
-                Me.DepthOfFrostPenetration = Main.Measurements.Length.Convert(pcLengthUnits.feet, pcLengthUnits.inches, value)
+                Me.DepthOfFrostPenetration = Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Inch, value)
             End Set
         End Property
 
@@ -1828,7 +1828,7 @@ Namespace pc07.DS
             End Get
             Set(value As Double)
                 If DataAdapter.IsEnglishUnitsUser Then
-                    DepthOfFrostPenetration = Main.Measurements.Length.Convert(pcLengthUnits.feet, pcLengthUnits.inches, value)
+                    DepthOfFrostPenetration = Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Inch, value)
                 Else
                     DepthOfFrostPenetration = value
                 End If
@@ -1843,7 +1843,7 @@ Namespace pc07.DS
                 If DataAdapter.IsEnglishUnitsUser Then
                     Return minStrength
                 Else
-                    Return Math.Round(Main.Measurements.Pressure.Convert(pcPressureUnits.psi, pcPressureUnits.MPa, minStrength), 2)
+                    Return Math.Round(Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, minStrength), 2)
                 End If
             End Get
         End Property
@@ -1853,7 +1853,7 @@ Namespace pc07.DS
                 If DataAdapter.IsEnglishUnitsUser Then
                     Return maxStrength
                 Else
-                    Return Math.Round(Main.Measurements.Pressure.Convert(pcPressureUnits.psi, pcPressureUnits.MPa, maxStrength), 2)
+                    Return Math.Round(Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, maxStrength), 2)
                 End If
             End Get
         End Property
@@ -1864,14 +1864,14 @@ Namespace pc07.DS
         ''' <value></value>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public ReadOnly Property uDryWeightMax As Double
+        Public ReadOnly Property uDryWeightMax As Double Implements CymeFenDesignLayerset.uDryWeightMax
             Get
                 ' 150 pcf is shown to metric users as about 2402.77 kg/m3.
                 Dim maxDryWeight As Double = 150
                 If DataAdapter.IsEnglishUnitsUser Then
                     Return maxDryWeight
                 Else
-                    Return Math.Round(Main.Measurements.DryWeight.Convert(pcDryWeightUnits.pcf, pcDryWeightUnits.kgm3, maxDryWeight), 2)
+                    Return Math.Round(Main.Measurements.DryWeight.Convert(pcDryWeightUnits.PoundsPerCubicFoot, pcDryWeightUnits.KilogramsPerCubicMeter, maxDryWeight), 2)
                 End If
             End Get
         End Property
@@ -1946,18 +1946,18 @@ Namespace pc07.DS
                 Dim uid_season As String = SeasonSet.SeasonsCollection.First.UID_SEASNUniqueID
                 For Each sv As CymeFenSeasonalValue In subgrade.SeasonalValues
                     If sv.UID_SEASNVSEANSUniqueID = uid_season Then
-                        result = New Pressure(sv.Modulus, pcPressureUnits.MPa)
+                        result = New Pressure(sv.Modulus, pcPressureUnits.MegaPascal)
                         Exit For
                     End If
                 Next
                 If result Is Nothing Then
                     'there was an error return the first seasonal value
-                    result = New Pressure(subgrade.SeasonalValues.First.Modulus, pcPressureUnits.MPa)
+                    result = New Pressure(subgrade.SeasonalValues.First.Modulus, pcPressureUnits.MegaPascal)
                 End If
 
             ElseIf subgrade.SeasonalValues.Count = 0 Then
                 'there are no seasonal values then use the value of the default e value for the subgrade
-                result = New Pressure(subgrade.Modulus, pcPressureUnits.MPa)
+                result = New Pressure(subgrade.Modulus, pcPressureUnits.MegaPascal)
             Else
                 ' If all seasons have the same modulus value there is NOT a critical season and just use that value
                 ' Else if there is one season that is more damaging than another, Determine from traffic patterns and 
@@ -1979,9 +1979,9 @@ Namespace pc07.DS
                 If multipleDistinctModuli Then
                     ' This can yield a Pressure of -1 MPa when no seasonal value matches the
                     ' critical season.
-                    result = New Pressure(getMostDamagingSeasonalModulus(seasonalValues), pcPressureUnits.MPa)
+                    result = New Pressure(getMostDamagingSeasonalModulus(seasonalValues), pcPressureUnits.MegaPascal)
                 Else
-                    result = New Pressure(modulus, pcPressureUnits.MPa)
+                    result = New Pressure(modulus, pcPressureUnits.MegaPascal)
                 End If
 
             End If
@@ -2018,7 +2018,7 @@ Namespace pc07.DS
                 If firstLayer Is Nothing Then
                     Return False
                 Else
-                    Return (firstLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Select_Material)
+                    Return (firstLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.MAT)
                 End If
             End Get
         End Property
@@ -2030,7 +2030,7 @@ Namespace pc07.DS
         Public ReadOnly Property AnalyzeableLayerNeeded As Boolean Implements CymeFenDesignLayerset.AnalyzeableLayerNeeded
             Get
                 Dim anAnalyzableLayerIsNeeded As Boolean = True
-                If (UID_DesignType = "5 - mat" And OrderedLayers.Count = 2) AndAlso (OrderedLayers.FirstOrDefault.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Select_Material And OrderedLayers.LastOrDefault.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade) Then
+                If (UID_DesignType = "5 - mat" And OrderedLayers.Count = 2) AndAlso (OrderedLayers.FirstOrDefault.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.MAT And OrderedLayers.LastOrDefault.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG) Then
                     anAnalyzableLayerIsNeeded = False
                 End If
                 Return anAnalyzableLayerIsNeeded
@@ -2048,7 +2048,7 @@ Namespace pc07.DS
                     Return True
                 ElseIf Owner.ProjectProperties.PreventChanges Then
                     For Each ldl As CymeFenDesignLayer In OrderedLayers
-                        If Not StaticLibraryTypes.LayerTypes.IsGeoOrBedrock(ldl.LayerTypeID) AndAlso ldl.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade AndAlso ldl.Thickness <= 0 Then
+                        If Not StaticLibraryTypes.LayerTypes.IsGeoOrBedrock(ldl.LayerTypeID) AndAlso ldl.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.SUBG AndAlso ldl.Thickness <= 0 Then
                             Return False
                         End If
                     Next

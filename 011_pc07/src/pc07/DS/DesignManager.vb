@@ -3,6 +3,9 @@ Partial Public Class DesignManager
 
     Implements pc07.IManageDesigns
 
+    Private mProject As SMS04AddIn.ORMapping.ISaveChanges
+    Private mDataAdapter As SMS04AddIn.ORMapping.IUpdateData
+    Private mDesignItems As Designs = Nothing
 
 #Region "Constructors"
 
