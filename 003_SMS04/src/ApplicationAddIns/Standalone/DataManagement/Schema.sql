@@ -21,6 +21,7 @@ CREATE TABLE [Branch] (
     [UID_BEBUniqueID] NVARCHAR(255),
     [Name] NVARCHAR(MAX),
     [BranchID] NVARCHAR(MAX),
+    [Sections] NVARCHAR(MAX),
     [_Area] NVARCHAR(MAX)
 );
 
@@ -45,8 +46,8 @@ CREATE TABLE [Section] (
     [UID_SRank] NVARCHAR(255),
     [UID_SShoulder] NVARCHAR(255),
     [UID_SStreet_Type] NVARCHAR(255),
-    [Lanes] INT,
-    [Slabs] INT,
+    [Lanes] NVARCHAR(MAX),
+    [Slabs] NVARCHAR(MAX),
     [SYS_Joint_Len] FLOAT,
     [SYS_Length] FLOAT,
     [SYS_Width] FLOAT,
@@ -58,6 +59,67 @@ CREATE TABLE [Section] (
     [_Area] NVARCHAR(MAX),
     [_Linear] NVARCHAR(MAX),
     [SYS_Area] FLOAT
+);
+
+CREATE TABLE [Network-History] (
+    [UID_Network-HistoryID] NVARCHAR(255) NOT NULL PRIMARY KEY,
+    [UID_NHNUNIQUEID] NVARCHAR(255),
+    [Comments] NVARCHAR(MAX)
+);
+
+CREATE TABLE [Network-Extension] (
+    [UID_NENUniqueID] NVARCHAR(255) NOT NULL PRIMARY KEY
+);
+
+CREATE TABLE [Branch-History] (
+    [UID_Branch-HistoryID] NVARCHAR(255) NOT NULL PRIMARY KEY,
+    [UID_BHNUNIQUEID] NVARCHAR(255),
+    [UID_BHBUNIQUEID] NVARCHAR(255),
+    [UID_BNetworkHistoryUID] NVARCHAR(255),
+    [UID_BUse] NVARCHAR(255),
+    [Sections] NVARCHAR(MAX),
+    [SYS_Area] FLOAT,
+    [SYS_Area Adjustment] FLOAT,
+    [Comments] NVARCHAR(MAX)
+);
+
+CREATE TABLE [Branch-Extension] (
+    [UID_BEBUniqueID] NVARCHAR(255) NOT NULL PRIMARY KEY
+);
+
+CREATE TABLE [Section-History] (
+    [UID_Section-HistoryID] NVARCHAR(255) NOT NULL PRIMARY KEY,
+    [UID_SHSUNIQUEID] NVARCHAR(255),
+    [UID_SHBUNIQUEID] NVARCHAR(255),
+    [UID_SBranchHistoryUID] NVARCHAR(255),
+    [From] NVARCHAR(MAX),
+    [To] NVARCHAR(MAX),
+    [Slabs] NVARCHAR(MAX),
+    [Grade] NVARCHAR(MAX),
+    [Lanes] NVARCHAR(MAX),
+    [Comments] NVARCHAR(MAX),
+    [UID_SZone] NVARCHAR(255),
+    [UID_SCategory] NVARCHAR(255),
+    [UID_SShoulder] NVARCHAR(255),
+    [UID_SStreet_Type] NVARCHAR(255),
+    [UID_SRank] NVARCHAR(255),
+    [SYS_Length] FLOAT,
+    [SYS_Width] FLOAT,
+    [SYS_Area Adjustment] FLOAT,
+    [SYS_Slab_Width] FLOAT,
+    [SYS_Slab_Leng] FLOAT,
+    [SYS_Joint_Len] FLOAT
+);
+
+CREATE TABLE [Section-Extension] (
+    [UID_SESUniqueID] NVARCHAR(255) NOT NULL PRIMARY KEY
+);
+
+CREATE TABLE [Family Assignment] (
+    [UID_FAUniqueID] NVARCHAR(255) NOT NULL PRIMARY KEY,
+    [UID_FASUniqueID] NVARCHAR(255),
+    [UID_FAFAMUniqueID] NVARCHAR(255),
+    [UID_FAFTUniqueID] NVARCHAR(255)
 );
 
 CREATE TABLE [Inspections] (
@@ -82,7 +144,7 @@ CREATE TABLE [Inspections] (
     [SYS_HasLoadDefect] BIT,
     [UID_HistoryUniqueID] NVARCHAR(255),
     [SYS_Inspected Area] FLOAT,
-    [Inspected Slabs] INT,
+    [Inspected Slabs] NVARCHAR(MAX),
     [Inspected Const Date] NVARCHAR(MAX),
     [UID_Inspected Surface] NVARCHAR(255),
     [UID_Inspected Use] NVARCHAR(255),
@@ -127,6 +189,11 @@ CREATE TABLE [Distress Codes] (
 CREATE TABLE [Measure Categories] (
     [UID_MCUniqueID] NVARCHAR(255) NOT NULL PRIMARY KEY,
     [UID_MCMeasureUniqueId] NVARCHAR(255),
+    [LowValue] FLOAT,
+    [HighValue] FLOAT,
+    [SYS_Color] INT,
+    [SYS_GraphColor] INT,
+    [SYS_Sort Order] NVARCHAR(MAX),
     [Name] NVARCHAR(MAX)
 );
 
@@ -527,6 +594,8 @@ CREATE TABLE [Evaluation_LayerSet] (
     [SYS_SubgradeDamageResults] NVARCHAR(MAX),
     [SYS_SurfaceDamageResults] NVARCHAR(MAX),
     [UID_SeasonSet] NVARCHAR(255),
+    [LoadTransfer] FLOAT,
+    [WeightedPCCFlexStrength] FLOAT,
     [UseDrainage] BIT
 );
 
@@ -1064,7 +1133,8 @@ CREATE TABLE [DrainageData] (
 );
 
 CREATE TABLE [Vehicles] (
-    [UID_VUniqueID] NVARCHAR(255) NOT NULL PRIMARY KEY,
+    [VehicleId] NVARCHAR(255) NOT NULL PRIMARY KEY,
+    [UID_VUniqueID] NVARCHAR(255),
     [UID_VUniqueIDProject] NVARCHAR(255),
     [Name] NVARCHAR(MAX),
     [Comments] NVARCHAR(MAX),
@@ -1077,6 +1147,9 @@ CREATE TABLE [Vehicles] (
     [Custom] BIT,
     [Aircraft] BIT,
     [UID_VGroundVehicleType] NVARCHAR(255),
+    [SurfaceThicknessGroupNumber] FLOAT,
+    [BaseThicknessGroupNumber] FLOAT,
+    [TypeOfGroundVehicle] NVARCHAR(MAX),
     [NumberOfAxles] INT
 );
 
@@ -1113,7 +1186,23 @@ CREATE TABLE [EvaluationPoints] (
 
 CREATE TABLE [SlopeIntercepts] (
     [VehicleId] NVARCHAR(255),
-    [Flexible] NVARCHAR(MAX)
+    [Flexible] BIT,
+    [SlopeA] FLOAT,
+    [SlopeB] FLOAT,
+    [SlopeC] FLOAT,
+    [SlopeD] FLOAT,
+    [InterceptA] FLOAT,
+    [InterceptB] FLOAT,
+    [InterceptC] FLOAT,
+    [InterceptD] FLOAT
+);
+
+CREATE TABLE [Characteristics] (
+    [VehicleId] NVARCHAR(255)
+);
+
+CREATE TABLE [Pictures] (
+    [VehicleId] NVARCHAR(255)
 );
 
 CREATE TABLE [P7VehicleEditorPermissions] (
