@@ -113,6 +113,7 @@ Public Class DesktopForm
             Try
                 Dim AddIn As IAmAnAddin = AddInsSchema.AddInFromAddInManagerRow(Row, FullTypeName)
                 If AddIn IsNot Nothing Then
+                    If TypeOf AddIn Is SMS04.DW.User.IAmAnAddInController Then CType(AddIn, SMS04.DW.User.IAmAnAddInController).SetDSPortalClient = CType(DesktopController.DataManager, IGetSpecializedDatasets)
                     mLoaded.AddInLoaded(AddIn, Me, DesktopController.DataManager.NewExternalPersistence(AddIn.UniqueID))
                     mAddIns.Add(AddIn)
                 End If

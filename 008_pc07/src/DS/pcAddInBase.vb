@@ -123,10 +123,11 @@ Public Class pcAddInBase
     End Sub
 
     ''' <summary>
-    ''' The next reader of PersistentState rebuilds the session state from the new file.
+    ''' The next reader of PersistentState and of the shared session state (FileOpenState) rebuilds it from the new file.
     ''' </summary>
     Protected Overrides Sub OnFileOpened()
         mPersistentSessionState = Nothing
+        FileOpened()
     End Sub
 
     Public Sub FileOpened()

@@ -27,6 +27,18 @@ Namespace DS
             End Get
         End Property
 
+        ''' <summary>
+        ''' Whether a section is marked as having a DCP test or a DCP layer model.
+        ''' </summary>
+        Public Shared Property Selected(FDR As CymeFenFeatureDataRecord, WhichType As Evaluation_Test_Types) As Boolean
+            Get
+                Return If(WhichType = Evaluation_Test_Types.DCPTest, FDR.SYS_FDRDCPTestSelected, FDR.SYS_FDRDCPLayerModelSelected)
+            End Get
+            Set(value As Boolean)
+                If WhichType = Evaluation_Test_Types.DCPTest Then FDR.SYS_FDRDCPTestSelected = value Else FDR.SYS_FDRDCPLayerModelSelected = value
+            End Set
+        End Property
+
         Public ReadOnly Property HammerLargeUID As String Implements IManageDCP.HammerLargeUID
             Get
                 Return EngineeringModule.DCP.Hammer.UniqueIDs.Large

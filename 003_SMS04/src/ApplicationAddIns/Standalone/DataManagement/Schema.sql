@@ -596,7 +596,10 @@ CREATE TABLE [Evaluation_LayerSet] (
     [UID_SeasonSet] NVARCHAR(255),
     [LoadTransfer] FLOAT,
     [WeightedPCCFlexStrength] FLOAT,
-    [UseDrainage] BIT
+    [UseDrainage] BIT,
+    [Cr] FLOAT,
+    [Cb] FLOAT,
+    [SCIEvaluation] FLOAT
 );
 
 CREATE TABLE [Evaluation_Layer] (

@@ -20,6 +20,7 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
     Implements IManageUpdatableAddInDataForStandaloneAddIns
     Implements IManageSelections
     Implements IHelpProcessExportData, IHelpProcessImportData
+    Implements IGetSpecializedDatasets
 
     Private mDB As StandaloneDatabase
     Private mlog As ILogErrors
@@ -115,6 +116,21 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
                 End Using
             End Using
         End Sub
+
+        ''' <summary>
+        ''' Runs SQL with its values handed in as parameters, named @0, @1 and so on in the order given, and
+        ''' fills what it selects into DS as the table TableName. Unlike OpenDataset, a failure throws.
+        ''' </summary>
+        Public Function Execute(ByVal DS As DataSet, ByVal TableName As String, ByVal SQL As String, ByVal ParamArray Values() As Object) As DataSet
+            Using connection As New SqlConnection(Me.connectionString)
+                Dim command As New SqlCommand(SQL, connection)
+                For i As Integer = 0 To Values.Length - 1
+                    command.Parameters.AddWithValue("@" & i, Values(i))
+                Next
+                Call New SqlDataAdapter(command).Fill(DS, TableName)
+                Return DS
+            End Using
+        End Function
     End Class
 
     Public Class DatabaseJET
@@ -415,7 +431,8 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
     End Function
 
     ''' <summary>
-    ''' Adds the rows of a page of an .e70 table to the table of the same name, column by column name.
+    ''' Adds the rows of a page of an .e70 table to the table of the same name, column by column name. A row
+    ''' without its key gets a new one.
     ''' </summary>
     Private Sub PostDataToMainFile(ByVal ApplicationUniqueID As String, ByVal DatabaseName As String, ByVal srcTableName As String, ByVal SYS_srcUIDFieldName As String, ByVal Data As DataTable) Implements IHelpProcessImportData.PostDataToMainFile
         Dim SQL As String = "SELECT * FROM [" & srcTableName & "] WHERE 1 = 0"
@@ -424,6 +441,9 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
             Dim Row As DataRow = DS.Tables(0).NewRow
             For Each Column As DataColumn In Data.Columns
                 If DS.Tables(0).Columns.Contains(Column.ColumnName) Then Row(Column.ColumnName) = Source(Column)
+            Next
+            For Each Key As DataColumn In DS.Tables(0).PrimaryKey
+                If Row.IsNull(Key) Then Row(Key) = Guid.NewGuid.ToString("N")
             Next
             DS.Tables(0).Rows.Add(Row)
         Next
@@ -440,6 +460,129 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
     End Sub
 
     Private Sub ReleaseResources() Implements IHelpProcessExportData.ReleaseResources, IHelpProcessImportData.ReleaseResources
+    End Sub
+#End Region
+
+#Region "The add-in's special datasets over the open database's tables"
+    ''' <summary>
+    ''' The tables of a vehicle, each tied to it by VehicleId. Vehicles comes first: the add-in takes the
+    ''' first table of a vehicle dataset as its Vehicles table.
+    ''' </summary>
+    Private Shared ReadOnly VehicleTables As String() = {"Vehicles", "Characteristics", "EvaluationPoints", "SlopeIntercepts", "GearTires", "Pictures"}
+
+    ''' <summary>
+    ''' Standard vehicles are those not marked Custom; user-defined ones are marked Custom.
+    ''' </summary>
+    Private Const StandardVehicles As String = "[VehicleId] IN (SELECT [VehicleId] FROM [Vehicles] WHERE [Custom] = 0 OR [Custom] IS NULL)"
+
+    ''' <summary>
+    ''' Standard traffic patterns are those that belong to no project.
+    ''' </summary>
+    Private Const StandardPatterns As String = "(SELECT [UID_PTRNUniqueID] FROM [TrafficPatterns] WHERE [UID_PTRNProjectUniqueID] IS NULL OR [UID_PTRNProjectUniqueID] = '')"
+
+    ''' <summary>
+    ''' The standard vehicles as last handed out. The add-in edits them in place; deleting, reverting and
+    ''' saving a standard vehicle work on these rows.
+    ''' </summary>
+    Private mStandardVehicles As DataSet = Nothing
+
+    Private ReadOnly Property SQLServer() As Database_SQL_Server
+        Get
+            Return CType(mDB, Database_SQL_Server)
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Each of the vehicle tables, with the rows that Where picks.
+    ''' </summary>
+    Private Function VehicleRows(ByVal Where As String, ByVal ParamArray Values() As Object) As DataSet
+        Dim Result As New DataSet
+        For Each Table In VehicleTables
+            SQLServer.Execute(Result, Table, "SELECT * FROM [" & Table & "] WHERE " & Where, Values)
+        Next
+        Return Result
+    End Function
+
+    ''' <summary>
+    ''' The rows of the vehicle tables that Where picks are replaced by the current rows of DS. Vehicles is
+    ''' emptied last, so that its rows still tell standard from user-defined while the others go.
+    ''' </summary>
+    Private Sub ReplaceVehicleRows(ByVal DS As DataSet, ByVal Where As String, ByVal ParamArray Values() As Object)
+        For i As Integer = VehicleTables.Length - 1 To 0 Step -1
+            SQLServer.Execute(New DataSet, VehicleTables(i), "DELETE FROM [" & VehicleTables(i) & "] WHERE " & Where, Values)
+        Next
+        For Each Table As DataTable In DS.Tables
+            If VehicleTables.Contains(Table.TableName) Then PostDataToMainFile("", "", Table.TableName, "", New DataView(Table, "", "", DataViewRowState.CurrentRows).ToTable)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' One vehicle's rows in every table of DS, deleted rows included.
+    ''' </summary>
+    Private Shared Function RowsOfVehicle(ByVal DS As DataSet, ByVal VehicleId As String) As List(Of DataRow)
+        Return (From Table As DataTable In DS.Tables From Row As DataRow In Table.Rows
+                Where Row("VehicleId", If(Row.RowState = DataRowState.Deleted, DataRowVersion.Original, DataRowVersion.Default)).ToString = VehicleId Select Row).ToList
+    End Function
+
+    ''' <summary>
+    ''' Tables named by WhichType, or for the vehicles: Vehicles and the tables tied to it. Options name the
+    ''' user-defined vehicle (UniqueID) and the other database on this server (RemoteDatabaseUID). An unknown
+    ''' WhichType gives Nothing.
+    ''' </summary>
+    Private Function GetSpecialDataset(ByVal WhichType As String, ByVal WhichOne As String, ByVal Options As ListItemMembers) As DataSet Implements IGetSpecializedDatasets.GetSpecialDataset
+        Dim Result As New DataSet
+        Select Case WhichType
+            Case "WeatherData", "DrainageData", "P7VehicleEditorPermissions"
+                Return SQLServer.Execute(Result, WhichType, "SELECT * FROM [" & WhichType & "]")
+            Case "P209StandardVehicles"
+                mStandardVehicles = VehicleRows(StandardVehicles)
+                Return mStandardVehicles
+            Case "P7UserDefinedVehicleUIDs"
+                Return SQLServer.Execute(Result, WhichType, "SELECT [VehicleId] AS [VehicleUID] FROM [Vehicles] WHERE [Custom] = 1")
+            Case "P7UserDefinedVehicle"
+                Return VehicleRows("[VehicleId] = @0", Options.Find(Function(O) O.UniqueID = "UniqueID").Name)
+            Case "TrafficStandardPatterns"
+                SQLServer.Execute(Result, "TrafficPatterns", "SELECT * FROM [TrafficPatterns] WHERE [UID_PTRNUniqueID] IN " & StandardPatterns)
+                Return SQLServer.Execute(Result, "Traffic", "SELECT * FROM [Traffic] WHERE [UID_TRFCPTRNUniqueID] IN " & StandardPatterns)
+            Case "TrafficPatternsFromRemoteDatabase"
+                Dim Builder As New SqlConnectionStringBuilder(ConnectionString) With {.InitialCatalog = Options.Find(Function(O) O.UniqueID = "RemoteDatabaseUID").Name}
+                For Each Table In {"PCProjects", "TrafficPatterns", "Traffic"}
+                    Call New Database_SQL_Server(Builder.ConnectionString).Execute(Result, Table, "SELECT * FROM [" & Table & "]")
+                Next
+                Return Result
+            Case Else
+                Return Nothing
+        End Select
+    End Function
+
+    ''' <summary>
+    ''' P7UserDefinedVehicle: the current rows of ds replace those stored for the vehicle WhichOne.
+    ''' P209StandardVehicles (no ds): WhichOne's rows in the standard vehicles handed out go back to what
+    ''' was read or last saved; with no WhichOne, those standard vehicles as they stand replace the stored ones.
+    ''' </summary>
+    Private Sub SetSpecialDataset(ByVal WhichOne As String, ByVal ds As DataSet, ByVal WhichType As String) Implements IGetSpecializedDatasets.SetSpecialDataset
+        If WhichType = "P7UserDefinedVehicle" Then
+            ReplaceVehicleRows(ds, "[VehicleId] = @0", WhichOne)
+        ElseIf WhichType = "P209StandardVehicles" AndAlso mStandardVehicles IsNot Nothing Then
+            If WhichOne <> "" Then
+                RowsOfVehicle(mStandardVehicles, WhichOne).ForEach(Sub(Row) Row.RejectChanges())
+            Else
+                ReplaceVehicleRows(mStandardVehicles, StandardVehicles)
+                mStandardVehicles.AcceptChanges()
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' A user-defined vehicle goes from the database at once; a standard one from the standard vehicles
+    ''' handed out, and from the database when they are saved.
+    ''' </summary>
+    Private Sub DeleteSpecialDataset(ByVal WhichType As String, ByVal WhichOne As String) Implements IGetSpecializedDatasets.DeleteSpecialDataset
+        If WhichType = "P7UserDefinedVehicle" Then
+            ReplaceVehicleRows(New DataSet, "[VehicleId] = @0", WhichOne)
+        ElseIf WhichType = "P209StandardVehicles" AndAlso mStandardVehicles IsNot Nothing Then
+            RowsOfVehicle(mStandardVehicles, WhichOne).ForEach(Sub(Row) Row.Delete())
+        End If
     End Sub
 #End Region
 
