@@ -29,6 +29,8 @@ Public Interface CymeFenGearTire
     Property ShapeType() As Integer
     Property uX() As Double
     Property uY() As Double
+    Property uPressureForTire() As Double
+    ReadOnly Property uContactAreaForTire() As Double
 
     Sub CopyFrom(source As CymeFenGearTire, bogieUIDMapping As Dictionary(Of String, String))
     ''' <summary>

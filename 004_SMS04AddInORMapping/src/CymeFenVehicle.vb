@@ -8,6 +8,7 @@ Public Interface CymeFenVehicle
     Inherits IHaveIdentity, IHaveAName
 
     ReadOnly Property InitialCustomState() As Boolean
+    ReadOnly Property IsDirty() As Boolean
     Property IsAircraft() As Boolean
     Property IsCustom() As Boolean
     Property StandardLoadValue() As Mass

@@ -82,7 +82,7 @@ Public Class EvaluationPoint
         End Set
     End Property
 
-    Public Property uX() As Double
+    Public Property uX() As Double Implements IAmAnEvaluationPoint.uX
         Get
             ' Returns the stored coordinate as a plain number in the user's selected units.
             Return X(EnglishUnitsSelected)
@@ -94,7 +94,7 @@ Public Class EvaluationPoint
         End Set
     End Property
 
-    Public Property uY() As Double
+    Public Property uY() As Double Implements IAmAnEvaluationPoint.uY
         Get
             Return Y(EnglishUnitsSelected)
         End Get

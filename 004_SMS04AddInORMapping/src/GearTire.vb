@@ -229,7 +229,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property uPressureForTire() As Double
+    Public Property uPressureForTire() As Double Implements CymeFenGearTire.uPressureForTire
         Get
             Return PressureForTire(EnglishUnitsSelected)
         End Get
@@ -241,7 +241,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public ReadOnly Property uContactAreaForTire() As Double
+    Public ReadOnly Property uContactAreaForTire() As Double Implements CymeFenGearTire.uContactAreaForTire
         Get
             Return uCalculatedContactAreaForTire
         End Get

@@ -9,6 +9,8 @@ Public Interface IAmAnEvaluationPoint
     Property X() As Length
     Property Y() As Length
     Property z() As Length
+    Property uX() As Double
+    Property uY() As Double
 
     Sub CopyFrom(source As IAmAnEvaluationPoint)
     Sub DeletePoint()

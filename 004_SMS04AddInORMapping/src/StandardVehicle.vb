@@ -45,7 +45,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Just to let AddIn ask if there were changes to reflect in the user interface
     ''' </summary>
-    Public ReadOnly Property IsDirty() As Boolean
+    Public ReadOnly Property IsDirty() As Boolean Implements CymeFenVehicle.IsDirty
         Get
             Return mIsDirty
         End Get

@@ -88,7 +88,7 @@ Public Class CoreLogEvaluations
     Inherits ORMappingLight.Evaluations(Of CoreLogEvaluation, CymeFenCoreLogEvaluation, IHaveCoreLog)
 
     Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
-        MyBase.New(Owner, DataAdapter, Evaluation_Test_Types.Core_Log, "")
+        MyBase.New(Owner, DataAdapter, Evaluation_Test_Types.CoreLog, "")
     End Sub
 
 
@@ -114,7 +114,7 @@ Public Class CoreLogEvaluation
     ''' </summary>
     Protected Overrides ReadOnly Property EvaluationFilterName As String
         Get
-            Return Evaluation_Test_Types.Core_Log.ToString
+            Return Evaluation_Test_Types.CoreLog.ToString
         End Get
     End Property
 
@@ -131,7 +131,7 @@ Public Class CoreLogEvaluation
     ''' Writes the flag only when it is False, so an FDR that is already marked is left
     ''' untouched.
     ''' </summary>
-    Public Sub VerifyToolSpecificBooleanIsSet()
+    Public Sub VerifyToolSpecificBooleanIsSet() Implements pcToolsCore.IHaveFDR.VerifyToolSpecificBooleanIsSet
         If Not Me.FDR.SYS_FDRCoreLogSelected Then Me.FDR.SYS_FDRCoreLogSelected = True
     End Sub
 
@@ -257,7 +257,11 @@ Public Class CoreLogLayerset
         Me.LayersCollection.Clear()
     End Sub
 
-    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UnAssigned) As CymeFenLayer
+    Public Overrides Function Copy() As CymeFenLayerSet
+        Return Nothing
+    End Function
+
+    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As CymeFenLayer
         Return Me.LayersCollection.AddNewItem("", True)
     End Function
 
@@ -283,6 +287,13 @@ Public Class CoreLogLayer
     Implements CymeFenCoreLogLayer
 
 End Class
+
+''' <summary>
+''' One layer of a core log.
+''' </summary>
+Public Interface CymeFenCoreLogLayer
+    Inherits IHaveIdentity, SMS04AddIn.ORMapping.ISaveChanges, pcToolsCore.CymeFenLayer
+End Interface
 
 Public Interface CymeFenCoreLog
     Inherits IHaveIdentity, pcToolsCore.CymeFenLayerSet, SMS04AddIn.ORMapping.IHaveLayersThatCanReadWriteXML

@@ -12,7 +12,7 @@ Imports SMS04AddIn.ORMapping
 ''' AssignThisFDRToASection (unless save is False).
 ''' </summary>
 Public Class FeatureDataRecord
-    Inherits CollectionMemberPCASE(Of pc07.DS.IAmDaldaraProject)
+    Inherits CollectionMemberPCASE(Of pc07.IAmDaldaraProject)
     Implements pcToolsCore.CymeFenFeatureDataRecord
 
 #Region "   Properties   "
@@ -20,7 +20,7 @@ Public Class FeatureDataRecord
 #Region "    Traffic Types    "
 
     ''' <summary>
-    ''' A rigid surface or OpstekBruggen use gives an empty list before the airfield check is
+    ''' A rigid surface or UNKNOWN use gives an empty list before the airfield check is
     ''' reached, so a rigid airfield record has no allowed areas. Airfields split into unsurfaced
     ''' and surfaced lists, and every other use gets the road areas.
     ''' </summary>
@@ -32,13 +32,13 @@ Public Class FeatureDataRecord
 
             'Check for no allowed TrafficAreas:
             If SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid _
-                                    Or SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.OpstekBruggen Then
+                                    Or SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN Then
 
                 result = NoAllowedTrafficAreas
 
-            ElseIf SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Vliegvelden Then
+            ElseIf SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
 
-                If SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Onverhard Then
+                If SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced Then
                     result = pcStaticLibrary.Types.TrafficAreaTypes.UnsurfacedTrafficAreaTypes
 
                 Else
@@ -110,14 +110,14 @@ Public Class FeatureDataRecord
 
 #End Region
 
-    Public ReadOnly Property AllowChanges As Boolean
+    Public ReadOnly Property AllowChanges As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.AllowChanges
         Get
             ' Edits are allowed only on ad hoc records whose owner does not prevent changes.
             Return (Me.AdHoc AndAlso Not Me.Owner.PreventChanges)
         End Get
     End Property
 
-    Public ReadOnly Property IsRigidSurface As Boolean
+    Public ReadOnly Property IsRigidSurface As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.IsRigidSurface
         Get
             ' Exact UID match. A category UID other than "Rigid" or "Flexible" makes both
             ' IsRigidSurface and IsFlexibleSurface False.
@@ -125,19 +125,19 @@ Public Class FeatureDataRecord
         End Get
     End Property
 
-    Public ReadOnly Property IsFlexibleSurface As Boolean
+    Public ReadOnly Property IsFlexibleSurface As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.IsFlexibleSurface
         Get
             Return Me.SYS_FDRSurfaceCategoryUID = "Flexible"
         End Get
     End Property
 
-    Public ReadOnly Property HasOverlay As Boolean
+    Public ReadOnly Property HasOverlay As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.HasOverlay
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property DefaultDate As DateTime
+    Public ReadOnly Property DefaultDate As DateTime Implements pcToolsCore.CymeFenFeatureDataRecord.DefaultDate
         Get
             Return Me.Owner.DefaultDate
         End Get
@@ -151,7 +151,7 @@ Public Class FeatureDataRecord
     ''' section. The recursion ends because AssignSUID clears AdHoc, so a record that was already
     ''' moved returns at once.
     ''' </summary>
-    Public Sub AssignThisAdHocFeatureToASection(UID_SUniqueID As String)
+    Public Sub AssignThisAdHocFeatureToASection(UID_SUniqueID As String) Implements pcToolsCore.CymeFenFeatureDataRecord.AssignThisAdHocFeatureToASection
 
         If Me.AdHoc Then
             Dim UID_OldFDRLocationUniqueID As String = Me.UID_LocationUniqueID
@@ -178,7 +178,7 @@ Public Class FeatureDataRecord
     ''' Returns every column of the Section row whose UID_SUniqueID equals this record's location
     ''' UID, keyed by column name. Zero matching rows, or several, give an empty dictionary.
     ''' </summary>
-    Public Function AllSectionProperties() As IDictionary(Of String, Object)
+    Public Function AllSectionProperties() As IDictionary(Of String, Object) Implements pcToolsCore.CymeFenFeatureDataRecord.AllSectionProperties
         Dim SQL As String = String.Format("Select * From [Section] Where [UID_SUniqueID]='{0}'", Replace(Me.UID_LocationUniqueID, "'", "''"))
         Dim d As New Dictionary(Of String, Object)
         Dim DT As DataTable = Me.DataAdapter.OpenDataset(SQL).Tables(0)
@@ -281,7 +281,7 @@ Public Class FeatureDataRecord
     ''' "A::B::C" becomes "C (A::B)". Empty pieces are dropped, so "A::::C" becomes "C (A)". Names
     ''' without "::" are returned unchanged.
     ''' </summary>
-    Public ReadOnly Property LocationNameBySectionID As String
+    Public ReadOnly Property LocationNameBySectionID As String Implements pcToolsCore.CymeFenFeatureDataRecord.LocationNameBySectionID
         Get
             Dim r As String
             If Not Me.LocationName.Contains("::") Then
@@ -294,7 +294,7 @@ Public Class FeatureDataRecord
         End Get
     End Property
 
-    Public Property SYS_FeatureLevel As String
+    Public Property SYS_FeatureLevel As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FeatureLevel
         Get
             Return Me.StringValue("SYS_FeatureLevel", "SYS_FeatureLevel")
         End Get
@@ -307,7 +307,7 @@ Public Class FeatureDataRecord
 
 #Region "   Traffic   "
 
-    Public Property TrafficArea As pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType
+    Public Property TrafficArea As pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType Implements pcToolsCore.IHaveTrafficArea.TrafficArea
         Get
 
             Dim result As pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType
@@ -355,8 +355,8 @@ Public Class FeatureDataRecord
                            ) As String
 
         Dim result As String = ""
-        'ADHOC Onverhard
-        If SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Onverhard And SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Vliegvelden Then
+        'ADHOC Unsurfaced
+        If SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced And SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
             result = pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA.UniqueID
         Else
 
@@ -365,7 +365,7 @@ Public Class FeatureDataRecord
             Dim strLastChar As String = LocationName
             strLastChar = Right(strLastChar, 1)
 
-            If SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Vliegvelden Then
+            If SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
                 Dim LocationPart As String = Nothing
 
                 If LocationName.LastIndexOf(":") <> -1 Then
@@ -426,7 +426,7 @@ Public Class FeatureDataRecord
                 Case "STORAGE"
                     result = "1 - area parking"
                 Case Else
-                    If SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Vliegvelden Then
+                    If SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
                         result = pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA.UniqueID
                     Else
                         result = "0 - area roads"
@@ -442,7 +442,7 @@ Public Class FeatureDataRecord
     ''' Reading can write. When the stored UID is empty, the getter derives the default, stores it,
     ''' pushes load transfer to the linked layer sets and saves the record.
     ''' </summary>
-    Public Property UID_TrafficArea As String
+    Public Property UID_TrafficArea As String Implements pcToolsCore.IHaveTrafficArea.UID_TrafficArea
         Get
             Dim trafficAreaUID As String = Me.StringValue("UID_TrafficArea", "UID_TrafficArea")
             'If TrafficArea property not defined
@@ -503,7 +503,7 @@ Public Class FeatureDataRecord
         End If
     End Sub
 
-    Public Property UID_SubgradeCategory As String
+    Public Property UID_SubgradeCategory As String Implements pcToolsCore.CymeFenFeatureDataRecord.UID_SubgradeCategory
         Get
             Return Me.StringValue("UID_SubgradeCategory", "UID_SubgradeCategory")
         End Get
@@ -523,7 +523,7 @@ Public Class FeatureDataRecord
 
 #End Region
 
-    Public Property SYS_FDRWGS84_X As Double
+    Public Property SYS_FDRWGS84_X As Double Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRWGS84_X
         Get
             Return Me.DoubleValue("SYS_FDRWGS84_X", "SYS_FDRWGS84_X")
         End Get
@@ -532,7 +532,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRWGS84_Y As Double
+    Public Property SYS_FDRWGS84_Y As Double Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRWGS84_Y
         Get
             Return Me.DoubleValue("SYS_FDRWGS84_Y", "SYS_FDRWGS84_Y")
         End Get
@@ -541,7 +541,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRExtendedProperties As String
+    Public Property SYS_FDRExtendedProperties As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRExtendedProperties
         Get
             Return Me.StringValue("SYS_FDRExtendedProperties", "SYS_FDRExtendedProperties")
         End Get
@@ -550,7 +550,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRTrueArea As Double
+    Public Property SYS_FDRTrueArea As Double Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRTrueArea
         Get
             Return Me.DoubleValue("SYS_FDRTrueArea", "SYS_FDRTrueArea")
         End Get
@@ -578,12 +578,12 @@ Public Class FeatureDataRecord
         End Get
     End Property
 
-    Public Property SYS_FDRUseCategory As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories Implements pcToolsCore.CymeFenFeatureDataRecord.UseCategory
+    Public Property SYS_FDRUseCategory As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRUseCategory
         Get
-            ' A read with no stored use category writes the Vliegvelden UID. The default then
+            ' A read with no stored use category writes the Airfield UID. The default then
             ' becomes stored data, though it is not saved here.
             If Me.SYS_FDRUseCategoryUID = "" Then
-                Me.SYS_FDRUseCategoryUID = ORMappingLight.FeatureDataRecordAttributes.UseCategory2UseCategoryUID(pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Vliegvelden)
+                Me.SYS_FDRUseCategoryUID = ORMappingLight.FeatureDataRecordAttributes.UseCategory2UseCategoryUID(pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield)
             End If
 
             Return ORMappingLight.FeatureDataRecordAttributes.UseCategoryUID2UseCategory(Me.SYS_FDRUseCategoryUID)
@@ -595,7 +595,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRSurfaceCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories Implements pcToolsCore.CymeFenFeatureDataRecord.SurfaceCategory
+    Public Property SYS_FDRSurfaceCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRSurfaceCategory
         Get
             Return ORMappingLight.FeatureDataRecordAttributes.SurfaceOrStructureCategoryUID2SurfaceOrStructureCategory(Me.SYS_FDRSurfaceCategoryUID)
         End Get
@@ -604,7 +604,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRStructureCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories
+    Public Property SYS_FDRStructureCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRStructureCategory
         Get
             ' The first read copies the surface category UID into the structure category, so the
             ' default becomes stored data.
@@ -619,7 +619,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRUseUID As String
+    Public Property SYS_FDRUseUID As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRUseUID
         Set(value As String)
             If Me.StringValue("SYS_FDRBranchUseUID", "SYS_FDRUseUID") <> value Then 'entry field is SYS_FDRBranchUseUID, underlying field is SYS_FDRUseUID
                 Me.StringValue("SYS_FDRBranchUseUID", "SYS_FDRUseUID") = value
@@ -652,7 +652,7 @@ Public Class FeatureDataRecord
 
 #Region "   Type   "
 
-    Public Property SYS_FDRSurfaceTypeUID As String Implements pcToolsCore.CymeFenFeatureDataRecord.SurfaceTypeUID
+    Public Property SYS_FDRSurfaceTypeUID As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRSurfaceTypeUID
         Get
             Return Me.StringValue("SYS_FDRSurfaceTypeUID", "SYS_FDRSurfaceTypeUID")
         End Get
@@ -661,7 +661,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SurfaceTypeName As String
+    Public Property SurfaceTypeName As String Implements pcToolsCore.CymeFenFeatureDataRecord.SurfaceTypeName
         Get
             Dim result As String = Me.StringValue("SurfaceTypeName", "SurfaceTypeName")
             ' An empty stored name falls back to the surface type UID.
@@ -695,7 +695,7 @@ Public Class FeatureDataRecord
 
 #End Region
 
-    Public Property BranchUseName As String
+    Public Property BranchUseName As String Implements pcToolsCore.CymeFenFeatureDataRecord.BranchUseName
         Get
             'Since BranchUseNames in the libraries can be changed it's
             'possible that the the UID has a value but the BranchUseName (property) is "" (when UID is changed by the user)
@@ -785,7 +785,7 @@ Public Class FeatureDataRecord
     ''' falls back to the section PID, and either name may still get a " - 02"-style suffix from the
     ''' LocationName setter. Pass save as False to batch several calls before one save.
     ''' </summary>
-    Public Sub AssignThisFDRToASection(SectionUniqueID As String, newLocationName As String, Optional save As Boolean = True)
+    Public Sub AssignThisFDRToASection(SectionUniqueID As String, newLocationName As String, Optional save As Boolean = True) Implements pcToolsCore.CymeFenFeatureDataRecord.AssignThisFDRToASection
         Dim SectionProperties As New FDRRelevantSectionProperties(Me.DataAdapter, SectionUniqueID)
 
         Me.AdHoc = False
@@ -864,7 +864,7 @@ Public Class FeatureDataRecord
     End Property
 
     '-----------------
-    Public Property SYS_FDRCoreLogSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.CoreLogSelected
+    Public Property SYS_FDRCoreLogSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRCoreLogSelected
         Get
             Return Me.BooleanValue("SYS_FDRCoreLogSelected", "SYS_FDRCoreLogSelected")
         End Get
@@ -873,7 +873,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRPPDSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.PPDSelected
+    Public Property SYS_FDRPPDSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRPPDSelected
         Get
             Return Me.BooleanValue("SYS_FDRPPDSelected", "SYS_FDRPPDSelected")
         End Get
@@ -882,7 +882,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRAPESelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.APESelected
+    Public Property SYS_FDRAPESelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRAPESelected
         Get
             Return Me.BooleanValue("SYS_FDRAPESelected", "SYS_FDRAPESelected")
         End Get
@@ -891,14 +891,14 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRLEEPSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.LEEPSelected
+    Public Property SYS_FDRLEEPSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRLEEPSelected
         Get
             Return Me.BooleanValue("SYS_FDRLEEPSelected", "SYS_FDRLEEPSelected")
         End Get
         Set(value As Boolean)
-            ' Unsurfaced (Onverhard) records can never have LEEP selected. A True value is stored
+            ' Unsurfaced (Unsurfaced) records can never have LEEP selected. A True value is stored
             ' as False without any error.
-            If (SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Onverhard) Then
+            If (SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced) Then
                 value = False
 
             End If
@@ -906,7 +906,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRDCPTestSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.DCPTestSelected
+    Public Property SYS_FDRDCPTestSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRDCPTestSelected
         Get
             Return Me.BooleanValue("SYS_FDRDCPTestSelected", "SYS_FDRDCPTestSelected")
         End Get
@@ -915,7 +915,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRDCPLayerModelSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.DCPLayerModelSelected
+    Public Property SYS_FDRDCPLayerModelSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRDCPLayerModelSelected
         Get
             Return Me.BooleanValue("SYS_FDRDCPLayerModelSelected", "SYS_FDRDCPLayerModelSelected")
         End Get
@@ -924,7 +924,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRNDTFWDSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.NDTFWDSelected
+    Public Property SYS_FDRNDTFWDSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRNDTFWDSelected
         Get
             Return Me.BooleanValue("SYS_FDRNDTFWDSelected", "SYS_FDRNDTFWDSelected")
         End Get
@@ -933,7 +933,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDROtherTestsSelected As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.OtherTestsSelected
+    Public Property SYS_FDROtherTestsSelected As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDROtherTestsSelected
         Get
             Return Me.IntegerValue("SYS_FDROtherTestsSelected", "SYS_FDROtherTestsSelected")
         End Get
@@ -1025,7 +1025,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep1 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.WorkFlowStep1
+    Public Property SYS_WorkFlowStep1 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep1
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep1", "SYS_WorkFlowStep1")
         End Get
@@ -1035,7 +1035,7 @@ Public Class FeatureDataRecord
     End Property
 
 
-    Public Property SYS_WorkFlowStep2 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.WorkFlowStep2
+    Public Property SYS_WorkFlowStep2 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep2
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep2", "SYS_WorkFlowStep2")
         End Get
@@ -1044,7 +1044,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep3 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.WorkFlowStep3
+    Public Property SYS_WorkFlowStep3 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep3
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep3", "SYS_WorkFlowStep3")
         End Get
@@ -1053,7 +1053,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep4 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.WorkFlowStep4
+    Public Property SYS_WorkFlowStep4 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep4
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep4", "SYS_WorkFlowStep4")
         End Get
@@ -1062,7 +1062,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep5 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.WorkFlowStep5
+    Public Property SYS_WorkFlowStep5 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep5
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep5", "SYS_WorkFlowStep5")
         End Get
@@ -1071,7 +1071,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep6 As Integer
+    Public Property SYS_WorkFlowStep6 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep6
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep6", "SYS_WorkFlowStep6")
         End Get
@@ -1081,7 +1081,7 @@ Public Class FeatureDataRecord
     End Property
 
 
-    Public Property SYS_FDRPCIConditionData As String
+    Public Property SYS_FDRPCIConditionData As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRPCIConditionData
         Get
             Return Me.StringValue("SYS_FDRPCIConditionData", "SYS_FDRPCIConditionData")
         End Get
@@ -1090,7 +1090,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRStructureCategoryUID As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRStructureCategoryUID
+    Public Property SYS_FDRStructureCategoryUID As String
         Get
             Return Me.StringValue("SYS_FDRStructureCategoryUID", "SYS_FDRStructureCategoryUID")
         End Get

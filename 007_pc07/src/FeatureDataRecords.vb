@@ -207,7 +207,7 @@ Public Class FeatureDataRecords
         Return newFDR
     End Function
 
-    Public Function AddNewAdHocFeatureDataRecord(WhichType As Evaluation_Test_Types, PIDEquivalentLocationName As String, SYS_FDRUseCategoryUID As String, SYS_FDRUseUID As String, SYS_FDRSurfaceCategoryUID As String, SYS_FDRSurfaceTypeUID As String, SurfaceTypeName As String, BranchUseName As String) As pcToolsCore.CymeFenFeatureDataRecord
+    Public Function AddNewAdHocFeatureDataRecord(WhichType As Evaluation_Test_Types, PIDEquivalentLocationName As String, SYS_FDRUseCategoryUID As String, SYS_FDRUseUID As String, SYS_FDRSurfaceCategoryUID As String, SYS_FDRSurfaceTypeUID As String, SurfaceTypeName As String, BranchUseName As String) As pcToolsCore.CymeFenFeatureDataRecord Implements ICollectFeatureDataRecords.AddNewAdHocFeatureDataRecord
         Dim newFDR As CymeFenFeatureDataRecord = AddNewItem("", True)   ' Save in DB to establish UniqueID
         With newFDR
             ' A fresh location ID means this record matches no section in
@@ -234,17 +234,17 @@ Public Class FeatureDataRecords
             ' Evaluation types not listed here get no selection flag. The two FWD types are set
             ' through the indexer, which takes the type.
             Select Case WhichType
-                Case Evaluation_Test_Types.APE_Evaluations
+                Case Evaluation_Test_Types.APE
                     .SYS_FDRAPESelected = True
-                Case Evaluation_Test_Types.LEEP_Evaluations
+                Case Evaluation_Test_Types.LEEP
                     .SYS_FDRLEEPSelected = True
-                Case Evaluation_Test_Types.FWD_Evaluations_Strands, Evaluation_Test_Types.FWD_Evaluations_Avg_Points
+                Case Evaluation_Test_Types.DCPTest, Evaluation_Test_Types.DCPLayerSet
                     Selected(newFDR, WhichType) = True
-                Case Evaluation_Test_Types.NDT_Evaluations
+                Case Evaluation_Test_Types.NDTFWDTest
                     .SYS_FDRNDTFWDSelected = True
-                Case Evaluation_Test_Types.PPD_Evaluations
+                Case Evaluation_Test_Types.PPD
                     .SYS_FDRPPDSelected = True
-                Case Evaluation_Test_Types.CoresAndLaboratory
+                Case Evaluation_Test_Types.CoreLog
                     .SYS_FDRCoreLogSelected = True
             End Select
         End With

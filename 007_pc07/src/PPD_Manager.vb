@@ -75,7 +75,7 @@ Public Class PPDEvaluations
     Inherits ORMappingLight.Evaluations(Of PPDEvaluation, IAmAPPD_Evaluation, IHavePPD)
 
     Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
-        MyBase.New(Owner, DataAdapter, Evaluation_Test_Types.PPD_RL, "")
+        MyBase.New(Owner, DataAdapter, Evaluation_Test_Types.PPD, "")
     End Sub
 
 
@@ -109,7 +109,7 @@ Public Class PPDEvaluation
     ''' </summary>
     Protected Overrides ReadOnly Property EvaluationFilterName As String
         Get
-            Return Evaluation_Test_Types.PPD_RL.ToString
+            Return Evaluation_Test_Types.PPD.ToString
         End Get
     End Property
 
@@ -117,7 +117,7 @@ Public Class PPDEvaluation
     ''' Writes the flag only when it is False, so an FDR that is already marked is left
     ''' untouched.
     ''' </summary>
-    Public Sub VerifyToolSpecificBooleanIsSet()
+    Public Sub VerifyToolSpecificBooleanIsSet() Implements pcToolsCore.IHaveFDR.VerifyToolSpecificBooleanIsSet
         If Not Me.FDR.SYS_FDRPPDSelected Then Me.FDR.SYS_FDRPPDSelected = True
     End Sub
 
@@ -185,9 +185,8 @@ Public Class PPDLayerset
 
     ''' <summary>
     ''' Builds the default layer stack when a layer set is created. For example, a rigid surface
-    ''' with an overlay gives ConcSurface, PCCBaseSlab, LimeTreated, UnboundCrushed and Subbase,
-    ''' which is five layers. A flexible surface with no overlay gives ACBase, LimeTreated,
-    ''' UnboundCrushed and Subbase, which is four.
+    ''' with an overlay gives PCCUBOV, PCCBS, STAB, BASE and SBASE, which is five layers. A
+    ''' flexible surface with no overlay gives AC, STAB, BASE and SBASE, which is four.
     ''' </summary>
     Protected Overrides Sub InitializeCreateNewItemDefaultProperties()
         MyBase.InitializeCreateNewItemDefaultProperties()
@@ -214,28 +213,28 @@ Public Class PPDLayerset
         If Me.Owner.HasOverlay Then
             If isRigidSurface Then
                 '"conc surface"
-                AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.ConcSurface)
+                AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.PCCUBOV)
             Else
                 '"AC surface"
-                AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.ACSurface)
+                AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.ACOV)
             End If
         End If
 
         ' A base layer is always added: a PCC slab on a rigid surface, AC otherwise.
         If isRigidSurface Then
             '"pcc base"
-            AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.PCCBaseSlab)
+            AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.PCCBS)
         Else
             '"AC base"
-            AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.ACBase)
+            AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.AC)
         End If
 
         '"lime treated"
-        AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.LimeTreated)
+        AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.STAB)
         '"unbound base"
-        AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.UnboundCrushed)
+        AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.BASE)
         '"subbase"
-        AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.Subbase)
+        AddDefaultLayerType(StaticLibraryTypes.LayerTypes.TypeIDs.SBASE)
 
     End Sub
 
@@ -253,7 +252,7 @@ Public Class PPDLayerset
         Me.LayersCollection.Clear()
     End Sub
 
-    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UnAssigned) As CymeFenLayer
+    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As CymeFenLayer
         Return Me.LayersCollection.AddNewItem("", True)
     End Function
 
@@ -317,6 +316,13 @@ Public Class PPDLayer
 
 
 End Class
+
+''' <summary>
+''' One layer of a plate-deflection layer set.
+''' </summary>
+Public Interface IAmAPPD_Layer
+    Inherits IHaveIdentity, SMS04AddIn.ORMapping.ISaveChanges, pcToolsCore.CymeFenLayer
+End Interface
 
 Public Interface IAmAPPDLayerset
     Inherits IHaveIdentity, pcToolsCore.CymeFenLayerSet, SMS04AddIn.ORMapping.IHaveLayersThatCanReadWriteXML

@@ -31,7 +31,7 @@ Public Class AddEvaluationToProject
         Dim rowData = GetResults(DataContext, AllowUnsurfaced, ProjectToModify.FDRs.Select(Function(fdrSelect As CymeFenFeatureDataRecord) fdrSelect.LocationName))
         ' Records are created as failure evaluations with APE and LEEP off, and no evaluation is
         ' added for them.
-        Return buildFDRsFromRowData(ProjectToModify, rowData, Evaluation_Test_Types.Failure_Evaluation, False, False, False)
+        Return buildFDRsFromRowData(ProjectToModify, rowData, Evaluation_Test_Types.NONE, False, False, False)
     End Function
     Private Shared Function buildFDRsFromRowData(ProjectToModify As IAmDaldaraProject, rowData As IEnumerable(Of AddEvaluationToProjectGridRowData),
                                                  whichType As Evaluation_Test_Types, selectAPE As Boolean, selectLEEP As Boolean,

@@ -18,14 +18,14 @@ Public Class AnalysisLoadFrequency
 
     Protected Overrides Sub OnNotificationOfChange(ItemChanged As BindingBase)
         ' The list is reloaded before selecting, so the stored value has an item to match.
-        LoadComboBox("Name", "UniqueID", ctl, controller.DataContext.AnalysisLoadFrequencyNames)
+        LoadComboBox("Name", "UniqueID", controller.DataContext.AnalysisLoadFrequencyNames)
         ' Recalculating before selection makes the recalculated value the one shown.
         If NeedsRecalc Then RecalculateLoadFromUse()
 
         ' An empty stored value leaves the combo's selection as the reload left it.
         If DirectCast(controller.FDR, IHaveAnalysisLoadFrequency).AnalysisLoadFrequency <> "" Then ctl.SelectedValue = DirectCast(controller.FDR, IHaveAnalysisLoadFrequency).AnalysisLoadFrequency
 
-        If controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Surface Then
+        If controller.FDR.SYS_FDRSurfaceCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN Then
             ctl.Enabled = True
         Else
             ctl.Enabled = False

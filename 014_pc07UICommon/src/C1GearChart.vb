@@ -168,7 +168,7 @@ Class C1GearChart
 				' Overlap outranks selection, so an overlapping selected tire shows as
 				' overlapping.
 				If IsIntersect Then
-					Return IUITire.TireState.Overlapping
+					Return IUITire.TireState.Overlapped
 				ElseIf CBool(_dr(_controller.TireSelectorFlag)) Then
 					Return IUITire.TireState.Selected
 				Else

@@ -4,7 +4,7 @@ Imports SMS04.ApplicationAddIns
 Imports SMS04AddIn.ORMapping
 Imports SMS04AddIn.UI
 
-Public Class CalcPCIController : Inherits SMS04AddIn.UI.pcFormControllerBase(Of SMS04AddIn.ORMapping.CymeFenDataContext)
+Public Class CalcPCIController : Inherits pcFormControllerBase(Of SMS04AddIn.ORMapping.CymeFenDataContext)
 
     ''' <summary>
     ''' Controller for the on-the-fly PCI form. It holds the current evaluation, frame and frame
@@ -138,7 +138,7 @@ Friend Class ProjectDates : Inherits SMS04AddIn.UI.ComboBox(Of CalcPCIController
         End If
     End Sub
 End Class
-Public Class Inspections : Inherits SMS04AddIn.UI.C1FlexGridForListItems(Of CalcPCIController, CalcPCI, UI.Common.CalcPCIEvaluation)
+Public Class Inspections : Inherits SMS04AddIn.UI.C1FlexGridForListItems(Of CalcPCIController, CalcPCI, CalcPCIEvaluation)
 
     ''' <summary>
     ''' True while an evaluation is being created. Reloading the grid during creation changes

@@ -163,11 +163,11 @@ Friend Class PavementUseCategory
     Protected Overrides Sub OnNotificationOfChange(ByVal ItemChanged As BindingBase)
         MyBase.OnNotificationOfChange(ItemChanged)
         Dim radiobutton As RadioButton = Nothing
-        ' Categories other than Airfield and Street leave both buttons as they were.
+        ' Categories other than Airfield and Roadway_Parking leave both buttons as they were.
         Select Case MyBase.Controller.FDR.SYS_FDRUseCategory
             Case CymeFenFeatureDataRecord.PavementUseCategories.Airfield
                 radiobutton = Me.Form.optAirfield
-            Case CymeFenFeatureDataRecord.PavementUseCategories.Street
+            Case CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
                 radiobutton = Me.Form.optRoadway
         End Select
 
@@ -197,7 +197,7 @@ Friend Class PavementUseCategory
             use = CymeFenFeatureDataRecord.PavementUseCategories.Airfield
             defaultselection = "RUNWAY"
         ElseIf Me.Form.optRoadway.Checked Then
-            use = CymeFenFeatureDataRecord.PavementUseCategories.Street
+            use = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
             defaultselection = "ROADWAY"
         End If
         If use.HasValue Then
@@ -292,7 +292,7 @@ Public Class PavementsurfaceCategory
                 Me.Form.optUnsurfaced.Checked = True
                 Me.Form.grpInspection.Visible = False
                 Me.NotifyInterestedParties()
-            Case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unspecified_SurfaceType
+            Case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN
                 Me.Form.grpInspection.Visible = False
                 Me.NotifyInterestedParties()
         End Select

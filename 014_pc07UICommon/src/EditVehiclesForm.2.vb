@@ -2,7 +2,7 @@ Imports System.Windows.Forms
 
 Imports pc07.UI.Common.EditVehicles
 
-Public Class EditVehiclesForm
+Partial Public Class EditVehiclesForm
 
     Public Sub New()
 
@@ -12,7 +12,7 @@ Public Class EditVehiclesForm
         ' Add any initialization after the InitializeComponent() call.
         Dim controller As New Common.EditVehicles.EditVehiclesController
         ' Attached after InitializeComponent so every designer control already exists.
-        controller.AddBinding(New EditVehicles.EditVehiclesFormBinding(controller, Me))
+        controller.AddBinding(New EditVehiclesFormBinding(controller, Me))
 
     End Sub
 

@@ -3,7 +3,7 @@ Imports SMS04.ApplicationAddIns
 ''' <summary>
 ''' Controls are declared in the designer partial. Behaviour is attached by EditVehiclesFormBinding.
 ''' </summary>
-Friend Class EditVehiclesForm
+Partial Public Class EditVehiclesForm
 
 
 End Class

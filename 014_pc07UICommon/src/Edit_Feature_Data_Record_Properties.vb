@@ -40,9 +40,9 @@ Public Class Edit_Feature_Data_Record_Properties
             If FDR.SYS_FDRSurfaceCategory <> oldSurfaceCategory Then
                 Dim surfaceCategoryUID = ""
                 Select Case FDR.SYS_FDRSurfaceCategory
-                    Case Is = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.FlexiblePavement
+                    Case Is = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                         surfaceCategoryUID = StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
-                    Case Is = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.RigidPavement
+                    Case Is = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                         surfaceCategoryUID = StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
                     Case Is = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
                         surfaceCategoryUID = StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory

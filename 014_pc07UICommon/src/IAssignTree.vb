@@ -1,5 +1,3 @@
-Imports pc07.UI.Common.IAssignTree
-
 ''' <summary>
 ''' An interface for lists of item which can be assigned to PreferredCutters.
 '''  Shared by the Preferred Cutter list in the Autoassign Settings panel, and the

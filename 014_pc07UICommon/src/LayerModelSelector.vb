@@ -170,12 +170,12 @@ Public Class LayerModelSelector
 
         ds = Project.AvailableLayerModels _
             ("", _
-             IAmDaldaraProject.ProjectSelection.TheProject, _
+             IAmDaldaraProject.ProjectSelection.OnlyThisProject, _
              Evaluation.FDR.UID_LocationUniqueID, _
              (Evaluation.EvaluationType = "APE"), _
              EvaluationTypes, _
-             CymeFenFeatureDataRecord.PavementUseCategories.UseCategoryIsUnknown, _
-             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.All, _
+             CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN, _
+             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
              Nothing)
         grdItems.AutoGenerateColumns = True
         ' Leaving the grid unbound on an empty result is what makes GetLayerset show the
@@ -194,12 +194,12 @@ Public Class LayerModelSelector
         Dim ds As DataSet
         ds = Project.AvailableLayerModels _
             ("", _
-             IAmDaldaraProject.ProjectSelection.TheWorkspace, _
+             IAmDaldaraProject.ProjectSelection.OnlyOtherProjects, _
              Evaluation.FDR.UID_LocationUniqueID, _
              (Evaluation.EvaluationType = "APE"), _
              New List(Of String)(New String() {Evaluation.EvaluationType}), _
-             CymeFenFeatureDataRecord.PavementUseCategories.UseCategoryIsUnknown, _
-             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.All, _
+             CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN, _
+             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
              Nothing)
         grdItems.AutoGenerateColumns = True
         If ds.Tables(0).Rows.Count = 0 Then
@@ -218,12 +218,12 @@ Public Class LayerModelSelector
 
         ds = Project.AvailableLayerModels _
             ("", _
-             IAmDaldaraProject.ProjectSelection.TheProject, _
+             IAmDaldaraProject.ProjectSelection.OnlyThisProject, _
              Evaluation.FDR.UID_LocationUniqueID, _
              (Evaluation.EvaluationType = "APE"), _
              New List(Of String)(New String() {"DCPLayerSet"}), _
-             CymeFenFeatureDataRecord.PavementUseCategories.UseCategoryIsUnknown, _
-             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.All, _
+             CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN, _
+             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
              Nothing)
         grdItems.AutoGenerateColumns = True
         If ds.Tables(0).Rows.Count = 0 Then
@@ -278,12 +278,12 @@ Public Class LayerModelSelector
         ' the none-found message states.
         ds = Project.AvailableLayerModels _
             ("", _
-             IAmDaldaraProject.ProjectSelection.TheWorkspace, _
+             IAmDaldaraProject.ProjectSelection.OnlyOtherProjects, _
              Nothing, _
              True, _
              New List(Of String)(New String() {"Design"}), _
              Evaluation.FDR.SYS_FDRUseCategory, _
-             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.All, _
+             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
              Nothing)
         grdItems.AutoGenerateColumns = True
         If ds.Tables(0).Rows.Count = 0 Then

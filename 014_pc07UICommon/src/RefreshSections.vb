@@ -133,7 +133,7 @@ Public Class RefreshSectionsGridHelper
           ' The grid shows ft² for English units, so the value is converted back to m². For
           ' example, 1,076.39 ft² becomes about 100 m².
           If CStr(row("FDRPropertyName")) = "SYS_FDRTrueArea" AndAlso _englishUnitsSelected Then 'Convert area to m2, because always stored in m2
-            changedProperty = Main.Measurements.Area.Convert(pcAreaUnits.FeetSquared, pcAreaUnits.MetersSquared, row("Value in PAVER Section")).ToString
+            changedProperty = Main.Measurements.Area.Convert(pcAreaUnits.SquareFoot, pcAreaUnits.SquareMeter, row("Value in PAVER Section")).ToString
           Else
             changedProperty = row("Value in PAVER Section").ToString
           End If
@@ -197,8 +197,8 @@ Public Class RefreshSectionsGridHelper
             Dim acresFc As Double = Convert.ToDouble(difference(fc & propItem))
             If _englishUnitsSelected Then 'Display  area in English units
               ' Area is stored in m². For example, 100 m² is displayed as 1,076.39 ft².
-              acresFdr = Main.Measurements.Area.Convert(pcAreaUnits.MetersSquared, pcAreaUnits.FeetSquared, acresFdr)
-              acresFc = Main.Measurements.Area.Convert(pcAreaUnits.MetersSquared, pcAreaUnits.FeetSquared, acresFc)
+              acresFdr = Main.Measurements.Area.Convert(pcAreaUnits.SquareMeter, pcAreaUnits.SquareFoot, acresFdr)
+              acresFc = Main.Measurements.Area.Convert(pcAreaUnits.SquareMeter, pcAreaUnits.SquareFoot, acresFc)
               row("Property") = row("Property").ToString & " (ft²)"
             Else
               row("Property") = row("Property").ToString & " (m²)"

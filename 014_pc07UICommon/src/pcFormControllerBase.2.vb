@@ -18,7 +18,7 @@ Partial Public Class pcFormControllerBase(Of DataContextType As {CymeFenDataCont
         Get
             ' The key is the constant followed by the test type name, so each test type keeps its
             ' own preference.
-            Dim tmppref As String = mDataContext.Preference(RespondToSelectionsPreference & TestType.ToString)
+            Dim tmppref As String = CType(mDataContext, IUpdateData).Preference(RespondToSelectionsPreference & TestType.ToString)
             ' An empty or unrecognised stored value reads as None.
             If tmppref = "" OrElse tmppref = RespondToSelectionsPreferenceTypes.None.ToString Then
                 RespondToDesktopSelections = RespondToSelectionsPreferenceTypes.None
@@ -33,7 +33,7 @@ Partial Public Class pcFormControllerBase(Of DataContextType As {CymeFenDataCont
         Set(ByVal value As RespondToSelectionsPreferenceTypes)
             ' The enum name is stored and the getter matches it by name. Renaming a member of
             ' RespondToSelectionsPreferenceTypes makes saved preferences read back as None.
-            mDataContext.Preference(RespondToSelectionsPreference & TestType.ToString) = value.ToString
+            CType(mDataContext, IUpdateData).Preference(RespondToSelectionsPreference & TestType.ToString) = value.ToString
         End Set
     End Property
 
@@ -113,10 +113,20 @@ Partial Public Class pcFormControllerBase(Of DataContextType As {CymeFenDataCont
             Return _Project
         End Get
         Set(value As ProjectType)
+            Dim OldUID As String = ProjectUID
             _Project = value
             ' This runs on every assignment, including Nothing or the same project.
             OnProjectChanged()
+            If ProjectUID <> OldUID Then OnProjectUIDChanged()
         End Set
+    End Property
+    ''' <summary>
+    ''' The UniqueID of Project, or "" with no project set.
+    ''' </summary>
+    Public ReadOnly Property ProjectUID As String
+        Get
+            Return If(_Project Is Nothing, "", _Project.UniqueID)
+        End Get
     End Property
     Private _Project As ProjectType = Nothing
     Protected Overridable Sub OnProjectChanged()

@@ -19,6 +19,15 @@ Namespace DS
             mPersistence = New SQLPCASEData(Me)
         End Sub
 
+        ''' <summary>
+        ''' The program's own add-in is registered selected, so the desktop creates it without an add-in library screen.
+        ''' </summary>
+        Protected Overrides ReadOnly Property AutomaticallySelectMe As Boolean
+            Get
+                Return True
+            End Get
+        End Property
+
         Public Function CalculateContingencyPCI(ByVal PCIEvaluation As DataSet) As Double Implements IAmDaldaraDataContext.CalculateContingencyPCI
 
             Dim PCIcalcProperties As New List(Of KeyValuePair(Of String, String))
@@ -88,7 +97,7 @@ Namespace DS
                 Select Case Category
                     Case CymeFenFeatureDataRecord.PavementUseCategories.Airfield
                         Use = "Airfield"
-                    Case CymeFenFeatureDataRecord.PavementUseCategories.RoadwayParking
+                    Case CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
                         Use = "Roadway/Parking"
                     Case Else
                         Use = ""
@@ -136,7 +145,7 @@ Namespace DS
 
         End Property
 
-        Public ReadOnly Property PavementSurfaceTypeNames(ByVal Category As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories, _
+        Public ReadOnly Property PavementSurfaceTypeNames(Optional ByVal Category As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
                                                           Optional ByVal AddDescription As Boolean = True) As ApplicationAddIns.ListItemMembers Implements IAmDaldaraDataContext.PavementSurfaceTypeNames
 
             Get
@@ -193,13 +202,13 @@ Namespace DS
             Get
 
                 Select Case Me.ContingencyMode
-                    Case SMS04AddIn.ORMapping.CymeFenDataContext.ContingencyModes.ActiveProjectBranch
+                    Case SMS04AddIn.ORMapping.CymeFenDataContext.ContingencyModes.AlwaysInventory
                         Return True
-                    Case SMS04AddIn.ORMapping.CymeFenDataContext.ContingencyModes.ActiveDirectoryBranch
+                    Case SMS04AddIn.ORMapping.CymeFenDataContext.ContingencyModes.ConditionalInventory
                         ' mNumSections only changes when SectionCount runs. Until then this reads
                         ' 0 or a stale count.
                         Return mNumSections > 0
-                    Case SMS04AddIn.ORMapping.CymeFenDataContext.ContingencyModes.NoProject
+                    Case SMS04AddIn.ORMapping.CymeFenDataContext.ContingencyModes.NoInventory
                         Return False
                     Case Else
                         ' Any mode not listed above allows responding to selections.
@@ -342,15 +351,15 @@ Namespace DS
             Select Case whichone
                 ' Each branch casts the project to the interface that owns that test type.
                 ' DirectCast throws if the project does not implement it.
-                Case Evaluation_Test_Types.DisasterAirfieldAssessmentRunway25inGrids, Evaluation_Test_Types.DisasterAirfieldAssessmentRunway50inGrids
+                Case Evaluation_Test_Types.APE, Evaluation_Test_Types.LEEP
                     Return DirectCast(proj, IHaveAPE_Leep).APE_Leep.AddEvaluationOrTestForFDR(currentProjectUID, whichone, EvaluationFDR)
-                Case Evaluation_Test_Types.SMSAZO_1, Evaluation_Test_Types.SMSAZO_2
+                Case Evaluation_Test_Types.DCPTest, Evaluation_Test_Types.DCPLayerSet
                     Return DirectCast(proj, IHaveDCP).DCP.AddEvaluationOrTestForFDR(currentProjectUID, whichone, EvaluationFDR)
-                Case Evaluation_Test_Types.CorePerProjectHeader
+                Case Evaluation_Test_Types.CoreLog
                     ' The core log call takes no test type, so both core-log branches pass the
                     ' same arguments.
                     Return DirectCast(proj, IHaveCoreLog).CoreLogs.AddEvaluationOrTestForFDR(currentProjectUID, EvaluationFDR)
-                Case Evaluation_Test_Types.FAARadarFWD
+                Case Evaluation_Test_Types.PPD
                     Return DirectCast(proj, IHaveCoreLog).CoreLogs.AddEvaluationOrTestForFDR(currentProjectUID, EvaluationFDR)
                 ' Unhandled test types return an empty string instead of throwing.
                 Case Else

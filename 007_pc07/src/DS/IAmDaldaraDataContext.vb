@@ -40,7 +40,7 @@ Namespace DS
         ReadOnly Property AnalysisLoadFrequencyNames As ListItemMembers
 
 
-        ReadOnly Property PavementSurfaceTypeNames(Optional Category As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.All, Optional AddDescription As Boolean = True) As ListItemMembers
+        ReadOnly Property PavementSurfaceTypeNames(Optional Category As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, Optional AddDescription As Boolean = True) As ListItemMembers
         ''' <summary>
         ''' This is the default property, so the context can be indexed by category directly. Unlike
         ''' surface type names, descriptions are off by default.

@@ -9,7 +9,7 @@ Public Class SeasonSets
     Public Sub New(ByVal Owner As IHaveIdentity, ByVal DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, "SeasonSets", "UID_SEASNSETUniqueID", "SeasonSetName", "UID_SEASNSETProject", "", "")
     End Sub
-    Public Sub RenameSeasonSet(ByVal UID_SeasonSet As String, ByVal NewName As String)
+    Public Sub RenameSeasonSet(ByVal UID_SeasonSet As String, ByVal NewName As String) Implements pcToolsCore.ICollectSeasonSets.RenameSeasonSet
         If UID_SeasonSet = "" Then Exit Sub
         Dim theSeasonSet = Item(UID_SeasonSet)
         If theSeasonSet Is Nothing Then Exit Sub
@@ -56,7 +56,7 @@ Public Class SeasonSets
         ' A HashSet collapses duplicate IDs. A project with no seasons gives an empty set.
         Dim retval As New HashSet(Of String)
         For Each theSeasonSet In Me.Members
-            For Each item In theSeasonSet.SeasonItems
+            For Each item As pcToolsCore.CymeFenSeason In theSeasonSet.SeasonItems
                 retval.Add(item.UniqueID)
             Next
         Next
@@ -67,7 +67,7 @@ Public Class SeasonSets
     ''' keep their IDs, seasons whose number is missing from the table are deleted, and new numbers
     ''' get new seasons.
     ''' </summary>
-    Public Sub CreateOrAdjustSeasonsets(ByVal UID_SeasonSet As String, ByVal currentData As DataSet, ByVal affectedLayersets As IList(Of pcToolsCore.CymeFenDesignLayerset))
+    Public Sub CreateOrAdjustSeasonsets(ByVal UID_SeasonSet As String, ByVal currentData As DataSet, ByVal affectedLayersets As IList(Of pcToolsCore.CymeFenDesignLayerset)) Implements pcToolsCore.ICollectSeasonSets.CreateOrAdjustSeasonsets
         Dim theSeasonSet = Item(UID_SeasonSet)
         'easily see if we already have a season with that season number in the data set
         Dim datarowsBySeasonNumber As New Dictionary(Of Integer, System.Data.DataRow)
@@ -118,7 +118,7 @@ Public Class SeasonSets
         Next
 
     End Sub
-    Public Function GetSeasonSetData(ByVal UID_SeasonSet As String) As DataSet
+    Public Function GetSeasonSetData(ByVal UID_SeasonSet As String) As DataSet Implements pcToolsCore.ICollectSeasonSets.GetSeasonSetData
         Dim retval As New DataSet("SeasonsetData")
 
         Dim dtSeasons As New DataTable("Seasons")
@@ -140,7 +140,7 @@ Public Class SeasonSets
         Dim seasonset_seasonitems = If(theSeasonSet Is Nothing, Nothing, (From x In theSeasonSet.SeasonItems Order By x.StartingDay).ToList)
         Dim allItems = seasonset_seasonitems
         If allItems Is Nothing Then allItems = New List(Of pcToolsCore.CymeFenSeason)
-        For Each item In allItems
+        For Each item As pcToolsCore.CymeFenSeason In allItems
             ' The argument order must match the column order above, because Rows.Add fills the
             ' columns by position.
             dtSeasons.Rows.Add(item.EndingDay, item.EndingPoint, item.SeasonNumber, item.StartingDay, item.StartingPoint,
@@ -172,13 +172,13 @@ Public Class SeasonSet
         ' The set is removed through the owning project's collection, not through this set.
         CType(Owner, pcToolsCore.IHaveSeasonSets).SeasonSets.SeasonSetsCollection.Delete(Me, True)
     End Sub
-    Public Sub DeleteSeason(ByVal Season As pcToolsCore.CymeFenSeason)
+    Public Sub DeleteSeason(ByVal Season As pcToolsCore.CymeFenSeason) Implements pcToolsCore.CymeFenSeasonSet.DeleteSeason
         ' The deletion is saved at once, so the caller does not need to call SaveChanges.
         SeasonsCollection.Delete(Season, True)
         SeasonsCollection.SaveChanges()
     End Sub
     Private mSeasons As Seasons = Nothing
-    Public Function newSeason() As pcToolsCore.CymeFenSeason
+    Public Function newSeason() As pcToolsCore.CymeFenSeason Implements pcToolsCore.CymeFenSeasonSet.newSeason
         Return SeasonsCollection.AddNewItem("", True)
     End Function
     Public Function newDefaultSeason() As CymeFenSeason Implements CymeFenSeasonSet.newDefaultSeason
@@ -290,7 +290,7 @@ Public Class Seasons
         MyBase.New(Owner, DataAdapter, "Seasons", "UID_SEASNUniqueID", "", "UID_SEASNSETUniqueID", "", "")
     End Sub
     Friend Sub CopyFromOtherCollection(otherSeasons As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.CymeFenSeason))
-        For Each item In otherSeasons.Members
+        For Each item As pcToolsCore.CymeFenSeason In otherSeasons.Members
             Me.CopyAndAddNewItem("", item)
         Next
     End Sub

@@ -9,7 +9,7 @@ Imports System.Linq
 Imports System.Xml
 
 Imports pc07.ORMappingLight
-Imports pcAddInBase
+Imports pc07.DS.pcAddInBase
 Imports pc07.ORMapping
 Imports SMS04.ApplicationAddIns
 Imports pcToolsCore
@@ -101,7 +101,7 @@ Namespace DS
       ce.FDRUniqueID = EvaluationFDR
       Return CType(ce, IHaveIdentity).UniqueID
     End Function
-    Function GetStandardSubgradeStrengthCategory(ByRef PavementType As Integer, ByVal SubgradeStrength As Double) As Integer
+    Function GetStandardSubgradeStrengthCategory(ByRef PavementType As Integer, ByVal SubgradeStrength As Double) As Integer Implements pcToolsCore.IHaveProjectProperties.GetStandardSubgradeStrengthCategory
       Return Traffic.GetStandardSubgradeStrengthCategory(PavementType, SubgradeStrength)
     End Function
 #End Region
@@ -160,7 +160,7 @@ Namespace DS
       End If
     End Sub
 
-    Public Property UnAssigned_FDRUniqueID() As String
+    Public Property UnAssigned_FDRUniqueID() As String Implements pcToolsCore.IHaveProjectProperties.UnAssigned_FDRUniqueID
       Get
         ' The column is read again after the create step and returns whatever CreateUnassignedFDR
         ' left in it.
@@ -187,8 +187,8 @@ Namespace DS
                                   Optional ByVal SectionUID As String = Nothing,
                                   Optional ByVal AllowUnsurfaced As Boolean = True,
                                   Optional ByVal AllowOnlyTheseEvaluationTypes As IList(Of String) = Nothing,
-                                  Optional ByVal UseCategory As CymeFenFeatureDataRecord.PavementUseCategories = CymeFenFeatureDataRecord.PavementUseCategories.AllPavements,
-                                  Optional ByVal SurfaceTypeCategory As CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.All,
+                                  Optional ByVal UseCategory As CymeFenFeatureDataRecord.PavementUseCategories = CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN,
+                                  Optional ByVal SurfaceTypeCategory As CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN,
                                   Optional ByVal DisallowTheseDesignAnalysisTypes As IList(Of String) = Nothing) As DataSet Implements IAmDaldaraProject.AvailableLayerModels
 
 #Region "ShapeTable"
@@ -218,35 +218,35 @@ Namespace DS
       If Not AllowUnsurfaced Then
         SearchString += String.Format(" AND Evaluation_LayerSet.UID_SurfaceTypeCategory <> '{0}'", StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory)
       End If
-      If UseCategory <> CymeFenFeatureDataRecord.PavementUseCategories.AllPavements Then
+      If UseCategory <> CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN Then
         SearchString += String.Format(" AND FeatureDataRecords.SYS_FDRUseCategoryUID = '{0}'", ORMappingLight.FeatureDataRecordAttributes.UseCategory2UseCategoryUID(UseCategory))
       End If
       ' Non-design evaluations match on the surface category UID. Design evaluations pass only
       ' when UID_DesignType is none of the listed types. Each block adds its types when the
       ' category is not the one it names; for example, Flexible runs the first and third blocks
       ' and excludes six types.
-      If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.All Then
+      If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN Then
         'Create all the items for a given category
         Dim ListOfDesignStuctureTypes As New List(Of StaticLibraryTypes.PavementStructureType.IDs)
         If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid Then
           'If we are NOT looking at rigid items then and unsurfaced, flexible and struner designs in
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.AC)
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.UnsurfacedNotAirfield)
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.UnsurfacedAirfield)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.Flexible)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.UnsurfacedStabilized)
         End If
         If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible Then
           'If we are NOT looking at flexible other the unsurfaced and structure, then add rigid items to the list
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.JRCP)
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.CRCP)
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.JPCP)
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.UBWC)
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.LoadTransferDevice)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.Rigid)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid)
         End If
-        If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Structure Then
+        If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.[Structure] Then
           'If we are NOT looking at the structure category, then add other types of flexible to list
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.FlexibleOther)
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.FlexibleCementStabilized)
-          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.StructureOther)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible)
+          ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.Mat)
         End If
         'Now finally, build the query for this
         '1. The evaluation category
@@ -392,7 +392,7 @@ Namespace DS
       Return (CType(Item, pcToolsCore.IHaveAnFDR).FDR.UID_LocationUniqueID = SectionUID)
     End Function
 
-    Public ReadOnly Property GetNDTFile(UID_File As String) As pcToolsCore.IAmAnNDTFWDFile Implements pcToolsCore.IHaveNDTFWD.GetNDTFile
+    Public ReadOnly Property GetNDTFile(UID_File As String) As pcToolsCore.IAmAnNDTFWDFile Implements pcToolsCore.IHaveEvaluations.GetNDTFile
       Get
         For Each H As pcToolsCore.IAmAnNDTFWDFile In NDTFWD.Files
           ' Linear scan that returns Nothing when no file has that UID.
@@ -429,15 +429,15 @@ Namespace DS
       Design.CopyFromOtherProject(Source.Design, FDRMap, TrafficPatternMap, SeasonSetMap, SeasonMap)
     End Sub
 
-    Public Function FDR(ByVal UID As String) As pcToolsCore.CymeFenFeatureDataRecord
+    Public Function FDR(ByVal UID As String) As pcToolsCore.CymeFenFeatureDataRecord Implements pcToolsCore.IHaveProjectProperties.FDR
       Return CType(FeatureDataRecords, ICollectItems(Of pcToolsCore.CymeFenFeatureDataRecord))(UID)
     End Function
 
-    Public Function FDRNew() As pcToolsCore.CymeFenFeatureDataRecord
+    Public Function FDRNew() As pcToolsCore.CymeFenFeatureDataRecord Implements pcToolsCore.IHaveProjectProperties.FDRNew
       Return CType(FeatureDataRecords, ICollectItems(Of pcToolsCore.CymeFenFeatureDataRecord)).AddNewItem("", True)
     End Function
 
-    Public Function FDRForUnassigned() As pcToolsCore.CymeFenFeatureDataRecord
+    Public Function FDRForUnassigned() As pcToolsCore.CymeFenFeatureDataRecord Implements pcToolsCore.IHaveProjectProperties.FDRForUnassigned
       ' Searches the loaded collection. When none is found, CreateUnassignedFDR adds one and the
       ' search runs again, returning Nothing if it still finds none.
       Dim Unassigned As pcToolsCore.CymeFenFeatureDataRecord = CType(FeatureDataRecords, IEnumerable(Of pcToolsCore.CymeFenFeatureDataRecord)).Where(Function(record) record.UID_LocationUniqueID = "UNASSIGNED").FirstOrDefault()
@@ -448,7 +448,7 @@ Namespace DS
       Return Unassigned
     End Function
 
-    Public ReadOnly Property FDRs As IEnumerable(Of pcToolsCore.CymeFenFeatureDataRecord)
+    Public ReadOnly Property FDRs As IEnumerable(Of pcToolsCore.CymeFenFeatureDataRecord) Implements pcToolsCore.IHaveProjectProperties.FDRs
       Get
         Return FeatureDataRecords
       End Get
@@ -486,7 +486,7 @@ Namespace DS
       Return False
     End Function
 
-    Public Function FeatureDataRecordUIDfromSectionUID(ByVal SectionUniqueID As String, Optional ByVal CreateIfMissing As Boolean = True) As String
+    Public Function FeatureDataRecordUIDfromSectionUID(ByVal SectionUniqueID As String, Optional ByVal CreateIfMissing As Boolean = True) As String Implements pcToolsCore.IHaveProjectProperties.FeatureDataRecordUIDfromSectionUID
       Return FeatureDataRecords.FeatureDataRecordUIDfromSectionUID(SectionUniqueID, CreateIfMissing, "")
     End Function
 
@@ -508,10 +508,22 @@ Namespace DS
       Select Case WhichTypeOut
         Case Evaluation_Test_Types.APE, Evaluation_Test_Types.LEEP
           Return CType(Project, pcToolsCore.IHaveAPE_Leep).APE_Leep.EvaluationUID2EvaluationUID(LocationUID, WhichTypeOut)
-        Case Evaluation_Test_Types.DCPTest, Evaluation_Test_Types.DCPLayerModel
+        Case Evaluation_Test_Types.DCPTest, Evaluation_Test_Types.DCPLayerSet
           Return CType(Project, IHaveDCP).DCP.LocationUID2EvaluationUID(LocationUID, WhichTypeOut)
         Case Else
           Return Nothing
+      End Select
+    End Function
+
+    ''' <summary>The APE, LEEP or DCP evaluations of a section, by the manager of their type; other types list none.</summary>
+    Public Function EvaluationsList(ByVal WhichOne As Evaluation_Test_Types, ByVal SectionUID As String) As ListItemMembers Implements IAmDaldaraProject.EvaluationsList
+      Select Case WhichOne
+        Case Evaluation_Test_Types.APE, Evaluation_Test_Types.LEEP
+          Return APE_Leep.EvaluationsList(WhichOne, SectionUID)
+        Case Evaluation_Test_Types.DCPTest, Evaluation_Test_Types.DCPLayerSet
+          Return DCP.EvaluationsList(WhichOne, SectionUID)
+        Case Else
+          Return New ListItemMembers
       End Select
     End Function
 
@@ -542,7 +554,7 @@ Namespace DS
               If FrostInformation IsNot Nothing Then
                 .Item("MinMean") = FrostInformation.MonthlyTempByParameter(CType(MonthIndex, StaticWeatherData.FrostStationInformation.Months), StaticWeatherData.FrostStationInformation.TemperatureTypes.Min)
                 .Item("MaxMean") = FrostInformation.MonthlyTempByParameter(CType(MonthIndex, StaticWeatherData.FrostStationInformation.Months), StaticWeatherData.FrostStationInformation.TemperatureTypes.Max)
-                .Item("Mean") = FrostInformation.MonthlyTempByParameter(CType(MonthIndex, StaticWeatherData.FrostStationInformation.Months), StaticWeatherData.FrostStationInformation.TemperatureTypes.Mean)
+                .Item("Mean") = FrostInformation.MonthlyTempByParameter(CType(MonthIndex, StaticWeatherData.FrostStationInformation.Months), StaticWeatherData.FrostStationInformation.TemperatureTypes.Avg)
               Else
                 .Item("MinMean") = 0
                 .Item("MaxMean") = 0
@@ -596,7 +608,7 @@ Namespace DS
           ' four station objects here.
           If Frost IsNot Nothing Then
             MaxRow(DiffIndex) = Frost.uMonthlyTempByParameter(CType(MonthIndex, StaticWeatherData.FrostStationInformation.Months), StaticWeatherData.FrostStationInformation.TemperatureTypes.Max)
-            AvgRow(DiffIndex) = Frost.uMonthlyTempByParameter(CType(MonthIndex, StaticWeatherData.FrostStationInformation.Months), StaticWeatherData.FrostStationInformation.TemperatureTypes.Mean)
+            AvgRow(DiffIndex) = Frost.uMonthlyTempByParameter(CType(MonthIndex, StaticWeatherData.FrostStationInformation.Months), StaticWeatherData.FrostStationInformation.TemperatureTypes.Avg)
             MinRow(DiffIndex) = Frost.uMonthlyTempByParameter(CType(MonthIndex, StaticWeatherData.FrostStationInformation.Months), StaticWeatherData.FrostStationInformation.TemperatureTypes.Min)
           Else
             MaxRow(DiffIndex) = DBNull.Value
@@ -1092,7 +1104,7 @@ Namespace DS
 
     End Property
 
-    Public Function NDTFWDExists(featureDataRecordUID As String) As Boolean Implements IHaveProjectProperties.NDTFWDExists
+    Public Function NDTFWDExists(featureDataRecordUID As String) As Boolean Implements pcToolsCore.IHaveAPE_Leep.NDTFWDExists
 
       Return Me.NDTFWD.NDTFWDExists(featureDataRecordUID)
     End Function
@@ -1109,12 +1121,12 @@ Namespace DS
       Return Nothing
     End Function
 
-    Public Function HasDCP(fdrUID As String) As Boolean
+    Public Function HasDCP(fdrUID As String) As Boolean Implements pcToolsCore.IHaveAPE_Leep.HasDCP
       ' True when at least one DCP layer model evaluation belongs to the FDR.
       Return DCP.LayerModelEvaluations.Where(Function(e) e.UID_EvaluationFDR = fdrUID).Count > 0
     End Function
 
-    ReadOnly Property FiveDayMeanItems() As List(Of pcToolsCore.CymeFenDailyHighLowTemp) Implements pcToolsCore.IManageFiveDayMeanDailyHighLow.FiveDayMeanItems
+    ReadOnly Property FiveDayMeanItems() As List(Of pcToolsCore.CymeFenDailyHighLowTemp) Implements pcToolsCore.IHaveAPE_Leep.FiveDayMeanItems
       Get
         Return (From r In FiveDayMean.DailyHighLowTemperatures.Members Select r).ToList
       End Get
@@ -1137,7 +1149,7 @@ Namespace DS
     ''' Builds only the empty report schema: four key columns, then 14 capacity and 14 rating
     ''' columns, 32 in all.
     ''' </summary>
-    Public Function GenerateFourteenGroupReportTable() As DataSet
+    Public Function GenerateFourteenGroupReportTable() As DataSet Implements pcToolsCore.IHaveAPE_Leep.GenerateFourteenGroupReportTable
       Dim Report As New DataSet
       Dim ReportTable As DataTable = Report.Tables.Add("FourteenGroupsReport")
       ReportTable.Columns.Add("UID_Layerset", GetType(String))
@@ -1220,7 +1232,7 @@ Namespace DS
         L.SetLayerModulusFromTemperature(WelleRia.pcFORTRAN.RTNs.P7EMCALCULATEACMODULUSFROMMEANTEMPERATURE(MeanPavTemp, InLoadFrequency))
       End Sub
 
-      Public Function CalculateMeanPavementTempFromDesignAirTemp(designAirTemp As Double) As Double Implements IHaveAPE_LEEPEngineering.CalculateMeanPavementTempFromDesignAirTemp
+      Public Function CalculateMeanPavementTempFromDesignAirTemp(designAirTemp As Double) As Double
         Return WelleRia.pcFORTRAN.RTNs.P7EMCALCULATEPAVEMENTDESIGNTEMPERATURE(designAirTemp)
       End Function
 
@@ -1312,7 +1324,7 @@ Namespace DS
 
 #Region "Drainage"
 
-    Public Property SYS_DrainageSummary As String
+    Public Property SYS_DrainageSummary As String Implements pcToolsCore.IHaveProjectProperties.SYS_DrainageSummary
       Get
         Return StringValue("SYS_DrainageSummary", "SYS_DrainageSummary")
       End Get
@@ -1330,7 +1342,7 @@ Namespace DS
       End Set
     End Property
 
-    ReadOnly Property Drainage As StaticDrainageData.DrainageStationInformation
+    ReadOnly Property Drainage As StaticDrainageData.DrainageStationInformation Implements pcToolsCore.IHaveDrainageInformation.Drainage
       Get
         Dim SerializedData As String = SYS_DrainageSummary
         If SerializedData = "" Then Return Nothing
@@ -1360,6 +1372,20 @@ Namespace DS
         Return mTrafficPatterns
       End Get
     End Property
+
+    ''' <summary>The layer sets of every APE, LEEP or design evaluation of this project.</summary>
+    Friend Function Layersets(ByVal WhichType As Evaluation_Test_Types) As IEnumerable(Of CymeFenLayerSet)
+      Select Case WhichType
+        Case Evaluation_Test_Types.APE
+          Return APE_Leep.APEEvaluations.SelectMany(Function(e) e.LayerSets).Cast(Of CymeFenLayerSet)()
+        Case Evaluation_Test_Types.LEEP
+          Return APE_Leep.LEEPEvaluations.SelectMany(Function(e) e.LayerSets).Cast(Of CymeFenLayerSet)()
+        Case Evaluation_Test_Types.Design
+          Return Design.Designs.SelectMany(Function(d) d.Layersets).Cast(Of CymeFenLayerSet)()
+        Case Else
+          Return New List(Of CymeFenLayerSet)
+      End Select
+    End Function
 
     Private Function setLayerModelsUsingTrafficToDirty(ByVal layerSets As IEnumerable(Of CymeFenLayerSet), ByVal changedPatternUIDs As HashSet(Of String), Optional ByVal isDesign As Boolean = False) As Boolean
       Dim anyDirty As Boolean = False
@@ -1411,14 +1437,14 @@ Namespace DS
         If DirectCast(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
           ' English-unit users get two decimals and metric users a whole number. The setter
           ' converts back before storing.
-          Return Math.Round(SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.FeetDec, SMS04.pcLengthUnits.Meters, DesignStormIndex), 2) 'retrieved value is always metric db value
+          Return Math.Round(SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Foot, SMS04.pcLengthUnits.Meter, DesignStormIndex), 2) 'retrieved value is always metric db value
         Else
           Return Math.Round(DesignStormIndex, 0)
         End If
       End Get
       Set(value As Double)
         If DirectCast(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
-          DesignStormIndex = SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Meters, SMS04.pcLengthUnits.FeetDec, value) 'convert back to metric (storage) value
+          DesignStormIndex = SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Meter, SMS04.pcLengthUnits.Foot, value) 'convert back to metric (storage) value
         Else
           DesignStormIndex = value
         End If
@@ -1661,7 +1687,7 @@ Namespace DS
         StringValue(ColumnnNames.UID_AnalysisFrostStationUniqueID, "SetUID_AnalysisFrostStationUniqueID") = value
         FrostCacheShared(UID_AnalysisFrostCityCountyUniqueID, value, Climate.Frost)
         MarkDesignLayersetsDirty()
-        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FrostCity, value <> "", ErrorLoggingKey)
+        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FrostStateOrStation, value <> "", ErrorLoggingKey)
 
         MonthyReadingsDelete()
         ' MonthyReadingsDelete has just removed the stored rows, so this read reseeds twelve
@@ -1858,7 +1884,7 @@ Namespace DS
       ' season sets are affected.
       If (IntegerValue(ColumnnNames.SeasonNormalStart) <> value) Then
         IntegerValue(ColumnnNames.SeasonNormalStart) = value
-        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.Seasonsets, False, ErrorLoggingkey)
+        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FreezingSeason, False, ErrorLoggingkey)
       End If
     End Sub
     Public ReadOnly Property NormalSeasonEndMonth As Integer Implements pcToolsCore.IHaveProjectProperties.NormalSeasonEndMonth
@@ -1870,7 +1896,7 @@ Namespace DS
     Public Sub SetNormalSeasonEndMonth(value As Integer, ErrorLoggingKey As Object) Implements pcToolsCore.IHaveProjectProperties.SetNormalSeasonEndMonth
       If (IntegerValue(ColumnnNames.SeasonNormalStop) <> value) Then
         IntegerValue(ColumnnNames.SeasonNormalStop) = value
-        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.Seasonsets, False, ErrorLoggingKey)
+        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FreezingSeason, False, ErrorLoggingKey)
 
       End If
     End Sub
@@ -1883,7 +1909,7 @@ Namespace DS
     Public Sub SetFreezingSeasonStartMonth(value As Integer, ErrorLoggingKey As Object) Implements pcToolsCore.IHaveProjectProperties.SetFreezingSeasonStartMonth
       If (IntegerValue(ColumnnNames.SeasonThawStart) <> value) Then
         IntegerValue(ColumnnNames.SeasonThawStart) = value
-        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.Seasonsets, False, ErrorLoggingKey)
+        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FreezingSeason, False, ErrorLoggingKey)
       End If
     End Sub
 
@@ -1901,7 +1927,7 @@ Namespace DS
     Public Sub SetFreezingSeasonEndMonth(value As Integer, ErrorLoggingKey As Object) Implements pcToolsCore.IHaveProjectProperties.SetFreezingSeasonEndMonth
       If (IntegerValue(ColumnnNames.SeasonThawStop) <> value) Then
         IntegerValue(ColumnnNames.SeasonThawStop) = value
-        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.Seasonsets, False, ErrorLoggingKey)
+        APE_Leep.ProjectPropertyChanged(UniqueID, IManageAPE_LEEP.ProjectPropertiesAffectingAPELEEPEvaluation.FreezingSeason, False, ErrorLoggingKey)
       End If
     End Sub
 
@@ -2049,7 +2075,7 @@ Namespace DS
     ''' <remarks></remarks>
     <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Naming", "CA1726")> _
     <System.Diagnostics.CodeAnalysis.SuppressMessage("Microsoft.Performance", "CA1811")>
-    Public Property UseMissionAircraft As Boolean
+    Public Property UseMissionAircraft As Boolean Implements pcToolsCore.IHaveMissionCriticalAircraft.UseMissionAircraft
       Get
         Return BooleanValue(ColumnnNames.UseMissionAircraft, "UseMissionAircraft")
       End Get
@@ -2061,7 +2087,7 @@ Namespace DS
     ''' <summary>Aircraft for the mission analysis</summary>
     ''' <value></value>
     ''' <remarks></remarks>
-    Public Property UID_MissionVehicle As String Implements pcToolsCore.IHaveProjectProperties.UID_MissionVehicle
+    Public Property UID_MissionVehicle As String Implements pcToolsCore.IHaveMissionCriticalAircraft.UID_MissionVehicle
       Get
         Return StringValue(ColumnnNames.UID_MissionVehicle, "UID_MissionVehicle")
       End Get
@@ -2073,7 +2099,7 @@ Namespace DS
     ''' <summary>Metric load in kilograms; uMissionLoad returns in English</summary>
     ''' <value></value>
     ''' <remarks></remarks>
-    Public Property MissionLoad As Double Implements pcToolsCore.IHaveProjectProperties.MissionLoad
+    Public Property MissionLoad As Double Implements pcToolsCore.IHaveMissionCriticalAircraft.MissionLoad
       Get
         Return DoubleValue(ColumnnNames.MissionLoad, "MissionLoad")
       End Get
@@ -2085,7 +2111,7 @@ Namespace DS
     ''' <summary>Always English; user maintence layer</summary>
     ''' <value>Mission load</value>
     ''' <remarks></remarks>
-    Public Property engMissionLoad As Double Implements pcToolsCore.IHaveProjectProperties.engMissionLoad
+    Public Property engMissionLoad As Double Implements pcToolsCore.IHaveMissionCriticalAircraft.engMissionLoad
       Get
         Return engPoundAvoirdupois2Kilogram(ColumnnNames.MissionLoad, "engMissionLoad")
       End Get
@@ -2098,7 +2124,7 @@ Namespace DS
     ''' <summary>Units based on pavements client profile</summary>
     ''' <value></value>
     ''' <remarks></remarks>
-    Property uMissionLoad As Double Implements pcToolsCore.IHaveProjectProperties.uMissionLoad
+    Property uMissionLoad As Double Implements pcToolsCore.IHaveMissionCriticalAircraft.uMissionLoad
       Get
         ' English-unit users read and write pounds through engMissionLoad; others use the stored
         ' metric value.

@@ -62,27 +62,27 @@ Public Class pcProjects
     ''' Example: 2 in gives 50.8 mm.
     ''' </summary>
     Public Function InchesToMillimeters(ByVal srcValue As Double) As Double Implements Import209.IManageDestinationDatabaseData.InchesToMillimeters
-        Return Measurements.Length.Convert(SMS04.pcLengthUnits.Inches, SMS04.pcLengthUnits.Millimeters, srcValue)
+        Return Measurements.Length.Convert(SMS04.pcLengthUnits.Inch, SMS04.pcLengthUnits.Millimeter, srcValue)
     End Function
 
     ''' <summary>
     ''' Example: 212 °F gives 100 °C.
     ''' </summary>
     Public Function FarenheightToCelsius(ByVal srcValue As Double) As Double Implements Import209.IManageDestinationDatabaseData.FarenheightToCelsius
-        Return Measurements.Temperature.Convert(SMS04.pcTemperatureUnits.FahrenheitEngineering, SMS04.pcTemperatureUnits.Celsius, srcValue)
+        Return Measurements.Temperature.Convert(SMS04.pcTemperatureUnits.Fahrenheit, SMS04.pcTemperatureUnits.Celsius, srcValue)
     End Function
 
     ''' <summary>
     ''' Example: 1 mil, which is 0.001 in, gives 25.4 µm.
     ''' </summary>
     Public Function mil2MicroM(ByVal srcValue As Double) As Double Implements Import209.IManageDestinationDatabaseData.mil2MicroM
-        Return Measurements.Length.Convert(SMS04.pcLengthUnits.Mils, SMS04.pcLengthUnits.Microns, srcValue)
+        Return Measurements.Length.Convert(SMS04.pcLengthUnits.Mil, SMS04.pcLengthUnits.Micrometer, srcValue)
     End Function
     ''' <summary>
     ''' Example: 100 psi gives about 0.6895 MPa.
     ''' </summary>
     Public Function PoundForcePerSquareInch2MegaPascal(ByVal srcValue As Double) As Double Implements Import209.IManageDestinationDatabaseData.PoundForcePerSquareInch2MegaPascal
-        Return Measurements.Pressure.Convert(SMS04.pcPressureUnits.PoundsPerSquareInch, SMS04.pcPressureUnits.MegaPascals, srcValue)
+        Return Measurements.Pressure.Convert(SMS04.pcPressureUnits.PoundForcePerSquareInch, SMS04.pcPressureUnits.MegaPascal, srcValue)
     End Function
     ''' <summary>
     ''' Example: 1 pcf gives about 16.02 kg/m³.
@@ -91,22 +91,22 @@ Public Class pcProjects
         Return Measurements.DryWeight.Convert(SMS04.pcDryWeightUnits.PoundsPerCubicFoot, SMS04.pcDryWeightUnits.KilogramsPerCubicMeter, srcValue)
     End Function
     Public Function PoundsPerCubicInch2KiloPascalsPerMillimeter(ByVal srcValue As Double) As Double Implements Import209.IManageDestinationDatabaseData.PoundsPerCubicInch2KiloPascalsPerMillimeter
-        Return Measurements.SoilReaction.Convert(SMS04.pcSoilReactionUnits.PCI, SMS04.pcSoilReactionUnits.MPa_mm, srcValue)
+        Return Measurements.SoilReaction.Convert(SMS04.pcSoilReactionUnits.PoundsPerCubicInch, SMS04.pcSoilReactionUnits.KiloPascalsPerMillimeter, srcValue)
     End Function
     Public Function KiloPascalsPerMillimeter2PoundsPerCubicInch(ByVal srcValue As Double) As Double Implements Import209.IManageDestinationDatabaseData.KiloPascalsPerMillimeter2PoundsPerCubicInch
-        Return Measurements.SoilReaction.Convert(SMS04.pcSoilReactionUnits.MPa_mm, SMS04.pcSoilReactionUnits.PCI, srcValue)
+        Return Measurements.SoilReaction.Convert(SMS04.pcSoilReactionUnits.KiloPascalsPerMillimeter, SMS04.pcSoilReactionUnits.PoundsPerCubicInch, srcValue)
     End Function
     ''' <summary>
     ''' Example: 1000 lbf gives about 4.448 kN.
     ''' </summary>
     Public Function PoundForce2KiloNewton(ByVal srcValue As Double) As Double Implements Import209.IManageDestinationDatabaseData.PoundForce2KiloNewton
-        Return Measurements.Force.Convert(SMS04.pcForceUnits.Pound, SMS04.pcForceUnits.KiloNewton, srcValue)
+        Return Measurements.Force.Convert(SMS04.pcForceUnits.PoundForce, SMS04.pcForceUnits.KiloNewton, srcValue)
     End Function
     ''' <summary>
     ''' Example: 1 lb gives 0.45359237 kg.
     ''' </summary>
     Public Function PoundAvoirdupois2Kilogram(ByVal srcValue As Double) As Double Implements Import209.IManageDestinationDatabaseData.PoundAvoirdupois2Kilogram
-        Return Measurements.Mass.Convert(SMS04.pcMassUnits.PoundAvordupois, SMS04.pcMassUnits.Kilogram, srcValue)
+        Return Measurements.Mass.Convert(SMS04.pcMassUnits.PoundAvoirdupois, SMS04.pcMassUnits.Kilogram, srcValue)
     End Function
     Public Function P7EMDEFLECTIONRATIOFROMPERCENTLOADTRANSFER(ByVal LoadTransfer As Double) As Double Implements Import209.IManageDestinationDatabaseData.P7EMDEFLECTIONRATIOFROMPERCENTLOADTRANSFER
         Return WelleRia.pcFORTRAN.RTNs.P7EMDEFLECTIONRATIOFROMPERCENTLOADTRANSFER(LoadTransfer)
@@ -188,7 +188,7 @@ Public Class pcProjects
         If Not String.IsNullOrEmpty(DefaultEvaluationTrafficPattern) Then
             Dim L As New List(Of String)
             L.Add(DefaultEvaluationTrafficPattern)
-            p.Traffic.AddStandardTraffic(pcToolsCore.CymeFenTrafficPattern.StandardCopyModes.BySimpleUseCategory, L, ErrorLoggingKey)
+            p.Traffic.AddStandardTraffic(pcToolsCore.CymeFenTrafficPattern.StandardCopyModes.ReadOnlyCopy, L, ErrorLoggingKey)
             ' Whichever pattern comes first in the project's list becomes the default.
             Dim TP As pcToolsCore.CymeFenTrafficPattern = p.Traffic.Patterns.FirstOrDefault
             If TP IsNot Nothing Then
@@ -308,7 +308,7 @@ Public Class pcProjects
                 Dim EBT_Id As String = pcAddIn.AddEvaluationOrTestForFDR(UID_ProjectUniqueID, WhichType, FDRUid)
                 ' This passes only the type, so every other setting takes its default: the
                 ' project's DesignAirTemp becomes 0, Cr, Cb and the SCI values become 0, the use
-                ' becomes RUNWAY/Aviation, the traffic area becomes
+                ' becomes RUNWAY/Airfield, the traffic area becomes
                 ' "0-A-RunwayEndsPrimaryTaxiways", PCI becomes 100 and frost damage becomes False.
                 FeatureDataRecordSetUsage(EvaluationProject, FDRUid, WhichType)
                 Return EBT_Id
@@ -353,15 +353,15 @@ Public Class pcProjects
                     Else
                         FDR.AnalysisLoadFrequency = "10 - Runways"
                     End If
-                Case Evaluation_Test_Types.DCP
+                Case Evaluation_Test_Types.DCPTest
                     FDR.SYS_FDRDCPTestSelected = True
-                Case Evaluation_Test_Types.DCPLayer
+                Case Evaluation_Test_Types.DCPLayerSet
                     FDR.SYS_FDRDCPLayerModelSelected = True
-                Case Evaluation_Test_Types.CoreLogs
+                Case Evaluation_Test_Types.CoreLog
                     FDR.SYS_FDRCoreLogSelected = True
                 Case Evaluation_Test_Types.PPD
                     FDR.SYS_FDRPPDSelected = True
-                Case Evaluation_Test_Types.FWD
+                Case Evaluation_Test_Types.NDTFWDTest
                     FDR.SYS_FDRNDTFWDSelected = True
             End Select
             ' An empty RigidOrFlex leaves the surface as it was. Any non-empty text other than the
@@ -369,13 +369,13 @@ Public Class pcProjects
             If RigidOrFlex <> "" Then
                 If RigidOrFlex = "Pavement Type: Rigid" Then
                     FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
-                    FDR.SYS_FDRSurfaceTypeUID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Cmnt.ToString
+                    FDR.SYS_FDRSurfaceTypeUID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC.ToString
                 ElseIf RigidOrFlex = "Pavement Type: Flexible" Then
                     FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
-                    FDR.SYS_FDRSurfaceTypeUID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.ACPC.ToString
+                    FDR.SYS_FDRSurfaceTypeUID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC.ToString
                 Else
                     FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Composite
-                    FDR.SYS_FDRSurfaceTypeUID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCCE.ToString
+                    FDR.SYS_FDRSurfaceTypeUID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.ACOV.ToString
                 End If
             End If
             ' A PavementUse other than 0 or 1 leaves the use unchanged, but it still falls into
@@ -383,10 +383,10 @@ Public Class pcProjects
             Select Case PavementUse
                 Case 0
                     FDR.SYS_FDRUseUID = "RUNWAY"
-                    FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Aviation
+                    FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Airfield
                 Case 1
                     FDR.SYS_FDRUseUID = "ROADWAY"
-                    FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Highway
+                    FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
             End Select
             If PavementUse = 0 Then
                 ' A TrafficArea with no matching case leaves the existing value. The highway

@@ -282,7 +282,7 @@ Namespace EditVehicles
                 Dim ic As DataColumnCollection
                 ' Returns contact area in square inches in either unit system. It converts from
                 ' square millimetres only when metric units are selected.
-                Dim ImperialOffTheTire = Function(IsEnglish As Boolean, Tire As CymeFenGearTire) If(IsEnglish, Tire.uContactAreaForTire, SMS04.Main.Measurements.Area.Convert(SMS04.pcAreaUnits.Square_Millimeters, SMS04.pcAreaUnits.Square_Inches, Tire.uContactAreaForTire))
+                Dim ImperialOffTheTire = Function(IsEnglish As Boolean, Tire As CymeFenGearTire) If(IsEnglish, Tire.uContactAreaForTire, SMS04.Main.Measurements.Area.Convert(SMS04.pcAreaUnits.SquareMillimeter, SMS04.pcAreaUnits.SquareInch, Tire.uContactAreaForTire))
 
                 'All right. Use a clone of the table. It will save a litte time and have the proper columns.
                 dt = Me.SelectedVehicle.GearTires.ToTable.Clone
@@ -520,7 +520,7 @@ Namespace EditVehicles
             End Get
         End Property
 
-        ReadOnly Property ThicknessText As String
+        ReadOnly Property ThicknessText As String Implements SMS04AddIn.UI.IOpenExcelReportData.ThicknessText
             Get
                 If Me.DataContext.EnglishUnitsSelected = False Then
                     Return "mm"
