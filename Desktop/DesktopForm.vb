@@ -121,6 +121,7 @@ Public Class DesktopForm
                 LogError("Loading " & FullTypeName, ex)
             End Try
         Next
+        If mAddIns.Count > 0 Then RegisterScreens()
     End Sub
 
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
@@ -203,11 +204,44 @@ Public Class DesktopForm
                 outputParameters = New List(Of KV) From {New KV("UID_SUniqueID", AddInventoryRow("Section", "UID_SUniqueID", "UID_BUniqueID", "UID_SBUniqueID", InputParameters))}
             Case PerformActionNames.SyncToSectionByUID
                 DesktopController.DataManager.CurrentSelection("Section") = InputParameters(0).Value
+            Case UpdateItems.UpdateData
+                UpdateData(InputParameters, DatasetData)
             Case Else
                 For Each AddIn As IAmAnAddin In mAddIns
                     AddIn.PerformAction(WhichOne, InputParameters, outputParameters, DatasetData)
                 Next
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' UpdateItems.UpdateData: applies the added, changed and deleted rows of the add-in's table to the table of
+    ''' the open database that TableName names, each found by its key (UIDFieldName). The whole table is read,
+    ''' because a changed row need not be among those that the add-in's sql selects.
+    ''' </summary>
+    Private Sub UpdateData(Parameters As IList(Of KV), Data As DataSet)
+        Dim P = Parameters.ToDictionary(Function(x) x.Key, Function(x) x.Value)
+        Dim Table As String = P(UpdateItems.TableName), Key As String = P(UpdateItems.UIDFieldName)
+        Dim View = DesktopController.DataManager.UpdatableDatasource("SELECT * FROM [" & Table & "]", Table, "", "")
+        Dim Target As DataTable = View.Datasource.Table
+        Dim Source As DataTable = If(Data.Tables.Contains(Table), Data.Tables(Table), Data.Tables(0))
+        For Each Row As DataRow In Source.Rows
+            If Row.RowState = DataRowState.Unchanged Then Continue For
+            Dim Version = If(Row.RowState = DataRowState.Deleted, DataRowVersion.Original, DataRowVersion.Current)
+            Dim UID As String = Row(Key, Version).ToString
+            Dim Found As DataRow = Target.Rows.Cast(Of DataRow).FirstOrDefault(Function(t) t.RowState <> DataRowState.Deleted AndAlso t(Key).ToString = UID)
+            If Row.RowState = DataRowState.Deleted Then
+                If Found IsNot Nothing Then Found.Delete()
+                Continue For
+            End If
+            If Found Is Nothing Then
+                Found = Target.NewRow
+                Target.Rows.Add(Found)
+            End If
+            For Each Column As DataColumn In Source.Columns
+                If Target.Columns.Contains(Column.ColumnName) Then Found(Column.ColumnName) = Row(Column)
+            Next
+        Next
+        View.Update()
     End Sub
 
     ''' <summary>
@@ -461,6 +495,24 @@ Public Class DesktopForm
     End Sub
 
     Public Sub Register_ReportViewerReport(Report As IAmAddInAction, SummaryItems As IList(Of IAmAddInAction), DetailItems As IList(Of IAmAddInAction), Definition As DataSet) Implements IHostDesktopAddIns.Register_ReportViewerReport
+    End Sub
+#End Region
+
+#Region "The add-in's screens"
+    ''' <summary>
+    ''' The screens (part 015) that the add-in asks the desktop to open through RequestApplicationAction,
+    ''' each also under Add-ins.
+    ''' </summary>
+    Private Sub RegisterScreens()
+        RegisterScreen("OpenForm.ProjectChecklist", "Projects checklist", Function(Value) New obvoVan.ProjectTreeSelector)
+        RegisterScreen("ProjectValues", "Project values for evaluation", Function(Value) New obvoVan.ProjectValuesForEvaluation(Value, pc07.Evaluation_Test_Types.APE))
+        RegisterScreen("DesignWizard", "Project values for design", Function(Value) New obvoVan.ProjectValuesForDesign)
+        RegisterScreen("Import209Data", "Import 2.09 data", Function(Value) New obvoVan.Import209Data)
+    End Sub
+
+    Private Sub RegisterScreen(ActionID As String, Text As String, NewScreen As Func(Of String, Form))
+        RegisterApplicationAction(ActionID, Sub(Value) HostThisView(NewScreen(Value), ActionID, Nothing))
+        mAddInsMenu.DropDownItems.Add(New ToolStripMenuItem(Text, Nothing, Sub() RequestApplicationAction(ActionID)) With {.Name = ActionID})
     End Sub
 #End Region
 

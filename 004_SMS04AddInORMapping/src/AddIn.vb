@@ -248,6 +248,12 @@ Public MustInherit Class AddIn
         End Get
     End Property
 
+    Private ReadOnly Property CymeFenDataContext_AvailableDatasetsWithoutCurrentDatabase() As ListItemMembers Implements CymeFenDataContext.AvailableDatasetsWithoutCurrentDatabase
+        Get
+            Return AvailableDatasetsWithoutCurrentDatabase
+        End Get
+    End Property
+
     Private mUnits As Units = Nothing
 
     Private ReadOnly Property UnitsText() As IManageUIUnitText Implements CymeFenDataContext.UnitsText

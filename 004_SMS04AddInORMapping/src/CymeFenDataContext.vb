@@ -48,6 +48,10 @@ Public Interface CymeFenDataContext
     Property ErrorBlinkMode() As ErrorBlinkModes
 
     ReadOnly Property DatabaseName() As String
+    ''' <summary>
+    ''' The inventory datasets that can be opened besides the current one.
+    ''' </summary>
+    ReadOnly Property AvailableDatasetsWithoutCurrentDatabase() As ListItemMembers
     ReadOnly Property UnitsText() As IManageUIUnitText
     ReadOnly Property SMS() As IHaveSharedTools
     ReadOnly Property Vehicles() As IManageVehicles

@@ -301,6 +301,8 @@ Public MustInherit Class DataGridViewHelper(Of ControllerType As FormControllerB
 	End Sub
 
 	Private Sub mDataGridView_SelectionChanged(sender As Object, e As EventArgs) Handles mDataGridView.SelectionChanged
+		' Mono clears the selection while the closed form disposes its grids, after the data context is shut down.
+		If controller.AddInController Is Nothing Then Exit Sub
 		Try
 			' The enable and visible check runs before the subclass hook on every selection
 			' change.

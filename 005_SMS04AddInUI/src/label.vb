@@ -25,6 +25,10 @@ Public MustInherit Class label(Of ControllerType As FormControllerBase, Formtype
 
     End Sub
 
+    Protected Overrides Sub ClearUIData()
+        ctl.Text = ""
+    End Sub
+
 End Class
 
 ''' <summary>

@@ -5,9 +5,9 @@
 Public Class CalcPCINewFrame
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents txtFrameNumber As New TextBox With {.Location = New Point(110, 12), .Width = 100}
-    Friend WithEvents cmdOK As New Button With {.Text = "&Ok", .DialogResult = DialogResult.OK, .Location = New Point(54, 44)}
-    Friend WithEvents cmdCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel, .Location = New Point(135, 44)}
+    Friend WithEvents txtFrameNumber As New TextBox With {.Name = "txtFrameNumber", .Location = New Point(110, 12), .Width = 100}
+    Friend WithEvents cmdOK As New Button With {.Name = "cmdOK", .Text = "&Ok", .DialogResult = DialogResult.OK, .Location = New Point(54, 44)}
+    Friend WithEvents cmdCancel As New Button With {.Name = "cmdCancel", .Text = "&Cancel", .DialogResult = DialogResult.Cancel, .Location = New Point(135, 44)}
 
     Private Sub New(FrameNumber As String, NumberTabIndex As Integer, OKTabIndex As Integer, CancelTabIndex As Integer)
         Text = "Add Frame"

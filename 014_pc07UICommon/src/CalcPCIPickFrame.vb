@@ -4,9 +4,9 @@
 Public Class CalcPCIPickFrame
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents lstFrames As New ListBox With {.Dock = DockStyle.Fill, .DisplayMember = "Name"}
-    Friend WithEvents cmdOK As New Button With {.Text = "&Ok", .DialogResult = DialogResult.OK, .Dock = DockStyle.Right, .Enabled = False}
-    Friend WithEvents cmdCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel, .Dock = DockStyle.Right}
+    Friend WithEvents lstFrames As New ListBox With {.Name = "lstFrames", .Dock = DockStyle.Fill, .DisplayMember = "Name"}
+    Friend WithEvents cmdOK As New Button With {.Name = "cmdOK", .Text = "&Ok", .DialogResult = DialogResult.OK, .Dock = DockStyle.Right, .Enabled = False}
+    Friend WithEvents cmdCancel As New Button With {.Name = "cmdCancel", .Text = "&Cancel", .DialogResult = DialogResult.Cancel, .Dock = DockStyle.Right}
 
     Private Sub New(Frames As IEnumerable(Of PCIFrame))
         Text = "Select Frame"

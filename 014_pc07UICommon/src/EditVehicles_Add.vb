@@ -5,11 +5,11 @@
 Friend Class EditVehicles_Add
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents txtName As New TextBox With {.Location = New Point(12, 12), .Width = 296}
-    Friend WithEvents optAircraft As New RadioButton With {.Text = "Aircraft", .Location = New Point(12, 42), .Checked = True}
-    Friend WithEvents optGround As New RadioButton With {.Text = "Ground vehicle", .Location = New Point(132, 42), .Width = 140}
-    Friend WithEvents cmdOk As New Button With {.Text = "&Ok", .DialogResult = DialogResult.OK, .Location = New Point(152, 76), .Enabled = False}
-    Friend WithEvents cmdCancel As New Button With {.Text = "&Cancel", .DialogResult = DialogResult.Cancel, .Location = New Point(233, 76)}
+    Friend WithEvents txtName As New TextBox With {.Name = "txtName", .Location = New Point(12, 12), .Width = 296}
+    Friend WithEvents optAircraft As New RadioButton With {.Name = "optAircraft", .Text = "Aircraft", .Location = New Point(12, 42), .Checked = True}
+    Friend WithEvents optGround As New RadioButton With {.Name = "optGround", .Text = "Ground vehicle", .Location = New Point(132, 42), .Width = 140}
+    Friend WithEvents cmdOk As New Button With {.Name = "cmdOk", .Text = "&Ok", .DialogResult = DialogResult.OK, .Location = New Point(152, 76), .Enabled = False}
+    Friend WithEvents cmdCancel As New Button With {.Name = "cmdCancel", .Text = "&Cancel", .DialogResult = DialogResult.Cancel, .Location = New Point(233, 76)}
     Private ReadOnly mExistingNames As HashSet(Of String)
 
     Private Sub New(ExistingNames As HashSet(Of String))

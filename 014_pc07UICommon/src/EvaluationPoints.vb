@@ -35,6 +35,7 @@ Friend Class EvaluationPoints
 
     Private Sub RebindToData()
         Dim Points = New BindingList(Of IAmAnEvaluationPoint)
+        If controller.SelectedVehicle Is Nothing Then ctl.DataSource = Points : Exit Sub
         ' Sort key is X*1000+Y, descending. (2,5) gives 2005 and comes before (1,900) at 1900. But
         ' (1,1500) gives 2500 and sorts above (2,0), so X dominates only while Y differences stay
         ' under 1000.

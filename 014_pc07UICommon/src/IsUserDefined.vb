@@ -14,7 +14,7 @@ Friend Class IsUserDefined
 
     Protected Overrides Property BooleanValue() As Boolean
         Get
-            Return controller.SelectedVehicle.IsCustom
+            Return controller.SelectedVehicle IsNot Nothing AndAlso controller.SelectedVehicle.IsCustom
         End Get
         Set(value As Boolean)
             ' Writes are ignored unless the user both may and chose to edit standard vehicles.

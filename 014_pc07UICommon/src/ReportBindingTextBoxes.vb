@@ -155,6 +155,7 @@ Class PercentLoadOnMainGear
 
 	Protected Overrides Property StringValue As String
 		Get
+			If controller.SelectedVehicle Is Nothing Then Return ""
 			Return controller.PercentLoadOnMainGear.ToString
 		End Get
 		Set(value As String)

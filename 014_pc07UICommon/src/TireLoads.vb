@@ -125,6 +125,7 @@ Friend Class TireLoads
     Private Sub RebindToData()
         ' Tires are shown by tire number. A fresh list replaces cell error texts, so every cell is
         ' revalidated straight after.
+        If controller.SelectedVehicle Is Nothing Then ctl.DataSource = Nothing : Exit Sub
         ctl.DataSource = New BindingListEx(Of CymeFenGearTire)(controller.SelectedVehicle.GearTireList.OrderBy(Function(t) t.TireNumber).ToList())
         ValidateAllCells()
     End Sub
@@ -146,7 +147,7 @@ Friend Class TireLoads
     Protected Overrides Sub OnEnableAndVisibleCheck()
         MyBase.OnEnableAndVisibleCheck()
         ctl.Columns(TireNumber).ReadOnly = True
-        ctl.Columns(IsNoseGearTire).Visible = controller.SelectedVehicle.IsAircraft
+        ctl.Columns(IsNoseGearTire).Visible = controller.SelectedVehicle IsNot Nothing AndAlso controller.SelectedVehicle.IsAircraft
     End Sub
 
     Private Sub tiresChanged()

@@ -23,7 +23,7 @@ Class BaseThicknessGroups
 
 	Protected Overrides Sub OnNotificationOfChange(ByVal ItemChanged As BindingBase)
 		MyBase.OnNotificationOfChange(ItemChanged)
-		SelectedValue = controller.SelectedVehicle.BaseThicknessNumber
+		If controller.SelectedVehicle IsNot Nothing Then SelectedValue = controller.SelectedVehicle.BaseThicknessNumber
 	End Sub
 
 	Protected Overrides Sub OnSelectedIndexChanged()
@@ -52,7 +52,7 @@ Class SurfaceThicknessGroups
 
 	Protected Overrides Sub OnNotificationOfChange(ByVal ItemChanged As BindingBase)
 		MyBase.OnNotificationOfChange(ItemChanged)
-		SelectedValue = controller.SelectedVehicle.SurfaceThicknessNumber
+		If controller.SelectedVehicle IsNot Nothing Then SelectedValue = controller.SelectedVehicle.SurfaceThicknessNumber
 	End Sub
 
 	Protected Overrides Sub OnSelectedIndexChanged()

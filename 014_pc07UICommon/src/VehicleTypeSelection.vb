@@ -24,6 +24,7 @@ Class VehicleTypeSelection
 
 	Protected Overrides Sub OnNotificationOfChange(ItemChanged As BindingBase)
 		MyBase.OnNotificationOfChange(ItemChanged)
+		If controller.SelectedVehicle Is Nothing Then Exit Sub
 
 		' Both buttons are set explicitly so the form always shows exactly one vehicle type.
 		If controller.SelectedVehicle.IsAircraft Then

@@ -261,6 +261,8 @@ namespace C1.Win.C1FlexGrid
             get => _style ?? (_style = Grid.Styles.Add("_col" + Guid.NewGuid().ToString("N")));
             set { _style = value; Grid.InvalidateStyles(); }
         }
+        /// <summary>The column's own style, made on first use; what is set on it shows in the column's cells.</summary>
+        public CellStyle StyleDisplay => Style;
         internal CellStyle StyleOrNull => _style;
         internal bool EffectiveVisible => _visible && !HiddenByGroup;
         public void Invalidate() => Grid.InvalidateGridColumn(IndexValue);

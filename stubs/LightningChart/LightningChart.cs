@@ -57,6 +57,11 @@ namespace Arction.WinForms.Charting
             ViewXY = new ViewXY(this);
         }
 
+        /// <summary>
+        /// The component's deployment key, set once before any chart is made; the stand-in needs none.
+        /// </summary>
+        public static void SetDeploymentKey(string key) { }
+
         public ChartTitle Title { get; } = new ChartTitle();
         public ViewXY ViewXY { get; }
         public RenderOptions RenderOptions { get; } = new RenderOptions();

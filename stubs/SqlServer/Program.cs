@@ -415,7 +415,11 @@ namespace SqlServerStandIn
                     type = declared.ExecuteScalar() as string ?? type;
                 }
                 var (kind, size) = TypeOf(type, expression);
-                list.Add(new Column(reader.GetName(i), kind, size, !(s["AllowDBNull"] is false) && !key, key,
+                // SQLite names a repeated column of a join "name:1"; SQL Server sends the name itself again.
+                string name = reader.GetName(i);
+                var dup = Regex.Match(name, @"^(.+):\d+$");
+                if (dup.Success && dup.Groups[1].Value == baseName) name = baseName;
+                list.Add(new Column(name, kind, size, !(s["AllowDBNull"] is false) && !key, key,
                     s["IsAutoIncrement"] is true, expression ? null : table, baseName));
             }
             return list;

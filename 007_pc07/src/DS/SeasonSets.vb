@@ -72,7 +72,7 @@ Public Class SeasonSets
         'easily see if we already have a season with that season number in the data set
         Dim datarowsBySeasonNumber As New Dictionary(Of Integer, System.Data.DataRow)
         For Each row As DataRow In currentData.Tables(0).Rows
-            Dim seasonnumber As Integer = IntegerValue(row("SeasonNumber"))
+            Dim seasonnumber As Integer = AllowNull.IntegerValue(row("SeasonNumber"))
             ' If two rows share a SeasonNumber, the last row wins.
             datarowsBySeasonNumber(seasonnumber) = row
         Next
@@ -103,10 +103,10 @@ Public Class SeasonSets
                     theSeason.SeasonNumber = keyvaluepair.Key
                 End If
                 Dim seasonDataRow As DataRow = keyvaluepair.Value
-                theSeason.EndingDay = IntegerValue(seasonDataRow("EndingDay"))
-                theSeason.EndingPoint = DoubleValue(seasonDataRow("EndingPoint"))
-                theSeason.StartingDay = IntegerValue(seasonDataRow("StartingDay"))
-                theSeason.StartingPoint = DoubleValue(seasonDataRow("StartingPoint"))
+                theSeason.EndingDay = AllowNull.IntegerValue(seasonDataRow("EndingDay"))
+                theSeason.EndingPoint = AllowNull.DoubleValue(seasonDataRow("EndingPoint"))
+                theSeason.StartingDay = AllowNull.IntegerValue(seasonDataRow("StartingDay"))
+                theSeason.StartingPoint = AllowNull.DoubleValue(seasonDataRow("StartingPoint"))
             Next
         End With
         'since 20161213 it appears that the seasonset must have been saved already in order for this to give correct results

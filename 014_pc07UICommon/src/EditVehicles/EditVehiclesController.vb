@@ -244,6 +244,8 @@ Namespace EditVehicles
                 Dim t As DataTable
                 Dim s As IDescribeAGraphDataSet
 
+                ' With no vehicle there is no graph.
+                If Me.SelectedVehicle Is Nothing Then Return Nothing
                 g = New DefIDescribeGraphDataSets("", Nothing)
 
                 ' Both axes are in inches. X runs from -100 to 100 and Y from -50 to 300.

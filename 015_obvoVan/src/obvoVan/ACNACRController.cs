@@ -12,6 +12,7 @@ using SMS04.DW.User;
 using SMS04AddIn.ORMapping;
 using SMS04AddIn.UI;
 using Vehicle = EngineeringModule.Traffic.Vehicle;
+using Fortran = WelleRia.Fortran;
 
 namespace obvoVan
 {
@@ -238,13 +239,13 @@ namespace obvoVan
 				throw new Exception("Invalid surface number");
 			}
 
-			toReturn.VehicleType = VehicleType.Multi;
+			toReturn.VehicleType = VehicleType.Air;
 
 			foreach(CymeFenGearTire gtComponent in SelectedVehicle.GearTireList)
 			{
 				var convShapeType = (Shape)gtComponent.ShapeType;
 				// Any FixType other than exactly "Pressure" is treated as a fixed contact area.
-				var convFixType = gtComponent.FixType == "Pressure" ? FixPressureOrContactArea.Pressure : FixPressureOrContactArea.Contact;
+				var convFixType = gtComponent.FixType == "Pressure" ? FixPressureOrContactArea.Pressure : FixPressureOrContactArea.ContactArea;
 
 				toReturn.Tires.Add(new Tire
 				{
@@ -266,7 +267,7 @@ namespace obvoVan
 				});
 			}
 
-			foreach(IAmAnEvaluationPoint evalComponent in SelectedVehicle.EvaluationPointList)
+			foreach(SMS04AddIn.ORMapping.IAmAnEvaluationPoint evalComponent in SelectedVehicle.EvaluationPointList)
 			{
 				toReturn.EvaluationPoints.Add(new EngineeringModule.Traffic.EvaluationPoint
 				{

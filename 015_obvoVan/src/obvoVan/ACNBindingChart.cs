@@ -2,7 +2,6 @@ using SMS04;
 using SMS04AddIn;
 using SMS04AddIn.ORMapping;
 using SMS04AddIn.UI;
-using SMS04AddIn.UI.Events;
 using System.Collections.Generic;
 using System;
 using System.Windows.Forms;
@@ -63,7 +62,7 @@ namespace obvoVan
                 // or tonnes, and it is multiplied by 1000 for the Mass units used here.
                 ctl.ChartGroups.Group0.CoordToDataCoord(e.X, e.Y, ref mouseX, ref mouseY);
 
-                Mass newLoad = new Mass((mouseX * 1000), ( controller.EnglishUnitsSelected ? pcMassUnits.pcUnits_Kilopounds : pcMassUnits.pcUnits_Tonnes));
+                Mass newLoad = new Mass((mouseX * 1000), ( controller.EnglishUnitsSelected ? pcMassUnits.PoundAvoirdupois : pcMassUnits.Kilogram));
                 controller.GetBinding<LoadToPlotHelper>().SetLoadValue(newLoad);
             }
         }
@@ -87,7 +86,7 @@ namespace obvoVan
                 // move the line.
                 if (leftMouseDown)
                 {
-                    Mass newLoad = new Mass((mouseX * 1000), (controller.EnglishUnitsSelected ? pcMassUnits.pcUnits_Kilopounds : pcMassUnits.pcUnits_Tonnes));
+                    Mass newLoad = new Mass((mouseX * 1000), (controller.EnglishUnitsSelected ? pcMassUnits.PoundAvoirdupois : pcMassUnits.Kilogram));
                     controller.GetBinding<LoadToPlotHelper>().SetLoadValue(newLoad);
                 }
             }

@@ -9,7 +9,6 @@ using SMS04AddIn.UI;
 using peldeNia;
 using pc07;
 using pc07.DS;
-using pc07.UI.Common.Verification;
 
 
 
@@ -33,7 +32,7 @@ namespace obvoVan
         }
         protected override Evaluation_Test_Types testType
         {
-            get { return Evaluation_Test_Types.Unknown; }
+            get { return Evaluation_Test_Types.NONE; }
         }
 
         public override void KValueInformation()
@@ -92,7 +91,7 @@ namespace obvoVan
             {
                 // Reads the same "LastRepProj" preference that
                 // SaveReportFormLastSelectedEvaluation writes.
-                return DataContext.SMS.get_ConfigurationPreference("LastRepProj");
+                return DataContext.SMS["LastRepProj"];
             }
         }
         internal void SaveReportFormLastSelectedEvaluation()
@@ -100,7 +99,7 @@ namespace obvoVan
             // An empty project UID leaves the earlier stored value in place.
             if (!String.IsNullOrEmpty(this.ProjectUID))
             {
-                DataContext.SMS.set_ConfigurationPreference("LastRepProj", this.ProjectUID);
+                DataContext.SMS["LastRepProj"] = this.ProjectUID;
             }
         }
         public List<ListItem> ReportSelectionList

@@ -1,8 +1,6 @@
 using SMS04.ApplicationAddIns;
 using SMS04AddIn.UI;
 using System.Windows.Forms;
-using pcToolsCore.EngineeringAPE;
-using pc07DSAPE_LEEP;
 
 namespace obvoVan
 {
@@ -25,7 +23,7 @@ namespace obvoVan
         protected override void OnEnableAndVisibleCheck()
         {
             base.OnEnableAndVisibleCheck();
-            var enabled = this.controller.FDR != null && this.controller.FDR.SYS_FDRSurfaceCategory == pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Pavement;
+            var enabled = this.controller.FDR != null && this.controller.FDR.SYS_FDRSurfaceCategory != pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN;
             this.AssociatedControl.Visible = enabled;
             this.ctl.Enabled = enabled;
         }

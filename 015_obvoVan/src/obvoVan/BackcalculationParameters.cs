@@ -12,7 +12,7 @@ namespace obvoVan {
             public int maxIterations;
             public double RMSEDeflectionBasin;
             public double RMSEModulusValue;
-            public IHaveLayerSetProperties.BackCalcLimits RMSELimits = IHaveLayerSetProperties.BackCalcLimits.EitherDeflectionBasinORModulus;
+            public IHaveLayerSetProperties.BackCalcLimits RMSELimits = IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli;
             public bool UseRMSE = true;
             public bool UseYULEA = true;
         }
@@ -96,9 +96,9 @@ namespace obvoVan {
             txtRMSEDeflectionBasin.Text = ValuesToUse.RMSEDeflectionBasin.ToString();
             txtRMSEModulus.Text = ValuesToUse.RMSEModulusValue.ToString();
 
-            optOnlyDeflectionBasin.Checked = ValuesToUse.RMSELimits == IHaveLayerSetProperties.BackCalcLimits.OnlyDeflectionBasin;
-            optEitherDeflectionBasinORModulus.Checked = ValuesToUse.RMSELimits == IHaveLayerSetProperties.BackCalcLimits.EitherDeflectionBasinORModulus;
-            optBothDeflectionBasinANDModulus.Checked = ValuesToUse.RMSELimits == IHaveLayerSetProperties.BackCalcLimits.DeflectionBasinANDModulus;
+            optOnlyDeflectionBasin.Checked = ValuesToUse.RMSELimits == IHaveLayerSetProperties.BackCalcLimits.Basin;
+            optEitherDeflectionBasinORModulus.Checked = ValuesToUse.RMSELimits == IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli;
+            optBothDeflectionBasinANDModulus.Checked = ValuesToUse.RMSELimits == IHaveLayerSetProperties.BackCalcLimits.BasinAndModuli;
             optUseRMSE.Checked = ValuesToUse.UseRMSE;
             optUseError.Checked = !ValuesToUse.UseRMSE;
 
@@ -127,32 +127,32 @@ namespace obvoVan {
         /// </summary>
         public static IHaveLayerSetProperties.BackCalcLimits StringToLimits(string param) {
             if (param.StartsWith("1|0|0")) {
-                return IHaveLayerSetProperties.BackCalcLimits.OnlyDeflectionBasin;
+                return IHaveLayerSetProperties.BackCalcLimits.Basin;
             }
             else if (param.StartsWith("1|1|0")) {
-                return IHaveLayerSetProperties.BackCalcLimits.DeflectionBasinANDModulus;
+                return IHaveLayerSetProperties.BackCalcLimits.BasinAndModuli;
             }
             else if (param.StartsWith("1|1|1")) {
-                return IHaveLayerSetProperties.BackCalcLimits.EitherDeflectionBasinORModulus;
+                return IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli;
             }
             else {
-                return IHaveLayerSetProperties.BackCalcLimits.EitherDeflectionBasinORModulus;
+                return IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli;
             }
 
         }
 
         /// <summary>
         /// This is the inverse of StringToLimits. Any enum value not listed maps to "1|1|1", which
-        /// reads back as EitherDeflectionBasinORModulus.
+        /// reads back as BasinOrModuli.
         /// </summary>
         public static string LimitsToString(IHaveLayerSetProperties.BackCalcLimits param) {
             switch (param) {
-                case IHaveLayerSetProperties.BackCalcLimits.OnlyDeflectionBasin:
+                case IHaveLayerSetProperties.BackCalcLimits.Basin:
                     return "1|0|0";
                     
-                case IHaveLayerSetProperties.BackCalcLimits.DeflectionBasinANDModulus:
+                case IHaveLayerSetProperties.BackCalcLimits.BasinAndModuli:
                     return "1|1|0";
-                case IHaveLayerSetProperties.BackCalcLimits.EitherDeflectionBasinORModulus:
+                case IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli:
                 default:
                     return "1|1|1";
                     
@@ -188,13 +188,13 @@ namespace obvoVan {
         /// </summary>
         private void optionChanged(object sender, EventArgs e) {
             if (optOnlyDeflectionBasin.Checked) {
-                _myValues.RMSELimits = IHaveLayerSetProperties.BackCalcLimits.OnlyDeflectionBasin;
+                _myValues.RMSELimits = IHaveLayerSetProperties.BackCalcLimits.Basin;
             }
             if (optEitherDeflectionBasinORModulus.Checked) {
-                _myValues.RMSELimits = IHaveLayerSetProperties.BackCalcLimits.EitherDeflectionBasinORModulus;
+                _myValues.RMSELimits = IHaveLayerSetProperties.BackCalcLimits.BasinOrModuli;
             }
             if (optBothDeflectionBasinANDModulus.Checked) {
-                _myValues.RMSELimits = IHaveLayerSetProperties.BackCalcLimits.DeflectionBasinANDModulus;
+                _myValues.RMSELimits = IHaveLayerSetProperties.BackCalcLimits.BasinAndModuli;
             }
         }
 

@@ -3,7 +3,6 @@ using System.Windows.Forms;
 
 using peldeNia;
 using SMS04AddIn.UI;
-using Infragistics.Win.UltraWinGrid;
 
 namespace obvoVan
 {

@@ -6,7 +6,6 @@ using pc07.DS;
 using pc07.UI.Common;
 using SMS04AddIn.ORMapping;
 using SMS04AddIn.UI;
-using pc07DS;
 using pcToolsCore;
 
 namespace obvoVan

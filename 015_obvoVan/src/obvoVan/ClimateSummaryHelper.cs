@@ -1,16 +1,10 @@
 using System;
 using System.Windows.Forms;
-using C1.Win.C1Excel;
 using SpreadsheetLight;
 using DocumentFormat.OpenXml.Spreadsheet;
 using SMS04.ApplicationAddIns;
 using pc07.UI.Common;
-using pc07.UI.Grid_Related;
-using pc07UIcommon;
 using obvoVan;
-using pcCalcs;
-using pc07DSServices;
-using pc07.Common;
 using SMS04AddIn.UI;
 
 

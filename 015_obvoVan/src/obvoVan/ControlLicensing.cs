@@ -1,5 +1,3 @@
-using Infragistics.Win;
-using Infragistics.Win.UltraWinGrid;
 
 namespace obvoVan
 {

@@ -1,5 +1,4 @@
 using pc07;
-using pc07.Data.Common;
 using pc07.UI.Common;
 using obvoVan;
 using SMS04AddIn.ORMapping;

@@ -44,8 +44,8 @@ namespace obvoVan
         {
             _project = project;
             _layerModel = layerModel;
-            // ReCheck is the starting method until SetSelectedLEMethod is called.
-            _selectedMethod = LayeredElasticSystemImplementations.ReCheck;
+            // YULEA is the starting method until SetSelectedLEMethod is called.
+            _selectedMethod = LayeredElasticSystemImplementations.YULEA;
         }
 
         internal CymeFenLayerSet LayerModel => _layerModel;

@@ -130,7 +130,7 @@ namespace obvoVan
 
 			// Pushes the record value back into the box after any change, so the text always
 			// reflects the stored number.
-			base.ctl.Text = base.StringValue;
+			base.ctl.Text = StringValue;
 		}
 	}
 
@@ -357,7 +357,7 @@ namespace obvoVan
                 case CymeFenFeatureDataRecord.PavementUseCategories.Airfield:
                     ctl = _baseControl.optAirfield;
                     break;
-                case CymeFenFeatureDataRecord.PavementUseCategories.Roadway:
+                case CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking:
                     ctl = _baseControl.optRoadway;
                     break;
             }
@@ -406,7 +406,7 @@ namespace obvoVan
             }
             else if (_baseControl.optRoadway.Checked)
             {
-                category = CymeFenFeatureDataRecord.PavementUseCategories.Roadway;
+                category = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking;
                 defaultUse = "ROADWAY";
             }
 
@@ -423,7 +423,7 @@ namespace obvoVan
                     // The default use is assigned only when the old use UID is absent from the new
                     // category's list. If the old use also belongs to the new category, it is
                     // kept.
-                    foreach (ListItem item in (List<ListItem>)controller.DataContext.get_PavementUseNames(controller.FDR.SYS_FDRUseCategory, false))
+                    foreach (ListItem item in (List<ListItem>)controller.DataContext[controller.FDR.SYS_FDRUseCategory, false])
                     {
                         if (item.UniqueID == ((List<ListItem>)oldItem)[0].UniqueID)
                             allOK = false;
@@ -489,7 +489,7 @@ namespace obvoVan
             // The list is reloaded for the current use category on every change, so it always
             // matches the selected radio button.
             BindingBase.LoadComboBox("Name", "UniqueID", base.ctl, 
-                controller.DataContext.get_PavementUseNames(controller.FDR.SYS_FDRUseCategory, false));
+                controller.DataContext[controller.FDR.SYS_FDRUseCategory, false]);
 
             string uid = controller.FDR.SYS_FDRUseUID;
             // An empty UID leaves the combo at whatever the reload selected.
@@ -538,13 +538,13 @@ namespace obvoVan
             switch (controller.FDR.SYS_FDRSurfaceCategory)
 #pragma warning restore CS0618 // Type or member is obsolete
             {
-                case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.FlexibleSurface:
+                case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible:
                     _baseControl.optFlexibleSurface.Checked = true;
                     _baseControl.grpInspection.Visible = true;
                     NotifyInterestedParties();
                     break;
 
-                case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.RigidSurface:
+                case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid:
                     _baseControl.optRigidSurface.Checked = true;
                     _baseControl.grpInspection.Visible = true;
                     NotifyInterestedParties();
@@ -590,9 +590,9 @@ namespace obvoVan
         {
             if (_baseControl.optFlexibleSurface.Checked)
 #pragma warning disable CS0618 // Type or member is obsolete
-                controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.FlexibleSurface;
+                controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible;
             else if (_baseControl.optRigidSurface.Checked)
-                controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.RigidSurface;
+                controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid;
             else if (_baseControl.optUnsurfaced.Checked)
                 controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced;
 #pragma warning restore CS0618 // Type or member is obsolete

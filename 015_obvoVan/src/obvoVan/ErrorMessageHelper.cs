@@ -1,7 +1,7 @@
 using SMS04AddIn.UI;
 using obvoVan;
 using System.Windows.Forms;
-using pc07UIcommon;
+using pc07.UI.Common;
 namespace obvoVan
 {
     /// <summary>

@@ -29,7 +29,7 @@ namespace obvoVan
             => controller.DataContext.Projects.ProjectsForEvaluation;
 
         public EvaluationComboBox(APELEEPReportsController controller, Reports form)
-            : base(controller, form.cboEvaluations, templateDoc: null, templateFieldDefName: "", projectID: "", existingHelper: null, reportTitle: "Evaluation Reports")
+            : base(controller, form.cboEvaluations, cmdEditProjects: null, comboBoxToolTipText: "", editButtonToolTipText: "", controlsToShowOrHide: null, formNameForErrorMessages: "Evaluation Reports")
         {
             // The report list is created here and in turn creates the section grid, so the chain
             // evaluation → report → grid is bound once, in this order.

@@ -4,7 +4,7 @@ using System.Collections.Generic;
 using System.Linq;
 using SMS04AddIn.UI;
 using System.Windows.Forms;
-using pc07UIcommon;
+using pc07.UI.Common;
 using pc07;
 
 namespace obvoVan

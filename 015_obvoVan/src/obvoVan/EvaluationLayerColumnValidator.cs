@@ -2,6 +2,7 @@ using System;
 using System.Linq;
 using System.Windows.Forms;
 using pcToolsCore;
+using IValidateAnEvaluationLayerColumn = pc07.UI.Common.IValidateGridColumn<pcToolsCore.CymeFenLayer, pcToolsCore.CymeFenLayerSet>;
 
 namespace obvoVan
 {
@@ -244,22 +245,22 @@ namespace obvoVan
 				var LEmodel = whichLayerModel as IAmALEEP_LayerSet;
 				if(LEmodel != null)
 				{
-					if(whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade)
+					if(whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.SUBG)
 					{
 						if(LEmodel.UID_LECalculationOption == StaticLibraryTypes.EMLECalculationOptions.UniqueIDs.BELBEVIO5Method)
 						{
 							return true;
 						}
 						// For LEEP layer sets a subgrade thickness is checked only under the BELBEVIO5
-						// option, or when the bottom layer is an aggregate subbase.
-						if(whichLayerModel.OrderedLayers.Last().LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.AggregateSubbase)
+						// option, or when the bottom layer is bedrock.
+						if(whichLayerModel.OrderedLayers.Last().LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK)
 						{
 							return true;
 						}
 						return false;
 					}
 				}
-				else if (whichLayer is IAmAnAPE_Layer && whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade)
+				else if (whichLayer is IAmAnAPE_Layer && whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.SUBG)
 			   {
 					return false;
 			   }
@@ -309,17 +310,17 @@ namespace obvoVan
 
 				if (whichLayerModel is IAmALEEP_LayerSet)
 				{
-					if (whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade)
+					if (whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.SUBG)
 					{
 						// Subgrade in LEEP sets gets a wider 1–240 limit instead of the usual
 						// 1–120.
 						if (!UnitsHelper.ValueIsInEnglishRange(v, 1, 240)) return "Subgrade thickness must be between " + UnitsHelper.uValueStringForErrorMessage(1) + " and " + UnitsHelper.uValueStringForErrorMessage(240) + " " + UnitsHelper.uValueUnitForMessage;
 						return "";
 					}
-					if(whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.DenseGraded || whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.OpenGraded)
+					if(whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.CSUBG || whichLayer.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.MSUBG)
 					{
-						var subg = whichLayerModel.OrderedLayers.Where(l => l.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.Subgrade).FirstOrDefault();
-						// A dense- or open-graded layer in a set with no subgrade gets the wider
+						var subg = whichLayerModel.OrderedLayers.Where(l => l.LayerTypeID == StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).FirstOrDefault();
+						// A compacted or modified subgrade layer in a set with no subgrade gets the wider
 						// 1–240 limit, with a message that still calls it subgrade.
 						if(subg == null)
 						{
@@ -389,13 +390,13 @@ namespace obvoVan
 
 		protected override string OnValueStringForErrorMessage(double englishValue)
 		{
-			return DataContext.EnglishUnitsSelected ? englishValue.ToString("N0") : SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.English_PSI, SMS04.pcPressureUnits.Metric_MPa, englishValue).ToString("N2");
+			return DataContext.EnglishUnitsSelected ? englishValue.ToString("N0") : SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.PoundForcePerSquareInch, SMS04.pcPressureUnits.MegaPascal, englishValue).ToString("N2");
 		}
 
 		protected override bool OnValueIsInEnglishRange(double uValue, double engMinimumValue, double engMaximumValue)
 		{
 			//Must calculate using 2 decimal points of precision
-			var englishValue = DataContext.EnglishUnitsSelected ? uValue : SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.Metric_MPa,SMS04.pcPressureUnits.English_PSI, uValue);
+			var englishValue = DataContext.EnglishUnitsSelected ? uValue : SMS04.Main.Measurements().Pressure.Convert(SMS04.pcPressureUnits.MegaPascal,SMS04.pcPressureUnits.PoundForcePerSquareInch, uValue);
 			// The value is rounded to 2 decimals after converting from MPa to psi, so tiny
 			// conversion errors at a boundary do not fail the test.
 			englishValue = Math.Round(englishValue, 2);

@@ -1,5 +1,4 @@
 using pc07;
-using pc07.Data.Common;
 using pc07.UI.Common;
 
 using obvoVan;
@@ -15,7 +14,6 @@ using SMS04AddIn.UI;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 
-using pcMap_EvalUI;
 
 namespace obvoVan {
   /// <summary>

@@ -1,7 +1,7 @@
 using C1.C1Excel;
 using pc07;
 using pc07.DS;
-using pc07UIcommon;
+using pc07.UI.Common;
 using pcToolsCore;
 using SMS04.ApplicationAddIns;
 using SMS04.DW;

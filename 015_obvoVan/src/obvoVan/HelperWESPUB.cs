@@ -1,13 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using Infragistics.Win.UltraWinGrid;
-using pc07.UI.ContourMaps.Shared;
-using pc07.UI.GF;
-using pc07.UI.ProjectValues;
-using pc07.UI.Welcome;
-using pc07UIevaluationPUB.Forms.Shared;
-using pc07UIevaluationPUB.Forms.uscVariance;
 using pcToolsCore;
 using SMS04.ApplicationAddIns;
 using SMS04AddIn.UI;
@@ -509,7 +502,7 @@ namespace obvoVan
     {
         internal ComboBoxProjectValues(ProjectValuesController Controller, ComboBox ctl, String ToolTipText, BindingBase Parent) : base(Controller, ctl, ToolTipText, "Evaluation Manager Form", Parent) { }
 
-        internal ComboBoxProjectValues(ProjectValuesController Controller, ComboBox ctl, String ToolTipText, BindingBase Parent, Button edit) : base(Controller, ctl, ToolTipText, "Evaluation Manager Form", Parent, edit: edit) { }
+        internal ComboBoxProjectValues(ProjectValuesController Controller, ComboBox ctl, String ToolTipText, BindingBase Parent, Button edit) : base(Controller, ctl, ToolTipText, "Evaluation Manager Form", Parent, EditButton: edit) { }
 
         protected override void OnEnableAndVisibleCheck()
         {

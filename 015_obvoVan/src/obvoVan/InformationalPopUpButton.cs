@@ -1,4 +1,3 @@
-using pc07.UI.Common.SQLiteDataEditing;
 using SMS04.ApplicationAddIns;
 using SMS04.DW.User;
 using SMS04AddIn.ORMapping;
@@ -132,7 +131,7 @@ namespace obvoVan
                     {
                         // The default k values are held in English units and are converted only
                         // for the metric display; the CBR values need no conversion.
-                        xx[ltr] = SMS04.Main.Measurements().SoilReaction.Convert(SMS04.pcSoilReactionUnits.English, SMS04.pcSoilReactionUnits.Metric, xx[ltr]);
+                        xx[ltr] = SMS04.Main.Measurements().SoilReaction.Convert(SMS04.pcSoilReactionUnits.PoundsPerCubicInch, SMS04.pcSoilReactionUnits.KiloPascalsPerMillimeter, xx[ltr]);
                     }
                     dt.Rows.Add("A", "CBR ≥ 13", "k ≥ 120", nn["A"], xx["A"]);
                     dt.Rows.Add("B", "8 < CBR < 13", "60 < k < 120", nn["B"], xx["B"]);

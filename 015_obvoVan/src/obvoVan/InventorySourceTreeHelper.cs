@@ -1,6 +1,6 @@
 using C1.Win.C1FlexGrid;
 using pc07;
-using pc07UIcommon;
+using pc07.UI.Common;
 using pcToolsCore;
 using SMS04AddIn.UI;
 using System;

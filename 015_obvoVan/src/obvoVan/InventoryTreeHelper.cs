@@ -1,4 +1,4 @@
-using pc07UIcommon;
+using pc07.UI.Common;
 using System;
 using System.Collections.Generic;
 using System.Linq;

@@ -27,8 +27,8 @@ namespace obvoVan
         {
             get
             {
-                if (Form.optYULEA.Checked) return LayeredElasticSystemImplementations.YuLEA;
-                if (Form.optBELBEVIO5.Checked) return LayeredElasticSystemImplementations.WESLEA;
+                if (Form.optYULEA.Checked) return LayeredElasticSystemImplementations.YULEA;
+                if (Form.optBELBEVIO5.Checked) return LayeredElasticSystemImplementations.BELBEVIO5;
                 // Falls back to BISAR whenever neither of the other two buttons is checked.
                 return LayeredElasticSystemImplementations.BISAR;
             }
@@ -36,11 +36,11 @@ namespace obvoVan
             set
             {
                 _loading = true;
-                if (value == LayeredElasticSystemImplementations.YuLEA)
+                if (value == LayeredElasticSystemImplementations.YULEA)
                 {
                     Form.optYULEA.Checked = true;
                 }
-                else if (value == LayeredElasticSystemImplementations.WESLEA)
+                else if (value == LayeredElasticSystemImplementations.BELBEVIO5)
                 {
                     Form.optBELBEVIO5.Checked = true;
                 }

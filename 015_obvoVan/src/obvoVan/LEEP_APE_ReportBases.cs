@@ -40,7 +40,7 @@ namespace obvoVan
         protected abstract string ReportTitle { get; }
         protected abstract string ReportSheetName { get; }
 
-        internal LEEP_APETabularReportBase(UI.IOpenExcelReportData dataContext, string reportName, List<String> subReportNames, int reportHeaderHeightInRows) : base(dataContext, reportName, subReportNames, reportHeaderHeightInRows)
+        internal LEEP_APETabularReportBase(SMS04AddIn.UI.IOpenExcelReportData dataContext, string reportName, List<String> subReportNames, int reportHeaderHeightInRows) : base(dataContext, reportName, subReportNames, reportHeaderHeightInRows)
         {
             
         }
@@ -53,11 +53,11 @@ namespace obvoVan
         {
             if (layerModel.FDR == null) return false;
             if (layerModel.SYS_Dirty) return false;
-            // Runway-category FDRs are dropped only when the report is not relevant to airfields,
-            // and road-category FDRs only when it is not relevant to roadways. Other categories
+            // Airfield-category FDRs are dropped only when the report is not relevant to airfields,
+            // and roadway/parking FDRs only when it is not relevant to roadways. Other categories
             // pass this step.
-            if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.AirField_Runway && !RelevantToAirfields) return false;
-            if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Road && !RelevantToRoadways) return false;
+            if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield && !RelevantToAirfields) return false;
+            if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking && !RelevantToRoadways) return false;
             if (!RelevantForFrostState(project.EvidenceOfFrost, layerModel.FDR.EvidenceOfFrostDamage, subReportID)) return false;
 
             // check traffic pattern relevance here in the derived class
@@ -452,7 +452,7 @@ namespace obvoVan
         /// LEEP layer models are placed before APE ones in the combined list. Any input that is not
         /// APE_LEEP_Input ends in an InvalidCastException.
         /// </summary>
-        protected override void OnGenerateReport(UI.ProgressForAsync progressIndicator, IAmDaldaraDataContext dataContext, IAmDaldaraProject project, IAmAPCaseEvaluationReport.ReportInput input, string whichSubReport = "")
+        protected override void OnGenerateReport(SMS04AddIn.UI.ProgressForAsync progressIndicator, IAmDaldaraDataContext dataContext, IAmDaldaraProject project, IAmAPCaseEvaluationReport.ReportInput input, string whichSubReport = "")
         {
             IAmAPCaseEvaluationReport.APE_LEEP_Input castInput = input as IAmAPCaseEvaluationReport.APE_LEEP_Input;
             if (castInput != null)

@@ -53,7 +53,7 @@ namespace obvoVan
                 row[poissonsRatioColumnName] = aLayer.PoissonsRatio > 0 ? aLayer.PoissonsRatio.ToString("F2") : "";
 
                 // Bond is not shown for PCCP and RCC layers.
-                if (aLayer.LayerTypeID == LayerTypes.TypeIDs.PCCP || aLayer.LayerTypeID == LayerTypes.TypeIDs.RCC)
+                if (aLayer.LayerTypeID == LayerTypes.TypeIDs.PCCP || aLayer.LayerTypeID == LayerTypes.TypeIDs.PCCRC)
                     row[bondColumnName] = "N/A";
                 else
                 {

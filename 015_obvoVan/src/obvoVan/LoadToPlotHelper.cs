@@ -75,7 +75,7 @@ namespace obvoVan
             if (double.TryParse(ctl.Text, out gross))
             {
                 // the displayed value is in kips or tonnes, depending on the selected units.
-                controller.LoadToPlot = new Mass(gross * 1000.0, controller.EnglishUnitsSelected ? pcMassUnits.poundsMass : pcMassUnits.kilograms);
+                controller.LoadToPlot = new Mass(gross * 1000.0, controller.EnglishUnitsSelected ? pcMassUnits.PoundAvoirdupois : pcMassUnits.Kilogram);
                 NotifyInterestedParties();
             }
         }

@@ -3,7 +3,6 @@ using SMS04.ApplicationAddIns;
 using SMS04AddIn;
 using SMS04AddIn.ORMapping;
 using SMS04AddIn.UI;
-using SMS04AddIn.UI.Events;
 using System;
 using System.Data;
 using System.Drawing;

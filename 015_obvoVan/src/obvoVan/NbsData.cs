@@ -510,7 +510,7 @@ namespace obvoVan
             {
                 return null;
             }
-            List<string> nodeNamePath = new List<string>(pid.Split(new string[] { "::" }, StringSplitOptions.None).Reverse());
+            List<string> nodeNamePath = new List<string>(pid.Split(new string[] { "::" }, StringSplitOptions.None).AsEnumerable().Reverse());
             // Appended so the first findNode call removes this node's own name, not a path part.
             nodeNamePath.Add(GetLocationForNode(thisNode).Name);
             return findNode(thisNode, nodeNamePath);

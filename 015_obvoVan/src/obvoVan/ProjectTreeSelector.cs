@@ -1,4 +1,4 @@
-using pc07DS;
+using pc07.DS;
 using SMS04AddIn;
 using SMS04AddIn.UI;
 using System.Collections;

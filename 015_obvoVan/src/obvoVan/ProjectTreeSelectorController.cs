@@ -1,23 +1,12 @@
-using pc07.Common;
 using pc07;
-using pc07Utilities;
-using pc07LoadDialog;
 using System.Windows.Forms;
-using pc07UIcommon;
-using pc07.Support.Utility;
+using pc07.UI.Common;
 using peldeNia;
 using pcToolsCore;
-using pcToolsCore.Evaluation.Structures;
-using pc07.Controllers.Structures;
-using Infragistics.Win.UltraWinTree;
-using static pc07UIexplorer_scriptingMELMELIN.ProjectTreeConstants;
-using pc07.Uiinterface.UITreeMenuActions;
 using System.Windows.Forms.VisualStyles;
 using SMS04AddIn.ORMapping;
-using pcToolsGeneric;
 using static System.Net.Mime.MediaTypeNames;
 using System.Resources;
-using SMS04AddInCustom.Actions.Model;
 
 namespace obvoVan
 {
@@ -34,7 +23,7 @@ namespace obvoVan
         /// <summary>
         /// Just pick one so we can tell that we're looking at an Evaluation Section or Child Section
         /// </summary>
-        override protected Evaluation_Test_Types testType => Evaluation_Test_Types.I571_Info;
+        override protected Evaluation_Test_Types testType => Evaluation_Test_Types.NONE;
       
 
 

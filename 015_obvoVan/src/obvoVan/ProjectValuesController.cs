@@ -1,8 +1,6 @@
-using pc07.ConstantsRepo;
 
 using peldeNia;
 
-using PWRroad2.resources;
 
 using SpreadsheetLight;
 
@@ -31,6 +29,12 @@ namespace obvoVan {
       _projectUIDsWithChangedFrostStation = new HashSet<string>();
       _projectUIDsWithChangedThawMonths = new HashSet<string>();
       _projectUIDsWithChangedFrostState = new HashSet<string>();
+    }
+    /// <summary>
+    /// Controller of the design project screen, wired to the screen's controls.
+    /// </summary>
+    public ProjectValuesController(IEvaluationUI UI) : this(pc07.Evaluation_Test_Types.Design) {
+      AddBinding(new ProjectValuesForDesignFormHelper(this, (Form)UI, UI, UI.InitialProjectUID));
     }
     public State CurrentFormState(bool checkForFrost = true) {
       State returnVal = new State();

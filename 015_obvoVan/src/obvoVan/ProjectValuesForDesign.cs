@@ -2,12 +2,10 @@ using System;
 using System.ComponentModel;
 using System.Windows.Forms;
 
-using pc07.BELBEVIO;
-using pc07DS;
-using pc07UIcommon;
+using pc07.DS;
+using pc07.UI.Common;
 using SMS04AddIn.ORMapping;
 using System.Drawing;
-using SMS04AddIns.Helpers;
 
 namespace obvoVan
 {

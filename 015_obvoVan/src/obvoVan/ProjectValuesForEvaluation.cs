@@ -1,11 +1,6 @@
 using System;
 using pc07.UI.Common;
 using SMS04AddIn.ORMapping;
-using pc07.Attributes;
-using pc07.DAL.SubSonic;
-using pc07.IoC;
-using pc07.Methods;
-using pc07.Properties;
 using System.Windows.Forms;
 using peldeNia;
 
@@ -30,6 +25,15 @@ namespace obvoVan
         public ProjectValuesForEvaluation()
         {
             InitializeComponent();
+        }
+
+        /// <summary>
+        /// Opens on the given project, with a controller for the given kind of evaluation.
+        /// </summary>
+        public ProjectValuesForEvaluation(String projectUID, pc07.Evaluation_Test_Types testType) : this()
+        {
+            _controller = new ProjectValuesController(testType);
+            _controller.AddBinding(new ProjectValuesForEvaluationFormHelper(_controller, this, this, projectUID));
         }
 
         #endregion Constructor

@@ -43,7 +43,7 @@ namespace obvoVan
         {
             var fromSectionSurfCat = GetSectionSurfaceCategory(anNBSData);
             var toSectionSurfCat = GetSectionSurfaceCategory(anotherNBSData);
-            var otherSectionTypeCat = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Other;
+            var otherSectionTypeCat = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN;
             // Other on either side suppresses the warning, and non-section nodes always report
             // Other.
             if (fromSectionSurfCat != toSectionSurfCat
@@ -68,7 +68,7 @@ namespace obvoVan
         {
             if (node.Level != LocationType.Section)
             {
-                return CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Other;
+                return CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN;
             }
             var section = (SectionNode)node;
             return section.SurfaceCategory;

@@ -30,7 +30,7 @@ namespace obvoVan
             foreach (System.Data.DataRow row in DataContext.OpenPAVERDataset(sql).Tables[0].Rows)
             {
                 var uid = row["UID_USEUniqueID"].ToString();
-                var name = row["Use"].StringValue();
+                var name = AllowNull.StringValue(row["Use"]);
                 BranchUses[uid] = name;
             }
 

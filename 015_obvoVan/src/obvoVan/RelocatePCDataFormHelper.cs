@@ -1,4 +1,4 @@
-using pc07UIcommon;
+using pc07.UI.Common;
 using SMS04.ApplicationAddIns;
 using SMS04AddIn.UI;
 using System.Windows.Forms;

@@ -69,12 +69,12 @@ namespace obvoVan {
             /// </summary>
             protected virtual void AddResultRow(ref Int32 currentRow, Int32 col, LayerModelType layerModel, IAmALEEP_or_APE_Result r) {
                 List<Object> results = new List<Object>();
-                results.Add(DataContext.Vehicles[r.UID_Vehicle].Name);
+                results.Add(DataContext.Vehicles.Item(r.UID_Vehicle).Name);
                 results.Add(r.uEvaluationLoad);
                 results.Add(r.EvaluationPasses);
-                // ACN and PCN String appear only for rigid-use sections. The header list checks
+                // ACN and PCN String appear only for airfield sections. The header list checks
                 // the same condition.
-                if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.RigidUse) {
+                if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield) {
                     results.Add(r.ACN);
                     results.Add(r.PCNString);
                 }
@@ -108,7 +108,7 @@ namespace obvoVan {
                 currentRow++;
                 List<Object> columnNameList = new List<Object>() { // parallels AddResultRow
                     "Vehicle", "Load", "Passes"};
-                if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.RigidUse) {
+                if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield) {
                     columnNameList.Add("ACN");
                     columnNameList.Add("PCN String");
                 }
@@ -189,7 +189,7 @@ namespace obvoVan {
                 foreach (IAmALEEP_Result r in
                     from IAmALEEP_Result r in layerModel.Results
                     orderby
-                       DataContext.Vehicles[r.UID_Vehicle].Name,
+                       DataContext.Vehicles.Item(r.UID_Vehicle).Name,
                        r.engEvaluationLoad,
                        r.EvaluationPasses
                     select r) {
@@ -325,7 +325,7 @@ namespace obvoVan {
                 foreach (IAmAnAPE_Result r in
                     from IAmAnAPE_Result r in layerModel.Results
                     orderby
-                       DataContext.Vehicles[r.UID_Vehicle].Name,
+                       DataContext.Vehicles.Item(r.UID_Vehicle).Name,
                        r.engEvaluationLoad,
                        r.EvaluationPasses
                     select r) {

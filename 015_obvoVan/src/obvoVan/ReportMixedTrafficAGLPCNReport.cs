@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 
 using SMS04;
-using SMS04.Data;
 using SMS04.DW.User;
 using SMS04.ApplicationAddIns;
 

@@ -8,7 +8,6 @@ using System.Drawing;
 
 using SMS04AddIn;
 using SMS04AddIn.UI;
-using SMS04AddIn.ORMapping.Units.Measurements;
 
 using pcToolsCore;
 using pc07;
@@ -184,10 +183,10 @@ namespace obvoVan
             kgHighestGrossWeight *= 1000.0;
 
             // 1170824_CR - Create the weightRatings based on standard units
-            uLowestGrossWeight = EnglishUnitsSelected ? kgLowestGrossWeight : Mass.Convert(pcMassUnits.Pounds, pcMassUnits.MetricTons, kgLowestGrossWeight);
+            uLowestGrossWeight = EnglishUnitsSelected ? kgLowestGrossWeight : Units.Measurements.Mass.Convert(pcMassUnits.PoundAvoirdupois, pcMassUnits.TonMetric, kgLowestGrossWeight);
             // With English units the scaled values are used as they are; otherwise they are
             // converted from pounds to metric tons.
-            uHighestGrossWeight = EnglishUnitsSelected ? kgHighestGrossWeight : Mass.Convert(pcMassUnits.Pounds, pcMassUnits.MetricTons, kgHighestGrossWeight);
+            uHighestGrossWeight = EnglishUnitsSelected ? kgHighestGrossWeight : Units.Measurements.Mass.Convert(pcMassUnits.PoundAvoirdupois, pcMassUnits.TonMetric, kgHighestGrossWeight);
         }
         #endregion
 

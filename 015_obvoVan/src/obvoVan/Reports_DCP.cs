@@ -1,9 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using pc07.BusinessRules;
 using pc07.DS;
-using pcTools;
 using System.Security;
 using pc07;
 

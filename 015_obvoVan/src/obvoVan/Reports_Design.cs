@@ -358,23 +358,23 @@ namespace obvoVan
         }
 
         /// <summary>
-        /// Any solution other than the first two, including PCCChosenDepth and the default case, is
+        /// Any solution other than the first two, including NoSelectedFrostSolution and the default case, is
         /// described as based on the non-frost thickness.
         /// </summary>
         public static string FormatChosenFrostSolutionForDisplay(CymeFenDesignLayerset.PossibleFrostSolutions chosenFrostSolution)
         {
             switch (chosenFrostSolution)
             {
-                case CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSectionStrength:
+                case CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength:
                     return "Joint/dowel information based on RSS PCC thickness";
 
-                case CymeFenDesignLayerset.PossibleFrostSolutions.LimitedPenetratingFrostDepth:
+                case CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration:
                     return "Joint/dowel information based on LSFP PCC thickness";
 
-                case CymeFenDesignLayerset.PossibleFrostSolutions.NonFrostSusceptiblePCCMaterialDepth:
+                case CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost:
                     return "Joint/dowel information based on non-frost PCC thickness";
 
-                case CymeFenDesignLayerset.PossibleFrostSolutions.PCCChosenDepth:    
+                case CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution:    
                     return "Joint/dowel information based on non-frost PCC thickness";
 
                 default:
@@ -413,7 +413,7 @@ namespace obvoVan
             AddRightAlignedItem(StartingRow, 0, "Pavement Use:", parameterValue);
             StartingRow = StartingRow + 1;
 
-            parameterValue = pcToolsCore.StaticLibraryTypes.EMPavementTypes.List(StaticLibraryTypes.PavementStructureType.ConvertID2String(Layerset.PavementTypeDesignOrEvaluation)).Description;
+            parameterValue = pcToolsCore.StaticLibraryTypes.EMPavementTypes.List(StaticLibraryTypes.PavementStructureType.ConvertID2String(Layerset.PavementTypeDesignOrEvaluation)).Name;
             AddRightAlignedItem(StartingRow, 0, "Design Type:", parameterValue);
             StartingRow = StartingRow + 1;
 
@@ -425,14 +425,14 @@ namespace obvoVan
                 StartingRow = StartingRow + 1;
             }
             
-            parameterValue = StaticLibraryTypes.EMDesignPavementCalculationModelTypes.List(Layerset.UID_DSAnalysisTypeCode).Description;
+            parameterValue = StaticLibraryTypes.EMDesignPavementCalculationModelTypes.List(Layerset.UID_DSAnalysisTypeCode).Name;
             AddRightAlignedItem(StartingRow, 0, "Analysis Type:", parameterValue);
             StartingRow = StartingRow + 1;
 
             if (Layerset.UID_DSAnalysisTypeCode == "LE_CalculationModel")
             {
-                if (Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.NewRigidPavementType3 || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.RigidOverlayApp3 ||
-                      Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.NewFlexiblePav1 || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.UnboundedFlexiblePav2)
+                if (Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.Rigid || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC ||
+                      Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC)
                 {
                     // The failure SCI row appears only for layered-elastic analysis of these four
                     // structure types.
@@ -482,13 +482,13 @@ namespace obvoVan
             AddRightAlignedItem(StartingRow++, 0, "Wander Width" + displayUnits + ":", displayValue);
 
 
-            if (Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.RigidOverlayApp3 || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.UnboundedFlexiblePav2)
+            if (Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC)
             {
                 AddRightAlignedItem(StartingRow++, 0, "Cb:", Math.Round(Layerset.CalcFactRigidOverlayCb, 2));
                 AddRightAlignedItem(StartingRow++, 0, "Cr:", Math.Round(Layerset.CalcFactRigidOverlayCr, 2));
             }
 
-            if (Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.NewRigidPavementType3 || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.RigidOverlayApp3 || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.NewFlexiblePav1 || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.AirfieldPavementAssessmentAirfieldPavementCCA10)
+            if (Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.Rigid || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC || Layerset.PavementStructureType == StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid)
             {
                 // Joint, dowel, load transfer and steel values come from the first layer in
                 // OrderedLayers. First() throws if the layerset has no layers.
@@ -506,7 +506,7 @@ namespace obvoVan
                 double displayLengthUnitConversionValue = 1.0;
                 double displayDiameterUnitConversionValue = 1.0;
                 CymeFenDesignLayerset.PossibleFrostSolutions chosenReportFrostSolution;
-                chosenReportFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.PCCChosenDepth;
+                chosenReportFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution;
 
                 if (EnglishUnitsSelected == true)
                 {
@@ -579,11 +579,11 @@ namespace obvoVan
             {
                 case "LE_CalculationModel":
                     columnHeaders = new List<object>{"Layer Type", "Material Type", "Analysis", "Thickness " + displayThicknessUnits};
-                    if (Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.NewFlexiblePav1 ||
-                        Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.NewRigidPavementType3 ||
-                        Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.UnboundedFlexiblePav2 ||
-                        Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.RigidOverlayApp3 ||
-                        Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.AirfieldPavementAssessmentAirfieldPavementCCA10)
+                    if (Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC ||
+                        Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.Rigid ||
+                        Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC ||
+                        Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC ||
+                        Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid)
                     {
                         columnHeaders.Add("Flexural Strength " + displayFlexStrengthUnits);
                     }
@@ -661,11 +661,11 @@ namespace obvoVan
                     else
                         rowData.Add(l.uLimitedSubgradePenetrationThickness);
                 }
-                if (Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.NewFlexiblePav1 ||
-                    Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.NewRigidPavementType3 ||
-                    Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.UnboundedFlexiblePav2 ||
-                    Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.RigidOverlayApp3 ||
-                    Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.AirfieldPavementAssessmentAirfieldPavementCCA10)
+                if (Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC ||
+                    Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.Rigid ||
+                    Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC ||
+                    Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC ||
+                    Layerset.PavementTypeDesignOrEvaluation == StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid)
                 {
                     if (l.uFlexuralStrength > 0)
                         rowData.Add(l.uFlexuralStrength);
@@ -763,7 +763,7 @@ namespace obvoVan
             DgnType = StaticLibraryTypes.PavementStructureType.ConvertString2ID(Layerset.UID_DesignType);
             // Airfield assessment and evaluation types write a fixed pattern note and return,
             // skipping the vehicle table entirely.
-            if (DgnType == StaticLibraryTypes.PavementStructureType.IDs.AirfieldPavementAssessmentAirfieldPavementCCA10 || DgnType == StaticLibraryTypes.PavementStructureType.IDs.AirfieldPavementEvaluation)
+            if (DgnType == StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid || DgnType == StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible)
             {
                 AddRightAlignedItem(startingRow++, 0, "Pattern Name:", "Standard Shoulder Traffic");
                 AddRightAlignedItem(startingRow++, 0, "", "(see UFC 3-260-02 Pavement Design for Airfields");
@@ -813,7 +813,7 @@ namespace obvoVan
             }
 
             ////flexible flex roads, runways has dfferent format
-            if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roads)
+            if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking)
             {
                 columnHeaders = new List<object>() { "", "Weight " + displayWeightUnits, "Weight " + displayWeightUnits, "Passes", "Passes" };
                 columnHeaders2 = new List<object>() { "Vehicles", "Traffic Area A,B", "Traffic Area C,D", "Traffic Area A,B,C", "Traffic Area D" };
@@ -849,7 +849,7 @@ namespace obvoVan
                         {
                             rowData.Add(Math.Round(ti.uLoad, MidpointRounding.AwayFromZero));
                         }
-                        if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roads)
+                        if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking)
                         {
                             if (EnglishUnitsSelected == true)
                             {
@@ -861,7 +861,7 @@ namespace obvoVan
                             }
                         }
                         rowData.Add(ti.TotalPasses);
-                        if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roads)
+                        if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking)
                             rowData.Add(ti.Passes_D);
                         if (Layerset.UID_DSAnalysisTypeCode != "LE_CalculationModel")
                             rowData.Add(ti.EquivalentPasses);
@@ -894,7 +894,7 @@ namespace obvoVan
                     rowData.Add(Math.Round(TrafficPattern.uLoad, MidpointRounding.AwayFromZero));
                 }
                 rowData.Add("");
-                if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roads)
+                if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking)
                 {
                     rowData.Add("");
                     rowData.Add("");
@@ -905,7 +905,7 @@ namespace obvoVan
 
             // ESALs are reported only for runways under non-elastic analyses, one row after the
             // traffic table.
-            if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Runways && Layerset.UID_DSAnalysisTypeCode != "LE_CalculationModel")
+            if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield && Layerset.UID_DSAnalysisTypeCode != "LE_CalculationModel")
             {
                 startingRow = startingRow + 1;
                 AddRightAlignedItem(startingRow, 0, "Estimated AASHTO ESALS:", Layerset.AASHTO_ESALs.ToString("0"));
@@ -914,7 +914,7 @@ namespace obvoVan
 
 
         /// <summary>
-        /// Returns true only for the four listed structure types, which include NewFlexiblePav1.
+        /// Returns true only for the four listed structure types, which include PCCOverlayOverAC.
         /// Every other type gives false.
         /// </summary>
         private bool GetIsRigid(StaticLibraryTypes.PavementStructureType.IDs ID)
@@ -922,10 +922,10 @@ namespace obvoVan
             bool rtn = false;
             switch (ID)
             {
-                case StaticLibraryTypes.PavementStructureType.IDs.NewFlexiblePav1:
-                case StaticLibraryTypes.PavementStructureType.IDs.RigidOverlayApp3:
-                case StaticLibraryTypes.PavementStructureType.IDs.NewRigidPavementType3:
-                case StaticLibraryTypes.PavementStructureType.IDs.AirfieldPavementAssessmentAirfieldPavementCCA10:
+                case StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC:
+                case StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC:
+                case StaticLibraryTypes.PavementStructureType.IDs.Rigid:
+                case StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid:
                     rtn = true;
                     break;
             }

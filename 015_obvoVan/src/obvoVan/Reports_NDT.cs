@@ -4,15 +4,13 @@ using System.Drawing;
 using pc07.DS;
 using System.Linq;
 using pc07;
-using pc07.Static.Libraries;
-using pc07DSServices;
 using SMS04;
 using C1.C1Excel;
 using SMS04AddIn.UI;
 using pcToolsCore;
 using System.Data;
 using pc07.NDT_FWD_Readers;
-using pc07UIcommon;
+using pc07.UI.Common;
 using static pcToolsCore.StaticLibraryTypes.LayerTypes;
 using static pcToolsCore.StaticLibraryTypes.EMLECalculationOptions;
 
@@ -301,7 +299,7 @@ namespace obvoVan
             base.SheetAdd(_modulusSubReport, "");
 
             // for formatting, we need to know the maximum number of layers
-            int maxLayers = LEEPList.Max(a => a.LayersCollection.Where(l => l.LayerTypeID != TypeIDs.userDefinedSurface && l.LayerTypeID != TypeIDs.posHardEvenlyBonded).Count());
+            int maxLayers = LEEPList.Max(a => a.LayersCollection.Where(l => l.LayerTypeID != TypeIDs.UNKNOWN && l.LayerTypeID != TypeIDs.BEDROCK).Count());
             int currentRow = 0;
             // The Navy layout is chosen by an exact match on the service code text. Every other
             // service, Army included, gets the shorter Army columns.
@@ -489,10 +487,10 @@ namespace obvoVan
             List<CymeFenLayer> layersNotUserDefinedLayer = new List<CymeFenLayer>();
             foreach(IAmALEEP_Layer curLayer in ls.OrderedLayers)
             {
-                // Only posHardEvenlyBonded is dropped here, while maxLayers also drops
-                // userDefinedSurface. Both filters decide how many cells a row fills, so they must
+                // Only BEDROCK is dropped here, while maxLayers also drops
+                // UNKNOWN. Both filters decide how many cells a row fills, so they must
                 // be kept in step with each other.
-                if(curLayer.LayerTypeID != TypeIDs.posHardEvenlyBonded) { layersNotUserDefinedLayer.Add(curLayer); }
+                if(curLayer.LayerTypeID != TypeIDs.BEDROCK) { layersNotUserDefinedLayer.Add(curLayer); }
             }
             int numLayers = layersNotUserDefinedLayer.Count();
             int numEmptyLayers = maxLayers - numLayers;
@@ -638,7 +636,7 @@ namespace obvoVan
             theRow.Add(locationName);
             // Any option other than BELBEVIO5Method is shown as YULEA.
             theRow.Add(ls.UID_LECalculationOption == UniqueIDs.BELBEVIO5Method ? "WESDEF" : "YULEA");
-            theRow.Add(ls.OrderedLayers.Where(l => l.LayerTypeID == TypeIDs.posHardEvenlyBonded).FirstOrDefault() != null ? "Yes" : "No");
+            theRow.Add(ls.OrderedLayers.Where(l => l.LayerTypeID == TypeIDs.BEDROCK).FirstOrDefault() != null ? "Yes" : "No");
 
             CurrentSheet[currentRow, 0].Style = _mediumBorderRightStyle;
             CurrentSheet[currentRow, 1].Style = _mediumBorderLeftStyle;
@@ -985,7 +983,7 @@ namespace obvoVan
                 // Subgrade and geo or mat layers have no bond entry. A Bond of 1 or more counts as
                 // fully bonded, exactly 0 as unbonded, and anything else (including negative
                 // values) as partially bonded.
-                if (l.LayerType.TypeID == TypeIDs.subgrade || pcToolsCore.StaticLibraryTypes.LayerTypes.IsGeoOrMat(l.LayerTypeID)){ layerValues.Add(""); }
+                if (l.LayerType.TypeID == TypeIDs.SUBG || pcToolsCore.StaticLibraryTypes.LayerTypes.IsGeoOrMat(l.LayerTypeID)){ layerValues.Add(""); }
                 else if (l.Bond >= 1) { layerValues.Add("Fully Bonded"); }
                 else if (l.Bond == 0) { layerValues.Add("Unbonded"); }
                 else { layerValues.Add("Partially Bonded"); }
@@ -1001,10 +999,10 @@ namespace obvoVan
 
                 var backcalcSectionColumnNames = new List<object>() { "Station", "Drop", "Load " + ForceUnits };
 
-                // One modulus column is made per layer, minus one when a posHardEvenlyBonded layer
+                // One modulus column is made per layer, minus one when a BEDROCK layer
                 // is present, because that layer has no backcalculated modulus shown.
                 int numEmptyLayerColumns = layerModel.LayersCollection.Count<IAmALEEP_Layer>();
-                if (layerModel.LayersCollection.Any(l => l.LayerType.TypeID == TypeIDs.posHardEvenlyBonded))
+                if (layerModel.LayersCollection.Any(l => l.LayerType.TypeID == TypeIDs.BEDROCK))
                     numEmptyLayerColumns--;
                 for (int layerCols = 1; layerCols <= numEmptyLayerColumns; layerCols++)
                 {

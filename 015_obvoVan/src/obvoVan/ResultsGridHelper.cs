@@ -72,7 +72,7 @@ namespace obvoVan
                     case "MAX SHEAR STRESS":
                     case "OCT. SHEAR STRESS":
                         strUnits = (english ? "psi" : "MPa");
-                        dMuliplier = (english ? 1.0 : SMS04AddIn.ORMapping.Units.Measurements.Pressure.Convert(pcPressureUnits.English_PSI,pcPressureUnits.Metric_MPa,1.0));
+                        dMuliplier = (english ? 1.0 : SMS04AddIn.ORMapping.Units.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch,pcPressureUnits.MegaPascal,1.0));
                         break;
                     case "STRAIN X":
                     case "STRAIN Y":

@@ -1,8 +1,6 @@
 namespace obvoVan
 {
 	using SMS04AddIn.UI;
-	using pc07UIcommon;
-	using pcCalcsI;
 	using pc07.UI.Common;
 
 	internal class LocationPlusMask

@@ -1,4 +1,3 @@
-using C1.Win.C1FlexGrid.Util.BaseControls;
 using pc07;
 using pc07.UI.Common;
 using pcToolsCore;
@@ -280,7 +279,7 @@ namespace obvoVan
             return false;
         }
 
-        private void addMatchingRepresentativeLayersetsToTable(IEnumerable<IAmAnEvaluation> toBeAdded, DataTable dt, IAmAPCaseEvaluationReport reportDefinition, string subReportID)
+        private void addMatchingRepresentativeLayersetsToTable(IEnumerable<IHaveFDR> toBeAdded, DataTable dt, IAmAPCaseEvaluationReport reportDefinition, string subReportID)
         {
             // Layersets
             // only want to report about the representative pavement sections

@@ -1,4 +1,3 @@
-using pc07.Data.Common;
 using obvoVan;
 
 using SMS04AddIn.ORMapping;

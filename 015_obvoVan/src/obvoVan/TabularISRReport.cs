@@ -71,7 +71,7 @@ internal class TabularISRReport : LEEP_APETabularReportBase
             double num = helper.ControllingResult?.ACNPCN ?? (-1.0);
             if (num < 0.0)
             {
-                parent.AddBoxedMergedColumn(currentRow, currentRow, StartCol, EndCol, lastBoxCell: false, "-");
+                parent.AddBoxedMergedColumn(currentRow, currentRow, StartCol, EndCol, wordWrap: false, "-");
             }
             else
             {
@@ -131,7 +131,7 @@ internal class TabularISRReport : LEEP_APETabularReportBase
                 2 => "Green",
                 _ => "-",
             };
-            parent.AddBoxedMergedColumn(currentRow, currentRow, StartCol, EndCol, lastBoxCell: false, text);
+            parent.AddBoxedMergedColumn(currentRow, currentRow, StartCol, EndCol, wordWrap: false, text);
         }
     }
 
@@ -189,7 +189,7 @@ internal class TabularISRReport : LEEP_APETabularReportBase
         protected override void OnAddSectionLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, LEEP_APETabularReportHelperBase helper, string subReportID)
         {
             string text = (OnGetMatchesWorkCategory(helper, _workHelper) ? "X" : "");
-            parent.AddBoxedMergedColumn(currentRow, currentRow, StartCol, EndCol, lastBoxCell: false, text);
+            parent.AddBoxedMergedColumn(currentRow, currentRow, StartCol, EndCol, wordWrap: false, text);
         }
     }
 

@@ -4,10 +4,7 @@ using System.Windows.Forms;
 using pcToolsCore.StaticLibraryTypes;
 using System.Linq;
 using pcToolsCore;
-using ErrorLogging;
-using pcToolsCore.EngineeringAPE;
-using pc07DSAPE_LEEP;
-using pc07DS;
+using pc07.DS;
 using System;
 
 namespace obvoVan

@@ -5,14 +5,13 @@ namespace obvoVan
    using  pc07.UI.Common;
    using  pcToolsCore;
    using  nif = pcToolsCore.StaticLibraryTypes;
-   using cst = pcToolsCore.StaticConstants;
    using  SMS04.ApplicationAddIns;
    using SMS04AddIn.ORMapping; 
-   using reports = pcToolsCore.StaticReports;
    using System;
    using System.Collections.Generic;
    using System.Linq;
    using System.Data;
+   using TrafficForm = pc07.UI.Common.Forms.Traffic_Form;
 
    public class TrafficController : pcFormControllerBase<CymeFenDataContext>
    {
@@ -22,14 +21,17 @@ namespace obvoVan
          Design_LayerSet_Data = 1,
          LayerSet_WhatIf = 2,
          Evaluation_Edit = 3,
-         Evaluation_ViewCalculatedResult = 4
+         Evaluation_ViewCalculatedResult = 4,
+         FreshLook = 5,
+         Evaluation_CalculationInProgress = 6
       }
 
       public enum PatternTypeModes
       {
          ForceMixed = 0,
          ForceIndividual = 1,
-         UseTrafficPatternValue = 2
+         UseTrafficPatternValue = 2,
+         SinglePatternValue = 3
       }
 
       internal Operating_Modes operating_Mode;
@@ -833,7 +835,7 @@ namespace obvoVan
          ListItemMembers list = new ListItemMembers();
          foreach (DataRow r in TBL.Rows)
          {
-            list.Add(r[UIDFieldName].StringValue(), r[NameFieldname].StringValue());
+            list.Add(AllowNull.StringValue(r[UIDFieldName]), AllowNull.StringValue(r[NameFieldname]));
          }
          return list;
       }
@@ -1210,7 +1212,7 @@ namespace obvoVan
 
       public CymeFenVehicle getVehicle(string vehicleUID)
       {
-         return this.DataContext.Vehicles[vehicleUID];
+         return this.DataContext.Vehicles.Item(vehicleUID);
       }
 
       /// <summary>
@@ -1224,7 +1226,7 @@ namespace obvoVan
          {
             useForCalculations = false;
          }
-         SelectedTrafficPattern.newTrafficItem(vehicleUID, useForCalculations, this.ErrorLoggingKey).engLoad = this.DataContext.Vehicles[vehicleUID].StandardLoadValue.EnglishValue;
+         SelectedTrafficPattern.newTrafficItem(vehicleUID, useForCalculations, this.ErrorLoggingKey).engLoad = this.DataContext.Vehicles.Item(vehicleUID).StandardLoadValue.EnglishValue;
          this.CalculateControllingTraffic();
       }
 
@@ -1247,8 +1249,8 @@ namespace obvoVan
 
       public void ModifyVehicleData(string oldUID, string newUID)
       {
-         SelectedTrafficPattern.TrafficCollection[oldUID].engLoad = this.DataContext.Vehicles[newUID].StandardLoadValue.EnglishValue;
-         string lName = this.DataContext.Vehicles[newUID].Name;
+         SelectedTrafficPattern.TrafficCollection[oldUID].engLoad = this.DataContext.Vehicles.Item(newUID).StandardLoadValue.EnglishValue;
+         string lName = this.DataContext.Vehicles.Item(newUID).Name;
          this.CalculateControllingTraffic();
       }
 
@@ -1258,8 +1260,8 @@ namespace obvoVan
       /// </summary>
       public void changeControllingVehicle(string uid, string vehicleUID)
       {
-         SelectedTrafficPattern.UID_TPControllingTraffic = uid.StringValue();
-         SelectedTrafficPattern.UID_VehicleId = vehicleUID.StringValue();
+         SelectedTrafficPattern.UID_TPControllingTraffic = AllowNull.StringValue(uid);
+         SelectedTrafficPattern.UID_VehicleId = AllowNull.StringValue(vehicleUID);
          this.SelectedTrafficPatternChanged();
       }
 

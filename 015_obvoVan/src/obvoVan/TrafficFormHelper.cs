@@ -8,6 +8,7 @@ using System.Linq;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 using System.Windows.Forms.VisualStyles;
+using TrafficForm = pc07.UI.Common.Forms.Traffic_Form;
 
 
 namespace obvoVan
@@ -390,7 +391,7 @@ namespace obvoVan
 
                 // The read-only option decides whether standard patterns are copied as ReadOnly or
                 // Editable.
-                var mode = frmTraffic.optReadOnly.Checked ? CymeFenTrafficPattern.StandardCopyModes.ReadOnly : CymeFenTrafficPattern.StandardCopyModes.Editable;
+                var mode = frmTraffic.optReadOnly.Checked ? CymeFenTrafficPattern.StandardCopyModes.ReadOnlyCopy : CymeFenTrafficPattern.StandardCopyModes.ReadWriteCopy;
 
                 var newUIDs = controller.NewTrafficPatternStandard(mode, listUIDs);
 

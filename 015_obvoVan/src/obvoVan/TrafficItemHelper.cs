@@ -1,4 +1,4 @@
-using pc07UIcommon;
+using pc07.UI.Common;
 using SMS04.DW.User;
 using SMS04AddIn.ORMapping;
 using SMS04AddIn.UI;

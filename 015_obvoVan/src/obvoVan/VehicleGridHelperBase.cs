@@ -1,4 +1,3 @@
-using pc07.UI.Common.SQLiteDataEditing;
 using pcToolsCore;
 using SMS04.ApplicationAddIns;
 using SMS04.DW.User;

@@ -1,4 +1,3 @@
-using pc07.UI.Common.SQLiteDataEditing;
 using SMS04AddIn.UI;
 using System;
 using System.Linq;

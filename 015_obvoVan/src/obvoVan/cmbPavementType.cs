@@ -1,4 +1,3 @@
-using pc07.UI.Common.SQLiteDataEditing;
 using SMS04AddIn.ORMapping;
 using SMS04AddIn.UI;
 using System.Collections.Generic;

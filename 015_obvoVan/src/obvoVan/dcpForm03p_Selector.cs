@@ -53,7 +53,7 @@ namespace obvoVan
 
 	internal class EvaluationsHelper : peldeNia.EvaluationDatesBase<ProjectTreeSelectorController, ProjectTreeSelector>
 	{
-		public EvaluationsHelper(ProjectTreeSelectorController controller, ProjectTreeSelector form) : base(controller, form, null, "Evaluation Checklist", pc07.Evaluation_Test_Types.None)
+		public EvaluationsHelper(ProjectTreeSelectorController controller, ProjectTreeSelector form) : base(controller, form, null, "Evaluation Checklist", pc07.Evaluation_Test_Types.NONE)
 		{
 			controller.AddBinding(new ExportToXMLHelper(controller, form, this));
 			controller.AddBinding(new ImportFromXMLHelper(controller, form, this));
@@ -530,7 +530,7 @@ namespace obvoVan
 		protected override void OnAux2_Click()
 		{
 			//Create a new AD-hoc project, and the evaluation data.
-			List<CymeFenFeatureDataRecord> evalFDRs = AddEvaluationToProject.AddEvaluationForNewAdHocSection(controller.Project, controller.DataContext, pc07.Evaluation_Test_Types.None, true, true, true);
+			List<CymeFenFeatureDataRecord> evalFDRs = AddEvaluationToProject.AddEvaluationForNewAdHocSection(controller.Project, controller.DataContext, pc07.Evaluation_Test_Types.NONE, true, true, true);
 			// The UIDs of the new records are collected so the matching grid row can be found
 			// after the list refreshes. Only the first match is selected and broadcast.
 			HashSet<string> evalFDRUIDs=new HashSet<string>();

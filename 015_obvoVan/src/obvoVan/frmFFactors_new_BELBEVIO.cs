@@ -4,8 +4,7 @@ using System.Data;
 using System.Windows.Forms;
 using SMS04;
 using pcToolsCore;
-using pc07UIcommon;
-using ModalForms;
+using pc07.UI.Common;
 using C1.Win.C1Chart;
 
 namespace obvoVan
@@ -50,7 +49,7 @@ namespace obvoVan
                     // Stored loads are in tonnes, and they are converted to kips only for
                     // English-unit display. Text that does not parse is shown as an empty cell
                     // instead of throwing.
-                    load = SMS04AddIn.ORMapping.Units.Measurements.Mass.Convert(pcMassUnits.Tonnes, pcMassUnits.Kips, load);
+                    load = SMS04AddIn.ORMapping.Units.Measurements.Mass.Convert(pcMassUnits.TonMetric, pcMassUnits.PoundAvoirdupois, load) / 1000;
                 }
                 result = load.ToString("N0");
             }

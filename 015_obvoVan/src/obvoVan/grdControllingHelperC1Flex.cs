@@ -7,6 +7,7 @@ using pc07.UI.Common;
 using SMS04.ApplicationAddIns;
 using SMS04AddIn.UI;
 using SMS04AddIn.ORMapping;
+using TrafficForm = pc07.UI.Common.Forms.Traffic_Form;
 
 
 namespace obvoVan

@@ -1,6 +1,6 @@
 using C1.C1Excel;
 using pc07.DS;
-using pc07UIcommon;
+using pc07.UI.Common;
 using pcToolsCore;
 using SMS04.ApplicationAddIns;
 using System;

@@ -1,4 +1,3 @@
-using pc07.UI.Common.SQLiteDataEditing;
 using SMS04AddIn.UI;
 using System.Windows.Forms;
 using TrafficForm = pc07.UI.Common.Forms.Traffic_Form;

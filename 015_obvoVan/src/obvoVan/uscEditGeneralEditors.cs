@@ -1,8 +1,6 @@
-using pcToolsCore.EngineeringAPE;
 using System;
 using System.Windows.Forms;
 using SMS04AddIn.UI;
-using pc07DSAPE_LEEP;
 
 
 namespace obvoVan

@@ -4,9 +4,6 @@ using System.Collections.Generic;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
-using uscExtensions;
-using pc07.Utilities;
-using pc07.UI.Dialogs;
 
 namespace obvoVan
 {
@@ -107,7 +104,7 @@ namespace obvoVan
         public void RefreshItems()
         {
             IEnumerable<IAssignTree.AssignableNode> UnassignedItems = null;
-            var tree = this.assignHelper.FDRAssignmentTreeWithItems(out UnassignedItems);
+            var tree = this.assignHelper.FDRAssignmentTreeWithItems(ref UnassignedItems);
             this.PopulateTree(tree);
             this.PopulateList(UnassignedItems);
         }

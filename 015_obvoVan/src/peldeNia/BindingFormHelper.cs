@@ -24,9 +24,9 @@ namespace peldeNia {
         {
 			// An explicit preference for the form wins; only when none applies does
 			// DefaultIsDesktopSelection decide the mode.
-			if (controller.RespondToDesktopSelectionsPreferenceForForm == RespondToSelectionsPreferenceTypes.RespondToDesktopSelections)
+			if (controller.RespondToDesktopSelectionsPreferenceForForm == RespondToSelectionsPreferenceTypes.Checked)
 				controller.SelectionMode = Evaluation_ControllerBase.SelectionModes.DesktopSelection;
-			else if (controller.RespondToDesktopSelectionsPreferenceForForm == RespondToSelectionsPreferenceTypes.DoNotRespondToDesktopSelections)
+			else if (controller.RespondToDesktopSelectionsPreferenceForForm == RespondToSelectionsPreferenceTypes.Unchecked)
 				controller.SelectionMode = Evaluation_ControllerBase.SelectionModes.InternalSelection;
 			else {
 				if (DefaultIsDesktopSelection)

@@ -2,8 +2,6 @@ using System;
 using System.Windows.Forms;
 using pc07.UI.Common;
 using pc07;
-using pc07.UI.evaluationAPL0405;
-using SMS04.pcGeneralUtilities;
 using SMS04AddIn.UI;
 
 namespace peldeNia

@@ -3,13 +3,10 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using pc07.UI.Common;
 using pc07;
-using pc07.UI.evaluationAPL0405;
 using pcToolsCore;
 using SMS04AddIn.ORMapping;
-using SMS04.ORMapping.LayerSetsAndComponents;
 using SMS04AddIn.UI;
 using obvoVan;
-using SMS04AddIn.ORMapping.Units.Measurements;
 
 namespace peldeNia
 {

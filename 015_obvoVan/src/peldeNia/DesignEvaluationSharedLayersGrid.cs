@@ -2,7 +2,6 @@ using pc07;
 using obvoVan;
 using pcToolsCore;
 using pcToolsCore.StaticLibraryTypes;
-using SMS04.ApplicationAddIn.UI.Localization.Errors;
 using SMS04.ApplicationAddIns;
 using SMS04AddIn.ORMapping;
 using SMS04AddIn.UI;
@@ -29,7 +28,7 @@ namespace peldeNia
 
         protected abstract void ValidateCellValues();
 
-        public LayerTypes.TypeIDs  firstLayerType = LayerTypes.TypeIDs.None;
+        public LayerTypes.TypeIDs  firstLayerType = LayerTypes.TypeIDs.UNKNOWN;
 
         public DesignEvaluationSharedLayersGrid(ControllerType controller, DataGridView ctl, string toolTipText, string userVisibleErrorString, BindingBase parent, Button createLayerButton, Button editLayerButton, Button copyLayerButton, Button deleteLayerButton, Button moveLayerUpButton, Button moveLayerDownButton, Button layerDetailsToggleButton = null)
             : base(controller, ctl, toolTipText, userVisibleErrorString, parent, createLayerButton, editLayerButton, copyLayerButton, deleteLayerButton, moveLayerUpButton, moveLayerDownButton, layerDetailsToggleButton)
@@ -510,7 +509,7 @@ namespace peldeNia
                 // PCC, asphalt and both milling/grinding layer types never get k-value
                 // highlighting; neither do layers with a negative k-value or ones a derived class
                 // marks as not relevant.
-                if (!LayerTypes.IsPCC(layer_type) && (layer_type != LayerTypes.TypeIDs.MillingGrindingTemp) && (layer_type != LayerTypes.TypeIDs.Asphalt) && (layer_type != LayerTypes.TypeIDs.MillingGrindingRigid) && ll.KValue >= 0 && OnEffectiveKRelevant(ll))
+                if (!LayerTypes.IsPCC(layer_type) && (layer_type != LayerTypes.TypeIDs.ACOV) && (layer_type != LayerTypes.TypeIDs.AC) && (layer_type != LayerTypes.TypeIDs.HQSTAB) && ll.KValue >= 0 && OnEffectiveKRelevant(ll))
                 {
                     // When a positive k-value is below the effective k, the k cell is highlighted
                     // and effective k is greyed; otherwise effective k is highlighted. For example
@@ -544,30 +543,30 @@ namespace peldeNia
             // unknown types fall to the default list.
             switch (LayerTypes.DBUID2Id(layerType))
             {
-                case LayerTypes.TypeIDs.Asphalt:
-                case LayerTypes.TypeIDs.MillingGrindingTemp:
+                case LayerTypes.TypeIDs.AC:
+                case LayerTypes.TypeIDs.ACOV:
                     analysisoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.ACModulusCalculationTypes);
                     break;
                 case LayerTypes.TypeIDs.PCC:
-                case LayerTypes.TypeIDs.OverlayAllowance:
+                case LayerTypes.TypeIDs.PCCBS:
                     analysisoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.PCCModulusCalculationTypes);
                     break;
-                case LayerTypes.TypeIDs.BituminousStabilized:
+                case LayerTypes.TypeIDs.BASE:
                     analysisoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.BaseModulusCalculationTypes);
                     break;
-                case LayerTypes.TypeIDs.EmulsionStabilized:
+                case LayerTypes.TypeIDs.SBASE:
                     analysisoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.SBaseModulusCalculationTypes);
                     break;
-                case LayerTypes.TypeIDs.CementModified:
+                case LayerTypes.TypeIDs.STAB:
                     analysisoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.StabModulusCalculationTypes);
                     break;
-                case LayerTypes.TypeIDs.MillingGrindingRigid:
+                case LayerTypes.TypeIDs.HQSTAB:
                     analysisoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.StabModulusCalculationTypes);
                     break;
-                case LayerTypes.TypeIDs.GeogridLayer:
+                case LayerTypes.TypeIDs.SUBG:
                     analysisoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.SubgModulusCalculationTypes);
                     break;
-                case LayerTypes.TypeIDs.CompositeSubgrade:
+                case LayerTypes.TypeIDs.CSUBG:
                     analysisoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.CSubgModulusCalculationTypes);
                     break;
                 default:
@@ -593,25 +592,25 @@ namespace peldeNia
             switch (ltype)
                 {
                     case LayerTypes.TypeIDs.PCC:
-                    case LayerTypes.TypeIDs.OverlayAllowance:
+                    case LayerTypes.TypeIDs.PCCBS:
                     backCalcoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.PCCModulusCalculationTypes);
                         break;
-                    case LayerTypes.TypeIDs.BituminousStabilized:
+                    case LayerTypes.TypeIDs.BASE:
                     backCalcoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.BaseModulusCalculationTypes);
                         break;
-                    case LayerTypes.TypeIDs.EmulsionStabilized:
+                    case LayerTypes.TypeIDs.SBASE:
                     backCalcoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.SBaseModulusCalculationTypes);
                         break;
-                    case LayerTypes.TypeIDs.CementModified:
+                    case LayerTypes.TypeIDs.STAB:
                     backCalcoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.StabModulusCalculationTypes);
                         break;
-                    case LayerTypes.TypeIDs.MillingGrindingRigid:
+                    case LayerTypes.TypeIDs.HQSTAB:
                     backCalcoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.StabModulusCalculationTypes);
                         break;
-                    case LayerTypes.TypeIDs.GeogridLayer:
+                    case LayerTypes.TypeIDs.SUBG:
                     backCalcoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.SubgModulusCalculationTypes);
                         break;
-                case LayerTypes.TypeIDs.CompositeSubgrade:
+                case LayerTypes.TypeIDs.CSUBG:
                     backCalcoptions.AddRange(pcStaticLibrary.Types.ModulusCalculationTypes.CSubgModulusCalculationTypes);
                     break;
                 default:
@@ -691,7 +690,7 @@ namespace peldeNia
                 {
                     // Changes are saved before the grid reloads, so the new rows come from the
                     // stored layer set and carry its updated permission flags.
-                    controller.SelectedLayerset.AddNewLayer(addForm.UID_LayerType, addForm.UID_MaterialType); 
+                    controller.SelectedLayerset.AddNewLayer(addForm.UID_LayerType, addForm.UID_MaterialType, controller.IsDesign); 
                     controller.ChangesExist = true;
                     controller.Save();
                     ReLoadLayers(); 

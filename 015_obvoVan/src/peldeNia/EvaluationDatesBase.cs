@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Threading.Tasks;
 using System.Windows.Forms;
-using pc07UIcommon;
+using pc07.UI.Common;
 using obvoVan;
 using SMS04.ApplicationAddIns;
 using SMS04AddIn.UI;
@@ -227,19 +227,19 @@ namespace peldeNia
 		{
 			_Loading = true;
 
-			// Yes and No force the mode; UseDefault applies DefaultState without writing any
+			// Checked and Unchecked force the mode; None applies DefaultState without writing any
 			// preference back.
 			switch (controller.RespondToDesktopSelectionsPreferenceForForm)
 			{
-				case UIcommon.RespondToSelectionsPreferenceTypes.Yes:
+				case UIcommon.RespondToSelectionsPreferenceTypes.Checked:
 					ctl.Checked = true;
 					controller.SelectionMode = Evaluation_ControllerBase.SelectionModes.DesktopSelection;
 					break;
-				case UIcommon.RespondToSelectionsPreferenceTypes.No:
+				case UIcommon.RespondToSelectionsPreferenceTypes.Unchecked:
 					ctl.Checked = false;
 					controller.SelectionMode = Evaluation_ControllerBase.SelectionModes.InternalSelection;
 					break;
-				case UIcommon.RespondToSelectionsPreferenceTypes.UseDefault:
+				case UIcommon.RespondToSelectionsPreferenceTypes.None:
 					ctl.Checked = DefaultState;
 					if (DefaultState) controller.SelectionMode = Evaluation_ControllerBase.SelectionModes.DesktopSelection;
 					else controller.SelectionMode = Evaluation_ControllerBase.SelectionModes.InternalSelection;
@@ -256,19 +256,19 @@ namespace peldeNia
 			get { return this.ctl.Checked; }
 			set
 			{
-				// Any user toggle stores an explicit Yes or No preference, so UseDefault no longer
+				// Any user toggle stores an explicit Checked or Unchecked preference, so None no longer
 				// applies to this form afterwards.
 				if (!_Loading)
 				{
 					if (this.ctl.Checked)
 					{
 						controller.SelectionMode = Evaluation_ControllerBase.SelectionModes.DesktopSelection;
-						controller.RespondToDesktopSelectionsPreferenceForForm = UIcommon.RespondToSelectionsPreferenceTypes.Yes;
+						controller.RespondToDesktopSelectionsPreferenceForForm = UIcommon.RespondToSelectionsPreferenceTypes.Checked;
 					}
 					else
 					{
 						controller.SelectionMode = Evaluation_ControllerBase.SelectionModes.InternalSelection;
-						controller.RespondToDesktopSelectionsPreferenceForForm = UIcommon.RespondToSelectionsPreferenceTypes.No;
+						controller.RespondToDesktopSelectionsPreferenceForForm = UIcommon.RespondToSelectionsPreferenceTypes.Unchecked;
 					}
 					this.OnCheckedChange();
 				}

@@ -150,17 +150,17 @@ namespace peldeNia
 		}
 
 		/// <summary>
-		/// The DALDARA variants count as rigid here even though they carry an asphalt overlay.
+		/// ACOverlayOverPCC counts as rigid here even though it carries an asphalt overlay.
 		/// </summary>
 		public bool isRigidSurface(PavementStructureType.IDs ID)
 		{
 			switch (ID)
 			{
-				case PavementStructureType.IDs.DALDARA:
-				case PavementStructureType.IDs.DALDARA_PCC:
-				case PavementStructureType.IDs.DALDARA_RCC:
-				case PavementStructureType.IDs.PCC:
-				case PavementStructureType.IDs.RCC:
+				case PavementStructureType.IDs.Rigid:
+				case PavementStructureType.IDs.ACOverlayOverPCC:
+				case PavementStructureType.IDs.PCCOverlayOverPCC:
+				case PavementStructureType.IDs.PCCOverlayOverAC:
+				case PavementStructureType.IDs.ShouldersRigid:
 					return true;
 				default:
 					return false;
@@ -171,9 +171,9 @@ namespace peldeNia
 		{
 			switch (ID)
 			{
-				case PavementStructureType.IDs.AC:
-				case PavementStructureType.IDs.AAC:
-				case PavementStructureType.IDs.ST:
+				case PavementStructureType.IDs.Flexible:
+				case PavementStructureType.IDs.ACOverlayOverAC:
+				case PavementStructureType.IDs.ShouldersFlexible:
 					return true;
 				default:
 					return false;
@@ -182,7 +182,7 @@ namespace peldeNia
 
 		public bool isMatorUnsurfacedLayerModel(PavementStructureType.IDs ID)
 		{
-			return ID == PavementStructureType.IDs.Cement || ID == PavementStructureType.IDs.Bituminous;
+			return ID == PavementStructureType.IDs.Mat || ID == PavementStructureType.IDs.Unsurfaced;
 		}
 
 		public abstract void RigidCriteriaInformation();
@@ -379,9 +379,9 @@ namespace peldeNia
 		{
 			get
 			{
-				// No selection, railroad surfaces and unassigned use all give an empty list
+				// No selection, rigid surfaces and unknown use all give an empty list
 				// instead of a guess.
-				if (SelectedLayerset == null || SelectedLayerset.FDR.SYS_FDRSurfaceCategory == CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Railroad || SelectedLayerset.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Unassigned)
+				if (SelectedLayerset == null || SelectedLayerset.FDR.SYS_FDRSurfaceCategory == CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid || SelectedLayerset.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN)
 					return new List<ListItem>();
 				if (SelectedLayerset.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield)
 				{
@@ -437,7 +437,7 @@ namespace peldeNia
 			{
 				if (SelectedLayerset ==  null)
 				{
-					if (SelectionMode == SelectionModeType.PID)
+					if (SelectionMode == SelectionModes.DesktopSelection)
 						return String.Format("{0} Evaluation - No data for {1}", toolName, DataContext.SelectedSectionPID);
 					else 
 						return String.Format("{0} Evaluation - No data selected", toolName);

@@ -6,17 +6,10 @@ using System.Linq;
 
 using SMS04AddIn.ORMapping;
 using SMS04AddIn.UI;
-using SMS04AddIn.UI.Controllers;
 using SMS04.DW.User;
-using SMS04.DW.Base;
 using SMS04.ApplicationAddIns;
 
 using pc07.DS;
-using pc07.UI.Controllers;
-using pc07.UI.Data;
-using pc07.UI.Data.Repository;
-using pc07.UI.Data.Repository.Collection;
-using pc07.EvaluationDetails;
 using pc07.UI.Common;
 
 #pragma warning disable 162
@@ -51,14 +44,14 @@ namespace peldeNia
 
                 foreach (DataRow row in ProjectUID2AssetIdentity().Tables[0].Rows)
                 {
-                    string assetUID = row["RPSUID"].StringValue();
+                    string assetUID = AllowNull.StringValue(row["RPSUID"]);
                     // Rows with an empty RPSUID, from the left outer join finding no report
                     // section, group under key "" and are labelled "Unassigned".
                     string sectionIdentity = "Unassigned";
 
                     if (assetUID != "")
                     {
-                        sectionIdentity = row["Site Name"].StringValue();
+                        sectionIdentity = AllowNull.StringValue(row["Site Name"]);
                         sectionIdentity = assetUID + "   " + sectionIdentity;
                     }
 
@@ -71,7 +64,7 @@ namespace peldeNia
                         _projectsByAssetUID.Add(assetUID, new List<pc07.IAmDaldaraProject>());
                     }
 
-                    _projectsByAssetUID[assetUID].Add(DataContext.Projects[row["UID_ProjectUniqueID"].StringValue()]);
+                    _projectsByAssetUID[assetUID].Add(DataContext.Projects[AllowNull.StringValue(row["UID_ProjectUniqueID"])]);
 
 
                 }
@@ -167,7 +160,7 @@ namespace peldeNia
             items.Clear();
             foreach (DataRow r in myData.Tables[0].Rows)
             {
-                items.Add(r[0].StringValue());
+                items.Add(AllowNull.StringValue(r[0]));
             }
 
         }
@@ -214,15 +207,15 @@ namespace peldeNia
                             {
                                 DataRow r = d.Tables[0].Rows[0];
 
-                                string surfaceCategory = r["Surface Category"].StringValue();
-                                string branchUseUID = r["UID_UseUCUniqueID"].StringValue();
-                                double sectionLength = r["SYS_Length"].DoubleValue();
-                                double sectionWidth = r["SYS_Width"].DoubleValue();
-                                double sectionAreaAdjustment = r["SYS_Area Adjustment"].DoubleValue();
-                                string surfaceTypeUID = r["UID_SSurface"].StringValue();
-                                string branchUseUID_forLookup = r["UID_BUse"].StringValue();
-                                string surfaceName = r["Surface"].StringValue();
-                                string useName = r["Use"].StringValue();
+                                string surfaceCategory = AllowNull.StringValue(r["Surface Category"]);
+                                string branchUseUID = AllowNull.StringValue(r["UID_UseUCUniqueID"]);
+                                double sectionLength = AllowNull.DoubleValue(r["SYS_Length"]);
+                                double sectionWidth = AllowNull.DoubleValue(r["SYS_Width"]);
+                                double sectionAreaAdjustment = AllowNull.DoubleValue(r["SYS_Area Adjustment"]);
+                                string surfaceTypeUID = AllowNull.StringValue(r["UID_SSurface"]);
+                                string branchUseUID_forLookup = AllowNull.StringValue(r["UID_BUse"]);
+                                string surfaceName = AllowNull.StringValue(r["Surface"]);
+                                string useName = AllowNull.StringValue(r["Use"]);
 
                                 
                             }
@@ -285,6 +278,7 @@ namespace peldeNia
 
         // expose to IAmAnEvalForm
         pc07.DS.IAmDaldaraDataContext pc07.UI.Common.IManageFeatureDataRecordsInAnEvaluationProject.DC { get { return this.DataContext; } }
+        System.Data.DataSet pc07.UI.Common.IManageFeatureDataRecordsInAnEvaluationProject.this[string EvaluationProjectUID] { get { return get_TrafficPatternsInEvaluation(EvaluationProjectUID); } }
 
         public System.Data.DataSet get_TrafficPatternsInEvaluation(string EvaluationProjectUID)
         {

@@ -5,28 +5,17 @@ using System.Linq;
 using System.Windows.Forms;
 using SMS04AddIn.ORMapping;
 using SMS04.DW.User;
-using SMS04.DW.Base;
 using SMS04.ApplicationAddIns;
 using SMS04AddIn.UI;
-using SMS04AddIn.UI.Controllers;
 using pc07.UI.Common;
-using pc07.UI.Data;
 using pc07.DS;
-using pc07.EvaluationDetails;
 
-using pc07.UI.Controllers;
 using pcToolsCore;
 using pcToolsCore.StaticLibraryTypes;
 
-using pc07.UI.Data.Repository;
-using pc07.UI.Data.Repository.Collection;
-using pc07DSAPE_LEEP;
-using pc07DSDCP_Data;
 
-using pc07DSDCP_Data.ORMapping_Entities;
 using SpreadsheetLight;
 
-using pc07DSDCP_Data.ORMapping_Results;
 
 #pragma warning disable 162
 #pragma warning disable 219
@@ -122,13 +111,13 @@ namespace peldeNia
                 FDR != null && 
                 FDR.UID_LocationUniqueID != null && FDR.UID_LocationUniqueID != "")  // allowing the section UID to be empty - may need to conditionally do this.
             {
-                DataContext.SMS.set_ConfigurationPreference(projectPreferenceID, projectUID);
-                DataContext.SMS.set_ConfigurationPreference(sectionPreferenceID, FDR.UID_LocationUniqueID);
+                DataContext.SMS[projectPreferenceID] = projectUID;
+                DataContext.SMS[sectionPreferenceID] = FDR.UID_LocationUniqueID;
             }
             else
             {
-                DataContext.SMS.set_ConfigurationPreference(projectPreferenceID, "");
-                DataContext.SMS.set_ConfigurationPreference(sectionPreferenceID, "");
+                DataContext.SMS[projectPreferenceID] = "";
+                DataContext.SMS[sectionPreferenceID] = "";
             }
 
         }
@@ -167,8 +156,8 @@ namespace peldeNia
         GetSelectedProjectAndSectionHelper(SelectionModes selectionMode, string projectPreferenceID, string sectionPreferenceID)
         {
             CheckSavingLastSelectedProjectAndSectionIsSupported(selectionMode);
-            string projectUID = DataContext.SMS.get_ConfigurationPreference(projectPreferenceID);
-            string sectionNo = DataContext.SMS.get_ConfigurationPreference(sectionPreferenceID);
+            string projectUID = DataContext.SMS[projectPreferenceID];
+            string sectionNo = DataContext.SMS[sectionPreferenceID];
 
             return ConstructSelection(projectUID, sectionNo);
         }
@@ -453,8 +442,8 @@ namespace peldeNia
 
         public RespondToSelectionsPreferenceTypes RespondToDesktopSelectionsPreferenceForForm
         {
-            get => this.get_RespondToDesktopSelections(testType);
-            set => this.set_RespondToDesktopSelections(testType, value);
+            get => this[testType];
+            set => this[testType] = value;
         }
 
         public bool RespondToDesktopSelectionsAllowed => DataContext.RespondToDesktopSelectionsAllowed;
@@ -486,11 +475,11 @@ namespace peldeNia
                         return "LEEP";
                     case pc07.Evaluation_Test_Types.CoreLog:
                         return "Core Log";
-                    case pc07.Evaluation_Test_Types.PBConly:
-                    case pc07.Evaluation_Test_Types.RCPonly:
+                    case pc07.Evaluation_Test_Types.DCPTest:
+                    case pc07.Evaluation_Test_Types.DCPLayerSet:
                         return "DCP";
-                    case pc07.Evaluation_Test_Types.FWDonly:
-                    case pc07.Evaluation_Test_Types.FWDandDCP:
+                    case pc07.Evaluation_Test_Types.NDTFWDFile:
+                    case pc07.Evaluation_Test_Types.NDTFWDTest:
                         return "NDT FWD";
                     case pc07.Evaluation_Test_Types.PPD:
                         return "PPD";

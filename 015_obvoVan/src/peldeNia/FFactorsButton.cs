@@ -6,14 +6,8 @@ using pcToolsCore;
 using pc07;
 using obvoVan;
 using SMS04;
-using SMS04.ORMapping.LayerSetsAndComponents;
-using pc07.UI.evaluationAPL0405;
-using pc07.pcTypes.Traffic;
-using pc07.pcTypes.Traffic.Patterns;
 using System.Data;
-using pc07.pcTypes.Soils;
 using SMS04AddIn.ORMapping;
-using SMS04AddIn.ORMapping.Units.Measurements;
 
 namespace peldeNia
 {
@@ -77,8 +71,8 @@ namespace peldeNia
                     ls.GetControllingVehicleForEvaluation(tp, ref uidVehicle, ref vcF, ref testAxleLoad);
                     // The load is converted from kilograms to pounds before it is passed to
                     // FFactors, so FFactors receives it in pounds.
-                    vcF = Mass.Convert(pcMassUnits.pcMassUnit_kg, pcMassUnits.pcMassUnit_lb, vcF);
-                    results = ls.FFactors(controller.DataContext.Vehicles[uidVehicle], vcF, testAxleLoad, ls.FDR.UID_TrafficArea, _isLE);
+                    vcF = Units.Measurements.Mass.Convert(pcMassUnits.Kilogram, pcMassUnits.PoundAvoirdupois, vcF);
+                    results = ls.FFactors(controller.DataContext.Vehicles.Item(uidVehicle), vcF, testAxleLoad, ls.FDR.UID_TrafficArea, _isLE);
                 }
                 // Only the first table of the returned data set is displayed.
                 DataTableViewer.ShowFFactorsDialog(results.Tables[0], controller.EnglishUnitsSelected);

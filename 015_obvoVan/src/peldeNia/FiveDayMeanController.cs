@@ -1,8 +1,7 @@
 using CymeFenDataContextORMapping = SMS04AddIn.ORMapping.CymeFenDataContext;
-using pc07UIcommon;
+using pc07.UI.Common;
 using pcToolsCore;
 using SMS04AddIn.UI;
-using SMS04AddIn.UI.ext;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -56,7 +55,7 @@ namespace peldeNia
 
     internal class FiveDayMeanFormHelper : BindingHelperForm<FiveDayMeanController, FiveDayMean>
     {
-        internal FiveDayMeanFormHelper(FiveDayMeanController controller, FiveDayMean form) : base(controller, form)
+        internal FiveDayMeanFormHelper(FiveDayMeanController controller, FiveDayMean form) : base(controller, form, "", "Five Day Mean")
         {
             controller.AddBinding(new ProjectDateHelper(controller, form, this));
             controller.AddBinding(new FiveDayMeanDateHelper(controller, form, this));

@@ -1,22 +1,12 @@
 using pc07.UI.Common;
-using pc07.UI.Common.UserSettings;
-using pcTools._2OptimizationSheet;
-using pcTools.AddIn._2OptimizationSheet;
-using pcTools.AddIn.Controller._2OptimizationSheet;
 using pcToolsCore;
 using SMS04;
 using SMS04.ApplicationAddIns;
 using SMS04.DW.User;
 using SMS04AddIn.ORMapping;
-using SMS04AddIn.User;
-using SMS04AddIn.UI.Reports;
-using SMS04AddInUI;
-using SMS04AddInUI.Sheets.Library;
 using SMS04AddIn;
 using System;
-using System.ApplicationAddIn;
 using System.Windows.Forms;
-using static System.ApplicationAddIn.pcTools;
 using SMS04AddIn.UI;
 
 

@@ -1,22 +1,14 @@
-using pc07.Data;
 using pc07.UI.Common;
-using pc07.UI.Common.UserSettings;
-using pcTools._3QueryEvaluation;
 using pcToolsCore;
 using SMS04;
 using SMS04.DW.User;
-using SMS04.DW.User.Extensions;
-using SMS04.DW.User.Settings.API;
-using SMS04AddIn.AddinNotification.API;
 using SMS04AddIn.ORMapping;
 using SMS04AddIn.UI;
 using System;
-using System.ApplicationAddIn;
 using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using System.Windows.Forms.VisualStyles;
-using static System.ApplicationAddIn.pcTools;
 
 namespace peldeNia
 {
@@ -33,7 +25,7 @@ namespace peldeNia
         private readonly string ACNPCNGreenTooltip = "GREEN: ACN / PCN ≤ 1.1, then Full aircraft operations as long as ACN/PCN and the load of the incoming aircraft < allowable load that the PCN is based upon.";
 
         public LEEP_or_APEgrid_Results(EvaluationLEEP_APE_ControllerBase controller, DataGridView ctl, string ToolTipText, LEEP_APElstVehiclesHelper parent) :
-            base(controller, ctl, ToolTipText, "ResultsGridErrortext", parent)
+            base(controller, ctl, ToolTipText, "ResultsGridErrortext", parent, null, null, null, null, null, null)
         {
             _parent = parent;
             GridInitialization();
@@ -131,14 +123,14 @@ namespace peldeNia
             // The analysis period column only matters when frost is considered, and only for rigid
             // or flexible pavement.
             bool showTypeColumn = controller.SelectedLayerset.FDR.AnalysisShouldConsiderFrost && HasPavement;
-            // Passes to fail for overlays is meaningless
-            bool showPassToFailColumns = controller.SelectedLayerset.FDR.SYS_FDRUseCategory != CymeFenFeatureDataRecord.PavementUseCategories.Overlay ;
+            // ACN/PCN apply to airfields, not to roadways and parking
+            bool showPassToFailColumns = controller.SelectedLayerset.FDR.SYS_FDRUseCategory != CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking ;
 
             ctl.Columns["PCC_Unbonded_Overlay"].Visible = showPCCOverlays;
             ctl.Columns["PCC_Partially_Bonded_Overlay"].Visible = showPCCOverlays;
             ctl.Columns["PCC_Fully_Bonded_Overlay"].Visible = showPCCOverlays;
             ctl.Columns["AC_Overlay"].Visible = showAC_Overlays;
-            // Overlay use categories hide every ACN/PCN column, whatever the pavement type.
+            // Roadway/parking use hides every ACN/PCN column, whatever the pavement type.
             if (showPassToFailColumns)
             {
                 ctl.Columns["ACN"].Visible = HasPavement;

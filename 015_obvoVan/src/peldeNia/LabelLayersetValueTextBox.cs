@@ -3,11 +3,8 @@ using System.Windows.Forms;
 using pcToolsCore;
 using pc07.UI.Common;
 using pc07;
-using pc07.UI.evaluationAPL0405;
 using SMS04AddIn.UI;
-using SMS04AddIn.ORMapping.Units.Measurements;
 using obvoVan;
-using SMS04.ORMapping.LayerSetsAndComponents;
 
 namespace peldeNia
 {

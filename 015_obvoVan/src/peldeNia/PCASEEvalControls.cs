@@ -145,10 +145,10 @@ namespace peldeNia
         {
             base.OnEnableAndVisibleCheck();
             // The panel shows only when the layer set's feature data record has the
-            // ItFeatureClasses use category. A null layer set compares as null, so the panel
+            // Airfield use category. A null layer set compares as null, so the panel
             // hides.
             ctl.Visible = (controller as EvaluationLEEP_APE_ControllerBase).SelectedLayerset?.FDR.SYS_FDRUseCategory ==
-                          pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.ItFeatureClasses;
+                          pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield;
                           
         }
     }

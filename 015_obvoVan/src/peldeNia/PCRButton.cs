@@ -6,14 +6,8 @@ using pcToolsCore;
 using pc07;
 using obvoVan;
 using SMS04;
-using SMS04.ORMapping.LayerSetsAndComponents;
-using pc07.UI.evaluationAPL0405;
-using pc07.pcTypes.Traffic;
-using pc07.pcTypes.Traffic.Patterns;
 using System.Data;
-using pc07.pcTypes.Soils;
 using SMS04AddIn.ORMapping;
-using SMS04AddIn.ORMapping.Units.Measurements;
 
 namespace peldeNia
 {
@@ -65,8 +59,8 @@ namespace peldeNia
                     ls.GetControllingVehicleForEvaluation(tp, ref uidVehicle, ref vcF, ref testAxleLoad);
                     // The converted load is not passed on below; only the vehicle, the test axle
                     // load and the traffic area are used.
-                    vcF = Mass.Convert(pcMassUnits.pcMassUnit_kg, pcMassUnits.pcMassUnit_lb, vcF);
-                    results = ls.PassToCoverageRatioAndCoverage(controller.DataContext.Vehicles[uidVehicle], 
+                    vcF = Units.Measurements.Mass.Convert(pcMassUnits.Kilogram, pcMassUnits.PoundAvoirdupois, vcF);
+                    results = ls.PassToCoverageRatioAndCoverage(controller.DataContext.Vehicles.Item(uidVehicle), 
                         testAxleLoad, ls.FDR.UID_TrafficArea);
                 }
                 DataTableViewer.ShowPCRDialog(results.Tables[0]);

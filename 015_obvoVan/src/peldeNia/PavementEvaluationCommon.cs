@@ -10,9 +10,6 @@ using SMS04AddIn.UI;
 using pcToolsCore;
 using SMS04AddIn.ORMapping;
 using pc07.UI.Common;
-using pcToolsCore.SQLserver_SRV;
-using pcToolsCore.Extentions;
-using pcToolsCore.ImportExport;
 
 namespace peldeNia
 {

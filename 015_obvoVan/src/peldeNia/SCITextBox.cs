@@ -2,10 +2,8 @@ using System;
 using System.Windows.Forms;
 using pc07.UI.Common;
 using pc07;
-using pc07.UI.evaluationAPL0405;
 using SMS04AddIn.UI;
 using pcToolsCore;
-using SMS04AddIn.ORMapping.Units.Measurements;
 
 namespace peldeNia
 {

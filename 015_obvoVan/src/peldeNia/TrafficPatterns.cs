@@ -99,7 +99,7 @@ namespace peldeNia
 				string Label = "";
 				if (controller.SelectedLayerset?.FDR?.SYS_FDRUseCategory == pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield) {
 					Label = "Airfield";
-				} else if (controller.SelectedLayerset?.FDR?.SYS_FDRUseCategory == pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway) {
+				} else if (controller.SelectedLayerset?.FDR?.SYS_FDRUseCategory == pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking) {
 					Label = "Roadway";
 				}
 				// The label names the use category; with neither category it reads just " Traffic

@@ -12,6 +12,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ReadOnly Property CategoryNumber As UInt16
         ReadOnly Property CategoryID As Integer
         ReadOnly Property IsSubgrade As Boolean
+        ReadOnly Property HasFrostCode As Boolean
 
         Function AllowLayerTypeChange(layerTypeToChange As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs) As Boolean
 

@@ -76,7 +76,7 @@ Namespace pcToolsCore.StaticLibraryTypes
             Return mIsSubgrade
          End Get
       End Property
-      Protected ReadOnly Property HasFrostCode() As Boolean
+      Protected ReadOnly Property HasFrostCode() As Boolean Implements CymeFenLayerTypeCategory.HasFrostCode
          Get
             Return mHasFrostCode
          End Get

@@ -5,7 +5,6 @@ using System.Windows.Forms;
 using SMS04AddIn.UI;
 using C1.Win.C1Chart;
 using System.Data;
-using SMS04AddIns;
 using SMS04AddIn;
 using System.Drawing;
 using pcToolsCore;

@@ -3,7 +3,6 @@ using System.ComponentModel;
 using System.Windows.Forms;
 
 using pcToolsCore;
-using pcToolsCore.Infrastructure;
 
 namespace obvoVan.TrafficForms
 {
