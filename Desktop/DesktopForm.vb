@@ -30,7 +30,6 @@ Public Class DesktopForm
     Public Sub New()
         Text = "Pavement Engineering Desktop"
         Size = New Size(900, 600)
-        IsMdiContainer = True
         Dim FileMenu As New ToolStripMenuItem("&File") With {.Name = MainMenuItems.File}
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&New database...", Nothing, Sub() NewDatabase(AskName("New database name", ""))) With {.Name = MainMenuItems.FileNew})
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&Open database...", Nothing, Sub() OpenDatabase(AskName("Database name", Preferences.LastOpenDatabase))) With {.Name = MainMenuItems.FileOpen})
@@ -270,8 +269,7 @@ Public Class DesktopForm
         Dim Frm = TryCast(View, Form)
         If Frm Is Nothing Then Exit Sub
         Frm.Name = ViewUniqueID
-        Frm.MdiParent = Me
-        Frm.Show()
+        Frm.Show(Me)
     End Sub
 
     Public ReadOnly Property ViewIsOpen(ViewFullTypeName As String, Optional ActivateViewIfFound As Boolean = True) As Boolean Implements IHostEssentialDesktopAddInOperations.ViewIsOpen
@@ -281,7 +279,7 @@ Public Class DesktopForm
     End Property
 
     Public Function IsThisViewOpen(PrimaryType As String, ByRef MySubType As String, Optional ActivateIfFound As Boolean = True, Optional LimitToThisSubType As String = "") As Boolean Implements SMS04.DW.UI.IDetectAView.IsThisViewOpen
-        Dim Found = MdiChildren.FirstOrDefault(Function(f) f.GetType.FullName = PrimaryType AndAlso (LimitToThisSubType = "" OrElse f.Name = LimitToThisSubType))
+        Dim Found = OwnedForms.FirstOrDefault(Function(f) f.GetType.FullName = PrimaryType AndAlso (LimitToThisSubType = "" OrElse f.Name = LimitToThisSubType))
         If Found Is Nothing Then Return False
         MySubType = Found.Name
         If ActivateIfFound Then Found.Activate()
