@@ -214,7 +214,7 @@ Public Class DesktopForm
 
     ''' <summary>
     ''' UpdateItems.UpdateData: applies the added, changed and deleted rows of the add-in's table to the table of
-    ''' the open database that TableName names, each found by its key (UIDFieldName). The whole table is read,
+    ''' the open database that TableName names, each found by its key (UIDFieldName, else the table's primary key). The whole table is read,
     ''' because a changed row need not be among those that the add-in's sql selects.
     ''' </summary>
     Private Sub UpdateData(Parameters As IList(Of KV), Data As DataSet)
@@ -222,6 +222,7 @@ Public Class DesktopForm
         Dim Table As String = P(UpdateItems.TableName), Key As String = P(UpdateItems.UIDFieldName)
         Dim View = DesktopController.DataManager.UpdatableDatasource("SELECT * FROM [" & Table & "]", Table, "", "")
         Dim Target As DataTable = View.Datasource.Table
+        If Key = "" Then Key = Target.PrimaryKey(0).ColumnName
         Dim Source As DataTable = If(Data.Tables.Contains(Table), Data.Tables(Table), Data.Tables(0))
         For Each Row As DataRow In Source.Rows
             If Row.RowState = DataRowState.Unchanged Then Continue For
@@ -506,6 +507,9 @@ Public Class DesktopForm
         RegisterScreen("ProjectValues", "Project values for evaluation", Function(Value) New obvoVan.ProjectValuesForEvaluation(Value, pc07.Evaluation_Test_Types.APE))
         RegisterScreen("DesignWizard", "Project values for design", Function(Value) New obvoVan.ProjectValuesForDesign)
         RegisterScreen("Import209Data", "Import 2.09 data", Function(Value) New obvoVan.Import209Data)
+        RegisterScreen("RelocatePCData", "Relocate evaluation data between sections", Function(Value) New obvoVan.RelocatePCData)
+        RegisterScreen("VehicleEditor", "Vehicles", Function(Value) New pc07.UI.Common.EditVehiclesForm)
+        RegisterScreen("ACNACRCharts", "ACN/ACR charts", Function(Value) New obvoVan.TrafficForms.ACNACRCharts)
     End Sub
 
     Private Sub RegisterScreen(ActionID As String, Text As String, NewScreen As Func(Of String, Form))

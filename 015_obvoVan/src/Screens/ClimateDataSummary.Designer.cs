@@ -57,6 +57,7 @@ namespace peldeNia
             this.dgvMonthlyTemperatures.Name = "dgvMonthlyTemperatures";
             this.dgvMonthlyTemperatures.RowHeadersVisible = false;
             this.dgvMonthlyTemperatures.CellFormatting += new System.Windows.Forms.DataGridViewCellFormattingEventHandler(this.dgvMonthlyTemperatures_CellFormatting);
+            this.dgvMonthlyTemperatures.DataBindingComplete += new System.Windows.Forms.DataGridViewBindingCompleteEventHandler(this.dgvMonthlyTemperatures_DataBindingComplete);
             //
             // lblDesignAirTemperature
             //

@@ -23,12 +23,20 @@ namespace peldeNia
             _controller = controller;
             _readings = controller.Project.MonthReadingsPIVOTED;
             dgvMonthlyTemperatures.DataSource = _readings;
+            dgvMonthlyTemperatures.ReadOnly = controller.ClimateDataReadOnly;
+            ShowDesignTemperatures();
+        }
+
+        /// <summary>
+        /// Only the row names and the twelve months are shown; the columns are made again
+        /// whenever the grid binds.
+        /// </summary>
+        private void dgvMonthlyTemperatures_DataBindingComplete(object sender, DataGridViewBindingCompleteEventArgs e)
+        {
             foreach (DataGridViewColumn column in dgvMonthlyTemperatures.Columns)
                 column.Visible = column.Name != "RowType" && !column.Name.EndsWith("Diff");
             dgvMonthlyTemperatures.Columns["RowHeader"].HeaderText = _controller.DataContext.UnitsText.Temperature;
             dgvMonthlyTemperatures.Columns["RowHeader"].ReadOnly = true;
-            dgvMonthlyTemperatures.ReadOnly = controller.ClimateDataReadOnly;
-            ShowDesignTemperatures();
         }
 
         private void ShowDesignTemperatures()
