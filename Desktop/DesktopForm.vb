@@ -507,7 +507,11 @@ Public Class DesktopForm
         RegisterScreen("ProjectValues", "Project values for evaluation", Function(Value) New obvoVan.ProjectValuesForEvaluation(Value, pc07.Evaluation_Test_Types.APE))
         RegisterScreen("DesignWizard", "Project values for design", Function(Value) New obvoVan.ProjectValuesForDesign)
         RegisterScreen("Import209Data", "Import 2.09 data", Function(Value) New obvoVan.Import209Data)
+        RegisterScreen("CalcPCI", "On-the-fly PCI", Function(Value) New pc07.UI.Common.CalcPCI)
         RegisterScreen("RelocatePCData", "Relocate evaluation data between sections", Function(Value) New obvoVan.RelocatePCData)
+        RegisterScreen("OpenForm.APE", "APE evaluation", Function(Value) New peldeNia.EvaluationLEEP_APE(pc07.Evaluation_Test_Types.APE))
+        RegisterScreen("OpenForm.LEEP", "LEEP evaluation", Function(Value) New peldeNia.EvaluationLEEP_APE(pc07.Evaluation_Test_Types.LEEP))
+        RegisterScreen("OpenForm.ACNACR", "ACN/ACR charts", Function(Value) New obvoVan.TrafficForms.ACNACRCharts())
         RegisterScreen("VehicleEditor", "Vehicles", Function(Value) New pc07.UI.Common.EditVehiclesForm)
         RegisterScreen("ACNACRCharts", "ACN/ACR charts", Function(Value) New obvoVan.TrafficForms.ACNACRCharts)
     End Sub

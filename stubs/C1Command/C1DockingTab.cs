@@ -11,6 +11,16 @@ namespace C1.Win.C1Command
     {
         void ISupportInitialize.BeginInit() { }
         void ISupportInitialize.EndInit() { }
+
+        // Mono's ErrorProvider puts its icon into the parent of the control it marks; a tab control holds pages only.
+        protected override Control.ControlCollection CreateControlsInstance() => new Pages(this);
+
+        private sealed class Pages : TabControl.ControlCollection
+        {
+            internal Pages(C1DockingTab owner) : base(owner) { }
+            public override void Add(Control value) { if (value is TabPage) base.Add(value); }
+            public override void SetChildIndex(Control child, int newIndex) { if (Contains(child)) base.SetChildIndex(child, newIndex); }
+        }
     }
 
     public class C1DockingTabPage : TabPage
