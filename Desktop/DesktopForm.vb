@@ -34,6 +34,9 @@ Public Class DesktopForm
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&New database...", Nothing, Sub() NewDatabase(AskName("New database name", ""))) With {.Name = MainMenuItems.FileNew})
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&Open database...", Nothing, Sub() OpenDatabase(AskName("Database name", Preferences.LastOpenDatabase))) With {.Name = MainMenuItems.FileOpen})
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&Connect...", Nothing, Sub() Connect(AskName("SQL Server connection string", ServerConnectString()))) With {.Name = MainMenuItems.Connect})
+        Dim MetricUnits As New ToolStripMenuItem("&Metric units", Nothing, Sub() SetUnitSystem(If(CurrentUnitSystem = "English", "Metric", "English"))) With {.Name = "MetricUnits"}
+        FileMenu.DropDownItems.Add(MetricUnits)
+        AddHandler FileMenu.DropDownOpening, Sub() MetricUnits.Checked = CurrentUnitSystem <> "English"
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("New database from .e70 file...", Nothing, Sub() RequestApplicationAction(IHostDesktopAddIns.pmtActions.FileNewE70Import)))
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("Export to .e70 file...", Nothing, Sub() RequestApplicationAction(IHostDesktopAddIns.pmtActions.E70Export)))
         FileMenu.DropDownItems.Add(New ToolStripSeparator)
@@ -205,11 +208,33 @@ Public Class DesktopForm
                 DesktopController.DataManager.CurrentSelection("Section") = InputParameters(0).Value
             Case UpdateItems.UpdateData
                 UpdateData(InputParameters, DatasetData)
+            Case "SelectItems"
+                SelectSections(DatasetData.Tables(0))
             Case Else
                 For Each AddIn As IAmAnAddin In mAddIns
                     AddIn.PerformAction(WhichOne, InputParameters, outputParameters, DatasetData)
                 Next
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' SelectItems: the user checks sections (Network::Branch::Section) in a list; their unique IDs replace the rows
+    ''' of the add-in's table, which stays empty when the list is closed without OK.
+    ''' </summary>
+    Private Sub SelectSections(UIDs As DataTable)
+        Dim Sections As DataTable = DesktopController.DataManager.OpenDataset("SELECT [UID_SUniqueID], [PID] FROM [PIDs] ORDER BY [PID]", "", "").Tables(0)
+        Dim List As New CheckedListBox With {.Dock = DockStyle.Fill, .CheckOnClick = True}
+        List.Items.AddRange(Sections.Rows.Cast(Of DataRow).Select(Function(r) r("PID")).ToArray)
+        Using Picker As New Form With {.Text = "Select sections", .Name = "SelectItems", .AcceptButton = New Button With {.Text = "OK", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}}
+            Picker.Controls.AddRange({List, CType(Picker.AcceptButton, Button)})
+            Dim Picked As Boolean = Picker.ShowDialog(Me) = DialogResult.OK
+            UIDs.Rows.Clear()
+            If Picked Then
+                For Each i As Integer In List.CheckedIndices
+                    UIDs.Rows.Add(Sections.Rows(i)("UID_SUniqueID"))
+                Next
+            End If
+        End Using
     End Sub
 
     ''' <summary>
@@ -364,11 +389,18 @@ Public Class DesktopForm
 #End Region
 
 #Region "Facts about the desktop"
+    ''' <summary>The unit system that the preferences name (File › Metric units): English unless it is Metric.</summary>
     Public ReadOnly Property CurrentUnitSystem As String Implements IHostDesktopAddIns.CurrentUnitSystem
         Get
-            Return "English"
+            Return If(Preferences("UnitSystem") = "Metric", "Metric", "English")
         End Get
     End Property
+
+    ''' <summary>Keeps the unit system in the preferences and tells the add-ins (UnitSystemChange).</summary>
+    Public Sub SetUnitSystem(Name As String)
+        Preferences("UnitSystem") = Name
+        RaiseEvent UnitSystemChange(Name)
+    End Sub
 
     Public ReadOnly Property Is64BitMode As Boolean Implements IHostEssentialDesktopAddInOperations.Is64BitMode
         Get
@@ -513,7 +545,25 @@ Public Class DesktopForm
         RegisterScreen("OpenForm.LEEP", "LEEP evaluation", Function(Value) New peldeNia.EvaluationLEEP_APE(pc07.Evaluation_Test_Types.LEEP))
         RegisterScreen("OpenForm.ACNACR", "ACN/ACR charts", Function(Value) New obvoVan.TrafficForms.ACNACRCharts())
         RegisterScreen("VehicleEditor", "Vehicles", Function(Value) New pc07.UI.Common.EditVehiclesForm)
-        RegisterScreen("ACNACRCharts", "ACN/ACR charts", Function(Value) New obvoVan.TrafficForms.ACNACRCharts)
+        RegisterScreen("OpenForm.Reports", "Evaluation reports", Function(Value) New obvoVan.Reports(Value))
+        RegisterApplicationAction("ImportVehicles", Sub(File) ImportVehicles(If(File <> "", File, AskFile("Import vehicles", False, "Vehicle Export File (*.vehicles)|*.vehicles"))))
+        mAddInsMenu.DropDownItems.Add(New ToolStripMenuItem("Import vehicles...", Nothing, Sub() RequestApplicationAction("ImportVehicles")) With {.Name = "ImportVehicles"})
+    End Sub
+
+    ''' <summary>
+    ''' Adds the custom vehicles of a file that the vehicle editor exported to the add-in's vehicles; those
+    ''' it holds already are skipped.
+    ''' </summary>
+    Public Sub ImportVehicles(FileName As String)
+        If FileName = "" Then Exit Sub
+        Dim AddIn = CType(GetAddInPointerByFullTypeName(GetType(pc07.DS.pcAddIn).FullName), pc07.DS.pcAddIn)
+        Dim Vehicles As DataSet = AddIn.ReadCustomVehicles(FileName), Imported, Skipped As Integer
+        If Vehicles Is Nothing Then
+            mStatusText.Text = "Not a vehicles file: " & FileName
+        Else
+            AddIn.ImportUserVehicles(Vehicles, Imported, Skipped)
+            mStatusText.Text = String.Format("{0} vehicles imported, {1} skipped", Imported, Skipped)
+        End If
     End Sub
 
     Private Sub RegisterScreen(ActionID As String, Text As String, NewScreen As Func(Of String, Form))
@@ -540,10 +590,10 @@ Public Class DesktopForm
         mLoaded.FileOpened(True)
     End Sub
 
-    Private Function AskFile(Caption As String, Save As Boolean) As String
+    Private Function AskFile(Caption As String, Save As Boolean, Optional Filter As String = "Exchange files (*.e70)|*.e70") As String
         Using Dlg As FileDialog = If(Save, CType(New SaveFileDialog, FileDialog), New OpenFileDialog)
             Dlg.Title = Caption
-            Dlg.Filter = "Exchange files (*.e70)|*.e70"
+            Dlg.Filter = Filter
             Return If(Dlg.ShowDialog(Me) = DialogResult.OK, Dlg.FileName, "")
         End Using
     End Function

@@ -35,8 +35,11 @@ Public Class GridLayouts
     End Sub
 
     Public Sub WriteUserData() Implements ICollectGridLayouts.WriteUserData
-        ' Before ReadUserData there is no file to write to, so the layouts stay in memory.
-        If mFilePath <> "" Then mData.WriteXml(mFilePath)
+        ' Before ReadUserData there is no file to write to, so the layouts stay in memory. The data folder
+        ' need not exist yet for a new user.
+        If mFilePath = "" Then Exit Sub
+        Directory.CreateDirectory(Path.GetDirectoryName(mFilePath))
+        mData.WriteXml(mFilePath)
     End Sub
 
     Private Function LayoutRows(Table As String, ToolName As String, TableName As String) As List(Of DataRow)

@@ -123,6 +123,9 @@ Public MustInherit Class BindingBase
                 ' Blink interval in milliseconds.
                 .BlinkRate = 200
             End With
+            ' Mono puts the error icon into the control's parent as a child control: in a table it takes a
+            ' column of its own on the right, not a row that squeezes the rows the designer laid out.
+            If TypeOf ctl.Parent Is TableLayoutPanel Then CType(ctl.Parent, TableLayoutPanel).GrowStyle = TableLayoutPanelGrowStyle.AddColumns
         End If
 
 		mToolTipText = TooltipText

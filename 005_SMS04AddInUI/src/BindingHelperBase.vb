@@ -343,8 +343,9 @@ Public MustInherit Class BindingHelperBase(Of ControllerType As FormControllerBa
 
 	Private Sub Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mctl.Click
 		' RespondToClick lets subclasses suppress OnClick. The busy cursor covers only the
-		' override.
-		If RespondToClick Then
+		' override. Mono raises a form's Closed inside Close(), so a click that closed the form
+		' may reach a binding already shut down (no control): that one does nothing.
+		If RespondToClick AndAlso mctl IsNot Nothing Then
 			Try
 				Using controller.BusyMouse(Me.ctl.FindForm, False)
 					OnClick(sender, e)

@@ -54,7 +54,7 @@ Public Class CalcPCIEvaluation
     ''' </summary>
     Public Overrides ReadOnly Property HasChanges As Boolean
         Get
-            If mData IsNot Nothing AndAlso mData.HasChanges Then
+            If mData IsNot Nothing AndAlso mData.HasChanges AndAlso RowState <> DataRowState.Deleted Then
                 mData.AcceptChanges()
                 Using Writer As New IO.StringWriter
                     mData.WriteXml(Writer, XmlWriteMode.WriteSchema)

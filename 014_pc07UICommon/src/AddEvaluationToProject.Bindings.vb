@@ -175,6 +175,10 @@ Friend Class AddEvaluationToProjectGridHelper
         Public Sub New(ByVal item As SMS04.ApplicationAddIns.ListItem)
             Me.Item = item
         End Sub
+        ' Mono's combo cells list the items by their text, not by DisplayMember.
+        Public Overrides Function ToString() As String
+            Return Name
+        End Function
     End Class
 
     ''' <summary>
@@ -339,6 +343,13 @@ Friend Class AddEvaluationToProjectGridHelper
     End Sub
 
     Protected Overrides Sub OnCellValueChanged(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
+        ' Mono's combo cells keep the text chosen, not its item's ValueMember: the cell takes the item of that name.
+        Dim Column = TryCast(Ctl.Columns(e.ColumnIndex), Windows.Forms.DataGridViewComboBoxColumn)
+        Dim Cell = If(e.RowIndex < 0, Nothing, Ctl.Rows(e.RowIndex).Cells(e.ColumnIndex))
+        If Column IsNot Nothing AndAlso TypeOf Cell?.Value Is String Then
+            Cell.Value = Column.Items.Cast(Of ListItemWrapper).FirstOrDefault(Function(w) w.Name = CStr(Cell.Value))?.Item
+            Exit Sub
+        End If
         MyBase.OnCellValueChanged(sender, e)
         Me.NotifyInterestedParties()
     End Sub

@@ -64,6 +64,7 @@ Public Class AddEvaluationToProject
             newFDR.SYS_FDRAPESelected = selectAPE
             ' LEEP is never selected for an unsurfaced section, even when the caller asks for it.
             newFDR.SYS_FDRLEEPSelected = selectLEEP AndAlso adhocFDR.SurfaceCategory <> pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory
+            newFDR.SaveChanges()
 
             If addEvaluationForNewFDR Then
                 ' The evaluation is added only after the frost, frequency and selection flags are

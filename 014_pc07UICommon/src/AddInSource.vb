@@ -11,12 +11,13 @@ Namespace Global.pc07.DS
         End Sub
 
         ''' <summary>
-        ''' Sets AddIn to the add-in that the open desktop window holds, unless AddIn is set already and Reload
-        ''' is False. AddIn stays Nothing when no desktop window is open or it has not loaded the add-in.
+        ''' Sets AddIn to the add-in that the open desktop window holds (the last opened, if several are), unless
+        ''' AddIn is set already and Reload is False. AddIn stays Nothing when no desktop window is open or it has
+        ''' not loaded the add-in.
         ''' </summary>
         Public Shared Sub LoadAddIn(ByRef AddIn As pcAddIn, Reload As Boolean)
             If AddIn IsNot Nothing AndAlso Not Reload Then Exit Sub
-            For Each Window As Form In Application.OpenForms
+            For Each Window As Form In Application.OpenForms.Cast(Of Form).Reverse
                 Dim Host As IHostEssentialDesktopAddInOperations = TryCast(Window, IHostEssentialDesktopAddInOperations)
                 If Host IsNot Nothing Then
                     AddIn = TryCast(Host.GetAddInPointerByFullTypeName(GetType(pcAddIn).FullName), pcAddIn)

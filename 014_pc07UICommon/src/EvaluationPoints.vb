@@ -33,7 +33,14 @@ Friend Class EvaluationPoints
 
     End Sub
 
+    Private mRebinding As Boolean
+
+    ''' <summary>
+    ''' Mono's grid focuses its cell editor while it binds, which validates the focused load text box
+    ''' again and would bind the grid anew in the middle of this binding; that second binding is skipped.
+    ''' </summary>
     Private Sub RebindToData()
+        If mRebinding Then Exit Sub
         Dim Points = New BindingList(Of IAmAnEvaluationPoint)
         If controller.SelectedVehicle Is Nothing Then ctl.DataSource = Points : Exit Sub
         ' Sort key is X*1000+Y, descending. (2,5) gives 2005 and comes before (1,900) at 1900. But
@@ -42,7 +49,12 @@ Friend Class EvaluationPoints
         For Each aPoint In controller.SelectedVehicle.EvaluationPointList.OrderByDescending(Function(ep) ep.uX * 1000.0 + ep.uY)
             Points.Add(aPoint)
         Next
-        ctl.DataSource = Points
+        mRebinding = True
+        Try
+            ctl.DataSource = Points
+        Finally
+            mRebinding = False
+        End Try
     End Sub
 
     Private Sub UpdateHeaderUnits()

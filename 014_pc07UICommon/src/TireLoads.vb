@@ -214,7 +214,7 @@ Friend Class TireLoads
                                 ' Mirroring runs during validation, before the edited cell
                                 ' commits. A value that cannot be converted to the column type
                                 ' leaves the mirror unchanged.
-                                prop.SetValue(mirrorTire, Convert.ChangeType(newValue, valueType))
+                                prop.SetValue(mirrorTire, Convert.ChangeType(newValue, If(valueType, prop.PropertyType)))
                                 ctl.Refresh()
                             Catch ex As Exception
                             End Try

@@ -9,6 +9,8 @@
 //       <Field Name="Images" Subreport="ISM Report-Images"/>
 //     </Report>
 //   </Reports>
+// The same, as elements (<C1FlexReportDefinitions><Report><Name>…</Name><Parameters><ReportParameter>…, <DataSources>,
+// <Fields><TextField>/<SubreportField>), as .flxr files write them, is read too.
 // A report takes its parameter values and its data (a table handed in as Recordset, or a DataSet .xml file named by
 // ConnectionString) and renders as plain text: its name, parameters, field texts, data rows and subreports.
 using System;
@@ -64,8 +66,14 @@ namespace C1.Win.FlexReport
 
         private static XElement Find(XElement all, string name)
         {
-            return all.Name == "Report" && (string)all.Attribute("Name") == name ? all
-                : all.Elements("Report").FirstOrDefault(r => (string)r.Attribute("Name") == name);
+            return all.Name == "Report" && Value(all, "Name") == name ? all
+                : all.Elements("Report").FirstOrDefault(r => Value(r, "Name") == name);
+        }
+
+        /// <summary>An attribute of the definition, or the child element of that name.</summary>
+        private static string Value(XElement e, string name)
+        {
+            return (string)e.Attribute(name) ?? (string)e.Element(name);
         }
 
         private void EnsureLoaded()
@@ -78,20 +86,20 @@ namespace C1.Win.FlexReport
         private void Apply(XElement all, XElement report)
         {
             _definition = report;
-            _parameters = report.Elements("Parameter").Select(p => new ReportParameter((string)p.Attribute("Name"))).ToList();
-            _dataSources = report.Elements("DataSource").Select(d => new DataSource((string)d.Attribute("Name"), (string)d.Attribute("RecordSource"))).ToList();
+            _parameters = report.Elements("Parameter").Concat(report.Elements("Parameters").Elements()).Select(p => new ReportParameter(Value(p, "Name"))).ToList();
+            _dataSources = report.Elements("DataSource").Concat(report.Elements("DataSources").Elements()).Select(d => new DataSource(Value(d, "Name"), Value(d, "RecordSource"))).ToList();
             if (_dataSources.Count == 0) _dataSources.Add(new DataSource("Main", null));
-            _fields = report.Elements("Field").Select(f =>
+            _fields = report.Elements("Field").Concat(report.Elements("Fields").Elements()).Select(f =>
             {
-                string sub = (string)f.Attribute("Subreport");
-                if (sub == null) return (object)new TextField((string)f.Attribute("Name"), (string)f.Attribute("Text"));
+                string sub = Value(f, "Subreport");
+                if (sub == null) return (object)new TextField(Value(f, "Name"), Value(f, "Text"));
                 var subreport = new C1FlexReport();
                 XElement subDefinition = Find(all, sub);
                 if (subDefinition == null) throw new InvalidDataException("The definition holds no subreport named '" + sub + "'.");
                 subreport._reportDefinition = _reportDefinition;
                 subreport._reportName = sub;
                 subreport.Apply(all, subDefinition);
-                return new SubreportField((string)f.Attribute("Name"), subreport);
+                return new SubreportField(Value(f, "Name"), subreport);
             }).ToList();
         }
 

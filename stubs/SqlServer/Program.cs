@@ -254,6 +254,8 @@ namespace SqlServerStandIn
                 t.Done(doneToken, 1, 0, 0);
                 return;
             }
+            // sys.databases: the database files of the data folder, by name
+            statement = Regex.Replace(statement, @"\bsys\.databases\b", m => "(" + string.Join(" UNION ALL ", Directory.GetFiles(folder, "*.db").Select(f => "SELECT '" + Path.GetFileNameWithoutExtension(f).Replace("'", "''") + "' AS name")) + ")", RegexOptions.IgnoreCase);
             bool query = verb == "SELECT" || verb == "WITH";
             if (fmtOnly && !query) return;
             using var cmd = db.CreateCommand();
@@ -484,7 +486,8 @@ namespace SqlServerStandIn
             Byte(0x81).UShort(columns.Count);
             foreach (var c in columns)
             {
-                Int(0).UShort((c.Nullable ? 1 : 0) | (c.Identity ? 0x10 : 0x08)); // user type, flags (0x08: updatable)
+                // user type, flags (0x08: updatable); Mono's SqlClient reads the fixed-size N types only when flagged nullable
+                Int(0).UShort((c.Nullable || c.Kind != 's' && c.Kind != 'x' ? 1 : 0) | (c.Identity ? 0x10 : 0x08));
                 switch (c.Kind)
                 {
                     case 'i': Byte(0x26).Byte(c.Size); break;

@@ -12,7 +12,7 @@ Imports KV = System.Collections.Generic.KeyValuePair(Of String, String)
 Public Class AddInTests
     Private Shared ReadOnly AddInFolder As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "bin", "addins"))
 
-    Private Shared Function NewAddIn(ByRef Desk As Desktop.DesktopForm) As pcAddIn
+    Friend Shared Function NewAddIn(ByRef Desk As Desktop.DesktopForm) As pcAddIn
         ForgetSharedData()
         Desk = New Desktop.DesktopForm
         DesktopController.Start("AddInTests", Desk)
@@ -27,12 +27,12 @@ Public Class AddInTests
     End Function
 
     ''' <summary>The first column of what a query gives on the open database.</summary>
-    Private Shared Function Column(SQL As String) As IEnumerable(Of String)
+    Friend Shared Function Column(SQL As String) As IEnumerable(Of String)
         Return DesktopController.DataManager.OpenDataset(SQL, "", "").Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString).ToList
     End Function
 
     ''' <summary>A host section, AIR::RW1::01, with a latest PCI of 70.</summary>
-    Private Shared Function NewSection(Desk As Desktop.DesktopForm) As String
+    Friend Shared Function NewSection(Desk As Desktop.DesktopForm) As String
         Dim Result As IList(Of KV) = Nothing
         Desk.PerformAction(PerformActionNames.CreateNewNetwork, New List(Of KV) From {New KV("NetworkID", "AIR")}, Result)
         Desk.PerformAction(PerformActionNames.CreateNewBranch, New List(Of KV) From {New KV("UID_NUniqueID", Result(0).Value), New KV("BranchID", "RW1")}, Result)

@@ -157,6 +157,9 @@ Namespace DS
         ' SectionSelectionData all look for it.
         NewFDR.UID_LocationUniqueID = "UNASSIGNED"
         DirectCast(NewFDR, ISaveChanges).SaveChanges()
+        UnAssigned_FDRUniqueID = NewFDR.UniqueID
+      Else
+        UnAssigned_FDRUniqueID = DS.Tables(0).Rows(0)("UID_FDRUniqueID").ToString
       End If
     End Sub
 

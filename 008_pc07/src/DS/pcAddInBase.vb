@@ -34,6 +34,8 @@ Public Class pcAddInBase
             ' logging was set as early to be the handler for static library errors.
             WelleRia.Logging.Logger = pcErrors.Instance
         End If
+        ' The calculations' log (pcErrors) writes to the error log of the add-in loaded last.
+        pcErrors.SetAddIn(Me)
 
     End Sub
 

@@ -1734,8 +1734,9 @@ Namespace ORMappingLight
                 ' UID and pattern map.
                 Dim copier = New EvaluationsCopier(_UserProfile, CType(destination, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID, Me.mUpdateEvaluationSettings, Me.mDataAdapter, Me.mPatternUIDs)
                 ' The copy takes the source's location name in place of the generated "- Copy"
-                ' name. This is assigned after SaveChanges has already run for the record.
+                ' name, and is saved again with it.
                 destination.LocationName = source.LocationName
+                CType(destination, SMS04AddIn.ORMapping.ISaveChanges).SaveChanges()
                 If mCopyAPE Then
                     copier.CopyCollection(FilterSource(mSourceProject.APE_Leep.APEEvaluations, CType(source, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID), mDestinationProject.APE_Leep.APEEvaluationsCollection)
                 End If

@@ -476,9 +476,14 @@ Namespace ORMappingLight
         End Property
 
         Private Sub FixInvalidBedrockModulusValue()
+            ' The Modulus read below comes back here: the inner call leaves the value as it is.
+            Static Fixing As Boolean
+            If Fixing Then Exit Sub
+            Fixing = True
             If LayerTypeID = LayerTypes.TypeIDs.Bedrock And Modulus <= 0.0 Then
                 Modulus = Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, 1000.0 * 1000.0)
             End If
+            Fixing = False
 
         End Sub
 

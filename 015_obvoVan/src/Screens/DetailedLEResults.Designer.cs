@@ -107,7 +107,7 @@ namespace obvoVan
             //
             // grpMethod
             //
-            this.grpMethod.AutoSize = true;
+            this.grpMethod.Size = new System.Drawing.Size(300, 45);
             this.grpMethod.Controls.Add(this.flpMethod);
             this.grpMethod.Name = "grpMethod";
             this.grpMethod.Text = "Layered elastic method";

@@ -144,6 +144,7 @@ namespace obvoVan
             this.flpClimateAndSettings.Name = "flpClimateAndSettings";
             this.flpClimateAndSettings.Size = new System.Drawing.Size(915, 383);
             this.flpClimateAndSettings.TabIndex = 18;
+            this.flpClimateAndSettings.WrapContents = false;
             // 
             // grpClimate
             // 
@@ -163,7 +164,6 @@ namespace obvoVan
             this.flpFrostItems.Controls.Add(this.grpTemperatureSettings);
             this.flpFrostItems.Controls.Add(this.chkEvidenceOfFrost);
             this.flpFrostItems.Controls.Add(this.grpFrostWorkflow);
-            this.flpFrostItems.Dock = System.Windows.Forms.DockStyle.Fill;
             this.flpFrostItems.FlowDirection = System.Windows.Forms.FlowDirection.TopDown;
             this.flpFrostItems.Location = new System.Drawing.Point(3, 16);
             this.flpFrostItems.Name = "flpFrostItems";
@@ -198,7 +198,6 @@ namespace obvoVan
             this.tlpFrostStations.Controls.Add(this.frostDetailButton, 1, 2);
             this.tlpFrostStations.Controls.Add(this.bClimateData, 2, 2);
             this.tlpFrostStations.Controls.Add(this.cmdStationFromMap, 3, 2);
-            this.tlpFrostStations.Dock = System.Windows.Forms.DockStyle.Fill;
             this.tlpFrostStations.Location = new System.Drawing.Point(3, 16);
             this.tlpFrostStations.Name = "tlpFrostStations";
             this.tlpFrostStations.RowCount = 3;
@@ -328,7 +327,6 @@ namespace obvoVan
             this.flpThawSeason.Controls.Add(this.lblThawSeason2);
             this.flpThawSeason.Controls.Add(this.cboThawTo);
             this.flpThawSeason.Controls.Add(this.cmdResetFreezingSeason);
-            this.flpThawSeason.Dock = System.Windows.Forms.DockStyle.Fill;
             this.flpThawSeason.Location = new System.Drawing.Point(3, 16);
             this.flpThawSeason.Name = "flpThawSeason";
             this.flpThawSeason.Size = new System.Drawing.Size(332, 32);
@@ -511,7 +509,6 @@ namespace obvoVan
             this.tlpAnalysisApe.Controls.Add(this.chkUseAlpha, 2, 0);
             this.tlpAnalysisApe.Controls.Add(this.cboRigidCriteria, 1, 0);
             this.tlpAnalysisApe.Controls.Add(this.label8, 0, 0);
-            this.tlpAnalysisApe.Dock = System.Windows.Forms.DockStyle.Fill;
             this.tlpAnalysisApe.Location = new System.Drawing.Point(3, 16);
             this.tlpAnalysisApe.Name = "tlpAnalysisApe";
             this.tlpAnalysisApe.RowCount = 1;
@@ -624,7 +621,6 @@ namespace obvoVan
             this.tlpRigidFailure.ColumnStyles.Add(new System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100F));
             this.tlpRigidFailure.Controls.Add(this.cboRigidFailureSCI, 1, 0);
             this.tlpRigidFailure.Controls.Add(this.lblRigidFailureSCI, 0, 0);
-            this.tlpRigidFailure.Dock = System.Windows.Forms.DockStyle.Fill;
             this.tlpRigidFailure.Location = new System.Drawing.Point(3, 16);
             this.tlpRigidFailure.Name = "tlpRigidFailure";
             this.tlpRigidFailure.RowCount = 1;

@@ -213,6 +213,14 @@ CREATE TABLE [Branch Use] (
     [UID_UseUPUniqueID] NVARCHAR(255)
 );
 
+-- The surface types and branch uses that the code names (LayerTypes' IDs and descriptions, the use IDs it
+-- tests), in the categories it reads: the choices for ad-hoc sections and a section's properties.
+INSERT INTO [Surface Type] ([UID_SurfaceUniqueID], [Surface], [DESCRIBE], [Surface Category]) VALUES
+    ('AC', 'AC', 'Asphalt Concrete', 'Flexible'), ('PCC', 'PCC', 'Portland Cement Concrete', 'Rigid'), ('UNS', 'UNS', 'Unsurfaced', 'Unsurfaced');
+INSERT INTO [Branch Use] ([UID_USEUniqueID], [Use], [UID_UseUCUniqueID]) VALUES
+    ('RUNWAY', 'RUNWAY', 'Airfield'), ('TAXIWAY', 'TAXIWAY', 'Airfield'), ('APRON', 'APRON', 'Airfield'),
+    ('ROADWAY', 'ROADWAY', 'Roadway/Parking'), ('PARKING', 'PARKING', 'Roadway/Parking');
+
 CREATE TABLE [Extrapolated Distress] (
     [Distress] INT,
     [Severity] NVARCHAR(MAX),
@@ -597,6 +605,7 @@ CREATE TABLE [Evaluation_LayerSet] (
     [LoadTransfer] FLOAT,
     [WeightedPCCFlexStrength] FLOAT,
     [UseDrainage] BIT,
+    [SCIOverlay] FLOAT,
     [Cr] FLOAT,
     [Cb] FLOAT,
     [SCIEvaluation] FLOAT

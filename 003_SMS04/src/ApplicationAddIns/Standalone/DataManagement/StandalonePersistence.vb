@@ -152,6 +152,27 @@ Public Class StandalonePersistence
     End Property
 
 
+    ''' <summary>
+    ''' The databases on the SQL Server of the open database, each by its name, which is also its unique ID.
+    ''' </summary>
+    Public Overrides Function AvailableInventoryDatasets() As ListItemMembers
+        Dim Result As New ListItemMembers
+        For Each Row As DataRow In mDB.OpenDataset("SELECT name FROM sys.databases WHERE name NOT IN ('master', 'tempdb', 'model', 'msdb') ORDER BY name", "", "").Tables(0).Rows
+            Result.Add(Row(0).ToString, Row(0).ToString)
+        Next
+        Return Result
+    End Function
+
+    Public Overrides Function CurrentInventoryUID() As String
+        Return New SqlClient.SqlConnectionStringBuilder(ConnectionString).InitialCatalog
+    End Function
+
+    Protected Overrides ReadOnly Property CurrentUserVisibleDatasetName As String
+        Get
+            Return CurrentInventoryUID()
+        End Get
+    End Property
+
 #Region "these use fixed schema"
 
     ''' <summary>
