@@ -435,17 +435,19 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
     ''' without its key gets a new one.
     ''' </summary>
     Private Sub PostDataToMainFile(ByVal ApplicationUniqueID As String, ByVal DatabaseName As String, ByVal srcTableName As String, ByVal SYS_srcUIDFieldName As String, ByVal Data As DataTable) Implements IHelpProcessImportData.PostDataToMainFile
-        Dim SQL As String = "SELECT * FROM [" & srcTableName & "] WHERE 1 = 0"
+        Dim SQL As String = "SELECT * FROM [" & srcTableName & "]"
         Dim DS As DataSet = mDB.OpenDataset(SQL)
         For Each Source As DataRow In Data.Rows
-            Dim Row As DataRow = DS.Tables(0).NewRow
+            ' A row whose key the table holds already (such as a row that every new database starts with) is updated.
+            Dim Row As DataRow = If(Data.Columns.Contains(SYS_srcUIDFieldName), DS.Tables(0).Rows.Cast(Of DataRow).FirstOrDefault(Function(r) r(SYS_srcUIDFieldName).ToString = Source(SYS_srcUIDFieldName).ToString), Nothing)
+            If Row Is Nothing Then Row = DS.Tables(0).NewRow
             For Each Column As DataColumn In Data.Columns
                 If DS.Tables(0).Columns.Contains(Column.ColumnName) Then Row(Column.ColumnName) = Source(Column)
             Next
             For Each Key As DataColumn In DS.Tables(0).PrimaryKey
                 If Row.IsNull(Key) Then Row(Key) = Guid.NewGuid.ToString("N")
             Next
-            DS.Tables(0).Rows.Add(Row)
+            If Row.RowState = DataRowState.Detached Then DS.Tables(0).Rows.Add(Row)
         Next
         mDB.Update(SQL, DS)
     End Sub
