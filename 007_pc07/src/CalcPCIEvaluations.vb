@@ -10,6 +10,9 @@ Public Class CalcPCIEvaluations
 
     Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, Evaluation_Test_Types.CalcPCI, "")
+        ' The project keeps one child collection for each table, the first of its kind of evaluations that was opened:
+        ' kept under a name of its own as well, these are saved with the project whichever was first.
+        CType(Owner, IHaveChildCollections).AddChildCollection("Evaluation." & Evaluation_Test_Types.CalcPCI.ToString, Me)
     End Sub
 End Class
 

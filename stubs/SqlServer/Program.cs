@@ -255,7 +255,7 @@ namespace SqlServerStandIn
                 return;
             }
             // sys.databases: the database files of the data folder, by name
-            statement = Regex.Replace(statement, @"\bsys\.databases\b", m => "(" + string.Join(" UNION ALL ", Directory.GetFiles(folder, "*.db").Select(f => "SELECT '" + Path.GetFileNameWithoutExtension(f).Replace("'", "''") + "' AS name")) + ")", RegexOptions.IgnoreCase);
+            statement = Regex.Replace(statement, @"\bsys\.databases\b", m => "(SELECT column1 AS name FROM (VALUES " + string.Join(", ", Directory.GetFiles(folder, "*.db").Select(f => "('" + Path.GetFileNameWithoutExtension(f).Replace("'", "''") + "')")) + "))", RegexOptions.IgnoreCase);
             bool query = verb == "SELECT" || verb == "WITH";
             if (fmtOnly && !query) return;
             using var cmd = db.CreateCommand();

@@ -2826,7 +2826,6 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
             Dim oldValue = BooleanValue("SYS_Dirty", "SYS_Dirty")
             BooleanValue("SYS_Dirty", "SYS_Dirty") = value
-            If value AndAlso Not oldValue Then Console.WriteLine("DIRTY " & Environment.StackTrace)
             ' The hook receives the old and new values even when they are equal.
             OnSYS_DirtyChange(oldValue, value)
         End Set
