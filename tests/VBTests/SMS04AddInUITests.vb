@@ -47,7 +47,7 @@ Public Class SMS04AddInUITests
     Private Shared Function WhenShown(Of T As Form)(Act As Action(Of T), Optional Other As Form = Nothing) As Timer
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
-                                Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso x IsNot Other)
+                                Dim f = Application.OpenForms.OfType(Of T).FirstOrDefault(Function(x) x.Visible AndAlso x.Modal AndAlso x IsNot Other)
                                 If f IsNot Nothing Then
                                     tm.Stop()
                                     Act(f)
