@@ -31,14 +31,14 @@ Public Class DesktopForm
         Text = "Pavement Engineering Desktop"
         Size = New Size(900, 600)
         Dim FileMenu As New ToolStripMenuItem("&File") With {.Name = MainMenuItems.File}
-        FileMenu.DropDownItems.Add(New ToolStripMenuItem("&New database...", Nothing, Sub() NewDatabase(AskName("New database name", ""))) With {.Name = MainMenuItems.FileNew})
-        FileMenu.DropDownItems.Add(New ToolStripMenuItem("&Open database...", Nothing, Sub() OpenDatabase(AskName("Database name", Preferences.LastOpenDatabase))) With {.Name = MainMenuItems.FileOpen})
+        FileMenu.DropDownItems.Add(New ToolStripMenuItem("&New database...", Nothing, Sub() Attempt(Sub() NewDatabase(AskName("New database name", "")))) With {.Name = MainMenuItems.FileNew})
+        FileMenu.DropDownItems.Add(New ToolStripMenuItem("&Open database...", Nothing, Sub() Attempt(Sub() OpenDatabase(AskName("Database name", Preferences.LastOpenDatabase)))) With {.Name = MainMenuItems.FileOpen})
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&Connect...", Nothing, Sub() Connect(AskName("SQL Server connection string", ServerConnectString()))) With {.Name = MainMenuItems.Connect})
         Dim MetricUnits As New ToolStripMenuItem("&Metric units", Nothing, Sub() SetUnitSystem(If(CurrentUnitSystem = "English", "Metric", "English"))) With {.Name = "MetricUnits"}
         FileMenu.DropDownItems.Add(MetricUnits)
         AddHandler FileMenu.DropDownOpening, Sub() MetricUnits.Checked = CurrentUnitSystem <> "English"
-        FileMenu.DropDownItems.Add(New ToolStripMenuItem("New database from .e70 file...", Nothing, Sub() RequestApplicationAction(IHostDesktopAddIns.pmtActions.FileNewE70Import)))
-        FileMenu.DropDownItems.Add(New ToolStripMenuItem("Export to .e70 file...", Nothing, Sub() RequestApplicationAction(IHostDesktopAddIns.pmtActions.E70Export)))
+        FileMenu.DropDownItems.Add(New ToolStripMenuItem("New database from .e70 file...", Nothing, Sub() Attempt(Sub() RequestApplicationAction(IHostDesktopAddIns.pmtActions.FileNewE70Import))))
+        FileMenu.DropDownItems.Add(New ToolStripMenuItem("Export to .e70 file...", Nothing, Sub() Attempt(Sub() RequestApplicationAction(IHostDesktopAddIns.pmtActions.E70Export))))
         FileMenu.DropDownItems.Add(New ToolStripSeparator)
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("E&xit", Nothing, Sub() Close()) With {.Name = "Exit"})
         mMenu.Items.AddRange(New ToolStripItem() {FileMenu, mAddInsMenu})
@@ -83,11 +83,24 @@ Public Class DesktopForm
     Public Sub OpenDatabase(Name As String)
         If Name = "" Then Exit Sub
         Dim Builder As New System.Data.SqlClient.SqlConnectionStringBuilder(ServerConnectString()) With {.InitialCatalog = Name}
+        Using Connection As New System.Data.SqlClient.SqlConnection(Builder.ConnectionString)
+            Connection.Open()
+        End Using
         DesktopController.DataManager.OpenDatabase(DatabaseType.SQL_Server, Name, Builder.ConnectionString, False)
         Preferences.LastOpenDatabase = Name
         mStatusText.Text = Name
         LoadAddIns()
         mLoaded.FileOpened(True)
+    End Sub
+
+    ''' <summary>Runs a command of the menus; an error it meets (a database that exists already or isn't there, a wrong file) is logged and shown in the status bar.</summary>
+    Private Sub Attempt(Command As Action)
+        Try
+            Command()
+        Catch ex As Exception
+            LogError(ex.Message, ex)
+            mStatusText.Text = ex.Message
+        End Try
     End Sub
 
     Public Sub OpenLastDatabase()
@@ -547,7 +560,7 @@ Public Class DesktopForm
         RegisterScreen("VehicleEditor", "Vehicles", Function(Value) New pc07.UI.Common.EditVehiclesForm)
         RegisterScreen("OpenForm.Reports", "Evaluation reports", Function(Value) New obvoVan.Reports(Value))
         RegisterApplicationAction("ImportVehicles", Sub(File) ImportVehicles(If(File <> "", File, AskFile("Import vehicles", False, "Vehicle Export File (*.vehicles)|*.vehicles"))))
-        mAddInsMenu.DropDownItems.Add(New ToolStripMenuItem("Import vehicles...", Nothing, Sub() RequestApplicationAction("ImportVehicles")) With {.Name = "ImportVehicles"})
+        mAddInsMenu.DropDownItems.Add(New ToolStripMenuItem("Import vehicles...", Nothing, Sub() Attempt(Sub() RequestApplicationAction("ImportVehicles"))) With {.Name = "ImportVehicles"})
     End Sub
 
     ''' <summary>
@@ -584,8 +597,8 @@ Public Class DesktopForm
     ''' <summary>Creates a new database and moves an .e70 file's tables into it (pmtActions.FileNewE70Import).</summary>
     Public Sub NewDatabaseFromE70(E70File As String, Name As String)
         If E70File = "" OrElse Name = "" Then Exit Sub
-        NewDatabase(Name)
         Dim Import As IImportE70Tables = New ImportE70Tables(False, "", E70File, IO.Path.GetTempPath, CType(DesktopController.DataManager, IHelpProcessImportData))
+        NewDatabase(Name)
         Import.ImportE70Data(IHostDesktopAddIns.pmtActions.FileNewE70Import, New StatusProgress(Me))
         mLoaded.FileOpened(True)
     End Sub

@@ -175,23 +175,23 @@ Public MustInherit Class ObjectFromDataRow
         End Set
     End Property
     ''' <summary>
-    ''' The column holds the Fahrenheit figure. The getter returns Celsius, and the setter takes
-    ''' Celsius and stores Fahrenheit.
+    ''' The column holds the Celsius figure. The getter returns Fahrenheit, and the setter takes
+    ''' Fahrenheit and stores Celsius.
     ''' </summary>
     Protected Property engFarenheight2Celsius(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Temperature.Convert(pcTemperatureUnits.Fahrenheit, pcTemperatureUnits.Celsius, DoubleValue(whichone))
+            Return Main.Measurements.Temperature.Convert(pcTemperatureUnits.Celsius, pcTemperatureUnits.Fahrenheit, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Temperature.Convert(pcTemperatureUnits.Celsius, pcTemperatureUnits.Fahrenheit, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Temperature.Convert(pcTemperatureUnits.Fahrenheit, pcTemperatureUnits.Celsius, value)
         End Set
     End Property
 
 
     Protected Property uFarenheight2Celsius(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            ' When IsEnglishUnitsUser is true, the column goes through the Fahrenheit to
-            ' Celsius conversion both ways. Otherwise it is used as stored. Only that second
+            ' When IsEnglishUnitsUser is true, the column goes through the Celsius to
+            ' Fahrenheit conversion both ways. Otherwise it is used as stored. Only that second
             ' branch rounds, to whole degrees.
             If Me.DataAdapter.IsEnglishUnitsUser Then
                 Return engFarenheight2Celsius(whichone)
@@ -212,27 +212,27 @@ Public MustInherit Class ObjectFromDataRow
         Get
             ' Reads through GetField rather than DoubleValue, so a column not holding a Double
             ' converts as 0.
-            Return Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, Me.GetField(Of Double)(WhichOne))
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, Me.GetField(Of Double)(WhichOne))
         End Get
         Set(ByVal value As Double)
-            Me.SetField(WhichOne, Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, value), PropertyName)
+            Me.SetField(WhichOne, Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, value), PropertyName)
         End Set
     End Property
 
     Protected Property engPoundsPerCubicInch2KiloPascalsPerMillimeter(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.PoundsPerCubicInch, pcSoilReactionUnits.KiloPascalsPerMillimeter, DoubleValue(whichone))
+            Return Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.KiloPascalsPerMillimeter, pcSoilReactionUnits.PoundsPerCubicInch, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.KiloPascalsPerMillimeter, pcSoilReactionUnits.PoundsPerCubicInch, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.PoundsPerCubicInch, pcSoilReactionUnits.KiloPascalsPerMillimeter, value)
         End Set
     End Property
     Protected Property engPoundAvoirdupois2Kilogram(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Mass.Convert(pcMassUnits.PoundAvoirdupois, pcMassUnits.Kilogram, DoubleValue(whichone))
+            Return Main.Measurements.Mass.Convert(pcMassUnits.Kilogram, pcMassUnits.PoundAvoirdupois, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.mass.convert(pcMassUnits.Kilogram, pcMassUnits.PoundAvoirdupois, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.mass.convert(pcMassUnits.PoundAvoirdupois, pcMassUnits.Kilogram, value)
         End Set
     End Property
 
@@ -371,28 +371,28 @@ Public MustInherit Class ObjectFromDataRow
 
     Protected Property PoundsPerCubicInch2KiloPascalsPerMillimeter(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.PoundsPerCubicInch, pcSoilReactionUnits.KiloPascalsPerMillimeter, DoubleValue(whichone))
+            Return Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.KiloPascalsPerMillimeter, pcSoilReactionUnits.PoundsPerCubicInch, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.KiloPascalsPerMillimeter, pcSoilReactionUnits.PoundsPerCubicInch, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.SoilReaction.Convert(pcSoilReactionUnits.PoundsPerCubicInch, pcSoilReactionUnits.KiloPascalsPerMillimeter, value)
         End Set
     End Property
 
     Protected Property PoundForcePerSquareInch2MegaPascal(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, DoubleValue(whichone))
+            Return Main.Measurements.Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundForcePerSquareInch, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundForcePerSquareInch, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, value)
         End Set
     End Property
 
     Protected Property PoundsPerCubicFoot2KilogramsPerCubicMeter(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.DryWeight.Convert(pcDryWeightUnits.PoundsPerCubicFoot, pcDryWeightUnits.KilogramsPerCubicMeter, DoubleValue(whichone))
+            Return Main.Measurements.DryWeight.Convert(pcDryWeightUnits.KilogramsPerCubicMeter, pcDryWeightUnits.PoundsPerCubicFoot, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.DryWeight.Convert(pcDryWeightUnits.KilogramsPerCubicMeter, pcDryWeightUnits.PoundsPerCubicFoot, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.DryWeight.Convert(pcDryWeightUnits.PoundsPerCubicFoot, pcDryWeightUnits.KilogramsPerCubicMeter, value)
         End Set
     End Property
 
@@ -452,10 +452,10 @@ Public MustInherit Class ObjectFromDataRow
 
     Protected Property engMil2Micrometer(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Length.Convert(pcLengthUnits.Mil, pcLengthUnits.Micrometer, DoubleValue(whichone))
+            Return Main.Measurements.Length.Convert(pcLengthUnits.Micrometer, pcLengthUnits.Mil, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Length.Convert(pcLengthUnits.Micrometer, pcLengthUnits.Mil, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Length.Convert(pcLengthUnits.Mil, pcLengthUnits.Micrometer, value)
         End Set
     End Property
     Protected Property uMil2Micrometer(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double

@@ -31,6 +31,7 @@ Public Class CalcPCIController : Inherits pcFormControllerBase(Of SMS04AddIn.ORM
         End Get
         Set(value As CymeFenCalcPCI_Evaluation)
             _PCIEvaluation = value
+            LimitToThisFrameUID = "" 'a frame filter of the evaluation shown before names none of this one's frames
             If IsNothing(value) Then
                 PCIFrame = Nothing
             Else

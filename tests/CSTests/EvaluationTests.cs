@@ -18,7 +18,7 @@ namespace CSTests
     /// </summary>
     public class EvaluationTests
     {
-        static pcAddIn NewAddIn(out Desktop.DesktopForm desk)
+        internal static pcAddIn NewAddIn(out Desktop.DesktopForm desk)
         {
             desk = new Desktop.DesktopForm();
             DesktopController.Start("EvaluationTests", desk);
@@ -53,7 +53,7 @@ namespace CSTests
         /// An evaluation of two flexible sections and a pattern of the given type and source: aircraft of the 14 groups,
         /// each flown at the given numbers of passes.
         /// </summary>
-        static IAmDaldaraProject NewProject(pcAddIn addIn, Desktop.DesktopForm desk, string patternType = "0 - individual", string sourcePattern = "", int groups = 2, params double[] passes)
+        internal static IAmDaldaraProject NewProject(pcAddIn addIn, Desktop.DesktopForm desk, string patternType = "0 - individual", string sourcePattern = "", int groups = 2, params double[] passes)
         {
             var project = addIn.Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2020, 1, 2), null);
             foreach (var id in new[] { "01", "02" })
@@ -78,7 +78,7 @@ namespace CSTests
             return project;
         }
 
-        static void Pump(int ms)
+        internal static void Pump(int ms)
         {
             var end = DateTime.Now.AddMilliseconds(ms);
             while (DateTime.Now < end) { Application.DoEvents(); System.Threading.Thread.Sleep(20); }
@@ -88,7 +88,7 @@ namespace CSTests
         /// Answers the next modal dialog to open (it would hold the run) with the given action, once it is
         /// activated as a window manager would (Xvfb has none).
         /// </summary>
-        static void Answer(Action<Form> action)
+        internal static void Answer(Action<Form> action)
         {
             var open = Application.OpenForms.Cast<Form>().ToList();
             var timer = new Timer { Interval = 100 };
@@ -129,7 +129,7 @@ namespace CSTests
         }
 
         /// <summary>New layer models, named Model A, for every section of the project, through the section picker.</summary>
-        static peldeNia.EvaluationLEEP_APE NewLayerModels(Desktop.DesktopForm desk, string action)
+        internal static peldeNia.EvaluationLEEP_APE NewLayerModels(Desktop.DesktopForm desk, string action)
         {
             var form = OpenScreen<peldeNia.EvaluationLEEP_APE>(desk, action);
             Answer(dialog =>
@@ -228,7 +228,7 @@ namespace CSTests
         }
 
         /// <summary>Layer values typed into the layers grid of the selected APE model, then Run analysis.</summary>
-        static void Analyse(peldeNia.EvaluationLEEP_APE form)
+        internal static void Analyse(peldeNia.EvaluationLEEP_APE form)
         {
             foreach (var (row, column, value) in new[] { (0, "Thickness", 4.0), (0, "CBR", 100.0), (1, "Thickness", 8.0), (2, "CBR", 10.0) })
                 form.grdLayers.Rows[row].Cells[column].Value = value;

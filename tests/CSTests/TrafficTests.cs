@@ -19,7 +19,7 @@ namespace CSTests
     /// </summary>
     public class TrafficTests
     {
-        static pcAddIn NewAddIn(out Desktop.DesktopForm desk, out string database)
+        internal static pcAddIn NewAddIn(out Desktop.DesktopForm desk, out string database)
         {
             // The vehicles are shared by every add-in: earlier tests' go.
             typeof(VehiclePersistenceXML).GetField("mVehicleList", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).SetValue(null, null);
@@ -33,7 +33,7 @@ namespace CSTests
             return (pcAddIn)desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn");
         }
 
-        static string NewVehicle(IManageVehicles vehicles, string name)
+        internal static string NewVehicle(IManageVehicles vehicles, string name)
         {
             var vehicle = vehicles.Create();
             vehicle.Name = name;
@@ -43,13 +43,13 @@ namespace CSTests
         static List<string> Column(string sql) =>
             DesktopController.DataManager.OpenDataset(sql, "", "").Tables[0].Rows.Cast<System.Data.DataRow>().Select(r => r[0].ToString()).ToList();
 
-        static T Find<T>(Control parent, Func<T, bool> match) where T : Control =>
+        internal static T Find<T>(Control parent, Func<T, bool> match) where T : Control =>
             parent.Controls.Cast<Control>().Select(c => c as T != null && match((T)c) ? (T)c : Find(c, match)).FirstOrDefault(c => c != null);
 
-        static void Click(Form form, string text) => Find<Button>(form, b => b.Text == text).PerformClick();
+        internal static void Click(Form form, string text) => Find<Button>(form, b => b.Text == text).PerformClick();
 
         /// <summary>Runs act on the first shown form of type T, from a timer, so that a modal dialog can be driven.</summary>
-        static void WhenShown<T>(Action<T> act) where T : Form
+        internal static void WhenShown<T>(Action<T> act) where T : Form
         {
             var timer = new Timer { Interval = 50 };
             timer.Tick += (s, e) =>

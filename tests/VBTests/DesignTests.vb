@@ -8,7 +8,7 @@ Imports Xunit
 ''' engine stand-in, whose zeros leave the CBR and k models without a controlling vehicle).
 ''' </summary>
 Public Class DesignTests
-    Private Shared Function NewDesign(ByRef Desk As Desktop.DesktopForm, ByRef Pattern As CymeFenTrafficPattern, Optional ByRef Project As IAmDaldaraProject = Nothing) As CymeFenDesign
+    Friend Shared Function NewDesign(ByRef Desk As Desktop.DesktopForm, ByRef Pattern As CymeFenTrafficPattern, Optional ByRef Project As IAmDaldaraProject = Nothing) As CymeFenDesign
         Dim AddIn = AddInTests.NewAddIn(Desk)
         Project = CType(AddIn.Projects.CreateNewDesignProject("Design", #1/3/2020#, Nothing), IAmDaldaraProject)
         Dim FDR = Project.FeatureDataRecords.AddNewFeatureDataRecord(AddInTests.NewSection(Desk))

@@ -282,11 +282,12 @@ Namespace PCASE
             'RESULTS go into an APE result
             Dim result As pcToolsCore.IAmALEEP_Result = leepLayerSet.ResultsCollection.AddNewItem("", True)
             result.ACN = evaluationData.ACN
-            ' The PCN goes through DealWithZeroPCN before it is used as a divisor, so both ratios
-            ' use the adjusted value. Example: ACN 60 over PCN 50 gives 1.2.
+            ' The PCN goes through DealWithZeroPCN before it is used as a divisor, also once read
+            ' back as a whole number (0.1 reads as 0), so both ratios use the adjusted value.
+            ' Example: ACN 60 over PCN 50 gives 1.2.
             result.PCN = Utilities.DealWithZeroPCN(evaluationData.PCN)
-            result.ACNPCN = evaluationData.ACN / result.PCN
-            result.MissionACNPCN = LayerModel.MissionACN / result.PCN
+            result.ACNPCN = evaluationData.ACN / Utilities.DealWithZeroPCN(result.PCN)
+            result.MissionACNPCN = LayerModel.MissionACN / Utilities.DealWithZeroPCN(result.PCN)
             result.PCNString = evaluationData.PCNString
             result.Frost_PCNString = evaluationData.PCNFrostString
             result.Frost_ACN = evaluationData.ACNFrost

@@ -46,6 +46,7 @@ namespace peldeNia
         internal readonly ComboBox cboChooseControllingVehicle = NewCombo();
         internal readonly CheckBox chkCalculateOverlays = new CheckBox { Text = "Calculate overlays", AutoSize = true };
         internal readonly Button cmdComments = NewButton("Comments...");
+        internal readonly Button cmdCompatibilityOptions = NewButton("2.09 options...");
         internal readonly uscMissionCriticalAircraft missionCriticalAircraft = new uscMissionCriticalAircraft();
 
         internal readonly GroupBox grpRigid = new GroupBox { Text = "Rigid pavement condition", Dock = DockStyle.Top, AutoSize = true };
@@ -113,7 +114,7 @@ namespace peldeNia
             pnlLayerModels.Controls.AddRange(new Control[] { grdLayersets, modelButtons });
 
             var surface = new FlowLayoutPanel { AutoSize = true, Dock = DockStyle.Fill };
-            surface.Controls.AddRange(new Control[] { optRigid, optFlexible, optUnsurfaced, NewLabel("Paver surface"), txtSurfaceType, lblDepthOfFrostUnits, chkCalculateOverlays, cmdComments });
+            surface.Controls.AddRange(new Control[] { optRigid, optFlexible, optUnsurfaced, NewLabel("Paver surface"), txtSurfaceType, lblDepthOfFrostUnits, chkCalculateOverlays, cmdComments, cmdCompatibilityOptions });
             var traffic = new FlowLayoutPanel { AutoSize = true, Dock = DockStyle.Fill };
             traffic.Controls.AddRange(new Control[] { lblTrafficPattern, cboTrafficPattern, cmdEditTrafficPatterns, lblTrafficMode, cboTrafficMode, cmdViewCalculatedTraffic,
                 lblChooseControllingTraffic, cboChooseControllingVehicle });

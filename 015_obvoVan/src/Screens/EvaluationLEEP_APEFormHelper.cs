@@ -22,6 +22,14 @@ namespace peldeNia
             controller.AddBinding(new ChkSelectionModeTrackSelections<EvaluationLEEP_APE_Controller, EvaluationLEEP_APE>(controller, form, form.chkTrackSelections, dates, false));
             controller.AddBinding(new PanelLayoutHelper<EvaluationLEEP_APE_Controller>(controller, form, dates));
             form.cmdClose.Click += (s, e) => form.Close();
+            // The 2.09 compatibility options of the selected layer model, for the analysis tool of the screen.
+            form.cmdCompatibilityOptions.Click += (s, e) =>
+            {
+                if (controller.SelectedLayerset != null)
+                    new pc07.UI.Common.CompatibilityOptions209Controller().ShowForm(controller.IsLEEP ? pc07.UI.Common.CompatibilityOptions209Controller.CompatibilityOptionModes.LEEPMode
+                        : controller.SelectedLayerset.LayersetIsRigid ? pc07.UI.Common.CompatibilityOptions209Controller.CompatibilityOptionModes.APEModeK
+                        : pc07.UI.Common.CompatibilityOptions209Controller.CompatibilityOptionModes.APEModeCBR, controller.SelectedLayerset);
+            };
             form.Load += (s, e) => controller.formLoadComplete();
         }
 
@@ -88,7 +96,9 @@ namespace peldeNia
             controller.AddBinding(new CalculationResultInformationButton<EvaluationLEEP_APE_Controller, EvaluationLEEP_APE>(controller, form.cmdCalculationInfo, calculate));
             controller.AddBinding(new DetailedLEResultsButton(controller, form.cmdDetailedLEResults, calculate));
             var vehicles = controller.AddBinding(new LEEP_APElstVehiclesHelper(controller, form.lstVehicles, calculate));
-            controller.AddBinding(new LEEP_or_APEgrid_Results(controller, form.grdResults, "Results of the selected vehicle", vehicles));
+            var results = controller.AddBinding(new LEEP_or_APEgrid_Results(controller, form.grdResults, "Results of the selected vehicle", vehicles));
+            // The list tells the grid only of another vehicle: the grid follows each analysis and layer model itself.
+            calculate.RequestNotificationOnChange(results);
         }
 
         protected override bool AllowUnsurfaced => controller.AllowsUnsurfaced;

@@ -20,7 +20,8 @@ namespace obvoVan
         private NewFDREditor(CymeFenFeatureDataRecord FDR, IAmDaldaraProject project)
         {
             InitializeComponent();
-            _controller = new NewFDREditorController(FDR, project);
+            // The base controller allows changes, and so checks the values typed, only with its project set.
+            _controller = new NewFDREditorController(FDR, project) { Project = project };
             _helper = _controller.AddBinding(new NewFDREditorFormHelper(_controller, this));
         }
 

@@ -16,6 +16,7 @@ namespace obvoVan
         public Reports(string projectUID)
         {
             InitializeComponent();
+            cmdClose.Click += (s, e) => Close();
             var controller = new APELEEPReportsController();
             var helper = controller.AddBinding(new ReportsFormHelper(controller, this, projectUID));
             helper.Startup();

@@ -77,18 +77,15 @@ namespace pc07.UI.Common.Forms
             var vehicleButtons = new FlowLayoutPanel { Dock = DockStyle.Fill, AutoSize = true };
             vehicleButtons.Controls.AddRange(new Control[] { cmdAddVehicle, cmdDeleteVehicle, pbTrafficWarning, lblVehicleError });
 
-            var controlling = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 1 };
+            // The choice of the controlling vehicle stays outside the group box, which is hidden while the pattern has none.
             var selector = new FlowLayoutPanel { Dock = DockStyle.Fill, AutoSize = true };
             selector.Controls.AddRange(new Control[] { chkAutoDetectControlling, lblControllingSelector, cboControllingSelector });
-            controlling.RowStyles.Add(new RowStyle(SizeType.AutoSize));
-            controlling.RowStyles.Add(new RowStyle(SizeType.Percent, 100));
-            controlling.Controls.AddRange(new Control[] { selector, C1grdControllingVehicle });
-            controllingGroupBox.Controls.Add(controlling);
+            controllingGroupBox.Controls.Add(C1grdControllingVehicle);
 
             var all = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 1 };
-            foreach (var height in new float[] { 0, 0, 0, 65, 0, 35 })
+            foreach (var height in new float[] { 0, 0, 0, 65, 0, 0, 35 })
                 all.RowStyles.Add(height == 0 ? new RowStyle(SizeType.AutoSize) : new RowStyle(SizeType.Percent, height));
-            all.Controls.AddRange(new Control[] { patterns, txtMessage, header, C1grdVehicles, vehicleButtons, controllingGroupBox });
+            all.Controls.AddRange(new Control[] { patterns, txtMessage, header, C1grdVehicles, vehicleButtons, selector, controllingGroupBox });
             Controls.Add(all);
 
             cmdCurves.Click += cmdCurves_Click;

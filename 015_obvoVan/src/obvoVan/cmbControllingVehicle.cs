@@ -47,7 +47,8 @@ namespace obvoVan
         {
             if (!controller.AutoDetectControlling)
             {
-                List<pcToolsCore.CymeFenTrafficItem> traffic = controller.Traffic.ToList();
+                // Traffic of a vehicle not in this database (Unknown-N in the grid) is not used in calculations, so it is not offered.
+                List<pcToolsCore.CymeFenTrafficItem> traffic = controller.Traffic.Where(t => controller.DataContext.Vehicles.Dictionary().ContainsKey(t.UID_Vehicle)).ToList();
                 ListItemMembers itemMembers = new ListItemMembers();
                 foreach (pcToolsCore.CymeFenTrafficItem t in traffic)
                 {

@@ -970,7 +970,6 @@ CREATE TABLE [TrafficPatterns] (
     [Passes] FLOAT,
     [DesignPeriods] INT,
     [UID_TPDesignPeriodType] NVARCHAR(255),
-    [UID_TPPavementType] NVARCHAR(255),
     [SYS_AllowChanges] BIT,
     [SYS_AllowHeaderChanges] BIT,
     [PatternId] NVARCHAR(MAX),

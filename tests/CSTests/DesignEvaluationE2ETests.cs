@@ -1,0 +1,88 @@
+using System;
+using System.Linq;
+using System.Windows.Forms;
+using obvoVan;
+using obvoVan.TrafficForms;
+using SMS04AddIn.ORMapping;
+using Xunit;
+using static CSTests.TrafficTests;
+
+namespace CSTests
+{
+    /// <summary>
+    /// Jobs 9 and 23: an APE or LEEP layer model's mixed pattern gets its controlling vehicle on the traffic screen,
+    /// also while the pattern has none (the engine stand-in finds none); its results are shown after each analysis;
+    /// its 2.09 compatibility options open from the evaluation screen.
+    /// </summary>
+    public class DesignEvaluationE2ETests
+    {
+        [Fact]
+        public void ControllingVehicleCanBeChosenWhileThePatternHasNone()
+        {
+            var addIn = NewAddIn(out var desk, out _);
+            var project = addIn.Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2020, 1, 2), null);
+            var vehicles = ((CymeFenDataContext)addIn).Vehicles;
+            NewVehicle(vehicles, "Jet");
+            NewVehicle(vehicles, "Tanker");
+            bool shown = false;
+            WhenShown<pc07.UI.Common.Forms.Traffic_Form>(screen =>
+            {
+                WhenShown<Traffic_CreateOrModify>(dialog => { Find<TextBox>(dialog, t => true).Text = "Mixed"; Click(dialog, "OK"); });
+                Click(screen, "New...");
+                WhenShown<pc07.UI.Common.ChooseVehicles>(dialog =>
+                {
+                    var list = Find<CheckedListBox>(dialog, c => true);
+                    for (int i = 0; i < list.Items.Count; i++) list.SetItemChecked(i, true);
+                    Click(dialog, "OK");
+                });
+                Click(screen, "Add vehicles...");
+                shown = Find<CheckBox>(screen, c => c.Text == "Detect the controlling vehicle").Visible;
+                screen.Close();
+            });
+            new TrafficController(TrafficController.Operating_Modes.Evaluation_Edit, "", project, TrafficController.PatternTypeModes.UseTrafficPatternValue, false, false, false).ShowTrafficDialog();
+            desk.Close();
+            Assert.True(shown);
+        }
+
+        [Fact]
+        public void LeepResultsOfTheChosenVehicleAreShown()
+        {
+            var addIn = EvaluationTests.NewAddIn(out var desk);
+            var project = EvaluationTests.NewProject(addIn, desk, patternType: "1 - mixed");
+            var pattern = project.Traffic.PatternsCollection.Members.Single();
+            pattern.UID_TPControllingTraffic = pattern.TrafficCollection.Members.Last().UniqueID;
+            ((SMS04AddIn.ORMapping.ISaveChanges)pattern).SaveChanges();
+            var form = EvaluationTests.NewLayerModels(desk, "OpenForm.LEEP");
+            form.grdLayers.Rows[0].Cells["Thickness"].Value = 4.0;
+            form.grdLayers.Rows[1].Cells["Thickness"].Value = 8.0;
+            form.tabs.SelectedTab = form.tabResults;
+            form.cmdCalculate.PerformClick();
+            EvaluationTests.Pump(300);
+            form.lstVehicles.SelectedIndex = 0;
+            EvaluationTests.Pump(300);
+            var rows = form.grdResults.Rows.Count;
+            var log = desk.Log.ToList();
+            desk.Close();
+            Assert.Empty(log);
+            Assert.Equal(1, rows);
+        }
+
+        [Fact]
+        public void CompatibilityOptionsOpenFromTheEvaluationScreen()
+        {
+            var addIn = EvaluationTests.NewAddIn(out var desk);
+            EvaluationTests.NewProject(addIn, desk);
+            var form = EvaluationTests.NewLayerModels(desk, "OpenForm.APE");
+            EvaluationTests.Answer(dialog =>
+            {
+                Find<RadioButton>(dialog, r => r.Name == "optCBRAlpha").PerformClick();
+                Find<Button>(dialog, b => b.Name == "cmdOK").PerformClick();
+            });
+            form.cmdCompatibilityOptions.PerformClick();
+            EvaluationTests.Pump(300);
+            var saved = SMS04.ApplicationAddIns.Standalone.DesktopController.DataManager.OpenDataset("SELECT UID_CBRCalculationOption FROM Evaluation_LayerSet ORDER BY 1", "", "").Tables[0].Rows.Cast<System.Data.DataRow>().Select(r => r[0].ToString()).ToList();
+            desk.Close();
+            Assert.Equal(new[] { pcToolsCore.StaticLibraryTypes.EMCBRCalculationOptions.UniqueIDs.AlphaCriteria, pcToolsCore.StaticLibraryTypes.EMCBRCalculationOptions.UniqueIDs.HybridCriteria }, saved);
+        }
+    }
+}
