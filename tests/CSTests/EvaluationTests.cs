@@ -18,16 +18,7 @@ namespace CSTests
     /// </summary>
     public class EvaluationTests
     {
-        internal static pcAddIn NewAddIn(out Desktop.DesktopForm desk)
-        {
-            desk = new Desktop.DesktopForm();
-            DesktopController.Start("EvaluationTests", desk);
-            DesktopController.Preferences.dbConnectString = "";
-            DesktopController.Preferences.smsAddInDirectory = System.IO.Path.GetFullPath(System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "bin", "addins"));
-            desk.NewDatabase("V" + Guid.NewGuid().ToString("N"));
-            desk.Show();
-            return (pcAddIn)desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn");
-        }
+        internal static pcAddIn NewAddIn(out Desktop.DesktopForm desk) => TrafficTests.NewAddIn(out desk, out _);
 
         /// <summary>A host section of network AIR, runway RW1, with its surface and a latest PCI of 70.</summary>
         static string NewSection(Desktop.DesktopForm desk, string id, string surface)

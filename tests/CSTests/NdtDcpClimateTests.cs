@@ -67,13 +67,7 @@ namespace CSTests
         static Desktop.DesktopForm NewDesktop(out IAmDaldaraProject project, out pcToolsCore.CymeFenFeatureDataRecord fdr)
         {
             ForgetStations();
-            var desk = new Desktop.DesktopForm();
-            DesktopController.Start("NdtDcpClimateTests", desk);
-            DesktopController.Preferences.dbConnectString = "";
-            DesktopController.Preferences.smsAddInDirectory = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "bin", "addins"));
-            desk.NewDatabase("T" + Guid.NewGuid().ToString("N"));
-            desk.Show();
-            project = ((pcAddIn)desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn")).Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2024, 3, 15), null);
+            project = TrafficTests.NewAddIn(out var desk, out _).Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2024, 3, 15), null);
             IList<KV> result = null;
             desk.PerformAction(PerformActionNames.CreateNewNetwork, new List<KV> { new KV("NetworkID", "AIR") }, ref result);
             desk.PerformAction(PerformActionNames.CreateNewBranch, new List<KV> { new KV("UID_NUniqueID", result[0].Value), new KV("BranchID", "RW1") }, ref result);

@@ -18,11 +18,12 @@ Friend Module Dialogs
         Return All(C).OfType(Of T).First(Function(x) x.Name = Name)
     End Function
 
-    ''' <summary>Each modal dialog gets its action once, after the tick, so it may open dialogs of its own; one without an action is closed.</summary>
+    ''' <summary>Each modal dialog gets its action once while it is shown, after the tick, so it may open dialogs of its own; one without an action is closed.</summary>
     Friend Function Drive(Actions As Dictionary(Of String, Action(Of Form))) As Timer
         Dim Seen As New HashSet(Of Form)
         Dim tm As New Timer With {.Interval = 50}
         AddHandler tm.Tick, Sub()
+                                Seen.RemoveWhere(Function(x) Not x.Visible)
                                 For Each f In Application.OpenForms.OfType(Of Form).Where(Function(x) x.Visible AndAlso x.Modal AndAlso Seen.Add(x)).ToList
                                     Dim Act As Action(Of Form) = Nothing
                                     If Actions.TryGetValue(f.GetType.Name, Act) Then f.BeginInvoke(Act, f) Else f.Close()

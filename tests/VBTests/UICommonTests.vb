@@ -5,44 +5,15 @@ Imports Xunit
 
 ''' <summary>
 ''' Part 014's screens (pc07.UI.Common) as the desktop opens them, on the add-in it loaded over a new database.
-''' Modal dialogs are driven from a timer by the type name of the form that comes up.
+''' Modal dialogs are driven from a timer by the type name of the form that comes up (Dialogs).
 ''' </summary>
 <Collection("WinForms")>
 Public Class UICommonTests
-
-    Private Shared Iterator Function All(C As Control) As IEnumerable(Of Control)
-        For Each Child As Control In C.Controls
-            Yield Child
-            For Each Grandchild In All(Child)
-                Yield Grandchild
-            Next
-        Next
-    End Function
-
-    Private Shared Function Find(Of T As Control)(C As Control, Name As String) As T
-        Return All(C).OfType(Of T).First(Function(x) x.Name = Name)
-    End Function
 
     Private Shared Sub Click(C As Control, Name As String)
         Find(Of Button)(C, Name).PerformClick()
         Application.DoEvents()
     End Sub
-
-    ''' <summary>Runs the action of each dialog that comes up, by the dialog's type name, once per dialog; others are closed.</summary>
-    Private Shared Function Drive(Desk As Form, Actions As Dictionary(Of String, Action(Of Form))) As Timer
-        Dim Seen As New HashSet(Of Form)
-        Dim tm As New Timer With {.Interval = 50}
-        AddHandler tm.Tick, Sub()
-                                Seen.RemoveWhere(Function(x) Not x.Visible)
-                                For Each f In Application.OpenForms.OfType(Of Form).Where(Function(x) x.Visible AndAlso x.Modal AndAlso Not Seen.Contains(x)).ToList
-                                    Seen.Add(f)
-                                    Dim Act As Action(Of Form) = Nothing
-                                    If Actions.TryGetValue(f.GetType.Name, Act) Then Act(f) Else f.Close()
-                                Next
-                            End Sub
-        tm.Start()
-        Return tm
-    End Function
 
     ''' <summary>The desktop, shown as the start shows it, with a new database and the add-in loaded.</summary>
     Private Shared Function NewDesktop() As Desktop.DesktopForm
@@ -50,12 +21,6 @@ Public Class UICommonTests
         AddInTests.NewAddIn(Desk)
         Desk.Show()
         Return Desk
-    End Function
-
-    Private Shared Function Screen(Desk As Desktop.DesktopForm, Action As String) As Form
-        Desk.RequestApplicationAction(Action)
-        Application.DoEvents()
-        Return Desk.OwnedForms.Last
     End Function
 
     Private Shared Function Names(F As Form) As String()
@@ -69,7 +34,7 @@ Public Class UICommonTests
         Try
             Dim Editor = Screen(Desk, "VehicleEditor")
             Dim Refused As Boolean
-            Using Drive(Desk, New Dictionary(Of String, Action(Of Form)) From {
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"EditVehicles_Add", Sub(d)
                                                  Find(Of TextBox)(d, "txtName").Text = "Truck"
                                                  Refused = Not Find(Of Button)(d, "cmdOk").Enabled
@@ -120,7 +85,7 @@ Public Class UICommonTests
         Dim Messages As New List(Of String), Coverage As String = ""
         Try
             Dim Editor = Screen(Desk, "VehicleEditor")
-            Using Drive(Desk, New Dictionary(Of String, Action(Of Form)) From {
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"EditVehicles_Add", Sub(d)
                                                  Find(Of TextBox)(d, "txtName").Text = "Tandem"
                                                  Find(Of RadioButton)(d, "optGround").Checked = True
@@ -226,7 +191,7 @@ Public Class UICommonTests
             Row("FDR_LocationName") = "Old" : Row("Section_LocationName") = "New"
             Row("FDR_PCI") = "70" : Row("Section_PCI") = "65"
             Dim Changes As Dictionary(Of String, Dictionary(Of String, String))
-            Using Drive(Desk, New Dictionary(Of String, Action(Of Form)) From {
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"RefreshSections", Sub(d)
                                                 ' The PCI row (the third row, after the section's group row and its Refresh all row) is unticked.
                                                 Dim Grid = Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(d, "c1gridDifferences")
@@ -253,7 +218,7 @@ Public Class UICommonTests
             Project.FeatureDataRecords.AddNewFeatureDataRecord(AddInTests.NewSection(Desk))
             Project.SaveChanges()
             Dim Name As String = ""
-            Using Drive(Desk, New Dictionary(Of String, Action(Of Form)) From {
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"Section_SelectForLayerset", Sub(d)
                                                           Find(Of TextBox)(d, "txtNewName").Text = "Runway model"
                                                           Click(d, "cmdSelectAll")
@@ -284,7 +249,7 @@ Public Class UICommonTests
         Dim Titles As New List(Of String)
         Using Dlg As New frmCompatibilityOptions209
             Dlg.Show()
-            Using Drive(Dlg, New Dictionary(Of String, Action(Of Form)) From {
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"DisplayHTMLContent", Sub(d)
                                                    Titles.Add(d.Text)
                                                    d.Close()
@@ -307,7 +272,7 @@ Public Class UICommonTests
             Dim AddIn = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pc07.DS.pcAddIn)
             AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing).SaveChanges()
             Dim PCI = Screen(Desk, "CalcPCI")
-            Using Drive(Desk, New Dictionary(Of String, Action(Of Form)) From {
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"Edit_Feature_Data_Record_Properties", Sub(d) Click(d, "cmdClose")},
                         {"CalcPCINewFrame", Sub(d)
                                                 Find(Of TextBox)(d, "txtFrameNumber").Text = "7"
@@ -350,7 +315,7 @@ Public Class UICommonTests
             Project.SaveChanges()
             Dim APE = CType(Project.APE_Leep.APEEvaluations.Single, pcToolsCore.IAmAnEvaluation)
             Dim Picked As pcToolsCore.CymeFenLayerSet
-            Using Drive(Desk, New Dictionary(Of String, Action(Of Form)) From {
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"LayerModelSelector", Sub(d)
                                                    Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(d, "grdItems").Row = 1
                                                    Click(d, "cmdOk")

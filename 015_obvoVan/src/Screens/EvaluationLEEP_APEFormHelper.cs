@@ -6,6 +6,7 @@ using System.Windows.Forms;
 using obvoVan;
 using pcToolsCore;
 using SMS04AddIn.UI;
+using Modes = pc07.UI.Common.CompatibilityOptions209Controller.CompatibilityOptionModes;
 
 namespace peldeNia
 {
@@ -26,9 +27,8 @@ namespace peldeNia
             form.cmdCompatibilityOptions.Click += (s, e) =>
             {
                 if (controller.SelectedLayerset != null)
-                    new pc07.UI.Common.CompatibilityOptions209Controller().ShowForm(controller.IsLEEP ? pc07.UI.Common.CompatibilityOptions209Controller.CompatibilityOptionModes.LEEPMode
-                        : controller.SelectedLayerset.LayersetIsRigid ? pc07.UI.Common.CompatibilityOptions209Controller.CompatibilityOptionModes.APEModeK
-                        : pc07.UI.Common.CompatibilityOptions209Controller.CompatibilityOptionModes.APEModeCBR, controller.SelectedLayerset);
+                    new pc07.UI.Common.CompatibilityOptions209Controller().ShowForm(controller.IsLEEP ? Modes.LEEPMode
+                        : controller.SelectedLayerset.LayersetIsRigid ? Modes.APEModeK : Modes.APEModeCBR, controller.SelectedLayerset);
             };
             form.Load += (s, e) => controller.formLoadComplete();
         }
