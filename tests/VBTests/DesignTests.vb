@@ -65,6 +65,41 @@ Public Class DesignTests
         Assert.Contains("has no traffic", Assert.Throws(Of ArgumentException)(Sub() NoTraffic.Calculate(Nothing, "")).Message)
     End Sub
 
+    <Fact>
+    Public Sub ControllingTrafficOfACalculatedDesignIsReadBackAndReported()
+        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As CymeFenTrafficPattern = Nothing, Project As IAmDaldaraProject = Nothing
+        Dim Design = NewDesign(Desk, Pattern, Project)
+        Dim Tanker = Pattern.TrafficCollection.Members.Last
+        ' The controlling vehicle chosen by hand
+        Pattern.AutoDetect = False
+        Pattern.UID_TPControllingTraffic = Tanker.UniqueID
+        CType(Pattern, SMS04AddIn.ORMapping.ISaveChanges).SaveChanges()
+        Dim CBR = NewLayerModel(Design, "CBR", PavementStructureType.UniqueIDs.Flexible, "CBR_CalculationModel", Pattern)
+        Dim File = IO.Path.Combine(IO.Path.GetTempPath, Guid.NewGuid.ToString("N") & ".xls")
+        Try
+            CBR.Calculate(Nothing, CBR)
+            Dim Controlling = CBR.DesignControllingTraffic
+            Assert.Equal(Tanker.UID_Vehicle, Controlling.UID_VehicleId)
+            ' The pattern's two items and the controlling pseudo-item of the serialized copy
+            Assert.Equal(Pattern.TrafficCollection.Members.Select(Function(t) t.UniqueID).Concat({"controlling"}).OrderBy(Function(u) u), Controlling.TrafficCollection.Members.Select(Function(t) t.UniqueID).OrderBy(Function(u) u))
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {{"DialogForm", Sub(d) UICommonTests.SaveAs(d, File)}})
+                Dim Report As New obvoVan.Reports_Design(New SMS04AddInUITests.ReportData)
+                Report.ReportAllDesignsInProject(New SMS04AddIn.UI.ProgressForAsync(Desk, False), Project, CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pc07.DS.pcAddIn))
+                Report.SaveProjectDesignsReport()
+            End Using
+            Using fs = IO.File.OpenRead(File)
+                Dim Sheet = New NPOI.HSSF.UserModel.HSSFWorkbook(fs).GetSheetAt(0)
+                Dim Cells = Enumerable.Range(0, Sheet.LastRowNum + 1).Where(Function(r) Sheet.GetRow(r) IsNot Nothing).SelectMany(Function(r) Sheet.GetRow(r).Cells.Select(Function(c) c.ToString)).ToList
+                Assert.Contains("Trucks", Cells)
+                Assert.Equal(2, Cells.Where(Function(c) c = "Tanker").Count)
+            End Using
+            Assert.Empty(Desk.Log)
+        Finally
+            Desk.Close()
+            IO.File.Delete(File)
+        End Try
+    End Sub
+
     ''' <summary>Runs the action, closing each modal dialog as it opens (it would hold the run); gives their captions.</summary>
     Friend Shared Function Dismissing(Action As Action) As List(Of String)
         Dim Shown As New List(Of String)

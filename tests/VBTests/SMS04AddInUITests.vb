@@ -259,10 +259,11 @@ Public Class SMS04AddInUITests
         End Using
     End Sub
 
-    Private Class ReportData
+    ''' <summary>A report's data from the open database.</summary>
+    Friend Class ReportData
         Implements IOpenExcelReportData
         Public Function OpenDataset(SQL As String) As DataSet Implements IOpenExcelReportData.OpenDataset
-            Return Nothing
+            Return SMS04.ApplicationAddIns.Standalone.DesktopController.DataManager.OpenDataset(SQL, "", "")
         End Function
         Public ReadOnly Property EnglishUnitsSelected As Boolean Implements IOpenExcelReportData.EnglishUnitsSelected
         Public ReadOnly Property ThicknessText As String Implements IOpenExcelReportData.ThicknessText

@@ -72,7 +72,7 @@ Public Class UICommonTests
     End Sub
 
     ''' <summary>Saves in Mono's file dialog under the given path.</summary>
-    Private Shared Sub SaveAs(Dialog As Form, Path As String)
+    Friend Shared Sub SaveAs(Dialog As Form, Path As String)
         All(Dialog).OfType(Of ComboBox).First(Function(c) c.GetType Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = Path
         All(Dialog).OfType(Of Button).First(Function(b) b.Text = "Save").PerformClick()
     End Sub

@@ -34,8 +34,11 @@ Namespace DS
             Throw New NotSupportedException("A deserialized traffic pattern is not saved.")
         End Sub
 
+        ''' <summary>A collection of the copy starts from one empty table: its items come from the copy alone.</summary>
         Public Function OpenDataset(SQL As String) As DataSet Implements IUpdateData.OpenDataset
-            Throw New NotSupportedException("A deserialized traffic pattern reads no data.")
+            Dim DS As New DataSet
+            DS.Tables.Add()
+            Return DS
         End Function
 
         Public Function OpenPAVERDataset(SQL As String) As DataSet Implements IUpdateData.OpenPAVERDataset
