@@ -399,10 +399,10 @@ Public MustInherit Class ObjectFromDataRow
 
     Protected Property engPoundForce2Newton(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            Return Main.Measurements.Force.Convert(pcForceUnits.PoundForce, pcForceUnits.Newton, DoubleValue(whichone))
+            Return Main.Measurements.Force.Convert(pcForceUnits.Newton, pcForceUnits.PoundForce, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Force.Convert(pcForceUnits.Newton, pcForceUnits.PoundForce, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Force.Convert(pcForceUnits.PoundForce, pcForceUnits.Newton, value)
         End Set
     End Property
 
@@ -425,11 +425,11 @@ Public MustInherit Class ObjectFromDataRow
 
     Protected Property engPoundForce2KiloNewton(ByVal whichone As String, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal PropertyName As String = "") As Double
         Get
-            ' Converts from kips to Newton; the setter converts back.
-            Return Main.Measurements.Force.Convert(pcForceUnits.kips, pcForceUnits.Newton, DoubleValue(whichone))
+            ' Converts the column's kilonewtons to pounds-force; the setter converts back.
+            Return Main.Measurements.Force.Convert(pcForceUnits.KiloNewton, pcForceUnits.PoundForce, DoubleValue(whichone))
         End Get
         Set(ByVal value As Double)
-            DoubleValue(whichone, PropertyName) = Main.Measurements.Force.Convert(pcForceUnits.Newton, pcForceUnits.kips, value)
+            DoubleValue(whichone, PropertyName) = Main.Measurements.Force.Convert(pcForceUnits.PoundForce, pcForceUnits.KiloNewton, value)
         End Set
     End Property
 

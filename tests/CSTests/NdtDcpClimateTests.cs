@@ -265,16 +265,22 @@ namespace CSTests
             }
         }
 
+        /// <summary>The KUAB file read into the evaluation, and a LEEP layer model given all its drops.</summary>
+        static void LeepModelOfTheKuabFile(Desktop.DesktopForm desk, IAmDaldaraProject project, pcToolsCore.CymeFenFeatureDataRecord fdr)
+        {
+            var file = project.NDTFWD.newFile("kuab.txt", fdr.UniqueID, File.ReadAllText(DataFile("kuab.txt")));
+            ((pcAddIn)desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn")).AddEvaluationOrTestForFDR(project.UniqueID, Evaluation_Test_Types.LEEP, fdr.UniqueID);
+            var layerSet = (pcToolsCore.CymeFenLayerSet)project.APE_Leep.LEEPEvaluations.Single().NewLayerset("LEEP");
+            layerSet.SaveLEEP_NDTs(file.Stations.SelectMany(st => st.Drops).Cast<pc07.NDT_FWD_Readers.IAmAnNDTFWDDropRaw>().ToList());
+        }
+
         [Fact]
         public void FwdDropsOfALeepLayerModelGiveItsIsmReport()
         {
             var desk = NewDesktop(out var project, out var fdr);
             try
             {
-                var file = project.NDTFWD.newFile("kuab.txt", fdr.UniqueID, File.ReadAllText(DataFile("kuab.txt")));
-                ((pcAddIn)desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn")).AddEvaluationOrTestForFDR(project.UniqueID, Evaluation_Test_Types.LEEP, fdr.UniqueID);
-                var layerSet = (pcToolsCore.CymeFenLayerSet)project.APE_Leep.LEEPEvaluations.Single().NewLayerset("LEEP");
-                layerSet.SaveLEEP_NDTs(file.Stations.SelectMany(st => st.Drops).Cast<pc07.NDT_FWD_Readers.IAmAnNDTFWDDropRaw>().ToList());
+                LeepModelOfTheKuabFile(desk, project, fdr);
                 // No back-calculated layers yet (the engine stand-in computes none): the FWD Excel reports have nothing to show.
                 RunReport(project, "Backcalculation Results", out int items);
                 Assert.Equal(0, items);
@@ -288,6 +294,35 @@ namespace CSTests
             }
             finally
             {
+                desk.Close();
+            }
+        }
+
+        [Fact]
+        public void IsmReportInEnglishUnitsIsTheMetricOneConverted()
+        {
+            var desk = NewDesktop(out var project, out var fdr);
+            try
+            {
+                LeepModelOfTheKuabFile(desk, project, fdr);
+                Func<string, double[]> ism = units =>
+                {
+                    desk.SetUnitSystem(units);
+                    var viewer = RunReport(project, "ISM Report-Images", out _);
+                    var lines = All(viewer).OfType<TextBox>().Single().Text.Split('\n').Select(l => l.TrimEnd('\r').Split('\t')).ToList();
+                    viewer.Close();
+                    int column = Array.IndexOf(lines.First(l => l.Contains("LayerModel")), "ISM");
+                    return lines.Where(l => l.Contains("LEEP")).Select(l => double.Parse(l[column])).ToArray();
+                };
+                // kN/µm in kips/in (pounds-force per mil): 224.809 lbf a kN over 1/25.4 mil a µm.
+                var ratios = ism("English").Zip(ism("Metric"), (e, m) => e / (m * 224.809 * 25.4)).ToList();
+                Assert.Equal(2, ratios.Count);
+                Assert.All(ratios, ratio => Assert.InRange(ratio, 0.999, 1.001));
+                Assert.Empty(desk.Log);
+            }
+            finally
+            {
+                desk.SetUnitSystem("English");
                 desk.Close();
             }
         }

@@ -8,7 +8,7 @@ Imports Xunit
 ''' <summary>
 ''' Jobs 1, 2, 19 and 20 as a new user meets them: mistakes made in the File menu leave the desktop on its
 ''' database, a screen of the Add-ins menu closes from its own button, and the layer values that the
-''' database holds in metric units read in the user's units.
+''' database holds in metric units, and a traffic item's load, read in the user's units.
 ''' </summary>
 <Collection("WinForms")>
 Public Class StartE70UnitsE2ETests
@@ -78,6 +78,26 @@ Public Class StartE70UnitsE2ETests
             Desk.SetUnitSystem("Metric")
             Assert.Equal(2243.0, Layer.uDryWeight)
             Assert.Equal(102.0, Layer.uThickness)
+        Finally
+            Desk.SetUnitSystem("English")
+            Desk.Close()
+        End Try
+    End Sub
+
+    ''' <summary>A traffic item's load, set in pounds as the traffic screen sets a vehicle's standard load, is stored in kilograms.</summary>
+    <Fact>
+    Public Sub TrafficLoadStoredInKilogramsReadsInPounds()
+        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As CymeFenTrafficPattern = Nothing
+        DesignTests.NewDesign(Desk, Pattern)
+        Try
+            Dim Item = Pattern.TrafficCollection.Members.First
+            Item.engLoad = 25000.0
+            CType(Item, SMS04AddIn.ORMapping.ISaveChanges).SaveChanges()
+            Assert.Contains("11339.8", AddInTests.Column("SELECT ROUND(Load, 1) FROM Traffic"))
+            ' The second figure is the critical design load, three quarters of the load.
+            Assert.Equal({25000.0, 18750.0}, {Item.uLoad, Item.uLoad_CD})
+            Desk.SetUnitSystem("Metric")
+            Assert.Equal({11339.8, 8505.0}, {Item.uLoad, Item.uLoad_CD})
         Finally
             Desk.SetUnitSystem("English")
             Desk.Close()

@@ -234,13 +234,13 @@ Public Class TrafficItem
             ' conversion. For example, a Load of 1,000 gives 750.
             R = Math.Round(Load * 0.75, 0)
 
-            ' With English units selected, the rounded value is converted from pounds to kilograms
+            ' With English units selected, the rounded value is converted from kilograms to pounds
             ' and rounded again. Otherwise R is already whole, so the second rounding changes
             ' nothing.
             If EnglishUnitsSelected = True Then
                 ' ** pcToolsCore uses Kilograms and SMS uses Pounds. ** 
-                E = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.PoundAvoirdupois, _
-                        SMS04.pcMassUnits.Kilogram, R)
+                E = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.Kilogram, _
+                        SMS04.pcMassUnits.PoundAvoirdupois, R)
                 x = Math.Round(E, 0)
             Else
                 x = Math.Round(R, 0)
@@ -268,14 +268,14 @@ Public Class TrafficItem
 
     Public Overloads Property engLoad() As Double Implements pcToolsCore.CymeFenTrafficItem.engLoad
         Get
-            ' engLoad reads Load converted from pounds to kilograms, and its setter applies the
+            ' engLoad reads Load converted from kilograms to pounds, and its setter applies the
             ' reverse conversion.
-            engLoad = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.PoundAvoirdupois, _
-                                SMS04.pcMassUnits.Kilogram, Load)
+            engLoad = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.Kilogram, _
+                                SMS04.pcMassUnits.PoundAvoirdupois, Load)
         End Get
         Set(ByVal Value As Double)
-            Load = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.Kilogram, _
-                                SMS04.pcMassUnits.PoundAvoirdupois, Value)
+            Load = SMS04.Main.Measurements.Mass.Convert(SMS04.pcMassUnits.PoundAvoirdupois, _
+                                SMS04.pcMassUnits.Kilogram, Value)
         End Set
     End Property
 
