@@ -1,9 +1,7 @@
 Imports SMS04.ApplicationAddIns
 
 ''' <summary>
-''' All cached tables and lookups are Shared, so every instance serves the same data. The first
-''' instance that triggers a load supplies it through its StaticData. Later instances' StaticData is
-''' used only for the unit selection in the station information wrappers.
+''' Each instance caches the tables and lookups that its StaticData, the open database, supplies.
 ''' </summary>
 Public Class Frost_And_Drainage_Data
     Implements IManageFrost, IManageDrainage
@@ -18,37 +16,37 @@ Public Class Frost_And_Drainage_Data
     ''' Nothing here means the frost data is still unloaded. checkWeatherAndDrainageData tests this
     ''' field before loading.
     ''' </summary>
-    Private Shared mFrostData As DataSet = Nothing
-    Private Shared mFrostLocations As New ListItemMembers
+    Private mFrostData As DataSet = Nothing
+    Private mFrostLocations As New ListItemMembers
     ''' <summary>
     ''' Keyed by location name, not location UID, because GetFrostData groups rows by name.
     ''' </summary>
-    Private Shared mFrostStations As IDictionary(Of String, ListItemMembers) = New Dictionary(Of String, ListItemMembers)
+    Private mFrostStations As IDictionary(Of String, ListItemMembers) = New Dictionary(Of String, ListItemMembers)
     ''' <summary>
     ''' Keyed by (location name, station UID). A later row with the same pair replaces the earlier
     ''' one.
     ''' </summary>
-    Private Shared mFrostStationInformation As IDictionary(Of Tuple(Of String, String), DataRow) = New Dictionary(Of Tuple(Of String, String), DataRow)
+    Private mFrostStationInformation As IDictionary(Of Tuple(Of String, String), DataRow) = New Dictionary(Of Tuple(Of String, String), DataRow)
 
 #End Region
 
 #Region "Drainage Properties"
 
 
-    Private Shared mDrainageData As DataSet = Nothing
+    Private mDrainageData As DataSet = Nothing
     ''' <summary>
     ''' Stays Nothing until the first drainage load. Each load then builds a new list.
     ''' </summary>
-    Private Shared mDrainageLocations As ListItemMembers = Nothing
+    Private mDrainageLocations As ListItemMembers = Nothing
     ''' <summary>
     ''' Keyed by location UID: UID_REGION in the old schema, UID_CountryAndState otherwise.
     ''' </summary>
-    Private Shared mDrainageStations As IDictionary(Of String, ListItemMembers) = New Dictionary(Of String, ListItemMembers)
+    Private mDrainageStations As IDictionary(Of String, ListItemMembers) = New Dictionary(Of String, ListItemMembers)
     ''' <summary>
     ''' Keyed by (location UID, station UID). A later row with the same pair replaces the earlier
     ''' one.
     ''' </summary>
-    Private Shared mDrainageStationInformation As IDictionary(Of Tuple(Of String, String), DataRow) = New Dictionary(Of Tuple(Of String, String), DataRow)
+    Private mDrainageStationInformation As IDictionary(Of Tuple(Of String, String), DataRow) = New Dictionary(Of Tuple(Of String, String), DataRow)
 
 #End Region
 
@@ -226,7 +224,7 @@ Public Class Frost_And_Drainage_Data
 
 
     ''' <summary>
-    ''' Returns the shared dictionary itself, so changes made by a caller alter the cache.
+    ''' Returns the cached dictionary itself, so changes made by a caller alter the cache.
     ''' </summary>
     Private Function IManageDrainage_StationValues() As IDictionary(Of String, ListItemMembers) Implements IManageDrainage.StationValues
         checkWeatherAndDrainageData()

@@ -30,9 +30,8 @@ Public MustInherit Class VehiclePersistenceXML
 
         mVehicleUpdater = vehiclePersistence
         UnitsProfile = Units
-        ' mVehicleList and mVehiclesSchema are Shared, so only the first instance loads the
-        ' catalogue. Later instances reuse that dictionary and schema, and use their own
-        ' persistence object only for the calls they make afterwards.
+        ' Each instance loads the catalogue of its own persistence, the database open when it
+        ' is built. mVehiclesSchema is Shared, and each load takes it again.
         If mVehicleList Is Nothing Then
             ' initialize mVehicleList
             mVehicleList = New Dictionary(Of String, CymeFenVehicle)
@@ -105,7 +104,7 @@ Public MustInherit Class VehiclePersistenceXML
     End Property
 
     ' PRIVATE (as the owning vehicle class knows about this stuff)
-    Private Shared mVehicleList As Dictionary(Of String, CymeFenVehicle) = Nothing
+    Private mVehicleList As Dictionary(Of String, CymeFenVehicle) = Nothing
 
     ''' <summary>
     ''' Signal to the member list members that SaveChanges should be invoked, which will commit any retained data

@@ -53,20 +53,9 @@ namespace CSTests
             view.Update();
         }
 
-        /// <summary>The weather and drainage stations, cached by the add-in for the whole session, are read again.</summary>
-        static void ForgetStations()
-        {
-            foreach (var f in typeof(SMS04AddIn.ORMapping.Frost_And_Drainage_Data).GetFields(System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).Where(f => !f.IsLiteral && !f.IsInitOnly))
-            {
-                var value = f.GetValue(null);
-                f.SetValue(null, value is System.Collections.IDictionary || value is ListItemMembers ? Activator.CreateInstance(value.GetType()) : null);
-            }
-        }
-
         /// <summary>The desktop with a new database, the add-in loaded, an evaluation project and a section in it.</summary>
         static Desktop.DesktopForm NewDesktop(out IAmDaldaraProject project, out pcToolsCore.CymeFenFeatureDataRecord fdr)
         {
-            ForgetStations();
             project = TrafficTests.NewAddIn(out var desk, out _).Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2024, 3, 15), null);
             IList<KV> result = null;
             desk.PerformAction(PerformActionNames.CreateNewNetwork, new List<KV> { new KV("NetworkID", "AIR") }, ref result);

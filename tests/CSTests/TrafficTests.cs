@@ -21,8 +21,6 @@ namespace CSTests
     {
         internal static pcAddIn NewAddIn(out Desktop.DesktopForm desk, out string database)
         {
-            // The vehicles are shared by every add-in: earlier tests' go.
-            typeof(VehiclePersistenceXML).GetField("mVehicleList", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).SetValue(null, null);
             desk = new Desktop.DesktopForm();
             DesktopController.Start("TrafficTests", desk);
             DesktopController.Preferences.dbConnectString = "";

@@ -13,7 +13,6 @@ Public Class AddInTests
     Private Shared ReadOnly AddInFolder As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "bin", "addins"))
 
     Friend Shared Function NewAddIn(ByRef Desk As Desktop.DesktopForm) As pcAddIn
-        ForgetSharedData()
         Desk = New Desktop.DesktopForm
         DesktopController.Start("AddInTests", Desk)
         DesktopController.Preferences.dbConnectString = ""

@@ -137,7 +137,6 @@ Public Class ORMappingTests
 
     <Fact>
     Public Sub VehicleCatalogueExportedToACompressedFileIsReadBackEqual()
-        ForgetSharedData()
         Dim store As New VehicleStore
         Dim catalogue As IManageVehicles = New Vehicles(store, New UnitSelection)
         Dim v As CymeFenVehicle = catalogue.Create()
@@ -187,7 +186,6 @@ Public Class ORMappingTests
 
     <Fact>
     Public Sub FrostAndDrainageStationsAreListedFromTheirDatasets()
-        ForgetSharedData()
         Dim data As New UnitSelection With {.Frost = New DataSet, .Drainage = New DataSet}
         data.Frost.Tables.Add(Table("Frost", "COUNTRY,STATE/PROVINCE,STN_NAME,FRACLAT,FRACLON,ELEVATION",
             {"USA ", "OH", "DAYTON ", "39.9", "-84.2", "306"},
@@ -212,17 +210,3 @@ Public Class ORMappingTests
     End Sub
 
 End Class
-
-''' <summary>
-''' The vehicle catalogue and the frost and drainage station lists are loaded once a process (Shared in 004):
-''' a test that gives them its own data first clears what another test loaded.
-''' </summary>
-Friend Module SharedData
-    Friend Sub ForgetSharedData()
-        GetType(VehiclePersistenceXML).GetField("mVehicleList", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).SetValue(Nothing, Nothing)
-        For Each Field In GetType(Frost_And_Drainage_Data).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Where(Function(f) Not f.IsLiteral AndAlso Not f.IsInitOnly)
-            Dim Value = Field.GetValue(Nothing)
-            Field.SetValue(Nothing, If(TypeOf Value Is IDictionary OrElse TypeOf Value Is SMS04.ApplicationAddIns.ListItemMembers, Activator.CreateInstance(Value.GetType), Nothing))
-        Next
-    End Sub
-End Module

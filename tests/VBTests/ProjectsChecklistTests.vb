@@ -73,7 +73,6 @@ Public Class ProjectsChecklistTests
         Assert.Equal({"RW-01"}, AddInTests.Column("SELECT LocationName FROM FeatureDataRecords WHERE AdHoc = 1 AND UID_FDRProjectUniqueID = '" & Copy.UniqueID & "'"))
         ' The projects that the add-in loads from the database again keep the unassigned records they have.
         Desk.Close()
-        ForgetSharedData()
         Dim Reopened As New Desktop.DesktopForm
         DesktopController.Start("AddInTests", Reopened)
         Reopened.OpenDatabase(DesktopController.Preferences.LastOpenDatabase)

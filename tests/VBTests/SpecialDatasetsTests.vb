@@ -17,7 +17,7 @@ Public Class SpecialDatasetsTests
     End Function
 
     ''' <summary>A row as a user or an import enters it: column name, value, column name, value …</summary>
-    Private Shared Sub AddRow(Table As String, ParamArray Values() As Object)
+    Friend Shared Sub AddRow(Table As String, ParamArray Values() As Object)
         Dim View = DesktopController.DataManager.UpdatableDatasource("SELECT * FROM [" & Table & "] WHERE 1 = 0", Table, "", "")
         Dim Row As DataRowView = View.Datasource.AddNew
         For i As Integer = 0 To Values.Length - 1 Step 2

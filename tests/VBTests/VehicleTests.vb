@@ -89,4 +89,20 @@ Public Class VehicleTests
         Assert.Equal({"Jet A", "Jet B"}, AddInTests.Column("SELECT Name FROM Vehicles ORDER BY Name"))
         Assert.Equal(3, AddInTests.Column("SELECT Number FROM GearTires WHERE VehicleId = '" & JetA & "'").Count)
     End Sub
+
+    ''' <summary>The second database that a run opens has its own vehicles, projects and stations, and takes the first one's exported vehicles.</summary>
+    <Fact>
+    Public Sub VehiclesExportedFromOneDatabaseAreImportedIntoTheNextOfTheRun()
+        Dim AddIn = AddInTests.NewAddIn(Desk), Vehicles = CType(AddIn, CymeFenDataContext).Vehicles
+        AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
+        Dim File As String = IO.Path.GetTempFileName & ".vehicles"
+        Vehicles.ExportToCompressed({NewAircraft(Vehicles, "Jet A")}, File)
+        Desk.NewDatabase("T" & Guid.NewGuid.ToString("N"))
+        SpecialDatasetsTests.AddRow("DrainageData", "UID_STN_NAME", "D1", "COUNTRY", "Canada", "STN_NAME", "Ottawa")
+        Desk.RequestApplicationActionWithUserSuppliedValue("ImportVehicles", File)
+        Assert.Empty(Desk.Log)
+        Assert.Equal({"Jet A"}, AddInTests.Column("SELECT Name FROM Vehicles WHERE Custom = 1"))
+        Assert.Empty(AddIn.Projects.ProjectsForEvaluation)
+        Assert.Equal({"Canada"}, AddIn.Drainage.LocationValues.Select(Function(li) li.Name))
+    End Sub
 End Class

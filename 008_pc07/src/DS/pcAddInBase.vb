@@ -91,9 +91,6 @@ Public Class pcAddInBase
     Private ReadOnly Property PersistentState As PersistentSessionState
         Get
             If mPersistentSessionState Is Nothing Then
-                ' A fresh state is about to be built, so the clear request set by FileOpened is
-                ' dropped here.
-                mSessionStateClearRequested = False
                 ' Finally ends the busy indicator even when building the state throws. If the
                 ' failure comes after the field was assigned, the partly built state stays in
                 ' place and is not rebuilt on the next read.
