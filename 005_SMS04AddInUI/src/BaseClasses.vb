@@ -166,9 +166,10 @@ Public MustInherit Class TextBox(Of ControllerType As FormControllerBase, Formty
     Protected Overrides Sub OnValidated(sender As Object, e As EventArgs)
         MyBase.OnValidated(sender, e)
         ' This has to be done in the beginning of the validated event, so that derived classes can 
-        ' access the new bound value in their OnValidated. Text that still shows the bound value is not
-        ' written back: Mono validates every text box of a closing form, also those the user never left.
-        If mTextBox.Text <> myStringValue Then Me.myStringValue = mTextBox.Text
+        ' access the new bound value in their OnValidated. Text that still shows the bound value, or that
+        ' of a disabled box, is not written back: Mono validates every text box of a closing form, also
+        ' those the user never left or could not enter.
+        If mTextBox.Enabled AndAlso mTextBox.Text <> myStringValue Then Me.myStringValue = mTextBox.Text
     End Sub
 
     Protected Overrides Sub OnBindingCurrentChanged(sender As Object, e As EventArgs)

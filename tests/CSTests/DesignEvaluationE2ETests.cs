@@ -10,12 +10,33 @@ using static CSTests.TrafficTests;
 namespace CSTests
 {
     /// <summary>
-    /// Jobs 9 and 23: an APE or LEEP layer model's mixed pattern gets its controlling vehicle on the traffic screen,
-    /// also while the pattern has none (the engine stand-in finds none); its results are shown after each analysis;
-    /// its 2.09 compatibility options open from the evaluation screen.
+    /// Jobs 4, 9 and 23: the project values for design on a new database; an APE or LEEP layer model's mixed pattern
+    /// gets its controlling vehicle on the traffic screen, also while the pattern has none (the engine stand-in finds
+    /// none); its results are shown after each analysis; its 2.09 compatibility options open from the evaluation screen.
     /// </summary>
     public class DesignEvaluationE2ETests
     {
+        [Fact]
+        public void DesignProjectValuesOfferTheFirstProjectAndSelectItWhenOpenedAgain()
+        {
+            NewAddIn(out var desk, out _);
+            // An error shown to the user is closed, so that the test fails on the desktop's log instead of waiting.
+            var closer = new Timer { Interval = 200, Enabled = true };
+            closer.Tick += (s, e) => Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Text == "Error Encountered")?.Close();
+            // The first project, offered on a new database, is refused and the screen closes with none; then it is made.
+            var offered = 0;
+            WhenShown<pc07.UI.Common.Evaluation_Projects_New>(dialog => { offered++; dialog.Close(); });
+            Click(EvaluationTests.OpenScreen<ProjectValuesForDesign>(desk, "DesignWizard"), "&Close");
+            WhenShown<pc07.UI.Common.Evaluation_Projects_New>(dialog => { offered++; dialog.txtProjName.Text = "Runway"; Click(dialog, "Ok"); });
+            Click(EvaluationTests.OpenScreen<ProjectValuesForDesign>(desk, "DesignWizard"), "&Close");
+            var selected = Find<ComboBox>(EvaluationTests.OpenScreen<ProjectValuesForDesign>(desk, "DesignWizard"), c => c.Name == "cboEvaluations").Text;
+            closer.Dispose();
+            desk.Close();
+            Assert.Empty(desk.Log);
+            Assert.Equal(2, offered);
+            Assert.StartsWith("Runway", selected);
+        }
+
         [Fact]
         public void ControllingVehicleCanBeChosenWhileThePatternHasNone()
         {

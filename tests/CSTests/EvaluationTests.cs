@@ -103,7 +103,7 @@ namespace CSTests
             DesktopController.DataManager.OpenDataset(sql, "", "").Tables[0].Rows.Cast<System.Data.DataRow>().Select(r => r[0].ToString()).ToList();
 
         /// <summary>The screen that the desktop opens for the action.</summary>
-        static T OpenScreen<T>(Desktop.DesktopForm desk, string action) where T : Form
+        internal static T OpenScreen<T>(Desktop.DesktopForm desk, string action) where T : Form
         {
             desk.RequestApplicationAction(action);
             Pump(300);
@@ -152,7 +152,7 @@ namespace CSTests
             form.cmdAddLayer.PerformClick();
             Pump(300);
             Assert.Equal(4, form.grdLayers.Rows.Count);
-            foreach (var (row, column, value) in new[] { (0, "Thickness", 4.0), (0, "CBR", 100.0), (1, "Thickness", 8.0), (3, "CBR", 10.0) })
+            foreach (var (row, column, value) in new[] { (0, "Thickness", 4.0), (0, "CBR", 100.0), (1, "Thickness", 8.0), (2, "Thickness", 6.0), (3, "CBR", 10.0) })
                 form.grdLayers.Rows[row].Cells[column].Value = value;
 
             form.tabs.SelectedTab = form.tabResults;
@@ -168,6 +168,25 @@ namespace CSTests
             Assert.Equal(new[] { "Unassigned no evaluation not applicable", "AIR::RW1::01 has results no evaluation", "AIR::RW1::02 no results no evaluation" },
                 project.FeatureDataRecords.Select(f => f.LocationName + " " + f.APEStatus + " " + f.LEEPStatus));
             Assert.Empty(desk.Log);
+        }
+
+        [Fact]
+        public void LayerValueOutOfRangeShowsItsCheckAndOneInRangeIsTakenInEitherUnitSystem()
+        {
+            var addIn = NewAddIn(out var desk);
+            NewProject(addIn, desk);
+            var thickness = NewLayerModels(desk, "OpenForm.APE").grdLayers.Rows[0].Cells["Thickness"];
+            // An asphalt layer of 1 to 120 in., 25 to 3048 mm: each value is checked in the units the desktop shows.
+            var shown = new List<string>();
+            foreach (var (units, value) in new[] { ("English", 100.0), ("Metric", 2000.0), ("Metric", 5000.0) })
+            {
+                desk.SetUnitSystem(units);
+                thickness.Value = value;
+                shown.Add(thickness.ErrorText);
+            }
+            desk.SetUnitSystem("English");
+            desk.Close();
+            Assert.Equal(new[] { "", "", "Thickness must be between 25 and 3048 mm" }, shown);
         }
 
         [Fact]

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
+using System.Linq;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 using obvoVan;
@@ -149,6 +150,8 @@ namespace peldeNia
             : base(controller, form.grdLayers, "Layers of the selected layer model", "APE/LEEP Eval Form", parent,
                   form.cmdAddLayer, null, null, form.cmdDeleteLayer, form.cmdMoveLayerUp, form.cmdMoveLayerDown)
         {
+            columnValidators = new List<pc07.UI.Common.IValidateGridColumn<CymeFenLayer, CymeFenLayerSet>> { new ThicknessColumnValidator(controller.DataContext),
+                new FlexuralStrengthColumnValidator(controller.DataContext), new ModulusColumnValidator(controller.DataContext) };
             AddLayerAndMaterialColumns();
             ctl.Columns.Add(new DataGridViewComboBoxColumn { Name = "FrostCode", DataPropertyName = "UID_FrostCode", HeaderText = "Frost Code", ValueMember = "UniqueID", DisplayMember = "Name", DataSource = controller.FrostCodes });
             AddColumn("Thickness", "uThickness", "Thickness");
@@ -181,8 +184,27 @@ namespace peldeNia
             ReLoadLayers();
         }
 
+        /// <summary>The checks of the layer columns that the grid shows.</summary>
+        private readonly List<pc07.UI.Common.IValidateGridColumn<CymeFenLayer, CymeFenLayerSet>> columnValidators;
+
+        /// <summary>
+        /// Each cell of a layer shows the first message of the checks that apply to it, as the vehicle editor's tire grid
+        /// does; the grid counts as invalid while one does.
+        /// </summary>
         protected override void ValidateCellValues()
         {
+            foreach (DataGridViewRow row in ctl.Rows)
+                if (row.DataBoundItem is CymeFenLayer layer)
+                    foreach (DataGridViewCell cell in row.Cells)
+                        cell.ErrorText = columnValidators.Where(v => v.AppliesTo(cell, controller.SelectedLayerset, layer))
+                            .Select(v => v.ValidationError(cell, controller.SelectedLayerset, layer)).FirstOrDefault(m => m != "") ?? "";
+        }
+
+        /// <summary>A value typed or set is checked with the others, which the checks of some columns read.</summary>
+        protected override void OnCellValueChanged(object sender, DataGridViewCellEventArgs e)
+        {
+            base.OnCellValueChanged(sender, e);
+            ValidateCellValues();
         }
     }
 

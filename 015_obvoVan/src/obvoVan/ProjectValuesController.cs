@@ -34,7 +34,7 @@ namespace obvoVan {
     /// Controller of the design project screen, wired to the screen's controls.
     /// </summary>
     public ProjectValuesController(IEvaluationUI UI) : this(pc07.Evaluation_Test_Types.Design) {
-      AddBinding(new ProjectValuesForDesignFormHelper(this, (Form)UI, UI, UI.InitialProjectUID));
+      AddBinding(new ProjectValuesForDesignFormHelper(this, (Form)UI, UI, UI.InitialProjectUID ?? ""));
     }
     public State CurrentFormState(bool checkForFrost = true) {
       State returnVal = new State();
