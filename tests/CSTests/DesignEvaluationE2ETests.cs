@@ -2,8 +2,6 @@ using System;
 using System.Linq;
 using System.Windows.Forms;
 using obvoVan;
-using obvoVan.TrafficForms;
-using SMS04AddIn.ORMapping;
 using Xunit;
 using static CSTests.TrafficTests;
 
@@ -11,8 +9,8 @@ namespace CSTests
 {
     /// <summary>
     /// Jobs 4, 9 and 23: the project values for design on a new database; an APE or LEEP layer model's mixed pattern
-    /// gets its controlling vehicle on the traffic screen, also while the pattern has none (the engine stand-in finds
-    /// none); its results are shown after each analysis; its 2.09 compatibility options open from the evaluation screen.
+    /// with its controlling vehicle: its results are shown after each analysis; its 2.09 compatibility options open
+    /// from the evaluation screen.
     /// </summary>
     public class DesignEvaluationE2ETests
     {
@@ -35,34 +33,6 @@ namespace CSTests
             Assert.Empty(desk.Log);
             Assert.Equal(2, offered);
             Assert.StartsWith("Runway", selected);
-        }
-
-        [Fact]
-        public void ControllingVehicleCanBeChosenWhileThePatternHasNone()
-        {
-            var addIn = NewAddIn(out var desk, out _);
-            var project = addIn.Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2020, 1, 2), null);
-            var vehicles = ((CymeFenDataContext)addIn).Vehicles;
-            NewVehicle(vehicles, "Jet");
-            NewVehicle(vehicles, "Tanker");
-            bool shown = false;
-            WhenShown<pc07.UI.Common.Forms.Traffic_Form>(screen =>
-            {
-                WhenShown<Traffic_CreateOrModify>(dialog => { Find<TextBox>(dialog, t => true).Text = "Mixed"; Click(dialog, "OK"); });
-                Click(screen, "New...");
-                WhenShown<pc07.UI.Common.ChooseVehicles>(dialog =>
-                {
-                    var list = Find<CheckedListBox>(dialog, c => true);
-                    for (int i = 0; i < list.Items.Count; i++) list.SetItemChecked(i, true);
-                    Click(dialog, "OK");
-                });
-                Click(screen, "Add vehicles...");
-                shown = Find<CheckBox>(screen, c => c.Text == "Detect the controlling vehicle").Visible;
-                screen.Close();
-            });
-            new TrafficController(TrafficController.Operating_Modes.Evaluation_Edit, "", project, TrafficController.PatternTypeModes.UseTrafficPatternValue, false, false, false).ShowTrafficDialog();
-            desk.Close();
-            Assert.True(shown);
         }
 
         [Fact]

@@ -256,6 +256,20 @@ namespace CSTests
             All(dialog).OfType<Button>().Single(b => b.Text == "Save").PerformClick();
         };
 
+        /// <summary>Runs the named report of the reports screen on all the layer models it lists, into the file; gives how many it listed.</summary>
+        static int RunReport(obvoVan.Reports reports, string name, string file)
+        {
+            reports.listReports.SelectedIndex = reports.listReports.FindStringExact(name);
+            Pump(200);
+            reports.cmdSelectAll.PerformClick();
+            var items = ((System.Data.DataTable)reports.grdLayersets.DataSource).Rows.Count;
+            Answer(SaveAs(file));
+            reports.cmdRunReport.PerformClick();
+            for (int i = 0; i < 50 && !System.IO.File.Exists(file); i++) Pump(200);
+            Pump(500);
+            return items;
+        }
+
         [Fact]
         public void ChecklistReportsAreWrittenAsWorkbooks()
         {
@@ -275,17 +289,7 @@ namespace CSTests
             {
                 var reports = (obvoVan.Reports)dialog;
                 foreach (var name in names)
-                {
-                    reports.listReports.SelectedIndex = reports.listReports.FindStringExact(name);
-                    Pump(200);
-                    reports.cmdSelectAll.PerformClick();
-                    items[name] = ((System.Data.DataTable)reports.grdLayersets.DataSource).Rows.Count;
-                    var file = System.IO.Path.Combine(folder, name + ".xls");
-                    Answer(SaveAs(file));
-                    reports.cmdRunReport.PerformClick();
-                    for (int i = 0; i < 50 && !System.IO.File.Exists(file); i++) Pump(200);
-                    Pump(500);
-                }
+                    items[name] = RunReport(reports, name, System.IO.Path.Combine(folder, name + ".xls"));
                 dialog.Close();
             });
             checklist.cmdReports.PerformClick();
@@ -330,14 +334,7 @@ namespace CSTests
             int items = 0;
             Answer(dialog =>
             {
-                var reports = (obvoVan.Reports)dialog;
-                reports.listReports.SelectedIndex = reports.listReports.FindStringExact("ISM Report-Excel");
-                Pump(200);
-                items = ((System.Data.DataTable)reports.grdLayersets.DataSource).Rows.Count;
-                Answer(SaveAs(file));
-                reports.cmdRunReport.PerformClick();
-                for (int i = 0; i < 50 && !System.IO.File.Exists(file); i++) Pump(200);
-                Pump(500);
+                items = RunReport((obvoVan.Reports)dialog, "ISM Report-Excel", file);
                 dialog.Close();
             });
             checklist.cmdReports.PerformClick();

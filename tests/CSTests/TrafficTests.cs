@@ -68,6 +68,7 @@ namespace CSTests
             var vehicles = ((CymeFenDataContext)addIn).Vehicles;
             NewVehicle(vehicles, "Jet");
             var tanker = NewVehicle(vehicles, "Tanker");
+            bool shown = false;
             WhenShown<pc07.UI.Common.Forms.Traffic_Form>(screen =>
             {
                 WhenShown<Traffic_CreateOrModify>(dialog => { Find<TextBox>(dialog, t => true).Text = "Mixed"; Click(dialog, "OK"); });
@@ -79,8 +80,10 @@ namespace CSTests
                     Click(dialog, "OK");
                 });
                 Click(screen, "Add vehicles...");
-                // The controlling vehicle chosen by hand
-                Find<CheckBox>(screen, c => c.Text == "Detect the controlling vehicle").Checked = false;
+                // The controlling vehicle chosen by hand, offered while the pattern has none (the engine stand-in finds none)
+                var detect = Find<CheckBox>(screen, c => c.Text == "Detect the controlling vehicle");
+                shown = detect.Visible;
+                detect.Checked = false;
                 var controlling = Find<ComboBox>(screen, c => c.Items.Cast<object>().Any(i => i.ToString().StartsWith("Tanker")));
                 controlling.SelectedItem = controlling.Items.Cast<object>().Single(i => i.ToString().StartsWith("Tanker"));
                 WhenShown<Traffic_CreateOrModify>(dialog => Click(dialog, "OK"));
@@ -88,6 +91,7 @@ namespace CSTests
                 screen.Close();
             });
             new TrafficController(TrafficController.Operating_Modes.Evaluation_Edit, "", project, TrafficController.PatternTypeModes.UseTrafficPatternValue, false, false, false).ShowTrafficDialog();
+            Assert.True(shown);
             Assert.Empty(desk.Log);
             Assert.Equal(new[] { "Mixed", "Mixed Copy" }, Column("SELECT PatternName FROM TrafficPatterns ORDER BY PatternName"));
             Assert.Equal(4, Column("SELECT UID_Vehicle FROM Traffic").Count);

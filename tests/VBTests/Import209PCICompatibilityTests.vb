@@ -42,7 +42,7 @@ End Module
 
 ''' <summary>
 ''' Jobs 15, 17 and 23 from the desktop's Add-ins menu: 2.09 data imported through its screen, an on-the-fly PCI
-''' entered on its screen, and the 2.09 compatibility options kept in a layer model.
+''' entered on its screen for two locations, and the 2.09 compatibility options kept in a layer model.
 ''' </summary>
 <Collection("WinForms")>
 Public Class Import209PCICompatibilityTests
@@ -107,32 +107,43 @@ Public Class Import209PCICompatibilityTests
             Find(Of ComboBox)(PCI, "cmbEvaluationDates").SelectedItem = Project
             Application.DoEvents()
             Dim Picked As String = ""
-            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
-                        {"CalcPCINewFrame", Sub(d) Find(Of Button)(d, "cmdOK").PerformClick()},
-                        {"CalcPCIAddDistress", Sub(d)
-                                                   Find(Of Button)(d, "cmdDistress").PerformClick()
-                                                   Find(Of Button)(d, "cmdOK").PerformClick()
-                                               End Sub},
-                        {"frmPickDistress", Sub(d)
-                                                Picked = String.Join("|", All(d).OfType(Of Button).Where(Function(b) b.Visible AndAlso b.Name.StartsWith("cmdDist")).OrderBy(Function(b) b.Name).Select(Function(b) b.Text))
-                                                Find(Of Button)(d, "cmdDist02").PerformClick()
-                                            End Sub},
-                        {"frmEnterOrCalculateValue", Sub(d)
-                                                         Find(Of TextBox)(d, "txtValue").Text = "3"
-                                                         Find(Of Button)(d, "cmdOK").PerformClick()
-                                                     End Sub},
-                        {"CalcPCISeverity", Sub(d) Find(Of Button)(d, "cmdM").PerformClick()}})
-                Find(Of Button)(PCI, "cmdNewPCI").PerformClick()
-            End Using
+            ' Two locations, each with a new frame and a distress.
+            For Each Quantity In {"3", "5"}
+                Using Drive(New Dictionary(Of String, Action(Of Form)) From {
+                            {"CalcPCINewFrame", Sub(d) Find(Of Button)(d, "cmdOK").PerformClick()},
+                            {"CalcPCIAddDistress", Sub(d)
+                                                       Find(Of Button)(d, "cmdDistress").PerformClick()
+                                                       Find(Of Button)(d, "cmdOK").PerformClick()
+                                                   End Sub},
+                            {"frmPickDistress", Sub(d)
+                                                    Picked = String.Join("|", All(d).OfType(Of Button).Where(Function(b) b.Visible AndAlso b.Name.StartsWith("cmdDist")).OrderBy(Function(b) b.Name).Select(Function(b) b.Text))
+                                                    Find(Of Button)(d, "cmdDist02").PerformClick()
+                                                End Sub},
+                            {"frmEnterOrCalculateValue", Sub(d)
+                                                             Find(Of TextBox)(d, "txtValue").Text = Quantity
+                                                             Find(Of Button)(d, "cmdOK").PerformClick()
+                                                         End Sub},
+                            {"CalcPCISeverity", Sub(d) Find(Of Button)(d, "cmdM").PerformClick()}})
+                    Find(Of Button)(PCI, "cmdNewPCI").PerformClick()
+                End Using
+            Next
             Assert.Equal("81 IMPROPER CROSS SECTION|85 POTHOLES", Picked)
-            Assert.Equal(1, Find(Of DataGridView)(PCI, "grdDistresses").Rows.Count)
+            ' The first location picked again drops the second one's frame filter and shows its own distress.
+            Using Drive(New Dictionary(Of String, Action(Of Form)))
+                Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(PCI, "grdInspections").Row = 1
+                Application.DoEvents()
+            End Using
+            Assert.Equal({3.0}, Find(Of DataGridView)(PCI, "grdDistresses").Rows.Cast(Of DataGridViewRow).Select(Function(r) CDbl(r.Cells("Quantity").Value)))
             PCI.Close()
             Application.DoEvents()
             Assert.Empty(Desk.Log)
-            Dim Saved = AddInTests.Column("SELECT XMLtabularData FROM Evaluation WHERE SYS_EvaluationType = 'CalcPCI' AND UID_EvaluationProject = '" & Project.UniqueID & "'").Single
-            Assert.Contains("<Distress>85</Distress>", Saved)
-            Assert.Contains("<Severity>M</Severity>", Saved)
-            Assert.Contains("<FrameNumber>1</FrameNumber>", Saved)
+            Dim Saved = AddInTests.Column("SELECT XMLtabularData FROM Evaluation WHERE SYS_EvaluationType = 'CalcPCI' AND UID_EvaluationProject = '" & Project.UniqueID & "'")
+            Assert.Equal(2, Saved.Count)
+            For Each Location In Saved
+                Assert.Contains("<Distress>85</Distress>", Location)
+                Assert.Contains("<Severity>M</Severity>", Location)
+                Assert.Contains("<FrameNumber>1</FrameNumber>", Location)
+            Next
         Finally
             Desk.Close()
         End Try

@@ -7,7 +7,8 @@ Imports KV = System.Collections.Generic.KeyValuePair(Of String, String)
 
 ''' <summary>
 ''' Jobs 3, 4, 5 and 16 from the desktop's Add-ins menu on a new database: the projects checklist with its
-''' evaluation manager and ad-hoc sections, project values, the section editor and the relocation of data.
+''' evaluation manager and ad-hoc sections, project values, the section editor with its checks and the relocation
+''' of data, whose screen closes cleanly after a move.
 ''' </summary>
 <Collection("WinForms")>
 Public Class ProjectsChecklistTests
@@ -98,16 +99,21 @@ Public Class ProjectsChecklistTests
     Public Sub SectionPickedInTheChecklistIsEditedAndSaved()
         Dim AddIn As pcAddIn = Nothing
         Dim Desk = NewDesktop(AddIn)
-        AddIn.Projects.CreateNewBaseEvaluation("Eval A", #1/2/2020#, Nothing)
+        Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Eval A", #1/2/2020#, Nothing)
         NewSections(Desk)
         Dim Checklist = Dialogs.Screen(Desk, "OpenForm.ProjectChecklist")
+        Dim Refused As Boolean
         Using Dialogs.Drive(New Dictionary(Of String, Action(Of Form)) From {
             {"Form", Sub(f)
                          Dialogs.Find(Of CheckedListBox)(f, "").SetItemChecked(0, True)
                          CType(f.AcceptButton, Button).PerformClick()
                      End Sub},
             {"NewFDREditor", Sub(f)
-                                 Dialogs.Find(Of TextBox)(f, "txtPCI").Text = "75"
+                                 ' A PCI outside 0 to 100 is refused and not saved.
+                                 Dim PCI = Dialogs.Find(Of TextBox)(f, "txtPCI")
+                                 PCI.Text = "150"
+                                 Refused = Not f.ValidateChildren() AndAlso Project.FeatureDataRecords.Single(Function(r) Not r.IsUnassigned).PCI = 70
+                                 PCI.Text = "75"
                                  f.ValidateChildren()
                                  Dialogs.Find(Of Button)(f, "cmdClose").PerformClick()
                              End Sub}})
@@ -115,6 +121,7 @@ Public Class ProjectsChecklistTests
             Dialogs.Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(Checklist, "grdSections").Select(1, 1)
             Dialogs.Find(Of Button)(Checklist, "cmdEditSection").PerformClick()
         End Using
+        Assert.True(Refused)
         Assert.Equal({"AIR::RW1::01 75"}, AddInTests.Column("SELECT LocationName || ' ' || CAST(PCI AS INT) FROM FeatureDataRecords WHERE UID_LocationUniqueID <> 'UNASSIGNED'"))
         Assert.Empty(Desk.Log)
     End Sub
@@ -135,6 +142,8 @@ Public Class ProjectsChecklistTests
             Tree.Select(Tree.Rows.Count - 1, 0)
         Next
         Dialogs.Find(Of Button)(Relocate, "cmdMove").PerformClick()
+        Relocate.Close()
+        Assert.True(Relocate.IsDisposed)
         Assert.Equal({Sections(1)}, AddInTests.Column("SELECT UID_LocationUniqueID FROM FeatureDataRecords WHERE UID_FDRUniqueID = '" & FDR.UniqueID & "'"))
         Assert.Empty(Desk.Log)
     End Sub
