@@ -29,7 +29,8 @@ Public Class DesktopForm
 
     Public Sub New()
         Text = "Pavement Engineering Desktop"
-        Size = New Size(900, 600)
+        StartPosition = FormStartPosition.Manual
+        Bounds = Screen.PrimaryScreen.WorkingArea
         Dim FileMenu As New ToolStripMenuItem("&File") With {.Name = MainMenuItems.File}
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&New database...", Nothing, Sub() Attempt(Sub() NewDatabase(AskName("New database name", "")))) With {.Name = MainMenuItems.FileNew})
         FileMenu.DropDownItems.Add(New ToolStripMenuItem("&Open database...", Nothing, Sub() Attempt(Sub() OpenDatabase(AskName("Database name", Preferences.LastOpenDatabase)))) With {.Name = MainMenuItems.FileOpen})

@@ -596,7 +596,7 @@ Partial Class EditVehiclesForm
         Me.C1SplitMain.AutoSizeElement = C1.Framework.AutoSizeElement.Both
         Me.C1SplitMain.BackColor = System.Drawing.Color.FromArgb(CType(CType(240, Byte), Integer), CType(CType(240, Byte), Integer), CType(CType(240, Byte), Integer))
         Me.C1SplitMain.CollapsingCueColor = System.Drawing.Color.FromArgb(CType(CType(133, Byte), Integer), CType(CType(133, Byte), Integer), CType(CType(150, Byte), Integer))
-        Me.tlpAll.SetColumnSpan(Me.C1SplitMain, 2)
+        Me.tlpAll.SetColumnSpan(Me.C1SplitMain, 1)
         Me.C1SplitMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.C1SplitMain.ForeColor = System.Drawing.Color.FromArgb(CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer), CType(CType(0, Byte), Integer))
         Me.C1SplitMain.Location = New System.Drawing.Point(3, 113)

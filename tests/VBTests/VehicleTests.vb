@@ -65,6 +65,13 @@ Public Class VehicleTests
         Assert.Equal({"8000", "10000"}, AddInTests.Column("SELECT StandardLoad FROM Vehicles ORDER BY Name"))
     End Sub
 
+    ''' <summary>The Selected Vehicle row (the vehicle list and its buttons) lays out at its preferred width.</summary>
+    <Fact>
+    Public Sub SelectedVehicleRowShowsAtItsPreferredWidth()
+        Dim Row = Find(Of GroupBox)(OpenEditor("Jet A"), "gbSelectedVehicle")
+        Assert.Equal(Row.PreferredSize.Width, Row.Width)
+    End Sub
+
     <Fact>
     Public Sub TireEditIsMirroredToTheOppositeTire()
         Dim Tires = Find(Of DataGridView)(OpenEditor("Jet A"), "grdTireLoad2")
