@@ -421,9 +421,14 @@ namespace EngineeringModule.DCP
             Double nextThickness = nextLayer.Thickness;
 
             // Percent difference relative to the current layer; 10 against 10.5 gives 5 percent. A
-            // current CBR of 0 divides by zero, giving infinity or NaN, neither of which is below
-            // the tolerance, so those layers are never joined.
-            if (100 * Math.Abs(currentCBR - nextCBR) / currentCBR < Set.JoinLayersTolerance)
+            // CBR of 0 or NaN gives infinity or NaN, so such a layer counts as 100 percent from
+            // one with a positive CBR and 0 percent from another without one.
+            Double difference = 100 * Math.Abs(currentCBR - nextCBR) / currentCBR;
+            if (Double.IsNaN(difference) || Double.IsInfinity(difference))
+            {
+                difference = currentCBR > 0 || nextCBR > 0 ? 100 : 0;
+            }
+            if (difference < Set.JoinLayersTolerance)
             {
                 currentLayer.Thickness = currentThickness + nextThickness;
                 Set.RemoveLayer(nextLayer);
