@@ -310,7 +310,11 @@ namespace EngineeringModule
 
 			int ixsym = 0;
 			int iysym = 0;
+			double x0 = x[0];
+			double y0 = y[0];
 			CheckForGearSymmetry(ntires, x, y, load, ref ixsym, ref iysym);
+			xx += x[0] - x0;
+			yy += y[0] - y0;
 
 			double nx;
 			// When the gear is symmetric, only half of the span is scanned.
@@ -458,7 +462,11 @@ namespace EngineeringModule
 
 			int ixsym = 0;
 			int iysym = 0;
+			double x0 = x[0];
+			double y0 = y[0];
 			CheckForGearSymmetry(x, y, load, ref ixsym, ref iysym);
+			xx += x[0] - x0;
+			yy += y[0] - y0;
 
 			double nx;
 			if (iysym == 1)
