@@ -72,10 +72,10 @@ namespace EngineeringModule.Traffic
                 y1 = 0.3989 * Math.Exp(-0.5 * Math.Pow(e / sigma, 2.0));
                 for (int i = 1; i <= n; i += 2)
                 {
-                    // Once the left ordinate drops below 1e-10, it and both following ordinates
-                    // are set to zero. Because y1 takes y3 forward, the remaining panels then add
-                    // nothing.
-                    if (y1 <= 1.0E-10)
+                    // Once the left ordinate is at or past the centre and drops below 1e-10, it
+                    // and both following ordinates are set to zero. Because y1 takes y3 forward,
+                    // the remaining panels then add nothing.
+                    if (y1 <= 1.0E-10 && e >= 0.0)
                     {
                         y1 = 0.0;
                         y2 = 0.0;
@@ -315,7 +315,7 @@ namespace EngineeringModule.Traffic
 
             TireUseFlag flag = TireUseFlag.USE_TIRE_FOR_PCR_CALCULATIONS;
 
-            j = GetNumberTiresFlagged(Vehicle, flag);
+            j = Math.Max(1, GetNumberTiresFlagged(Vehicle, flag));
             // Working arrays hold 100 tires, so any flagged tires beyond the first 100 are
             // ignored. n is the tire count used from here on.
             if (j > 100)
@@ -387,7 +387,7 @@ namespace EngineeringModule.Traffic
             }
 
             // Divides by n, so at least one tire must be present. GetFlaggedTires always fills
-            // slot 0, but the count n comes from GetNumberTiresFlagged.
+            // slot 0, and n is at least 1.
             double tavgw = avgtw / n;
             FacilityType ifacilitytype = FacilityType.AIRFIELD;
             // Only the code 1 selects ROAD. Every other value is treated as AIRFIELD.
@@ -636,7 +636,7 @@ namespace EngineeringModule.Traffic
                     double y8;
                     double y9;
 
-                    if (y1 <= 1.0E-10)
+                    if (y1 <= 1.0E-10 && e >= 0.0)
                     {
                         y1 = 0.0;
                         y8 = 0.0;
@@ -1056,7 +1056,7 @@ namespace EngineeringModule.Traffic
             double[] pcr = new double[201];
 
             const double pi = 3.141592653589793;
-            int j = GetNumberTiresFlagged(myVehicle, TireUseFlag.USE_TIRE_FOR_PCR_CALCULATIONS);
+            int j = Math.Max(1, GetNumberTiresFlagged(myVehicle, TireUseFlag.USE_TIRE_FOR_PCR_CALCULATIONS));
 
             double[] x1 = new double[j];
             double[] x2 = new double[j];
