@@ -17,12 +17,12 @@ namespace pc07.NDT_FWD_Readers
         }
 
         /// <summary>
-        /// Fixed-column check needs a first line of at least 30 characters, otherwise the index
-        /// throws.
+        /// Fixed-column check needs a first line of at least 30 characters, otherwise it
+        /// returns false.
         /// </summary>
         public override bool CanParse(string UCaseFirstLine)
         {
-            if ((UCaseFirstLine[0] == 'S') && (UCaseFirstLine[29] == 'F'))
+            if ((UCaseFirstLine.Length >= 30) && (UCaseFirstLine[0] == 'S') && (UCaseFirstLine[29] == 'F'))
                 return true;
             else
                 return false;
@@ -117,7 +117,7 @@ namespace pc07.NDT_FWD_Readers
                     default:
                         break;
                 }
-                if (lineCount >= 37)
+                if (lineCount >= 37 && line.Length > 0)
                 {
                     // Each record's first character sets its type: G is a position, S starts a
                     // station, comment and E lines are skipped, and anything else is a drop.
