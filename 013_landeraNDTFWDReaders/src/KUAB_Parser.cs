@@ -360,8 +360,8 @@ namespace pc07.NDT_FWD_Readers
                                 for (int sensorOrdinal = 0; sensorOrdinal < _useSensorCount; sensorOrdinal++)
                                 {
                                     // Deflection columns are assumed to follow D0 contiguously.
-                                    // Unparsable values are skipped rather than stored, which
-                                    // shifts later values against the sensor mask.
+                                    // Unparsable values are stored as NaN so later values stay
+                                    // aligned with the sensor mask.
                                     int deflOrderRewind = DeflectionOrder + sensorOrdinal;
                                     double deflectionValue;
                                     if (Double.TryParse(data.ElementAt(deflOrderRewind), out deflectionValue))
@@ -371,6 +371,10 @@ namespace pc07.NDT_FWD_Readers
                                             deflectionValue = Converter.Mil2Micrometer(deflectionValue);
                                         }
                                         drop.Deflections.Add(deflectionValue);
+                                    }
+                                    else
+                                    {
+                                        drop.Deflections.Add(double.NaN);
                                     }
                                 }
                             }
@@ -393,8 +397,11 @@ namespace pc07.NDT_FWD_Readers
                             {
                                 string OutPutString = ProcessGPGGA(value);
                                 // Latitude and longitude text is capped at 12 characters.
-                                fileStationDrops[stationNumber].Latitude = OutPutString.Split(',')[0].Length > 12 ? OutPutString.Split(',')[0].Substring(0, 12) : OutPutString.Split(',')[0];
-                                fileStationDrops[stationNumber].Longitude = OutPutString.Split(',')[1].Length > 12 ? OutPutString.Split(',')[1].Substring(0, 12) : OutPutString.Split(',')[1];
+                                if (OutPutString.Contains(","))
+                                {
+                                    fileStationDrops[stationNumber].Latitude = OutPutString.Split(',')[0].Length > 12 ? OutPutString.Split(',')[0].Substring(0, 12) : OutPutString.Split(',')[0];
+                                    fileStationDrops[stationNumber].Longitude = OutPutString.Split(',')[1].Length > 12 ? OutPutString.Split(',')[1].Substring(0, 12) : OutPutString.Split(',')[1];
+                                }
                             }
                             else if (value.Equals("\"DISREGARD\"", StringComparison.OrdinalIgnoreCase))
                             {
@@ -451,7 +458,8 @@ namespace pc07.NDT_FWD_Readers
                             // indexes count only the kept ones.
                             if (useSenseor[sensorIndex])
                             {
-                                newNDTDropDeflection(_drop, _useSensorIndex, deflectionValue, _useSensorIndex);
+                                if (!double.IsNaN(deflectionValue))
+                                    newNDTDropDeflection(_drop, _useSensorIndex, deflectionValue, _useSensorIndex);
                                 _useSensorIndex++;
                             }
                             sensorIndex++;
@@ -469,7 +477,7 @@ namespace pc07.NDT_FWD_Readers
         /// </summary>
         private static double DDMMSSToDecimalDegrees(string data)
         {
-            double ddmmss = Convert.ToDouble(data) / 100.0;
+            double ddmmss = Convert.ToDouble(data, System.Globalization.CultureInfo.InvariantCulture) / 100.0;
             int degree = (int)ddmmss;
             double minutes = ((ddmmss - degree) * 100.0) / 60.0;
             return degree + minutes;
@@ -498,7 +506,7 @@ namespace pc07.NDT_FWD_Readers
                     longitude *= -1;
                 }
 
-                return (latitude.ToString() + "," + longitude.ToString());
+                return (latitude.ToString(System.Globalization.CultureInfo.InvariantCulture) + "," + longitude.ToString(System.Globalization.CultureInfo.InvariantCulture));
 
             }
             catch (Exception ex)
