@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.IO;
 
 namespace pc07.NDT_FWD_Readers
@@ -134,7 +135,7 @@ namespace pc07.NDT_FWD_Readers
                         {
                             // The plate radius is taken as written; no unit conversion is applied
                             // here.
-                            LoadPlateRadius = Double.Parse(_x[1]);
+                            LoadPlateRadius = Double.Parse(_x[1], CultureInfo.InvariantCulture);
                         }
                         if (Contains(key, "NumberOfDeflectionSensors"))
                         {
@@ -167,7 +168,7 @@ namespace pc07.NDT_FWD_Readers
                     {
                         // Every X distance must parse or the import fails, while Y distances
                         // default to 0 and may be fewer than X.
-                        doubSensor.Add(Double.Parse(val));
+                        doubSensor.Add(Double.Parse(val, CultureInfo.InvariantCulture));
                     }
 
                     splitArray = yValues.Split(',');
@@ -177,7 +178,7 @@ namespace pc07.NDT_FWD_Readers
                         foreach (string val in splitArray)
                         {
                             double yOffset;
-                            doubSensor1.Add(Double.TryParse(val, out yOffset) ? yOffset : 0.0);
+                            doubSensor1.Add(Double.TryParse(val, NumberStyles.Float | NumberStyles.AllowThousands, CultureInfo.InvariantCulture, out yOffset) ? yOffset : 0.0);
                         }
                     }
 
@@ -227,12 +228,12 @@ namespace pc07.NDT_FWD_Readers
                             _X = _X[1].Split(',');
                             // The first value on a drop line is the load; the remaining values are
                             // deflections for sensors 0 upward.
-                            double deflection1 = Double.Parse(_X[0]);
+                            double deflection1 = Double.Parse(_X[0], CultureInfo.InvariantCulture);
                             var drop = newNDTDrop(station, i, deflection1);
 
                             for (int j = 1; j < _X.GetLength(0); j++)
                             {
-                                double deflection = Double.Parse(_X[j]);
+                                double deflection = Double.Parse(_X[j], CultureInfo.InvariantCulture);
                                 newNDTDropDeflection(drop, j - 1, deflection, j);
                             }
                             i++;
