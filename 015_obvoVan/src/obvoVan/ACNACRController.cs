@@ -37,6 +37,7 @@ namespace obvoVan
 		private DataView _rigidResultView;
 		private CymeFenVehicle _selectedVehicle;
 		private Vehicle _engVehicleCache;
+		private bool _engVehicleCacheIsFlexible;
 		private bool _surfaceTypeIsFlexible;
 		private bool _acnMode;
 		private bool _lineMode;
@@ -192,12 +193,12 @@ namespace obvoVan
 		}
 
 		/// <summary>
-		/// Returns the cached engine vehicle whenever the UniqueID matches, whatever IsFlexible is
-		/// passed. The surface flag only takes effect when a new vehicle is built.
+		/// Returns the cached engine vehicle when the UniqueID and the IsFlexible flag both match.
+		/// Otherwise a new vehicle is built for the requested surface.
 		/// </summary>
 		internal Vehicle SelectedVehicleAsEngModType(bool IsFlexible)
 		{
-			if(_engVehicleCache != null && SelectedVehicle != null && _engVehicleCache.UniqueID == SelectedVehicle.UniqueID)
+			if(_engVehicleCache != null && SelectedVehicle != null && _engVehicleCache.UniqueID == SelectedVehicle.UniqueID && _engVehicleCacheIsFlexible == IsFlexible)
 			{
 				return _engVehicleCache;
 			}
@@ -277,6 +278,7 @@ namespace obvoVan
 			}
 
 			_engVehicleCache = toReturn;
+			_engVehicleCacheIsFlexible = IsFlexible;
 
 			return toReturn;
 		}
@@ -705,11 +707,6 @@ namespace obvoVan
 				if (SelectedVehicle.UniqueID == _acrSlopeInterceptCacheVehicleUID && _acrFlexSlopeInterceptCache != null)
 				{
 					return convertSlopeInterceptToCurrentUnits(_acrFlexSlopeInterceptCache);
-				}
-				//If we have an existing rigid calculation but not flex, we can use that to save a calculation
-				if (SelectedVehicle.UniqueID == _acrSlopeInterceptCacheVehicleUID && _acrRigidSlopeInterceptCache != null)
-				{
-					return convertSlopeInterceptToCurrentUnits(_acrRigidSlopeInterceptCache);
 				}
 			}
 
