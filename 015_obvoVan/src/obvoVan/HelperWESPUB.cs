@@ -239,7 +239,7 @@ namespace obvoVan
             base.OnTrafficPatternsListChanged(projectUID);
             // Only a change to this project's pattern list reloads the combo; other projects are
             // ignored.
-            if (projectUID == (controller?.Project.UniqueID ?? ""))
+            if (projectUID == (controller?.Project?.UniqueID ?? ""))
             {
                 ReloadList();
             }
@@ -477,10 +477,9 @@ namespace obvoVan
                     // The controller is told about the frost change before listeners refresh.
                     controller.SelectedProjectIncludeFrostChanged();
                     NotifyInterestedParties();
-                    // The save runs on a thread-pool task, so it can finish after this setter
-                    // returns and after the notifications above have refreshed the screen; nothing
-                    // here waits for it or observes its failure.
-                    System.Threading.Tasks.Task.Run(() => { this.controller.SavePendingChanges(); });
+                    // The save runs on the calling thread once the notifications above have
+                    // refreshed the screen.
+                    this.controller.SavePendingChanges();
                 }
             }
         }
