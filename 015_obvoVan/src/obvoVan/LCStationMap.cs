@@ -313,7 +313,7 @@ namespace obvoVan
                 {
                     finished = true;
                 }
-                else if (newFilteredList.Count <= 8)
+                else if (newFilteredList.Count <= 8 || filterDistance == 0d)
                 {
                     filteredList = newFilteredList;
                     finished = true;
