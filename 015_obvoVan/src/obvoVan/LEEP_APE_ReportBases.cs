@@ -282,7 +282,7 @@ namespace obvoVan
 
 
                     // A branch that has no matching Branch and Branch Use row keeps its null
-                    // value.
+                    // value here; parseFDRLocation names it from the FDR location.
                     if (branchUIDToReportBranchProperties.ContainsKey(buid))
                     {
                         branchUIDToReportBranchProperties[buid] = new TabularReportBranchProperties(branchID, branchName, branchUseName);
@@ -309,9 +309,10 @@ namespace obvoVan
                 sectionID = suidToReportSectionProperties[suid].SectionID;
             }
 
-            // The fallback runs when either value is missing. A section ID or branch UID already
-            // found is not replaced.
-            if (string.IsNullOrEmpty(branchUID) || string.IsNullOrEmpty(sectionID))
+            // The fallback runs when either value is missing, or the branch has no properties yet
+            // (no matching Branch and Branch Use row). A section ID or branch UID already found is
+            // not replaced.
+            if (string.IsNullOrEmpty(branchUID) || string.IsNullOrEmpty(sectionID) || branchUIDToReportBranchProperties[branchUID] == null)
             {
                 // olf xlsexporter has this code to track down missing data
                 // hopefully many of the cases below can be attributed to fdrs from other branches in the same project
@@ -361,19 +362,20 @@ namespace obvoVan
 
                 // The FDR's own UniqueID serves as a per-FDR branch key. Its branch ID and branch
                 // name are both the parsed branch ID, and the use falls back to "Unknown", so the
-                // sort comparer gets a non-empty use.
+                // sort comparer gets a non-empty use. A section's branch without properties is
+                // named the same way.
                 if (string.IsNullOrEmpty(branchUID))
                 {
                     // brute force
                     branchUID = fdr.UniqueID;
-                    if (!branchUIDToReportBranchProperties.ContainsKey(branchUID))
-                    {
-                        branchUIDToReportBranchProperties.Add(branchUID, 
-                            new TabularReportBranchProperties(
-                                branchID, 
-                                branchID,
-                                string.IsNullOrEmpty(fdr.BranchUseName)? "Unknown" : fdr.BranchUseName));
-                    }
+                }
+                if (!branchUIDToReportBranchProperties.ContainsKey(branchUID) || branchUIDToReportBranchProperties[branchUID] == null)
+                {
+                    branchUIDToReportBranchProperties[branchUID] = 
+                        new TabularReportBranchProperties(
+                            branchID, 
+                            branchID,
+                            string.IsNullOrEmpty(fdr.BranchUseName)? "Unknown" : fdr.BranchUseName);
                 }
             }
         }
