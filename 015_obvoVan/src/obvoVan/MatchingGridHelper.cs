@@ -68,12 +68,12 @@ namespace obvoVan
         {
             get
             {
-                // Row 0 is the header row. Returns true once any row is ticked, but false as soon
-                // as an unset Select cell is reached before that.
+                // Row 0 is the header row. Returns true once any row is ticked; unset Select
+                // cells are skipped.
                 for (int i = 1; i < ctl.Rows.Count; ++i)
                 {
                     var value = ctl.Rows[i]["Select"];
-                    if (value == null) return false;
+                    if (value == null) continue;
                     if ((bool)value == true) return true;
                 }
                 return false;
@@ -87,9 +87,8 @@ namespace obvoVan
                 var nodeMatches = new List<Tuple<SectionNode, SectionNode>>();
                 for(int i = 1; i < ctl.Rows.Count; ++i)
                 {
-                    // Casts Select to bool directly, so every row scanned must hold a checkbox
-                    // value.
-                    if((bool)ctl.Rows[i]["Select"] == true)
+                    // Rows with an unset Select cell are treated as not ticked.
+                    if(ctl.Rows[i]["Select"] as bool? == true)
                     {
                         var sourcePID = ctl.Rows[i][IDColumnName].ToString();
                         var destinationPID = GetDestinationString(ctl.Rows[i]);
