@@ -419,14 +419,23 @@ namespace obvoVan
         {
         }
 
+        private string _currentSubReportID;
+
+        internal override void AddSectionLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, LEEP_APETabularReportHelperBase helper, string subReportID)
+        {
+          _currentSubReportID = subReportID;
+          base.AddSectionLevelColumnContent(parent, currentRow, helper, subReportID);
+        }
+
         private bool overlaysAreRelevant(LEEP_APETabularReportHelperBase helper)
         {
           IAmALEEP_or_APE_Result result = helper.ControllingResult;
+          double pcn = (_currentSubReportID == _subReportNormal) ? result.PCN : result.Frost_PCN;
           // Overlays count only when the ACN/PCN ratio, rounded to one decimal, exceeds 1.1; e.g.
           // ACN 45 over PCN 40 is 1.125, rounds to 1.1 and gives no overlay, while ACN 46 over PCN
           // 40 is 1.15, rounds to 1.2 and does. The PCN > 0 test short-circuits first so a zero
           // PCN never reaches the division.
-          return (result.PCN > 0.0) && (Math.Round(result.ACN / result.PCN, 1) > 1.1);
+          return (pcn > 0.0) && (Math.Round(result.ACN / pcn, 1) > 1.1);
         }
 
         protected double OverlayColumnValue(LEEP_APETabularReportHelperBase helper, double engOverlayValue, double overlayValue)
