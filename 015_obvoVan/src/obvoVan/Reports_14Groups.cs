@@ -313,9 +313,9 @@ namespace obvoVan
                 }
 
                 DataView sortedView = currentDataSet.Tables[0].DefaultView;
-                // Sorting by location, then pass order, keeps each layer set's rows together,
+                // Sorting by location, then layer set, then pass order, keeps each layer set's rows together,
                 // which the pass-level count below relies on.
-                sortedView.Sort = "[Location Name] asc, PassOrder asc";
+                sortedView.Sort = "[Location Name] asc, UID_Layerset asc, PassOrder asc";
                 DataTable sortedDt = sortedView.ToTable();
 
                 // Generate the rows for the table  
