@@ -111,7 +111,11 @@ internal class TabularISRReport : LEEP_APETabularReportBase
                 num = 0;
             }
 
-            if (num3 <= 1.1)
+            if (num3 < 0.0)
+            {
+                num2 = 3;
+            }
+            else if (num3 <= 1.1)
             {
                 num2 = 2;
             }
