@@ -890,10 +890,9 @@ namespace obvoVan
          p.SYS_UseInEvaluation = true;
          p.UID_TPSubgradeCategory = "0 - category a";
 
-         // The check is case-sensitive against "roadway", while NewTrafficPattern tests for
-         // "Airfield". The two methods can therefore choose different areas for the same pavement
-         // use.
-         if (p.UID_TPPavementUseCategory.Contains("roadway"))
+         // The check is case-sensitive against "Roadway", as stored in "Roadway/Parking", while
+         // NewTrafficPattern tests for "Airfield".
+         if (p.UID_TPPavementUseCategory.Contains("Roadway"))
          {
             p.UID_TPTrafficArea = "1 - area parking";
          }
@@ -1198,7 +1197,7 @@ namespace obvoVan
          this.SelectedTrafficPattern.PatternName = tName;
          if (SelectedTrafficPattern.UID_TPPavementUseCategory != dType)
          {
-            if (dType.Contains("roadway"))
+            if (dType.Contains("Roadway"))
             {
                SelectedTrafficPattern.UID_TPTrafficArea = "1 - area parking";
             }
