@@ -47,7 +47,7 @@ namespace obvoVan
             base.OnUnitSystemChanged(NewSystemIsEnglish);
             // Patterns are reloaded on a unit change so displayed values follow the new system,
             // keeping the current selection by UID.
-            controller.GetBinding<cmbTrafficPatterns>().ReloadTrafficPatterns();
+            controller.GetBinding<cmbTrafficPatterns>().ReloadTrafficPatterns(controller.selectedTrafficPatternUID);
         }
     }
 
