@@ -158,9 +158,9 @@ namespace peldeNia {
         {
             if (projectsWereModified)
             {
-                // Takes the combo's current selection (null after a reload clears the list) as the
-                // controller's project.
-                controller.Project = ctl.SelectedItem as IAmDaldaraProject; //this just loads whatever item is chosen: it doesn't modify the list of items.
+                // Takes the combo's current selection as the controller's project; after a reload
+                // cleared it, the controller's project as the new list holds it, or null if gone.
+                controller.Project = (ctl.SelectedItem ?? ctl.Items.OfType<IAmDaldaraProject>().FirstOrDefault(p => p.UniqueID == controller.ProjectUID)) as IAmDaldaraProject; //this just loads whatever item is chosen: it doesn't modify the list of items.
             }
 
             // An existing project is reselected; otherwise the first item is chosen, or nothing if
