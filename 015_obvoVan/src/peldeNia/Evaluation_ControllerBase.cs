@@ -70,13 +70,13 @@ namespace peldeNia
         }
 
         /// <summary>
-        /// The selectionMode argument is not consulted; the check reads the SelectionMode property,
+        /// The check reads the selectionMode argument,
         /// so InternalSelection throws NotSupportedException only when a derived class leaves
         /// either independent-mode preference ID null.
         /// </summary>
         void CheckSavingLastSelectedProjectAndSectionIsSupported(SelectionModes selectionMode)
         {
-            if (SelectionMode == SelectionModes.InternalSelection && !SupportsSavingLastSelectedProjectAndSectionInIndependentMode)
+            if (selectionMode == SelectionModes.InternalSelection && !SupportsSavingLastSelectedProjectAndSectionInIndependentMode)
             {
                 throw new NotSupportedException();
             }
