@@ -39,7 +39,7 @@ namespace peldeNia
         {
             // The date always lies inside the generated window, so the lookup finds a reading. The
             // result is null unless the five days before the date all have highs and lows.
-            return TemperatureGridsHelper.GenerateDailyReadings(project, date).Where(r => r.Date == date.Date).FirstOrDefault().FiveDayMean;
+            return TemperatureGridsHelper.GenerateDailyReadings(project, date.Date).Where(r => r.Date == date.Date).FirstOrDefault().FiveDayMean;
         }
 
         internal bool IsReadOnly => _isReadOnly;
