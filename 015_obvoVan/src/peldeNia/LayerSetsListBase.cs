@@ -300,9 +300,9 @@ namespace peldeNia
 			IHaveFDR Core = null;
 			foreach (var OneEvaluation in Evaluations())
 			{
-				// This lookup compares the evaluation's UniqueID with the record's UniqueID, not
-				// UID_EvaluationFDR.
-				if (OneEvaluation.UniqueID == FDR.UniqueID)
+				// This lookup compares the evaluation's UID_EvaluationFDR with the record's
+				// UniqueID.
+				if (OneEvaluation.UID_EvaluationFDR == FDR.UniqueID)
 				{
 					Core = OneEvaluation;
 					break;
