@@ -137,6 +137,30 @@ namespace BRADALIX.DD.vdb4E70
                                         NewE70Table.PutDecimal(colName, AllowNull.DecimalValue(r[colName]));
                                         break;
                                     }
+
+                                case "int16":
+                                    {
+                                        NewE70Table.PutInt16(colName, AllowNull.ShortValue(r[colName]));
+                                        break;
+                                    }
+
+                                case "int64":
+                                    {
+                                        NewE70Table.PutInt64(colName, r[colName] is DBNull ? 0L : Conversions.ToLong(r[colName]));
+                                        break;
+                                    }
+
+                                case "byte":
+                                    {
+                                        NewE70Table.PutByte(colName, AllowNull.ByteValue(r[colName]));
+                                        break;
+                                    }
+
+                                case "guid":
+                                    {
+                                        NewE70Table.PutGuid(colName, r[colName] is DBNull ? Guid.Empty : (Guid)r[colName]);
+                                        break;
+                                    }
                             }
 
                             // colType
@@ -297,6 +321,26 @@ namespace BRADALIX.DD.vdb4E70
                     case "System.Int32":
                         {
                             sql = sql + "INT";
+                            break;
+                        }
+                    case "System.Int16":
+                        {
+                            sql = sql + "SMALLINT";
+                            break;
+                        }
+                    case "System.Int64":
+                        {
+                            sql = sql + "BIGINT";
+                            break;
+                        }
+                    case "System.Byte":
+                        {
+                            sql = sql + "TINYINT";
+                            break;
+                        }
+                    case "System.Guid":
+                        {
+                            sql = sql + "UNIQUEIDENTIFIER";
                             break;
                         }
                     case "System.Double":

@@ -89,6 +89,10 @@ namespace VistaDB
             public void PutDouble(string ColumnName, double Value) { mRow[ColumnName] = Value; }
             public void PutInt32(string ColumnName, int Value) { mRow[ColumnName] = Value; }
             public void PutDecimal(string ColumnName, decimal Value) { mRow[ColumnName] = Value; }
+            public void PutInt16(string ColumnName, short Value) { mRow[ColumnName] = Value; }
+            public void PutInt64(string ColumnName, long Value) { mRow[ColumnName] = Value; }
+            public void PutByte(string ColumnName, byte Value) { mRow[ColumnName] = Value; }
+            public void PutGuid(string ColumnName, Guid Value) { mRow[ColumnName] = Value; }
 
             public void Post()
             {
@@ -126,6 +130,10 @@ namespace VistaDB.DDA
         void PutDouble(string ColumnName, double Value);
         void PutInt32(string ColumnName, int Value);
         void PutDecimal(string ColumnName, decimal Value);
+        void PutInt16(string ColumnName, short Value);
+        void PutInt64(string ColumnName, long Value);
+        void PutByte(string ColumnName, byte Value);
+        void PutGuid(string ColumnName, Guid Value);
         void Post();
     }
 }
