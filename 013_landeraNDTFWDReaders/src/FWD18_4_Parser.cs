@@ -25,7 +25,7 @@ namespace pc07.NDT_FWD_Readers
         public override bool CanParse(string UCaseFirstLine)
         {
             string[] _lineParts = UCaseFirstLine.Split(new char[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
-            if ((UCaseFirstLine[0] == 'R') && (_lineParts.Last().Contains('F')))
+            if ((UCaseFirstLine.Length > 0) && (UCaseFirstLine[0] == 'R') && (_lineParts.Last().Contains('F')))
                 return true;
             else
                 return false;
@@ -120,7 +120,7 @@ namespace pc07.NDT_FWD_Readers
                     default:
                         break;
                 }
-                if (lineCount >= 37)
+                if (lineCount >= 37 && line.Length > 0)
                 {
                     switch (line[0])
                     {
