@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.IO;
 
 namespace pc07.NDT_FWD_Readers
@@ -63,11 +64,11 @@ namespace pc07.NDT_FWD_Readers
                     case 3 :
                         // Radius plus one 6-character x offset per sensor. For 7 sensors that
                         // needs 6 + 42 = 48 characters.
-                        radius = Single.Parse(line.Substring(0, 6));
+                        radius = Single.Parse(line.Substring(0, 6), CultureInfo.InvariantCulture);
                         startOS = 6;
                         for (int i = 0; i < NoOfSensors; i++)
                         {
-                            xOffSets.Add(Single.Parse(line.Substring(startOS, 6)));
+                            xOffSets.Add(Single.Parse(line.Substring(startOS, 6), CultureInfo.InvariantCulture));
                             startOS += 6;
                         }
                         break;
@@ -104,9 +105,9 @@ namespace pc07.NDT_FWD_Readers
                         for (int i = 0; i < NoOfSensors; i++)
                         {
                             if (dUnit == DistanceUnits.inch)
-                                yOffSets.Add((float)Converter.Inch2Millimeter(Single.Parse(line.Substring(startOS, 6))));
+                                yOffSets.Add((float)Converter.Inch2Millimeter(Single.Parse(line.Substring(startOS, 6), CultureInfo.InvariantCulture)));
                             else
-                                yOffSets.Add (Single.Parse(line.Substring(startOS, 6)));
+                                yOffSets.Add (Single.Parse(line.Substring(startOS, 6), CultureInfo.InvariantCulture));
                             
                             startOS += 6;
                         }
@@ -124,8 +125,8 @@ namespace pc07.NDT_FWD_Readers
                     switch (line[0])
                     {
                         case 'G':
-                            latitude = Single.Parse(line.Substring(8, 11));
-                            longitude = Single.Parse(line.Substring(19, 11));
+                            latitude = Single.Parse(line.Substring(8, 11), CultureInfo.InvariantCulture);
+                            longitude = Single.Parse(line.Substring(19, 11), CultureInfo.InvariantCulture);
                             break;
                         case 'E':
                             break;
@@ -133,13 +134,13 @@ namespace pc07.NDT_FWD_Readers
                             // Drop numbering restarts at 1 for every station.
                             dropCount = 1;
                             NDTStation = newNDTStation();
-                            NDTStation.StationDMI = Double.Parse(line.Substring(1, 8));
+                            NDTStation.StationDMI = Double.Parse(line.Substring(1, 8), CultureInfo.InvariantCulture);
 
-                            NDTStation.AirTemp = !String.IsNullOrWhiteSpace(line.Substring(23, 3)) ? (tUnit == TemperatureUnits.F ? Converter.Fahrenheit2Celsius(Double.Parse(line.Substring(23, 3).Trim())) : Double.Parse(line.Substring(23, 3).Trim())) : -9999.9;
-                            NDTStation.SurfaceTemp = !String.IsNullOrWhiteSpace(line.Substring(20, 3)) ? (tUnit == TemperatureUnits.F ? Converter.Fahrenheit2Celsius(Double.Parse(line.Substring(20, 3).Trim())) : Double.Parse(line.Substring(20, 3).Trim())) : -9999.9;
+                            NDTStation.AirTemp = !String.IsNullOrWhiteSpace(line.Substring(23, 3)) ? (tUnit == TemperatureUnits.F ? Converter.Fahrenheit2Celsius(Double.Parse(line.Substring(23, 3).Trim(), CultureInfo.InvariantCulture)) : Double.Parse(line.Substring(23, 3).Trim(), CultureInfo.InvariantCulture)) : -9999.9;
+                            NDTStation.SurfaceTemp = !String.IsNullOrWhiteSpace(line.Substring(20, 3)) ? (tUnit == TemperatureUnits.F ? Converter.Fahrenheit2Celsius(Double.Parse(line.Substring(20, 3).Trim(), CultureInfo.InvariantCulture)) : Double.Parse(line.Substring(20, 3).Trim(), CultureInfo.InvariantCulture)) : -9999.9;
                             // An empty pavement temperature falls back to the surface temperature.
                             // When both are empty the value is the -9999.9 placeholder.
-                            NDTStation.PavementTemp = !String.IsNullOrWhiteSpace(line.Substring(13, 5)) ? (tUnit == TemperatureUnits.F ? Converter.Fahrenheit2Celsius(Double.Parse(line.Substring(13, 5).Trim())) : Double.Parse(line.Substring(13, 5).Trim())) : !String.IsNullOrWhiteSpace(line.Substring(20, 3)) ? (tUnit == TemperatureUnits.F ? Converter.Fahrenheit2Celsius(Double.Parse(line.Substring(20, 3).Trim())) : Double.Parse(line.Substring(20, 3).Trim())) : -9999.9;
+                            NDTStation.PavementTemp = !String.IsNullOrWhiteSpace(line.Substring(13, 5)) ? (tUnit == TemperatureUnits.F ? Converter.Fahrenheit2Celsius(Double.Parse(line.Substring(13, 5).Trim(), CultureInfo.InvariantCulture)) : Double.Parse(line.Substring(13, 5).Trim(), CultureInfo.InvariantCulture)) : !String.IsNullOrWhiteSpace(line.Substring(20, 3)) ? (tUnit == TemperatureUnits.F ? Converter.Fahrenheit2Celsius(Double.Parse(line.Substring(20, 3).Trim(), CultureInfo.InvariantCulture)) : Double.Parse(line.Substring(20, 3).Trim(), CultureInfo.InvariantCulture)) : -9999.9;
 
                             NDTStation.Lane = line.Substring(9, 4);
                             NDTStation.Condition = line.Substring(18, 2);
@@ -157,13 +158,13 @@ namespace pc07.NDT_FWD_Readers
                         default:
                             // Drops read before any S line attach to the station made at the start
                             // of Parse.
-                            float LoadValue = pUnit == PressureUnits.kPa ? Single.Parse(line.Substring(0, 6)) : (float)Converter.PoundForcePerSquareInch2KiloPascal(Single.Parse(line.Substring(0, 6)));
+                            float LoadValue = pUnit == PressureUnits.kPa ? Single.Parse(line.Substring(0, 6), CultureInfo.InvariantCulture) : (float)Converter.PoundForcePerSquareInch2KiloPascal(Single.Parse(line.Substring(0, 6), CultureInfo.InvariantCulture));
                             IAmAnNDTFWDDropRaw NDTDrop = newNDTDrop(NDTStation, dropCount, LoadValue);
                             dropCount++;
                             startOS = 6;
                             for (int i = 0; i < NoOfSensors; i++)
                             {
-                                double DeflValue = pUnit == PressureUnits.kPa ? Single.Parse(line.Substring(startOS, 6)) : (float)Converter.PoundForcePerSquareInch2KiloPascal(Single.Parse(line.Substring(startOS, 6)));
+                                double DeflValue = pUnit == PressureUnits.kPa ? Single.Parse(line.Substring(startOS, 6), CultureInfo.InvariantCulture) : (float)Converter.PoundForcePerSquareInch2KiloPascal(Single.Parse(line.Substring(startOS, 6), CultureInfo.InvariantCulture));
 
                                 newNDTDropDeflection(NDTDrop, i, DeflValue, i);
                                 startOS += 6;
