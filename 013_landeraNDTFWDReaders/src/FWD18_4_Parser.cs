@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.IO;
 
@@ -75,7 +76,7 @@ namespace pc07.NDT_FWD_Readers
                             isMetric = false;
                         }
                         
-                        radius = Single.Parse(line.Substring(1, 4));
+                        radius = Single.Parse(line.Substring(1, 4), CultureInfo.InvariantCulture);
                         LoadPlateRadius = radius;
                         // Contact area in m² when the radius is in mm. For example, r = 150 gives
                         // 0.0225 × π ≈ 0.0707.
@@ -85,7 +86,7 @@ namespace pc07.NDT_FWD_Readers
 
                         for (int i = 0; i < NoOfSensors; i++)
                         {
-                            xOffSets.Add(Single.Parse(line.Substring(startOS,length)));
+                            xOffSets.Add(Single.Parse(line.Substring(startOS,length), CultureInfo.InvariantCulture));
                             startOS += length;
                         }
                         break;
@@ -107,7 +108,7 @@ namespace pc07.NDT_FWD_Readers
 
                         for (int i = 0; i < NoOfSensors; i++)
                         {
-                            yOffSets.Add(Single.Parse(line.Substring(startOS, length)));
+                            yOffSets.Add(Single.Parse(line.Substring(startOS, length), CultureInfo.InvariantCulture));
                             startOS += length;
                         }
 
@@ -125,8 +126,8 @@ namespace pc07.NDT_FWD_Readers
                     switch (line[0])
                     {
                         case 'G':
-                            latitude = Single.Parse(line.Substring(8, 11));
-                            longitude = Single.Parse(line.Substring(19, 11));
+                            latitude = Single.Parse(line.Substring(8, 11), CultureInfo.InvariantCulture);
+                            longitude = Single.Parse(line.Substring(19, 11), CultureInfo.InvariantCulture);
                             break;
                         case 'E':
                             break;
@@ -138,7 +139,7 @@ namespace pc07.NDT_FWD_Readers
                             NDTStation = newNDTStation();
                             stations.Add(NDTStation);
 
-                            double DMI = Double.Parse(line.Substring(1, 8));
+                            double DMI = Double.Parse(line.Substring(1, 8), CultureInfo.InvariantCulture);
                             NDTStation.StationDMI = DMI;
 
                             tempParseHelper(line, NDTStation, isMetric);
@@ -178,9 +179,9 @@ namespace pc07.NDT_FWD_Readers
             int PaveLocation = SurfaceTempStartOS;
 
 
-            station.AirTemp = String.IsNullOrEmpty(line.Substring(AirLocation, length).Trim())? 0: Double.Parse(line.Substring(AirLocation,length).Trim());
-            station.SurfaceTemp = String.IsNullOrEmpty(line.Substring(SurfLocation, length).Trim()) ? 0 : Double.Parse(line.Substring(SurfLocation, length).Trim());
-            station.PavementTemp = String.IsNullOrEmpty(line.Substring(PaveLocation, length).Trim()) ? station.SurfaceTemp: Double.Parse(line.Substring(PaveLocation,length).Trim());
+            station.AirTemp = String.IsNullOrEmpty(line.Substring(AirLocation, length).Trim())? 0: Double.Parse(line.Substring(AirLocation,length).Trim(), CultureInfo.InvariantCulture);
+            station.SurfaceTemp = String.IsNullOrEmpty(line.Substring(SurfLocation, length).Trim()) ? 0 : Double.Parse(line.Substring(SurfLocation, length).Trim(), CultureInfo.InvariantCulture);
+            station.PavementTemp = String.IsNullOrEmpty(line.Substring(PaveLocation, length).Trim()) ? station.SurfaceTemp: Double.Parse(line.Substring(PaveLocation,length).Trim(), CultureInfo.InvariantCulture);
         
             if (!isMetric)
             {
@@ -201,7 +202,7 @@ namespace pc07.NDT_FWD_Readers
 
             int length = isMetric ? 4 : 6;
             
-            float LoadValue = Single.Parse(line.Substring(dropLocation, length));
+            float LoadValue = Single.Parse(line.Substring(dropLocation, length), CultureInfo.InvariantCulture);
 
             if (!isMetric)
             {
@@ -220,7 +221,7 @@ namespace pc07.NDT_FWD_Readers
 
             for (int i = 0; i < NoOfDeflectors; i++)
             {
-                float DeflValue = Single.Parse(line.Substring(dropLocation, length));
+                float DeflValue = Single.Parse(line.Substring(dropLocation, length), CultureInfo.InvariantCulture);
                 if (!isMetric)
                 {
                     DeflValue = (float)Converter.Mil2Micrometer(DeflValue);
