@@ -1,8 +1,10 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Globalization;
 using System.Linq;
 using System.Text;
+using System.Threading;
 using pc07.NDT_FWD_Readers;
 using Xunit;
 
@@ -10,9 +12,33 @@ namespace CSTests
 {
     public class FWDReaderTests
     {
+        private static string DataPath(string name)
+        {
+            return Path.Combine(Path.GetDirectoryName(new Uri(typeof(FWDReaderTests).Assembly.CodeBase).LocalPath), "Data", name);
+        }
+
+        /// <summary>Reads a file's text as NDTManager.newFile does.</summary>
+        private static NdtFile ReadText(string text, string formatKey)
+        {
+            IParser parser = Parser(new StringReader(text).ReadLine());
+            Assert.Equal(formatKey, parser.FormatKey());
+            NdtFile file = new NdtFile();
+            using (StreamReader reader = new StreamReader(new MemoryStream(Encoding.UTF8.GetBytes(text))))
+                parser.ParseFile(reader, file);
+            return file;
+        }
+
+        private static void InCulture(string name, Action action)
+        {
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo(name);
+            try { action(); }
+            finally { Thread.CurrentThread.CurrentCulture = culture; }
+        }
+
         private static NdtFile Read(string name, string formatKey)
         {
-            string path = Path.Combine(Path.GetDirectoryName(new Uri(typeof(FWDReaderTests).Assembly.CodeBase).LocalPath), "Data", name);
+            string path = DataPath(name);
             IParser parser = Parser(File.ReadLines(path).First());
             Assert.Equal(formatKey, parser.FormatKey());
             NdtFile file = new NdtFile();
@@ -90,10 +116,54 @@ namespace CSTests
 
         [Theory]
         [InlineData("Deflections of runway 2", null)]
+        [InlineData("Site 12", null)]
+        [InlineData("", null)]
         [InlineData("a,b,c,d,e,ikuab,m5", "FWD-18.2")]
         public void FirstLineChoosesTheFirstParserThatTakesIt(string firstLine, string formatKey)
         {
             Assert.Equal(formatKey, Parser(firstLine)?.FormatKey());
+        }
+
+        [Theory]
+        [InlineData("fwd18_3.txt", "FWD-18.3")]
+        [InlineData("fwd18_4.txt", "FWD-18.4")]
+        public void FwdFileEndingInABlankLineIsRead(string name, string formatKey)
+        {
+            Assert.Single(ReadText(File.ReadAllText(DataPath(name)) + "\n", formatKey).Stations.Last().Drops);
+        }
+
+        [Theory]
+        [InlineData("fwd18_3.txt", "FWD-18.3")]
+        [InlineData("fwd18_4.txt", "FWD-18.4")]
+        [InlineData("pddx.txt", "PDDX")]
+        public void FileNumbersReadTheSameUnderACommaDecimalCulture(string name, string formatKey)
+        {
+            Func<NdtFile, double[]> numbers = f => new[] { f.LoadPlateRadius }.Concat(f.Sensors.Select(s => s.XOffset))
+                .Concat(f.Stations.SelectMany(s => s.Drops).SelectMany(d => new[] { d.LoadValue }.Concat(Deflections(d)))).ToArray();
+            double[] expected = numbers(Read(name, formatKey));
+            InCulture("de-DE", () => Assert.Equal(expected, numbers(Read(name, formatKey))));
+        }
+
+        [Fact]
+        public void KuabBlankDeflectionCellLeavesOnlyItsOwnSensorOut()
+        {
+            NdtFile file = ReadText(File.ReadAllText(DataPath("kuab.txt")).Replace("  550  350", "       350"), "KUAB");
+            IAmAnNDTFWDDropRaw drop = file.Stations.First().Drops.Last();
+
+            Assert.Equal(new double[] { 300, 600 }, drop.DropDeflections.Select(d => d.Sensor.XOffset));
+            Assert.Equal(new double[] { 350, 170 }, Deflections(drop));
+        }
+
+        [Theory]
+        [InlineData("$GPGGA,123519,4916.45,N,12311.12,W,1,08,0.9,545.4,M,46.9,M,,*47", "49.274166666", "-123.1853333")]
+        [InlineData("$GPGGA,123519", "", "")]
+        public void KuabGpsCommentGivesTheStationPositionUnderACommaDecimalCulture(string gps, string latitude, string longitude)
+        {
+            InCulture("de-DE", () =>
+            {
+                IAmAnNDTFWDStationRaw station = ReadText(File.ReadAllText(DataPath("kuab.txt")).Replace("\"crack nearby\"", gps), "KUAB").Stations.First();
+                Assert.Equal(new[] { latitude, longitude }, new[] { station.Latitude, station.Longitude });
+            });
         }
 
         [Theory]
