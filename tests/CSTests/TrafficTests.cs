@@ -99,6 +99,24 @@ namespace CSTests
         }
 
         [Fact]
+        public void PatternRenamedToRoadwayUseGetsTheParkingArea()
+        {
+            var addIn = NewAddIn(out var desk, out _);
+            var project = addIn.Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2020, 1, 2), null);
+            project.Traffic.newTrafficPattern("Wing", "Airfield");
+            WhenShown<pc07.UI.Common.Forms.Traffic_Form>(screen =>
+            {
+                WhenShown<Traffic_CreateOrModify>(dialog => { dialog.cboPavementUse.SelectedValue = "Roadway/Parking"; Click(dialog, "OK"); });
+                Click(screen, "Rename...");
+                screen.Close();
+            });
+            new TrafficController(TrafficController.Operating_Modes.Evaluation_Edit, "", project, TrafficController.PatternTypeModes.UseTrafficPatternValue, false, false, false).ShowTrafficDialog();
+            Assert.Empty(desk.Log);
+            Assert.Equal(new[] { "Roadway/Parking" }, Column("SELECT UID_TPPavementUseCategory FROM TrafficPatterns"));
+            Assert.Equal(new[] { "1 - area parking" }, Column("SELECT UID_TPTrafficArea FROM TrafficPatterns"));
+        }
+
+        [Fact]
         public void PatternsComeFromAnotherDatabaseAndFromTheStandardOnes()
         {
             var addIn = NewAddIn(out var desk, out var first);
