@@ -307,6 +307,85 @@ namespace CSTests
             Assert.Empty(desk.Log);
         }
 
+        [Fact]
+        public void IsrReportNamesABranchOfNoUseFromItsSection()
+        {
+            var addIn = NewAddIn(out var desk);
+            NewProject(addIn, desk, sourcePattern: "WESF8#<1(Z6D#>;+-K");
+            var form = NewLayerModels(desk, "OpenForm.APE");
+            Analyse(form);
+            form.Close();
+            // Branches given no use, as a new branch is (the report once failed on them).
+            var branches = DesktopController.DataManager.UpdatableDatasource("SELECT * FROM [Branch]", "Branch", "", "");
+            foreach (var row in branches.Datasource.Cast<System.Data.DataRowView>().ToList())
+                row["UID_BUse"] = DBNull.Value;
+            branches.Update();
+
+            Assert.Equal(new[] { "RW1|01|70" }, ReportRows(desk, "ISR Report").Where(r => r.Contains("|70|")).Select(r => string.Join("|", r.Split('|').Take(3))));
+            Assert.Empty(desk.Log);
+        }
+
+        [Fact]
+        public void MixedTrafficReportOfTheThawWeakenedPeriodGivesTheOverlayItsPcnNeeds()
+        {
+            var addIn = NewAddIn(out var desk);
+            var project = NewProject(addIn, desk, sourcePattern: "WESF8#<1(Z6D#>;+-K");
+            project.EvidenceOfFrost = true;
+            var fdr = project.FeatureDataRecords.Single(f => f.LocationName == "AIR::RW1::01");
+            fdr.EvidenceOfFrostDamage = true;
+            var form = NewLayerModels(desk, "OpenForm.APE");
+            Analyse(form);
+            form.Close();
+            // ACN 50 over a PCN of 60 needs no overlay, over the thaw-weakened PCN of 40 it does.
+            foreach (var result in project.APE_Leep.APEEvaluations.SelectMany(e => e.LayerSets).Single(l => ((CymeFenLayerSet)l).FDR == fdr).Results)
+            {
+                result.ACN = 50; result.PCN = 60; result.Frost_ACN = 50; result.Frost_PCN = 40; result.engFrost_AC_Overlay = 3;
+                ((SMS04AddIn.ORMapping.ISaveChanges)result).SaveChanges();
+            }
+
+            // The AC overlay column of the aircraft's row.
+            Assert.Equal(new[] { "3.0" }, ReportRows(desk, "Mixed Traffic AGL-PCN Report Thaw-Weakened Period").Where(r => r.Contains("|AF-GROUP01|")).Select(r => r.Split('|')[14]));
+            Assert.Empty(desk.Log);
+        }
+
+        [Fact]
+        public void FourteenGroupReportKeepsTheApeAndLeepModelsOfASectionApart()
+        {
+            var addIn = NewAddIn(out var desk);
+            NewProject(addIn, desk, sourcePattern: "WESF8#<1(Z6D#>;+-K", groups: 14, passes: new[] { 100.0, 1000, 10000, 100000 });
+            var form = NewLayerModels(desk, "OpenForm.APE");
+            Analyse(form);
+            form.Close();
+            // A LEEP model of the same sections, analysed on the first: two models of one location name.
+            form = NewLayerModels(desk, "OpenForm.LEEP");
+            foreach (var (row, column, value) in new[] { (0, "Thickness", 4.0), (0, "Mod", 500000.0), (1, "Thickness", 8.0), (1, "Mod", 50000.0), (2, "Mod", 10000.0) })
+                form.grdLayers.Rows[row].Cells[column].Value = value;
+            form.tabs.SelectedTab = form.tabResults;
+            form.cmdCalculate.PerformClick();
+            Pump(300);
+            form.Close();
+
+            // The four pass intensity levels of one model, then of the other (their rows once alternated).
+            Assert.Equal(new[] { "01|I", "|II", "|III", "|IV", "01|I", "|II", "|III", "|IV" },
+                ReportRows(desk, "14-Group AGL Normal Period").Where(r => r.Split('|').Length == 16 && r.Split('|')[1].Trim('I', 'V') == "" && r.Split('|')[1] != "").Select(r => string.Join("|", r.Split('|').Take(2))));
+            Assert.Empty(desk.Log);
+        }
+
+        /// <summary>The rows of the named report, run from the checklist's reports screen on all the layer models it lists.</summary>
+        static List<string> ReportRows(Desktop.DesktopForm desk, string name)
+        {
+            var file = System.IO.Path.Combine(System.IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") + ".xls");
+            var checklist = OpenScreen<obvoVan.ProjectTreeSelector>(desk, "OpenForm.ProjectChecklist");
+            Answer(dialog =>
+            {
+                RunReport((obvoVan.Reports)dialog, name, file);
+                dialog.Close();
+            });
+            checklist.cmdReports.PerformClick();
+            Pump(300);
+            return Rows(file);
+        }
+
         /// <summary>The rows of a workbook's first sheet, their cells joined by |.</summary>
         static List<string> Rows(string file)
         {

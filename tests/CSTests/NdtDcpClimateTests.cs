@@ -145,6 +145,29 @@ namespace CSTests
         }
 
         [Fact]
+        public void StationMapOnOneOfNineStationsAtOnePlaceListsThemAll()
+        {
+            // Nine stations at one place: no halving of the search radius leaves eight or fewer (the search never ended).
+            var stations = Enumerable.Range(1, 9).Select(i => new SMS04AddIn.ORMapping.StaticWeatherData.StationLocationInformation("OH", "W" + i, "USA-OH", "Station " + i, 40.0, -83.0)).ToList();
+            int listed = 0;
+            var thread = new System.Threading.Thread(() =>
+            {
+                using (var form = new Form())
+                {
+                    var map = new obvoVan.LCStationMap();
+                    form.Controls.Add(map);
+                    map.InitializeMap();
+                    map.InitializeWithStations(stations, "", "W1");
+                    listed = Find<ListBox>(map, "lstNearbyStations").Items.Count;
+                }
+            }) { IsBackground = true };
+            thread.SetApartmentState(System.Threading.ApartmentState.STA);
+            thread.Start();
+            Assert.True(thread.Join(20000));
+            Assert.Equal(9, listed);
+        }
+
+        [Fact]
         public void DrainageStationOfADesignProject()
         {
             var desk = NewDesktop(out _, out _);
