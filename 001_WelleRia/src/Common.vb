@@ -11,7 +11,7 @@ Public NotInheritable Class Common
     ''' every tire is given a fixed contact area (Fix_Pressure 1, the "Contact Area" fix type), so
     ''' the tire pressure follows the load; otherwise each tire keeps its own fix type.
     ''' </summary>
-    Public Shared Function GetVehicleStructure(ByVal Vehicle As SMS04AddIn.ORMapping.CymeFenVehicle, ByVal ConstantTireContactArea As Boolean) As Structures.strVehicleData
+    Public Shared Function GetVehicleStructure(ByVal Vehicle As SMS04AddIn.ORMapping.IVehicle, ByVal ConstantTireContactArea As Boolean) As Structures.strVehicleData
         Dim O As Structures.strVehicleData = PCASE.Vehicles.GetVehicleStructure(Vehicle)
         If ConstantTireContactArea Then
             For i As Integer = 0 To O.NTIRES - 1

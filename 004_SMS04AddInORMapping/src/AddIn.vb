@@ -1,16 +1,16 @@
 Public MustInherit Class AddIn
     Inherits SMS04.DW.User.SMSAddInBaseExended
-    Implements IHaveSharedTools, IUpdateData, CymeFenDataContext
+    Implements IHaveSharedTools, IUpdateData, IDataContext
 
     Public Const UnAssignedLocationUID As String = "UNASSIGNED"
 
-    Protected MustOverride ReadOnly Property Vehicles As IManageVehicles Implements CymeFenDataContext.Vehicles
+    Protected MustOverride ReadOnly Property Vehicles As IManageVehicles Implements IDataContext.Vehicles
 
     Public Sub New(addInUniqueID As String, Optional menuItemName As String = "", Optional addToMenu As Boolean = False)
         MyBase.New(addInUniqueID, menuItemName, addToMenu)
     End Sub
 
-    Public Sub RaiseEventOnUserFocusChanged(classUniqueID As String, itemUniqueID As String, userText As String) Implements CymeFenDataContext.RaiseEventOnUserFocusChanged
+    Public Sub RaiseEventOnUserFocusChanged(classUniqueID As String, itemUniqueID As String, userText As String) Implements IDataContext.RaiseEventOnUserFocusChanged
         RaiseOnUserFocusChange(classUniqueID, itemUniqueID, userText)
     End Sub
 
@@ -28,12 +28,12 @@ Public MustInherit Class AddIn
     ''' - Handler should use the dictionary passed as the new list of location data that
     '''   should be rendered by the data handling addin. 
     ''' </remarks>
-    Public Event LocationDataChanged(Locations As Dictionary(Of String, String)) Implements CymeFenDataContext.LocationDataChanged
+    Public Event LocationDataChanged(Locations As Dictionary(Of String, String)) Implements IDataContext.LocationDataChanged
     ''' <summary>
     ''' Handlers run synchronously in subscription order on the raising thread. With no
     ''' subscribers the raise does nothing, and a handler exception propagates to the caller.
     ''' </summary>
-    Public Sub RaiseEventLocationDataChanged(Locations As Dictionary(Of String, String)) Implements CymeFenDataContext.RaiseEventLocationDataChanged
+    Public Sub RaiseEventLocationDataChanged(Locations As Dictionary(Of String, String)) Implements IDataContext.RaiseEventLocationDataChanged
         RaiseEvent LocationDataChanged(Locations)
     End Sub
 
@@ -53,8 +53,8 @@ Public MustInherit Class AddIn
     ''' - Handler should respond by ensuring that any view of the data that is impacted is
     '''   kept up to date.
     ''' </remarks>
-    Public Event ProjectsListChanged(ReloadList As Boolean, ProjectsModified As Boolean) Implements CymeFenDataContext.ProjectsListChanged
-    Public Sub RaiseEventProjectsListChanged(ReloadList As Boolean, ProjectsModified As Boolean) Implements CymeFenDataContext.RaiseEventProjectsListChanged
+    Public Event ProjectsListChanged(ReloadList As Boolean, ProjectsModified As Boolean) Implements IDataContext.ProjectsListChanged
+    Public Sub RaiseEventProjectsListChanged(ReloadList As Boolean, ProjectsModified As Boolean) Implements IDataContext.RaiseEventProjectsListChanged
         RaiseEvent ProjectsListChanged(ReloadList, ProjectsModified)
     End Sub
 
@@ -64,11 +64,11 @@ Public MustInherit Class AddIn
     Public Event LayerModelListChanged(
         projectUID As String,
         evaluationUID As String
-    ) Implements CymeFenDataContext.LayerModelListChanged
+    ) Implements IDataContext.LayerModelListChanged
     Public Sub RaiseEventLayerModelListChanged(
         projectUID As String,
         evaluationUID As String
-    ) Implements CymeFenDataContext.RaiseEventLayerModelListChanged
+    ) Implements IDataContext.RaiseEventLayerModelListChanged
         RaiseEvent LayerModelListChanged(projectUID, evaluationUID)
     End Sub
 
@@ -84,40 +84,40 @@ Public MustInherit Class AddIn
     ''' - Handler should respond by ensuring that any view of the data that is impacted is
     '''   kept up to date.
     ''' </remarks>
-    Public Event TrafficPatternsListChanged(ProjectUniqueID As String) Implements CymeFenDataContext.TrafficPatternsListChanged
-    Public Sub RaiseEventTrafficPatternsListChanged(ProjectUniqueID As String) Implements CymeFenDataContext.RaiseEventTrafficPatternsListChanged
+    Public Event TrafficPatternsListChanged(ProjectUniqueID As String) Implements IDataContext.TrafficPatternsListChanged
+    Public Sub RaiseEventTrafficPatternsListChanged(ProjectUniqueID As String) Implements IDataContext.RaiseEventTrafficPatternsListChanged
         RaiseEvent TrafficPatternsListChanged(ProjectUniqueID)
     End Sub
 
     ''' <summary>
     ''' Event signals that frost station assigned to project has changed
     ''' </summary>
-    Public Event ProjectFrostStationChanged(ProjectUniqueID As String) Implements CymeFenDataContext.ProjectFrostStationChanged
-    Public Sub RaiseEventProjectFrostStationChanged(ProjectUniqueID As String) Implements CymeFenDataContext.RaiseEventProjectFrostStationChanged
+    Public Event ProjectFrostStationChanged(ProjectUniqueID As String) Implements IDataContext.ProjectFrostStationChanged
+    Public Sub RaiseEventProjectFrostStationChanged(ProjectUniqueID As String) Implements IDataContext.RaiseEventProjectFrostStationChanged
         RaiseEvent ProjectFrostStationChanged(ProjectUniqueID)
     End Sub
 
     ''' <summary>
     ''' Event signals that thaw months assigned to project have changed
     ''' </summary>
-    Public Event ProjectThawMonthsChanged(ProjectUniqueID As String) Implements CymeFenDataContext.ProjectThawMonthsChanged
-    Public Sub RaiseEventProjectThawMonthsChanged(ProjectUniqueID As String) Implements CymeFenDataContext.RaiseEventProjectThawMonthsChanged
+    Public Event ProjectThawMonthsChanged(ProjectUniqueID As String) Implements IDataContext.ProjectThawMonthsChanged
+    Public Sub RaiseEventProjectThawMonthsChanged(ProjectUniqueID As String) Implements IDataContext.RaiseEventProjectThawMonthsChanged
         RaiseEvent ProjectThawMonthsChanged(ProjectUniqueID)
     End Sub
 
-    Public Event ProjectIncludeFrostChanged(ByVal projectUniqueID As String) Implements CymeFenDataContext.ProjectIncludeFrostChanged
-    Public Sub RaiseEventProjectIncludeFrostChanged(projectUniqueID As String) Implements CymeFenDataContext.RaiseEventProjectIncludeFrostChanged
+    Public Event ProjectIncludeFrostChanged(ByVal projectUniqueID As String) Implements IDataContext.ProjectIncludeFrostChanged
+    Public Sub RaiseEventProjectIncludeFrostChanged(projectUniqueID As String) Implements IDataContext.RaiseEventProjectIncludeFrostChanged
         RaiseEvent ProjectIncludeFrostChanged(projectUniqueID)
     End Sub
 
     Public Event TrafficPatternDetailsChanged(
         projectUniqueID As String,
         changedTrafficPatternUIDs As HashSet(Of String)
-    ) Implements CymeFenDataContext.TrafficPatternDetailsChanged
+    ) Implements IDataContext.TrafficPatternDetailsChanged
     Public Sub RaiseEventTrafficPatternDetailsChanged(
         projectUniqueID As String,
         changedTrafficPatternUIDs As HashSet(Of String)
-    ) Implements CymeFenDataContext.RaiseEventTrafficPatternDetailsChanged
+    ) Implements IDataContext.RaiseEventTrafficPatternDetailsChanged
         RaiseEvent TrafficPatternDetailsChanged(
             projectUniqueID,
             changedTrafficPatternUIDs
@@ -125,7 +125,7 @@ Public MustInherit Class AddIn
     End Sub
 #End Region
 
-    Public Sub SelectSection(SectionUniqueID As String) Implements CymeFenDataContext.SelectSection
+    Public Sub SelectSection(SectionUniqueID As String) Implements IDataContext.SelectSection
 
         MyBase.SelectSection(SectionUniqueID)
 
@@ -135,7 +135,7 @@ Public MustInherit Class AddIn
     ''' Returns PID for section designated by specified SectionUniqeID
     ''' </summary>
 
-    Private Function CymeFenDataContext_PID(SectionUniqueID As String) As String Implements CymeFenDataContext.PID
+    Private Function IDataContext_PID(SectionUniqueID As String) As String Implements IDataContext.PID
 
         Return PID(SectionUniqueID)
 
@@ -145,7 +145,7 @@ Public MustInherit Class AddIn
     ''' Gets the PID of the currently selected section
     ''' </summary>
     ''' <remarks>Returns empty string if current selection is not a section</remarks>
-    Public ReadOnly Property SelectedSectionPID() As String Implements CymeFenDataContext.SelectedSectionPID
+    Public ReadOnly Property SelectedSectionPID() As String Implements IDataContext.SelectedSectionPID
         Get
             Dim uid As String = MyBase.SectionCurrentUID
 
@@ -229,26 +229,26 @@ Public MustInherit Class AddIn
 
     End Function
 
-    Private ReadOnly Property SMS() As IHaveSharedTools Implements CymeFenDataContext.SMS
+    Private ReadOnly Property SMS() As IHaveSharedTools Implements IDataContext.SMS
         Get
             ' The shared tools exposed through the data context are this add-in itself.
             Return Me
         End Get
     End Property
 
-    Private ReadOnly Property CymeFenDataContext_Inventory() As SMS04.DW.User.CymeFenLightWeightPavementInventory Implements CymeFenDataContext.Inventory
+    Private ReadOnly Property IDataContext_Inventory() As SMS04.DW.User.ILightWeightPavementInventory Implements IDataContext.Inventory
         Get
             Return Inventory
         End Get
     End Property
 
-    Private ReadOnly Property DatabaseName() As String Implements CymeFenDataContext.DatabaseName
+    Private ReadOnly Property DatabaseName() As String Implements IDataContext.DatabaseName
         Get
             Return DataPortal.CurrentUserVisibleDatasetName
         End Get
     End Property
 
-    Private ReadOnly Property CymeFenDataContext_AvailableDatasetsWithoutCurrentDatabase() As ListItemMembers Implements CymeFenDataContext.AvailableDatasetsWithoutCurrentDatabase
+    Private ReadOnly Property IDataContext_AvailableDatasetsWithoutCurrentDatabase() As ListItemMembers Implements IDataContext.AvailableDatasetsWithoutCurrentDatabase
         Get
             Return AvailableDatasetsWithoutCurrentDatabase
         End Get
@@ -256,7 +256,7 @@ Public MustInherit Class AddIn
 
     Private mUnits As Units = Nothing
 
-    Private ReadOnly Property UnitsText() As IManageUIUnitText Implements CymeFenDataContext.UnitsText
+    Private ReadOnly Property UnitsText() As IManageUIUnitText Implements IDataContext.UnitsText
         Get
             ' Units is created lazily, once per add-in instance, until the next file open.
             If mUnits Is Nothing Then mUnits = New Units(Me)
@@ -273,43 +273,43 @@ Public MustInherit Class AddIn
         mUnits = Nothing
     End Sub
 
-    Public Property ErrorBlinkMode As CymeFenDataContext.ErrorBlinkModes Implements CymeFenDataContext.ErrorBlinkMode
+    Public Property ErrorBlinkMode As IDataContext.ErrorBlinkModes Implements IDataContext.ErrorBlinkMode
         Get
             Dim lValue As String = Preference("ErrorBlinkMode")
 
             ' An empty or unrecognised stored value falls back to Blink. Values are stored as
             ' enum member names, so renaming a member makes existing saved values read as
             ' Blink.
-            If lValue = "" OrElse lValue = CymeFenDataContext.ErrorBlinkModes.Blink.ToString Then
-                Return CymeFenDataContext.ErrorBlinkModes.Blink
-            ElseIf lValue = CymeFenDataContext.ErrorBlinkModes.NoBlink.ToString Then
-                Return CymeFenDataContext.ErrorBlinkModes.NoBlink
+            If lValue = "" OrElse lValue = IDataContext.ErrorBlinkModes.Blink.ToString Then
+                Return IDataContext.ErrorBlinkModes.Blink
+            ElseIf lValue = IDataContext.ErrorBlinkModes.NoBlink.ToString Then
+                Return IDataContext.ErrorBlinkModes.NoBlink
             Else
-                Return CymeFenDataContext.ErrorBlinkModes.Blink
+                Return IDataContext.ErrorBlinkModes.Blink
             End If
         End Get
-        Set(value As CymeFenDataContext.ErrorBlinkModes)
+        Set(value As IDataContext.ErrorBlinkModes)
             Preference("ErrorBlinkMode") = value.ToString
         End Set
     End Property
 
-    Public Property ContingencyMode As CymeFenDataContext.ContingencyModes Implements CymeFenDataContext.ContingencyMode
+    Public Property ContingencyMode As IDataContext.ContingencyModes Implements IDataContext.ContingencyMode
         Get
             Dim lValue As String = Preference("ContingencyMode")
 
             ' An empty or unrecognised stored value falls back to AlwaysInventory. Values are
             ' stored as enum member names, as with ErrorBlinkMode.
-            If lValue = "" OrElse lValue = CymeFenDataContext.ContingencyModes.AlwaysInventory.ToString Then
-                Return CymeFenDataContext.ContingencyModes.AlwaysInventory
-            ElseIf lValue = CymeFenDataContext.ContingencyModes.NoInventory.ToString Then
-                Return CymeFenDataContext.ContingencyModes.NoInventory
-            ElseIf lValue = CymeFenDataContext.ContingencyModes.ConditionalInventory.ToString Then
-                Return CymeFenDataContext.ContingencyModes.ConditionalInventory
+            If lValue = "" OrElse lValue = IDataContext.ContingencyModes.AlwaysInventory.ToString Then
+                Return IDataContext.ContingencyModes.AlwaysInventory
+            ElseIf lValue = IDataContext.ContingencyModes.NoInventory.ToString Then
+                Return IDataContext.ContingencyModes.NoInventory
+            ElseIf lValue = IDataContext.ContingencyModes.ConditionalInventory.ToString Then
+                Return IDataContext.ContingencyModes.ConditionalInventory
             Else
-                Return CymeFenDataContext.ContingencyModes.AlwaysInventory
+                Return IDataContext.ContingencyModes.AlwaysInventory
             End If
         End Get
-        Set(value As CymeFenDataContext.ContingencyModes)
+        Set(value As IDataContext.ContingencyModes)
             Preference("ContingencyMode") = value.ToString
         End Set
     End Property
@@ -550,7 +550,7 @@ Public MustInherit Class AddIn
     ''' Both interfaces route through OpenDataset, so the macro-text cleanup applies to every
     ''' caller.
     ''' </summary>
-    Private Function OpenPAVERDataset1(SQL As String) As DataSet Implements IUpdateData.OpenPAVERDataset, CymeFenDataContext.OpenPAVERDataset
+    Private Function OpenPAVERDataset1(SQL As String) As DataSet Implements IUpdateData.OpenPAVERDataset, IDataContext.OpenPAVERDataset
         Return OpenPAVERDataset(SQL)
     End Function
 

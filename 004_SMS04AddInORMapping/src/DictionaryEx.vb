@@ -33,12 +33,12 @@ Public Class DictionaryEx(Of TKey, TValue)
 		End Get
 	End Property
 
-	Private _bindingListInvokeHelper As CymeFenBindingListInvokeHelper = Nothing
-	Public Property BindingListInvokeHelper As CymeFenBindingListInvokeHelper
+	Private _bindingListInvokeHelper As IBindingListInvokeHelper = Nothing
+	Public Property BindingListInvokeHelper As IBindingListInvokeHelper
 		Get
 			Return _BindingListInvokeHelper
 		End Get
-		Set(value As CymeFenBindingListInvokeHelper)
+		Set(value As IBindingListInvokeHelper)
 			_bindingListInvokeHelper = value
 		End Set
 	End Property

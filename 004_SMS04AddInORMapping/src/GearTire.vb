@@ -6,16 +6,16 @@ Imports SMS04.ApplicationAddIns
 ''' </summary>
 Public Class GearTire
     Inherits ObjectFromDataRow
-    Implements CymeFenGearTire
+    Implements IGearTire
 
     ''' <summary>
     ''' The vehicle supplies the maximum load for the area calculation and the tire list used
     ''' when renumbering after a delete.
     ''' </summary>
-    Private mV As CymeFenVehicle
+    Private mV As IVehicle
     Private ReadOnly mUnits As IManageUnitsUserSelection
 
-    Public Sub New(Row As DataRow, V As CymeFenVehicle, Units As IManageUnitsUserSelection)
+    Public Sub New(Row As DataRow, V As IVehicle, Units As IManageUnitsUserSelection)
         MyBase.New(Row)
         mV = V
         mUnits = Units
@@ -39,7 +39,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property ContactAreaForTire() As Area Implements CymeFenGearTire.ContactAreaForTire
+    Public Property ContactAreaForTire() As Area Implements IGearTire.ContactAreaForTire
         Get
             ' True marks the stored value as English, which matches the setter writing
             ' EnglishValue.
@@ -50,7 +50,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property FixType() As String Implements CymeFenGearTire.FixType
+    Public Property FixType() As String Implements IGearTire.FixType
         Get
             Dim R As String
             ' The stored flag has only two states, so any FixType that is not pressure reads
@@ -73,7 +73,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property IsNoseGearTire() As Boolean Implements CymeFenGearTire.IsNoseGearTire
+    Public Property IsNoseGearTire() As Boolean Implements IGearTire.IsNoseGearTire
         Get
             Return BooleanValue("NoseGearTire", "IsNoseGearTire")
         End Get
@@ -91,7 +91,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property PercentLoad() As Double Implements CymeFenGearTire.PercentLoad
+    Public Property PercentLoad() As Double Implements IGearTire.PercentLoad
         Get
             Return DoubleValue("PercentOfLoad", "PercentLoad")
         End Get
@@ -103,7 +103,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property PressureForTire() As Pressure Implements CymeFenGearTire.PressureForTire
+    Public Property PressureForTire() As Pressure Implements IGearTire.PressureForTire
         Get
             Return New Pressure(DoubleValue("Pressure", "PressureForTire"), True)
         End Get
@@ -112,7 +112,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property ShapeRatioForTire() As Double Implements CymeFenGearTire.ShapeRatioForTire
+    Public Property ShapeRatioForTire() As Double Implements IGearTire.ShapeRatioForTire
         Get
             Return DoubleValue("Shape", "ShapeRatioForTire")
         End Get
@@ -121,7 +121,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property ShapeType() As Integer Implements CymeFenGearTire.ShapeType
+    Public Property ShapeType() As Integer Implements IGearTire.ShapeType
         Get
             Return IntegerValue("ShapeType", "ShapeType")
         End Get
@@ -130,7 +130,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInAcn() As Boolean Implements CymeFenGearTire.UseInAcn
+    Public Property UseInAcn() As Boolean Implements IGearTire.UseInAcn
         Get
             Return BooleanValue("UseForAcn", "UseInAcn")
         End Get
@@ -139,7 +139,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInBeta() As Boolean Implements CymeFenGearTire.UseInBeta
+    Public Property UseInBeta() As Boolean Implements IGearTire.UseInBeta
         Get
             Return BooleanValue("UseForBeta", "UseInBeta")
         End Get
@@ -148,7 +148,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInEswl() As Boolean Implements CymeFenGearTire.UseInEswl
+    Public Property UseInEswl() As Boolean Implements IGearTire.UseInEswl
         Get
             Return BooleanValue("UseForEswl", "UseInEswl")
         End Get
@@ -157,7 +157,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInLed() As Boolean Implements CymeFenGearTire.UseInLed
+    Public Property UseInLed() As Boolean Implements IGearTire.UseInLed
         Get
             Return BooleanValue("UseForLed", "UseInLed")
         End Get
@@ -166,7 +166,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInPcr() As Boolean Implements CymeFenGearTire.UseInPcr
+    Public Property UseInPcr() As Boolean Implements IGearTire.UseInPcr
         Get
             Return BooleanValue("UseForPcr", "UseInPcr")
         End Get
@@ -175,7 +175,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property UseInStress() As Boolean Implements CymeFenGearTire.UseInStress
+    Public Property UseInStress() As Boolean Implements IGearTire.UseInStress
         Get
             Return BooleanValue("UseForStress", "UseInStress")
         End Get
@@ -184,7 +184,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property X() As Length Implements CymeFenGearTire.X
+    Public Property X() As Length Implements IGearTire.X
         Get
             Return New Length(DoubleValue("xCoordinate", "X"), True)
         End Get
@@ -193,7 +193,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property Y() As Length Implements CymeFenGearTire.Y
+    Public Property Y() As Length Implements IGearTire.Y
         Get
             Return New Length(DoubleValue("yCoordinate", "Y"), True)
         End Get
@@ -211,7 +211,7 @@ Public Class GearTire
         End Get
     End Property
 
-    Public Property uX() As Double Implements CymeFenGearTire.uX
+    Public Property uX() As Double Implements IGearTire.uX
         Get
             Return X(EnglishUnitsSelected)
         End Get
@@ -220,7 +220,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property uY() As Double Implements CymeFenGearTire.uY
+    Public Property uY() As Double Implements IGearTire.uY
         Get
             Return Y(EnglishUnitsSelected)
         End Get
@@ -229,7 +229,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public Property uPressureForTire() As Double Implements CymeFenGearTire.uPressureForTire
+    Public Property uPressureForTire() As Double Implements IGearTire.uPressureForTire
         Get
             Return PressureForTire(EnglishUnitsSelected)
         End Get
@@ -241,7 +241,7 @@ Public Class GearTire
         End Set
     End Property
 
-    Public ReadOnly Property uContactAreaForTire() As Double Implements CymeFenGearTire.uContactAreaForTire
+    Public ReadOnly Property uContactAreaForTire() As Double Implements IGearTire.uContactAreaForTire
         Get
             Return uCalculatedContactAreaForTire
         End Get
@@ -253,7 +253,7 @@ Public Class GearTire
         ContactAreaForTire = New Area(uCalculatedContactAreaForTire, EnglishUnitsSelected)
     End Sub
 
-    Private ReadOnly Property uCalculatedContactAreaForTire() As Double Implements CymeFenGearTire.uCalculatedContactAreaForTire
+    Private ReadOnly Property uCalculatedContactAreaForTire() As Double Implements IGearTire.uCalculatedContactAreaForTire
         Get
             Dim A As Double
             ' Area is load share times maximum load divided by pressure. For example, 25
@@ -269,7 +269,7 @@ Public Class GearTire
         End Get
     End Property
 
-    Public Property TireNumber() As Integer Implements CymeFenGearTire.TireNumber
+    Public Property TireNumber() As Integer Implements IGearTire.TireNumber
         Get
             Return IntegerValue("Number", "TireNumber")
         End Get
@@ -298,7 +298,7 @@ Public Class GearTire
 
     End Function
 
-    Public Sub CopyFrom(sourceTire As CymeFenGearTire, bogieUIDMapping As Dictionary(Of String, String)) Implements CymeFenGearTire.CopyFrom 'implementation of CymeFenGearTire
+    Public Sub CopyFrom(sourceTire As IGearTire, bogieUIDMapping As Dictionary(Of String, String)) Implements IGearTire.CopyFrom 'implementation of IGearTire
         With sourceTire
             Me.IsNoseGearTire = .IsNoseGearTire
             Me.X = .X
@@ -327,7 +327,7 @@ Public Class GearTire
         End With
     End Sub
 
-    Public Sub DeleteTire() Implements CymeFenGearTire.DeleteTire
+    Public Sub DeleteTire() Implements IGearTire.DeleteTire
         ' Remove takes the row out of the table instead of marking it Deleted.
         ObjectRow.Table.Rows.Remove(ObjectRow)
         Dim n As Integer = 1

@@ -25,7 +25,7 @@ Public Interface ICollectItems(Of Out InstanceInterfaceType As IHaveIdentity)
     ReadOnly Property Members() As IEnumerable(Of InstanceInterfaceType)
     ReadOnly Property MembersForUI() As ComponentModel.IBindingList
 
-    Function MembersForUIWitInvokeHelper(helper As CymeFenBindingListInvokeHelper) As ComponentModel.IBindingList
+    Function MembersForUIWitInvokeHelper(helper As IBindingListInvokeHelper) As ComponentModel.IBindingList
     ''' <summary>
     ''' NameFieldLength defaults to 50, and an empty ForceThisUniqueID is the default.
     ''' </summary>

@@ -7,16 +7,16 @@ Imports SMS04.ApplicationAddIns
 ''' </summary>
 Public Interface IManageVehicles
 
-  Function Dictionary() As IDictionary(Of String, CymeFenVehicle)
+  Function Dictionary() As IDictionary(Of String, IVehicle)
 
-  Function Item(VehicleUniqueID As String) As CymeFenVehicle
+  Function Item(VehicleUniqueID As String) As IVehicle
   ''' <summary>
   ''' A new vehicle gets default substructure unless False is passed.
   ''' </summary>
-  Function Create(Optional ByVal addDefaultSubstructure As Boolean = True) As CymeFenVehicle
-  Function Copy(VehicleToCopy As CymeFenVehicle) As CymeFenVehicle
+  Function Create(Optional ByVal addDefaultSubstructure As Boolean = True) As IVehicle
+  Function Copy(VehicleToCopy As IVehicle) As IVehicle
   'returns uniqueID
-  Function Add(NewVehicle As CymeFenVehicle) As String
+  Function Add(NewVehicle As IVehicle) As String
   Sub [Delete](UniqueID As String)
 
   ''' <summary>
@@ -26,15 +26,15 @@ Public Interface IManageVehicles
   ''' </summary>
   ''' <param name="VehicleToEdit"><a subclass of>vehicle</a></param>
   ''' <remarks></remarks>
-  Sub UpdateUserDefinedVehicle(VehicleToEdit As CymeFenVehicle)
+  Sub UpdateUserDefinedVehicle(VehicleToEdit As IVehicle)
 
   Sub UpdateStandardVehicles()
-  Sub CalculateEvaluationPoints(Vehicle As CymeFenVehicle)
+  Sub CalculateEvaluationPoints(Vehicle As IVehicle)
   ''' <summary>
   ''' Vehicles move between the standard and custom sets in either direction.
   ''' </summary>
-  Sub MoveCustomVehicleToStandard(movedVehicle As CymeFenVehicle)
-  Sub MoveStandardVehicleToCustom(movedVehicle As CymeFenVehicle)
+  Sub MoveCustomVehicleToStandard(movedVehicle As IVehicle)
+  Sub MoveStandardVehicleToCustom(movedVehicle As IVehicle)
 
   Function Aircraft() As ListItemMembers
   Function All() As ListItemMembers

@@ -12,7 +12,7 @@ Imports SMS04.ApplicationAddIns
 '''  </remarks>
 Public MustInherit Class StandardVehicle
     Inherits CollectionMemberWithoutOwner
-    Implements CymeFenVehicle
+    Implements IVehicle
 
     ''' <summary>
     ''' Fixed at construction. Editing IsCustom later does not change it.
@@ -45,17 +45,17 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Just to let AddIn ask if there were changes to reflect in the user interface
     ''' </summary>
-    Public ReadOnly Property IsDirty() As Boolean Implements CymeFenVehicle.IsDirty
+    Public ReadOnly Property IsDirty() As Boolean Implements IVehicle.IsDirty
         Get
             Return mIsDirty
         End Get
     End Property
 
-    Public Sub EvaluationPointEdited() Implements CymeFenVehicle.EvaluationPointEdited
+    Public Sub EvaluationPointEdited() Implements IVehicle.EvaluationPointEdited
         SetDirty()
     End Sub
 
-    Public Sub GearTireEdited() Implements CymeFenVehicle.GearTireEdited
+    Public Sub GearTireEdited() Implements IVehicle.GearTireEdited
         SetDirty()
     End Sub
     Protected Sub SetDirty()
@@ -65,7 +65,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' True if vehicle was initially custom in dataset
     ''' </summary>
-    Private ReadOnly Property InitialCustomState() As Boolean Implements CymeFenVehicle.InitialCustomState
+    Private ReadOnly Property InitialCustomState() As Boolean Implements IVehicle.InitialCustomState
         Get
             Return mInitialCustomState
         End Get
@@ -74,7 +74,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Dataset containing the vehicle data
     ''' </summary>
-    Private ReadOnly Property DatasetForVehicle() As DataSet Implements CymeFenVehicle.DatasetForVehicle
+    Private ReadOnly Property DatasetForVehicle() As DataSet Implements IVehicle.DatasetForVehicle
         Get
             Return ObjectRow.Table.DataSet
         End Get
@@ -129,7 +129,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Comments for this vehicle
     ''' </summary>
-    Public Property CommentsValue() As String Implements CymeFenVehicle.CommentsValue
+    Public Property CommentsValue() As String Implements IVehicle.CommentsValue
         Get
             Return Me("Comments", "CommentsValue")
         End Get
@@ -144,7 +144,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Surface thickness group code
     ''' </summary>
-    Public Property SurfaceThicknessNumber() As String Implements CymeFenVehicle.SurfaceThicknessNumber
+    Public Property SurfaceThicknessNumber() As String Implements IVehicle.SurfaceThicknessNumber
         Get
             ' The stored value is a Double, so the string reflects that. For example, a stored
             ' 3 returns "3" and 2.5 returns "2.5".
@@ -181,7 +181,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Is this a custom vehicle?
     ''' </summary>
-    Public Property IsCustom() As Boolean Implements CymeFenVehicle.IsCustom
+    Public Property IsCustom() As Boolean Implements IVehicle.IsCustom
         Get
             Return BooleanValue("Custom", "IsCustom")
         End Get
@@ -196,7 +196,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Is this an Aircraft?
     ''' </summary>
-    Public Property IsAircraft() As Boolean Implements CymeFenVehicle.IsAircraft
+    Public Property IsAircraft() As Boolean Implements IVehicle.IsAircraft
         Get
             Return BooleanValue("Aircraft", "IsAircraft")
         End Get
@@ -226,7 +226,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Base thickness group code
     ''' </summary>
-    Public Property BaseThicknessNumber() As String Implements CymeFenVehicle.BaseThicknessNumber
+    Public Property BaseThicknessNumber() As String Implements IVehicle.BaseThicknessNumber
         Get
             Return IntegerValue("BaseThicknessGroupNumber", "BaseThicknessNumber").ToString
         End Get
@@ -249,7 +249,7 @@ Public MustInherit Class StandardVehicle
     ''' <remarks>Standard stores as English because these values do not change as
     ''' a result of the Units selection
     ''' </remarks>
-    Public Property StandardLoadValue() As Mass Implements CymeFenVehicle.StandardLoadValue
+    Public Property StandardLoadValue() As Mass Implements IVehicle.StandardLoadValue
         Get
             Return New Mass(DoubleValue("StandardLoad", "StandardLoadValue"), True)
         End Get
@@ -266,7 +266,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Minimum weight of loaded vehicle
     ''' </summary>
-    Public Property MinimumLoadValue() As Mass Implements CymeFenVehicle.MinimumLoadValue
+    Public Property MinimumLoadValue() As Mass Implements IVehicle.MinimumLoadValue
         Get
             Return New Mass(DoubleValue("MinimumLoad", "MinimumLoadValue"), True)
         End Get
@@ -281,7 +281,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' Maximum weight of loaded vehicle
     ''' </summary>
-    Public Property MaximumLoadValue() As Mass Implements CymeFenVehicle.MaximumLoadValue
+    Public Property MaximumLoadValue() As Mass Implements IVehicle.MaximumLoadValue
         Get
             Return New Mass(DoubleValue("MaximumLoad", "MaximumLoadValue"), True)
         End Get
@@ -305,10 +305,10 @@ Public MustInherit Class StandardVehicle
 #End Region
 
     ''' <summary>
-    ''' Copy values from one CymeFenVehicle to this
+    ''' Copy values from one IVehicle to this
     ''' </summary>
     ''' <param name="source">Vehicle to copy from</param>
-    Protected Overridable Sub CopyFrom(ByVal source As CymeFenVehicle)
+    Protected Overridable Sub CopyFrom(ByVal source As IVehicle)
         'Note:  do not copy UID, InitialCustomState, DatasetForVehicle
 
 
@@ -318,7 +318,7 @@ Public MustInherit Class StandardVehicle
         Next
         ' Existing tires are removed before the source's tires are added, so the copy ends
         ' with exactly the source's tires.
-        For Each tire As CymeFenGearTire In Me.GearTireList
+        For Each tire As IGearTire In Me.GearTireList
             tire.DeleteTire()
         Next
 
@@ -345,7 +345,7 @@ Public MustInherit Class StandardVehicle
         ' GearTire.CopyFrom records in it is visible to the later ones.
         Dim T2TM As New Dictionary(Of String, String)
 
-        For Each SourceTire As CymeFenGearTire In source.GearTireList
+        For Each SourceTire As IGearTire In source.GearTireList
             Dim tgt = NewGearTire()
             tgt.CopyFrom(SourceTire, T2TM)
         Next
@@ -357,9 +357,9 @@ Public MustInherit Class StandardVehicle
 
     ''' <summary>
     ''' The interface forwards to the overridable CopyFrom, so derived overrides also run when
-    ''' the copy is called through CymeFenVehicle.
+    ''' the copy is called through IVehicle.
     ''' </summary>
-    Private Sub CymeFenVehicle_CopyFrom(source As CymeFenVehicle) Implements CymeFenVehicle.CopyFrom
+    Private Sub IVehicle_CopyFrom(source As IVehicle) Implements IVehicle.CopyFrom
         Me.CopyFrom(source)
     End Sub
 
@@ -368,7 +368,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' View containing the table of gear tires for this vehicle
     ''' </summary>
-    Public ReadOnly Property GearTires() As DataView Implements CymeFenVehicle.GearTires
+    Public ReadOnly Property GearTires() As DataView Implements IVehicle.GearTires
         Get
             If (mGearTires Is Nothing) Then
                 ' The view is built once. Its filter uses the UniqueID at first access, and
@@ -380,7 +380,7 @@ Public MustInherit Class StandardVehicle
     End Property
 
 
-    Public Function NewGearTire() As CymeFenGearTire Implements CymeFenVehicle.NewGearTire
+    Public Function NewGearTire() As IGearTire Implements IVehicle.NewGearTire
         ' The id is set before EndEdit so the row already matches the view's VehicleId filter
         ' when it joins the table.
         Dim Row = GearTires.AddNew()
@@ -390,7 +390,7 @@ Public MustInherit Class StandardVehicle
         Return New GearTire(Row.Row, Me, mUnits)
     End Function
 
-    Public Function NewEvaluationPoint() As IAmAnEvaluationPoint Implements CymeFenVehicle.NewEvaluationPoint
+    Public Function NewEvaluationPoint() As IAmAnEvaluationPoint Implements IVehicle.NewEvaluationPoint
         Dim Row = EvaluationPoints.AddNew()
         Row("VehicleId") = UniqueID
         Row.EndEdit()
@@ -407,7 +407,7 @@ Public MustInherit Class StandardVehicle
     ''' <summary>
     ''' View containing the table of evaluation points for this vehicle
     ''' </summary>
-    Public ReadOnly Property EvaluationPoints() As DataView Implements CymeFenVehicle.EvaluationPoints
+    Public ReadOnly Property EvaluationPoints() As DataView Implements IVehicle.EvaluationPoints
         Get
             If (mEvaluationPoints Is Nothing) Then
                 mEvaluationPoints = New DataView(DatasetForVehicle.Tables("EvaluationPoints"), String.Format("{0}='{1}'", "VehicleId", UniqueID), "", DataViewRowState.CurrentRows)
@@ -416,7 +416,7 @@ Public MustInherit Class StandardVehicle
         End Get
     End Property
 
-    Public Sub AddEvaluationPointRow() Implements CymeFenVehicle.AddEvaluationPointRow
+    Public Sub AddEvaluationPointRow() Implements IVehicle.AddEvaluationPointRow
         ' A new point starts at the origin, with all three coordinates at zero.
         Dim Row = EvaluationPoints.AddNew
         Row("VehicleId") = UniqueID
@@ -427,7 +427,7 @@ Public MustInherit Class StandardVehicle
         SetDirty()
     End Sub
 
-    Public Sub ClearEvaluationPoints() Implements CymeFenVehicle.ClearEvaluationPoints
+    Public Sub ClearEvaluationPoints() Implements IVehicle.ClearEvaluationPoints
         Dim Views = EvaluationPoints
         ' Rows are collected first because deleting them while the view is being enumerated
         ' would change the view during the loop.
@@ -450,13 +450,13 @@ Public MustInherit Class StandardVehicle
 
 #Region " Slope Intercepts "
 
-    Public Function FlexibleACNSlopeIntercepts() As DataView Implements CymeFenVehicle.FlexibleACNSlopeIntercepts
+    Public Function FlexibleACNSlopeIntercepts() As DataView Implements IVehicle.FlexibleACNSlopeIntercepts
         ' A new view is built on each call. Rows whose Flexible column is True belong here,
         ' and the Rigid view below takes the False ones.
         Return New DataView(DatasetForVehicle.Tables("SlopeIntercepts"), String.Format("{0}='{1}' AND {2} = True", "VehicleId", UniqueID, "Flexible"), "", DataViewRowState.CurrentRows)
     End Function
 
-    Public Function RigidACNSlopeIntercepts() As DataView Implements CymeFenVehicle.RigidACNSlopeIntercepts
+    Public Function RigidACNSlopeIntercepts() As DataView Implements IVehicle.RigidACNSlopeIntercepts
         Return New DataView(DatasetForVehicle.Tables("SlopeIntercepts"), String.Format("{0}='{1}' AND {2} = False", "VehicleId", UniqueID, "Flexible"), "", DataViewRowState.CurrentRows)
     End Function
 
@@ -468,7 +468,7 @@ Public MustInherit Class StandardVehicle
     ''' <param name="X">x coordinate of the tire</param>
     ''' <param name="Y">y coordinate of the tire</param>
     ''' <param name="IsNoseGear">True if the tire belongs to the nose gear</param>
-    Public Sub AddTire(ByVal X As Double, ByVal Y As Double, ByVal IsNoseGear As Boolean) Implements CymeFenVehicle.AddTire
+    Public Sub AddTire(ByVal X As Double, ByVal Y As Double, ByVal IsNoseGear As Boolean) Implements IVehicle.AddTire
         Dim Row As DataRowView
         Row = GearTires.AddNew()
         Row("VehicleId") = UniqueID
@@ -514,15 +514,15 @@ Public MustInherit Class StandardVehicle
     ''' Area, surface and ratio for each traffic area; the engine computes them in the add-in's
     ''' vehicles, and a vehicle without it has none.
     ''' </summary>
-    Public Overridable ReadOnly Property PassToCoverageRatios() As List(Of Tuple(Of String, String, Double)) Implements CymeFenVehicle.PassToCoverageRatios
+    Public Overridable ReadOnly Property PassToCoverageRatios() As List(Of Tuple(Of String, String, Double)) Implements IVehicle.PassToCoverageRatios
         Get
             Return New List(Of Tuple(Of String, String, Double))
         End Get
     End Property
 
-    Public ReadOnly Property GearTireList() As IEnumerable(Of CymeFenGearTire) Implements CymeFenVehicle.GearTireList
+    Public ReadOnly Property GearTireList() As IEnumerable(Of IGearTire) Implements IVehicle.GearTireList
         Get
-            Dim list As New List(Of CymeFenGearTire)
+            Dim list As New List(Of IGearTire)
             Dim dt = DatasetForVehicle.Tables("GearTires")
 
             ' Each call returns a new snapshot list with new wrappers over the current rows.
@@ -536,7 +536,7 @@ Public MustInherit Class StandardVehicle
     End Property
 
 
-    Public ReadOnly Property EvaluationPointList() As IEnumerable(Of IAmAnEvaluationPoint) Implements CymeFenVehicle.EvaluationPointList
+    Public ReadOnly Property EvaluationPointList() As IEnumerable(Of IAmAnEvaluationPoint) Implements IVehicle.EvaluationPointList
         Get
             Dim list As New List(Of IAmAnEvaluationPoint)
             Dim dt = DatasetForVehicle.Tables("EvaluationPoints")
@@ -564,7 +564,7 @@ Public MustInherit Class UserDefinedVehicle
     Public Sub SaveChanges(AddIn As IPersistVehicles)
         ' The whole dataset is handed over along with this vehicle's id. Choosing which rows
         ' to save is left to the persister.
-        AddIn.SaveUserDefinedVehicle(UniqueID, CType(Me, CymeFenVehicle).DatasetForVehicle)
+        AddIn.SaveUserDefinedVehicle(UniqueID, CType(Me, IVehicle).DatasetForVehicle)
     End Sub
 
     Protected Overrides Sub SaveChangesForDescendents()

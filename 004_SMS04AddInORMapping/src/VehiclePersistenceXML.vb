@@ -34,7 +34,7 @@ Public MustInherit Class VehiclePersistenceXML
         ' is built. mVehiclesSchema is Shared, and each load takes it again.
         If mVehicleList Is Nothing Then
             ' initialize mVehicleList
-            mVehicleList = New Dictionary(Of String, CymeFenVehicle)
+            mVehicleList = New Dictionary(Of String, IVehicle)
             ' pull back the standard vehicle list
 
             Dim standardVehicleTable As DataSet = vehiclePersistence.GetStandardVehicles()
@@ -85,11 +85,11 @@ Public MustInherit Class VehiclePersistenceXML
         End Get
     End Property
 
-    Protected MustOverride Function StandardVehicleCreate(ByVal Row As System.Data.DataRow) As CymeFenVehicle
+    Protected MustOverride Function StandardVehicleCreate(ByVal Row As System.Data.DataRow) As IVehicle
 
-    Protected MustOverride Function UserDefinedVehicleCreate(ByVal Row As System.Data.DataRow) As CymeFenVehicle
-    Protected MustOverride Sub VehicleCalculateACNSlopeIntercept(Vehicle As CymeFenVehicle)
-    Protected MustOverride Sub CalculateEvaluationPoints(Vehicle As CymeFenVehicle) Implements IManageVehicles.CalculateEvaluationPoints
+    Protected MustOverride Function UserDefinedVehicleCreate(ByVal Row As System.Data.DataRow) As IVehicle
+    Protected MustOverride Sub VehicleCalculateACNSlopeIntercept(Vehicle As IVehicle)
+    Protected MustOverride Sub CalculateEvaluationPoints(Vehicle As IVehicle) Implements IManageVehicles.CalculateEvaluationPoints
 
     ''' <summary>
     ''' Returns the Base Schema without data for Airports into a dataset to ensure valid format
@@ -104,7 +104,7 @@ Public MustInherit Class VehiclePersistenceXML
     End Property
 
     ' PRIVATE (as the owning vehicle class knows about this stuff)
-    Private mVehicleList As Dictionary(Of String, CymeFenVehicle) = Nothing
+    Private mVehicleList As Dictionary(Of String, IVehicle) = Nothing
 
     ''' <summary>
     ''' Signal to the member list members that SaveChanges should be invoked, which will commit any retained data
@@ -126,7 +126,7 @@ Public MustInherit Class VehiclePersistenceXML
     ''' <remarks></remarks>
     ''' <param name="addDefaultSubstructure">If Customer selects a non-default vehicle, don't add in all the crap - 
     ''' just create the basic container that will be replaced</param>
-    Friend Function Create(Optional ByVal addDefaultSubstructure As Boolean = True) As CymeFenVehicle Implements IManageVehicles.Create
+    Friend Function Create(Optional ByVal addDefaultSubstructure As Boolean = True) As IVehicle Implements IManageVehicles.Create
 
         ' Each new vehicle gets its own empty dataset. The new row stays in the Added state
         ' and is not put in the dictionary here; that happens only when a custom vehicle goes
@@ -143,8 +143,8 @@ Public MustInherit Class VehiclePersistenceXML
         ' and schedule it to be added to the table
         dt.Rows.Add(row)
 
-        Dim veh As CymeFenVehicle = Me.UserDefinedVehicleCreate(ds.Tables(0).Rows(0))
-        Dim v As CymeFenVehicle = veh
+        Dim veh As IVehicle = Me.UserDefinedVehicleCreate(ds.Tables(0).Rows(0))
+        Dim v As IVehicle = veh
         ' The Acftid field would be set up during the Add method
         Utilities.PreventNulls(ds.Tables(0).Rows(0))
 
@@ -217,7 +217,7 @@ Public MustInherit Class VehiclePersistenceXML
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function Dictionary() As System.Collections.Generic.IDictionary(Of String, CymeFenVehicle) Implements IManageVehicles.Dictionary
+    Public Function Dictionary() As System.Collections.Generic.IDictionary(Of String, IVehicle) Implements IManageVehicles.Dictionary
         ' This is the live shared dictionary, so changes made by callers affect every
         ' instance.
         Return mVehicleList
@@ -229,7 +229,7 @@ Public MustInherit Class VehiclePersistenceXML
     ''' <param name="VehicleUniqueID">The unique id of the required vehicle</param>
     ''' <returns>The requested vehicle, if one exists</returns>
     ''' <remarks></remarks>
-    Friend Function Vehicle(ByVal VehicleUniqueID As String) As CymeFenVehicle Implements IManageVehicles.Item
+    Friend Function Vehicle(ByVal VehicleUniqueID As String) As IVehicle Implements IManageVehicles.Item
 
         If mVehicleList.ContainsKey(VehicleUniqueID) Then
             Return mVehicleList(VehicleUniqueID)
@@ -246,9 +246,9 @@ Public MustInherit Class VehiclePersistenceXML
     ''' <returns>The new vehicle</returns>
     ''' <remarks>As this is a copy, there's no need to pump default data into it, as the copy
     ''' will have defaults too, so no need to create the new vehicle with defaults assigned</remarks>
-    Friend Function Copy(vehicleToCopy As CymeFenVehicle) As CymeFenVehicle Implements IManageVehicles.Copy
+    Friend Function Copy(vehicleToCopy As IVehicle) As IVehicle Implements IManageVehicles.Copy
 
-        Dim newVehicle As CymeFenVehicle = Create(False)
+        Dim newVehicle As IVehicle = Create(False)
 
         ' now copy the passed carterpillar into the new vehicle
         newVehicle.CopyFrom(vehicleToCopy)
@@ -262,7 +262,7 @@ Public MustInherit Class VehiclePersistenceXML
     ''' </summary>
     ''' <param name="newVehicle">The vehicle to add to the list</param>
     ''' <remarks></remarks>
-    Friend Function VehicleAdd(ByVal NewVehicle As CymeFenVehicle) As CymeFenVehicle
+    Friend Function VehicleAdd(ByVal NewVehicle As IVehicle) As IVehicle
         Dim ID As String = NewVehicle.UniqueID
 
         ' to preserve file size, and prevent the accidental edit which HAS to be done on the underlying file, even
@@ -283,7 +283,7 @@ Public MustInherit Class VehiclePersistenceXML
         Return NewVehicle
     End Function
 
-    Private Function Add(NewVehicle As CymeFenVehicle) As String Implements IManageVehicles.Add
+    Private Function Add(NewVehicle As IVehicle) As String Implements IManageVehicles.Add
         Return VehicleAdd(NewVehicle).UniqueID
     End Function
 
@@ -292,7 +292,7 @@ Public MustInherit Class VehiclePersistenceXML
     ''' </summary>
     ''' <param name="VehicleToEdit"></param>
     ''' <remarks></remarks>
-    Protected Sub UpdateUserDefinedVehicle(VehicleToEdit As CymeFenVehicle) Implements IManageVehicles.UpdateUserDefinedVehicle
+    Protected Sub UpdateUserDefinedVehicle(VehicleToEdit As IVehicle) Implements IManageVehicles.UpdateUserDefinedVehicle
 
         ' as there are structural changes, the log-log slopes are invalidated - recalculate them
         Me.VehicleCalculateACNSlopeIntercept(VehicleToEdit)
@@ -309,7 +309,7 @@ Public MustInherit Class VehiclePersistenceXML
     ''' The Item setter adds or replaces the entry under UniqueID, so saving an existing custom
     ''' vehicle overwrites both the dictionary entry and the stored file.
     ''' </summary>
-    Protected Sub SaveCustomVehicle(v As CymeFenVehicle)
+    Protected Sub SaveCustomVehicle(v As IVehicle)
 
         ' when saving the aircraft to the list, force the List Entry Name to be
         ' same as the Aircraft Name .. it's easier to handle this way when
@@ -414,7 +414,7 @@ Public MustInherit Class VehiclePersistenceXML
         ' the UniqueID read from the first Vehicles row. A missing or empty Vehicles table
         ' throws here.
         If Not mVehicleList.ContainsKey(VehicleUID) Then
-            Dim myNewVehicle As CymeFenVehicle = Me.UserDefinedVehicleCreate(VehicleDataset.Tables("Vehicles").Rows(0))
+            Dim myNewVehicle As IVehicle = Me.UserDefinedVehicleCreate(VehicleDataset.Tables("Vehicles").Rows(0))
             SaveCustomVehicle(myNewVehicle)
             result = True
         Else
@@ -470,7 +470,7 @@ Public MustInherit Class VehiclePersistenceXML
     Public Sub RevertChanges(ByVal UniqueID As String) Implements IManageVehicles.RevertChanges
         If mVehicleList.ContainsKey(UniqueID) Then
 
-            Dim vehicle As CymeFenVehicle = mVehicleList(UniqueID)
+            Dim vehicle As IVehicle = mVehicleList(UniqueID)
             ' The branch is chosen by InitialCustomState, not IsCustom, so a vehicle moved
             ' between sets in this session reverts by the kind it was loaded as.
             If vehicle.InitialCustomState Then
@@ -527,9 +527,9 @@ Public MustInherit Class VehiclePersistenceXML
     ''' Create(False) issues a new unique ID, so the custom copy has a different key from the
     ''' standard vehicle it replaces.
     ''' </summary>
-    Protected Overridable Sub MoveStandardVehicleToCustom(movedVehicle As CymeFenVehicle) Implements IManageVehicles.MoveStandardVehicleToCustom
+    Protected Overridable Sub MoveStandardVehicleToCustom(movedVehicle As IVehicle) Implements IManageVehicles.MoveStandardVehicleToCustom
 
-        Dim temp As CymeFenVehicle = Create(False)
+        Dim temp As IVehicle = Create(False)
 
         temp.CopyFrom(movedVehicle)
         temp.Name = movedVehicle.Name
@@ -550,11 +550,11 @@ Public MustInherit Class VehiclePersistenceXML
 
     End Sub
 
-    Protected Overridable Sub MoveCustomVehicleToStandard(movedVehicle As CymeFenVehicle) Implements IManageVehicles.MoveCustomVehicleToStandard
+    Protected Overridable Sub MoveCustomVehicleToStandard(movedVehicle As IVehicle) Implements IManageVehicles.MoveCustomVehicleToStandard
 
         ' createStandardRow returns Nothing when no standard vehicle is loaded, and that
         ' Nothing is passed straight to StandardVehicleCreate.
-        Dim temp As CymeFenVehicle = StandardVehicleCreate(createStandardRow())
+        Dim temp As IVehicle = StandardVehicleCreate(createStandardRow())
 
         temp.CopyFrom(movedVehicle)
         temp.Name = movedVehicle.Name
@@ -577,14 +577,14 @@ Public MustInherit Class VehiclePersistenceXML
 
     End Sub
 
-    Protected ReadOnly Property Members() As IEnumerable(Of CymeFenVehicle)
+    Protected ReadOnly Property Members() As IEnumerable(Of IVehicle)
         Get
 
             ' Returns a snapshot list, so later changes to the dictionary don't affect a loop
             ' over Members that is already running.
-            Dim veh As New List(Of CymeFenVehicle)
+            Dim veh As New List(Of IVehicle)
 
-            For Each thisItem As CymeFenVehicle In mVehicleList.Values
+            For Each thisItem As IVehicle In mVehicleList.Values
                 veh.Add(thisItem)
             Next
 

@@ -3,8 +3,8 @@
 ''' nothing.
 ''' </summary>
 Public MustInherit Class EditGridLayout
-    Private mGridActuator As CYMEFENGridActuator
-    Public Sub New(ByVal GridActuator As CYMEFENGridActuator, ByVal AllowVisibilityChanges As Boolean)
+    Private mGridActuator As IGridActuator
+    Public Sub New(ByVal GridActuator As IGridActuator, ByVal AllowVisibilityChanges As Boolean)
         MyBase.New()
         mGridActuator = GridActuator
         'This call is required by the Windows Form Designer.

@@ -80,7 +80,7 @@ Public MustInherit Class FormControllerBase
     Public Event UnitSystemChanged As UnitSystemChangedEventHandler
     Public Delegate Sub UserFocusChangedEventHandler(ByVal ClassUniqueID As String, ByVal ItemUniqueID As String, ByVal UserText As String)
     Public Event UserFocusChanged As UserFocusChangedEventHandler
-    Protected MustOverride Function GetAddInController() As CymeFenDataContext
+    Protected MustOverride Function GetAddInController() As IDataContext
 
 
     Sub New()
@@ -108,7 +108,7 @@ Public MustInherit Class FormControllerBase
         End Get
     End Property
 
-    Private WithEvents mAddIn As CymeFenDataContext
+    Private WithEvents mAddIn As IDataContext
 
     Public Overridable ReadOnly Property EnglishUnitsSelected() As Boolean
         Get
@@ -389,7 +389,7 @@ Public MustInherit Class FormControllerBase
         Return AllowNull.StringValue(table.Rows(0)("Surface Category"))
     End Function
 
-    Public ReadOnly Property AddInController() As CymeFenDataContext
+    Public ReadOnly Property AddInController() As IDataContext
         Get
             Return mAddIn
         End Get

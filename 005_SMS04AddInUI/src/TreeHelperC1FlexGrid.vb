@@ -8,11 +8,11 @@ Imports SMS04AddIn.ORMapping
 ''' Enumeration order is not guaranteed.
 ''' </summary>
 Public Class TreeNodes
-    Implements IEnumerable(Of CymeFenTreeNode)
+    Implements IEnumerable(Of ITreeNode)
 
-    Private data As New Dictionary(Of String, CymeFenTreeNode)
+    Private data As New Dictionary(Of String, ITreeNode)
 
-    Default Public ReadOnly Property Item(ByVal ID As String) As CymeFenTreeNode
+    Default Public ReadOnly Property Item(ByVal ID As String) As ITreeNode
         Get
             If data.ContainsKey(ID) = True Then
                 Return data(ID)
@@ -21,11 +21,11 @@ Public Class TreeNodes
         End Get
     End Property
 
-    Public Sub Add(ByVal node As CymeFenTreeNode)
+    Public Sub Add(ByVal node As ITreeNode)
         data(node.ID) = node
     End Sub
 
-    Public Function GetEnumerator() As IEnumerator(Of CymeFenTreeNode) Implements IEnumerable(Of CymeFenTreeNode).GetEnumerator
+    Public Function GetEnumerator() As IEnumerator(Of ITreeNode) Implements IEnumerable(Of ITreeNode).GetEnumerator
         Return data.Values.GetEnumerator
     End Function
 
@@ -34,7 +34,7 @@ Public Class TreeNodes
     End Function
 End Class
 
-Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControllerBase, FormType As Form, DataSourceType As CymeFenTreeNode)
+Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControllerBase, FormType As Form, DataSourceType As ITreeNode)
     Inherits BindingHelperBase(Of ControllerType, C1FlexGrid, FormType)
  
     Private mDataSource As DataSourceType   'Set will copy the current IsExpanded state to the new data, *if there is such a state*
@@ -53,14 +53,14 @@ Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControlle
         End Set
     End Property
 
-    Private Sub RecursivelyCopyIsExpanded(ByVal dest As CymeFenTreeNode, ByVal source As CymeFenTreeNode)
+    Private Sub RecursivelyCopyIsExpanded(ByVal dest As ITreeNode, ByVal source As ITreeNode)
         ' Nodes are matched by ID at each level. A node with no counterpart in the old tree keeps
         ' its own IsExpanded, and so do its descendants.
         If source Is Nothing Then Exit Sub
         dest.IsExpanded = source.IsExpanded
 
-        For Each ch As CymeFenTreeNode In dest.ChildNodes
-            Dim cht As CymeFenTreeNode = source.ChildNodes.Item(ch.ID)
+        For Each ch As ITreeNode In dest.ChildNodes
+            Dim cht As ITreeNode = source.ChildNodes.Item(ch.ID)
             RecursivelyCopyIsExpanded(ch, cht)
         Next
     End Sub
@@ -73,7 +73,7 @@ Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControlle
     ''' root ID is skipped, because the root is DataSource itself, and the search walks down A and
     ''' then B. Every row must be a node row.
     ''' </summary>
-    Protected Function FindNode(ByVal row As Row) As CymeFenTreeNode
+    Protected Function FindNode(ByVal row As Row) As ITreeNode
         'Given a row in our flexgrid tree, find the Node in our datasource that corresponds to it.
         Dim currentnode As Node = row.Node
         Dim l As List(Of String) = New List(Of String)
@@ -85,7 +85,7 @@ Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControlle
         'Now, L holds a list of IDs starting with us and moving up the chain
 
         'Now for each item in L from the last-1 to 0, jump down
-        Dim currentDSNode As CymeFenTreeNode = Me.DataSource
+        Dim currentDSNode As ITreeNode = Me.DataSource
         For i As Integer = l.Count - 2 To 0 Step -1
             currentDSNode = currentDSNode.ChildNodes.Item(l(i))
         Next
@@ -106,7 +106,7 @@ Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControlle
         End Try
     End Sub
 
-    Private Sub PopulateGridHelper(ByVal node As CymeFenTreeNode, ByVal level As Integer)
+    Private Sub PopulateGridHelper(ByVal node As ITreeNode, ByVal level As Integer)
         ' Every data node, the root included, becomes a node row, and the root is at level 0.
         Dim r As Row = ctl.Rows.AddNode(level).Row
         'Additional Data
@@ -119,7 +119,7 @@ Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControlle
         r(IDColumnName) = node.ID
 
         ' Sorted by ID so row order does not depend on dictionary order.
-        For Each ch As CymeFenTreeNode In node.ChildNodes.OrderBy(Function(ByVal childNode As CymeFenTreeNode) childNode.ID)     'Child Nodes
+        For Each ch As ITreeNode In node.ChildNodes.OrderBy(Function(ByVal childNode As ITreeNode) childNode.ID)     'Child Nodes
             'A regular node-with-children.
             PopulateGridHelper(ch, level + 1)
         Next
@@ -134,7 +134,7 @@ Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControlle
         For i As Integer = 0 To ctl.Rows.Count - 1
             Dim r As Row = ctl.Rows(i)
             If r.IsNode Then
-                Dim node As CymeFenTreeNode = FindNode(r)
+                Dim node As ITreeNode = FindNode(r)
                 r.Node.Expanded = node.IsExpanded
             End If
         Next
@@ -235,7 +235,7 @@ Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControlle
             ' its own Try, so it runs even if syncing the data fails.
             If e.Row >= 0 AndAlso e.Row < Me.ctl.Rows.Count Then
                 Dim r As Row = Me.ctl.Rows(e.Row)
-                Dim n As CymeFenTreeNode = Me.FindNode(r)
+                Dim n As ITreeNode = Me.FindNode(r)
                 n.IsExpanded = r.Node.Expanded
             End If
         Catch ex As Exception

@@ -1,12 +1,12 @@
 Public Class winC1FlexGridActuator
-    Implements CYMEFENGridActuator
+    Implements IGridActuator
     Private mctl As C1.Win.C1FlexGrid.C1FlexGrid
 
     Public Sub New(ByVal ctl As C1.Win.C1FlexGrid.C1FlexGrid)
         mctl = ctl
     End Sub
 
-    Public Property ColumnHeadersHeight() As Integer Implements CYMEFENGridActuator.ColumnHeadersHeight
+    Public Property ColumnHeadersHeight() As Integer Implements IGridActuator.ColumnHeadersHeight
         Get
             ' Only row 0 is read, though the setter writes every fixed row.
             If Not mctl.Rows(0) Is Nothing Then
@@ -23,7 +23,7 @@ Public Class winC1FlexGridActuator
         End Set
     End Property
 
-    Public Property RowHeight() As Integer Implements CYMEFENGridActuator.RowHeight
+    Public Property RowHeight() As Integer Implements IGridActuator.RowHeight
         Get
             Return mctl.Rows.DefaultSize
         End Get
@@ -38,7 +38,7 @@ Public Class winC1FlexGridActuator
         End Set
     End Property
 
-    Public Property wrapText() As Boolean Implements CYMEFENGridActuator.wrapText
+    Public Property wrapText() As Boolean Implements IGridActuator.wrapText
         Get
             ' Wrapping applies to the fixed (header) style only, not data cells.
             Return mctl.Styles("Fixed").WordWrap
@@ -48,7 +48,7 @@ Public Class winC1FlexGridActuator
         End Set
     End Property
 
-    Public Property columnSettings() As DataTable Implements CYMEFENGridActuator.columnSettings
+    Public Property columnSettings() As DataTable Implements IGridActuator.columnSettings
 
         Get
             'The DataTable we will ultimately return 

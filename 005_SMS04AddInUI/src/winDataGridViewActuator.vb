@@ -1,12 +1,12 @@
 Public Class winDataGridViewActuator
-    Implements CYMEFENGridActuator
+    Implements IGridActuator
     Private mGrid As DataGridView
 
     Public Sub New(ByVal grid As DataGridView)
         mGrid = grid
     End Sub
 
-    Public Property ColumnHeadersHeight() As Integer Implements CYMEFENGridActuator.ColumnHeadersHeight
+    Public Property ColumnHeadersHeight() As Integer Implements IGridActuator.ColumnHeadersHeight
         Get
             Return mGrid.ColumnHeadersHeight
         End Get
@@ -24,7 +24,7 @@ Public Class winDataGridViewActuator
     End Property
 
 
-    Public Property RowHeight() As Integer Implements CYMEFENGridActuator.RowHeight
+    Public Property RowHeight() As Integer Implements IGridActuator.RowHeight
         Get
             ' Reports the template, which rows sized individually may not match.
             Return mGrid.RowTemplate.Height
@@ -40,7 +40,7 @@ Public Class winDataGridViewActuator
         End Set
     End Property
 
-    Public Property wrapText() As Boolean Implements CYMEFENGridActuator.wrapText
+    Public Property wrapText() As Boolean Implements IGridActuator.wrapText
         Get
             ' Only an explicit True counts; NotSet reads as false.
             Return mGrid.ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.True
@@ -54,7 +54,7 @@ Public Class winDataGridViewActuator
         End Set
     End Property
 
-    Public Property columnSettings() As DataTable Implements CYMEFENGridActuator.columnSettings
+    Public Property columnSettings() As DataTable Implements IGridActuator.columnSettings
 
         Get
             'The DataTable we will ultimately return 

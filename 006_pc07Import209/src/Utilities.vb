@@ -20,7 +20,7 @@ Friend Module Utilities
     ''' an ID the library lacks gives the Unknown material.
     ''' </summary>
     Friend Sub MaterialTypeGet(ByVal OldMaterialType As String, ByVal LayerDescription As String, ByVal MaterialTypeID As String, ByRef NewMaterialType As String, ByRef NewMaterialTypeUID As String)
-        Dim Material As CymeFenMaterialType = MaterialTypes.ItemByUID(MaterialTypeID)
+        Dim Material As IMaterialType = MaterialTypes.ItemByUID(MaterialTypeID)
         If Material Is Nothing Then Material = MaterialTypes.ItemByTypeID(MaterialTypes.TypeIDs.UNKNOWN)
         NewMaterialType = Material.Description
         NewMaterialTypeUID = Material.UniqueID

@@ -6,7 +6,7 @@ Imports SMS04AddIn.ORMapping
 ''' A project's on-the-fly PCI evaluations: its Evaluation rows of type CalcPCI.
 ''' </summary>
 Public Class CalcPCIEvaluations
-    Inherits ORMappingLight.Evaluations(Of CalcPCIEvaluation, CymeFenCalcPCI_Evaluation, IHaveCalcPCIData)
+    Inherits ORMappingLight.Evaluations(Of CalcPCIEvaluation, ICalcPCI_Evaluation, IHaveCalcPCIData)
 
     Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, Evaluation_Test_Types.CalcPCI, "")
@@ -22,12 +22,12 @@ End Class
 ''' </summary>
 Public Class CalcPCIEvaluation
     Inherits ORMappingLight.Evaluation(Of IHaveCalcPCIData)
-    Implements CymeFenCalcPCI_Evaluation
+    Implements ICalcPCI_Evaluation
 
     Private mData As DataSet = Nothing
-    Private mFrames As ChildCollection(Of CymeFenCalcPCI_Evaluation, PCIFrame) = Nothing
-    Private mDistresses As ChildCollection(Of CymeFenCalcPCI_Evaluation, PCIDistress) = Nothing
-    Private mSamples As ChildCollection(Of CymeFenCalcPCI_Evaluation, PCISample) = Nothing
+    Private mFrames As ChildCollection(Of ICalcPCI_Evaluation, PCIFrame) = Nothing
+    Private mDistresses As ChildCollection(Of ICalcPCI_Evaluation, PCIDistress) = Nothing
+    Private mSamples As ChildCollection(Of ICalcPCI_Evaluation, PCISample) = Nothing
 
     Protected Overrides ReadOnly Property EvaluationFilterName As String
         Get
@@ -68,32 +68,32 @@ Public Class CalcPCIEvaluation
         End Get
     End Property
 
-    Public ReadOnly Property Frames As CymeFenChildCollection(Of PCIFrame) Implements CymeFenCalcPCI_Evaluation.Frames
+    Public ReadOnly Property Frames As IChildCollection(Of PCIFrame) Implements ICalcPCI_Evaluation.Frames
         Get
-            If mFrames Is Nothing Then mFrames = New ChildCollection(Of CymeFenCalcPCI_Evaluation, PCIFrame)(Data, Me, DataAdapter)
+            If mFrames Is Nothing Then mFrames = New ChildCollection(Of ICalcPCI_Evaluation, PCIFrame)(Data, Me, DataAdapter)
             Return mFrames
         End Get
     End Property
 
-    Public ReadOnly Property Distresses As CymeFenChildCollection(Of PCIDistress) Implements CymeFenCalcPCI_Evaluation.Distresses
+    Public ReadOnly Property Distresses As IChildCollection(Of PCIDistress) Implements ICalcPCI_Evaluation.Distresses
         Get
-            If mDistresses Is Nothing Then mDistresses = New ChildCollection(Of CymeFenCalcPCI_Evaluation, PCIDistress)(Data, Me, DataAdapter)
+            If mDistresses Is Nothing Then mDistresses = New ChildCollection(Of ICalcPCI_Evaluation, PCIDistress)(Data, Me, DataAdapter)
             Return mDistresses
         End Get
     End Property
 
-    Public ReadOnly Property Samples As CymeFenChildCollection(Of PCISample) Implements CymeFenCalcPCI_Evaluation.Samples
+    Public ReadOnly Property Samples As IChildCollection(Of PCISample) Implements ICalcPCI_Evaluation.Samples
         Get
-            If mSamples Is Nothing Then mSamples = New ChildCollection(Of CymeFenCalcPCI_Evaluation, PCISample)(Data, Me, DataAdapter)
+            If mSamples Is Nothing Then mSamples = New ChildCollection(Of ICalcPCI_Evaluation, PCISample)(Data, Me, DataAdapter)
             Return mSamples
         End Get
     End Property
 
-    Public Sub CalculateContingencyPCI() Implements CymeFenCalcPCI_Evaluation.CalculateContingencyPCI
+    Public Sub CalculateContingencyPCI() Implements ICalcPCI_Evaluation.CalculateContingencyPCI
         ContingencyPCI = CType(DataAdapter, DS.IAmDaldaraDataContext).CalculateContingencyPCI(Data)
     End Sub
 
-    Public Property ContingencyPCI As Double Implements CymeFenCalcPCI_Evaluation.ContingencyPCI
+    Public Property ContingencyPCI As Double Implements ICalcPCI_Evaluation.ContingencyPCI
         Get
             Return FDR.PCI
         End Get
@@ -106,39 +106,39 @@ Public Class CalcPCIEvaluation
     ''' <summary>
     ''' The distress codes of the open database's [Distress Codes] table, in code order.
     ''' </summary>
-    Public ReadOnly Property Distress_Codes As Distress_Codes Implements CymeFenCalcPCI_Evaluation.Distress_Codes
+    Public ReadOnly Property Distress_Codes As Distress_Codes Implements ICalcPCI_Evaluation.Distress_Codes
         Get
             Return New Distress_Codes(DataAdapter.OpenPAVERDataset("SELECT * FROM [Distress Codes] ORDER BY [Distress Code]").Tables(0))
         End Get
     End Property
 
-    Public WriteOnly Property FDRUniqueID As String Implements CymeFenCalcPCI_Evaluation.FDRUniqueID
+    Public WriteOnly Property FDRUniqueID As String Implements ICalcPCI_Evaluation.FDRUniqueID
         Set(value As String)
             UID_EvaluationFDR = value
         End Set
     End Property
 
-    Public ReadOnly Property LocationName As String Implements CymeFenCalcPCI_Evaluation.LocationName
+    Public ReadOnly Property LocationName As String Implements ICalcPCI_Evaluation.LocationName
         Get
             Return FDR.LocationName
         End Get
     End Property
 
-    Public ReadOnly Property IsRigid As Boolean Implements CymeFenCalcPCI_Evaluation.IsRigid
+    Public ReadOnly Property IsRigid As Boolean Implements ICalcPCI_Evaluation.IsRigid
         Get
             Return FDR.IsRigidSurface
         End Get
     End Property
 
-    Public ReadOnly Property IsFlexible As Boolean Implements CymeFenCalcPCI_Evaluation.IsFlexible
+    Public ReadOnly Property IsFlexible As Boolean Implements ICalcPCI_Evaluation.IsFlexible
         Get
             Return FDR.IsFlexibleSurface
         End Get
     End Property
 
-    Public ReadOnly Property IsAirfield As Boolean Implements CymeFenCalcPCI_Evaluation.IsAirfield
+    Public ReadOnly Property IsAirfield As Boolean Implements ICalcPCI_Evaluation.IsAirfield
         Get
-            Return FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Airfield
+            Return FDR.SYS_FDRUseCategory = IFeatureDataRecord.PavementUseCategories.Airfield
         End Get
     End Property
 End Class
@@ -147,7 +147,7 @@ End Class
 ''' A frame of an on-the-fly PCI evaluation, a row of its Frames table.
 ''' </summary>
 Public Class PCIFrame
-    Inherits TableMemberBase(Of CymeFenCalcPCI_Evaluation)
+    Inherits TableMemberBase(Of ICalcPCI_Evaluation)
 
     Public Sub New()
         MyBase.New("Frames", "UID_FRMUniqueID", "FrameNumber")
@@ -161,7 +161,7 @@ End Class
 ''' A distress in a frame, a row of the evaluation's Distresses table.
 ''' </summary>
 Public Class PCIDistress
-    Inherits TableMemberBase(Of CymeFenCalcPCI_Evaluation)
+    Inherits TableMemberBase(Of ICalcPCI_Evaluation)
 
     Public Sub New()
         MyBase.New("Distresses", "UID_FDUniqueID", "", "", "UID_FDFRMUniqueID")
@@ -235,7 +235,7 @@ End Class
 ''' A sample of an on-the-fly PCI evaluation, a row of its Samples table.
 ''' </summary>
 Public Class PCISample
-    Inherits TableMemberBase(Of CymeFenCalcPCI_Evaluation)
+    Inherits TableMemberBase(Of ICalcPCI_Evaluation)
 
     Public Sub New()
         MyBase.New("Samples", "UID_SMPUniqueID", "SAMPLENR")

@@ -21,7 +21,7 @@ End Interface
 ''' <summary>
 ''' Contract for a PCI evaluation, which gives access to its frames, distresses and samples.
 ''' </summary>
-Public Interface CymeFenCalcPCI_Evaluation
+Public Interface ICalcPCI_Evaluation
     Inherits IAmAnEvaluation
 
     Sub CalculateContingencyPCI()
@@ -32,7 +32,7 @@ Public Interface CymeFenCalcPCI_Evaluation
     ReadOnly Property IsRigid As Boolean
     ReadOnly Property IsFlexible As Boolean
     ReadOnly Property IsAirfield As Boolean
-    ReadOnly Property Frames As CymeFenChildCollection(Of PCIFrame)
-    ReadOnly Property Distresses As CymeFenChildCollection(Of PCIDistress)
-    ReadOnly Property Samples As CymeFenChildCollection(Of PCISample)
+    ReadOnly Property Frames As IChildCollection(Of PCIFrame)
+    ReadOnly Property Distresses As IChildCollection(Of PCIDistress)
+    ReadOnly Property Samples As IChildCollection(Of PCISample)
 End Interface

@@ -19,7 +19,7 @@ Public Class OR_CoreLogManager
     ''' Stays Nothing until the Collection property is first read. Members go through that
     ''' property, so they never see Nothing.
     ''' </summary>
-    Private mEvaluations As ICollectItems(Of CymeFenCoreLogEvaluation) = Nothing
+    Private mEvaluations As ICollectItems(Of ICoreLogEvaluation) = Nothing
 
     Public Sub New(Project As IHaveCoreLog, DataAdapter As IUpdateData)
         mProject = Project
@@ -38,7 +38,7 @@ Public Class OR_CoreLogManager
     ''' or the link to the FDR is not written. The return value is the ID of the new evaluation.
     ''' </summary>
     Public Function AddEvaluationOrTestForFDR(currentProjectUID As String, EvaluationFDR As String) As String Implements IManageCoreLogs.AddEvaluationOrTestForFDR
-        Dim NewEval As CymeFenCoreLogEvaluation = Collection.AddNewItem("", True)
+        Dim NewEval As ICoreLogEvaluation = Collection.AddNewItem("", True)
 
         NewEval.UID_EvaluationFDR = EvaluationFDR
         NewEval.SaveChanges()
@@ -62,13 +62,13 @@ Public Class OR_CoreLogManager
         End Get
     End Property
 
-    Public ReadOnly Property All As IEnumerable(Of CymeFenCoreLogEvaluation) Implements IManageCoreLogs.All
+    Public ReadOnly Property All As IEnumerable(Of ICoreLogEvaluation) Implements IManageCoreLogs.All
         Get
             Return Collection.Members
         End Get
     End Property
 
-    Public ReadOnly Property Collection As ICollectItems(Of CymeFenCoreLogEvaluation) Implements IManageCoreLogs.Collection
+    Public ReadOnly Property Collection As ICollectItems(Of ICoreLogEvaluation) Implements IManageCoreLogs.Collection
         Get
             ' The owner is the project, so each project has its own core log evaluations.
             If mEvaluations Is Nothing Then mEvaluations = New CoreLogEvaluations(mProject, DataAdapter)
@@ -85,7 +85,7 @@ End Class
 ''' The Core_Log type given here sets the kind of evaluation this collection holds.
 ''' </summary>
 Public Class CoreLogEvaluations
-    Inherits ORMappingLight.Evaluations(Of CoreLogEvaluation, CymeFenCoreLogEvaluation, IHaveCoreLog)
+    Inherits ORMappingLight.Evaluations(Of CoreLogEvaluation, ICoreLogEvaluation, IHaveCoreLog)
 
     Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, Evaluation_Test_Types.CoreLog, "")
@@ -100,9 +100,9 @@ End Class
 ''' </summary>
 Public Class CoreLogEvaluation
     Inherits ORMappingLight.Evaluation(Of IHaveCoreLog)
-    Implements CymeFenCoreLogEvaluation
+    Implements ICoreLogEvaluation
 
-    Private mCoreLogs As ICollectItems(Of CymeFenCoreLog) = Nothing
+    Private mCoreLogs As ICollectItems(Of ICoreLog) = Nothing
 
     Protected Overrides Sub InitializeCreateNewItemDefaultProperties()
         MyBase.InitializeCreateNewItemDefaultProperties()
@@ -122,7 +122,7 @@ Public Class CoreLogEvaluation
     ''' <summary>
     ''' Each new layer set is a new core log, added to this evaluation with an empty name.
     ''' </summary>
-    Public Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet Implements CymeFenCoreLogEvaluation.NewLayerset
+    Public Function NewLayerset(Optional newName As String = "") As ILayerSet Implements ICoreLogEvaluation.NewLayerset
         Return CoreLogs.AddNewItem("", True)
     End Function
 
@@ -135,13 +135,13 @@ Public Class CoreLogEvaluation
         If Not Me.FDR.SYS_FDRCoreLogSelected Then Me.FDR.SYS_FDRCoreLogSelected = True
     End Sub
 
-    Public ReadOnly Property All As IEnumerable(Of CymeFenCoreLog) Implements CymeFenCoreLogEvaluation.All
+    Public ReadOnly Property All As IEnumerable(Of ICoreLog) Implements ICoreLogEvaluation.All
         Get
             Return CoreLogs.Members
         End Get
     End Property
 
-    Public ReadOnly Property CoreLogs As ICollectItems(Of CymeFenCoreLog) Implements CymeFenCoreLogEvaluation.CoreLogs
+    Public ReadOnly Property CoreLogs As ICollectItems(Of ICoreLog) Implements ICoreLogEvaluation.CoreLogs
         Get
             ' The owner is this evaluation, so each evaluation has its own core logs.
             If mCoreLogs Is Nothing Then mCoreLogs = New CoreLogLayersets(Me, Me.DataAdapter)
@@ -152,7 +152,7 @@ Public Class CoreLogEvaluation
     ''' <summary>
     ''' Gives the core logs to IHaveFDR callers as general layer sets.
     ''' </summary>
-    Overloads ReadOnly Property Layersets As IEnumerable(Of pcToolsCore.CymeFenLayerSet) Implements pcToolsCore.IHaveFDR.Layersets
+    Overloads ReadOnly Property Layersets As IEnumerable(Of pcToolsCore.ILayerSet) Implements pcToolsCore.IHaveFDR.Layersets
         Get
             Return Me.All
         End Get
@@ -169,7 +169,7 @@ Public Class CoreLogEvaluation
 End Class
 
 Public Class CoreLogLayersets
-    Inherits pc07.ORMappingLight.Layersets(Of CoreLogLayerset, CymeFenCoreLog, CymeFenCoreLogEvaluation)
+    Inherits pc07.ORMappingLight.Layersets(Of CoreLogLayerset, ICoreLog, ICoreLogEvaluation)
 
     Public Sub New(owner As IHaveIdentity, dataAdapter As IUpdateData)
         MyBase.New(owner, dataAdapter)
@@ -182,16 +182,16 @@ End Class
 ''' One core log. Its layers are read in order of RelativeLayerNumber.
 ''' </summary>
 Public Class CoreLogLayerset
-    Inherits pc07.ORMappingLight.LayerSet(Of CymeFenCoreLogEvaluation, CymeFenCoreLogLayer)
-    Implements CymeFenCoreLog
+    Inherits pc07.ORMappingLight.LayerSet(Of ICoreLogEvaluation, ICoreLogLayer)
+    Implements ICoreLog
 
-    Private mLayers As ICollectItems(Of CymeFenCoreLogLayer) = Nothing
+    Private mLayers As ICollectItems(Of ICoreLogLayer) = Nothing
 
     Protected Overrides Sub InitializeCreateNewItemDefaultProperties()
         MyBase.InitializeCreateNewItemDefaultProperties()
     End Sub
 
-    Protected Overrides Sub DeleteThisLayer(Layer As CymeFenLayer)
+    Protected Overrides Sub DeleteThisLayer(Layer As ILayer)
         Me.LayersCollection.Delete(Layer, True)
     End Sub
 
@@ -199,7 +199,7 @@ Public Class CoreLogLayerset
         Return Me.Name
     End Function
 
-    Protected Overrides Sub PatternCalculation(Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), Scenario As CymeFenLayerSet, Pattern As pcToolsCore.CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+    Protected Overrides Sub PatternCalculation(Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), Scenario As ILayerSet, Pattern As pcToolsCore.ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
 
     End Sub
 
@@ -207,13 +207,13 @@ Public Class CoreLogLayerset
 
     End Sub
 
-    Protected ReadOnly Overrides Property OrderedLayerMembers As IEnumerable(Of CymeFenCoreLogLayer)
+    Protected ReadOnly Overrides Property OrderedLayerMembers As IEnumerable(Of ICoreLogLayer)
         Get
             Return Me.All_Layers
         End Get
     End Property
 
-    Public ReadOnly Property All_Layers As IEnumerable(Of CymeFenCoreLogLayer) Implements CymeFenCoreLog.All_Layers
+    Public ReadOnly Property All_Layers As IEnumerable(Of ICoreLogLayer) Implements ICoreLog.All_Layers
         Get
             ' Sorted ascending by RelativeLayerNumber. OrderBy is stable, so layers with the
             ' same number keep their collection order.
@@ -221,14 +221,14 @@ Public Class CoreLogLayerset
         End Get
     End Property
 
-    Public ReadOnly Property LayersCollection As ICollectItems(Of CymeFenCoreLogLayer) Implements CymeFenCoreLog.LayersCollection
+    Public ReadOnly Property LayersCollection As ICollectItems(Of ICoreLogLayer) Implements ICoreLog.LayersCollection
         Get
             If mLayers Is Nothing Then mLayers = New CoreLogLayers(Me, Me.DataAdapter)
             Return mLayers
         End Get
     End Property
 
-    Protected Overrides ReadOnly Property Layer(UID_Layer As String) As CymeFenLayer
+    Protected Overrides ReadOnly Property Layer(UID_Layer As String) As ILayer
         Get
             Return Me.LayersCollection.Item(UID_Layer)
         End Get
@@ -240,7 +240,7 @@ Public Class CoreLogLayerset
     ''' </summary>
     Protected Overrides ReadOnly Property IsMat As Boolean
         Get
-            Dim firstLayer As pcToolsCore.CymeFenLayer = Me.OrderedLayerMembers.FirstOrDefault
+            Dim firstLayer As pcToolsCore.ILayer = Me.OrderedLayerMembers.FirstOrDefault
             If firstLayer Is Nothing Then Return False
 
             Return firstLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Mat
@@ -257,16 +257,16 @@ Public Class CoreLogLayerset
         Me.LayersCollection.Clear()
     End Sub
 
-    Public Overrides Function Copy() As CymeFenLayerSet
+    Public Overrides Function Copy() As ILayerSet
         Return Nothing
     End Function
 
-    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As CymeFenLayer
+    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As ILayer
         Return Me.LayersCollection.AddNewItem("", True)
     End Function
 
 
-    Protected Overrides Sub RemoveItem(Layer As pcToolsCore.CymeFenLayer)
+    Protected Overrides Sub RemoveItem(Layer As pcToolsCore.ILayer)
         Me.LayersCollection.Delete(Layer, True)
     End Sub
 
@@ -274,7 +274,7 @@ Public Class CoreLogLayerset
 End Class
 
 Public Class CoreLogLayers
-    Inherits pc07.ORMappingLight.Layers(Of CoreLogLayer, CymeFenCoreLogLayer, CymeFenCoreLog)
+    Inherits pc07.ORMappingLight.Layers(Of CoreLogLayer, ICoreLogLayer, ICoreLog)
 
     Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, "")
@@ -283,30 +283,30 @@ Public Class CoreLogLayers
 End Class
 
 Public Class CoreLogLayer
-    Inherits pc07.ORMappingLight.Layer(Of CymeFenCoreLog)
-    Implements CymeFenCoreLogLayer
+    Inherits pc07.ORMappingLight.Layer(Of ICoreLog)
+    Implements ICoreLogLayer
 
 End Class
 
 ''' <summary>
 ''' One layer of a core log.
 ''' </summary>
-Public Interface CymeFenCoreLogLayer
-    Inherits IHaveIdentity, SMS04AddIn.ORMapping.ISaveChanges, pcToolsCore.CymeFenLayer
+Public Interface ICoreLogLayer
+    Inherits IHaveIdentity, SMS04AddIn.ORMapping.ISaveChanges, pcToolsCore.ILayer
 End Interface
 
-Public Interface CymeFenCoreLog
-    Inherits IHaveIdentity, pcToolsCore.CymeFenLayerSet, SMS04AddIn.ORMapping.IHaveLayersThatCanReadWriteXML
+Public Interface ICoreLog
+    Inherits IHaveIdentity, pcToolsCore.ILayerSet, SMS04AddIn.ORMapping.IHaveLayersThatCanReadWriteXML
 
-    ReadOnly Property All_Layers As IEnumerable(Of CymeFenCoreLogLayer)
-    ReadOnly Property LayersCollection As ICollectItems(Of CymeFenCoreLogLayer)
+    ReadOnly Property All_Layers As IEnumerable(Of ICoreLogLayer)
+    ReadOnly Property LayersCollection As ICollectItems(Of ICoreLogLayer)
 
 End Interface
 
-Public Interface CymeFenCoreLogEvaluation
+Public Interface ICoreLogEvaluation
     Inherits IHaveIdentity, SMS04AddIn.ORMapping.ISaveChanges, SMS04AddIn.ORMapping.IHaveCommonEvaluationFields, pcToolsCore.IHaveFDR, pcToolsCore.IAmAnEvaluation
 
-    ReadOnly Property All As IEnumerable(Of CymeFenCoreLog)
-    ReadOnly Property CoreLogs As ICollectItems(Of CymeFenCoreLog)
+    ReadOnly Property All As IEnumerable(Of ICoreLog)
+    ReadOnly Property CoreLogs As ICollectItems(Of ICoreLog)
 
 End Interface

@@ -53,7 +53,7 @@ Friend Class FDRRelevantSectionProperties
     ' Factory
     Friend Shared Function SectionPropertiesForFDRList(
         ByVal dataAdapter As SMS04AddIn.ORMapping.IUpdateData,
-        ByVal FDRs As IList(Of CymeFenFeatureDataRecord)) _
+        ByVal FDRs As IList(Of IFeatureDataRecord)) _
         As IDictionary(Of String, FDRRelevantSectionProperties)
 
         ' Maps each record's UniqueID to its section's properties. The section data is fetched
@@ -62,7 +62,7 @@ Friend Class FDRRelevantSectionProperties
 
         Dim SUniqueIDs As New List(Of String)
 
-        For Each FDR As CymeFenFeatureDataRecord In FDRs
+        For Each FDR As IFeatureDataRecord In FDRs
             Dim sectionUID As String = FDR.UID_LocationUniqueID
             ' Deduplicating keeps each section ID once in the IN list. Empty location IDs are
             ' never queried.
@@ -83,7 +83,7 @@ Friend Class FDRRelevantSectionProperties
             End If
         Next
 
-        For Each FDR As CymeFenFeatureDataRecord In FDRs
+        For Each FDR As IFeatureDataRecord In FDRs
 
             Dim SU As String = FDR.UID_LocationUniqueID
             If SU <> "" And data_SU_Section.ContainsKey(SU) Then

@@ -13,7 +13,7 @@ Imports SMS04AddIn.ORMapping
 ''' </summary>
 Public Class FeatureDataRecord
     Inherits CollectionMemberPCASE(Of pc07.IAmDaldaraProject)
-    Implements pcToolsCore.CymeFenFeatureDataRecord
+    Implements pcToolsCore.IFeatureDataRecord
 
 #Region "   Properties   "
 
@@ -24,21 +24,21 @@ Public Class FeatureDataRecord
     ''' reached, so a rigid airfield record has no allowed areas. Airfields split into unsurfaced
     ''' and surfaced lists, and every other use gets the road areas.
     ''' </summary>
-    Public ReadOnly Property AllowedTrafficArea As IEnumerable(Of pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType) Implements pcToolsCore.CymeFenFeatureDataRecord.AllowedTrafficArea
+    Public ReadOnly Property AllowedTrafficArea As IEnumerable(Of pcToolsCore.StaticLibraryTypes.ITrafficAreaType) Implements pcToolsCore.IFeatureDataRecord.AllowedTrafficArea
         Get
-            Dim result As IEnumerable(Of pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType)
+            Dim result As IEnumerable(Of pcToolsCore.StaticLibraryTypes.ITrafficAreaType)
 
-            Dim NoAllowedTrafficAreas As New List(Of pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType)
+            Dim NoAllowedTrafficAreas As New List(Of pcToolsCore.StaticLibraryTypes.ITrafficAreaType)
 
             'Check for no allowed TrafficAreas:
-            If SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid _
-                                    Or SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN Then
+            If SYS_FDRSurfaceCategory = pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid _
+                                    Or SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.UNKNOWN Then
 
                 result = NoAllowedTrafficAreas
 
-            ElseIf SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
+            ElseIf SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield Then
 
-                If SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced Then
+                If SYS_FDRSurfaceCategory = pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced Then
                     result = pcStaticLibrary.Types.TrafficAreaTypes.UnsurfacedTrafficAreaTypes
 
                 Else
@@ -66,7 +66,7 @@ Public Class FeatureDataRecord
 
 #Region "    Inspection Results   "
 
-    Public Property PCI As Double Implements pcToolsCore.CymeFenFeatureDataRecord.PCI
+    Public Property PCI As Double Implements pcToolsCore.IFeatureDataRecord.PCI
         Get
             Return Me.DoubleValue("PCI", "PCI")
         End Get
@@ -77,7 +77,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property PCICategory As String Implements pcToolsCore.CymeFenFeatureDataRecord.PCICategory
+    Public Property PCICategory As String Implements pcToolsCore.IFeatureDataRecord.PCICategory
         Get
             Return Me.StringValue("PCICategory", "PCICategory")
         End Get
@@ -86,7 +86,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property LoadDistress As Double Implements pcToolsCore.CymeFenFeatureDataRecord.LoadDistress
+    Public Property LoadDistress As Double Implements pcToolsCore.IFeatureDataRecord.LoadDistress
         Get
             Return Me.DoubleValue("LoadDistress", "LoadDistress")
         End Get
@@ -97,7 +97,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public ReadOnly Property PavementStructureType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs Implements pcToolsCore.CymeFenFeatureDataRecord.PavementStructureType
+    Public ReadOnly Property PavementStructureType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs Implements pcToolsCore.IFeatureDataRecord.PavementStructureType
         Get
             ' A new HistoricalLayerModel is built on every read, from the current location UID and
             ' surface flags.
@@ -110,14 +110,14 @@ Public Class FeatureDataRecord
 
 #End Region
 
-    Public ReadOnly Property AllowChanges As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.AllowChanges
+    Public ReadOnly Property AllowChanges As Boolean Implements pcToolsCore.IFeatureDataRecord.AllowChanges
         Get
             ' Edits are allowed only on ad hoc records whose owner does not prevent changes.
             Return (Me.AdHoc AndAlso Not Me.Owner.PreventChanges)
         End Get
     End Property
 
-    Public ReadOnly Property IsRigidSurface As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.IsRigidSurface
+    Public ReadOnly Property IsRigidSurface As Boolean Implements pcToolsCore.IFeatureDataRecord.IsRigidSurface
         Get
             ' Exact UID match. A category UID other than "Rigid" or "Flexible" makes both
             ' IsRigidSurface and IsFlexibleSurface False.
@@ -125,19 +125,19 @@ Public Class FeatureDataRecord
         End Get
     End Property
 
-    Public ReadOnly Property IsFlexibleSurface As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.IsFlexibleSurface
+    Public ReadOnly Property IsFlexibleSurface As Boolean Implements pcToolsCore.IFeatureDataRecord.IsFlexibleSurface
         Get
             Return Me.SYS_FDRSurfaceCategoryUID = "Flexible"
         End Get
     End Property
 
-    Public ReadOnly Property HasOverlay As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.HasOverlay
+    Public ReadOnly Property HasOverlay As Boolean Implements pcToolsCore.IFeatureDataRecord.HasOverlay
         Get
             Return True
         End Get
     End Property
 
-    Public ReadOnly Property DefaultDate As DateTime Implements pcToolsCore.CymeFenFeatureDataRecord.DefaultDate
+    Public ReadOnly Property DefaultDate As DateTime Implements pcToolsCore.IFeatureDataRecord.DefaultDate
         Get
             Return Me.Owner.DefaultDate
         End Get
@@ -151,7 +151,7 @@ Public Class FeatureDataRecord
     ''' section. The recursion ends because AssignSUID clears AdHoc, so a record that was already
     ''' moved returns at once.
     ''' </summary>
-    Public Sub AssignThisAdHocFeatureToASection(UID_SUniqueID As String) Implements pcToolsCore.CymeFenFeatureDataRecord.AssignThisAdHocFeatureToASection
+    Public Sub AssignThisAdHocFeatureToASection(UID_SUniqueID As String) Implements pcToolsCore.IFeatureDataRecord.AssignThisAdHocFeatureToASection
 
         If Me.AdHoc Then
             Dim UID_OldFDRLocationUniqueID As String = Me.UID_LocationUniqueID
@@ -165,7 +165,7 @@ Public Class FeatureDataRecord
                 Dim UID_Projectuniqeid As String = SMS04.ApplicationAddIns.AllowNull.StringValue(FDRrow("UID_FDRProjectUniqueID"))
                 Dim UID_FDRUniqueID As String = SMS04.ApplicationAddIns.AllowNull.StringValue(FDRrow("UID_FDRUniqueID"))
 
-                Dim FDR As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.CymeFenFeatureDataRecord) = Me.Projects_Item(UID_Projectuniqeid).FeatureDataRecords
+                Dim FDR As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.IFeatureDataRecord) = Me.Projects_Item(UID_Projectuniqeid).FeatureDataRecords
                 FDR.Item(UID_FDRUniqueID).AssignThisAdHocFeatureToASection(UID_SUniqueID)
 
             Next
@@ -178,7 +178,7 @@ Public Class FeatureDataRecord
     ''' Returns every column of the Section row whose UID_SUniqueID equals this record's location
     ''' UID, keyed by column name. Zero matching rows, or several, give an empty dictionary.
     ''' </summary>
-    Public Function AllSectionProperties() As IDictionary(Of String, Object) Implements pcToolsCore.CymeFenFeatureDataRecord.AllSectionProperties
+    Public Function AllSectionProperties() As IDictionary(Of String, Object) Implements pcToolsCore.IFeatureDataRecord.AllSectionProperties
         Dim SQL As String = String.Format("Select * From [Section] Where [UID_SUniqueID]='{0}'", Replace(Me.UID_LocationUniqueID, "'", "''"))
         Dim d As New Dictionary(Of String, Object)
         Dim DT As DataTable = Me.DataAdapter.OpenDataset(SQL).Tables(0)
@@ -240,7 +240,7 @@ Public Class FeatureDataRecord
 
 #Region "   General   "
 
-    Public Property AdHoc As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.AdHoc
+    Public Property AdHoc As Boolean Implements pcToolsCore.IFeatureDataRecord.AdHoc
         Get
             Return Me.BooleanValue("AdHoc", "AdHoc")
         End Get
@@ -249,7 +249,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property LocationName As String Implements pcToolsCore.CymeFenFeatureDataRecord.LocationName
+    Public Property LocationName As String Implements pcToolsCore.IFeatureDataRecord.LocationName
         Get
             Return Me.StringValue("LocationName", "LocationName")
         End Get
@@ -264,9 +264,9 @@ Public Class FeatureDataRecord
             ' the original value. So "Loc", with "Loc" and "Loc - 02" taken, becomes "Loc - 03"
             ' and not "Loc - 02 - 02". Numbers have two digits up to 99 and three after that.
             While (Me.Owner.FDRs.Where(
-                Function(fdrWhere As pcToolsCore.CymeFenFeatureDataRecord) fdrWhere IsNot Me
+                Function(fdrWhere As pcToolsCore.IFeatureDataRecord) fdrWhere IsNot Me
                 ).Any(
-                Function(fdrAny As pcToolsCore.CymeFenFeatureDataRecord) fdrAny.LocationName = newLocationName) = True)
+                Function(fdrAny As pcToolsCore.IFeatureDataRecord) fdrAny.LocationName = newLocationName) = True)
 
                 i = i + 1
                 newLocationName = String.Format("{0} - {1}", value, i.ToString("00"))
@@ -281,7 +281,7 @@ Public Class FeatureDataRecord
     ''' "A::B::C" becomes "C (A::B)". Empty pieces are dropped, so "A::::C" becomes "C (A)". Names
     ''' without "::" are returned unchanged.
     ''' </summary>
-    Public ReadOnly Property LocationNameBySectionID As String Implements pcToolsCore.CymeFenFeatureDataRecord.LocationNameBySectionID
+    Public ReadOnly Property LocationNameBySectionID As String Implements pcToolsCore.IFeatureDataRecord.LocationNameBySectionID
         Get
             Dim r As String
             If Not Me.LocationName.Contains("::") Then
@@ -294,7 +294,7 @@ Public Class FeatureDataRecord
         End Get
     End Property
 
-    Public Property SYS_FeatureLevel As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FeatureLevel
+    Public Property SYS_FeatureLevel As String Implements pcToolsCore.IFeatureDataRecord.SYS_FeatureLevel
         Get
             Return Me.StringValue("SYS_FeatureLevel", "SYS_FeatureLevel")
         End Get
@@ -307,10 +307,10 @@ Public Class FeatureDataRecord
 
 #Region "   Traffic   "
 
-    Public Property TrafficArea As pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType Implements pcToolsCore.IHaveTrafficArea.TrafficArea
+    Public Property TrafficArea As pcToolsCore.StaticLibraryTypes.ITrafficAreaType Implements pcToolsCore.IHaveTrafficArea.TrafficArea
         Get
 
-            Dim result As pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType
+            Dim result As pcToolsCore.StaticLibraryTypes.ITrafficAreaType
 
             ' Any UID that does not match one of the six listed areas maps to TrafficAreaA.
             Select Case Me.UID_TrafficArea
@@ -332,7 +332,7 @@ Public Class FeatureDataRecord
 
             Return result
         End Get
-        Set(value As pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType)
+        Set(value As pcToolsCore.StaticLibraryTypes.ITrafficAreaType)
             ' Goes through UID_TrafficArea so the load-transfer update applies. A Nothing value
             ' throws NullReferenceException.
             Me.UID_TrafficArea = value.UniqueID
@@ -349,14 +349,14 @@ Public Class FeatureDataRecord
     ''' </summary>
     Public Shared Function GetTrafficUIDwithDefault(
                            LocationName As String,
-                           SYS_FDRUseCategory As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories,
-                           SYS_FDRSurfaceCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories,
+                           SYS_FDRUseCategory As pcToolsCore.IFeatureDataRecord.PavementUseCategories,
+                           SYS_FDRSurfaceCategory As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories,
                            SYS_FDRUseUID As String
                            ) As String
 
         Dim result As String = ""
         'ADHOC Unsurfaced
-        If SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced And SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
+        If SYS_FDRSurfaceCategory = pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced And SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield Then
             result = pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA.UniqueID
         Else
 
@@ -365,7 +365,7 @@ Public Class FeatureDataRecord
             Dim strLastChar As String = LocationName
             strLastChar = Right(strLastChar, 1)
 
-            If SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
+            If SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield Then
                 Dim LocationPart As String = Nothing
 
                 If LocationName.LastIndexOf(":") <> -1 Then
@@ -426,7 +426,7 @@ Public Class FeatureDataRecord
                 Case "STORAGE"
                     result = "1 - area parking"
                 Case Else
-                    If SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
+                    If SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield Then
                         result = pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA.UniqueID
                     Else
                         result = "0 - area roads"
@@ -469,20 +469,20 @@ Public Class FeatureDataRecord
     ''' <summary>
     ''' Layer sets of evaluations linked to another record are left alone.
     ''' </summary>
-    Private Sub UpdatePropertyOnLayerSets(Of T)(evaluation As pcToolsCore.IHaveFDR, setter As Action(Of pcToolsCore.CymeFenLayerSet, T), newValue As T)
+    Private Sub UpdatePropertyOnLayerSets(Of T)(evaluation As pcToolsCore.IHaveFDR, setter As Action(Of pcToolsCore.ILayerSet, T), newValue As T)
         If CType(evaluation, SMS04AddIn.ORMapping.IHaveCommonEvaluationFields).UID_EvaluationFDR = Me.UniqueID Then
-            For Each layerSet As pcToolsCore.CymeFenLayerSet In evaluation.Layersets
+            For Each layerSet As pcToolsCore.ILayerSet In evaluation.Layersets
                 setter(layerSet, newValue)
             Next
         End If
     End Sub
 
     ''' <summary>
-    ''' Private, but it implements CymeFenFeatureDataRecord.UpdateAssociatedLayersets and is reached
+    ''' Private, but it implements IFeatureDataRecord.UpdateAssociatedLayersets and is reached
     ''' through that interface. Visits both the APE and LEEP evaluations of the owner. The overload
     ''' above filters them to those linked to this record.
     ''' </summary>
-    Private Sub UpdatePropertyOnLayerSets(Of T)(setter As Action(Of pcToolsCore.CymeFenLayerSet, T), newValue As T) Implements pcToolsCore.CymeFenFeatureDataRecord.UpdateAssociatedLayersets
+    Private Sub UpdatePropertyOnLayerSets(Of T)(setter As Action(Of pcToolsCore.ILayerSet, T), newValue As T) Implements pcToolsCore.IFeatureDataRecord.UpdateAssociatedLayersets
         For Each APE As pcToolsCore.IAmAnAPEEvaluation In DirectCast(Me.Owner, pcToolsCore.IHaveAPE_Leep).APE_Leep.APEEvaluations
             Me.UpdatePropertyOnLayerSets(APE, setter, newValue)
         Next
@@ -503,7 +503,7 @@ Public Class FeatureDataRecord
         End If
     End Sub
 
-    Public Property UID_SubgradeCategory As String Implements pcToolsCore.CymeFenFeatureDataRecord.UID_SubgradeCategory
+    Public Property UID_SubgradeCategory As String Implements pcToolsCore.IFeatureDataRecord.UID_SubgradeCategory
         Get
             Return Me.StringValue("UID_SubgradeCategory", "UID_SubgradeCategory")
         End Get
@@ -512,7 +512,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property UID_LocationUniqueID As String Implements pcToolsCore.CymeFenFeatureDataRecord.UID_LocationUniqueID
+    Public Property UID_LocationUniqueID As String Implements pcToolsCore.IFeatureDataRecord.UID_LocationUniqueID
         Get
             Return Me.StringValue("UID_LocationUniqueID", "UID_LocationUniqueID")
         End Get
@@ -523,7 +523,7 @@ Public Class FeatureDataRecord
 
 #End Region
 
-    Public Property SYS_FDRWGS84_X As Double Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRWGS84_X
+    Public Property SYS_FDRWGS84_X As Double Implements pcToolsCore.IFeatureDataRecord.SYS_FDRWGS84_X
         Get
             Return Me.DoubleValue("SYS_FDRWGS84_X", "SYS_FDRWGS84_X")
         End Get
@@ -532,7 +532,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRWGS84_Y As Double Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRWGS84_Y
+    Public Property SYS_FDRWGS84_Y As Double Implements pcToolsCore.IFeatureDataRecord.SYS_FDRWGS84_Y
         Get
             Return Me.DoubleValue("SYS_FDRWGS84_Y", "SYS_FDRWGS84_Y")
         End Get
@@ -541,7 +541,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRExtendedProperties As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRExtendedProperties
+    Public Property SYS_FDRExtendedProperties As String Implements pcToolsCore.IFeatureDataRecord.SYS_FDRExtendedProperties
         Get
             Return Me.StringValue("SYS_FDRExtendedProperties", "SYS_FDRExtendedProperties")
         End Get
@@ -550,7 +550,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRTrueArea As Double Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRTrueArea
+    Public Property SYS_FDRTrueArea As Double Implements pcToolsCore.IFeatureDataRecord.SYS_FDRTrueArea
         Get
             Return Me.DoubleValue("SYS_FDRTrueArea", "SYS_FDRTrueArea")
         End Get
@@ -578,33 +578,33 @@ Public Class FeatureDataRecord
         End Get
     End Property
 
-    Public Property SYS_FDRUseCategory As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRUseCategory
+    Public Property SYS_FDRUseCategory As pcToolsCore.IFeatureDataRecord.PavementUseCategories Implements pcToolsCore.IFeatureDataRecord.SYS_FDRUseCategory
         Get
             ' A read with no stored use category writes the Airfield UID. The default then
             ' becomes stored data, though it is not saved here.
             If Me.SYS_FDRUseCategoryUID = "" Then
-                Me.SYS_FDRUseCategoryUID = ORMappingLight.FeatureDataRecordAttributes.UseCategory2UseCategoryUID(pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield)
+                Me.SYS_FDRUseCategoryUID = ORMappingLight.FeatureDataRecordAttributes.UseCategory2UseCategoryUID(pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield)
             End If
 
             Return ORMappingLight.FeatureDataRecordAttributes.UseCategoryUID2UseCategory(Me.SYS_FDRUseCategoryUID)
         End Get
-        Set(value As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories)
+        Set(value As pcToolsCore.IFeatureDataRecord.PavementUseCategories)
 
             Me.SYS_FDRUseCategoryUID = ORMappingLight.FeatureDataRecordAttributes.UseCategory2UseCategoryUID(value)
 
         End Set
     End Property
 
-    Public Property SYS_FDRSurfaceCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRSurfaceCategory
+    Public Property SYS_FDRSurfaceCategory As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories Implements pcToolsCore.IFeatureDataRecord.SYS_FDRSurfaceCategory
         Get
             Return ORMappingLight.FeatureDataRecordAttributes.SurfaceOrStructureCategoryUID2SurfaceOrStructureCategory(Me.SYS_FDRSurfaceCategoryUID)
         End Get
-        Set(value As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories)
+        Set(value As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories)
             Me.SYS_FDRSurfaceCategoryUID = ORMappingLight.FeatureDataRecordAttributes.SurfaceOrStructureCategory2SurfaceOrStructurecategoryUID(value)
         End Set
     End Property
 
-    Public Property SYS_FDRStructureCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRStructureCategory
+    Public Property SYS_FDRStructureCategory As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories Implements pcToolsCore.IFeatureDataRecord.SYS_FDRStructureCategory
         Get
             ' The first read copies the surface category UID into the structure category, so the
             ' default becomes stored data.
@@ -614,12 +614,12 @@ Public Class FeatureDataRecord
 
             Return ORMappingLight.FeatureDataRecordAttributes.SurfaceOrStructureCategoryUID2SurfaceOrStructureCategory(SYS_FDRStructureCategoryUID)
         End Get
-        Set(value As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories)
+        Set(value As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories)
             SYS_FDRStructureCategoryUID = ORMappingLight.FeatureDataRecordAttributes.SurfaceOrStructureCategory2SurfaceOrStructurecategoryUID(value)
         End Set
     End Property
 
-    Public Property SYS_FDRUseUID As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRUseUID
+    Public Property SYS_FDRUseUID As String Implements pcToolsCore.IFeatureDataRecord.SYS_FDRUseUID
         Set(value As String)
             If Me.StringValue("SYS_FDRBranchUseUID", "SYS_FDRUseUID") <> value Then 'entry field is SYS_FDRBranchUseUID, underlying field is SYS_FDRUseUID
                 Me.StringValue("SYS_FDRBranchUseUID", "SYS_FDRUseUID") = value
@@ -652,7 +652,7 @@ Public Class FeatureDataRecord
 
 #Region "   Type   "
 
-    Public Property SYS_FDRSurfaceTypeUID As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRSurfaceTypeUID
+    Public Property SYS_FDRSurfaceTypeUID As String Implements pcToolsCore.IFeatureDataRecord.SYS_FDRSurfaceTypeUID
         Get
             Return Me.StringValue("SYS_FDRSurfaceTypeUID", "SYS_FDRSurfaceTypeUID")
         End Get
@@ -661,7 +661,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SurfaceTypeName As String Implements pcToolsCore.CymeFenFeatureDataRecord.SurfaceTypeName
+    Public Property SurfaceTypeName As String Implements pcToolsCore.IFeatureDataRecord.SurfaceTypeName
         Get
             Dim result As String = Me.StringValue("SurfaceTypeName", "SurfaceTypeName")
             ' An empty stored name falls back to the surface type UID.
@@ -695,7 +695,7 @@ Public Class FeatureDataRecord
 
 #End Region
 
-    Public Property BranchUseName As String Implements pcToolsCore.CymeFenFeatureDataRecord.BranchUseName
+    Public Property BranchUseName As String Implements pcToolsCore.IFeatureDataRecord.BranchUseName
         Get
             'Since BranchUseNames in the libraries can be changed it's
             'possible that the the UID has a value but the BranchUseName (property) is "" (when UID is changed by the user)
@@ -722,10 +722,10 @@ Public Class FeatureDataRecord
     End Sub
 
     ''' <summary>
-    ''' Private implementation of CymeFenFeatureDataRecord.RaiseLEEPStatusChanged. Callers reach it
+    ''' Private implementation of IFeatureDataRecord.RaiseLEEPStatusChanged. Callers reach it
     ''' only through the interface.
     ''' </summary>
-    Private Sub RaiseLeepStatusChanged_Old() Implements pcToolsCore.CymeFenFeatureDataRecord.RaiseLEEPStatusChanged
+    Private Sub RaiseLeepStatusChanged_Old() Implements pcToolsCore.IFeatureDataRecord.RaiseLEEPStatusChanged
         RaiseLeepStatusChanged()
     End Sub
 
@@ -737,10 +737,10 @@ Public Class FeatureDataRecord
     End Sub
 
     ''' <summary>
-    ''' Private implementation of CymeFenFeatureDataRecord.RaiseAPEStatusChanged. Callers reach it only
+    ''' Private implementation of IFeatureDataRecord.RaiseAPEStatusChanged. Callers reach it only
     ''' through the interface.
     ''' </summary>
-    Private Sub RaiseApeStatusChanged_Old() Implements pcToolsCore.CymeFenFeatureDataRecord.RaiseAPEStatusChanged
+    Private Sub RaiseApeStatusChanged_Old() Implements pcToolsCore.IFeatureDataRecord.RaiseAPEStatusChanged
         RaiseApeStatusChanged()
     End Sub
 
@@ -750,7 +750,7 @@ Public Class FeatureDataRecord
     ''' not store it raw. Every other value that parses as a Double in the current culture is stored
     ''' as a number, even when it is meant for a text field. The record is saved once at the end.
     ''' </summary>
-    Public Sub UpdatePropertiesFromChangeSet(changedProperties As Dictionary(Of String, String)) Implements pcToolsCore.CymeFenFeatureDataRecord.UpdatePropertiesFromChangeSet
+    Public Sub UpdatePropertiesFromChangeSet(changedProperties As Dictionary(Of String, String)) Implements pcToolsCore.IFeatureDataRecord.UpdatePropertiesFromChangeSet
         Dim sValue As String = ""
         If changedProperties.TryGetValue("LocationName", sValue) Then
             ' Property LocationName is a special case
@@ -785,7 +785,7 @@ Public Class FeatureDataRecord
     ''' falls back to the section PID, and either name may still get a " - 02"-style suffix from the
     ''' LocationName setter. Pass save as False to batch several calls before one save.
     ''' </summary>
-    Public Sub AssignThisFDRToASection(SectionUniqueID As String, newLocationName As String, Optional save As Boolean = True) Implements pcToolsCore.CymeFenFeatureDataRecord.AssignThisFDRToASection
+    Public Sub AssignThisFDRToASection(SectionUniqueID As String, newLocationName As String, Optional save As Boolean = True) Implements pcToolsCore.IFeatureDataRecord.AssignThisFDRToASection
         Dim SectionProperties As New FDRRelevantSectionProperties(Me.DataAdapter, SectionUniqueID)
 
         Me.AdHoc = False
@@ -838,33 +838,33 @@ Public Class FeatureDataRecord
         End Get
     End Property
 
-    Public ReadOnly Property APEStatus As String Implements pcToolsCore.CymeFenFeatureDataRecord.APEStatus
+    Public ReadOnly Property APEStatus As String Implements pcToolsCore.IFeatureDataRecord.APEStatus
         Get
             Dim result As String = Me.Owner.APE_Leep.EvaluationsStatus(Evaluation_Test_Types.APE, Me)
             Return result
         End Get
     End Property
 
-    Public ReadOnly Property APECount As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.APECount
+    Public ReadOnly Property APECount As Integer Implements pcToolsCore.IFeatureDataRecord.APECount
         Get
             Return Me.Owner.APE_Leep.EvaluationsCount(Evaluation_Test_Types.APE, Me)
         End Get
     End Property
 
-    Public ReadOnly Property LEEPStatus As String Implements pcToolsCore.CymeFenFeatureDataRecord.LEEPStatus
+    Public ReadOnly Property LEEPStatus As String Implements pcToolsCore.IFeatureDataRecord.LEEPStatus
         Get
             Return Me.Owner.APE_Leep.EvaluationsStatus(Evaluation_Test_Types.LEEP, Me)
         End Get
     End Property
 
-    Public ReadOnly Property LEEPCount As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.LEEPCount
+    Public ReadOnly Property LEEPCount As Integer Implements pcToolsCore.IFeatureDataRecord.LEEPCount
         Get
             Return Me.Owner.APE_Leep.EvaluationsCount(Evaluation_Test_Types.LEEP, Me)
         End Get
     End Property
 
     '-----------------
-    Public Property SYS_FDRCoreLogSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRCoreLogSelected
+    Public Property SYS_FDRCoreLogSelected As Boolean Implements pcToolsCore.IFeatureDataRecord.SYS_FDRCoreLogSelected
         Get
             Return Me.BooleanValue("SYS_FDRCoreLogSelected", "SYS_FDRCoreLogSelected")
         End Get
@@ -873,7 +873,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRPPDSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRPPDSelected
+    Public Property SYS_FDRPPDSelected As Boolean Implements pcToolsCore.IFeatureDataRecord.SYS_FDRPPDSelected
         Get
             Return Me.BooleanValue("SYS_FDRPPDSelected", "SYS_FDRPPDSelected")
         End Get
@@ -882,7 +882,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRAPESelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRAPESelected
+    Public Property SYS_FDRAPESelected As Boolean Implements pcToolsCore.IFeatureDataRecord.SYS_FDRAPESelected
         Get
             Return Me.BooleanValue("SYS_FDRAPESelected", "SYS_FDRAPESelected")
         End Get
@@ -891,14 +891,14 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRLEEPSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRLEEPSelected
+    Public Property SYS_FDRLEEPSelected As Boolean Implements pcToolsCore.IFeatureDataRecord.SYS_FDRLEEPSelected
         Get
             Return Me.BooleanValue("SYS_FDRLEEPSelected", "SYS_FDRLEEPSelected")
         End Get
         Set(value As Boolean)
             ' Unsurfaced (Unsurfaced) records can never have LEEP selected. A True value is stored
             ' as False without any error.
-            If (SYS_FDRSurfaceCategory = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced) Then
+            If (SYS_FDRSurfaceCategory = pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced) Then
                 value = False
 
             End If
@@ -906,7 +906,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRDCPTestSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRDCPTestSelected
+    Public Property SYS_FDRDCPTestSelected As Boolean Implements pcToolsCore.IFeatureDataRecord.SYS_FDRDCPTestSelected
         Get
             Return Me.BooleanValue("SYS_FDRDCPTestSelected", "SYS_FDRDCPTestSelected")
         End Get
@@ -915,7 +915,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRDCPLayerModelSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRDCPLayerModelSelected
+    Public Property SYS_FDRDCPLayerModelSelected As Boolean Implements pcToolsCore.IFeatureDataRecord.SYS_FDRDCPLayerModelSelected
         Get
             Return Me.BooleanValue("SYS_FDRDCPLayerModelSelected", "SYS_FDRDCPLayerModelSelected")
         End Get
@@ -924,7 +924,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDRNDTFWDSelected As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRNDTFWDSelected
+    Public Property SYS_FDRNDTFWDSelected As Boolean Implements pcToolsCore.IFeatureDataRecord.SYS_FDRNDTFWDSelected
         Get
             Return Me.BooleanValue("SYS_FDRNDTFWDSelected", "SYS_FDRNDTFWDSelected")
         End Get
@@ -933,7 +933,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_FDROtherTestsSelected As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDROtherTestsSelected
+    Public Property SYS_FDROtherTestsSelected As Integer Implements pcToolsCore.IFeatureDataRecord.SYS_FDROtherTestsSelected
         Get
             Return Me.IntegerValue("SYS_FDROtherTestsSelected", "SYS_FDROtherTestsSelected")
         End Get
@@ -943,7 +943,7 @@ Public Class FeatureDataRecord
     End Property
 
     '--------------
-    Public Property SYS_FDRInspectionUID As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRInspectionUID
+    Public Property SYS_FDRInspectionUID As String Implements pcToolsCore.IFeatureDataRecord.SYS_FDRInspectionUID
         Get
             Return Me.StringValue("SYS_FDRInspectionUID", "SYS_FDRInspectionUID")
         End Get
@@ -952,7 +952,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property ConditionValue As Double Implements pcToolsCore.CymeFenFeatureDataRecord.ConditionValue
+    Public Property ConditionValue As Double Implements pcToolsCore.IFeatureDataRecord.ConditionValue
         Get
             Return Me.DoubleValue("ConditionValue", "ConditionValue")
         End Get
@@ -962,7 +962,7 @@ Public Class FeatureDataRecord
     End Property
 
     ' mag niet op Inspectiedata gezet worden, net als PercentLoad...
-    Public Property PercentLoad As Double Implements pcToolsCore.CymeFenFeatureDataRecord.PercentLoad
+    Public Property PercentLoad As Double Implements pcToolsCore.IFeatureDataRecord.PercentLoad
         Get
             Return Me.DoubleValue("PercentLoad", "PercentLoad")
         End Get
@@ -971,7 +971,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property Area As Double Implements pcToolsCore.CymeFenFeatureDataRecord.Area
+    Public Property Area As Double Implements pcToolsCore.IFeatureDataRecord.Area
         Get
             Return Me.DoubleValue("Area", "Area")
         End Get
@@ -980,7 +980,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property Length As Double Implements pcToolsCore.CymeFenFeatureDataRecord.Length
+    Public Property Length As Double Implements pcToolsCore.IFeatureDataRecord.Length
         Get
             Return Me.DoubleValue("Length", "Length")
         End Get
@@ -989,7 +989,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property Width As Double Implements pcToolsCore.CymeFenFeatureDataRecord.Width
+    Public Property Width As Double Implements pcToolsCore.IFeatureDataRecord.Width
         Get
             Return Me.DoubleValue("Width", "Width")
         End Get
@@ -998,7 +998,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property uArea As Double Implements pcToolsCore.CymeFenFeatureDataRecord.uArea
+    Public Property uArea As Double Implements pcToolsCore.IFeatureDataRecord.uArea
         Get
             Return MyBase.uArea("Area")
         End Get
@@ -1007,7 +1007,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Private Property uLength As Double Implements pcToolsCore.CymeFenFeatureDataRecord.uLength
+    Private Property uLength As Double Implements pcToolsCore.IFeatureDataRecord.uLength
         Get
             Return MyBase.uLength("Length")
         End Get
@@ -1016,7 +1016,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property uWidth As Double Implements pcToolsCore.CymeFenFeatureDataRecord.uWidth
+    Public Property uWidth As Double Implements pcToolsCore.IFeatureDataRecord.uWidth
         Get
             Return MyBase.uLength("Width")
         End Get
@@ -1025,7 +1025,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep1 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep1
+    Public Property SYS_WorkFlowStep1 As Integer Implements pcToolsCore.IFeatureDataRecord.SYS_WorkFlowStep1
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep1", "SYS_WorkFlowStep1")
         End Get
@@ -1035,7 +1035,7 @@ Public Class FeatureDataRecord
     End Property
 
 
-    Public Property SYS_WorkFlowStep2 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep2
+    Public Property SYS_WorkFlowStep2 As Integer Implements pcToolsCore.IFeatureDataRecord.SYS_WorkFlowStep2
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep2", "SYS_WorkFlowStep2")
         End Get
@@ -1044,7 +1044,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep3 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep3
+    Public Property SYS_WorkFlowStep3 As Integer Implements pcToolsCore.IFeatureDataRecord.SYS_WorkFlowStep3
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep3", "SYS_WorkFlowStep3")
         End Get
@@ -1053,7 +1053,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep4 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep4
+    Public Property SYS_WorkFlowStep4 As Integer Implements pcToolsCore.IFeatureDataRecord.SYS_WorkFlowStep4
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep4", "SYS_WorkFlowStep4")
         End Get
@@ -1062,7 +1062,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep5 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep5
+    Public Property SYS_WorkFlowStep5 As Integer Implements pcToolsCore.IFeatureDataRecord.SYS_WorkFlowStep5
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep5", "SYS_WorkFlowStep5")
         End Get
@@ -1071,7 +1071,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public Property SYS_WorkFlowStep6 As Integer Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_WorkFlowStep6
+    Public Property SYS_WorkFlowStep6 As Integer Implements pcToolsCore.IFeatureDataRecord.SYS_WorkFlowStep6
         Get
             Return Me.IntegerValue("SYS_WorkFlowStep6", "SYS_WorkFlowStep6")
         End Get
@@ -1081,7 +1081,7 @@ Public Class FeatureDataRecord
     End Property
 
 
-    Public Property SYS_FDRPCIConditionData As String Implements pcToolsCore.CymeFenFeatureDataRecord.SYS_FDRPCIConditionData
+    Public Property SYS_FDRPCIConditionData As String Implements pcToolsCore.IFeatureDataRecord.SYS_FDRPCIConditionData
         Get
             Return Me.StringValue("SYS_FDRPCIConditionData", "SYS_FDRPCIConditionData")
         End Get
@@ -1100,7 +1100,7 @@ Public Class FeatureDataRecord
         End Set
     End Property
 
-    Public ReadOnly Property IsUnassigned As Boolean Implements pcToolsCore.CymeFenFeatureDataRecord.IsUnassigned
+    Public ReadOnly Property IsUnassigned As Boolean Implements pcToolsCore.IFeatureDataRecord.IsUnassigned
         Get
             ' A record counts as unassigned only when its location UID is exactly "UNASSIGNED".
             Return (Me.UID_LocationUniqueID = "UNASSIGNED")

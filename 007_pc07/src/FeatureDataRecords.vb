@@ -17,7 +17,7 @@ Imports SMS04AddIn.ORMapping.Attributes
 Imports SMS04AddIn.ORMapping.Utilities
 
 Public Class FeatureDataRecords
-    Inherits ObjectCollectionWithOWner(Of FeatureDataRecord, CymeFenFeatureDataRecord, IAmDaldaraProject)
+    Inherits ObjectCollectionWithOWner(Of FeatureDataRecord, IFeatureDataRecord, IAmDaldaraProject)
     Implements ICollectFeatureDataRecords
 
     Public Sub New(ByVal Owner As SMS04.ApplicationAddIns.IHaveIdentity, ByVal DataAdapter As IUpdateData)
@@ -30,7 +30,7 @@ Public Class FeatureDataRecords
     ''' records that already hold evaluation data. Otherwise it returns True, even when nothing
     ''' changed.
     ''' </summary>
-    Protected Overrides Function XMLReadOverwriteMemberProperties(ByVal member As CymeFenFeatureDataRecord, ByVal rowFromXML As System.Data.DataRow, ByVal resultCollection As ICollectXMLReadResults) As Boolean
+    Protected Overrides Function XMLReadOverwriteMemberProperties(ByVal member As IFeatureDataRecord, ByVal rowFromXML As System.Data.DataRow, ByVal resultCollection As ICollectXMLReadResults) As Boolean
         If member.IsUnassigned Then
             Return False
         End If
@@ -164,7 +164,7 @@ Public Class FeatureDataRecords
         Return True
     End Function
 
-    Protected Overrides Sub XMLReadOnNewItemImported(newItem As CymeFenFeatureDataRecord, resultCollection As ICollectXMLReadResults)
+    Protected Overrides Sub XMLReadOnNewItemImported(newItem As IFeatureDataRecord, resultCollection As ICollectXMLReadResults)
         MyBase.XMLReadOnNewItemImported(newItem, resultCollection)
         ' Only imported records that point at a section are checked. Ad hoc and unassigned records
         ' carry no section to look up.
@@ -188,7 +188,7 @@ Public Class FeatureDataRecords
     End Sub
 
 
-    Protected Overrides Function MembersForUIFilter() As Func(Of CymeFenFeatureDataRecord, Boolean)
+    Protected Overrides Function MembersForUIFilter() As Func(Of IFeatureDataRecord, Boolean)
         ' Unassigned records exist in the collection but are hidden from the UI.
         Return Function(fdr) Not fdr.IsUnassigned
     End Function
@@ -200,15 +200,15 @@ Public Class FeatureDataRecords
         MyBase.Delete(WhichOne, Save)
     End Sub
 
-    Public Function AddNewFeatureDataRecord(ByVal SectionUID As String) As CymeFenFeatureDataRecord Implements ICollectFeatureDataRecords.AddNewFeatureDataRecord
-        Dim newFDR As CymeFenFeatureDataRecord = AddNewItem("", True)   ' Save in DB to establish UniqueID
+    Public Function AddNewFeatureDataRecord(ByVal SectionUID As String) As IFeatureDataRecord Implements ICollectFeatureDataRecords.AddNewFeatureDataRecord
+        Dim newFDR As IFeatureDataRecord = AddNewItem("", True)   ' Save in DB to establish UniqueID
         ' Links the new record to the section at once, with no location name.
         newFDR.AssignThisFDRToASection(SectionUID, "", True)
         Return newFDR
     End Function
 
-    Public Function AddNewAdHocFeatureDataRecord(WhichType As Evaluation_Test_Types, PIDEquivalentLocationName As String, SYS_FDRUseCategoryUID As String, SYS_FDRUseUID As String, SYS_FDRSurfaceCategoryUID As String, SYS_FDRSurfaceTypeUID As String, SurfaceTypeName As String, BranchUseName As String) As pcToolsCore.CymeFenFeatureDataRecord Implements ICollectFeatureDataRecords.AddNewAdHocFeatureDataRecord
-        Dim newFDR As CymeFenFeatureDataRecord = AddNewItem("", True)   ' Save in DB to establish UniqueID
+    Public Function AddNewAdHocFeatureDataRecord(WhichType As Evaluation_Test_Types, PIDEquivalentLocationName As String, SYS_FDRUseCategoryUID As String, SYS_FDRUseUID As String, SYS_FDRSurfaceCategoryUID As String, SYS_FDRSurfaceTypeUID As String, SurfaceTypeName As String, BranchUseName As String) As pcToolsCore.IFeatureDataRecord Implements ICollectFeatureDataRecords.AddNewAdHocFeatureDataRecord
+        Dim newFDR As IFeatureDataRecord = AddNewItem("", True)   ' Save in DB to establish UniqueID
         With newFDR
             ' A fresh location ID means this record matches no section in
             ' FeatureDataRecordUIDfromSectionUID.
@@ -256,7 +256,7 @@ Public Class FeatureDataRecords
     Public Function FeatureDataRecordUIDfromSectionUID(ByVal SectionUniqueID As String, Optional CreateIfMissing As Boolean = True, Optional locationName As String = "") As String Implements ICollectFeatureDataRecords.FeatureDataRecordUIDfromSectionUID
         ' An empty section ID maps to "UNASSIGNED", so every unassigned lookup shares one record.
         If (SectionUniqueID = "") Then SectionUniqueID = "UNASSIGNED"
-        Dim thisFDR As CymeFenFeatureDataRecord = Nothing
+        Dim thisFDR As IFeatureDataRecord = Nothing
         ' The first record with a matching location ID wins.
         For Each fdr In Members
             If fdr.UID_LocationUniqueID = SectionUniqueID Then
@@ -299,7 +299,7 @@ Public Class FeatureDataRecords
     ''' and unassigned records are never compared. If the record passed in is ad hoc or unassigned,
     ''' the table comes back empty.
     ''' </summary>
-    Protected Function DifferencesFromAssignedSections(Optional ByVal FDR As CymeFenFeatureDataRecord = Nothing) As DataSet Implements ICollectFeatureDataRecords.DifferencesFromAssignedSections
+    Protected Function DifferencesFromAssignedSections(Optional ByVal FDR As IFeatureDataRecord = Nothing) As DataSet Implements ICollectFeatureDataRecords.DifferencesFromAssignedSections
         Dim dsDifferences As New DataSet
         Dim dtDifferences As DataTable = dsDifferences.Tables.Add("Differences")
         With dtDifferences.Columns
@@ -323,7 +323,7 @@ Public Class FeatureDataRecords
             .Add("FDR_SYS_FDRUseCategoryUID", GetType(String))
             .Add("Section_SYS_FDRUseCategoryUID", GetType(String))
         End With
-        Dim listOfFDRs As New List(Of CymeFenFeatureDataRecord)
+        Dim listOfFDRs As New List(Of IFeatureDataRecord)
         If FDR Is Nothing Then
             For Each validFDR As FeatureDataRecord In Members
                 If Not validFDR.AdHoc And Not validFDR.IsUnassigned Then listOfFDRs.Add(validFDR)

@@ -16,7 +16,7 @@ Public Interface IAmDaldaraProject
     ''' By default this searches only this project, allows unsurfaced sections, and takes every
     ''' surface category and use category.
     ''' </summary>
-    Function AvailableLayerModels(Optional AvoidThisItem As String = "", Optional ProjectsToSearch As IAmDaldaraProject.ProjectSelection = IAmDaldaraProject.ProjectSelection.OnlyThisProject, Optional SectionUID As String = Nothing, Optional AllowUnsurfaced As Boolean = True, Optional AllowOnlyTheseEvaluationTypes As IList(Of String) = Nothing, Optional UseCategory As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN, Optional SurfaceTypeCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, Optional DisallowTheseDesignAnalysisTypes As IList(Of String) = Nothing) As DataSet
+    Function AvailableLayerModels(Optional AvoidThisItem As String = "", Optional ProjectsToSearch As IAmDaldaraProject.ProjectSelection = IAmDaldaraProject.ProjectSelection.OnlyThisProject, Optional SectionUID As String = Nothing, Optional AllowUnsurfaced As Boolean = True, Optional AllowOnlyTheseEvaluationTypes As IList(Of String) = Nothing, Optional UseCategory As pcToolsCore.IFeatureDataRecord.PavementUseCategories = pcToolsCore.IFeatureDataRecord.PavementUseCategories.UNKNOWN, Optional SurfaceTypeCategory As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories = pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, Optional DisallowTheseDesignAnalysisTypes As IList(Of String) = Nothing) As DataSet
 
     ''' <summary>
     ''' True when this project, or anything it holds, has changes that are not saved.
@@ -57,9 +57,9 @@ Public Interface IAmDaldaraProject
     ''' <summary>
     ''' Deletes the FDR together with the evaluations tied to it.
     ''' </summary>
-    Sub DeleteFDRAndAssociatedEvaluations(fdr As pcToolsCore.CymeFenFeatureDataRecord)
+    Sub DeleteFDRAndAssociatedEvaluations(fdr As pcToolsCore.IFeatureDataRecord)
 
-    Function FDRHasEvaluationData(fdr As pcToolsCore.CymeFenFeatureDataRecord) As Boolean
+    Function FDRHasEvaluationData(fdr As pcToolsCore.IFeatureDataRecord) As Boolean
 
     ''' <summary>
     ''' Each value is set explicitly, so reordering the members does not change their numbers.

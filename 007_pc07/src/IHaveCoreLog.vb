@@ -15,8 +15,8 @@ End Interface
 Public Interface IManageCoreLogs
 
     Function AddEvaluationOrTestForFDR(currentProjectUID As String, EvaluationFDR As String) As String
-    ReadOnly Property Collection As ICollectItems(Of CymeFenCoreLogEvaluation)
-    ReadOnly Property All As IEnumerable(Of CymeFenCoreLogEvaluation)
+    ReadOnly Property Collection As ICollectItems(Of ICoreLogEvaluation)
+    ReadOnly Property All As IEnumerable(Of ICoreLogEvaluation)
     ''' <summary>
     ''' Accepts any IHaveFDR, not only core log evaluations.
     ''' </summary>

@@ -5,5 +5,5 @@ Imports SMS04AddIn.ORMapping
 ''' Exposes only the collection, with no add or delete members here.
 ''' </summary>
 Public Interface IManageCalcPCI
-    ReadOnly Property Evaluations As ICollectItems(Of CymeFenCalcPCI_Evaluation)
+    ReadOnly Property Evaluations As ICollectItems(Of ICalcPCI_Evaluation)
 End Interface

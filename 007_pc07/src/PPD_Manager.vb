@@ -91,7 +91,7 @@ Public Class PPDEvaluation
 
     Private mLayersets As ICollectItems(Of IAmAPPDLayerset) = Nothing
 
-    Public Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet Implements IAmAPPD_Evaluation.NewLayerset
+    Public Function NewLayerset(Optional newName As String = "") As ILayerSet Implements IAmAPPD_Evaluation.NewLayerset
 
         'Adding Members to the collection automatically saves changes to the database.
         'The ID will be returned from the Database
@@ -147,7 +147,7 @@ Public Class PPDEvaluation
     ''' <summary>
     ''' Gives the layer sets to IHaveFDR callers as general layer sets.
     ''' </summary>
-    Private ReadOnly Property Layersets_Interface As IEnumerable(Of pcToolsCore.CymeFenLayerSet) Implements pcToolsCore.IHaveFDR.Layersets
+    Private ReadOnly Property Layersets_Interface As IEnumerable(Of pcToolsCore.ILayerSet) Implements pcToolsCore.IHaveFDR.Layersets
         Get
             Return Me.AllLayersets
         End Get
@@ -170,11 +170,11 @@ Public Class PPDLayerset
 
     Private mLayers As ICollectItems(Of IAmAPPD_Layer) = Nothing
 
-    Protected Overrides Sub DeleteThisLayer(Layer As CymeFenLayer)
+    Protected Overrides Sub DeleteThisLayer(Layer As ILayer)
         LayersCollection.Delete(Layer, True)
     End Sub
 
-    Protected Overrides Sub PatternCalculation(Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), Scenario As CymeFenLayerSet, Pattern As pcToolsCore.CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+    Protected Overrides Sub PatternCalculation(Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), Scenario As ILayerSet, Pattern As pcToolsCore.ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
 
     End Sub
 
@@ -199,7 +199,7 @@ Public Class PPDLayerset
         ' Each layer is added first and then given its type and a category position of 0. The
         ' type is set after the add, so a second save is needed.
         Dim AddDefaultLayerType = Sub(lt As StaticLibraryTypes.LayerTypes.TypeIDs)
-                                      Dim newLayer As pcToolsCore.CymeFenLayer = Me.LayersCollection.AddNewItem("", True)
+                                      Dim newLayer As pcToolsCore.ILayer = Me.LayersCollection.AddNewItem("", True)
 
                                       newLayer.LayerTypeID = lt
                                       newLayer.LayerPositionInCategory = 0
@@ -244,7 +244,7 @@ Public Class PPDLayerset
         Me.Owner.Layersets.Delete(Me, True)
     End Sub
 
-    Public Overrides Function Copy() As CymeFenLayerSet
+    Public Overrides Function Copy() As ILayerSet
         Return Nothing
     End Function
 
@@ -252,12 +252,12 @@ Public Class PPDLayerset
         Me.LayersCollection.Clear()
     End Sub
 
-    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As CymeFenLayer
+    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As ILayer
         Return Me.LayersCollection.AddNewItem("", True)
     End Function
 
 
-    Protected Overrides Sub RemoveItem(Layer As pcToolsCore.CymeFenLayer)
+    Protected Overrides Sub RemoveItem(Layer As pcToolsCore.ILayer)
         Me.LayersCollection.Delete(Layer, True)
     End Sub
 
@@ -275,7 +275,7 @@ Public Class PPDLayerset
         End Get
     End Property
 
-    Private ReadOnly Property OrderedLayers As IEnumerable(Of pcToolsCore.CymeFenLayer) Implements pcToolsCore.CymeFenLayerSet.OrderedLayers
+    Private ReadOnly Property OrderedLayers As IEnumerable(Of pcToolsCore.ILayer) Implements pcToolsCore.ILayerSet.OrderedLayers
         Get
             ' Sorted by LayerNumber, while OrderedLayerMembers sorts by RelativeLayerNumber.
             ' The two orders agree only when both numbers rank the layers the same way.
@@ -283,7 +283,7 @@ Public Class PPDLayerset
         End Get
     End Property
 
-    Protected Overloads Overrides ReadOnly Property Layer(UID_Layer As String) As CymeFenLayer
+    Protected Overloads Overrides ReadOnly Property Layer(UID_Layer As String) As ILayer
         Get
             Return Me.LayersCollection.Item(UID_Layer)
         End Get
@@ -321,11 +321,11 @@ End Class
 ''' One layer of a plate-deflection layer set.
 ''' </summary>
 Public Interface IAmAPPD_Layer
-    Inherits IHaveIdentity, SMS04AddIn.ORMapping.ISaveChanges, pcToolsCore.CymeFenLayer
+    Inherits IHaveIdentity, SMS04AddIn.ORMapping.ISaveChanges, pcToolsCore.ILayer
 End Interface
 
 Public Interface IAmAPPDLayerset
-    Inherits IHaveIdentity, pcToolsCore.CymeFenLayerSet, SMS04AddIn.ORMapping.IHaveLayersThatCanReadWriteXML
+    Inherits IHaveIdentity, pcToolsCore.ILayerSet, SMS04AddIn.ORMapping.IHaveLayersThatCanReadWriteXML
 
     ReadOnly Property OrderedLayerMembers As IEnumerable(Of IAmAPPD_Layer)
     ReadOnly Property LayersCollection As ICollectItems(Of IAmAPPD_Layer)

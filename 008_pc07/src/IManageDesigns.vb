@@ -4,9 +4,9 @@ Imports SMS04AddIn.ORMapping
 ''' DesignsCollection gives managed access to the items, and Designs gives plain enumeration.
 ''' </summary>
 Public Interface IManageDesigns
-    ReadOnly Property DesignsCollection As ICollectItems(Of CymeFenDesign)
+    ReadOnly Property DesignsCollection As ICollectItems(Of IDesign)
 
-    ReadOnly Property Designs As IEnumerable(Of CymeFenDesign)
+    ReadOnly Property Designs As IEnumerable(Of IDesign)
 
     ''' <summary>
     ''' The four dictionaries map string UIDs for FDRs, traffic patterns, season sets and seasons,

@@ -11,19 +11,19 @@ Public Class LayersetRules
     Private mPreventChanges As Boolean
     Friend mIsAirfield As Boolean
     Friend mIsRigid As Boolean
-    Private mLayerset As CymeFenLayerSet
-    Private mDesignlayerset As CymeFenDesignLayerset = Nothing
+    Private mLayerset As ILayerSet
+    Private mDesignlayerset As IDesignLayerset = Nothing
     Private mDesignLayersetUseDrainage As Boolean = False
     'NO LIBRARY TYPE CHECKING FOR VERY CUSTOMIZED LIBRARY
 
-    Public Sub New(ByVal PreventChanges As Boolean, ByVal Layerset As CymeFenLayerSet, ConsiderDrainage As Boolean, IsRigid As Boolean)
+    Public Sub New(ByVal PreventChanges As Boolean, ByVal Layerset As ILayerSet, ConsiderDrainage As Boolean, IsRigid As Boolean)
         Initialize(PreventChanges, Layerset, IsRigid)
         mEvaluationConsiderDrainage = ConsiderDrainage
     End Sub
     ''' <summary>
     ''' Only this constructor sets mDesignlayerset, so IsDesign is true only for rules built here.
     ''' </summary>
-    Public Sub New(ByVal PreventChanges As Boolean, ByVal Layerset As CymeFenDesignLayerset, ByVal DesignTypeUID As String, ByVal ServiceUID As String, IsRigid As Boolean)
+    Public Sub New(ByVal PreventChanges As Boolean, ByVal Layerset As IDesignLayerset, ByVal DesignTypeUID As String, ByVal ServiceUID As String, IsRigid As Boolean)
         Initialize(PreventChanges, Layerset, IsRigid)
         mDesignlayerset = Layerset
         mDesignLayersetUseDrainage = Layerset.UseDrainage
@@ -32,7 +32,7 @@ Public Class LayersetRules
     ''' The four rule objects keep a reference to this instance and read mPreventChanges and
     ''' mLayerset when they are evaluated, not when they are created.
     ''' </summary>
-    Friend Sub Initialize(ByVal PreventChanges As Boolean, ByVal Layerset As CymeFenLayerSet, IsRigid As Boolean)
+    Friend Sub Initialize(ByVal PreventChanges As Boolean, ByVal Layerset As ILayerSet, IsRigid As Boolean)
         mLayerset = Layerset
         mIsRigid = IsRigid
         mPreventChanges = PreventChanges
@@ -40,7 +40,7 @@ Public Class LayersetRules
         mMoveUpRule = New AllowMoveUpRule(Me)
         mMoveDownRule = New AllowMoveDownRule(Me)
         mDeleteRule = New AllowDeleteRule(Me)
-    End Sub '(PreventChanges As Boolean, Layerset As CymeFenLayerSet)
+    End Sub '(PreventChanges As Boolean, Layerset As ILayerSet)
 
     Friend ReadOnly Property PreventChanges As Boolean
         Get
@@ -54,7 +54,7 @@ Public Class LayersetRules
     ''' categories the existing layers of the new layer's category are renumbered 1, 2, 3 in
     ''' ExistingLayers order, and the new layer keeps 0.
     ''' </summary>
-    Friend Sub AfterNewLayerCreated(ByVal ExistingLayers As IEnumerable(Of CymeFenLayer), ByVal NewLayerType As LayerType, ByVal NewLayer As CymeFenLayer)
+    Friend Sub AfterNewLayerCreated(ByVal ExistingLayers As IEnumerable(Of ILayer), ByVal NewLayerType As LayerType, ByVal NewLayer As ILayer)
         ' Categories are matched by UniqueID. DirectCast throws if the category does not implement
         ' IHaveIdentity.
         Dim catuid = DirectCast(NewLayerType.Category, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID
@@ -83,16 +83,16 @@ Public Class LayersetRules
                 NextPosition += 1
             End If
         Next 'l
-    End Sub 'AfterNewLayerCreated(ByVal ExistingLayers as System.Collections.Generic.IEnumerable(Of CymeFenLayer), ByVal NewLayerType as LayerType, ByVal NewLayer as CymeFenLayer)
+    End Sub 'AfterNewLayerCreated(ByVal ExistingLayers as System.Collections.Generic.IEnumerable(Of ILayer), ByVal NewLayerType as LayerType, ByVal NewLayer as ILayer)
 
     'COMMENT: MOST OF THIS IS IMPLEMENTED AS THE LAYER TYPE
     'BECAUSE MANY OF THESE RULES BECOME MORE COMPLICATED OVER TIME
     'AND CONCEPTUALLY DO NOT BELONG TO THE LAYERSET, BUT ONLY DEAL WITH
     'ITS TYPE AND OR THOSE OF ITS IMMEDIATE NEIGHBORS
 
-    Public Sub BeforeLayerDeleted(ByVal whichLayer As CymeFenLayer)
+    Public Sub BeforeLayerDeleted(ByVal whichLayer As ILayer)
         'reserved for later use
-    End Sub 'BeforeLayerDeleted(ByVal whichLayer as CymeFenLayer)
+    End Sub 'BeforeLayerDeleted(ByVal whichLayer as ILayer)
 
     Public Sub AfterLayerDeleted(ByVal layerTypeDeleted As LayerType)
         'reserved for later use
@@ -104,7 +104,7 @@ Public Class LayersetRules
     ''' </summary>
     Friend Function LayerSetSurfaceThickness() As Double
         Dim total As Double = 0.0#
-        For Each LifthItem As CymeFenLayer In mLayerset.OrderedLayers
+        For Each LifthItem As ILayer In mLayerset.OrderedLayers
             Select Case LifthItem.LayerType.Category.CategoryID
                 Case LayerTypeCategories.CategorySurface.ID, LayerTypeCategories.CategoryOverlay.ID
                     total += LifthItem.Thickness
@@ -144,7 +144,7 @@ Public Class LayersetRules
     ''' </summary>
     Public Function LayerTypesAllowed(ByVal ID As PavementStructureType.IDs, ByVal IsRigid As Boolean, ByVal IsDesign As Boolean, ByVal AllowUnsurfaced As Boolean) As System.Collections.Generic.IEnumerable(Of LayerType)
         Dim AllowedLayerTypes As New List(Of LayerType)
-        For Each cat As CymeFenLayerTypeCategory In pcStaticLibrary.Types.LayerTypeCategories
+        For Each cat As ILayerTypeCategory In pcStaticLibrary.Types.LayerTypeCategories
             cat.AddMyLayerTypesThatCanBeInserted(mLayerset, IsDesign, mLayerset.PavementStructureType, AllowedLayerTypes)
         Next 'cat
         Return AllowedLayerTypes
@@ -153,8 +153,8 @@ Public Class LayersetRules
     ''' <summary>
     ''' The result holds only what the layer's own category adds. ID is passed through as given.
     ''' </summary>
-    Public Function LayerTypeChangesAllowed(ByVal layerToChange As CymeFenLayer, ByVal ID As PavementStructureType.IDs, ByVal IsRigid As Boolean, ByVal IsDesign As Boolean) As System.Collections.Generic.IEnumerable(Of LayerType)
-        Dim ThisCategory As CymeFenLayerTypeCategory = layerToChange.LayerType.Category
+    Public Function LayerTypeChangesAllowed(ByVal layerToChange As ILayer, ByVal ID As PavementStructureType.IDs, ByVal IsRigid As Boolean, ByVal IsDesign As Boolean) As System.Collections.Generic.IEnumerable(Of LayerType)
+        Dim ThisCategory As ILayerTypeCategory = layerToChange.LayerType.Category
         Dim CandidateLayerTypeList As IList(Of LayerType) = New List(Of LayerType)
         Dim FullLayerTypeList As IList(Of LayerType) = New List(Of LayerType)
         For Each item In mLayerset.LayerTypeList(ThisCategory.CategoryID)
@@ -162,13 +162,13 @@ Public Class LayersetRules
         Next 'item
         ThisCategory.AddMyLayerTypesThatCanBeChangedFor(layerToChange.LayerType, mLayerset, IsDesign, ID, CandidateLayerTypeList)
         Return CandidateLayerTypeList
-    End Function 'LayerTypeChangesAllowed(ByVal layerToChange as CymeFenLayer, ByVal ID as PavementStructureType.IDs, ByVal IsRigid as Boolean, ByVal IsDesign as Boolean) as System.Collections.Generic.IEnumerable(Of LayerType)
+    End Function 'LayerTypeChangesAllowed(ByVal layerToChange as ILayer, ByVal ID as PavementStructureType.IDs, ByVal IsRigid as Boolean, ByVal IsDesign as Boolean) as System.Collections.Generic.IEnumerable(Of LayerType)
 
     ''' <summary>
     ''' Aluminum mats and asphalt overlays are always refused. Bonded, partially bonded and unbonded
     ''' PCC overlays are allowed only for NewRigidOverlay3. Any type not listed is allowed.
     ''' </summary>
-    Private Function GetAddThisItemDesign(ByVal CurrentSurfaceLayer As CymeFenLayer, ByVal item As LayerType, ByVal ID As PavementStructureType.IDs, ByVal HasDrainage As Boolean, ByVal ExistingLayerTypes As System.Collections.Generic.HashSet(Of LayerTypes.TypeIDs)) As Boolean
+    Private Function GetAddThisItemDesign(ByVal CurrentSurfaceLayer As ILayer, ByVal item As LayerType, ByVal ID As PavementStructureType.IDs, ByVal HasDrainage As Boolean, ByVal ExistingLayerTypes As System.Collections.Generic.HashSet(Of LayerTypes.TypeIDs)) As Boolean
         Dim GetAddThisItem As Boolean = True
         Select Case item.TypeID
             Case LayerTypes.Aluminum_Mat.ID : GetAddThisItem = False
@@ -185,14 +185,14 @@ Public Class LayersetRules
                 End Select '(ID)
         End Select '(item.TypeID)
         Return GetAddThisItem
-    End Function 'GetAddThisItemDesign(ByVal CurrentSurfaceLayer as CymeFenLayer, ByVal item as LayerType, ByVal ID as PavementStructureType.IDs, ByVal HasDrainage as Boolean, ByVal ExistingLayerTypes as System.Collections.Generic.HashSet(Of TypeIDs)) as Boolean
+    End Function 'GetAddThisItemDesign(ByVal CurrentSurfaceLayer as ILayer, ByVal item as LayerType, ByVal ID as PavementStructureType.IDs, ByVal HasDrainage as Boolean, ByVal ExistingLayerTypes as System.Collections.Generic.HashSet(Of TypeIDs)) as Boolean
 
     ''' <summary>
     ''' Overlay types depend only on compatibility with the current surface layer. In that case
     ''' CurrentSurfaceLayer must not be Nothing. The other types follow the same table as the design
     ''' check.
     ''' </summary>
-    Private Function GetAddThisItemEvaluation(ByVal CurrentSurfaceLayer As CymeFenLayer, ByVal item As LayerType, ByVal ID As PavementStructureType.IDs, ByVal HasDrainage As Boolean, ByVal ExistingLayerTypes As System.Collections.Generic.HashSet(Of LayerTypes.TypeIDs)) As Boolean
+    Private Function GetAddThisItemEvaluation(ByVal CurrentSurfaceLayer As ILayer, ByVal item As LayerType, ByVal ID As PavementStructureType.IDs, ByVal HasDrainage As Boolean, ByVal ExistingLayerTypes As System.Collections.Generic.HashSet(Of LayerTypes.TypeIDs)) As Boolean
         Dim GetAddThisItem As Boolean = True
         If item.IsOverlay Then
             GetAddThisItem = item.IsCompatibleSurfaceLayerType(CurrentSurfaceLayer.LayerType)
@@ -211,7 +211,7 @@ Public Class LayersetRules
             End Select
         End If 'item.IsOverlay
         Return GetAddThisItem
-    End Function 'GetAddThisItemEvaluation(ByVal CurrentSurfaceLayer as CymeFenLayer, ByVal item as LayerType, ByVal ID as PavementStructureType.IDs, ByVal HasDrainage as Boolean, ByVal ExistingLayerTypes as System.Collections.Generic.HashSet(Of TypeIDs)) as Boolean
+    End Function 'GetAddThisItemEvaluation(ByVal CurrentSurfaceLayer as ILayer, ByVal item as LayerType, ByVal ID as PavementStructureType.IDs, ByVal HasDrainage as Boolean, ByVal ExistingLayerTypes as System.Collections.Generic.HashSet(Of TypeIDs)) as Boolean
     ''' <summary>
     ''' True only for rules built with a design layerset.
     ''' </summary>
@@ -225,10 +225,10 @@ Public Class LayersetRules
     ''' Links layers in OrderedLayers order. The first has no PreviousLayer and the last has no
     ''' NextLayer. An empty layerset gives an empty list.
     ''' </summary>
-    Private Function DoublyLinkedListOfLayers(ByVal Layerset As CymeFenLayerSet) As System.Collections.Generic.List(Of LinkedLayer)
+    Private Function DoublyLinkedListOfLayers(ByVal Layerset As ILayerSet) As System.Collections.Generic.List(Of LinkedLayer)
         Dim ListOfLayers As New List(Of LinkedLayer)
         Dim lastll As LinkedLayer = Nothing
-        For Each lyr As CymeFenLayer In Layerset.OrderedLayers
+        For Each lyr As ILayer In Layerset.OrderedLayers
             Dim ll As New LinkedLayer(lyr)
             ll.PreviousLayer = lastll
             ListOfLayers.Add(ll)
@@ -236,7 +236,7 @@ Public Class LayersetRules
             lastll = ll
         Next 'lyr
         Return ListOfLayers
-    End Function 'DoublyLinkedListOfLayers(byval Layerset as CymeFenLayerSet) as System.Collections.Generic.List(Of LinkedLayer)
+    End Function 'DoublyLinkedListOfLayers(byval Layerset as ILayerSet) as System.Collections.Generic.List(Of LinkedLayer)
 
     ''' <summary>
     ''' The flags are snapshots. Call this again after any layer is added, removed, moved or
@@ -246,7 +246,7 @@ Public Class LayersetRules
     Friend Sub LimitUserActions()
         Dim ListOfLayers As System.Collections.Generic.List(Of LinkedLayer) = DoublyLinkedListOfLayers(mLayerset)
         For Each ll As LinkedLayer In ListOfLayers
-            Dim lyr As CymeFenLayer = ll.Layer
+            Dim lyr As ILayer = ll.Layer
             lyr.SYS_AllowMoveDown = MoveDownRule.AllowOperation(ll)
             lyr.SYS_AllowMoveUp = MoveUpRule.AllowOperation(ll)
             lyr.SYS_AllowDelete = DeleteRule.AllowOperation(ll)
@@ -258,7 +258,7 @@ Public Class LayersetRules
     ''' SetNotAllowed is applied to every layer in order.
     ''' </summary>
     Private Sub EnforceReadonly()
-        For Each LIFTH As CymeFenLayer In mLayerset.OrderedLayers
+        For Each LIFTH As ILayer In mLayerset.OrderedLayers
             LIFTH.SetNotAllowed()
         Next 'LIFTH
     End Sub 'EnforceReadonly() 'PREVENTS FROM EVER RETURNING TRUE IN FUTURE
@@ -380,15 +380,15 @@ Public Class LayersetRules
     ''' DoublyLinkedListOfLayers.
     ''' </summary>
     Private Class LinkedLayer
-        Private _Layer As CymeFenLayer
-        Public Sub New(ByVal innerlayer As CymeFenLayer)
+        Private _Layer As ILayer
+        Public Sub New(ByVal innerlayer As ILayer)
             _Layer = innerlayer
-        End Sub 'New(ByVal innerlayer as CymeFenLayer)
-        Public ReadOnly Property Layer As CymeFenLayer
+        End Sub 'New(ByVal innerlayer as ILayer)
+        Public ReadOnly Property Layer As ILayer
             Get
                 Return _Layer
             End Get
-        End Property 'ReadOnly Property Layer as CymeFenLayer
+        End Property 'ReadOnly Property Layer as ILayer
         Public Property PreviousLayer As LinkedLayer = Nothing
         Public Property NextLayer As LinkedLayer = Nothing
     End Class 'LinkedLayer

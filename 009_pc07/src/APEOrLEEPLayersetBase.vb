@@ -8,7 +8,7 @@ Imports SMS04.ApplicationAddIns
 ''' taken from ResultMembers. With no controlling result, getters return 0, "" or a zero Mass
 ''' instead of Nothing.
 ''' </summary>
-Public MustInherit Class APEOrLEEPLayersetBase(Of OwnerType As IAmAnEvaluation, MemberType As CymeFenLayer, ResultType As IAmALEEP_or_APE_Result)
+Public MustInherit Class APEOrLEEPLayersetBase(Of OwnerType As IAmAnEvaluation, MemberType As ILayer, ResultType As IAmALEEP_or_APE_Result)
     Inherits pc07.ORMappingLight.LayerSet(Of OwnerType, MemberType)
     Implements IAmAnAPE_Or_LEEP_LayerSet
 
@@ -19,7 +19,7 @@ Public MustInherit Class APEOrLEEPLayersetBase(Of OwnerType As IAmAnEvaluation, 
     Protected MustOverride ReadOnly Property ResultsForReadWriteXML As SMS04AddIn.ORMapping.IReadWriteXML Implements SMS04AddIn.ORMapping.IHaveResultsThatCanReadWriteXML.ResultsCollectionForReadWriteXML
 
 
-    Protected Overrides Sub LEEP_Or_APE_Or_Design_Layerset_Initialize(ByVal Count As Integer, ByVal Owner As pcToolsCore.IHaveFDR, ByVal NewLayerset As pcToolsCore.CymeFenLayerSet)
+    Protected Overrides Sub LEEP_Or_APE_Or_Design_Layerset_Initialize(ByVal Count As Integer, ByVal Owner As pcToolsCore.IHaveFDR, ByVal NewLayerset As pcToolsCore.ILayerSet)
 
         ' Base initialization runs first, so the thaw-season step sees the initialized layer
         ' set.
@@ -44,7 +44,7 @@ Public MustInherit Class APEOrLEEPLayersetBase(Of OwnerType As IAmAnEvaluation, 
         ThawSeasonEndMonth = Owner.ProjectProperties.FreezingSeasonEndMonth
     End Sub
 
-    ReadOnly Property FeatureDataRecord As CymeFenFeatureDataRecord Implements IAmAnAPE_Or_LEEP_LayerSet.FeatureDataRecord
+    ReadOnly Property FeatureDataRecord As IFeatureDataRecord Implements IAmAnAPE_Or_LEEP_LayerSet.FeatureDataRecord
         Get
 
             Return FDR

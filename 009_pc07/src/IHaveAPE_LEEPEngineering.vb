@@ -18,23 +18,23 @@ Public Interface IHaveAPE_LEEPEngineering
     ''' fiveDay is ByRef, so an implementation can replace the caller's array reference, not
     ''' just its contents.
     ''' </summary>
-    Function CalculateACModulusFromMeanTempBackCalculation(ByVal Layer As pcToolsCore.CymeFenLayer, ByRef fiveDay() As Double, ByVal surfaceTemp As Double, ByVal InLoadFrequency As Double) As Double
-    Sub CalculatePCCModulusFromFlexStrength(ByVal Layer As pcToolsCore.CymeFenLayer)
-    Function DepthToBedrock(ByVal L As pcToolsCore.CymeFenLayerSet, ByVal pBedrockDepth As Double) As Boolean
-    Sub GetACModulusFromTemperature(ByVal L As pcToolsCore.CymeFenLayerSet, ByVal DesingAirTemp As Double)
-    Function CalculateEnLayeredElasticModulus(ByVal Layer As pcToolsCore.CymeFenLayer, ByVal inEnPlus1 As Double) As Double
+    Function CalculateACModulusFromMeanTempBackCalculation(ByVal Layer As pcToolsCore.ILayer, ByRef fiveDay() As Double, ByVal surfaceTemp As Double, ByVal InLoadFrequency As Double) As Double
+    Sub CalculatePCCModulusFromFlexStrength(ByVal Layer As pcToolsCore.ILayer)
+    Function DepthToBedrock(ByVal L As pcToolsCore.ILayerSet, ByVal pBedrockDepth As Double) As Boolean
+    Sub GetACModulusFromTemperature(ByVal L As pcToolsCore.ILayerSet, ByVal DesingAirTemp As Double)
+    Function CalculateEnLayeredElasticModulus(ByVal Layer As pcToolsCore.ILayer, ByVal inEnPlus1 As Double) As Double
 
-    Function CalculateControllingVehicle(ByVal L As pcToolsCore.CymeFenLayerSet, ByVal TP As pcToolsCore.CymeFenTrafficPattern, ByVal subgradeStrength As Double, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle)) As pcToolsCore.OnTheFlyTrafficPatternResults
+    Function CalculateControllingVehicle(ByVal L As pcToolsCore.ILayerSet, ByVal TP As pcToolsCore.ITrafficPattern, ByVal subgradeStrength As Double, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle)) As pcToolsCore.OnTheFlyTrafficPatternResults
 
     ''' <summary>
     ''' engInStdDevMeanAnnualFreezingDays is ByRef, so an implementation can overwrite the
     ''' caller's variable.
     ''' </summary>
-    Function GetDepthOfFrostResults(ByVal engInMeanAnnualTemperature As Double, ByVal engInMeanAnnualFreezingDegreeDays As Double, ByRef engInStdDevMeanAnnualFreezingDays As Double, ByVal InMeanLengthFreezingSeason As Double, ByVal InStdDevMeanLengthFreezingSeason As Double, ByVal layerModel As pcToolsCore.CymeFenLayerSet) As Double
+    Function GetDepthOfFrostResults(ByVal engInMeanAnnualTemperature As Double, ByVal engInMeanAnnualFreezingDegreeDays As Double, ByRef engInStdDevMeanAnnualFreezingDays As Double, ByVal InMeanLengthFreezingSeason As Double, ByVal InStdDevMeanLengthFreezingSeason As Double, ByVal layerModel As pcToolsCore.ILayerSet) As Double
 
 
-    Sub APE_Calculation(ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal Scenario As pcToolsCore.IAmAnAPE_LayerSet, ByVal Pattern As pcToolsCore.CymeFenTrafficPattern, ByVal Progress As IProgress(Of Tuple(Of String, Integer)))
-    Sub LEEP_Calculation(ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal Scenario As pcToolsCore.IAmALEEP_LayerSet, ByVal Pattern As pcToolsCore.CymeFenTrafficPattern, ByVal Progress As IProgress(Of Tuple(Of String, Integer)))
+    Sub APE_Calculation(ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal Scenario As pcToolsCore.IAmAnAPE_LayerSet, ByVal Pattern As pcToolsCore.ITrafficPattern, ByVal Progress As IProgress(Of Tuple(Of String, Integer)))
+    Sub LEEP_Calculation(ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal Scenario As pcToolsCore.IAmALEEP_LayerSet, ByVal Pattern As pcToolsCore.ITrafficPattern, ByVal Progress As IProgress(Of Tuple(Of String, Integer)))
 
     Sub APE_CalculateCBRsLowVolume(ByVal layerModel As pcToolsCore.IAmAnAPE_LayerSet, ByVal degfPavementSurfaceTemperature As Double, ByVal degfFiveDayMeanAirTemperature As Double, ByVal kipsISM As Double, ByVal yearsPavementAge As Double)
 

@@ -71,7 +71,7 @@ Public Class OR_APE_LEEP_Manager
         End Select
         Return li
     End Function
-    Public Function EvaluationsStatus(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As CymeFenFeatureDataRecord) As String Implements IManageAPE_LEEP.EvaluationsStatus
+    Public Function EvaluationsStatus(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As IFeatureDataRecord) As String Implements IManageAPE_LEEP.EvaluationsStatus
         Select Case WhichOne
             Case Evaluation_Test_Types.APE
                 Dim Evaluation As IAmAnAPEEvaluation = Nothing
@@ -136,7 +136,7 @@ Public Class OR_APE_LEEP_Manager
         ' Reached only for a test type other than APE or LEEP.
         Return "fail status"
     End Function
-    Public Function EvaluationsCount(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As CymeFenFeatureDataRecord) As Integer Implements IManageAPE_LEEP.EvaluationsCount
+    Public Function EvaluationsCount(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As IFeatureDataRecord) As Integer Implements IManageAPE_LEEP.EvaluationsCount
         Select Case WhichOne
         Case Evaluation_Test_Types.APE
                 ' The count is the number of layer sets in the first matching evaluation, not
@@ -162,7 +162,7 @@ Public Class OR_APE_LEEP_Manager
     ''' Any type other than APE or LEEP deletes nothing and leaves the feature's flags
     ''' unchanged.
     ''' </summary>
-    Public Sub DeleteEvaluation(ByVal FDR As CymeFenFeatureDataRecord, ByVal WhichType As Evaluation_Test_Types, ByVal Evaluation As IHaveFDR) Implements IManageAPE_LEEP.DeleteEvaluation
+    Public Sub DeleteEvaluation(ByVal FDR As IFeatureDataRecord, ByVal WhichType As Evaluation_Test_Types, ByVal Evaluation As IHaveFDR) Implements IManageAPE_LEEP.DeleteEvaluation
         Select Case WhichType
             Case Evaluation_Test_Types.APE
             APEEvaluationsCollection.Delete(Evaluation, True)

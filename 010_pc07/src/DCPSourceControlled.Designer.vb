@@ -93,7 +93,7 @@ Public Interface IAmADCPLayerModelEvaluation
 End Interface
 
 Public Interface IAmADCPLayer
-    Inherits SMS04.ApplicationAddIns.IHaveIdentity, SMS04.ApplicationAddIns.IHaveAnOwner, SMS04AddIn.ORMapping.ISaveChanges, pcToolsCore.CymeFenLayer
+    Inherits SMS04.ApplicationAddIns.IHaveIdentity, SMS04.ApplicationAddIns.IHaveAnOwner, SMS04AddIn.ORMapping.ISaveChanges, pcToolsCore.ILayer
     ReadOnly Property EngineeringModel() As EngineeringModule.DCP.IAmADCPLayer
     Property BearingCapacity() As Double
     Property engBearingCapacity() As Double
@@ -111,7 +111,7 @@ Public Interface IManageDCP
     ReadOnly Property Project() As pcToolsCore.IHaveProjectProperties
     ReadOnly Property HammerLargeUID() As String
     ReadOnly Property SoilCorrelationAllSoilsUID() As String
-    Function CreateNewLayerSetRequired(ByVal whichone As Evaluation_Test_Types, ByVal FDR As pcToolsCore.CymeFenFeatureDataRecord, ByVal FeatureDataRecordUID As String, ByRef EvaluationOut As pcToolsCore.IHaveFDR) As Boolean
+    Function CreateNewLayerSetRequired(ByVal whichone As Evaluation_Test_Types, ByVal FDR As pcToolsCore.IFeatureDataRecord, ByVal FeatureDataRecordUID As String, ByRef EvaluationOut As pcToolsCore.IHaveFDR) As Boolean
     ReadOnly Property EvaluationForBen(ByVal whichone As Evaluation_Test_Types, ByVal ProjectUID As String, ByVal UIDFDR As String) As pcToolsCore.IHaveFDR
     ReadOnly Property EvaluationForBenUnassigned(ByVal whichone As Evaluation_Test_Types, ByVal ProjectUID As String) As pcToolsCore.IHaveFDR
     Sub DeleteEvaluation(ByVal WhichType As Evaluation_Test_Types, ByVal Evaluation As pcToolsCore.IHaveFDR)

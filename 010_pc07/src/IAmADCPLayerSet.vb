@@ -9,7 +9,7 @@ Imports pcToolsCore
 ''' Layer model built from DCP tests. Its layers are reached in depth order through OrderedLayers.
 ''' </summary>
 Public Interface IAmADCPLayerSet
-    Inherits IHaveIdentity, IHaveAnOwner, ISaveChanges, IHaveCommentAndExtendedData, IHaveAName, CymeFenLayerSet, Global.SMS04AddIn.ORMapping.IHaveLayersThatCanReadWriteXML
+    Inherits IHaveIdentity, IHaveAnOwner, ISaveChanges, IHaveCommentAndExtendedData, IHaveAName, ILayerSet, Global.SMS04AddIn.ORMapping.IHaveLayersThatCanReadWriteXML
     Sub Delete()
 
     ''' <summary>

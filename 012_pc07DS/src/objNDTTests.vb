@@ -364,7 +364,7 @@ Public Class NDTTests
         Const group As String = "NDT File Assignment"
         Dim obj As IAmAnNDTFWDTest = Me.MemberWithMatchingEvaluationTypeAndFDRUID(entityRow, Evaluation_Test_Types.NDTFWDTest)
         If obj IsNot Nothing Then
-            Dim fdr As CymeFenFeatureDataRecord = CType(obj, IHaveAnFDR).FDR
+            Dim fdr As IFeatureDataRecord = CType(obj, IHaveAnFDR).FDR
             If fdr Is Nothing Then
                 resultsCollection.AddResult(group, "Missing section", "Not imported because an NDT file assignment for this section already exists in this database")
             Else

@@ -3,7 +3,7 @@
 ''' Cancel.
 ''' </summary>
 Friend Class AddEvaluationToProjectController
-    Inherits pcFormControllerBase(Of SMS04AddIn.ORMapping.CymeFenDataContext)
+    Inherits pcFormControllerBase(Of SMS04AddIn.ORMapping.IDataContext)
 
 
     ReadOnly Property surfaceTypes As New SMS04.ApplicationAddIns.ListItemMembers

@@ -26,19 +26,19 @@ Public Class AddEvaluationToProject
         ' them.
         Return ui.controller.Rows
     End Function
-    Public Shared Function AddAdHocLocationToProject(ProjectToModify As IAmDaldaraProject, DataContext As pc07.DS.IAmDaldaraDataContext, AllowUnsurfaced As Boolean) As List(Of CymeFenFeatureDataRecord)
+    Public Shared Function AddAdHocLocationToProject(ProjectToModify As IAmDaldaraProject, DataContext As pc07.DS.IAmDaldaraDataContext, AllowUnsurfaced As Boolean) As List(Of IFeatureDataRecord)
         ' The project's existing location names go to the dialog along with the data context.
-        Dim rowData = GetResults(DataContext, AllowUnsurfaced, ProjectToModify.FDRs.Select(Function(fdrSelect As CymeFenFeatureDataRecord) fdrSelect.LocationName))
+        Dim rowData = GetResults(DataContext, AllowUnsurfaced, ProjectToModify.FDRs.Select(Function(fdrSelect As IFeatureDataRecord) fdrSelect.LocationName))
         ' Records are created as failure evaluations with APE and LEEP off, and no evaluation is
         ' added for them.
         Return buildFDRsFromRowData(ProjectToModify, rowData, Evaluation_Test_Types.NONE, False, False, False)
     End Function
     Private Shared Function buildFDRsFromRowData(ProjectToModify As IAmDaldaraProject, rowData As IEnumerable(Of AddEvaluationToProjectGridRowData),
                                                  whichType As Evaluation_Test_Types, selectAPE As Boolean, selectLEEP As Boolean,
-                                                 addEvaluationForNewFDR As Boolean) As List(Of CymeFenFeatureDataRecord)
-        Dim retVal As New List(Of CymeFenFeatureDataRecord)
+                                                 addEvaluationForNewFDR As Boolean) As List(Of IFeatureDataRecord)
+        Dim retVal As New List(Of IFeatureDataRecord)
         For Each adhocFDR As AddEvaluationToProjectGridRowData In rowData
-            Dim newFDR As CymeFenFeatureDataRecord = ProjectToModify.FeatureDataRecords.AddNewAdHocFeatureDataRecord(whichType,
+            Dim newFDR As IFeatureDataRecord = ProjectToModify.FeatureDataRecords.AddNewAdHocFeatureDataRecord(whichType,
                                                                                                                   adhocFDR.PID,
                                                                                                                   adhocFDR.UseCategory,
                                                                                                                   adhocFDR.PavementUse.UniqueID,
@@ -77,10 +77,10 @@ Public Class AddEvaluationToProject
         Return retVal
     End Function
     Public Shared Function AddEvaluationForNewAdHocSection(ProjectToModify As IAmDaldaraProject, DataContext As pc07.DS.IAmDaldaraDataContext, WhichType As Evaluation_Test_Types,
-                                                           AllowUnsurfaced As Boolean, Optional apeSelected As Boolean = False, Optional leepSelected As Boolean = False) As List(Of CymeFenFeatureDataRecord)
+                                                           AllowUnsurfaced As Boolean, Optional apeSelected As Boolean = False, Optional leepSelected As Boolean = False) As List(Of IFeatureDataRecord)
 
         Dim selections = GetResults(DataContext, AllowUnsurfaced,
-                                    (From fdr As CymeFenFeatureDataRecord In ProjectToModify.FDRs Select fdr.LocationName))
+                                    (From fdr As IFeatureDataRecord In ProjectToModify.FDRs Select fdr.LocationName))
         ' A Nothing result from the dialog ends here with Nothing, and no records are added to the
         ' project.
         If selections Is Nothing Then Return Nothing

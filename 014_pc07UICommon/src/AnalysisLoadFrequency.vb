@@ -25,7 +25,7 @@ Public Class AnalysisLoadFrequency
         ' An empty stored value leaves the combo's selection as the reload left it.
         If DirectCast(controller.FDR, IHaveAnalysisLoadFrequency).AnalysisLoadFrequency <> "" Then ctl.SelectedValue = DirectCast(controller.FDR, IHaveAnalysisLoadFrequency).AnalysisLoadFrequency
 
-        If controller.FDR.SYS_FDRSurfaceCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN Then
+        If controller.FDR.SYS_FDRSurfaceCategory <> IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN Then
             ctl.Enabled = True
         Else
             ctl.Enabled = False

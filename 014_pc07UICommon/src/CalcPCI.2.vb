@@ -4,7 +4,7 @@ Imports SMS04.ApplicationAddIns
 Imports SMS04AddIn.ORMapping
 Imports SMS04AddIn.UI
 
-Public Class CalcPCIController : Inherits pcFormControllerBase(Of SMS04AddIn.ORMapping.CymeFenDataContext)
+Public Class CalcPCIController : Inherits pcFormControllerBase(Of SMS04AddIn.ORMapping.IDataContext)
 
     ''' <summary>
     ''' Controller for the on-the-fly PCI form. It holds the current evaluation, frame and frame
@@ -25,11 +25,11 @@ Public Class CalcPCIController : Inherits pcFormControllerBase(Of SMS04AddIn.ORM
             Return EvaluationExists AndAlso PCIEvaluation.Distresses.Items.Count > 0
         End Get
     End Property
-    Friend Property PCIEvaluation As CymeFenCalcPCI_Evaluation
+    Friend Property PCIEvaluation As ICalcPCI_Evaluation
         Get
             Return _PCIEvaluation
         End Get
-        Set(value As CymeFenCalcPCI_Evaluation)
+        Set(value As ICalcPCI_Evaluation)
             _PCIEvaluation = value
             LimitToThisFrameUID = "" 'a frame filter of the evaluation shown before names none of this one's frames
             If IsNothing(value) Then
@@ -52,7 +52,7 @@ Public Class CalcPCIController : Inherits pcFormControllerBase(Of SMS04AddIn.ORM
             _PCIFrame = value
         End Set
     End Property
-    Private _PCIEvaluation As CymeFenCalcPCI_Evaluation
+    Private _PCIEvaluation As ICalcPCI_Evaluation
     Private _PCIFrame As PCIFrame
 
     ''' <summary>
@@ -195,7 +195,7 @@ Public Class Inspections : Inherits SMS04AddIn.UI.C1FlexGridForListItems(Of Calc
     ''' </summary>
     Private Sub ReloadContingencyPCIs()
         Dim L As List(Of CalcPCIEvaluation) = New List(Of CalcPCIEvaluation)
-        For Each _E As CymeFenCalcPCI_Evaluation In controller.Project.CalcPCI.Evaluations
+        For Each _E As ICalcPCI_Evaluation In controller.Project.CalcPCI.Evaluations
             Dim E As CalcPCIEvaluation = _E
             L.Add(E)
         Next
@@ -240,7 +240,7 @@ Public Class Inspections : Inherits SMS04AddIn.UI.C1FlexGridForListItems(Of Calc
             'thus preventing any other part of the UI code from performing a save!
             controller.Project.SaveChanges()
             'add this new eval to the project fdr list
-            Dim FDR As pcToolsCore.CymeFenFeatureDataRecord = controller.Project.FeatureDataRecords.AddNewItem()
+            Dim FDR As pcToolsCore.IFeatureDataRecord = controller.Project.FeatureDataRecords.AddNewItem()
             ' Evaluations created here are ad hoc feature data records.
             FDR.AdHoc = True
             'then show user the feature properties dialog so they can edit the details

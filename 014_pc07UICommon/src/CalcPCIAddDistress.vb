@@ -7,7 +7,7 @@ Public Class CalcPCIAddDistress
     Dim IsAirfield As Boolean
     Dim IsRigid As Boolean = False
     Dim IsFlexible As Boolean = False
-    Dim Evaluation As CymeFenCalcPCI_Evaluation
+    Dim Evaluation As ICalcPCI_Evaluation
     Dim F As PCIFrame
     Dim Distress As PCIDistress = Nothing
     ''' <summary>

@@ -33,7 +33,7 @@ Public Class CalcPCINewFrame
     ''' <summary>
     ''' The new frame, or Nothing on Cancel.
     ''' </summary>
-    Public Shared Function GetNewFrame(Evaluation As CymeFenCalcPCI_Evaluation, NumberTabIndex As Integer, OKTabIndex As Integer, CancelTabIndex As Integer) As PCIFrame
+    Public Shared Function GetNewFrame(Evaluation As ICalcPCI_Evaluation, NumberTabIndex As Integer, OKTabIndex As Integer, CancelTabIndex As Integer) As PCIFrame
         Using F As New CalcPCINewFrame((Evaluation.Frames.Items.Count + 1).ToString, NumberTabIndex, OKTabIndex, CancelTabIndex)
             If F.ShowDialog() <> DialogResult.OK Then Return Nothing
             Dim Frame As PCIFrame = Evaluation.Frames.AddNewItem

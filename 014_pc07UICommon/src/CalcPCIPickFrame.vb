@@ -31,7 +31,7 @@ Public Class CalcPCIPickFrame
         If lstFrames.SelectedItem IsNot Nothing Then DialogResult = DialogResult.OK
     End Sub
 
-    Public Shared Function PickFrameUID(Evaluation As CymeFenCalcPCI_Evaluation) As String
+    Public Shared Function PickFrameUID(Evaluation As ICalcPCI_Evaluation) As String
         Using F As New CalcPCIPickFrame(Evaluation.Frames.Items)
             If F.ShowDialog() <> DialogResult.OK OrElse F.lstFrames.SelectedItem Is Nothing Then Return ""
             Return DirectCast(F.lstFrames.SelectedItem, PCIFrame).UniqueID

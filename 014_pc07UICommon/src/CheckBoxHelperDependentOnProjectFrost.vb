@@ -1,7 +1,7 @@
 ''' <summary>
 ''' A check box that is visible only when the controller's project reports evidence of frost.
 ''' </summary>
-Public MustInherit Class CheckBoxHelperDependentOnProjectFrost(Of DataContextType As SMS04AddIn.ORMapping.CymeFenDataContext, ControllerType As pcFormControllerBase(Of DataContextType), FormType As System.Windows.Forms.Form)
+Public MustInherit Class CheckBoxHelperDependentOnProjectFrost(Of DataContextType As SMS04AddIn.ORMapping.IDataContext, ControllerType As pcFormControllerBase(Of DataContextType), FormType As System.Windows.Forms.Form)
     Inherits SMS04AddIn.UI.CheckBox(Of ControllerType, FormType)
 
     Public Sub New(ByVal Controller As ControllerType, ByVal ctl As System.Windows.Forms.CheckBox, ByVal TooltipText As String, ByVal UserVisibleErrorString As String, ByVal StartsEnabled As Boolean, ByVal parent As SMS04AddIn.UI.BindingBase)

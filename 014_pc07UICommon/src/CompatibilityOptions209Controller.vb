@@ -8,7 +8,7 @@ Imports SMS04AddIn.ORMapping
 ''' This controller adds form helpers to open the Compatibility dialog for a 2.0.9 project
 ''' </summary>
 Public Class CompatibilityOptions209Controller
-    Inherits pcFormControllerBase(Of CymeFenDataContext) ' DataContext could also be an CymeFenDatabase
+    Inherits pcFormControllerBase(Of IDataContext) ' DataContext could also be an IDatabase
 
     ''' <summary>
     ''' Options for the controller, the mode refers to the analysis tool.
@@ -43,7 +43,7 @@ Public Class CompatibilityOptions209Controller
     ''' <param name="mode">appropriate for what analysis tool we are in</param>
     ''' <param name="layerModel">from the project to get initial options and store the return options</param>
     ''' <returns>an enumerated value telling what options were changed by the user</returns>
-    Public Function ShowForm(mode As CompatibilityOptionModes, layerModel As CymeFenLayerSet) As CompatibilityOptionChangeResults
+    Public Function ShowForm(mode As CompatibilityOptionModes, layerModel As ILayerSet) As CompatibilityOptionChangeResults
         Dim dialogForm As frmCompatibilityOptions209 = New frmCompatibilityOptions209
 
         'Handle all the form logic through a helper so that we can define the form functionality in a testable way

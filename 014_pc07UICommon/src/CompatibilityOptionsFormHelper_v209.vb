@@ -25,7 +25,7 @@ Public Class CompatibilityOptions209FormHelper
     ''' child reads the LE selection in its own constructor. The LE helper must therefore exist
     ''' before the vehicle rules run.
     ''' </summary>
-    Public Sub New(controller As CompatibilityOptions209Controller, form As frmCompatibilityOptions209, layerModel As CymeFenLayerSet)
+    Public Sub New(controller As CompatibilityOptions209Controller, form As frmCompatibilityOptions209, layerModel As ILayerSet)
         MyBase.New(controller, form, "", "", form.cmdCancel)
         controller.AddBinding(New LEOptionsHelper(controller, form, Me, layerModel))
         controller.AddBinding(New CBROptionsHelper(controller, form, Me, layerModel))
@@ -180,7 +180,7 @@ End Class
 Friend Class LEOptionsHelper
     Inherits OptionsHelperBase
 
-    Friend Sub New(controller As CompatibilityOptions209Controller, form As frmCompatibilityOptions209, parent As BindingBase, layerModel As CymeFenLayerSet)
+    Friend Sub New(controller As CompatibilityOptions209Controller, form As frmCompatibilityOptions209, parent As BindingBase, layerModel As ILayerSet)
         MyBase.New(controller, form.optLEYULEA, EMLECalculationOptions.UniqueIDs.YULEAMethod,
               form.optLEWES5, EMLECalculationOptions.UniqueIDs.BELBEVIO5Method, parent, layerModel.UID_LECalculationOption)
         ' The vehicle helper gets this LE helper as its parent. LE changes therefore reach it
@@ -193,7 +193,7 @@ End Class
 Friend Class CBROptionsHelper
     Inherits OptionsHelperBase
 
-    Public Sub New(controller As CompatibilityOptions209Controller, form As frmCompatibilityOptions209, parent As BindingBase, layerModel As CymeFenLayerSet)
+    Public Sub New(controller As CompatibilityOptions209Controller, form As frmCompatibilityOptions209, parent As BindingBase, layerModel As ILayerSet)
         MyBase.New(controller, form.optCBRAlpha, EMCBRCalculationOptions.UniqueIDs.AlphaCriteria,
             form.optCBRBeta, EMCBRCalculationOptions.UniqueIDs.HybridCriteria, parent, layerModel.UID_CBRCalculationOption)
 
@@ -206,7 +206,7 @@ Friend Class VehicleOptionsHelper
 
     Dim mForm As frmCompatibilityOptions209
     Dim mParent As LEOptionsHelper
-    Public Sub New(controller As CompatibilityOptions209Controller, form As frmCompatibilityOptions209, parent As LEOptionsHelper, layerModel As CymeFenLayerSet)
+    Public Sub New(controller As CompatibilityOptions209Controller, form As frmCompatibilityOptions209, parent As LEOptionsHelper, layerModel As ILayerSet)
         MyBase.New(controller, form.optTireContactPressure, EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactPressure,
               form.optTireContactArea, EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactArea, parent, layerModel.UID_VehicleCalculationOption)
         mForm = form

@@ -9,8 +9,8 @@ Imports SMS04
 ''' refresh saved at least one change.
 ''' </summary>
 Public Class EditFeatureDataRecordController
-    Inherits pcFormControllerBase(Of CymeFenDataContext)
-    Friend Property FDR As CymeFenFeatureDataRecord
+    Inherits pcFormControllerBase(Of IDataContext)
+    Friend Property FDR As IFeatureDataRecord
     Friend Property FDRCollection As ICollectFeatureDataRecords
     Friend Property PropertiesRefreshed As Boolean = False
 End Class
@@ -82,7 +82,7 @@ End Class
 
 MustInherit Class PropertiesCheckBoxDependentOnProjectFrost
     Inherits CheckBoxHelperDependentOnProjectFrost(Of _
-        CymeFenDataContext, _
+        IDataContext, _
             EditFeatureDataRecordController, Edit_Feature_Data_Record_Properties)
     Friend Sub New(ByVal C As EditFeatureDataRecordController, _
     ByVal ctl As CheckBox, _
@@ -165,9 +165,9 @@ Friend Class PavementUseCategory
         Dim radiobutton As RadioButton = Nothing
         ' Categories other than Airfield and Roadway_Parking leave both buttons as they were.
         Select Case MyBase.Controller.FDR.SYS_FDRUseCategory
-            Case CymeFenFeatureDataRecord.PavementUseCategories.Airfield
+            Case IFeatureDataRecord.PavementUseCategories.Airfield
                 radiobutton = Me.Form.optAirfield
-            Case CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
+            Case IFeatureDataRecord.PavementUseCategories.Roadway_Parking
                 radiobutton = Me.Form.optRoadway
         End Select
 
@@ -191,13 +191,13 @@ Friend Class PavementUseCategory
                          MyBase.Controller.FDR.BranchUseName)
         ' Stays without a value when neither button is checked, and then the click changes
         ' nothing.
-        Dim use As Global.System.Nullable(Of CymeFenFeatureDataRecord.PavementUseCategories)
+        Dim use As Global.System.Nullable(Of IFeatureDataRecord.PavementUseCategories)
         Dim defaultselection As String = Nothing
         If Me.Form.optAirfield.Checked Then
-            use = CymeFenFeatureDataRecord.PavementUseCategories.Airfield
+            use = IFeatureDataRecord.PavementUseCategories.Airfield
             defaultselection = "RUNWAY"
         ElseIf Me.Form.optRoadway.Checked Then
-            use = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
+            use = IFeatureDataRecord.PavementUseCategories.Roadway_Parking
             defaultselection = "ROADWAY"
         End If
         If use.HasValue Then
@@ -280,19 +280,19 @@ Public Class PavementsurfaceCategory
         ' without checking any button. Every listed category notifies dependents, but any other
         ' value does nothing.
         Select Case MyBase.controller.FDR.SYS_FDRSurfaceCategory
-            Case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
+            Case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                 Me.Form.optFlexibleSurface.Checked = True
                 Me.Form.grpInspection.Visible = True
                 Me.NotifyInterestedParties()
-            Case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
+            Case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                 Me.Form.optRigidSurface.Checked = True
                 Me.Form.grpInspection.Visible = True
                 Me.NotifyInterestedParties()
-            Case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
+            Case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
                 Me.Form.optUnsurfaced.Checked = True
                 Me.Form.grpInspection.Visible = False
                 Me.NotifyInterestedParties()
-            Case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN
+            Case IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN
                 Me.Form.grpInspection.Visible = False
                 Me.NotifyInterestedParties()
         End Select
@@ -300,11 +300,11 @@ Public Class PavementsurfaceCategory
 
     Protected Overrides Sub OnRadioButtonClick(ByVal sender As Object, ByVal e As System.EventArgs)
         If Me.Form.optFlexibleSurface.Checked Then
-            MyBase.controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
+            MyBase.controller.FDR.SYS_FDRSurfaceCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
         ElseIf Me.Form.optRigidSurface.Checked Then
-            MyBase.controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
+            MyBase.controller.FDR.SYS_FDRSurfaceCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
         ElseIf Me.Form.optUnsurfaced.Checked Then
-            MyBase.controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
+            MyBase.controller.FDR.SYS_FDRSurfaceCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
         End If
         ' Re-runs the display logic directly so inspection visibility and dependent bindings
         ' follow the new category.
@@ -405,7 +405,7 @@ Class RefreshPropertiesButtonHelper
         End If
 
         ' Frost evidence is hidden for unsurfaced sections and shown for every other category.
-        If MyBase.controller.FDR.SYS_FDRSurfaceCategory <> pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced Then
+        If MyBase.controller.FDR.SYS_FDRSurfaceCategory <> pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced Then
             Me.Form.chkEvidenceOfFrost.Visible = True
         Else
             Me.Form.chkEvidenceOfFrost.Visible = False
@@ -594,22 +594,22 @@ Friend Class AnalysisStructureType
         MyBase.OnNotificationOfChange(ItemChanged)
         ' Categories other than the three listed leave no button checked.
         Select Case Controller.FDR.SYS_FDRStructureCategory
-            Case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
+            Case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                 Me.Form.optFlexibleStructure.Checked = True
-            Case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
+            Case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                 Me.Form.optRigidStructure.Checked = True
-            Case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
+            Case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
                 Me.Form.optUnsurfacedStructure.Checked = True
         End Select
     End Sub
     Protected Overrides Sub OnRadioButtonClick(sender As Object, e As EventArgs)
 
         If Me.Form.optFlexibleStructure.Checked Then
-            Me.controller.FDR.SYS_FDRStructureCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
+            Me.controller.FDR.SYS_FDRStructureCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
         ElseIf Me.Form.optRigidStructure.Checked Then
-            Me.controller.FDR.SYS_FDRStructureCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
+            Me.controller.FDR.SYS_FDRStructureCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
         Else
-            Me.controller.FDR.SYS_FDRStructureCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
+            Me.controller.FDR.SYS_FDRStructureCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
         End If
 
         Me.NotifyInterestedParties()
@@ -633,7 +633,7 @@ Public Class TrafficAreas
         'preset the options.
         MyBase.OnNotificationOfChange(ItemChanged)
 
-        Dim traffictypes As IEnumerable(Of pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType) _
+        Dim traffictypes As IEnumerable(Of pcToolsCore.StaticLibraryTypes.ITrafficAreaType) _
             = DirectCast(MyBase.controller.FDR, pcToolsCore.IHaveTrafficArea).AllowedTrafficArea
         ' Items are replaced on every notification, not merged.
         MyBase.ctl.Items.Clear()
@@ -654,7 +654,7 @@ Public Class TrafficAreas
     End Sub
     Protected Overrides Sub OnSelectedIndexChanged()
         DirectCast(MyBase.controller.FDR, pcToolsCore.IHaveTrafficArea).UID_TrafficArea _
-            = DirectCast(Me.SelectedItem, pcToolsCore.StaticLibraryTypes.CymeFenTrafficAreaType).UniqueID
+            = DirectCast(Me.SelectedItem, pcToolsCore.StaticLibraryTypes.ITrafficAreaType).UniqueID
     End Sub
 End Class
 #End Region

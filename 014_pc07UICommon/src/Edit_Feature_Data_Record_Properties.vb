@@ -13,7 +13,7 @@ Public Class Edit_Feature_Data_Record_Properties
     ''' <param name="parentController">The controller that fired the call for this form.</param>
     ''' <returns>True if the form returns DialogResult.OK, false otherwise.</returns>
     <Obsolete("Do not use this any more; replaced by NewFDREditor.EditFDR in obvoVan")>
-    Public Shared Function EditFDR(ByVal FDR As CymeFenFeatureDataRecord, ByVal project As IAmDaldaraProject, ByVal parentController As SMS04AddIn.UI.FormControllerBase) As Boolean
+    Public Shared Function EditFDR(ByVal FDR As IFeatureDataRecord, ByVal project As IAmDaldaraProject, ByVal parentController As SMS04AddIn.UI.FormControllerBase) As Boolean
 
         Dim EditFDRForm As New Edit_Feature_Data_Record_Properties()
 
@@ -40,11 +40,11 @@ Public Class Edit_Feature_Data_Record_Properties
             If FDR.SYS_FDRSurfaceCategory <> oldSurfaceCategory Then
                 Dim surfaceCategoryUID = ""
                 Select Case FDR.SYS_FDRSurfaceCategory
-                    Case Is = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
+                    Case Is = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                         surfaceCategoryUID = StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
-                    Case Is = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
+                    Case Is = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                         surfaceCategoryUID = StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
-                    Case Is = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
+                    Case Is = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
                         surfaceCategoryUID = StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory
                 End Select
                 ' The UID stays empty when the category is none of the three cases, and the

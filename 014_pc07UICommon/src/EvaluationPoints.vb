@@ -58,7 +58,7 @@ Friend Class EvaluationPoints
     End Sub
 
     Private Sub UpdateHeaderUnits()
-        Dim lengthUnits = CType(controller.DataContext, CymeFenDataContext).UnitsText.Thickness
+        Dim lengthUnits = CType(controller.DataContext, IDataContext).UnitsText.Thickness
         ctl.Columns(X).HeaderText = String.Format("X ({0})", lengthUnits)
         ctl.Columns(Y).HeaderText = String.Format("Y ({0})", lengthUnits)
     End Sub

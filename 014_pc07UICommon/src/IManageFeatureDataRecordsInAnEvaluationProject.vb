@@ -1,6 +1,6 @@
 Public Interface IManageFeatureDataRecordsInAnEvaluationProject
     ReadOnly Property DC() As pc07.DS.IAmDaldaraDataContext
-    Sub RemoveSectionFromEvaluation(fdr As pcToolsCore.CymeFenFeatureDataRecord)
+    Sub RemoveSectionFromEvaluation(fdr As pcToolsCore.IFeatureDataRecord)
     ''' <summary>
     ''' Default property, so callers can write manager(EvaluationProjectUID) to get that project's
     ''' traffic patterns.

@@ -25,7 +25,7 @@ Public Class LayerModelSelector
     Public Shared Function GetLayerset(ByVal Project As IAmDaldaraProject, _
                                        ByVal Evaluation As IAmAnEvaluation, _
                                        ByVal SelectionType As LayersetSelectionType, _
-                                       ByVal DataContext As DS.IAmDaldaraDataContext) As CymeFenLayerSet
+                                       ByVal DataContext As DS.IAmDaldaraDataContext) As ILayerSet
         ' SelectedLayerset needs the data context to resolve the UIDs of the chosen row back to a
         ' layer set object.
         Dim selector As New LayerModelSelector() With {.mDataContext = DataContext}
@@ -121,7 +121,7 @@ Public Class LayerModelSelector
         Return ""
     End Function
 
-    Private ReadOnly Property SelectedLayerset() As CymeFenLayerSet
+    Private ReadOnly Property SelectedLayerset() As ILayerSet
         Get
             ' Row 0 is the grid's header row, so a value of 0 or less means no data row is
             ' selected. Cancelling also yields Nothing.
@@ -174,8 +174,8 @@ Public Class LayerModelSelector
              Evaluation.FDR.UID_LocationUniqueID, _
              (Evaluation.EvaluationType = "APE"), _
              EvaluationTypes, _
-             CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN, _
-             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
+             IFeatureDataRecord.PavementUseCategories.UNKNOWN, _
+             IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
              Nothing)
         grdItems.AutoGenerateColumns = True
         ' Leaving the grid unbound on an empty result is what makes GetLayerset show the
@@ -198,8 +198,8 @@ Public Class LayerModelSelector
              Evaluation.FDR.UID_LocationUniqueID, _
              (Evaluation.EvaluationType = "APE"), _
              New List(Of String)(New String() {Evaluation.EvaluationType}), _
-             CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN, _
-             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
+             IFeatureDataRecord.PavementUseCategories.UNKNOWN, _
+             IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
              Nothing)
         grdItems.AutoGenerateColumns = True
         If ds.Tables(0).Rows.Count = 0 Then
@@ -222,8 +222,8 @@ Public Class LayerModelSelector
              Evaluation.FDR.UID_LocationUniqueID, _
              (Evaluation.EvaluationType = "APE"), _
              New List(Of String)(New String() {"DCPLayerSet"}), _
-             CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN, _
-             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
+             IFeatureDataRecord.PavementUseCategories.UNKNOWN, _
+             IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
              Nothing)
         grdItems.AutoGenerateColumns = True
         If ds.Tables(0).Rows.Count = 0 Then
@@ -283,7 +283,7 @@ Public Class LayerModelSelector
              True, _
              New List(Of String)(New String() {"Design"}), _
              Evaluation.FDR.SYS_FDRUseCategory, _
-             CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
+             IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
              Nothing)
         grdItems.AutoGenerateColumns = True
         If ds.Tables(0).Rows.Count = 0 Then

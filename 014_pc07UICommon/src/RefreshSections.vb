@@ -2,7 +2,7 @@ Imports SMS04
 Imports SMS04AddIn.UI
 Imports pcToolsCore
 Public Class RefreshSectionsGridHelper
-  Inherits C1FlexGridForListItems(Of RefreshSectionsController, RefreshSections, CymeFenFeatureDataRecord)
+  Inherits C1FlexGridForListItems(Of RefreshSectionsController, RefreshSections, IFeatureDataRecord)
 
   Private ReadOnly _propertyTable As DataTable
   Private ReadOnly _englishUnitsSelected As Boolean

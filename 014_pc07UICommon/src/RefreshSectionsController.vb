@@ -2,7 +2,7 @@ Imports SMS04AddIn.UI
 Imports SMS04AddIn
 
 Public Class RefreshSectionsController
-    Inherits pcFormControllerBase(Of SMS04AddIn.ORMapping.CymeFenDataContext)
+    Inherits pcFormControllerBase(Of SMS04AddIn.ORMapping.IDataContext)
 
     Public Function ShowSectionRefresh(ByVal Differences As DataSet) As Dictionary(Of String, Dictionary(Of String, String))
         Dim form As New RefreshSections()

@@ -39,7 +39,7 @@ Public Class Section_SelectForLayerset
                                              ShowNameField As Boolean,
                                              IncludeAPE As Boolean,
                                              IncludeLEEP As Boolean,
-                                             parentForm As Form) As IEnumerable(Of CymeFenFeatureDataRecord)
+                                             parentForm As Form) As IEnumerable(Of IFeatureDataRecord)
 
         ' An empty AvoidthisItem is passed, so no item is excluded by that parameter here.
         Dim Uids As IEnumerable(Of DataRow) = Section_SelectForLayerset.GetFDRUIDs(LayersetName,
@@ -52,7 +52,7 @@ Public Class Section_SelectForLayerset
                                                                                    AllowUnsurfaced,
                                                                                    IncludeAPE,
                                                                                    IncludeLEEP)
-        Dim pList As List(Of CymeFenFeatureDataRecord) = New List(Of CymeFenFeatureDataRecord)
+        Dim pList As List(Of IFeatureDataRecord) = New List(Of IFeatureDataRecord)
         Dim j As Integer = 0
         Dim k As Integer = Uids.Count
         Using bgw As New ProgressForAsync(parentForm, False)
@@ -135,9 +135,9 @@ Public Class Section_SelectForLayerset
     End Sub
 
     Private Sub cmdNewAdHoc_Click(sender As Object, e As EventArgs) Handles cmdNewAdHoc.Click
-        Dim faIds As List(Of CymeFenFeatureDataRecord) = AddEvaluationToProject.AddAdHocLocationToProject(mProject, mDataContext, mAllowUnsurfaced)
+        Dim faIds As List(Of IFeatureDataRecord) = AddEvaluationToProject.AddAdHocLocationToProject(mProject, mDataContext, mAllowUnsurfaced)
         Dim uids As New HashSet(Of String)
-        For Each f As CymeFenFeatureDataRecord In faIds
+        For Each f As IFeatureDataRecord In faIds
             ' Saved before LoadFDRs so the reloaded selection data includes the new records.
             f.SaveChanges()
             uids.Add(f.UniqueID)

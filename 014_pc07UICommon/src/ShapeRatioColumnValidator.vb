@@ -5,7 +5,7 @@ Imports SMS04AddIn.UI
 ''' Validates the Shape ratio column used in PCaseGridView.
 ''' </summary>
 Class ShapeRatioColumnValidator
-	Inherits GridColumnValidatorBase(Of CymeFenGearTire, CymeFenVehicle)
+	Inherits GridColumnValidatorBase(Of IGearTire, IVehicle)
 
 	Friend Sub New()
 		MyBase.New("AspectRatio", "Aspect ratio", False)
@@ -15,7 +15,7 @@ Class ShapeRatioColumnValidator
 	''' <summary>
 	''' Determine validation for errors and return "" if everything is okay; otherwise,  return a specific error.
 	''' </summary>
-	Protected Overrides Function OnValidationError(Cell As DataGridViewCell, OwningItem As CymeFenVehicle, RowItem As CymeFenGearTire) As String
+	Protected Overrides Function OnValidationError(Cell As DataGridViewCell, OwningItem As IVehicle, RowItem As IGearTire) As String
 		Dim RetErrorString As String
 		Dim ShapeRatioNumber As Double
 

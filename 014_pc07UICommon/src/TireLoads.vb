@@ -24,7 +24,7 @@ Friend Class TireLoads
     Const UseInLed = "UseForLED"
     Const UseInBeta = "UseForBeta"
     Const IsNoseGearTire = "NoseGear"
-    Private ReadOnly ColumnValidators As IList(Of IValidateGridColumn(Of CymeFenGearTire, CymeFenVehicle))
+    Private ReadOnly ColumnValidators As IList(Of IValidateGridColumn(Of IGearTire, IVehicle))
 
     Private _IsMirroredHelper As MirrorTireEdits
 
@@ -88,17 +88,17 @@ Friend Class TireLoads
         ctl.SelectionMode = DataGridViewSelectionMode.FullRowSelect
         ctl.AutoGenerateColumns = False
 
-        ColumnValidators = New List(Of IValidateGridColumn(Of CymeFenGearTire, CymeFenVehicle))
-        ColumnValidators.Add(New PositiveDoubleValidator(Of CymeFenGearTire, CymeFenVehicle)(TireLoads.PercentLoad, "Percent load", False))
-        ColumnValidators.Add(New PositiveDoubleValidator(Of CymeFenGearTire, CymeFenVehicle)(TirePressure, "Tire pressure", False))
-        ColumnValidators.Add(New PositiveDoubleValidator(Of CymeFenGearTire, CymeFenVehicle)(ContactArea, "Contact area", False))
+        ColumnValidators = New List(Of IValidateGridColumn(Of IGearTire, IVehicle))
+        ColumnValidators.Add(New PositiveDoubleValidator(Of IGearTire, IVehicle)(TireLoads.PercentLoad, "Percent load", False))
+        ColumnValidators.Add(New PositiveDoubleValidator(Of IGearTire, IVehicle)(TirePressure, "Tire pressure", False))
+        ColumnValidators.Add(New PositiveDoubleValidator(Of IGearTire, IVehicle)(ContactArea, "Contact area", False))
         ColumnValidators.Add(New ShapeRatioColumnValidator())
 
 
     End Sub
 
     Private Function CellError(Cell As DataGridViewCell,
-                               Tire As CymeFenGearTire) As String
+                               Tire As IGearTire) As String
         Dim Result = ""
         Dim Vehicle = controller.SelectedVehicle
         ' Validators run in the order they were added, and the first non-empty message wins, so
@@ -114,9 +114,9 @@ Friend Class TireLoads
 
     Private Sub ValidateAllCells()
         For Each row As DataGridViewRow In ctl.Rows
-            If TypeOf row.DataBoundItem Is CymeFenGearTire Then
+            If TypeOf row.DataBoundItem Is IGearTire Then
                 For Each cell As DataGridViewCell In row.Cells
-                    cell.ErrorText = CellError(cell, CType(row.DataBoundItem, CymeFenGearTire))
+                    cell.ErrorText = CellError(cell, CType(row.DataBoundItem, IGearTire))
                 Next
             End If
         Next
@@ -126,16 +126,16 @@ Friend Class TireLoads
         ' Tires are shown by tire number. A fresh list replaces cell error texts, so every cell is
         ' revalidated straight after.
         If controller.SelectedVehicle Is Nothing Then ctl.DataSource = Nothing : Exit Sub
-        ctl.DataSource = New BindingListEx(Of CymeFenGearTire)(controller.SelectedVehicle.GearTireList.OrderBy(Function(t) t.TireNumber).ToList())
+        ctl.DataSource = New BindingListEx(Of IGearTire)(controller.SelectedVehicle.GearTireList.OrderBy(Function(t) t.TireNumber).ToList())
         ValidateAllCells()
     End Sub
 
     Private Sub UpdateHeaderUnits()
-        Dim lengthUnits = CType(controller.DataContext, CymeFenDataContext).UnitsText.Thickness
+        Dim lengthUnits = CType(controller.DataContext, IDataContext).UnitsText.Thickness
         ctl.Columns(X).HeaderText = String.Format("X ({0})", lengthUnits)
         ctl.Columns(Y).HeaderText = String.Format("Y ({0})", lengthUnits)
-        ctl.Columns(TirePressure).HeaderText = String.Format("Contact pressure ({0})", CType(controller.DataContext, CymeFenDataContext).UnitsText.Modulus)
-        ctl.Columns(ContactArea).HeaderText = String.Format("Calculated contact area ({0})", CType(controller.DataContext, CymeFenDataContext).UnitsText.Area)
+        ctl.Columns(TirePressure).HeaderText = String.Format("Contact pressure ({0})", CType(controller.DataContext, IDataContext).UnitsText.Modulus)
+        ctl.Columns(ContactArea).HeaderText = String.Format("Calculated contact area ({0})", CType(controller.DataContext, IDataContext).UnitsText.Area)
     End Sub
 
     Protected Overrides Sub OnNotificationOfChange(ItemChanged As SMS04AddIn.UI.BindingBase)
@@ -166,7 +166,7 @@ Friend Class TireLoads
     End Function
 
     Protected Overrides Sub OnDeleteClick()
-        CType(ctl.SelectedRows(0).DataBoundItem, CymeFenGearTire).DeleteTire()
+        CType(ctl.SelectedRows(0).DataBoundItem, IGearTire).DeleteTire()
         tiresChanged()
         RebindToData()
         NotifyInterestedParties()
@@ -175,8 +175,8 @@ Friend Class TireLoads
     Protected Overrides Sub OnCellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs)
         MyBase.OnCellValidating(sender, e)
         Dim item = ctl.Rows(e.RowIndex).Cells(e.ColumnIndex).OwningRow.DataBoundItem
-        If TypeOf item Is CymeFenGearTire Then
-            Dim tire = CType(item, CymeFenGearTire)
+        If TypeOf item Is IGearTire Then
+            Dim tire = CType(item, IGearTire)
             ' A tire at X = 0 would match itself as its own mirror, so centreline tires are never
             ' mirrored.
             If _IsMirroredHelper.BoolValue And Not (CType(tire.X, Measurement(Of SMS04.pcLengthUnits, Length)).MetricValue = 0) Then
@@ -233,8 +233,8 @@ Friend Class TireLoads
         If ctl IsNot Nothing AndAlso controller.SelectedVehicle IsNot Nothing Then
             Dim cell = ctl.Rows(e.RowIndex).Cells(e.ColumnIndex)
             Dim item = cell.OwningRow.DataBoundItem
-            If TypeOf item Is CymeFenGearTire Then
-                Dim tire = CType(item, CymeFenGearTire)
+            If TypeOf item Is IGearTire Then
+                Dim tire = CType(item, IGearTire)
                 cell.ErrorText = CellError(cell, tire)
             End If
             tiresChanged()
@@ -279,7 +279,7 @@ Friend Class TireLoads
         Dim addMirror As Boolean
         ' With 98 rows, adding a tire plus its mirror reaches the 100-tire limit given in
         ' CreateInfo. The third argument is false from 99 rows on.
-        If EditVehicles_AddTire.GetNewTire(controller.SelectedVehicle.IsAircraft, CType(controller.DataContext, CymeFenDataContext).UnitsText.Thickness, ctl.Rows.Count < 99, newX, newY, isNoseGear, addMirror) Then
+        If EditVehicles_AddTire.GetNewTire(controller.SelectedVehicle.IsAircraft, CType(controller.DataContext, IDataContext).UnitsText.Thickness, ctl.Rows.Count < 99, newX, newY, isNoseGear, addMirror) Then
             controller.SelectedVehicle.AddTire(newX, newY, isNoseGear)
             If addMirror Then
                 ' Placed at -X with the same Y, which is exactly how mirror tires are found during

@@ -5,7 +5,7 @@ Imports SMS04.DW.User
 Imports SMS04.ApplicationUI
 Imports SMS04AddIn.UI
 Imports SMS04AddIn.ORMapping
-Partial Public Class pcFormControllerBase(Of DataContextType As {CymeFenDataContext}, ProjectType As {IHaveProjectProperties}) : Inherits FormControllerBase
+Partial Public Class pcFormControllerBase(Of DataContextType As {IDataContext}, ProjectType As {IHaveProjectProperties}) : Inherits FormControllerBase
     Private WithEvents mDataContext As IAmDaldaraDataContext
     Private Const RespondToSelectionsPreference As String = "RespondToSelectionsPreference"
     Sub New()
@@ -38,7 +38,7 @@ Partial Public Class pcFormControllerBase(Of DataContextType As {CymeFenDataCont
     End Property
 
 
-    Protected Overrides Function GetAddInController() As SMS04AddIn.ORMapping.CymeFenDataContext
+    Protected Overrides Function GetAddInController() As SMS04AddIn.ORMapping.IDataContext
         Dim pcAddin As DS.pcAddIn = Nothing
         AddInSource.LoadAddIn(pcAddin, False)
         ' Assigning the WithEvents field is what hooks mDataContext_BeforeFeatureDataRecordDeleted
@@ -76,7 +76,7 @@ Partial Public Class pcFormControllerBase(Of DataContextType As {CymeFenDataCont
     End Function
     Private Function GetVehicles(ByVal UseAir As Boolean, ByVal UseGround As Boolean) As ListItemMembers
         Dim ret As New ListItemMembers
-        For Each crft As CymeFenVehicle In DataContext.Vehicles.Dictionary.Values
+        For Each crft As IVehicle In DataContext.Vehicles.Dictionary.Values
             ' Both flags true returns every vehicle, and both false returns an empty list.
             If (crft.IsAircraft And UseAir) Or (Not crft.IsAircraft And UseGround) Then
                 Dim desc As String = ""

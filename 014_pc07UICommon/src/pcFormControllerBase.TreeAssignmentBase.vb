@@ -2,7 +2,7 @@ Imports pcToolsCore
 Imports SMS04.ApplicationAddIns
 Imports SMS04AddIn.ORMapping
 
-Partial Public Class pcFormControllerBase(Of DataContextType As {CymeFenDataContext}, ProjectType As {IHaveProjectProperties})
+Partial Public Class pcFormControllerBase(Of DataContextType As {IDataContext}, ProjectType As {IHaveProjectProperties})
     Partial MustInherit Class TreeAssignmentBase(Of AssignItemType As {IHaveAnFDR, IHaveAName})
 
         ''' <summary>

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Fixes the project type to IAmDaldaraProject; both constructors only forward to the base.
 ''' </summary>
-Public Class pcFormControllerBase(Of DataContextType As SMS04AddIn.ORMapping.CymeFenDataContext)
+Public Class pcFormControllerBase(Of DataContextType As SMS04AddIn.ORMapping.IDataContext)
     Inherits pcFormControllerBase(Of DataContextType, IAmDaldaraProject)
 
     Public Sub New()

@@ -8,7 +8,7 @@ Imports SMS04AddIn.ORMapping
 
 Namespace pcToolsCore
     Public Interface IAmALEEP_Layer
-        Inherits IHaveIdentity, INotifyPropertyChanging, INotifyPropertyChanged, ISaveChanges, CymeFenLayer
+        Inherits IHaveIdentity, INotifyPropertyChanging, INotifyPropertyChanged, ISaveChanges, ILayer
 
         Property ModulusError() As Double
         Property Surface() As Boolean

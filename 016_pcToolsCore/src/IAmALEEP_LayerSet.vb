@@ -31,8 +31,8 @@ Namespace pcToolsCore
         ''' <summary>
         ''' Read-only; set it through SetLEEPControllingTraffic together with its results.
         ''' </summary>
-        ReadOnly Property LEEPControllingTraffic() As CymeFenTrafficPattern
-        Sub SetLEEPControllingTraffic(ByVal TP As CymeFenTrafficPattern, ByVal Results As OnTheFlyTrafficPatternResults)
+        ReadOnly Property LEEPControllingTraffic() As ITrafficPattern
+        Sub SetLEEPControllingTraffic(ByVal TP As ITrafficPattern, ByVal Results As OnTheFlyTrafficPatternResults)
         Property SYS_ControllingTrafficData() As String
 
         Property SYS_DrainageSummary() As String

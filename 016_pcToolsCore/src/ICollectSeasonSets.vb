@@ -2,10 +2,10 @@ Imports SMS04AddIn.ORMapping
 
 Namespace pcToolsCore
     Public Interface ICollectSeasonSets
-        Inherits ICollectItems(Of CymeFenSeasonSet)
+        Inherits ICollectItems(Of ISeasonSet)
 
         ''' <summary>
-        ''' Returns a HashSet, so each season UID appears once; CymeFenLayer.VerifySeasonalValues
+        ''' Returns a HashSet, so each season UID appears once; ILayer.VerifySeasonalValues
         ''' accepts this same type.
         ''' </summary>
         Function SeasonUIDs() As HashSet(Of String)
@@ -14,12 +14,12 @@ Namespace pcToolsCore
         ''' affectedLayersets lists the design layer sets that depend on this season set and may
         ''' need adjusting with it.
         ''' </summary>
-        Sub CreateOrAdjustSeasonsets(ByVal UID_SeasonSet As String, ByVal currentData As DataSet, ByVal affectedLayersets As IList(Of CymeFenDesignLayerset))
+        Sub CreateOrAdjustSeasonsets(ByVal UID_SeasonSet As String, ByVal currentData As DataSet, ByVal affectedLayersets As IList(Of IDesignLayerset))
 
-        ' note : should be allowed to generalize all these to CymeFenSeasonSet
-        ReadOnly Property AllYear As CymeFenSeasonSet
-        Sub VerifySeasonalValues(Optional ByVal LayerSet As CymeFenDesignLayerset = Nothing)
-        Function newSeasonSetObject(name As String, deletable As Boolean, IsAllYear As Boolean, includeDefaultSeason As Boolean) As CymeFenSeasonSet
+        ' note : should be allowed to generalize all these to ISeasonSet
+        ReadOnly Property AllYear As ISeasonSet
+        Sub VerifySeasonalValues(Optional ByVal LayerSet As IDesignLayerset = Nothing)
+        Function newSeasonSetObject(name As String, deletable As Boolean, IsAllYear As Boolean, includeDefaultSeason As Boolean) As ISeasonSet
 
         ''' <summary>
         ''' Change the name of the season (UID_Season), and update dependent items.

@@ -38,7 +38,7 @@ Namespace pcToolsCore
         ''' Returns the UIDs as a List of String. ErrorLoggingKey is passed through as an Object key
         ''' for logging.
         ''' </summary>
-        Function AddStandardTraffic(CopyMode As CymeFenTrafficPattern.StandardCopyModes, StandardPatternuids As IList(Of String), ErrorLoggingKey As Object) As List(Of String)
+        Function AddStandardTraffic(CopyMode As ITrafficPattern.StandardCopyModes, StandardPatternuids As IList(Of String), ErrorLoggingKey As Object) As List(Of String)
 
         ''' <summary>
         ''' Imports one or many Traffic Patterns from one external database to the current-opened database through copy.
@@ -54,15 +54,15 @@ Namespace pcToolsCore
         ''' PatternsCollection is typed as ICollectItems; Patterns below is a plain IEnumerable for
         ''' iteration.
         ''' </summary>
-        ReadOnly Property PatternsCollection As ICollectItems(Of CymeFenTrafficPattern)
+        ReadOnly Property PatternsCollection As ICollectItems(Of ITrafficPattern)
 
-        Function PatternsByUseCategory(useCategory As CymeFenFeatureDataRecord.PavementUseCategories) As IList(Of ListItem)
+        Function PatternsByUseCategory(useCategory As IFeatureDataRecord.PavementUseCategories) As IList(Of ListItem)
 
-        ReadOnly Property Patterns As IEnumerable(Of CymeFenTrafficPattern)
+        ReadOnly Property Patterns As IEnumerable(Of ITrafficPattern)
 
         Function CopyNameForTrafficPattern(name As String) As String
 
-        Function newTrafficPattern(PatternName As String, ByVal UID_TPPavementUseCategory As String) As CymeFenTrafficPattern
+        Function newTrafficPattern(PatternName As String, ByVal UID_TPPavementUseCategory As String) As ITrafficPattern
 
         ''' <summary>
         ''' TrafficPatternUIDMapping is a dictionary relating pattern UIDs between the two

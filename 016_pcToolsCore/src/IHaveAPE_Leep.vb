@@ -19,13 +19,13 @@ Namespace pcToolsCore
 
         Function NDTFWDExists(ByVal featureDataRecordUID As String) As Boolean
 
-        Function DCPLayersets(ByVal featureDataRecordUID As String) As IEnumerable(Of CymeFenLayerSet)
+        Function DCPLayersets(ByVal featureDataRecordUID As String) As IEnumerable(Of ILayerSet)
 
         Function HasDCP(ByVal fdrUID As String) As Boolean
         ''' <summary>
         ''' Returns a List, so callers can count and index it directly.
         ''' </summary>
-        ReadOnly Property FiveDayMeanItems() As List(Of CymeFenDailyHighLowTemp)
+        ReadOnly Property FiveDayMeanItems() As List(Of IDailyHighLowTemp)
         Function GenerateFourteenGroupReportTable() As DataSet
 
     End Interface

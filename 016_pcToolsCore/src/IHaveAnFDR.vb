@@ -9,7 +9,7 @@ Namespace pcToolsCore
         ''' <summary>
         ''' Read-only; the record cannot be reassigned through this interface.
         ''' </summary>
-        ReadOnly Property FDR As CymeFenFeatureDataRecord
+        ReadOnly Property FDR As IFeatureDataRecord
 
     End Interface
 

@@ -21,7 +21,7 @@ Namespace pcToolsCore
         Inherits ICheckForUnassigned
 
         ' layer sets
-        Function NewLayerset(Optional ByVal newName As String = "") As CymeFenLayerSet
+        Function NewLayerset(Optional ByVal newName As String = "") As ILayerSet
 
         ''' <summary>
         ''' Checks the tool-specific Boolean on this evaluation; each tool decides which flag that
@@ -33,7 +33,7 @@ Namespace pcToolsCore
         ''' Read-only sequence; NewLayerset is the member offered here for adding one, and its name
         ''' defaults to an empty String.
         ''' </summary>
-        ReadOnly Property Layersets As IEnumerable(Of CymeFenLayerSet)
+        ReadOnly Property Layersets As IEnumerable(Of ILayerSet)
 
     End Interface
 

@@ -103,20 +103,20 @@ Namespace pcToolsCore
         Function CalculateMissionVehicleACN(ByVal UID_MissionVehicle As String, ByVal Load As Double, type As String) As Double
         Function JointDeflectionRatioFromLoadTransfer(ByVal InPercentLoadTransfer As Double) As Double
 
-        ' Add a new CymeFenLayer to the layer set.
-        Shadows Function AddNewItemLayersetSpecific(Optional ByVal layerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As CymeFenLayer
+        ' Add a new ILayer to the layer set.
+        Shadows Function AddNewItemLayersetSpecific(Optional ByVal layerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As ILayer
 
         ''' <summary>
         ''' Overloads RemoveItem so a layer object can be passed directly.
         ''' </summary>
-        Overloads Sub RemoveItem(Layer As CymeFenLayer)
+        Overloads Sub RemoveItem(Layer As ILayer)
 
         ''' <summary>
-        ''' Return the CymeFenLayer with this UID, or if no UID specified then the first CymeFenLayer in the collection.
+        ''' Return the ILayer with this UID, or if no UID specified then the first ILayer in the collection.
         ''' </summary>
         ''' <param name="UID_Layer">UID of the matching layer</param>
         ''' <value>Empty (Nothing) if no match for UID</value>
-        Default Overloads ReadOnly Property Layer(ByVal UID_Layer As String) As CymeFenLayer
+        Default Overloads ReadOnly Property Layer(ByVal UID_Layer As String) As ILayer
 
         ReadOnly Property NDTs() As IEnumerable(Of IAmALEEP_NDT)
 

@@ -25,10 +25,10 @@ Public Interface IHaveProjectProperties
     ''' CreateIfMissing defaults to True, so a call without it can create a record.
     ''' </summary>
     Function FeatureDataRecordUIDfromSectionUID(SectionUniqueID As String, Optional CreateIfMissing As Boolean = True) As String
-   Function FDR(UID As String) As CymeFenFeatureDataRecord
-   Function FDRForUnassigned() As CymeFenFeatureDataRecord
-   Function FDRNew() As CymeFenFeatureDataRecord
-   ReadOnly Property FDRs() As IEnumerable(Of CymeFenFeatureDataRecord)
+   Function FDR(UID As String) As IFeatureDataRecord
+   Function FDRForUnassigned() As IFeatureDataRecord
+   Function FDRNew() As IFeatureDataRecord
+   ReadOnly Property FDRs() As IEnumerable(Of IFeatureDataRecord)
    Property SYS_DrainageSummary() As String
    Property SYS_FrostDataSummary() As String
    Property DesignStormIndex() As Double
@@ -43,7 +43,7 @@ Public Interface IHaveProjectProperties
    Property SYS_RMSELimits() As String
    Property SYS_UseRMSE() As Boolean
    Property DefaultDate() As Date
-   Function DCPLayersets(ByVal featureDataRecordUID As String) As IEnumerable(Of CymeFenLayerSet)
+   Function DCPLayersets(ByVal featureDataRecordUID As String) As IEnumerable(Of ILayerSet)
    Property ProjectComments() As String
    Property ProjectLocation() As String
    Property ProjectDesigner() As String

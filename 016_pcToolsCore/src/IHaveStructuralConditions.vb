@@ -9,7 +9,7 @@ Namespace pcToolsCore
         Inherits IHaveAnInspectionDate
         Inherits IHaveRepresentative
 
-        ReadOnly Property FeatureDataRecord() As CymeFenFeatureDataRecord
+        ReadOnly Property FeatureDataRecord() As IFeatureDataRecord
         ''' <summary>
         ''' Values are boxed as Object, so readers must cast each one to its stored type.
         ''' </summary>

@@ -6,8 +6,8 @@ Namespace pcToolsCore
     ''' </summary>
     Public Interface IHaveTrafficArea
         Property UID_TrafficArea As String
-        Property TrafficArea As CymeFenTrafficAreaType
-        ReadOnly Property AllowedTrafficArea As IEnumerable(Of CymeFenTrafficAreaType)
+        Property TrafficArea As ITrafficAreaType
+        ReadOnly Property AllowedTrafficArea As IEnumerable(Of ITrafficAreaType)
     End Interface
 
 End Namespace

@@ -22,10 +22,10 @@ Namespace pcToolsCore
         Function EvaluationUID2EvaluationUID(ByVal UID_Location As String, ByVal WhichTypeOut As Evaluation_Test_Types) As String
 
         Function EvaluationsList(ByVal WhichOne As Evaluation_Test_Types, ByVal LocationUID As String) As ListItemMembers
-        Function EvaluationsStatus(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As CymeFenFeatureDataRecord) As String
+        Function EvaluationsStatus(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As IFeatureDataRecord) As String
 
 
-        Function EvaluationsCount(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As CymeFenFeatureDataRecord) As Integer
+        Function EvaluationsCount(ByVal WhichOne As Evaluation_Test_Types, ByVal FDR As IFeatureDataRecord) As Integer
         Function AddEvaluationOrTestForFDR(ByVal currentProjectUID As String, ByVal whichone As Evaluation_Test_Types, ByVal EvaluationFDR As String) As String
 
         ''' <summary>
@@ -34,7 +34,7 @@ Namespace pcToolsCore
         ''' </summary>
         Default ReadOnly Property Evaluation(ByVal whichone As Evaluation_Test_Types, ByVal EvalUID As String) As IHaveFDR
 
-        Sub DeleteEvaluation(ByVal FDR As CymeFenFeatureDataRecord,
+        Sub DeleteEvaluation(ByVal FDR As IFeatureDataRecord,
                 ByVal WhichType As Evaluation_Test_Types,
                 ByVal Evaluation As IHaveFDR)
 

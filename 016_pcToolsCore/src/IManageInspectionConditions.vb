@@ -68,25 +68,25 @@ Public Interface IManageInspectionConditions
    ''' </summary>
    Sub CalculateCbCrSCI(ByRef InPCI As Double, ByRef InPercentLoadDistress As Double, ByRef OutCb As Double, ByRef OutCr As Double, ByRef OutSCI As Double)
    Sub CalculateCbCr(ByRef InSCI As Double, ByRef OutCb As Double, ByRef OutCr As Double)
-   Function PostConditions(FDR As pcToolsCore.CymeFenFeatureDataRecord, ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String
+   Function PostConditions(FDR As pcToolsCore.IFeatureDataRecord, ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String
    ''' <summary>
    ''' Overload that takes an explicit inspection date; the other overload has none.
    ''' </summary>
-   Function PostConditions(InspectionDate As Date, FDR As pcToolsCore.CymeFenFeatureDataRecord, ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String
-   Function ConfirmOrCreateInspection(InspectionDate As Date, FDR As pcToolsCore.CymeFenFeatureDataRecord) As String
-   Function SectionInspectionExists(FDR As pcToolsCore.CymeFenFeatureDataRecord) As Boolean
+   Function PostConditions(InspectionDate As Date, FDR As pcToolsCore.IFeatureDataRecord, ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String
+   Function ConfirmOrCreateInspection(InspectionDate As Date, FDR As pcToolsCore.IFeatureDataRecord) As String
+   Function SectionInspectionExists(FDR As pcToolsCore.IFeatureDataRecord) As Boolean
    Function RequiredConditionMeasureExists(UID_Measure As String) As Boolean
    Sub CheckACNPCNSelected()
-   Function ConditionMeasureExistsForLocation(FDR As pcToolsCore.CymeFenFeatureDataRecord, UID_Measure As String) As Boolean
-   Sub DeleteConditionMeasureValue(FDR As pcToolsCore.CymeFenFeatureDataRecord, UID_Measure As String)
-   Sub DeleteConditionMeasureValues(FDR As pcToolsCore.CymeFenFeatureDataRecord, measureUIDs As System.Collections.Generic.IList(Of String))
+   Function ConditionMeasureExistsForLocation(FDR As pcToolsCore.IFeatureDataRecord, UID_Measure As String) As Boolean
+   Sub DeleteConditionMeasureValue(FDR As pcToolsCore.IFeatureDataRecord, UID_Measure As String)
+   Sub DeleteConditionMeasureValues(FDR As pcToolsCore.IFeatureDataRecord, measureUIDs As System.Collections.Generic.IList(Of String))
    ''' <summary>
    ''' Overloaded on the value type. A numeric argument binds to the Double form; pass text to reach
    ''' the String form.
    ''' </summary>
-   Sub AddOrUpdateConditionMeasure(FDR As pcToolsCore.CymeFenFeatureDataRecord, InspectionDate As Date, UID_Measure As String, MeasureValue As Double)
-   Sub AddOrUpdateConditionMeasure(FDR As pcToolsCore.CymeFenFeatureDataRecord, InspectionDate As Date, UID_Measure As String, MeasureValue As String)
-   Sub AddOrUpdateConditionsForLEEPandAPE(FDR As pcToolsCore.CymeFenFeatureDataRecord, InspectionDate As Date, conditionValues As System.Collections.Generic.Dictionary(Of String, Object))
+   Sub AddOrUpdateConditionMeasure(FDR As pcToolsCore.IFeatureDataRecord, InspectionDate As Date, UID_Measure As String, MeasureValue As Double)
+   Sub AddOrUpdateConditionMeasure(FDR As pcToolsCore.IFeatureDataRecord, InspectionDate As Date, UID_Measure As String, MeasureValue As String)
+   Sub AddOrUpdateConditionsForLEEPandAPE(FDR As pcToolsCore.IFeatureDataRecord, InspectionDate As Date, conditionValues As System.Collections.Generic.Dictionary(Of String, Object))
    Sub CreateRequiredPCASEMeasures()
 
 End Interface

@@ -6,7 +6,7 @@ Namespace pcToolsCore
         ''' <summary>
         ''' calcDepths is an array, so several depths are computed in one call.
         ''' </summary>
-        Function LESystemStressStrainResults(vehicle As CymeFenVehicle, grossWeight As Mass, calcDepths As Length(), calcMethod As LayeredElasticSystemImplementations) As DataTable
+        Function LESystemStressStrainResults(vehicle As IVehicle, grossWeight As Mass, calcDepths As Length(), calcMethod As LayeredElasticSystemImplementations) As DataTable
     End Interface
 
 End Namespace

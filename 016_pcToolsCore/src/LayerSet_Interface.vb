@@ -13,7 +13,7 @@ Namespace pcToolsCore
     ''' implementer has to supply the frost, traffic, modulus, representative and evaluation members
     ''' as well as the layer editing below.
     ''' </summary>
-    Public Interface CymeFenLayerSet
+    Public Interface ILayerSet
         Inherits IHaveIdentity, IHaveAnOwner, IHaveAName,
             ORMapping.ISaveChanges,
             ORMapping.IHaveCommentAndExtendedData,
@@ -34,9 +34,9 @@ Namespace pcToolsCore
 
         ReadOnly Property LocationNameBySectionID As String
 
-        Sub DeleteLayer(ByVal Layer As CymeFenLayer)
+        Sub DeleteLayer(ByVal Layer As ILayer)
         ''' <summary>
-        ''' This takes the same HashSet type that CymeFenSeasonSet.SeasonUIDs and
+        ''' This takes the same HashSet type that ISeasonSet.SeasonUIDs and
         ''' IAmAnEvaluation.SeasonUIDs expose, so either can be passed straight in.
         ''' </summary>
         Sub VerifySeasonalValues(ByVal SeasonUIDs As HashSet(Of String))
@@ -45,19 +45,19 @@ Namespace pcToolsCore
         ReadOnly Property DrainageCalculatedLayerThickness As Double
 
         Sub LimitUserActions()
-        Sub MoveLayerDown(ByVal whichOne As CymeFenLayer)
-        Sub MoveLayerUp(ByVal whichOne As CymeFenLayer)
+        Sub MoveLayerDown(ByVal whichOne As ILayer)
+        Sub MoveLayerUp(ByVal whichOne As ILayer)
         Sub NormalizeLayerPositions()
         ''' <summary>
         ''' Omitted arguments become empty strings or Nothing, and PavementUseCategory becomes
         ''' Airfield. A non-airfield caller that leaves it out gets airfield handling.
         ''' </summary>
-        Function AddNewLayer(ByVal UID_LayerType As String, ByVal UID_MaterialType As String, ByVal isDesign As Boolean, Optional ByVal UID_Season As String = "", Optional ByVal ServiceType As String = "", Optional ByVal TrafficPattern As CymeFenTrafficPattern = Nothing, Optional ByVal PavementUseCategory As CymeFenFeatureDataRecord.PavementUseCategories = CymeFenFeatureDataRecord.PavementUseCategories.Airfield, Optional ByVal CompactionString As String = "", Optional ByVal pavementtype As String = "") As CymeFenLayer
+        Function AddNewLayer(ByVal UID_LayerType As String, ByVal UID_MaterialType As String, ByVal isDesign As Boolean, Optional ByVal UID_Season As String = "", Optional ByVal ServiceType As String = "", Optional ByVal TrafficPattern As ITrafficPattern = Nothing, Optional ByVal PavementUseCategory As IFeatureDataRecord.PavementUseCategories = IFeatureDataRecord.PavementUseCategories.Airfield, Optional ByVal CompactionString As String = "", Optional ByVal pavementtype As String = "") As ILayer
         ''' <summary>
         ''' This returns a layer rather than updating in place, so callers should keep using the
         ''' returned object instead of ChangedLayer.
         ''' </summary>
-        Function ChangeLayer(ByVal ChangedLayer As CymeFenLayer, ByVal isDesign As Boolean, ByVal isLeep As Boolean) As CymeFenLayer
+        Function ChangeLayer(ByVal ChangedLayer As ILayer, ByVal isDesign As Boolean, ByVal isLeep As Boolean) As ILayer
         Sub CreateNewEvaluationLayers(ByVal SurfaceLayerTypeID As String, ByVal AllowUnsurfaced As Boolean, ByVal defaultFlexStrength As Double, SurfaceCategory As PavementStructureType.IDs)
         ReadOnly Property PavementStructureType As PavementStructureType.IDs
         ''' <summary>
@@ -65,11 +65,11 @@ Namespace pcToolsCore
         ''' depend on both together with the design and unsurfaced flags.
         ''' </summary>
         Function LayerTypesAllowed(ByVal ID As PavementStructureType.IDs, IsRigid As Boolean, ByVal IsDesign As Boolean, ByVal AllowUnsurfaced As Boolean) As IEnumerable(Of LayerType)
-        Function LayerTypeChangesAllowed(ByVal layerToChange As CymeFenLayer, ByVal ID As PavementStructureType.IDs, ByVal IsRigid As Boolean, ByVal IsDesign As Boolean) As IEnumerable(Of LayerType)
-        Sub ImportLayers(ByVal source As CymeFenLayerSet)
+        Function LayerTypeChangesAllowed(ByVal layerToChange As ILayer, ByVal ID As PavementStructureType.IDs, ByVal IsRigid As Boolean, ByVal IsDesign As Boolean) As IEnumerable(Of LayerType)
+        Sub ImportLayers(ByVal source As ILayerSet)
         ReadOnly Property LayersetName As String
         Sub Delete()
-        Function Copy() As CymeFenLayerSet
+        Function Copy() As ILayerSet
         Sub Layers_Clear()
         ReadOnly Property NDTsCollection As ORMapping.ICollectItems(Of IAmALEEP_NDT)
 
@@ -141,29 +141,29 @@ Namespace pcToolsCore
         Property SYS_Dirty As Boolean 'indicates if continuous result is processed
         ReadOnly Property uDeflectionText As String
 
-        ReadOnly Property OrderedLayers As IEnumerable(Of CymeFenLayer)
+        ReadOnly Property OrderedLayers As IEnumerable(Of ILayer)
         ReadOnly Property UID_ServiceCode As String
 
-        Function AbsoluteLayerPosition(ByVal whichLayer As CymeFenLayer) As Integer
-        Function LayerAbove(ByVal myLayer As CymeFenLayer) As CymeFenLayer
-        Function LayerBelow(ByVal myLayer As CymeFenLayer) As CymeFenLayer
+        Function AbsoluteLayerPosition(ByVal whichLayer As ILayer) As Integer
+        Function LayerAbove(ByVal myLayer As ILayer) As ILayer
+        Function LayerBelow(ByVal myLayer As ILayer) As ILayer
         Function ThereIsAFrostSusceptibleLayer() As Boolean
         ''' <summary>
         ''' Item1 is the Boolean answer and Item2 an accompanying Double. Read Item1 before relying
         ''' on Item2.
         ''' </summary>
-        Function LayerIsPartOfFullyBondedPCCStructure(ByVal whichLayer As CymeFenLayer) As Tuple(Of Boolean, Double)
+        Function LayerIsPartOfFullyBondedPCCStructure(ByVal whichLayer As ILayer) As Tuple(Of Boolean, Double)
 
         Sub SetLayerModulusFromTemperature(engNewModulus As Double)
         Sub UpdateSubgradeLayersIfNeeded()
     End Interface
 
-    Public Interface CymeFenSeasonSet
+    Public Interface ISeasonSet
         Inherits IHaveIdentity, ORMapping.ISaveChanges
         Sub Delete()
-        Sub DeleteSeason(Season As CymeFenSeason)
-        Function newSeason() As CymeFenSeason
-        Function newDefaultSeason() As CymeFenSeason
+        Sub DeleteSeason(Season As ISeason)
+        Function newSeason() As ISeason
+        Function newDefaultSeason() As ISeason
         Property SYS_IsAllYear() As Boolean
         Property UID_SEASNSETUniqueID() As String
         Property UID_SEASNSETProject() As String
@@ -171,8 +171,8 @@ Namespace pcToolsCore
         Property UID_VerifyId() As String
         Property Deleteable() As Boolean
 
-        ReadOnly Property SeasonItems As IEnumerable(Of CymeFenSeason)
-        ReadOnly Property SeasonsCollection As ORMapping.ICollectItems(Of CymeFenSeason)
+        ReadOnly Property SeasonItems As IEnumerable(Of ISeason)
+        ReadOnly Property SeasonsCollection As ORMapping.ICollectItems(Of ISeason)
 
         ''' <summary>
         ''' Being a HashSet, this drops duplicate UIDs and keeps no order.
@@ -183,10 +183,10 @@ Namespace pcToolsCore
         ''' ValueEquals is kept apart from Object.Equals, so reference equality and hashing in
         ''' collections are unaffected.
         ''' </summary>
-        Function ValueEquals(OtherSeasonSet As CymeFenSeasonSet) As Boolean
+        Function ValueEquals(OtherSeasonSet As ISeasonSet) As Boolean
     End Interface
 
-    Public Interface CymeFenSeason
+    Public Interface ISeason
         Inherits IHaveIdentity, ORMapping.ISaveChanges
         Property UID_SEASNUniqueID() As String
         Property UID_SEASNSETUniqueID() As String
@@ -195,9 +195,9 @@ Namespace pcToolsCore
         Property EndingPoint() As Double
         Property StartingDay() As Integer
         Property EndingDay() As Integer
-        ReadOnly Property SeasonalValueItems As IEnumerable(Of CymeFenSeasonalValue)
+        ReadOnly Property SeasonalValueItems As IEnumerable(Of ISeasonalValue)
 
-        Function ValueEquals(ByVal OtherSeason As CymeFenSeason) As Boolean
+        Function ValueEquals(ByVal OtherSeason As ISeason) As Boolean
 
     End Interface
 
@@ -208,7 +208,7 @@ Namespace pcToolsCore
     ''' A seasonal value links a season and a layer through its UID properties, and its identifiers
     ''' are the names declared here.
     ''' </summary>
-    Public Interface CymeFenSeasonalValue
+    Public Interface ISeasonalValue
         Inherits IHaveIdentity, ORMapping.ISaveChanges
         Property uModulus As Double
         Property UID_SEASNVUniqueID() As String
@@ -234,11 +234,11 @@ Namespace pcToolsCore
 
     End Interface
 
-    Public Interface CymeFenTrafficItem
+    Public Interface ITrafficItem
         Inherits IHaveIdentity,
             IHaveAnOwner,
             ORMapping.ISaveChanges
-        ReadOnly Property Vehicle As ORMapping.CymeFenVehicle
+        ReadOnly Property Vehicle As ORMapping.IVehicle
         Property UID_TRFCUniqueID() As String
         Property UID_TRFCPTRNUniqueID() As String
         Property UID_Vehicle() As String
@@ -264,7 +264,7 @@ Namespace pcToolsCore
 
     End Interface
 
-    Public Interface CymeFenTrafficPattern
+    Public Interface ITrafficPattern
         Inherits IHaveIdentity, IHaveAnOwner, ORMapping.ISaveChanges
         Enum StandardCopyModes
             OnlyTrafficIsReadonly
@@ -277,7 +277,7 @@ Namespace pcToolsCore
         ''' An empty string for the subgrade category or traffic area is the default when the
         ''' argument is omitted.
         ''' </summary>
-        Function CalculateControllingTrafficForDesignLayerSet(ByVal D As CymeFenDesign, ByVal L As CymeFenDesignLayerset, Optional ByVal UID_TPSubgradeCategory As String = "", Optional ByVal UID_TPTrafficArea As String = "") As OnTheFlyTrafficPatternResults
+        Function CalculateControllingTrafficForDesignLayerSet(ByVal D As IDesign, ByVal L As IDesignLayerset, Optional ByVal UID_TPSubgradeCategory As String = "", Optional ByVal UID_TPTrafficArea As String = "") As OnTheFlyTrafficPatternResults
         Function GetVehicleListItems() As List(Of VehicleListItems)
         Function GetVehiclesForChooseControlling() As List(Of VehicleListItems)
         Function SerializeTraffic(ByVal Results As OnTheFlyTrafficPatternResults) As String
@@ -287,10 +287,10 @@ Namespace pcToolsCore
         Property UID_TPControllingTraffic As String 'AA-45DC8D86-42BA-4379-BBB3-54300644A5AB
         Property UID_TPPavementType As String 'AsphaltConcrete
         Property PatternName As String
-        ReadOnly Property ControllingTraffic As CymeFenTrafficItem
-        ReadOnly Property TrafficCollection As ORMapping.ICollectItems(Of CymeFenTrafficItem)
-        Function UnboundClone(ByVal patternTraffic As CymeFenTrafficItem) As CymeFenTrafficItem
-        Function newTrafficItem(ByVal UID_Vehicle As String, ByVal Save As Boolean, ErrorLoggingKey As Object) As CymeFenTrafficItem
+        ReadOnly Property ControllingTraffic As ITrafficItem
+        ReadOnly Property TrafficCollection As ORMapping.ICollectItems(Of ITrafficItem)
+        Function UnboundClone(ByVal patternTraffic As ITrafficItem) As ITrafficItem
+        Function newTrafficItem(ByVal UID_Vehicle As String, ByVal Save As Boolean, ErrorLoggingKey As Object) As ITrafficItem
         Property SYS_AllowChanges As Boolean 'used to allow code to set the value/ Also used to disable the value change process.
         Property SYS_AllowHeaderChanges As Boolean
         Property UID_SRCpattern As String

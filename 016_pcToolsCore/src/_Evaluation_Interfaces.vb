@@ -16,7 +16,7 @@ Namespace pcToolsCore
         ''' DCPLayersets is redeclared from IAmAnEvaluation. VB treats this as shadowing, so an
         ''' implementer must map both members.
         ''' </summary>
-        ReadOnly Property DCPLayersets As IEnumerable(Of CymeFenLayerSet)
+        ReadOnly Property DCPLayersets As IEnumerable(Of ILayerSet)
         Function EvaluationUID2EvaluationUID(ByVal Evaluation As IHaveFDR, ByVal WhichTypeOut As pc07.Evaluation_Test_Types) As String
         ReadOnly Property LayerSets As IEnumerable(Of IAmAnAPE_LayerSet)
         ReadOnly Property LayerSetsCollection As ORMapping.ICollectItems(Of IAmAnAPE_LayerSet)
@@ -44,30 +44,30 @@ Namespace pcToolsCore
         ReadOnly Property EvaluationType As String
         ReadOnly Property IsRigidSurface As Boolean
         ReadOnly Property IsFlexibleSurface As Boolean
-        ReadOnly Property DCPLayersets As IEnumerable(Of CymeFenLayerSet)
+        ReadOnly Property DCPLayersets As IEnumerable(Of ILayerSet)
         ReadOnly Property HasOverlay As Boolean
         Property UID_Final As String
         ReadOnly Property MemberCount As Integer
         ReadOnly Property UID_ServiceCode As String
         ReadOnly Property SeasonUIDs As HashSet(Of String)
-        ReadOnly Property AllYear As CymeFenSeasonSet
+        ReadOnly Property AllYear As ISeasonSet
 
     End Interface
 
     Public Interface IHaveTrafficItems
-        ReadOnly Property RepresentativeTrafficVehicle As ORMapping.CymeFenVehicle
-        ReadOnly Property TrafficItems As IEnumerable(Of CymeFenTrafficItem)
+        ReadOnly Property RepresentativeTrafficVehicle As ORMapping.IVehicle
+        ReadOnly Property TrafficItems As IEnumerable(Of ITrafficItem)
     End Interface
 
     ''' <summary>
     ''' An APE layer adds strength, effective K, frost effective K and derived PCC values to
-    ''' CymeFenLayer, each in plain, u and eng form.
+    ''' ILayer, each in plain, u and eng form.
     ''' </summary>
     Public Interface IAmAnAPE_Layer
         Inherits IHaveIdentity,
             ComponentModel.INotifyPropertyChanging,
             ComponentModel.INotifyPropertyChanged,
-            ORMapping.ISaveChanges, CymeFenLayer
+            ORMapping.ISaveChanges, ILayer
 
         Property Strength As Double
         Property uStrength As Double
@@ -96,8 +96,8 @@ Namespace pcToolsCore
             IHaveAName,
             ORMapping.ISaveChanges, ORMapping.IHaveCommonEvaluationFields, IShowPseudoStructureCalculationResults, IAmAnAPE_Or_LEEP_LayerSet
         ''' <summary>
-        ''' This narrows OrderedLayers to IAmAnAPE_Layer and shadows the CymeFenLayer version inherited
-        ''' through CymeFenLayerSet, so implementers provide both.
+        ''' This narrows OrderedLayers to IAmAnAPE_Layer and shadows the ILayer version inherited
+        ''' through ILayerSet, so implementers provide both.
         ''' </summary>
         ReadOnly Property OrderedLayers As IEnumerable(Of IAmAnAPE_Layer)
         ReadOnly Property LayersCollection As ORMapping.ICollectItems(Of IAmAnAPE_Layer)
@@ -110,8 +110,8 @@ Namespace pcToolsCore
         Function Get_Results_ByVehicle(ByVal UID_Vehicle As String, ByVal UID_Traffic As String) As List(Of IAmAnAPE_Result)
         Sub EffectiveKValuesVerify()
         Property UID_FrostControllingLayer As String
-        ReadOnly Property APEControllingTraffic As CymeFenTrafficPattern
-        Sub SetAPEControllingTraffic(TP As CymeFenTrafficPattern, Results As OnTheFlyTrafficPatternResults)
+        ReadOnly Property APEControllingTraffic As ITrafficPattern
+        Sub SetAPEControllingTraffic(TP As ITrafficPattern, Results As OnTheFlyTrafficPatternResults)
         Property SYS_ControllingTrafficData As String
         Property SYS_DrainageSummary As String
         ReadOnly Property uFlexRigid As Boolean
@@ -142,7 +142,7 @@ Namespace pcToolsCore
     End Interface
 
     Public Interface IAmAnAPE_Or_LEEP_LayerSet
-        Inherits CymeFenLayerSet, ORMapping.IHaveResultsThatCanReadWriteXML, IHaveStructuralConditions
+        Inherits ILayerSet, ORMapping.IHaveResultsThatCanReadWriteXML, IHaveStructuralConditions
         ''' <summary>
         ''' The frost flag here matches the frostResults argument of
         ''' FillInFourteenGroupReportResults.

@@ -359,7 +359,7 @@ namespace BRADALIX.DD.vdb4E70
 
         private void Zip()
         {
-            BRADALIX.DD.Zip.CymeFenZipFile z = new BRADALIX.DD.Zip.ZipFile(E70Filename);
+            BRADALIX.DD.Zip.IZipFile z = new BRADALIX.DD.Zip.ZipFile(E70Filename);
             z.AddDirectory(TemporaryDirectoryPath, "");
             z.Save();
         }

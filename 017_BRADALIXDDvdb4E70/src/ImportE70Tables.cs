@@ -26,8 +26,8 @@ namespace BRADALIX.DD.vdb4E70
             // Exload everything to a in a shared directory and then remap everthing to the main database
             try
             {
-                CymeFenZipFile withBlock = new ZipFile(E70Filename);
-                withBlock.ExtractAll(TemporaryDirectoryPath, CymeFenZipFile.ExtractExistingFileAction.OverwriteSilently);
+                IZipFile withBlock = new ZipFile(E70Filename);
+                withBlock.ExtractAll(TemporaryDirectoryPath, IZipFile.ExtractExistingFileAction.OverwriteSilently);
             }
             catch (Exception ex)
             {

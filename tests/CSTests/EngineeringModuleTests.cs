@@ -134,7 +134,7 @@ namespace CSTests
             return vehicle;
         }
 
-        private class Tire : CymeFenTire
+        private class Tire : ITire
         {
             public double x { get; set; }
             public double y { get; set; }
@@ -161,12 +161,12 @@ namespace CSTests
             public VehicleType VehicleType { get; set; }
             public int SurfNum { get; set; }
             public int BaseNum { get; set; }
-            public List<CymeFenTire> Tires { get; } = new List<CymeFenTire>();
+            public List<ITire> Tires { get; } = new List<ITire>();
             public List<IAmAnEvaluationPoint> EvaluationPoints { get; } = new List<IAmAnEvaluationPoint>();
             public string ID { get; set; }
             public string Name { get; set; }
             public IAmAnEvaluationPoint AddNewEvaluationPoint() { throw new NotSupportedException(); }
-            public CymeFenTire AddNewTire() { throw new NotSupportedException(); }
+            public ITire AddNewTire() { throw new NotSupportedException(); }
             public int CompareTo(object other) { return 0; }
         }
     }

@@ -49,7 +49,7 @@ namespace CSTests
             var project = addIn.Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2020, 1, 2), null);
             foreach (var id in new[] { "01", "02" })
                 project.FeatureDataRecords.AddNewFeatureDataRecord(NewSection(desk, id, "AC"));
-            var vehicles = ((SMS04AddIn.ORMapping.CymeFenDataContext)addIn).Vehicles;
+            var vehicles = ((SMS04AddIn.ORMapping.IDataContext)addIn).Vehicles;
             var pattern = project.Traffic.newTrafficPattern("Aircraft groups", "Airfield");
             pattern.UID_TPPatternType = patternType;
             pattern.UID_SRCpattern = sourcePattern;
@@ -131,7 +131,7 @@ namespace CSTests
             });
             form.cmdNewModel.PerformClick();
             Pump(300);
-            SelectRow(form.grdLayersets, l => ((CymeFenLayerSet)l).FDR.LocationName == "AIR::RW1::01");
+            SelectRow(form.grdLayersets, l => ((ILayerSet)l).FDR.LocationName == "AIR::RW1::01");
             return form;
         }
 
@@ -277,7 +277,7 @@ namespace CSTests
             NewProject(addIn, desk, sourcePattern: "WESF8#<1(Z6D#>;+-K", groups: 14, passes: new[] { 100.0, 1000, 10000, 100000 });
             var form = NewLayerModels(desk, "OpenForm.APE");
             Analyse(form);
-            SelectRow(form.grdLayersets, l => ((CymeFenLayerSet)l).FDR.LocationName == "AIR::RW1::02");
+            SelectRow(form.grdLayersets, l => ((ILayerSet)l).FDR.LocationName == "AIR::RW1::02");
             Analyse(form);
             form.Close();
 
@@ -337,7 +337,7 @@ namespace CSTests
             Analyse(form);
             form.Close();
             // ACN 50 over a PCN of 60 needs no overlay, over the thaw-weakened PCN of 40 it does.
-            foreach (var result in project.APE_Leep.APEEvaluations.SelectMany(e => e.LayerSets).Single(l => ((CymeFenLayerSet)l).FDR == fdr).Results)
+            foreach (var result in project.APE_Leep.APEEvaluations.SelectMany(e => e.LayerSets).Single(l => ((ILayerSet)l).FDR == fdr).Results)
             {
                 result.ACN = 50; result.PCN = 60; result.Frost_ACN = 50; result.Frost_PCN = 40; result.engFrost_AC_Overlay = 3;
                 ((SMS04AddIn.ORMapping.ISaveChanges)result).SaveChanges();

@@ -54,7 +54,7 @@ namespace CSTests
         }
 
         /// <summary>The desktop with a new database, the add-in loaded, an evaluation project and a section in it.</summary>
-        static Desktop.DesktopForm NewDesktop(out IAmDaldaraProject project, out pcToolsCore.CymeFenFeatureDataRecord fdr)
+        static Desktop.DesktopForm NewDesktop(out IAmDaldaraProject project, out pcToolsCore.IFeatureDataRecord fdr)
         {
             project = TrafficTests.NewAddIn(out var desk, out _).Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2024, 3, 15), null);
             IList<KV> result = null;
@@ -278,11 +278,11 @@ namespace CSTests
         }
 
         /// <summary>The KUAB file read into the evaluation, and a LEEP layer model given all its drops.</summary>
-        static void LeepModelOfTheKuabFile(Desktop.DesktopForm desk, IAmDaldaraProject project, pcToolsCore.CymeFenFeatureDataRecord fdr)
+        static void LeepModelOfTheKuabFile(Desktop.DesktopForm desk, IAmDaldaraProject project, pcToolsCore.IFeatureDataRecord fdr)
         {
             var file = project.NDTFWD.newFile("kuab.txt", fdr.UniqueID, File.ReadAllText(DataFile("kuab.txt")));
             ((pcAddIn)desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn")).AddEvaluationOrTestForFDR(project.UniqueID, Evaluation_Test_Types.LEEP, fdr.UniqueID);
-            var layerSet = (pcToolsCore.CymeFenLayerSet)project.APE_Leep.LEEPEvaluations.Single().NewLayerset("LEEP");
+            var layerSet = (pcToolsCore.ILayerSet)project.APE_Leep.LEEPEvaluations.Single().NewLayerset("LEEP");
             layerSet.SaveLEEP_NDTs(file.Stations.SelectMany(st => st.Drops).Cast<pc07.NDT_FWD_Readers.IAmAnNDTFWDDropRaw>().ToList());
         }
 

@@ -18,7 +18,7 @@ namespace CSTests
         {
             var addIn = NewAddIn(out var desk, out _);
             var project = addIn.Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2020, 1, 2), null);
-            var vehicles = ((CymeFenDataContext)addIn).Vehicles;
+            var vehicles = ((IDataContext)addIn).Vehicles;
             var jet = NewVehicle(vehicles, "Jet");
             var gone = NewVehicle(vehicles, "Gone");
             var pattern = project.Traffic.newTrafficPattern("Imported", "Airfield");

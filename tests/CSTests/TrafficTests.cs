@@ -65,7 +65,7 @@ namespace CSTests
         {
             var addIn = NewAddIn(out var desk, out _);
             var project = addIn.Projects.CreateNewBaseEvaluation("Evaluation", new DateTime(2020, 1, 2), null);
-            var vehicles = ((CymeFenDataContext)addIn).Vehicles;
+            var vehicles = ((IDataContext)addIn).Vehicles;
             NewVehicle(vehicles, "Jet");
             var tanker = NewVehicle(vehicles, "Tanker");
             bool shown = false;
@@ -120,7 +120,7 @@ namespace CSTests
         public void PatternsComeFromAnotherDatabaseAndFromTheStandardOnes()
         {
             var addIn = NewAddIn(out var desk, out var first);
-            var jet = NewVehicle(((CymeFenDataContext)addIn).Vehicles, "Jet");
+            var jet = NewVehicle(((IDataContext)addIn).Vehicles, "Jet");
             var source = addIn.Projects.CreateNewBaseEvaluation("Source", new DateTime(2020, 1, 2), null);
             source.Traffic.newTrafficPattern("Wing", "Airfield").newTrafficItem(jet, true, null);
             desk.NewDatabase("R" + Guid.NewGuid().ToString("N"));
@@ -136,7 +136,7 @@ namespace CSTests
             var controller = new TrafficController(TrafficController.Operating_Modes.Evaluation_Edit, "", project, TrafficController.PatternTypeModes.UseTrafficPatternValue, false, false, false);
             var sourceProject = controller.GetProjectsForTrafficPatternImport(controller.DatabasesAvailable.Single(d => d.Name == first).UniqueID).Single(p => p.Name == "Source");
             controller.NewTrafficPatternImport(controller.GetImportTrafficPatterns(first, sourceProject.UniqueID).Select(p => p.UniqueID).ToList(), first);
-            controller.NewTrafficPatternStandard(pcToolsCore.CymeFenTrafficPattern.StandardCopyModes.ReadOnlyCopy, controller.StandardTrafficPatterns().Select(p => p.UniqueID).ToList());
+            controller.NewTrafficPatternStandard(pcToolsCore.ITrafficPattern.StandardCopyModes.ReadOnlyCopy, controller.StandardTrafficPatterns().Select(p => p.UniqueID).ToList());
             Assert.Empty(desk.Log);
             Assert.Equal(new[] { "Standard", "Wing" }, Column("SELECT PatternName FROM TrafficPatterns WHERE UID_PTRNProjectUniqueID = '" + project.UniqueID + "' ORDER BY PatternName"));
             Assert.Equal(new[] { jet }, Column("SELECT UID_Vehicle FROM Traffic"));
@@ -146,7 +146,7 @@ namespace CSTests
         public void AcnAcrChartsTabulateTheLoadsOfTheAircraft()
         {
             var addIn = NewAddIn(out var desk, out _);
-            NewVehicle(((CymeFenDataContext)addIn).Vehicles, "Jet");
+            NewVehicle(((IDataContext)addIn).Vehicles, "Jet");
             desk.RequestApplicationAction("OpenForm.ACNACR");
             var grid = desk.OwnedForms.OfType<ACNACRCharts>().Single().grdAircraftResults;
             Assert.Empty(desk.Log);

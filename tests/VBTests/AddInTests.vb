@@ -89,7 +89,7 @@ Public Class AddInTests
         Dim Data = SeasonSets.GetSeasonSetData(TwoSeasons.UniqueID)
         Data.Tables(0).Rows(0)("EndingDay") = 180
         Data.Tables(0).Rows.Add(180, 100, 2, 181, 0)
-        SeasonSets.CreateOrAdjustSeasonsets(TwoSeasons.UniqueID, Data, New List(Of pcToolsCore.CymeFenDesignLayerset))
+        SeasonSets.CreateOrAdjustSeasonsets(TwoSeasons.UniqueID, Data, New List(Of pcToolsCore.IDesignLayerset))
         Dim Seasons = SeasonSets.GetSeasonSetData(TwoSeasons.UniqueID).Tables(0).Rows.Cast(Of DataRow)
         Assert.Equal({"1-180", "181-180"}, Seasons.Select(Function(r) r("StartingDay").ToString & "-" & r("EndingDay").ToString))
         Assert.Single(SeasonSets.AllYear.SeasonItems)
@@ -166,7 +166,7 @@ Public Class AddInTests
     <Fact>
     Public Sub CustomVehicleJoinsTheCatalogueAndIsSaved()
         Dim Desk As Desktop.DesktopForm = Nothing
-        Dim Vehicles = CType(NewAddIn(Desk), SMS04AddIn.ORMapping.CymeFenDataContext).Vehicles
+        Dim Vehicles = CType(NewAddIn(Desk), SMS04AddIn.ORMapping.IDataContext).Vehicles
         Dim Vehicle = Vehicles.Create()
         Vehicle.Name = "Custom"
         Dim UID As String = Vehicles.Add(Vehicle)

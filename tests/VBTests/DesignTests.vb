@@ -8,11 +8,11 @@ Imports Xunit
 ''' engine stand-in, whose zeros leave the CBR and k models without a controlling vehicle).
 ''' </summary>
 Public Class DesignTests
-    Friend Shared Function NewDesign(ByRef Desk As Desktop.DesktopForm, ByRef Pattern As CymeFenTrafficPattern, Optional ByRef Project As IAmDaldaraProject = Nothing) As CymeFenDesign
+    Friend Shared Function NewDesign(ByRef Desk As Desktop.DesktopForm, ByRef Pattern As ITrafficPattern, Optional ByRef Project As IAmDaldaraProject = Nothing) As IDesign
         Dim AddIn = AddInTests.NewAddIn(Desk)
         Project = CType(AddIn.Projects.CreateNewDesignProject("Design", #1/3/2020#, Nothing), IAmDaldaraProject)
         Dim FDR = Project.FeatureDataRecords.AddNewFeatureDataRecord(AddInTests.NewSection(Desk))
-        Dim Vehicles = CType(AddIn, SMS04AddIn.ORMapping.CymeFenDataContext).Vehicles
+        Dim Vehicles = CType(AddIn, SMS04AddIn.ORMapping.IDataContext).Vehicles
         Pattern = Project.Traffic.newTrafficPattern("Trucks", "Airfield")
         For Each Name In {"Truck", "Tanker"}
             Dim Vehicle = Vehicles.Create()
@@ -26,7 +26,7 @@ Public Class DesignTests
     End Function
 
     ''' <summary>A layer model of the given structure and model, an asphalt surface on a subgrade.</summary>
-    Private Shared Function NewLayerModel(Design As CymeFenDesign, Name As String, PavementStructure As String, Model As String, Pattern As CymeFenTrafficPattern) As CymeFenDesignLayerset
+    Private Shared Function NewLayerModel(Design As IDesign, Name As String, PavementStructure As String, Model As String, Pattern As ITrafficPattern) As IDesignLayerset
         Dim LayerModel = Design.AddLayerModel(Name, PavementStructure, Model, "0-A-RunwayEndsPrimaryTaxiways", Pattern.UniqueID, False, 0)
         LayerModel.AddNewLayer(LayerTypes.Id2DBUID(LayerTypes.TypeIDs.AC), MaterialTypes.Id2DBUID(MaterialTypes.TypeIDs.ACALLBIT), True)
         LayerModel.AddNewLayer(LayerTypes.Id2DBUID(LayerTypes.TypeIDs.SUBG), MaterialTypes.Id2DBUID(MaterialTypes.TypeIDs.COHCUT), True)
@@ -35,7 +35,7 @@ Public Class DesignTests
 
     <Fact>
     Public Sub FlexibleDesignsAreCalculated()
-        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As CymeFenTrafficPattern = Nothing
+        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As ITrafficPattern = Nothing
         Dim Design = NewDesign(Desk, Pattern)
         Dim LayeredElastic = NewLayerModel(Design, "LE", PavementStructureType.UniqueIDs.Flexible, "LE_CalculationModel", Pattern)
         Dim Shoulder = NewLayerModel(Design, "Shoulder", PavementStructureType.UniqueIDs.ShouldersFlexible, "CBR_CalculationModel", Pattern)
@@ -54,7 +54,7 @@ Public Class DesignTests
 
     <Fact>
     Public Sub DesignNeedsTrafficAndAKnownModel()
-        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As CymeFenTrafficPattern = Nothing, Project As IAmDaldaraProject = Nothing
+        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As ITrafficPattern = Nothing, Project As IAmDaldaraProject = Nothing
         Dim Design = NewDesign(Desk, Pattern, Project)
         Dim Unknown = NewLayerModel(Design, "Unknown", PavementStructureType.UniqueIDs.ShouldersFlexible, "CBR_CalculationModel", Pattern)
         Unknown.UID_DSAnalysisTypeCode = "Thickness_Model"
@@ -67,7 +67,7 @@ Public Class DesignTests
 
     <Fact>
     Public Sub ControllingTrafficOfACalculatedDesignIsReadBackAndReported()
-        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As CymeFenTrafficPattern = Nothing, Project As IAmDaldaraProject = Nothing
+        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As ITrafficPattern = Nothing, Project As IAmDaldaraProject = Nothing
         Dim Design = NewDesign(Desk, Pattern, Project)
         Dim Tanker = Pattern.TrafficCollection.Members.Last
         ' The controlling vehicle chosen by hand

@@ -150,7 +150,7 @@ Public Class Import209PCICompatibilityTests
     End Sub
 
     ''' <summary>The options dialog on a layer model, as an evaluation screen opens it: one option picked, then OK or Cancel.</summary>
-    Private Shared Function ShowOptions(Mode As CompatibilityOptions209Controller.CompatibilityOptionModes, LayerModel As pcToolsCore.CymeFenLayerSet,
+    Private Shared Function ShowOptions(Mode As CompatibilityOptions209Controller.CompatibilityOptionModes, LayerModel As pcToolsCore.ILayerSet,
                                         Choice As String, OK As Boolean) As CompatibilityOptions209Controller.CompatibilityOptionChangeResults
         Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                     {"frmCompatibilityOptions209", Sub(d)

@@ -11,7 +11,7 @@ Imports KV = System.Collections.Generic.KeyValuePair(Of String, String)
 ''' database of the SQL Server stand-in.
 ''' </summary>
 Public Class NdtDcpClimateTests
-    Private Shared Function NewProject(ByRef Desk As Desktop.DesktopForm, ByRef FDR As CymeFenFeatureDataRecord) As IAmDaldaraProject
+    Private Shared Function NewProject(ByRef Desk As Desktop.DesktopForm, ByRef FDR As IFeatureDataRecord) As IAmDaldaraProject
         Dim Project = AddInTests.NewAddIn(Desk).Projects.CreateNewBaseEvaluation("Evaluation", #3/15/2024#, Nothing)
         Dim Result As IList(Of KV) = Nothing
         Desk.PerformAction(PerformActionNames.CreateNewNetwork, New List(Of KV) From {New KV("NetworkID", "AIR")}, Result)
@@ -31,13 +31,13 @@ Public Class NdtDcpClimateTests
 
     <Fact>
     Public Sub LeepLayerModelIsBackCalculatedFileByFile()
-        Dim Desk As Desktop.DesktopForm = Nothing, FDR As CymeFenFeatureDataRecord = Nothing
+        Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
         Dim Project = NewProject(Desk, FDR)
         Dim Files = {"kuab.txt", "pddx.txt"}.Select(Function(f) Project.NDTFWD.newFile(f, FDR.UniqueID, IO.File.ReadAllText(DataFile(f)))).ToList
         Assert.Throws(Of NotSupportedException)(Sub() Project.NDTFWD.newFile("notes.txt", FDR.UniqueID, "Field notes of the survey"))
         Assert.Equal(2, Project.NDTFWD.Files.Count)
         CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pcAddIn).AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.LEEP, FDR.UniqueID)
-        Dim LayerSet = CType(Project.APE_Leep.LEEPEvaluations.Single.NewLayerset("LEEP"), CymeFenLayerSet)
+        Dim LayerSet = CType(Project.APE_Leep.LEEPEvaluations.Single.NewLayerset("LEEP"), ILayerSet)
         Assert.Null(LayerSet.RunBackCalculation(Nothing, Nothing))
         LayerSet.MaxIterationsIn = 15
         LayerSet.SaveLEEP_NDTs(Files.SelectMany(Function(f) f.Stations).SelectMany(Function(s) s.Drops).Cast(Of NDT_FWD_Readers.IAmAnNDTFWDDropRaw).ToList)
@@ -52,7 +52,7 @@ Public Class NdtDcpClimateTests
 
     <Fact>
     Public Sub DcpFileOfTheSmallHammerGetsItsCBRs()
-        Dim Desk As Desktop.DesktopForm = Nothing, FDR As CymeFenFeatureDataRecord = Nothing
+        Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
         Dim Project = NewProject(Desk, FDR)
         Project.DCP.AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.DCPTest, FDR.UniqueID)
         Dim Evaluation = Project.DCP.TestEvaluations.Single

@@ -123,15 +123,15 @@ Public Class ORMappingTests
         Public Sub New(Store As IPersistVehicles, Units As IManageUnitsUserSelection)
             MyBase.New(Store, Units)
         End Sub
-        Protected Overrides Function StandardVehicleCreate(Row As DataRow) As CymeFenVehicle
+        Protected Overrides Function StandardVehicleCreate(Row As DataRow) As IVehicle
             Return New Vehicle(Row, UnitsProfile)
         End Function
-        Protected Overrides Function UserDefinedVehicleCreate(Row As DataRow) As CymeFenVehicle
+        Protected Overrides Function UserDefinedVehicleCreate(Row As DataRow) As IVehicle
             Return New Vehicle(Row, UnitsProfile)
         End Function
-        Protected Overrides Sub VehicleCalculateACNSlopeIntercept(Vehicle As CymeFenVehicle)
+        Protected Overrides Sub VehicleCalculateACNSlopeIntercept(Vehicle As IVehicle)
         End Sub
-        Protected Overrides Sub CalculateEvaluationPoints(Vehicle As CymeFenVehicle)
+        Protected Overrides Sub CalculateEvaluationPoints(Vehicle As IVehicle)
         End Sub
     End Class
 
@@ -139,7 +139,7 @@ Public Class ORMappingTests
     Public Sub VehicleCatalogueExportedToACompressedFileIsReadBackEqual()
         Dim store As New VehicleStore
         Dim catalogue As IManageVehicles = New Vehicles(store, New UnitSelection)
-        Dim v As CymeFenVehicle = catalogue.Create()
+        Dim v As IVehicle = catalogue.Create()
         v.Name = "Test loader"
         v.AddTire(-10, 5, False)
         Dim id = catalogue.Add(v)

@@ -48,7 +48,7 @@ Public Class ProjectsChecklistTests
         Assert.True(Dialogs.Find(Of Button)(Checklist, "cmdEvaluationManager").Height > 0)
         Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Eval A", #1/2/2020#, Nothing)
         ' Mono's combo cells keep the text that was chosen.
-        Dim Sections As List(Of pcToolsCore.CymeFenFeatureDataRecord)
+        Dim Sections As List(Of pcToolsCore.IFeatureDataRecord)
         Using Dialogs.Drive(New Dictionary(Of String, Action(Of Form)) From {{"AddEvaluationToProject", Sub(f)
                                                                                                          Dim Grid = Dialogs.Find(Of DataGridView)(f, "dgvAdHocSections")
                                                                                                          Grid.Rows(0).Cells("PID").Value = "TW-01"

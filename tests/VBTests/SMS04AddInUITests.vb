@@ -185,7 +185,7 @@ Public Class SMS04AddInUITests
         Public Sub New()
             MyBase.New("")
         End Sub
-        Protected Overrides Function GetAddInController() As CymeFenDataContext
+        Protected Overrides Function GetAddInController() As IDataContext
             Return Nothing
         End Function
         Public Overrides ReadOnly Property EnglishUnitsSelected As Boolean

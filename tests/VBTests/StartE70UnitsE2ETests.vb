@@ -66,7 +66,7 @@ Public Class StartE70UnitsE2ETests
 
     <Fact>
     Public Sub LayerValuesStoredInMetricReadInTheUsersUnits()
-        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As CymeFenTrafficPattern = Nothing
+        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As ITrafficPattern = Nothing
         Dim Design = DesignTests.NewDesign(Desk, Pattern)
         Desk.Show()
         Try
@@ -87,7 +87,7 @@ Public Class StartE70UnitsE2ETests
     ''' <summary>A traffic item's load, set in pounds as the traffic screen sets a vehicle's standard load, is stored in kilograms.</summary>
     <Fact>
     Public Sub TrafficLoadStoredInKilogramsReadsInPounds()
-        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As CymeFenTrafficPattern = Nothing
+        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As ITrafficPattern = Nothing
         DesignTests.NewDesign(Desk, Pattern)
         Try
             Dim Item = Pattern.TrafficCollection.Members.First

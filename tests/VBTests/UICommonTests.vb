@@ -138,7 +138,7 @@ Public Class UICommonTests
                 Assert.Equal("Vehicle Designation: Tandem", Sheet.GetRow(1).GetCell(0).StringCellValue)
             End Using
             Assert.Contains("Export Complete", Messages)
-            Dim Back = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), CymeFenDataContext).Vehicles.ImportFromCompressed(Export)
+            Dim Back = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), IDataContext).Vehicles.ImportFromCompressed(Export)
             Assert.Equal({"Tandem"}, Back.Tables("Vehicles").Rows.Cast(Of DataRow).Select(Function(r) r("Name").ToString))
             Assert.Equal(3, Back.Tables("GearTires").Rows.Count)
         Finally
@@ -152,7 +152,7 @@ Public Class UICommonTests
     Public Sub ChooseVehiclesListsTheKindAskedFor()
         Dim Desk = NewDesktop()
         Try
-            Dim Vehicles = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), CymeFenDataContext).Vehicles
+            Dim Vehicles = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), IDataContext).Vehicles
             For Each Kind In {Tuple.Create("Jet", True), Tuple.Create("Truck", False)}
                 Dim V = Vehicles.Create(True)
                 V.Name = Kind.Item1
@@ -314,7 +314,7 @@ Public Class UICommonTests
             Project.APE_Leep.LEEPEvaluations.Single.NewLayerset("Wet season")
             Project.SaveChanges()
             Dim APE = CType(Project.APE_Leep.APEEvaluations.Single, pcToolsCore.IAmAnEvaluation)
-            Dim Picked As pcToolsCore.CymeFenLayerSet
+            Dim Picked As pcToolsCore.ILayerSet
             Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"LayerModelSelector", Sub(d)
                                                    Find(Of C1.Win.C1FlexGrid.C1FlexGrid)(d, "grdItems").Row = 1

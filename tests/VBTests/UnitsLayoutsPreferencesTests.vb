@@ -20,7 +20,7 @@ Public Class UnitsLayoutsPreferencesTests
             Assert.Equal("Standard Load (lb)", Load())
             Desk.SetUnitSystem("Metric")
             Assert.Equal("Standard Load (kg)", Load())
-            Assert.False(CType(AddIn, CymeFenDataContext).EnglishUnitsSelected)
+            Assert.False(CType(AddIn, IDataContext).EnglishUnitsSelected)
             Dim Again As New Desktop.DesktopForm
             DesktopController.Start("AddInTests", Again)
             Assert.Equal("Metric", Again.CurrentUnitSystem)

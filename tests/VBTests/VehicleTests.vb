@@ -33,7 +33,7 @@ Public Class VehicleTests
     End Function
 
     Private Function OpenEditor(ParamArray Names As String()) As Form
-        Dim Vehicles = CType(AddInTests.NewAddIn(Desk), CymeFenDataContext).Vehicles
+        Dim Vehicles = CType(AddInTests.NewAddIn(Desk), IDataContext).Vehicles
         For Each Name In Names
             NewAircraft(Vehicles, Name)
         Next
@@ -85,7 +85,7 @@ Public Class VehicleTests
 
     <Fact>
     Public Sub ExportedVehiclesAreImportedOnce()
-        Dim Vehicles = CType(AddInTests.NewAddIn(Desk), CymeFenDataContext).Vehicles
+        Dim Vehicles = CType(AddInTests.NewAddIn(Desk), IDataContext).Vehicles
         Dim JetA As String = NewAircraft(Vehicles, "Jet A"), JetB As String = NewAircraft(Vehicles, "Jet B")
         Dim File As String = IO.Path.GetTempFileName & ".vehicles"
         Vehicles.ExportToCompressed({JetA, JetB}, File)
@@ -100,7 +100,7 @@ Public Class VehicleTests
     ''' <summary>The second database that a run opens has its own vehicles, projects and stations, and takes the first one's exported vehicles.</summary>
     <Fact>
     Public Sub VehiclesExportedFromOneDatabaseAreImportedIntoTheNextOfTheRun()
-        Dim AddIn = AddInTests.NewAddIn(Desk), Vehicles = CType(AddIn, CymeFenDataContext).Vehicles
+        Dim AddIn = AddInTests.NewAddIn(Desk), Vehicles = CType(AddIn, IDataContext).Vehicles
         AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
         Dim File As String = IO.Path.GetTempFileName & ".vehicles"
         Vehicles.ExportToCompressed({NewAircraft(Vehicles, "Jet A")}, File)

@@ -26,7 +26,7 @@ Public Class VehiclesTrafficAcnE2ETests
         Row("UID_TPPavementSurfaceCategory") = "Rigid"
         Row.EndEdit()
         Patterns.Update()
-        Project.Traffic.AddStandardTraffic(pcToolsCore.CymeFenTrafficPattern.StandardCopyModes.ReadWriteCopy, {"STD"}, Nothing)
+        Project.Traffic.AddStandardTraffic(pcToolsCore.ITrafficPattern.StandardCopyModes.ReadWriteCopy, {"STD"}, Nothing)
         Assert.Empty(Desk.Log)
         Assert.Equal({"Rigid"}, AddInTests.Column("SELECT UID_TPPavementSurfaceCategory FROM TrafficPatterns WHERE PatternName = 'Apron-Editable Copy'"))
     End Sub

@@ -40,17 +40,17 @@ Public Class WelleRiaTests
     <Fact>
     Public Sub DepthToBedrockGivesTheRockLayerTheDepthLeft()
         Dim rock = Fake.[New](Of IAmALEEP_Layer)("LayerTypeID", LayerTypes.TypeIDs.BEDROCK, "Thickness", 0.0, "engThickness", 0.0)
-        Dim layers = New List(Of CymeFenLayer) From {
+        Dim layers = New List(Of ILayer) From {
             Layer(LayerTypes.TypeIDs.AC, 6), Layer(LayerTypes.TypeIDs.BASE, 12), Layer(LayerTypes.TypeIDs.SUBG, 30), rock}
-        Dim layerSet = Fake.[New](Of CymeFenLayerSet)("OrderedLayers", layers)
+        Dim layerSet = Fake.[New](Of ILayerSet)("OrderedLayers", layers)
         Assert.True(Utilities.DepthToBedrock(layerSet, 120.004))
         Assert.Equal(72.0, rock.engThickness, 9)
     End Sub
 
     <Fact>
     Public Sub ThawWeakenedFractionCountsMonthsOverTheYearEnd()
-        Assert.Equal(4 / 12.0, Utilities.ThawWeakenedYearFraction(Fake.[New](Of CymeFenLayerSet)("ThawSeasonStartMonth", 11, "ThawSeasonEndMonth", 2)), 9)
-        Assert.Equal(3 / 12.0, Utilities.ThawWeakenedYearFraction(Fake.[New](Of CymeFenLayerSet)("ThawSeasonStartMonth", 3, "ThawSeasonEndMonth", 5)), 9)
+        Assert.Equal(4 / 12.0, Utilities.ThawWeakenedYearFraction(Fake.[New](Of ILayerSet)("ThawSeasonStartMonth", 11, "ThawSeasonEndMonth", 2)), 9)
+        Assert.Equal(3 / 12.0, Utilities.ThawWeakenedYearFraction(Fake.[New](Of ILayerSet)("ThawSeasonStartMonth", 3, "ThawSeasonEndMonth", 5)), 9)
     End Sub
 
     <Fact>
@@ -90,7 +90,7 @@ Public Class WelleRiaTests
 
     <Fact>
     Public Sub FrostDepthReachesTheEngine()
-        Dim layerSet = Fake.[New](Of CymeFenLayerSet)("OrderedLayers", New List(Of CymeFenLayer) From {
+        Dim layerSet = Fake.[New](Of ILayerSet)("OrderedLayers", New List(Of ILayer) From {
             Layer(LayerTypes.TypeIDs.AC, 4), Layer(LayerTypes.TypeIDs.SUBG, 0)})
         ' -1 would mean the call failed; the engine stand-in answers 0.
         Assert.Equal(0.0, Fortran.Frost.GetDepthOfFrostResults(50, 1000, 100, 3, 0.5, layerSet))

@@ -26,7 +26,7 @@ Namespace Fortran
 		''' <param name="InStdDevMeanLengthFreezingSeason">The standard deviation of the length of the freezing season.</param>
 		''' <param name="layerModel">The respective layer model for which the calculation is being performed.</param>
 		''' <returns>The frost depth</returns>
-		Public Shared Function GetDepthOfFrostResults(engInMeanAnnualTemperature As Double, engInMeanAnnualFreezingDegreeDays As Double, ByRef engInStdDevMeanAnnualFreezingDays As Double, InMeanLengthFreezingSeason As Double, InStdDevMeanLengthFreezingSeason As Double, layerModel As pcToolsCore.CymeFenLayerSet) As Double
+		Public Shared Function GetDepthOfFrostResults(engInMeanAnnualTemperature As Double, engInMeanAnnualFreezingDegreeDays As Double, ByRef engInStdDevMeanAnnualFreezingDays As Double, InMeanLengthFreezingSeason As Double, InStdDevMeanLengthFreezingSeason As Double, layerModel As pcToolsCore.ILayerSet) As Double
 			Try
 				'Setup the LayerThicknessSet.
 				Dim layerSet As New List(Of Structures.LayerData)

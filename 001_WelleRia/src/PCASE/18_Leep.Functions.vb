@@ -15,7 +15,7 @@ Public NotInheritable Class Leep
     ''' Results are cleared before anything runs, so a failed run leaves the scenario without
     ''' results. A SystemException is logged and swallowed, and the caller is not told.
     ''' </summary>
-    Public Shared Sub Calculation(Vehicles As IDictionary(Of String, ORM.CymeFenVehicle), Scenario As IAmALEEP_LayerSet, Pattern As CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+    Public Shared Sub Calculation(Vehicles As IDictionary(Of String, ORM.IVehicle), Scenario As IAmALEEP_LayerSet, Pattern As ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
         Scenario.ClearResults()
         Try
             Dim MyCalc As IDoAPE_LEEPCalculations = New LEEPCalculationHelper(Scenario, Pattern, Vehicles)
@@ -41,7 +41,7 @@ Public NotInheritable Class Leep
     ''' solver or the read-back throws, the error is logged and the results built so far are
     ''' returned, which may be none.
     ''' </summary>
-    Public Shared Function GetLayeredElasticSystem(vehicle As ORM.CymeFenVehicle, grossWeight As ORM.Mass, layerModel As CymeFenLayerSet, InDepths As ORM.Length(), calcMethod As EngineeringModule.LayeredElasticSystemImplementations) As LayeredElasticSystemResults
+    Public Shared Function GetLayeredElasticSystem(vehicle As ORM.IVehicle, grossWeight As ORM.Mass, layerModel As ILayerSet, InDepths As ORM.Length(), calcMethod As EngineeringModule.LayeredElasticSystemImplementations) As LayeredElasticSystemResults
         Dim vehData As Structures.strVehicleData = Common.GetVehicleStructure(vehicle, layerModel.UID_VehicleCalculationOption = EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactArea)
         Dim pavData As New Structures.StrLedPavementData(0)
         Dim numberCalcPoints As Integer = vehicle.EvaluationPointList.Count
@@ -49,7 +49,7 @@ Public NotInheritable Class Leep
         Dim calcDepths As New Structures.StrLEDCalcDepths(0)
         ' The layer count is the next free slot, so the kept layers are packed without gaps.
         pavData.InNumberOfLayers = 0
-        For Each layerModelLayer As CymeFenLayer In layerModel.OrderedLayers
+        For Each layerModelLayer As ILayer In layerModel.OrderedLayers
             If Not LayerTypes.IsGeoOrBedrock(layerModelLayer.LayerTypeID) Then
                 With pavData.InLayers(pavData.InNumberOfLayers)
                     .InInterfaceCondition = Utilities.AdjustPartialBondValue(layerModelLayer.Bond)

@@ -23,8 +23,8 @@ Namespace PCASE
             End Get
         End Property
 
-        Public Sub New(scenario As pcToolsCore.CymeFenLayerSet, pattern As pcToolsCore.CymeFenTrafficPattern,
-                       vehicles As IDictionary(Of String, CymeFenVehicle))
+        Public Sub New(scenario As pcToolsCore.ILayerSet, pattern As pcToolsCore.ITrafficPattern,
+                       vehicles As IDictionary(Of String, IVehicle))
             MyBase.New(scenario, pattern, vehicles)
         End Sub
 

@@ -8,7 +8,7 @@ Namespace PCASE
     Private mPavementData As Structures.strAPERigidPavement
     Private mAnalysisData As Structures.strAPERigidAnalysis
 
-    Friend Sub New(scenario As IAmAnAPE_LayerSet, pattern As CymeFenTrafficPattern, vehicles As IDictionary(Of String, ORMapping.CymeFenVehicle))
+    Friend Sub New(scenario As IAmAnAPE_LayerSet, pattern As ITrafficPattern, vehicles As IDictionary(Of String, ORMapping.IVehicle))
       MyBase.New(scenario, pattern, vehicles)
     End Sub
 
@@ -246,7 +246,7 @@ Namespace PCASE
       CType(LayerModel, IAmAnAPE_LayerSet).WeightedPCCFlexStrength = flexStrengthTimesThickness / pccThickness
       Dim modelLayers As DataTable
       modelLayers = CreateLayerResultsTable()
-      Dim olayers As IEnumerable(Of CymeFenLayer)
+      Dim olayers As IEnumerable(Of ILayer)
       olayers = LayerModel.OrderedLayers.ToList()
       ' Only the controlling-layer flags are set here. Every other column is NaN.
       For layerCounter As Integer = 0 To olayers.Count() - 1
@@ -281,9 +281,9 @@ Namespace PCASE
     ''' </summary>
     ''' <remarks>This routine calculates all vehicles in the dictionary, where the
     ''' UniqueId of the aircraft is the key and the value is the aircraft itself.  This dictionary must only contain the aircraft that are in the loading.</remarks>
-    Public Shared Sub Calculation(Vehicles As IDictionary(Of String, ORMapping.CymeFenVehicle),
+    Public Shared Sub Calculation(Vehicles As IDictionary(Of String, ORMapping.IVehicle),
                                   Scenario As IAmAnAPE_LayerSet,
-                                  Pattern As CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+                                  Pattern As ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
       ' Old results are cleared before the try, so a failed run leaves none. SystemExceptions are
       ' logged and not rethrown.
       Scenario.ClearResults()

@@ -12,8 +12,8 @@ Namespace PCASE
 
         Private mAnalysisData As Structures.strAPEFlexibleAnalysis
 
-        Friend Sub New(scenario As pcToolsCore.IAmAnAPE_LayerSet, pattern As pcToolsCore.CymeFenTrafficPattern,
-                       vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle))
+        Friend Sub New(scenario As pcToolsCore.IAmAnAPE_LayerSet, pattern As pcToolsCore.ITrafficPattern,
+                       vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle))
             MyBase.New(scenario, pattern, vehicles)
         End Sub
 
@@ -140,10 +140,10 @@ Namespace PCASE
             Dim layerResultsTable = CreateLayerResultsTable()
             ' OrderedLayers is taken once as a list, so result layer i maps to the same layer
             ' order used for the pavement structure.
-            Dim orderedLayers As IEnumerable(Of pcToolsCore.CymeFenLayer) = LayerModel.OrderedLayers.ToList()
+            Dim orderedLayers As IEnumerable(Of pcToolsCore.ILayer) = LayerModel.OrderedLayers.ToList()
 
             For i As Integer = 0 To resultData.NUMLAYERS - 1
-                Dim layer As pcToolsCore.CymeFenLayer = orderedLayers.ElementAtOrDefault(i)
+                Dim layer As pcToolsCore.ILayer = orderedLayers.ElementAtOrDefault(i)
                 Dim layerResult = resultData.Layers(i)
 
                 ' The two flags are True when this layer's ID equals the controlling or

@@ -13,8 +13,8 @@ Namespace PCASE
 
         Protected mPavementData As Structures.strAPEFlexibleUnsurfacedMATPavement
 
-        Friend Sub New(scenario As pcToolsCore.IAmAnAPE_LayerSet, pattern As pcToolsCore.CymeFenTrafficPattern,
-                       vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle))
+        Friend Sub New(scenario As pcToolsCore.IAmAnAPE_LayerSet, pattern As pcToolsCore.ITrafficPattern,
+                       vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle))
             MyBase.New(scenario, pattern, vehicles)
         End Sub
 

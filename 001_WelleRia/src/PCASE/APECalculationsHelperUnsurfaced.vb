@@ -17,7 +17,7 @@ Namespace PCASE
         ''' </summary>
         Private mReducedPassLevels As Boolean = False
 
-        Friend Sub New(scenario As pcToolsCore.IAmAnAPE_LayerSet, pattern As pcToolsCore.CymeFenTrafficPattern, vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle))
+        Friend Sub New(scenario As pcToolsCore.IAmAnAPE_LayerSet, pattern As pcToolsCore.ITrafficPattern, vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle))
             MyBase.New(scenario, pattern, vehicles)
         End Sub
 
@@ -67,7 +67,7 @@ Namespace PCASE
         Protected Overrides Function OnCalculateResultForOneTrafficItem(trafficItem As Tuple(Of String, Double, Double)) As pcToolsCore.IAmALEEP_or_APE_Result
             'reduce total pass level - based on PCASE 4 implementation
             If CType(LayerModel, pcToolsCore.IHaveAnFDR).FDR.SYS_FDRUseCategory =
-                pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield And
+                pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield And
                 mAnalysisData.EVALUATIONPASSES > 10000 Then
                 ' Applies only to airfields. E.g. 25,000 passes become
                 ' 10,000, while 8,000 stays unchanged.
@@ -116,10 +116,10 @@ Namespace PCASE
             result.PCC_Unbonded_Overlay = 0
 
             Dim layerResultsTable = CreateLayerResultsTable()
-            Dim orderedLayers As IEnumerable(Of pcToolsCore.CymeFenLayer) = LayerModel.OrderedLayers.ToList()
+            Dim orderedLayers As IEnumerable(Of pcToolsCore.ILayer) = LayerModel.OrderedLayers.ToList()
             For i As Integer = 0 To resultData.NUMLAYERS - 1
                 Dim layerResult = resultData.Layers(i)
-                Dim layer As pcToolsCore.CymeFenLayer = orderedLayers(i)
+                Dim layer As pcToolsCore.ILayer = orderedLayers(i)
 
                 ' The result carries no controlling flags or pseudo layer thicknesses, so the
                 ' flags are False, the pseudo columns NaN and extra asphalt 0.

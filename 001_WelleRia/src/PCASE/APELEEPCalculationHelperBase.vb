@@ -6,34 +6,34 @@ Namespace PCASE
 ''' </summary>
 Friend MustInherit Class APELEEPCalculationHelperBase
     Implements IDoAPE_LEEPCalculations
-    Private _LayerModel As CymeFenLayerSet
-    Private _VehiclesDictionary As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle)
-    Private _TrafficPattern As CymeFenTrafficPattern
+    Private _LayerModel As ILayerSet
+    Private _VehiclesDictionary As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle)
+    Private _TrafficPattern As ITrafficPattern
 
     Protected MustOverride Sub OnFillEvaluationAnalysisStructure()
     Protected MustOverride Sub OnFillEvaluationPavementStructure()
     Protected MustOverride Sub OnAdjustAnalysisStructureForTrafficItem(trafficItem As Tuple(Of String, Double, Double))
     Protected MustOverride Function OnCalculateResultForOneTrafficItem(trafficItem As Tuple(Of String, Double, Double)) As IAmALEEP_or_APE_Result
 
-    Protected ReadOnly Property LayerModel As CymeFenLayerSet
+    Protected ReadOnly Property LayerModel As ILayerSet
         Get
             Return _LayerModel
         End Get
     End Property
 
-    Protected ReadOnly Property VehiclesDictionary As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle)
+    Protected ReadOnly Property VehiclesDictionary As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle)
         Get
             Return _VehiclesDictionary
         End Get
     End Property
 
-    Protected ReadOnly Property TrafficPattern As CymeFenTrafficPattern
+    Protected ReadOnly Property TrafficPattern As ITrafficPattern
         Get
             Return _TrafficPattern
         End Get
     End Property
 
-    Friend Sub New(scenario As CymeFenLayerSet, pattern As CymeFenTrafficPattern, vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle))
+    Friend Sub New(scenario As ILayerSet, pattern As ITrafficPattern, vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle))
         Me._LayerModel = scenario
         Me._TrafficPattern = pattern
         Me._VehiclesDictionary = vehicles

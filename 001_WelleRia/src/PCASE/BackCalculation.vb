@@ -8,7 +8,7 @@ Partial Public NotInheritable Class BackCalculation
 
     Public Shared Function Calculation(engLoadPlateThickness As Double,
             ByVal SensorData As List(Of pc07.NDT_FWD_Readers.IAmAnNDTFWDSensorRaw),
-            ByVal Scenario As pcToolsCore.CymeFenLayerSet,
+            ByVal Scenario As pcToolsCore.ILayerSet,
             ByVal basins As IEnumerable(Of pcToolsCore.IAmALEEP_NDT),
             Optional Progress As IProgress(Of Tuple(Of String, Integer)) = Nothing) As CalculationResults
 
@@ -138,7 +138,7 @@ Partial Public NotInheritable Class BackCalculation
     End Class
 
     Public Shared Function CalculationSingleCalls(engLoadPlateThickness As Double, ByVal SensorData As List(Of pc07.NDT_FWD_Readers.IAmAnNDTFWDSensorRaw),
-                                         ByVal Scenario As pcToolsCore.CymeFenLayerSet,
+                                         ByVal Scenario As pcToolsCore.ILayerSet,
                                          ByVal basins As IEnumerable(Of pcToolsCore.IAmALEEP_NDT),
                                          Optional Progress As IProgress(Of Tuple(Of String, Integer)) = Nothing) As CalculationResults
 
@@ -463,7 +463,7 @@ Partial Public NotInheritable Class BackCalculation
     'Sub to estimate depth to bedrock at for each FWD reading
 
 
-    Public Shared Sub EstimateDepthToBedrockForNDTs(LeepData As IEnumerable(Of pcToolsCore.IAmALEEP_NDT), SensorData As List(Of pc07.NDT_FWD_Readers.IAmAnNDTFWDSensorRaw), scenario As pcToolsCore.CymeFenLayerSet)
+    Public Shared Sub EstimateDepthToBedrockForNDTs(LeepData As IEnumerable(Of pcToolsCore.IAmALEEP_NDT), SensorData As List(Of pc07.NDT_FWD_Readers.IAmAnNDTFWDSensorRaw), scenario As pcToolsCore.ILayerSet)
 
 
         Dim dLoad() As Double = Nothing
@@ -540,7 +540,7 @@ Partial Public NotInheritable Class BackCalculation
     End Sub
 
     Public Shared Function CalculatePerformAndDo(engLoadPlateThickness As Double, ByVal SensorData As List(Of pc07.NDT_FWD_Readers.IAmAnNDTFWDSensorRaw),
-                                         ByVal Scenario As pcToolsCore.CymeFenLayerSet,
+                                         ByVal Scenario As pcToolsCore.ILayerSet,
                                          ByVal basins As IEnumerable(Of pcToolsCore.IAmALEEP_NDT),
         UseModulusRepBasin As Boolean, Optional Progress As IProgress(Of Tuple(Of String, Integer)) = Nothing) As CalculationResults
 
@@ -621,7 +621,7 @@ Partial Public NotInheritable Class BackCalculation
         Next
     End Sub
 
-    Friend Shared Function CopyBackCalcPavementData(ByRef pScenario As pcToolsCore.CymeFenLayerSet, ByRef pLayerNumbers() As Integer, PavementTemp As Double) As Structures.strBackCalcPavementData
+    Friend Shared Function CopyBackCalcPavementData(ByRef pScenario As pcToolsCore.ILayerSet, ByRef pLayerNumbers() As Integer, PavementTemp As Double) As Structures.strBackCalcPavementData
         'Function copies basic pavement parameters structure from the access simulation file into BackCalc pavement data structure
         'Also reads array of layer interpreters to use to extract output data back from IDS
         Dim i As Integer
@@ -756,7 +756,7 @@ Partial Public NotInheritable Class BackCalculation
         Return BackCalcData
     End Function
 
-    Friend Shared Function GetBackCalculationLayer(ByRef Scenario As pcToolsCore.CymeFenLayerSet, ByRef pLayerNumbers() As Integer, ByRef LeepData As IEnumerable(Of pcToolsCore.IAmALEEP_NDT), ByRef pOutBackCalcData() As Structures.strBackCalcOutputData) As List(Of pcToolsCore.IAmALEEP_BackCalculationLayer)
+    Friend Shared Function GetBackCalculationLayer(ByRef Scenario As pcToolsCore.ILayerSet, ByRef pLayerNumbers() As Integer, ByRef LeepData As IEnumerable(Of pcToolsCore.IAmALEEP_NDT), ByRef pOutBackCalcData() As Structures.strBackCalcOutputData) As List(Of pcToolsCore.IAmALEEP_BackCalculationLayer)
         'Subroutine transfers Layer Interpreter Data from Back Calc output data structures to Leep Data Layer Interpreter object
         'This has to be done sequentially. Iloop must be the same for both the pLeepData And pOutBackCalcData variable or array
 
@@ -926,7 +926,7 @@ Partial Public NotInheritable Class BackCalculation
 
 #Region "Filters & Constants"
 
-    Friend Shared Function CopyBackCalcEvaluationData(ByVal leepLayerModel As pcToolsCore.CymeFenLayerSet) As Structures.StrBackCalcAnalysisData
+    Friend Shared Function CopyBackCalcEvaluationData(ByVal leepLayerModel As pcToolsCore.ILayerSet) As Structures.StrBackCalcAnalysisData
         'here is where I need to map the current model data to an analysis calc modulus data
 
         'Function copies analysis option data into BackCalc Analysis Calc Modulus data structure

@@ -63,9 +63,9 @@ Namespace PCASE
         ''' types take one vehicle per traffic item, in collection order. Returns Nothing when the
         ''' analysis type code is neither CBR/K nor layered elastic.
         ''' </summary>
-        Public Shared Function GetDefaultPavementStructure(ByVal FacilityType As Int32, ByVal Design As pcToolsCore.CymeFenDesign, ByVal L As pcToolsCore.CymeFenDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal ConsiderDrainage As Int32, ByVal Service As Int32) As List(Of pcToolsCore.CymeFenDesignLayer)
+        Public Shared Function GetDefaultPavementStructure(ByVal FacilityType As Int32, ByVal Design As pcToolsCore.IDesign, ByVal L As pcToolsCore.IDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal ConsiderDrainage As Int32, ByVal Service As Int32) As List(Of pcToolsCore.IDesignLayer)
             Dim CEnum As Int32
-            Dim Seasonz As pcToolsCore.CymeFenSeasonSet
+            Dim Seasonz As pcToolsCore.ISeasonSet
             Dim VehicleArray As Byte()
             Dim FacilitytypeID As Integer
             Dim NumberVehicles As Integer = 0
@@ -76,14 +76,14 @@ Namespace PCASE
             If (PavementType = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible Or PavementType = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid) Then
                 VehicleArray = DefaultAirfieldShoulderVehicle(NumberVehicles, CEnum)
             Else
-                Dim VehicleCollection As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle)
+                Dim VehicleCollection As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle)
                 VehicleCollection = Design.Vehicles
                 NumberVehicles = L.TrafficPattern.TrafficCollection.Count
 
                 ReDim VehicleData(NumberVehicles - 1)
                 Dim idx As Int32
                 idx = 0
-                For Each item As pcToolsCore.CymeFenTrafficItem In L.TrafficPattern.TrafficCollection
+                For Each item As pcToolsCore.ITrafficItem In L.TrafficPattern.TrafficCollection
                     ' A traffic item whose vehicle UID is not in Design.Vehicles makes this lookup
                     ' throw KeyNotFoundException. Tire contact area is held constant only when the
                     ' layer set selects that option.
@@ -112,7 +112,7 @@ Namespace PCASE
         ''' PavementType only steers the overlay step in the list builder. The layer set's wander
         ''' width is refreshed as a side effect.
         ''' </summary>
-        Private Shared Function DefaultLayerset_LayeredElastic(ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet, ByVal Design As pcToolsCore.CymeFenDesign, ByVal L As pcToolsCore.CymeFenDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal vehicleNumber As Int32, ByRef ByteArray() As Byte, ByVal trafficAreaID As Int32, ByVal ConsiderDrainage As Int32, ByVal Service As Int32) As List(Of pcToolsCore.CymeFenDesignLayer)
+        Private Shared Function DefaultLayerset_LayeredElastic(ByVal SeasonSet As pcToolsCore.ISeasonSet, ByVal Design As pcToolsCore.IDesign, ByVal L As pcToolsCore.IDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal vehicleNumber As Int32, ByRef ByteArray() As Byte, ByVal trafficAreaID As Int32, ByVal ConsiderDrainage As Int32, ByVal Service As Int32) As List(Of pcToolsCore.IDesignLayer)
             Dim ILEDPavementType As Integer
             Dim LEDPavement As New Structures.strDesignLEDefaultPavement(0)
             Dim DesignTypeId As Int32
@@ -132,7 +132,7 @@ Namespace PCASE
         ''' unsurfaced calls take no traffic area. Any type outside the three groups gives an empty
         ''' list.
         ''' </summary>
-        Private Shared Function DefaultLayerset_CBR_K(ByVal L As pcToolsCore.CymeFenDesignLayerset, ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal FacilitytypeID As Integer, ByVal vehicleNumber As Integer, ByRef ByteArray() As Byte, ByVal trafficAreaID As Int32, ByVal ConsiderDrainage As Int32, ByVal Service As Int32, ByVal FacilityType As Int32) As List(Of pcToolsCore.CymeFenDesignLayer)
+        Private Shared Function DefaultLayerset_CBR_K(ByVal L As pcToolsCore.IDesignLayerset, ByVal SeasonSet As pcToolsCore.ISeasonSet, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal FacilitytypeID As Integer, ByVal vehicleNumber As Integer, ByRef ByteArray() As Byte, ByVal trafficAreaID As Int32, ByVal ConsiderDrainage As Int32, ByVal Service As Int32, ByVal FacilityType As Int32) As List(Of pcToolsCore.IDesignLayer)
             ' set layer set properties from fortran memory
             L.engWanderWidth = pcFORTRAN.RTNs.P7EMGETSTANDARDWANDERWIDTH(L.FDR.SYS_FDRUseCategory, Enumerations.GetTrafficAreaEnumeration(L.UID_TrafficArea))
             Select Case PavementType
@@ -186,7 +186,7 @@ Namespace PCASE
                     Return ReturnLayerListUnsurfaced(L, SeasonSet, pavementStructure)
 
                 Case Else
-                    Return New List(Of pcToolsCore.CymeFenDesignLayer)
+                    Return New List(Of pcToolsCore.IDesignLayer)
 
             End Select
         End Function
@@ -195,7 +195,7 @@ Namespace PCASE
         ''' Numbers consecutive layers of the same category from 0, so categories A, A, B, A give 0,
         ''' 1, 0, 0. Callers start with an empty category and -1.
         ''' </summary>
-        Private Shared Sub SetNewLayerRelativePosition(newLayer As pcToolsCore.CymeFenLayer, ByRef lastCategoryUID As String, ByRef PositionInCategory As Integer)
+        Private Shared Sub SetNewLayerRelativePosition(newLayer As pcToolsCore.ILayer, ByRef lastCategoryUID As String, ByRef PositionInCategory As Integer)
             Dim newCat As String
 
             If newLayer.LayerType Is Nothing OrElse newLayer.LayerType.Category Is Nothing Then
@@ -218,7 +218,7 @@ Namespace PCASE
         ''' the native constructible minimum thickness, replacing the default minimum just copied.
         ''' In PCCOverlayOverPCC, PCC layers keep their default.
         ''' </summary>
-        Private Shared Sub SetConstructableThicknessBelowOverlay(layer As pcToolsCore.CymeFenDesignLayer, PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs)
+        Private Shared Sub SetConstructableThicknessBelowOverlay(layer As pcToolsCore.IDesignLayer, PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs)
             If pcToolsCore.StaticLibraryTypes.PavementStructureType.IsOverlayStructure(PavementType) Then
                 If Not (layer.LayerType.IsOverlay Or layer.LayerType.IsNaturalSubgrade) Then
                     ' Skips only a PCC layer in a PCCOverlayOverPCC structure.
@@ -234,8 +234,8 @@ Namespace PCASE
         ''' the native routine's layer order. Defaults are copied first so the layer type is known
         ''' for the overlay and category steps.
         ''' </summary>
-        Private Shared Function ReturnLayerListRigid(ByVal Lset As pcToolsCore.CymeFenDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet, ByVal pavementStructure As Structures.strDesignRigidPavement) As List(Of pcToolsCore.CymeFenDesignLayer)
-            Dim L As New List(Of pcToolsCore.CymeFenDesignLayer)
+        Private Shared Function ReturnLayerListRigid(ByVal Lset As pcToolsCore.IDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal SeasonSet As pcToolsCore.ISeasonSet, ByVal pavementStructure As Structures.strDesignRigidPavement) As List(Of pcToolsCore.IDesignLayer)
+            Dim L As New List(Of pcToolsCore.IDesignLayer)
             Dim CurData As Structures.strDesignRigidPavementLayer
             Dim lastCategoryUID As String = ""
             Dim positionInCategory As Integer = -1
@@ -243,7 +243,7 @@ Namespace PCASE
             Dim overlayFlag As Boolean = pcToolsCore.StaticLibraryTypes.PavementStructureType.IsOverlayStructure(PavementType)
 
             For i As Integer = 0 To pavementStructure.InNumberOfLayers - 1
-                Dim newLyr As pcToolsCore.CymeFenDesignLayer = Lset.LayersCollection.AddNewItem("", True)
+                Dim newLyr As pcToolsCore.IDesignLayer = Lset.LayersCollection.AddNewItem("", True)
                 newLyr.Owner = Lset.UniqueID
                 CurData = pavementStructure.InLayers(i)
 
@@ -261,9 +261,9 @@ Namespace PCASE
         ''' Airfields always default to 25 percent load transfer. Other facilities get 25 only for
         ''' the traffic area "1 - area parking", matched exactly, and 0 otherwise.
         ''' </summary>
-        Public Shared Sub SetLoadTransferPercentToDefault(ByVal layerSet As pcToolsCore.CymeFenDesignLayerset, ByVal layer As pcToolsCore.CymeFenDesignLayer)
+        Public Shared Sub SetLoadTransferPercentToDefault(ByVal layerSet As pcToolsCore.IDesignLayerset, ByVal layer As pcToolsCore.IDesignLayer)
             With layer
-                If layerSet.FDR.SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
+                If layerSet.FDR.SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield Then
                     .LoadTransfer = 25
                 Else
                     If layerSet.UID_TrafficArea = "1 - area parking" Then
@@ -275,7 +275,7 @@ Namespace PCASE
             End With
         End Sub
 
-        Private Shared Sub CopyRigidLayerDefaults(ByVal layerSet As pcToolsCore.CymeFenDesignLayerset, ByVal layer As pcToolsCore.CymeFenDesignLayer, ByVal strLayer As Structures.strDesignRigidPavementLayer, ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet)
+        Private Shared Sub CopyRigidLayerDefaults(ByVal layerSet As pcToolsCore.IDesignLayerset, ByVal layer As pcToolsCore.IDesignLayer, ByVal strLayer As Structures.strDesignRigidPavementLayer, ByVal SeasonSet As pcToolsCore.ISeasonSet)
             layer.engDryWeight = strLayer.InDryWeight
             layer.MoistureContent = strLayer.InMoistureContent
             ' FrostTypes throws KeyNotFoundException when the native frost code has no matching
@@ -290,7 +290,7 @@ Namespace PCASE
             CopyLayerAnalyze(layerSet, layer, strLayer.Compute)
             layer.engMinimumThickness = strLayer.MinimumThickness
 
-            Dim mattye As pcToolsCore.StaticLibraryTypes.CymeFenMaterialType = pcToolsCore.StaticLibraryTypes.MaterialTypes.List()(pcToolsCore.StaticLibraryTypes.MaterialTypes.Id2DBUID(strLayer.InMaterialType))
+            Dim mattye As pcToolsCore.StaticLibraryTypes.IMaterialType = pcToolsCore.StaticLibraryTypes.MaterialTypes.List()(pcToolsCore.StaticLibraryTypes.MaterialTypes.Id2DBUID(strLayer.InMaterialType))
             layer.BaseEFactor = mattye.BaseEFactor
             layer.SubbaseEFactor = mattye.SubbaseEFactor
             layer.engFlexuralStrength = strLayer.InFlexuralStrength
@@ -310,8 +310,8 @@ Namespace PCASE
         ''' Afterwards the layer is left on the last season of the set, and an empty season set
         ''' writes nothing.
         ''' </summary>
-        Private Shared Sub SetSeasonalLEDDefaults(lyr As pcToolsCore.CymeFenDesignLayer, SeasonSet As pcToolsCore.CymeFenSeasonSet, engModulus As Double, PoissonsRatio As Double, Bond As Double)
-            For Each TSE As pcToolsCore.CymeFenSeason In SeasonSet.SeasonItems
+        Private Shared Sub SetSeasonalLEDDefaults(lyr As pcToolsCore.IDesignLayer, SeasonSet As pcToolsCore.ISeasonSet, engModulus As Double, PoissonsRatio As Double, Bond As Double)
+            For Each TSE As pcToolsCore.ISeason In SeasonSet.SeasonItems
                 lyr.UID_Season = TSE.UniqueID
                 lyr.engModulus = engModulus
                 lyr.PoissonsRatio = PoissonsRatio
@@ -323,8 +323,8 @@ Namespace PCASE
         ''' Uses the same per-season pattern as SetSeasonalLEDDefaults, leaving the layer on the
         ''' last season.
         ''' </summary>
-        Private Shared Sub SetSeasonalCBRDefaults(lyr As pcToolsCore.CymeFenDesignLayer, SeasonSet As pcToolsCore.CymeFenSeasonSet, CBR As Double)
-            For Each TSE As pcToolsCore.CymeFenSeason In SeasonSet.SeasonItems
+        Private Shared Sub SetSeasonalCBRDefaults(lyr As pcToolsCore.IDesignLayer, SeasonSet As pcToolsCore.ISeasonSet, CBR As Double)
+            For Each TSE As pcToolsCore.ISeason In SeasonSet.SeasonItems
                 lyr.UID_Season = TSE.UniqueID
                 lyr.CBR = CBR
             Next
@@ -334,8 +334,8 @@ Namespace PCASE
         ''' Uses the same per-season pattern as SetSeasonalLEDDefaults, leaving the layer on the
         ''' last season.
         ''' </summary>
-        Private Shared Sub SetSeasonalKDefaults(lyr As pcToolsCore.CymeFenDesignLayer, SeasonSet As pcToolsCore.CymeFenSeasonSet, engKValue As Double, EngModulus As Double, InPoissonRatio As Double)
-            For Each TSE As pcToolsCore.CymeFenSeason In SeasonSet.SeasonItems
+        Private Shared Sub SetSeasonalKDefaults(lyr As pcToolsCore.IDesignLayer, SeasonSet As pcToolsCore.ISeasonSet, engKValue As Double, EngModulus As Double, InPoissonRatio As Double)
+            For Each TSE As pcToolsCore.ISeason In SeasonSet.SeasonItems
                 lyr.UID_Season = TSE.UniqueID
                 lyr.engKValue = engKValue
                 lyr.engModulus = EngModulus
@@ -343,14 +343,14 @@ Namespace PCASE
             Next
         End Sub
 
-        Private Shared Function ReturnLayerListUnsurfaced(ByVal Lset As pcToolsCore.CymeFenDesignLayerset, ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet, ByVal pavementStructure As Structures.strDesignUnsurfacedPavement) As List(Of pcToolsCore.CymeFenDesignLayer)
-            Dim L As New List(Of pcToolsCore.CymeFenDesignLayer)
+        Private Shared Function ReturnLayerListUnsurfaced(ByVal Lset As pcToolsCore.IDesignLayerset, ByVal SeasonSet As pcToolsCore.ISeasonSet, ByVal pavementStructure As Structures.strDesignUnsurfacedPavement) As List(Of pcToolsCore.IDesignLayer)
+            Dim L As New List(Of pcToolsCore.IDesignLayer)
             Dim CurData As Structures.strDesignUnsurfacedPavementLayer
             Dim lastCategoryUID As String = ""
             Dim positionInCategory As Integer = -1
 
             For i As Integer = 0 To pavementStructure.InNumberOfLayers - 1
-                Dim newLyr As pcToolsCore.CymeFenDesignLayer = Lset.LayersCollection.AddNewItem("", True)
+                Dim newLyr As pcToolsCore.IDesignLayer = Lset.LayersCollection.AddNewItem("", True)
                 newLyr.Owner = Lset.UniqueID
                 CurData = pavementStructure.InLayers(i)
 
@@ -362,7 +362,7 @@ Namespace PCASE
             Return L
         End Function
 
-        Private Shared Sub CopyUnsurfacedLayerDefaults(ByVal lyr As pcToolsCore.CymeFenDesignLayer, ByVal strLayer As Structures.strDesignUnsurfacedPavementLayer, SeasonSet As pcToolsCore.CymeFenSeasonSet)
+        Private Shared Sub CopyUnsurfacedLayerDefaults(ByVal lyr As pcToolsCore.IDesignLayer, ByVal strLayer As Structures.strDesignUnsurfacedPavementLayer, SeasonSet As pcToolsCore.ISeasonSet)
             With lyr
                 .LayerTypeID = strLayer.InLayerType
                 .MaterialTypeID = strLayer.InMaterialType
@@ -383,7 +383,7 @@ Namespace PCASE
             SetSeasonalCBRDefaults(lyr, SeasonSet, strLayer.InCBR)
         End Sub
 
-        Private Shared Sub CopyMatLayerDefaults(ByVal lyr As pcToolsCore.CymeFenDesignLayer, ByVal strLayer As Structures.strDesignMatPavementLayer, SeasonSet As pcToolsCore.CymeFenSeasonSet)
+        Private Shared Sub CopyMatLayerDefaults(ByVal lyr As pcToolsCore.IDesignLayer, ByVal strLayer As Structures.strDesignMatPavementLayer, SeasonSet As pcToolsCore.ISeasonSet)
             With lyr
                 .LayerTypeID = strLayer.InLayerType
                 .MaterialTypeID = strLayer.InMaterialType
@@ -404,8 +404,8 @@ Namespace PCASE
             SetSeasonalCBRDefaults(lyr, SeasonSet, strLayer.InCBR)
         End Sub
 
-        Private Shared Function ReturnLayerListLayeredElastic(ByVal Lset As pcToolsCore.CymeFenDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet, ByVal pavementStructure As Structures.strDesignLEDefaultPavement) As List(Of pcToolsCore.CymeFenDesignLayer)
-            Dim L As New List(Of pcToolsCore.CymeFenDesignLayer)
+        Private Shared Function ReturnLayerListLayeredElastic(ByVal Lset As pcToolsCore.IDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal SeasonSet As pcToolsCore.ISeasonSet, ByVal pavementStructure As Structures.strDesignLEDefaultPavement) As List(Of pcToolsCore.IDesignLayer)
+            Dim L As New List(Of pcToolsCore.IDesignLayer)
             Dim CurStruct As Structures.strDesignLELayer
             Dim lastCategoryUID As String = ""
             Dim positionInCategory As Integer = -1
@@ -413,7 +413,7 @@ Namespace PCASE
             Dim overlayFlag As Boolean = pcToolsCore.StaticLibraryTypes.PavementStructureType.IsOverlayStructure(PavementType)
 
             For i As Integer = 0 To pavementStructure.numLayers - 1
-                Dim newLyr As pcToolsCore.CymeFenDesignLayer = Lset.LayersCollection.AddNewItem("", True)
+                Dim newLyr As pcToolsCore.IDesignLayer = Lset.LayersCollection.AddNewItem("", True)
                 newLyr.Owner = Lset.UniqueID
                 CurStruct = pavementStructure.DesignLELayer(i)
 
@@ -433,7 +433,7 @@ Namespace PCASE
         ''' PCCPBOV and PCCUBOV are. Overlay is judged from layerSet's
         ''' PavementStructureType.
         ''' </summary>
-        Private Shared Sub CopyLayerAnalyze(layerSet As pcToolsCore.CymeFenDesignLayerset, layer As pcToolsCore.CymeFenDesignLayer, layerCalculate As Int32)
+        Private Shared Sub CopyLayerAnalyze(layerSet As pcToolsCore.IDesignLayerset, layer As pcToolsCore.IDesignLayer, layerCalculate As Int32)
             With layer
                 If layerCalculate <= 0 Or layerCalculate = 2 Then
                     .Analyze = False
@@ -459,7 +459,7 @@ Namespace PCASE
         ''' PCCUBOV unbonded. PCC is partially bonded when it is the first layer of the
         ''' set and fully otherwise, and every other type is fully bonded.
         ''' </summary>
-        Private Shared Sub CopyLayeredElasticLayerDefaults(ByVal layerSet As pcToolsCore.CymeFenDesignLayerset, ByVal layer As pcToolsCore.CymeFenDesignLayer, ByVal strLayer As Structures.strDesignLELayer, SeasonSet As pcToolsCore.CymeFenSeasonSet)
+        Private Shared Sub CopyLayeredElasticLayerDefaults(ByVal layerSet As pcToolsCore.IDesignLayerset, ByVal layer As pcToolsCore.IDesignLayer, ByVal strLayer As Structures.strDesignLELayer, SeasonSet As pcToolsCore.ISeasonSet)
             layer.LayerTypeID = strLayer.ilayertype
             layer.MaterialTypeID = strLayer.imatid
 
@@ -494,8 +494,8 @@ Namespace PCASE
             SetSeasonalLEDDefaults(layer, SeasonSet, strLayer.modulus, strLayer.poissonratio, DefaultBond)
         End Sub
 
-        Private Shared Function ReturnLayerListFlexible(ByVal Lset As pcToolsCore.CymeFenDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet, ByVal pavementStructure As Structures.strDesignFlexiblePavement) As List(Of pcToolsCore.CymeFenDesignLayer)
-            Dim L As New List(Of pcToolsCore.CymeFenDesignLayer)
+        Private Shared Function ReturnLayerListFlexible(ByVal Lset As pcToolsCore.IDesignLayerset, ByVal PavementType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal SeasonSet As pcToolsCore.ISeasonSet, ByVal pavementStructure As Structures.strDesignFlexiblePavement) As List(Of pcToolsCore.IDesignLayer)
+            Dim L As New List(Of pcToolsCore.IDesignLayer)
             Dim CurData As Structures.strDesignFlexiblePavementLayer
             Dim lastCategoryUID As String = ""
             Dim positionInCategory As Integer = -1
@@ -503,7 +503,7 @@ Namespace PCASE
             Dim overlayFlag As Boolean = pcToolsCore.StaticLibraryTypes.PavementStructureType.IsOverlayStructure(PavementType)
 
             For i As Integer = 0 To pavementStructure.InNumberOfLayers - 1
-                Dim newLyr As pcToolsCore.CymeFenDesignLayer = Lset.LayersCollection.AddNewItem("", True)
+                Dim newLyr As pcToolsCore.IDesignLayer = Lset.LayersCollection.AddNewItem("", True)
                 newLyr.Owner = Lset.UniqueID
                 CurData = pavementStructure.InLayers(i)
 
@@ -516,7 +516,7 @@ Namespace PCASE
             Return L
         End Function
 
-        Private Shared Sub CopyFlexibleLayerDefaults(ByVal layerSet As pcToolsCore.CymeFenDesignLayerset, ByVal layer As pcToolsCore.CymeFenDesignLayer, ByVal strLayer As Structures.strDesignFlexiblePavementLayer, SeasonSet As pcToolsCore.CymeFenSeasonSet)
+        Private Shared Sub CopyFlexibleLayerDefaults(ByVal layerSet As pcToolsCore.IDesignLayerset, ByVal layer As pcToolsCore.IDesignLayer, ByVal strLayer As Structures.strDesignFlexiblePavementLayer, SeasonSet As pcToolsCore.ISeasonSet)
             layer.engDryWeight = strLayer.InDryWeight
             layer.MoistureContent = strLayer.InMoistureContent
             layer.UID_LYFrostType = FrostTypes(strLayer.InFrostCode).UniqueID
@@ -555,7 +555,7 @@ Namespace PCASE
         ''' Recomputes one layer's defaults from the traffic, choosing the routine by surface type.
         ''' Every type not listed, UnsurfacedStabilized included, gets layered-elastic defaults.
         ''' </summary>
-        Public Shared Sub SetDefaultValues(ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal layerSet As pcToolsCore.CymeFenDesignLayerset, ByVal layer As pcToolsCore.CymeFenDesignLayer, ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Traffic As List(Of pcToolsCore.CymeFenTrafficItem), ByVal Service As Int32, ByVal LayerType As Int32, ByVal SurfaceType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet)
+        Public Shared Sub SetDefaultValues(ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal layerSet As pcToolsCore.IDesignLayerset, ByVal layer As pcToolsCore.IDesignLayer, ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Traffic As List(Of pcToolsCore.ITrafficItem), ByVal Service As Int32, ByVal LayerType As Int32, ByVal SurfaceType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs, ByVal SeasonSet As pcToolsCore.ISeasonSet)
             Select Case SurfaceType
                 Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.Flexible, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC, pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible
                     Dim flexibleLayer As Structures.strDesignFlexiblePavementLayer = GetLayerDefaultsFlexible(TrafficArea, NumberVehicles, Vehicles, Traffic, Service, LayerType)
@@ -581,12 +581,12 @@ Namespace PCASE
         ''' native arguments are sent as 0. Failures are logged and the defaults are returned as
         ''' they stood.
         ''' </summary>
-        Private Shared Function GetLayerDefaultsLED(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal Traffic As List(Of pcToolsCore.CymeFenTrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignLELayer
+        Private Shared Function GetLayerDefaultsLED(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal Traffic As List(Of pcToolsCore.ITrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignLELayer
             Dim LayerDefaults As New Structures.strDesignLELayer
             Dim VehicleData(NumberVehicles - 1) As Structures.strVehicleData
             Dim idx As Int32 = 0
             Dim VehicleArray() As Byte
-            For Each item As pcToolsCore.CymeFenTrafficItem In Traffic
+            For Each item As pcToolsCore.ITrafficItem In Traffic
                 ' Tire contact area is never held constant for single-layer defaults, unlike the
                 ' full-structure path.
                 VehicleData(idx) = Common.GetVehicleStructure(Vehicles(item.UID_Vehicle), False)
@@ -604,12 +604,12 @@ Namespace PCASE
         ''' <summary>
         ''' Same vehicle-array rule as GetLayerDefaultsLED: NumberVehicles must equal Traffic.Count.
         ''' </summary>
-        Private Shared Function GetLayerDefaultsFlexible(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal Traffic As List(Of pcToolsCore.CymeFenTrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignFlexiblePavementLayer
+        Private Shared Function GetLayerDefaultsFlexible(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal Traffic As List(Of pcToolsCore.ITrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignFlexiblePavementLayer
             Dim LayerDefaults As New Structures.strDesignFlexiblePavementLayer
             Dim VehicleData(NumberVehicles - 1) As Structures.strVehicleData
             Dim idx As Int32 = 0
             Dim VehicleArray() As Byte
-            For Each item As pcToolsCore.CymeFenTrafficItem In Traffic
+            For Each item As pcToolsCore.ITrafficItem In Traffic
                 VehicleData(idx) = Common.GetVehicleStructure(Vehicles(item.UID_Vehicle), False)
                 idx += 1
             Next
@@ -622,12 +622,12 @@ Namespace PCASE
             Return LayerDefaults
         End Function
 
-        Private Shared Function GetLayerDefaultsRigid(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal Traffic As List(Of pcToolsCore.CymeFenTrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignRigidPavementLayer
+        Private Shared Function GetLayerDefaultsRigid(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal Traffic As List(Of pcToolsCore.ITrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignRigidPavementLayer
             Dim LayerDefaults As New Structures.strDesignRigidPavementLayer
             Dim VehicleData(NumberVehicles - 1) As Structures.strVehicleData
             Dim idx As Int32 = 0
             Dim VehicleArray() As Byte
-            For Each item As pcToolsCore.CymeFenTrafficItem In Traffic
+            For Each item As pcToolsCore.ITrafficItem In Traffic
                 VehicleData(idx) = Common.GetVehicleStructure(Vehicles(item.UID_Vehicle), False)
                 idx += 1
             Next
@@ -644,12 +644,12 @@ Namespace PCASE
         ''' Same vehicle-array rule as GetLayerDefaultsLED; TrafficArea is not passed to this
         ''' routine.
         ''' </summary>
-        Private Shared Function GetLayerDefaultsUnsurfaced(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal Traffic As List(Of pcToolsCore.CymeFenTrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignUnsurfacedPavementLayer
+        Private Shared Function GetLayerDefaultsUnsurfaced(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal Traffic As List(Of pcToolsCore.ITrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignUnsurfacedPavementLayer
             Dim LayerDefaults As New Structures.strDesignUnsurfacedPavementLayer
             Dim VehicleData(NumberVehicles - 1) As Structures.strVehicleData
             Dim idx As Int32 = 0
             Dim VehicleArray() As Byte
-            For Each item As pcToolsCore.CymeFenTrafficItem In Traffic
+            For Each item As pcToolsCore.ITrafficItem In Traffic
                 VehicleData(idx) = Common.GetVehicleStructure(Vehicles(item.UID_Vehicle), False)
                 idx += 1
             Next
@@ -666,12 +666,12 @@ Namespace PCASE
         ''' Same vehicle-array rule as GetLayerDefaultsLED; TrafficArea is not passed to this
         ''' routine.
         ''' </summary>
-        Private Shared Function GetLayerDefaultsMat(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal Traffic As List(Of pcToolsCore.CymeFenTrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignMatPavementLayer
+        Private Shared Function GetLayerDefaultsMat(ByVal TrafficArea As Int32, ByVal NumberVehicles As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal Traffic As List(Of pcToolsCore.ITrafficItem), ByVal Service As Int32, ByVal LayerType As Int32) As Structures.strDesignMatPavementLayer
             Dim LayerDefaults As New Structures.strDesignMatPavementLayer
             Dim VehicleData(NumberVehicles - 1) As Structures.strVehicleData
             Dim idx As Int32 = 0
             Dim VehicleArray() As Byte
-            For Each item As pcToolsCore.CymeFenTrafficItem In Traffic
+            For Each item As pcToolsCore.ITrafficItem In Traffic
                 VehicleData(idx) = Common.GetVehicleStructure(Vehicles(item.UID_Vehicle), False)
                 idx += 1
             Next
@@ -721,10 +721,10 @@ Namespace PCASE
         ''' Only ShouldersFlexible and ShouldersRigid are designed; any other type leaves the layers
         ''' untouched.
         ''' </summary>
-        Public Shared Sub ReCalculateDesign_AirfieldShoulder(ByVal UseFrost As Boolean, ByVal FrostPenetration As Double, ByVal Design As pcToolsCore.CymeFenDesign, ByVal L As pcToolsCore.CymeFenDesignLayerset, ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue), ByVal MeanAnnualTemperature As Double, ByVal StdDevMeanAnnualFreezingDegreeDay As Double, ByVal MeanAnnualFreezingDegreeDay As Double, ByVal MeanLengthFreezingSeason As Double, ByVal StdDevMeanLengthFreezingSeason As Double)
+        Public Shared Sub ReCalculateDesign_AirfieldShoulder(ByVal UseFrost As Boolean, ByVal FrostPenetration As Double, ByVal Design As pcToolsCore.IDesign, ByVal L As pcToolsCore.IDesignLayerset, ByRef SeasonalValues As List(Of pcToolsCore.ISeasonalValue), ByVal MeanAnnualTemperature As Double, ByVal StdDevMeanAnnualFreezingDegreeDay As Double, ByVal MeanAnnualFreezingDegreeDay As Double, ByVal MeanLengthFreezingSeason As Double, ByVal StdDevMeanLengthFreezingSeason As Double)
 
             Dim Vehicle As Structures.strVehicleData
-            Dim LayerArray As List(Of pcToolsCore.CymeFenDesignLayer)
+            Dim LayerArray As List(Of pcToolsCore.IDesignLayer)
             LayerArray = L.OrderedLayersList
             Vehicle = DefaultAirfieldShoulderVehicle()
             Dim Load As Double
@@ -745,9 +745,9 @@ Namespace PCASE
         ''' first traffic item, which must then exist. UnsurfacedStabilized and the two airfield
         ''' shoulder types are not designed here.
         ''' </summary>
-        Public Shared Sub ReCalculateDesign_CBR_k(ByVal ControllingVehicle As SMS04AddIn.ORMapping.CymeFenVehicle, ByVal UseFrost As Boolean, ByVal FrostPenetration As Double, ByVal TrafficPattern As pcToolsCore.CymeFenTrafficPattern, ByVal Design As pcToolsCore.CymeFenDesign, ByVal L As pcToolsCore.CymeFenDesignLayerset, ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue), ByVal MeanAnnualTemperature As Double, ByVal StdDevMeanAnnualFreezingDegreeDay As Double, ByVal MeanAnnualFreezingDegreeDay As Double, ByVal MeanLengthFreezingSeason As Double, ByVal StdDevMeanLengthFreezingSeason As Double)
+        Public Shared Sub ReCalculateDesign_CBR_k(ByVal ControllingVehicle As SMS04AddIn.ORMapping.IVehicle, ByVal UseFrost As Boolean, ByVal FrostPenetration As Double, ByVal TrafficPattern As pcToolsCore.ITrafficPattern, ByVal Design As pcToolsCore.IDesign, ByVal L As pcToolsCore.IDesignLayerset, ByRef SeasonalValues As List(Of pcToolsCore.ISeasonalValue), ByVal MeanAnnualTemperature As Double, ByVal StdDevMeanAnnualFreezingDegreeDay As Double, ByVal MeanAnnualFreezingDegreeDay As Double, ByVal MeanLengthFreezingSeason As Double, ByVal StdDevMeanLengthFreezingSeason As Double)
             Dim Vehicle As Structures.strVehicleData = Common.GetVehicleStructure(ControllingVehicle, L.UID_VehicleCalculationOption = pcToolsCore.StaticLibraryTypes.EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactArea)
-            Dim LayerArray As List(Of pcToolsCore.CymeFenDesignLayer) = L.OrderedLayersList
+            Dim LayerArray As List(Of pcToolsCore.IDesignLayer) = L.OrderedLayersList
             Vehicle = Common.GetVehicleStructure(ControllingVehicle, L.UID_VehicleCalculationOption = pcToolsCore.StaticLibraryTypes.EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactArea)
             Dim Load As Double
             Dim EquivalentPasses As Double
@@ -781,7 +781,7 @@ Namespace PCASE
         ''' One vehicle entry per traffic item, in Members order; that order also fixes the traffic
         ''' index of the damage arrays.
         ''' </summary>
-        Public Shared Sub ReCalculateDesign_LayeredElastic(ByVal Service As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal TrafficPattern As pcToolsCore.CymeFenTrafficPattern, ByVal Design As pcToolsCore.CymeFenDesign, ByVal LyrSet As pcToolsCore.CymeFenDesignLayerset, ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet)
+        Public Shared Sub ReCalculateDesign_LayeredElastic(ByVal Service As Int32, ByVal Vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal TrafficPattern As pcToolsCore.ITrafficPattern, ByVal Design As pcToolsCore.IDesign, ByVal LyrSet As pcToolsCore.IDesignLayerset, ByVal SeasonSet As pcToolsCore.ISeasonSet)
             Dim VehicleArray(TrafficPattern.TrafficCollection.Members.Count - 1) As Structures.strVehicleData
             Dim idx As Int32 = 0
             For Each item In TrafficPattern.TrafficCollection.Members
@@ -805,7 +805,7 @@ Namespace PCASE
         ''' not in the current maps are skipped, so results saved against seasons or items no longer
         ''' present are dropped.
         ''' </summary>
-        Private Shared Sub fillCDFArrayFromDamageData(ByVal trafficPattern As pcToolsCore.CymeFenTrafficPattern, ByVal damageTable As System.Data.DataTable, ByVal seasonUIDToIdx As Dictionary(Of String, Int32), ByVal trafficUIDToVehicleIdx As Dictionary(Of String, Int32), ByVal damageArray As Double(,,))
+        Private Shared Sub fillCDFArrayFromDamageData(ByVal trafficPattern As pcToolsCore.ITrafficPattern, ByVal damageTable As System.Data.DataTable, ByVal seasonUIDToIdx As Dictionary(Of String, Int32), ByVal trafficUIDToVehicleIdx As Dictionary(Of String, Int32), ByVal damageArray As Double(,,))
             For Each row As System.Data.DataRow In damageTable.Rows
                 Dim damageVehicleUID As String = row(UID_Vehicle_ColumnName).ToString()
 
@@ -853,14 +853,14 @@ Namespace PCASE
         ''' item UIDs make Dictionary.Add throw. Both datasets need a table named DamageResults.
         ''' Only the season map is returned.
         ''' </summary>
-        Public Shared Function FillCDFArraysFromDamageData(ByVal trafficPattern As pcToolsCore.CymeFenTrafficPattern, ByVal seasonSet As pcToolsCore.CymeFenSeasonSet, ByVal surfaceDamageResults As System.Data.DataSet, ByVal subgradeDamageResults As System.Data.DataSet, ByVal surfaceDamageArray As Double(,,), ByVal subgradeDamageArray As Double(,,)) As System.Collections.Generic.Dictionary(Of String, Int32)
+        Public Shared Function FillCDFArraysFromDamageData(ByVal trafficPattern As pcToolsCore.ITrafficPattern, ByVal seasonSet As pcToolsCore.ISeasonSet, ByVal surfaceDamageResults As System.Data.DataSet, ByVal subgradeDamageResults As System.Data.DataSet, ByVal surfaceDamageArray As Double(,,), ByVal subgradeDamageArray As Double(,,)) As System.Collections.Generic.Dictionary(Of String, Int32)
 
             Dim seasonNumber As Integer = 0
             Dim trafficItemNumber As Integer = 0
             Dim seasonUIDToIdx As New Dictionary(Of String, Int32)
             Dim trafficUIDToVehicleIdx As New Dictionary(Of String, Int32)
 
-            For Each season As pcToolsCore.CymeFenSeason In seasonSet.SeasonItems
+            For Each season As pcToolsCore.ISeason In seasonSet.SeasonItems
                 seasonUIDToIdx.Add(season.UniqueID, seasonNumber)
                 seasonNumber += 1
             Next
@@ -880,8 +880,8 @@ Namespace PCASE
         ''' Builds one row per season and traffic item. For example, 2 seasons and 3 items give 6
         ''' rows of 206 columns: 5 key columns plus 201 offsets.
         ''' </summary>
-        Private Shared Function convertDamageArrayToDataset(ByVal TrafficPattern As pcToolsCore.CymeFenTrafficPattern,
-                                                            ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet,
+        Private Shared Function convertDamageArrayToDataset(ByVal TrafficPattern As pcToolsCore.ITrafficPattern,
+                                                            ByVal SeasonSet As pcToolsCore.ISeasonSet,
                                                             ByVal damageArray As Double(,,)) As System.Data.DataSet
             Dim result As New System.Data.DataSet
             Dim t As Data.DataTable = result.Tables.Add(DamageResultsTableName)
@@ -903,7 +903,7 @@ Namespace PCASE
             ' vehicleCount advances with the season loop and seasonCount with the traffic item
             ' loop. So the first damage array index follows season order and the second follows
             ' traffic order, the (season, vehicle, offset) shape LayeredElasticDesign allocates.
-            For Each season As pcToolsCore.CymeFenSeason In SeasonSet.SeasonItems
+            For Each season As pcToolsCore.ISeason In SeasonSet.SeasonItems
                 seasonCount = 0
                 For Each item In TrafficPattern.TrafficCollection.Members
 
@@ -1089,13 +1089,13 @@ Namespace PCASE
         End Sub
 
         Private Shared Sub LayeredElasticDesign(ByRef Service As Int32,
-                ByVal Design As pcToolsCore.CymeFenDesign,
+                ByVal Design As pcToolsCore.IDesign,
                 ByVal VehicleData() As Structures.strVehicleData,
-                ByVal TrafficPattern As pcToolsCore.CymeFenTrafficPattern,
-                ByVal Layerset As pcToolsCore.CymeFenDesignLayerset,
-                ByVal SeasonSet As pcToolsCore.CymeFenSeasonSet)
+                ByVal TrafficPattern As pcToolsCore.ITrafficPattern,
+                ByVal Layerset As pcToolsCore.IDesignLayerset,
+                ByVal SeasonSet As pcToolsCore.ISeasonSet)
 
-            Dim LayerArray As List(Of pcToolsCore.CymeFenDesignLayer) = Layerset.OrderedLayersList
+            Dim LayerArray As List(Of pcToolsCore.IDesignLayer) = Layerset.OrderedLayersList
 
             Dim VehicleArray() As Byte = Fortran.Utility.GetVehicleArray(VehicleData)
             Dim LEDPavement As New Structures.strDesignLEPavement(0)
@@ -1110,7 +1110,7 @@ Namespace PCASE
             Dim subgradeDamageArray(ns_designTPseason - 1, nveh_designPG - 1, Max_Damage_Column) As Double
 
 
-            Dim bottomLayer As pcToolsCore.CymeFenLayer
+            Dim bottomLayer As pcToolsCore.ILayer
             bottomLayer = Layerset.OrderedLayers.Last
 
             LEDPavement.numLayers = LayerArray.Count
@@ -1134,12 +1134,12 @@ Namespace PCASE
             ' to it after the per-season loops below. If it has none, the first season of the
             ' collection is used.
             Dim SeasonUID As String = LayerArray.FirstOrDefault.UID_Season
-            For Each TSE As pcToolsCore.CymeFenSeason In SeasonSet.SeasonsCollection
+            For Each TSE As pcToolsCore.ISeason In SeasonSet.SeasonsCollection
                 Li = 0
                 If String.IsNullOrEmpty(SeasonUID) Then
                     SeasonUID = TSE.UniqueID
                 End If
-                For Each T As pcToolsCore.CymeFenDesignLayer In LayerArray
+                For Each T As pcToolsCore.IDesignLayer In LayerArray
                     ' Each layer is pointed at the season before its Poisson's ratio, bond and
                     ' modulus are read for that season's block.
                     T.UID_Season = TSE.UniqueID
@@ -1171,7 +1171,7 @@ Namespace PCASE
             Next
 
             LEDAnalysis.wanderwidth = Layerset.engWanderWidth
-            Dim topPCCLayer As pcToolsCore.CymeFenDesignLayer
+            Dim topPCCLayer As pcToolsCore.IDesignLayer
             ' Load transfer is taken only from the first PCC layer in order; with no PCC layer it
             ' is 0.
             topPCCLayer = LayerArray.Where(Function(l) l.IsPCC).FirstOrDefault
@@ -1188,7 +1188,7 @@ Namespace PCASE
             LEDAnalysis.itrafficarea = pcCoreStaticLib.Types.TrafficAreaTypes(Layerset.UID_TrafficArea).Enumeration
             Dim vehIdx As Int32 = 0
 
-            For Each TSE As pcToolsCore.CymeFenSeason In SeasonSet.SeasonItems
+            For Each TSE As pcToolsCore.ISeason In SeasonSet.SeasonItems
                 Dim seasonIdx As Int32 = 0
                 Dim nDays As Int32
                 ' The day count includes both end days. A season that wraps past the year end is
@@ -1230,7 +1230,7 @@ Namespace PCASE
             ' Thickness results are read from the first 20-slot block, the first season's entries,
             ' in the same layer order they were sent.
             Li = 0
-            For Each T As pcToolsCore.CymeFenDesignLayer In LayerArray
+            For Each T As pcToolsCore.IDesignLayer In LayerArray
                 ' Restores the season remembered above, so the layers do not stay pointed at the
                 ' last season of the loop.
                 If SeasonUID <> "" Then T.UID_Season = SeasonUID
@@ -1261,13 +1261,13 @@ Namespace PCASE
         ''' frost type UID, and Compute is 1 for analyzed layers and 0 otherwise. Shoulder designs
         ''' send InType 9, all others 0.
         ''' </summary>
-        Private Shared Function createDesignFlexiblePavementStructure(ByVal Layers As List(Of pcToolsCore.CymeFenDesignLayer), ByVal useFrost As Boolean, ByVal isShoulderDesign As Boolean) As Structures.strDesignFlexiblePavement
+        Private Shared Function createDesignFlexiblePavementStructure(ByVal Layers As List(Of pcToolsCore.IDesignLayer), ByVal useFrost As Boolean, ByVal isShoulderDesign As Boolean) As Structures.strDesignFlexiblePavement
 
             Dim DesignStructure As New Structures.strDesignFlexiblePavement(0)
 
             Dim LayerCount As Integer = 0
             Dim D2 As Structures.strDesignFlexiblePavementLayer
-            For Each T As pcToolsCore.CymeFenDesignLayer In Layers
+            For Each T As pcToolsCore.IDesignLayer In Layers
                 D2 = New Structures.strDesignFlexiblePavementLayer
                 D2.ID = DirectCast(T, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID
                 D2.InThickness = T.engThickness
@@ -1313,12 +1313,12 @@ Namespace PCASE
                ByVal engLoad As Double,
                ByVal equivalentPasses As Double,
                ByVal UseFrost As Boolean,
-               ByVal Design As pcToolsCore.CymeFenDesign,
+               ByVal Design As pcToolsCore.IDesign,
                ByVal FrostPenetration As Double,
                ByVal isShoulderDesign As Boolean,
-               ByRef Layers As List(Of pcToolsCore.CymeFenDesignLayer),
-               ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue),
-               ByRef LayerSet As pcToolsCore.CymeFenDesignLayerset) As Boolean
+               ByRef Layers As List(Of pcToolsCore.IDesignLayer),
+               ByRef SeasonalValues As List(Of pcToolsCore.ISeasonalValue),
+               ByRef LayerSet As pcToolsCore.IDesignLayerset) As Boolean
 
             Dim DesignStructure As Structures.strDesignFlexiblePavement = createDesignFlexiblePavementStructure(Layers, UseFrost, isShoulderDesign)
 
@@ -1394,12 +1394,12 @@ Namespace PCASE
             ByVal engLoad As Double,
             ByVal equivalentPasses As Double,
             ByVal UseFrost As Boolean,
-            ByVal Design As pcToolsCore.CymeFenDesign,
+            ByVal Design As pcToolsCore.IDesign,
             ByVal FrostPenetration As Double,
             ByVal isShoulderDesign As Boolean,
-            ByRef Layers As List(Of pcToolsCore.CymeFenDesignLayer),
-            ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue),
-            ByRef LayerSet As pcToolsCore.CymeFenDesignLayerset)
+            ByRef Layers As List(Of pcToolsCore.IDesignLayer),
+            ByRef SeasonalValues As List(Of pcToolsCore.ISeasonalValue),
+            ByRef LayerSet As pcToolsCore.IDesignLayerset)
 
             If Not FlexibleDesignHelper(Vehicle, engLoad, equivalentPasses, UseFrost, Design, FrostPenetration, isShoulderDesign, Layers, SeasonalValues, LayerSet) Then
                 TurnOffComputeForDrainageLayer(Layers, Design)
@@ -1412,8 +1412,8 @@ Namespace PCASE
         ''' Only layers of type DRA are fixed here. Other types that
         ''' IsDrainage accepts keep their Analyze flag.
         ''' </summary>
-        Private Shared Sub TurnOffComputeForDrainageLayer(ByRef Layers As List(Of pcToolsCore.CymeFenDesignLayer), Design As pcToolsCore.CymeFenDesign)
-            For Each dl As pcToolsCore.CymeFenDesignLayer In Layers
+        Private Shared Sub TurnOffComputeForDrainageLayer(ByRef Layers As List(Of pcToolsCore.IDesignLayer), Design As pcToolsCore.IDesign)
+            For Each dl As pcToolsCore.IDesignLayer In Layers
                 If dl.LayerType.TypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.DRA Then
                     dl.Analyze = False
                     dl.engThickness = Design.engDrainageLayerThickness
@@ -1424,7 +1424,7 @@ Namespace PCASE
         ''' Drainage layers take the largest of calculated, design and minimum thickness, so 3, 4
         ''' and 2 give 4. Other layers ignore designThickness and take max(calculated, minimum).
         ''' </summary>
-        Private Shared Function SelectThickness(ByVal layer As pcToolsCore.CymeFenDesignLayer, ByVal calculatedThickness As Double, ByVal designThickness As Double) As Double
+        Private Shared Function SelectThickness(ByVal layer As pcToolsCore.IDesignLayer, ByVal calculatedThickness As Double, ByVal designThickness As Double) As Double
             If layer.LayerType.TypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.DRA Then
                 Return Math.Max(Math.Max(calculatedThickness, designThickness), layer.engMinimumThickness)
             Else
@@ -1436,10 +1436,10 @@ Namespace PCASE
         ''' Two passes over the layers. The first only checks, and returns False before anything is
         ''' written, so a rejected result leaves every layer as it was. The second pass writes.
         ''' </summary>
-        Private Shared Function CopyLayerThicknessesAfterCalculate(Of FortranResultStructType As Structure)(Design As pcToolsCore.CymeFenDesign, LayerSet As pcToolsCore.CymeFenDesignLayerset, UseFrost As Boolean, ResultsNonFrost() As FortranResultStructType, ResultsRSS() As FortranResultStructType, ResultsLSFP() As FortranResultStructType, IDExtractor As Func(Of FortranResultStructType, String), ThicknessExtractor As Func(Of FortranResultStructType, Double), RSSThicknessExtractor As Func(Of FortranResultStructType, Double), LSFPThicknessExtractor As Func(Of FortranResultStructType, Double), MinThicknessExtractor As Func(Of FortranResultStructType, Double)) As Boolean
+        Private Shared Function CopyLayerThicknessesAfterCalculate(Of FortranResultStructType As Structure)(Design As pcToolsCore.IDesign, LayerSet As pcToolsCore.IDesignLayerset, UseFrost As Boolean, ResultsNonFrost() As FortranResultStructType, ResultsRSS() As FortranResultStructType, ResultsLSFP() As FortranResultStructType, IDExtractor As Func(Of FortranResultStructType, String), ThicknessExtractor As Func(Of FortranResultStructType, Double), RSSThicknessExtractor As Func(Of FortranResultStructType, Double), LSFPThicknessExtractor As Func(Of FortranResultStructType, Double), MinThicknessExtractor As Func(Of FortranResultStructType, Double)) As Boolean
             Dim AnomalousAnalyze As Boolean = ((LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC) Or (LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC) Or (LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC))
             Dim AnomalousOverlay As Boolean = (LayerSet.PavementTypeDesignOrEvaluation = pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC)
-            For Each thisLayer As pcToolsCore.CymeFenDesignLayer In LayerSet.OrderedLayers
+            For Each thisLayer As pcToolsCore.IDesignLayer In LayerSet.OrderedLayers
                 ' For ACOverlayOverPCC, ACOverlayOverAC and PCCOverlayOverAC, only overlay layers take
                 ' results. For every other pavement type, PCCOverlayOverPCC included, every layer
                 ' qualifies.
@@ -1461,16 +1461,16 @@ Namespace PCASE
             Next
 
 
-            For Each thisLayer As pcToolsCore.CymeFenDesignLayer In LayerSet.OrderedLayers
+            For Each thisLayer As pcToolsCore.IDesignLayer In LayerSet.OrderedLayers
                 Dim ExtractedLayer As FortranResultStructType
                 If (AnomalousAnalyze And thisLayer.LayerType.IsOverlay) Or (AnomalousOverlay And (thisLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC Or thisLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Overlay_Rigid_Pavement)) Or (Not AnomalousAnalyze) Then
                     ExtractedLayer = GetMatchingFortranResultLayerByUID(thisLayer, ResultsNonFrost, IDExtractor)
                     ' For road designs only, a positive minimum from the native result replaces
                     ' the stored minimum, whether or not the layer is analyzed.
-                    If Design.FDR.SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking AndAlso MinThicknessExtractor.Invoke(ExtractedLayer) > 0 Then thisLayer.engMinimumThickness = MinThicknessExtractor.Invoke(ExtractedLayer)
+                    If Design.FDR.SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.Roadway_Parking AndAlso MinThicknessExtractor.Invoke(ExtractedLayer) > 0 Then thisLayer.engMinimumThickness = MinThicknessExtractor.Invoke(ExtractedLayer)
                     If thisLayer.Analyze And IDExtractor.Invoke(ExtractedLayer) = thisLayer.UniqueID Then
                         If LayerSet.UID_DesignType = "8 - AC overlay Over AC" And thisLayer.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.ACOV Then  'All AC on AC overlay designs need have the full minimum thickness of asphalt.  CRREL theory is being abandands on the basis that it is too cumbersome in the field and applying full new AC thickness over AC confuses construction crews.
-                            Dim ExistingAC As pcToolsCore.CymeFenLayer = (From Lyr As pcToolsCore.CymeFenLayer In LayerSet.OrderedLayers Where Lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC Select Lyr).FirstOrDefault
+                            Dim ExistingAC As pcToolsCore.ILayer = (From Lyr As pcToolsCore.ILayer In LayerSet.OrderedLayers Where Lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC Select Lyr).FirstOrDefault
                             Dim RequiredThickness As Double
                             If ExistingAC IsNot Nothing Then
                                 ' For example, a minimum of 5 with an existing surface AC of 2
@@ -1505,7 +1505,7 @@ Namespace PCASE
             Next
 
             ' The 120 cap runs over every layer, including layers that took no result.
-            For Each thisLayer As pcToolsCore.CymeFenDesignLayer In LayerSet.OrderedLayers
+            For Each thisLayer As pcToolsCore.IDesignLayer In LayerSet.OrderedLayers
                 If thisLayer.engMinimumThickness > 120 Then
                     thisLayer.engMinimumThickness = 120
                 End If
@@ -1524,24 +1524,24 @@ Namespace PCASE
               ByVal engLoad As Double,
               ByVal equivalentPasses As Double,
               ByVal UseFrost As Boolean,
-              ByVal Design As pcToolsCore.CymeFenDesign,
+              ByVal Design As pcToolsCore.IDesign,
               ByVal isShoulder As Boolean,
               ByVal FrostPenetration As Double,
-              ByRef Layers As List(Of pcToolsCore.CymeFenDesignLayer),
-              ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue),
+              ByRef Layers As List(Of pcToolsCore.IDesignLayer),
+              ByRef SeasonalValues As List(Of pcToolsCore.ISeasonalValue),
               ByVal MeanAnnualTemperature As Double,
               ByVal StdDevMeanAnnualFreezingDegreeDay As Double,
               ByVal MeanAnnualFreezingDegreeDay As Double,
               ByVal MeanLengthFreezingSeason As Double,
               ByVal StdDevMeanLengthFreezingSeason As Double,
-              ByVal LayerSet As pcToolsCore.CymeFenDesignLayerset) As Boolean
+              ByVal LayerSet As pcToolsCore.IDesignLayerset) As Boolean
 
             Dim DesignStructure As New Structures.strDesignRigidPavement(0)
             Dim DesignParameters As New Structures.strDesignRigidAnalysis
             Dim DesignResult As New Structures.strDesignRigidResult(0)
             Dim D2 As Structures.strDesignRigidPavementLayer
             Dim LayerCount As Integer = 0
-            For Each DL As pcToolsCore.CymeFenDesignLayer In Layers
+            For Each DL As pcToolsCore.IDesignLayer In Layers
                 D2 = New Structures.strDesignRigidPavementLayer
                 D2.ID = DirectCast(DL, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID
                 D2.InThickness = DL.engThickness
@@ -1593,7 +1593,7 @@ Namespace PCASE
             DesignParameters.InWanderWidth = LayerSet.engWanderWidth
             ' Load transfer and percent steel come only from the first PCC layer; without one,
             ' both are 0.
-            Dim concreteLayer = (From l As pcToolsCore.CymeFenDesignLayer In Layers Where l.IsPCC).FirstOrDefault
+            Dim concreteLayer = (From l As pcToolsCore.IDesignLayer In Layers Where l.IsPCC).FirstOrDefault
             If concreteLayer IsNot Nothing Then
                 DesignParameters.PercentLoadTransfer = concreteLayer.LoadTransfer
                 DesignParameters.PercentSteel = concreteLayer.PercentSteel
@@ -1654,7 +1654,7 @@ Namespace PCASE
             LayerSet.AASHTO_ESALs = DesignResult.AASHTOEstimatedESALS
 
             ' Effective k values are recomputed only once the new thicknesses are in place.
-            CType(LayerSet, pcToolsCore.CymeFenLayerSet).GetEffectiveKValues()
+            CType(LayerSet, pcToolsCore.ILayerSet).GetEffectiveKValues()
             Return True
 
         End Function
@@ -1663,17 +1663,17 @@ Namespace PCASE
                 ByVal engLoad As Double,
             ByVal equivalentPasses As Double,
             ByVal UseFrost As Boolean,
-            ByVal Design As pcToolsCore.CymeFenDesign,
+            ByVal Design As pcToolsCore.IDesign,
             ByVal isShoulder As Boolean,
             ByVal FrostPenetration As Double,
-            ByRef Layers As List(Of pcToolsCore.CymeFenDesignLayer),
-            ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue),
+            ByRef Layers As List(Of pcToolsCore.IDesignLayer),
+            ByRef SeasonalValues As List(Of pcToolsCore.ISeasonalValue),
             ByVal MeanAnnualTemperature As Double,
             ByVal StdDevMeanAnnualFreezingDegreeDay As Double,
             ByVal MeanAnnualFreezingDegreeDay As Double,
             ByVal MeanLengthFreezingSeason As Double,
             ByVal StdDevMeanLengthFreezingSeason As Double,
-            ByVal LayerSet As pcToolsCore.CymeFenDesignLayerset)
+            ByVal LayerSet As pcToolsCore.IDesignLayerset)
 
             ' This is the same single retry as in FlexibleDesign: drainage layers are fixed at the
             ' design drainage thickness and the design runs again, unchecked.
@@ -1687,16 +1687,16 @@ Namespace PCASE
         Private Shared Sub UnsurfacedDesign(ByVal Vehicle As Structures.strVehicleData,
             ByVal engLoad As Double,
             ByVal equivalentPasses As Double,
-            ByVal Design As pcToolsCore.CymeFenDesign,
-            ByRef Layers As List(Of pcToolsCore.CymeFenDesignLayer),
-            ByVal LayerSet As pcToolsCore.CymeFenDesignLayerset)
+            ByVal Design As pcToolsCore.IDesign,
+            ByRef Layers As List(Of pcToolsCore.IDesignLayer),
+            ByVal LayerSet As pcToolsCore.IDesignLayerset)
 
             Dim DesignStructure As New Structures.strDesignUnsurfacedPavement(0)
             Dim DesignParameters As New Structures.strDesignUnsurfacedAnalysis
             Dim DesignResult As New Structures.strDesignUnsurfacedResult(0)
             Dim D2 As Structures.strDesignUnsurfacedPavementLayer
             Dim LayerCount As Integer = 0
-            For Each DL As pcToolsCore.CymeFenDesignLayer In Layers
+            For Each DL As pcToolsCore.IDesignLayer In Layers
                 D2 = New Structures.strDesignUnsurfacedPavementLayer
                 D2.ID = DirectCast(DL, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID
                 D2.InThickness = DL.engThickness
@@ -1714,7 +1714,7 @@ Namespace PCASE
             DesignParameters.InDesignPasses = equivalentPasses
             ' Airfield passes are capped at 10,000 with an information message, so 25,000 passes
             ' are designed as 10,000. Road designs keep their passes.
-            If Design.FDR.SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield And DesignParameters.InDesignPasses > 10000 Then
+            If Design.FDR.SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield And DesignParameters.InDesignPasses > 10000 Then
                 DesignParameters.InDesignPasses = 10000
                 LayerSet.CalculationResultInformationMessage_Add("Information", unsurfacedOrMatPassLimitMessage)
             End If
@@ -1727,14 +1727,14 @@ Namespace PCASE
                 Logging.LogError(System.Reflection.MethodInfo.GetCurrentMethod.ReflectedType.FullName & "." & System.Reflection.MethodInfo.GetCurrentMethod.Name, ex)
             End Try
 
-            For Each thisLayer As pcToolsCore.CymeFenDesignLayer In Layers
+            For Each thisLayer As pcToolsCore.IDesignLayer In Layers
                 With thisLayer
                     Dim ExtractedLayer = GetMatchingFortranResultLayerByUID(thisLayer, DesignResult.InLayers, Function(f) f.ID)
                     ' The computed thickness is applied only to analyzed layers with a matching
                     ' result, and never below the layer minimum.
                     If thisLayer.Analyze And DirectCast(thisLayer, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID = ExtractedLayer.ID Then .engThickness = Math.Max(thisLayer.engMinimumThickness, ExtractedLayer.InThickness)
                     ' TA7-10 - Extracted Minimum Thickness is not served currently by Airfield.
-                    If Design.FDR.SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking AndAlso ExtractedLayer.MiminumThickness > 0 Then thisLayer.engMinimumThickness = ExtractedLayer.MiminumThickness
+                    If Design.FDR.SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.Roadway_Parking AndAlso ExtractedLayer.MiminumThickness > 0 Then thisLayer.engMinimumThickness = ExtractedLayer.MiminumThickness
 
                     ' The required aggregate CBR is rounded to a whole number and clamped to
                     ' 0–100. Math.Round rounds half to even by default, so 42.5 becomes 42 and
@@ -1763,9 +1763,9 @@ Namespace PCASE
         Private Shared Sub MATDesign(ByVal vehicle As Structures.strVehicleData,
                 ByVal engLoad As Double,
                    ByVal equivalentPasses As Double,
-                   ByVal Design As pcToolsCore.CymeFenDesign,
-                   ByRef Layers As List(Of pcToolsCore.CymeFenDesignLayer),
-              ByVal LayerSet As pcToolsCore.CymeFenDesignLayerset)
+                   ByVal Design As pcToolsCore.IDesign,
+                   ByRef Layers As List(Of pcToolsCore.IDesignLayer),
+              ByVal LayerSet As pcToolsCore.IDesignLayerset)
 
             ' The mat design reuses the unsurfaced layer structure for its input.
             Dim DesignStructure As New Structures.strDesignUnsurfacedPavement(0)
@@ -1773,7 +1773,7 @@ Namespace PCASE
             Dim DesignResult As New Structures.strDesignMatResult(0)
             Dim D2 As Structures.strDesignUnsurfacedPavementLayer
             Dim LayerCount As Integer = 0
-            For Each DL As pcToolsCore.CymeFenDesignLayer In Layers
+            For Each DL As pcToolsCore.IDesignLayer In Layers
                 D2 = New Structures.strDesignUnsurfacedPavementLayer
                 D2.ID = DirectCast(DL, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID
                 D2.InThickness = DL.engThickness
@@ -1791,7 +1791,7 @@ Namespace PCASE
             DesignParameters.InDesignPasses = equivalentPasses
             ' This is the same 10,000-pass airfield cap as the unsurfaced design. The message is
             ' added before the cap, with the same end result.
-            If Design.FDR.SYS_FDRUseCategory = pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield And DesignParameters.InDesignPasses > 10000 Then
+            If Design.FDR.SYS_FDRUseCategory = pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield And DesignParameters.InDesignPasses > 10000 Then
                 LayerSet.CalculationResultInformationMessage_Add("Information", unsurfacedOrMatPassLimitMessage)
                 DesignParameters.InDesignPasses = 10000
             End If
@@ -1804,7 +1804,7 @@ Namespace PCASE
                 Logging.LogError(System.Reflection.MethodInfo.GetCurrentMethod.ReflectedType.FullName & "." & System.Reflection.MethodInfo.GetCurrentMethod.Name, ex)
             End Try
 
-            For Each thisLayer As pcToolsCore.CymeFenDesignLayer In Layers
+            For Each thisLayer As pcToolsCore.IDesignLayer In Layers
                 With thisLayer
                     ' The mat layer itself never takes a computed thickness or CBR.
                     If .LayerTypeID <> pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.Mat Then
@@ -1845,7 +1845,7 @@ Namespace PCASE
         ''' logged. Callers detect a miss by comparing the returned ID with the layer UID.
         ''' </summary>
         Private Shared Function GetMatchingFortranResultLayerByUID(Of FortranResultStructType As Structure) _
-            (layer As pcToolsCore.CymeFenDesignLayer,
+            (layer As pcToolsCore.IDesignLayer,
             ResultArray() As FortranResultStructType,
             IDExtractor As Func(Of FortranResultStructType, String)) As FortranResultStructType
             If layer.LayerType.IsNaturalSubgrade Then
@@ -1879,7 +1879,7 @@ Namespace PCASE
         ''' <param name="drainageCoeffStabBase"></param>
         ''' <param name="drainageCoeffBase"></param>
         ''' <param name="draingeCoeffSubbase"></param>
-        Public Shared Function EstimateAASHTOESALFlexible(ByVal layerModel As pcToolsCore.CymeFenDesignLayerset,
+        Public Shared Function EstimateAASHTOESALFlexible(ByVal layerModel As pcToolsCore.IDesignLayerset,
                                                           ByVal reliability As Double,
                                                           ByVal standardDeviation As Double,
                                                           ByVal presentServiceabilityIndexChange As Double,
@@ -1931,7 +1931,7 @@ Namespace PCASE
         ''' <param name="engEffectivePCCThickness"></param>
         ''' <param name="topPCCLayerengFlexStrength"></param>
         ''' <param name="topPCCLayerengModulus"></param>
-        Public Shared Function EstimateAASHTOESALRigid(ByVal layerModel As pcToolsCore.CymeFenDesignLayerset,
+        Public Shared Function EstimateAASHTOESALRigid(ByVal layerModel As pcToolsCore.IDesignLayerset,
                                                        ByVal presentServiceabilityIndexChange As Double,
                                                        ByVal designTerminalServiceabilityIndex As Double,
                                                        ByVal drainageCoeff As Double,
@@ -1977,7 +1977,7 @@ Namespace PCASE
         ''' <param name="maximumDowelSpacing">maximum doweling spacing, in mm</param>
         ''' <param name="minimumDowelDiameter">minimum dowel diameter, in mm</param>
         ''' <param name="maximumDowelDiameter">maximum dowel diameter, in mm</param>
-        Public Shared Sub GetPCCJointAndDowelRequirements(ByVal pccLayer As pcToolsCore.CymeFenDesignLayer, ByVal selectedThickness As Double,
+        Public Shared Sub GetPCCJointAndDowelRequirements(ByVal pccLayer As pcToolsCore.IDesignLayer, ByVal selectedThickness As Double,
                                                ByRef minimumJointSpacing As Double, ByRef maximumJointSpacing As Double,
                                                ByRef minimumDowelLength As Double, ByRef maximumDowelSpacing As Double,
                                                ByRef minimumDowelDiameter As Double, ByRef maximumDowelDiameter As Double)

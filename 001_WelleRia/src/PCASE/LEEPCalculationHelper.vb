@@ -13,9 +13,9 @@ Namespace PCASE
 #End Region
 
 #Region "Constructors"
-		Friend Sub New(ByVal scenario As pcToolsCore.CymeFenLayerSet, _
-						ByVal pattern As pcToolsCore.CymeFenTrafficPattern, _
-						ByVal vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle))
+		Friend Sub New(ByVal scenario As pcToolsCore.ILayerSet, _
+						ByVal pattern As pcToolsCore.ITrafficPattern, _
+						ByVal vehicles As IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle))
 			MyBase.New(scenario, pattern, vehicles)
 		End Sub
 #End Region
@@ -89,8 +89,8 @@ Namespace PCASE
 			mAnalysisData = New Structures.strLeAnalysisData
 			With mAnalysisData
 				'find one PCC layer and the top layer (for flexural strength)
-				Dim pccLayer As pcToolsCore.CymeFenLayer = Nothing
-				Dim topLayer As pcToolsCore.CymeFenLayer = Nothing
+				Dim pccLayer As pcToolsCore.ILayer = Nothing
+				Dim topLayer As pcToolsCore.ILayer = Nothing
 				For Each layer As pcToolsCore.IAmALEEP_Layer In LayerModel.OrderedLayers
 					If topLayer Is Nothing Then topLayer = layer
 					If pccLayer Is Nothing AndAlso pcToolsCore.StaticLibraryTypes.LayerTypes.IsPCC(layer.LayerTypeID) Then pccLayer = layer
@@ -195,7 +195,7 @@ Namespace PCASE
 					layerIndex = 0
 					' No Exit For here, so the last matching layer type wins. If nothing matches,
 					' the last ordered layer is used.
-					For Each layer As pcToolsCore.CymeFenLayer In LayerModel.OrderedLayers
+					For Each layer As pcToolsCore.ILayer In LayerModel.OrderedLayers
 						If layerTypeIDIsSubbaseOrSubgrade(layer.LayerTypeID) Then
 							subgradeIndex = layerIndex
 						End If
@@ -372,9 +372,9 @@ Namespace PCASE
             result.UID_Vehicle = trafficItem.Item1
             result.UID_Scenario = DirectCast(LayerModel, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID
             'report the actual layer UniqueIDs that are controlling 
-            Dim subgradeLayer As pcToolsCore.CymeFenLayer = LayerModel.OrderedLayers.Where(Function(l) DirectCast(l, pcToolsCore.IAmALEEP_Layer).Subgrade).FirstOrDefault
+            Dim subgradeLayer As pcToolsCore.ILayer = LayerModel.OrderedLayers.Where(Function(l) DirectCast(l, pcToolsCore.IAmALEEP_Layer).Subgrade).FirstOrDefault
             Dim controllingUID As String
-            Dim surfaceLayer As pcToolsCore.CymeFenLayer = LayerModel.OrderedLayers.Where(Function(l) DirectCast(l, pcToolsCore.IAmALEEP_Layer).Surface).FirstOrDefault
+            Dim surfaceLayer As pcToolsCore.ILayer = LayerModel.OrderedLayers.Where(Function(l) DirectCast(l, pcToolsCore.IAmALEEP_Layer).Surface).FirstOrDefault
             Dim subgradeUniqueId As String = String.Empty
             Dim surfaceUniqueId As String = String.Empty
             If Not subgradeLayer Is Nothing Then subgradeUniqueId = DirectCast(subgradeLayer, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID
@@ -391,7 +391,7 @@ Namespace PCASE
             If LayerModel.IsRigid And mFirstVehicleInPattern Then
                 'set the k value, report it on the layer - for display on the treeview - hack
                 'first non-geogrid, non-geotextile layer
-                Dim subbaseLayer As pcToolsCore.CymeFenLayer = LayerModel.OrderedLayers.Where(Function(l) l.MaterialTypeID <> pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.Geogrid And l.MaterialTypeID <> pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.NA).FirstOrDefault()
+                Dim subbaseLayer As pcToolsCore.ILayer = LayerModel.OrderedLayers.Where(Function(l) l.MaterialTypeID <> pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.Geogrid And l.MaterialTypeID <> pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.NA).FirstOrDefault()
                 If Not subbaseLayer Is Nothing Then
                     subbaseLayer.engEffectiveK = evaluationData.EffectiveK
                     subbaseLayer.engFrostEffectiveK = evaluationData.EffectiveKFrost
@@ -411,9 +411,9 @@ Namespace PCASE
 		''' </summary>
 		Protected Function DetermineLEPavementType(ByVal layerModel As pcToolsCore.IAmALEEP_LayerSet) As Integer
 			Dim rigidCounter As Integer = 0
-			Dim surfaceLayer As pcToolsCore.CymeFenLayer = Nothing
+			Dim surfaceLayer As pcToolsCore.ILayer = Nothing
 			Dim layerNumber As Integer = 1
-			Dim secondLayer As pcToolsCore.CymeFenLayer = Nothing
+			Dim secondLayer As pcToolsCore.ILayer = Nothing
 			For Each layer As pcToolsCore.IAmALEEP_Layer In layerModel.OrderedLayers
 				If layerNumber = 1 Then surfaceLayer = layer
 				If layerNumber = 2 Then secondLayer = layer
@@ -472,7 +472,7 @@ Namespace PCASE
 		Protected Overrides Sub AfterCalculation()
 			MyBase.AfterCalculation()
 			If LayerModel.IsFlexible Then
-				Dim bottomLayer As pcToolsCore.CymeFenLayer = LayerModel.OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySubgrade.ID).Last
+				Dim bottomLayer As pcToolsCore.ILayer = LayerModel.OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySubgrade.ID).Last
 				If Not bottomLayer Is Nothing Then
 					bottomLayer.CBR = EngineeringModule.MaterialRelationshipsFunctions.GetCBRFromModulus(bottomLayer.engModulus)
 				End If

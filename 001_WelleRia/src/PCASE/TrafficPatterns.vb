@@ -15,7 +15,7 @@ Public NotInheritable Class TrafficPatterns
     ''' Writes results back onto the pattern and its traffic items, because no results object is
     ''' passed on. Returns the pattern's total equivalent passes, or 0 if the calculation throws.
     ''' </summary>
-    Public Shared Function CalculateControllingForTrafficPatternEdit(ByVal TrafficPattern As pcToolsCore.CymeFenTrafficPattern, ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle)) As Double
+    Public Shared Function CalculateControllingForTrafficPatternEdit(ByVal TrafficPattern As pcToolsCore.ITrafficPattern, ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle)) As Double
         ' Every entry point passes "First Crack" as the criteria; only the rigid routine reads it.
         Dim UID_TPFailureCriteria As String = "First Crack"
         'Get Enumerations
@@ -39,8 +39,8 @@ Public NotInheritable Class TrafficPatterns
     ''' Results go into a new results object, so the pattern and its traffic items are not written.
     ''' If the calculation throws, the object comes back with its default values.
     ''' </summary>
-    Public Shared Function CalculateControllingForDesignLayerSet(ByVal D As pcToolsCore.CymeFenDesign, ByVal L As pcToolsCore.CymeFenDesignLayerset, ByVal TrafficPattern As pcToolsCore.CymeFenTrafficPattern,
-        ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), Optional ByVal UID_TPSubgradeCategory As String = "", Optional ByVal UID_TPTrafficArea As String = "") As pcToolsCore.OnTheFlyTrafficPatternResults
+    Public Shared Function CalculateControllingForDesignLayerSet(ByVal D As pcToolsCore.IDesign, ByVal L As pcToolsCore.IDesignLayerset, ByVal TrafficPattern As pcToolsCore.ITrafficPattern,
+        ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), Optional ByVal UID_TPSubgradeCategory As String = "", Optional ByVal UID_TPTrafficArea As String = "") As pcToolsCore.OnTheFlyTrafficPatternResults
 
         Dim Res As New pcToolsCore.OnTheFlyTrafficPatternResults
 
@@ -74,7 +74,7 @@ Public NotInheritable Class TrafficPatterns
     ''' Order of checks matters: rigid wins over mat, and mat wins over flexible. Anything not
     ''' flagged as one of these is treated as unsurfaced.
     ''' </summary>
-    Private Shared Function trafficSurfaceCategoryUIDFromLayerSet(ByVal L As pcToolsCore.CymeFenLayerSet) As String
+    Private Shared Function trafficSurfaceCategoryUIDFromLayerSet(ByVal L As pcToolsCore.ILayerSet) As String
         Dim surfTrafficUID As String
         If L.LayersetIsRigid Then
             surfTrafficUID = "Rigid"
@@ -92,7 +92,7 @@ Public NotInheritable Class TrafficPatterns
     ''' Wander width and load transfer are fixed at zero. Auto-detect is forced on, so the pattern's
     ''' chosen controlling item is ignored.
     ''' </summary>
-    Public Shared Function CalculateControllingForLeepOrAPE(ByVal L As pcToolsCore.CymeFenLayerSet, ByVal TrafficPattern As pcToolsCore.CymeFenTrafficPattern, ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal SubgradeStrength As Double) As pcToolsCore.OnTheFlyTrafficPatternResults
+    Public Shared Function CalculateControllingForLeepOrAPE(ByVal L As pcToolsCore.ILayerSet, ByVal TrafficPattern As pcToolsCore.ITrafficPattern, ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal SubgradeStrength As Double) As pcToolsCore.OnTheFlyTrafficPatternResults
         Dim Res As New pcToolsCore.OnTheFlyTrafficPatternResults
         Dim UID_TPPavementUseCategory As Integer = L.FDR.SYS_FDRUseCategory
         Dim UID_TPTrafficArea As Integer = Enumerations.GetTrafficAreaEnumeration(L.FDR.UID_TrafficArea)
@@ -112,10 +112,10 @@ Public NotInheritable Class TrafficPatterns
     ''' member order, at the front of the arrays. Index is 1-based and passed ByRef, so the routine
     ''' called can replace it with the controlling vehicle it finds.
     ''' </summary>
-    Private Shared Function CalculateControllingTrafficInternal(ByVal TrafficPattern As pcToolsCore.CymeFenTrafficPattern, ByVal PavementUseCategory As Integer,
+    Private Shared Function CalculateControllingTrafficInternal(ByVal TrafficPattern As pcToolsCore.ITrafficPattern, ByVal PavementUseCategory As Integer,
                 ByVal trafficSurfaceCategoryUID As String,
                 ByVal TrafficArea As Integer, ByVal engWanderWidth As Double, ByVal LoadTransfer As Double, ByVal TrafficPattern_AutoDetect As Boolean,
-                  ByVal SubgradeStrength As Double, ByVal UID_RigidCriteria As String, ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, CymeFenVehicle), ByVal Results As pcToolsCore.OnTheFlyTrafficPatternResults) As Double
+                  ByVal SubgradeStrength As Double, ByVal UID_RigidCriteria As String, ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, IVehicle), ByVal Results As pcToolsCore.OnTheFlyTrafficPatternResults) As Double
         ' This is an upper bound, so each array gets one slot per traffic item. For example, 3
         ' items give arrays of length 3; 0 items give empty arrays. Slots left over after skipped
         ' items keep zero or default values.
@@ -130,7 +130,7 @@ Public NotInheritable Class TrafficPatterns
         Dim Vehicles2() As Structures.strVehicleData = New Structures.strVehicleData(VehicleCount) {}
 
         Dim n As Integer = 0
-        For Each TI As pcToolsCore.CymeFenTrafficItem In TrafficPattern.TrafficCollection.Members
+        For Each TI As pcToolsCore.ITrafficItem In TrafficPattern.TrafficCollection.Members
             ' n counts only matched items, so an array position can differ from the item's
             ' position in the collection.
             If Vehicles.ContainsKey(TI.UID_Vehicle) Then
@@ -171,7 +171,7 @@ Public NotInheritable Class TrafficPatterns
             ' loop. This keeps array slot n aligned with the item.
             n = 0
             If Results Is Nothing Then
-                For Each TI As pcToolsCore.CymeFenTrafficItem In TrafficPattern.TrafficCollection.Members
+                For Each TI As pcToolsCore.ITrafficItem In TrafficPattern.TrafficCollection.Members
                     If Vehicles.ContainsKey(TI.UID_Vehicle) Then
                         TI.EquivalentPasses = EquivalentPasses(n)
                         ' Index - 1 turns the 1-based controlling index back into a 0-based array
@@ -224,7 +224,7 @@ Public NotInheritable Class TrafficPatterns
     ''' returns 0.
     ''' </summary>
     Friend Shared Function GetMixedTrafficFlexible(ByRef Index As Integer, ByVal WanderWidth As Double, ByVal SubgradeStrength As Double, ByVal PavementUseCategory As Integer,
-                                      ByVal TrafficArea As Integer, ByVal PavementSurfaceCategory As Integer, ByRef InPattern As pcToolsCore.CymeFenTrafficPattern,
+                                      ByVal TrafficArea As Integer, ByVal PavementSurfaceCategory As Integer, ByRef InPattern As pcToolsCore.ITrafficPattern,
                                       ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double, ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData) As Double
         Try
             ' This is the count of all traffic items, including items skipped for an unknown
@@ -254,7 +254,7 @@ Public NotInheritable Class TrafficPatterns
     ''' 0.
     ''' </summary>
     Friend Shared Function GetMixedTrafficUnsurfaced(ByRef Index As Integer, ByVal WanderWidth As Double, ByVal SubgradeStrength As Double, ByVal PavementUseCategory As Integer, ByVal TrafficArea As Integer, ByVal PavementSurfaceCategory As Integer,
-        ByRef InPattern As pcToolsCore.CymeFenTrafficPattern, ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double,
+        ByRef InPattern As pcToolsCore.ITrafficPattern, ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double,
          ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData, ByVal isUnsurfacedMat As Boolean) As Double
         Try
             Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count
@@ -289,7 +289,7 @@ Public NotInheritable Class TrafficPatterns
     ''' </summary>
     Friend Shared Function GetMixedTrafficMats(ByRef Index As Integer, ByVal WanderWidth As Double, ByVal SubgradeStrength As Double,
                                                 ByVal PavementUseCategory As Integer, ByVal TrafficArea As Integer, ByVal PavementSurfaceCategory As Integer,
-                                                    ByRef InPattern As pcToolsCore.CymeFenTrafficPattern, ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double,
+                                                    ByRef InPattern As pcToolsCore.ITrafficPattern, ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double,
                                                         ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData) As Double
         Try
             Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count
@@ -314,10 +314,10 @@ Public NotInheritable Class TrafficPatterns
     ''' items, and the last match wins when a vehicle repeats. Returns 0 when nothing matches, the
     ''' same as a match on the first item.
     ''' </summary>
-    Friend Shared Function GetIndexOfControllingVehicle(ByVal TrafficVehicles As IEnumerable(Of pcToolsCore.CymeFenTrafficItem), ByVal ControllingId As String) As Integer
+    Friend Shared Function GetIndexOfControllingVehicle(ByVal TrafficVehicles As IEnumerable(Of pcToolsCore.ITrafficItem), ByVal ControllingId As String) As Integer
         Dim n As Integer = 0
         Dim contIndex As Integer
-        For Each v As pcToolsCore.CymeFenTrafficItem In TrafficVehicles
+        For Each v As pcToolsCore.ITrafficItem In TrafficVehicles
             If v.UID_Vehicle = ControllingId Then
                 contIndex = n
             End If
@@ -331,7 +331,7 @@ Public NotInheritable Class TrafficPatterns
     ''' ratio and LTE are fixed here rather than taken from the pattern.
     ''' </summary>
     Friend Shared Function GetMixedTrafficRigid(ByRef Index As Integer, ByVal LoadTransfer As Double,
-                                                ByVal WanderWidth As Double, ByVal SubgradeStrength As Double, ByVal PavementUseCategory As Integer, ByVal PavementSurfaceCategory As Integer, ByVal TrafficArea As Integer, ByVal UID_RigidCriteria As String, ByRef InPattern As pcToolsCore.CymeFenTrafficPattern, ByRef InGrossWeights() As Double,
+                                                ByVal WanderWidth As Double, ByVal SubgradeStrength As Double, ByVal PavementUseCategory As Integer, ByVal PavementSurfaceCategory As Integer, ByVal TrafficArea As Integer, ByVal UID_RigidCriteria As String, ByRef InPattern As pcToolsCore.ITrafficPattern, ByRef InGrossWeights() As Double,
                                                 ByRef InPasses() As Double, ByRef OutThickness() As Double, ByRef OutAllowablePasses() As Double,
                                                 ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData) As Double
         Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count

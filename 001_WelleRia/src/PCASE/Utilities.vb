@@ -9,7 +9,7 @@ Public NotInheritable Class Utilities
     ''' base layer's index. Returns the KValue of the first base layer found, or 0 when there is
     ''' none.
     ''' </summary>
-    Friend Shared Function GetBaseCBR(ByVal Layers As List(Of pcToolsCore.CymeFenDesignLayer), ByVal SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue)) As Double
+    Friend Shared Function GetBaseCBR(ByVal Layers As List(Of pcToolsCore.IDesignLayer), ByVal SeasonalValues As List(Of pcToolsCore.ISeasonalValue)) As Double
         GetBaseCBR = 0.0#
         For n = 0 To Layers.Count - 1
             If IsBaseLayer(Layers(n)) Then
@@ -22,7 +22,7 @@ Public NotInheritable Class Utilities
     ''' <summary>
     ''' PCC pavement layers count as base layers here, along with both stabilized base types.
     ''' </summary>
-    Friend Shared Function IsBaseLayer(ByVal Layer As pcToolsCore.CymeFenDesignLayer) As Boolean
+    Friend Shared Function IsBaseLayer(ByVal Layer As pcToolsCore.IDesignLayer) As Boolean
         IsBaseLayer = False
         Dim lt = Layer.LayerTypeID
         If lt = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.STAB _
@@ -138,7 +138,7 @@ Public NotInheritable Class Utilities
     ''' <summary>
     ''' Changes layer thicknesses in place. Returns False only when a SystemException is caught.
     ''' </summary>
-    Public Shared Function DepthToBedrock(ByRef pLayerSet As pcToolsCore.CymeFenLayerSet, ByVal pBedrockDepth As Double) As Boolean
+    Public Shared Function DepthToBedrock(ByRef pLayerSet As pcToolsCore.ILayerSet, ByVal pBedrockDepth As Double) As Boolean
         Return DepthToBedrockPrivate(pLayerSet, pBedrockDepth)
     End Function
 
@@ -147,7 +147,7 @@ Public NotInheritable Class Utilities
     ''' the rock layer to 102. A rock layer with positive thickness above it would also be
     ''' subtracted.
     ''' </summary>
-    Friend Shared Function DepthToBedrockPrivate(ByRef pLayerSet As pcToolsCore.CymeFenLayerSet, ByVal pBedrockDepth As Double) As Boolean
+    Friend Shared Function DepthToBedrockPrivate(ByRef pLayerSet As pcToolsCore.ILayerSet, ByVal pBedrockDepth As Double) As Boolean
         DepthToBedrockPrivate = True
 
 
@@ -241,7 +241,7 @@ Public NotInheritable Class Utilities
     ''' and wrap over the year end. For example, start 11 and end 2 give 4 months, or 0.333; equal
     ''' start and end months give 1/12.
     ''' </summary>
-    Friend Shared Function ThawWeakenedYearFraction(ByVal layerModel As pcToolsCore.CymeFenLayerSet) As Double
+    Friend Shared Function ThawWeakenedYearFraction(ByVal layerModel As pcToolsCore.ILayerSet) As Double
         Dim thawStartMonth As Integer = CType(layerModel, pcToolsCore.IHaveFrostData).ThawSeasonStartMonth
         Dim thawEndMonth As Integer = CType(layerModel, pcToolsCore.IHaveFrostData).ThawSeasonEndMonth
         Dim thawLengthMonths As Integer

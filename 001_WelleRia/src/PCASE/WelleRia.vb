@@ -29,7 +29,7 @@ Public Class Vehicles
     ''' </summary>
     ''' <param name="Vehicle"></param>
     ''' <returns></returns>
-    Public Shared Function GetVehicleStructure(ByVal Vehicle As SMS04AddIn.ORMapping.CymeFenVehicle) As WelleRia.Structures.strVehicleData
+    Public Shared Function GetVehicleStructure(ByVal Vehicle As SMS04AddIn.ORMapping.IVehicle) As WelleRia.Structures.strVehicleData
         '' Setup
         Dim O As New WelleRia.Structures.strVehicleData(1)
         O.Id = Vehicle.UniqueID
@@ -46,7 +46,7 @@ Public Class Vehicles
         O.VehicleType = Math.Abs(-CInt(Vehicle.IsAircraft))
         '' Tires
         Dim i As Integer = 0
-        Dim V As SMS04AddIn.ORMapping.CymeFenGearTire
+        Dim V As SMS04AddIn.ORMapping.IGearTire
         Dim x As Integer
         ' Tires are filled by index in list order, so the Tires array must have room for every
         ' entry in GearTireList. The same applies to Points and EvaluationPointList below.
@@ -101,7 +101,7 @@ Public NotInheritable Class FlexibleCBR
     ''' <param name="Seasons">Seasons</param>
     ''' <param name="SeasonalValues">Seasonal Values</param>
     ''' <returns></returns>
-    Public Shared Function GetFlexibleDesignThickness(ByRef InTrafficPattern As pcToolsCore.CymeFenTrafficPattern, ByRef InVehicles As List(Of SMS04AddIn.ORMapping.CymeFenVehicle), ByRef Layers As List(Of pcToolsCore.CymeFenDesignLayer), ByRef Seasons As List(Of pcToolsCore.CymeFenSeason), ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue)) As Boolean
+    Public Shared Function GetFlexibleDesignThickness(ByRef InTrafficPattern As pcToolsCore.ITrafficPattern, ByRef InVehicles As List(Of SMS04AddIn.ORMapping.IVehicle), ByRef Layers As List(Of pcToolsCore.IDesignLayer), ByRef Seasons As List(Of pcToolsCore.ISeason), ByRef SeasonalValues As List(Of pcToolsCore.ISeasonalValue)) As Boolean
 
         '' Setup
         Dim Results As Boolean
@@ -111,7 +111,7 @@ Public NotInheritable Class FlexibleCBR
             Dim Parameters As WelleRia.Structures.strFlexibleThicknessParameters
             Dim CDF As WelleRia.Structures.strFlexibleThicknessCDF
             Dim Vehicle As WelleRia.Structures.strVehicleData
-            Dim Layer As pcToolsCore.CymeFenDesignLayer
+            Dim Layer As pcToolsCore.IDesignLayer
             Dim SurfaceRequiredThickness As Double
             Dim T As Integer
             Dim j As Integer

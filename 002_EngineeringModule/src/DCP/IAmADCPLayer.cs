@@ -6,7 +6,7 @@ namespace EngineeringModule.DCP
     /// A DCP layer's ending depth is read-only, so it is derived from the start and thickness
     /// rather than set.
     /// </summary>
-    public interface IAmADCPLayer : CymeFenLayer
+    public interface IAmADCPLayer : ILayer
     {
         double StartingDepth { get; set; }
         double EndingDepth { get; }

@@ -2,7 +2,7 @@ using EngineeringModule.LayerModels;
 
 namespace EngineeringModule.DCP
 {
-    public interface IAmADCPLayerSet : CymeFenLayerset<IAmADCPLayer>
+    public interface IAmADCPLayerSet : ILayerset<IAmADCPLayer>
     {
         /// <summary>
         /// Tolerance used when adjacent layers are merged; its units follow the layer depths.

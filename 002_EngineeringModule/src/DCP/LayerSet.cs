@@ -8,7 +8,7 @@ namespace EngineeringModule.DCP
     /// <summary>
     /// A set of DCP layers, with the routines that build and recalculate them.
     /// </summary>
-    public class LayerSet : IAmADCPLayerSet, CymeFenLayerset<IAmADCPLayer>
+    public class LayerSet : IAmADCPLayerSet, ILayerset<IAmADCPLayer>
     {
         /// <summary>
         /// Default thickness of each starting layer before neighbouring layers are joined.
@@ -562,7 +562,7 @@ namespace EngineeringModule.DCP
         #endregion Unit Conversions
     }
 
-    internal class Layer : IAmADCPLayer, CymeFenLayer
+    internal class Layer : IAmADCPLayer, ILayer
     {
         public Layer()
         {

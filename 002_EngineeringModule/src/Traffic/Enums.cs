@@ -15,7 +15,7 @@ namespace EngineeringModule.Traffic
     public enum TireUseFlag
     {
         /// <summary>
-        /// Each flag matches one Use property on CymeFenTire; numbering starts at 1.
+        /// Each flag matches one Use property on ITire; numbering starts at 1.
         /// </summary>
         USE_TIRE_FOR_PCC_CALCULATIONS = 1,          // True/False
         USE_TIRE_FOR_ESWL_CALCULATIONS = 2,         // True/False

@@ -15,7 +15,7 @@ namespace EngineeringModule.Traffic
         VehicleType VehicleType { get; set; }
         int SurfNum { get; set; }
         int BaseNum { get; set; }
-        List<CymeFenTire> Tires { get; }
+        List<ITire> Tires { get; }
         List<IAmAnEvaluationPoint> EvaluationPoints { get; }
         string ID { get; set; }
         string Name { get; set; }
@@ -24,6 +24,6 @@ namespace EngineeringModule.Traffic
         /// in.
         /// </summary>
         IAmAnEvaluationPoint AddNewEvaluationPoint();
-        CymeFenTire AddNewTire();
+        ITire AddNewTire();
     }
 }

@@ -693,7 +693,7 @@ namespace EngineeringModule.Traffic
 
             for (int i = 0; i < myVehicle.Tires.Count; i++)
             {
-                CymeFenTire atire = myVehicle.Tires[i];
+                ITire atire = myVehicle.Tires[i];
                 switch (iflag)
                 {
                     case TireUseFlag.USE_TIRE_FOR_PCC_CALCULATIONS:
@@ -742,7 +742,7 @@ namespace EngineeringModule.Traffic
             int j = 0;
             for (int i = 0; i < myVehicle.Tires.Count; i++)
             {
-                CymeFenTire atire = myVehicle.Tires[i];
+                ITire atire = myVehicle.Tires[i];
                 flag = 0;
                 switch (iflag)
                 {
@@ -837,7 +837,7 @@ namespace EngineeringModule.Traffic
             {
                 j = 0;
                 int i = 0;
-                CymeFenTire atire = myVehicle.Tires[i];
+                ITire atire = myVehicle.Tires[i];
                 x[j] = atire.x;
                 y[j] = atire.y;
                 tl[j] = gw * atire.PctGW / 100;
@@ -906,7 +906,7 @@ namespace EngineeringModule.Traffic
             int j = 0;
             for (int i = 0; i < myVehicle.Tires.Count; i++)
             {
-                CymeFenTire atire = myVehicle.Tires[i];
+                ITire atire = myVehicle.Tires[i];
                 flag = 0;
                 switch (iflag)
                 {
@@ -994,7 +994,7 @@ namespace EngineeringModule.Traffic
             {
                 j = 0;
                 int i = 0;
-                CymeFenTire atire = myVehicle.Tires[i];
+                ITire atire = myVehicle.Tires[i];
                 x[j] = atire.x;
                 y[j] = atire.y;
                 tl[j] = gw * atire.PctGW / 100;

@@ -5,7 +5,7 @@ namespace EngineeringModule.Traffic
     /// <summary>
     /// A tire of a Vehicle held in memory.
     /// </summary>
-    public class Tire : CymeFenTire
+    public class Tire : ITire
     {
         public double x { get; set; }
         public double y { get; set; }

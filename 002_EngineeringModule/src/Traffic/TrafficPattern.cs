@@ -6,23 +6,23 @@ namespace EngineeringModule.Traffic
     /// The item list is created on first use, so Traffic is empty, never null, before any item is
     /// added.
     /// </summary>
-    public class TrafficPattern : CymeFenTrafficPattern
+    public class TrafficPattern : ITrafficPattern
     {
-        private IList<CymeFenTrafficItem> _trafficItems;
+        private IList<ITrafficItem> _trafficItems;
 
-        public void AddTrafficItem(CymeFenTrafficItem newItem)
+        public void AddTrafficItem(ITrafficItem newItem)
         {
             TrafficItems.Add(newItem);
         }
 
 
-        private IList<CymeFenTrafficItem> TrafficItems
+        private IList<ITrafficItem> TrafficItems
         {
             get
             {
                 if (_trafficItems == null)
                 {
-                    _trafficItems = new List<CymeFenTrafficItem>();
+                    _trafficItems = new List<ITrafficItem>();
                 }
 
                 return _trafficItems;
@@ -33,7 +33,7 @@ namespace EngineeringModule.Traffic
         /// Returns the live list as IEnumerable. Items added later show up in it, and a caller
         /// could cast it back and change it.
         /// </summary>
-        public IEnumerable<CymeFenTrafficItem> Traffic
+        public IEnumerable<ITrafficItem> Traffic
         {
             get { return TrafficItems; }
         }
@@ -42,7 +42,7 @@ namespace EngineeringModule.Traffic
     /// <summary>
     /// Same lazy list pattern as TrafficPattern. Duplicates and nulls are stored as given.
     /// </summary>
-    public class TrafficItem : CymeFenTrafficItem
+    public class TrafficItem : ITrafficItem
     {
         private IList<IAmAnEMVehicle> _vehicles;
 

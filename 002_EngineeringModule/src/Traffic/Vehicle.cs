@@ -9,7 +9,7 @@ namespace EngineeringModule.Traffic
     /// </summary>
     public class Vehicle : IAmAnEMVehicle
     {
-        private readonly List<CymeFenTire> _tires = new List<CymeFenTire>();
+        private readonly List<ITire> _tires = new List<ITire>();
         private readonly List<IAmAnEvaluationPoint> _evaluationPoints = new List<IAmAnEvaluationPoint>();
 
         public double MaxLoad { get; set; }
@@ -18,7 +18,7 @@ namespace EngineeringModule.Traffic
         public VehicleType VehicleType { get; set; }
         public int SurfNum { get; set; }
         public int BaseNum { get; set; }
-        public List<CymeFenTire> Tires { get { return _tires; } }
+        public List<ITire> Tires { get { return _tires; } }
         public List<IAmAnEvaluationPoint> EvaluationPoints { get { return _evaluationPoints; } }
         public string ID { get; set; }
         public string Name { get; set; }
@@ -31,7 +31,7 @@ namespace EngineeringModule.Traffic
             return point;
         }
 
-        public CymeFenTire AddNewTire()
+        public ITire AddNewTire()
         {
             var tire = new Tire();
             _tires.Add(tire);

@@ -4,7 +4,7 @@ Namespace ApplicationAddIns
 ''' </summary>
 Public MustInherit Class AddInCompositeBase
     Inherits AddInBase
-    Implements CymeFenCompositeAddIn
+    Implements ICompositeAddIn
     ''' <summary>
     ''' Component add-ins are kept in the order they were added, and events are forwarded in that
     ''' same order.
@@ -57,19 +57,19 @@ Public MustInherit Class AddInCompositeBase
     ''' <summary>
     ''' Exposes this add-in's host and data portal to its components.
     ''' </summary>
-    Private ReadOnly Property Host1() As IHostDesktopAddIns Implements CymeFenCompositeAddIn.Host
+    Private ReadOnly Property Host1() As IHostDesktopAddIns Implements ICompositeAddIn.Host
         Get
             Return Me.Host
         End Get
     End Property
 
-    Private ReadOnly Property DataPortal1() As IHaveSMSData Implements CymeFenCompositeAddIn.DataPortal
+    Private ReadOnly Property DataPortal1() As IHaveSMSData Implements ICompositeAddIn.DataPortal
         Get
             Return DataPortal
         End Get
     End Property
 
-    Private ReadOnly Property IsEnglishUnits() As Boolean Implements CymeFenCompositeAddIn.IsEnglishUnits
+    Private ReadOnly Property IsEnglishUnits() As Boolean Implements ICompositeAddIn.IsEnglishUnits
         Get
             ' Ordinal comparison with "English". Any other value, including a different case,
             ' counts as not English.

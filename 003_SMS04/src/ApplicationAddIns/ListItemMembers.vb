@@ -114,7 +114,7 @@ Namespace ApplicationAddIns
             Me.Sort(AddressOf ListItemMembers.Comparison(Of ListItem))
             Return Me
         End Function
-        Private Shared Function Comparison(Of CymeFenListElement)(ByVal x As CymeFenListElement, ByVal y As CymeFenListElement) As Integer
+        Private Shared Function Comparison(Of IListElement)(ByVal x As IListElement, ByVal y As IListElement) As Integer
             If x Is Nothing Then
                 If y Is Nothing Then
                     ' If x is null and y is null, they're
@@ -164,7 +164,7 @@ Namespace ApplicationAddIns
                 End If
             End If
         End Function
-        Private Shared Function ComparisonByPartNumberSort(Of CymeFenListElement)(ByVal x As CymeFenListElement, ByVal y As CymeFenListElement) As Integer
+        Private Shared Function ComparisonByPartNumberSort(Of IListElement)(ByVal x As IListElement, ByVal y As IListElement) As Integer
             If x Is Nothing Then
                 If y Is Nothing Then
                     ' If x is null and y is null, they're

@@ -9,9 +9,9 @@ End Namespace
 Namespace DW.DeskTop
 
     ''' <summary>
-    ''' Each flag corresponds to an argument of the Add methods in CymeFenUserProfileProxy.
+    ''' Each flag corresponds to an argument of the Add methods in IUserProfileProxy.
     ''' </summary>
-    Public Interface CymeFenUserSelectableItem
+    Public Interface IUserSelectableItem
         Inherits ApplicationAddIns.IHaveIdentity
         Inherits IHaveToolTipText
 
@@ -37,16 +37,16 @@ Namespace DW.DeskTop
     ''' Only launch-view items carry AllowMultipleInstances, matching the extra argument of
     ''' AddALaunchViewActionItem.
     ''' </summary>
-    Public Interface CymeFenUserSelectableLaunchViewActionItem
-        Inherits CymeFenUserSelectableActionItem
+    Public Interface IUserSelectableLaunchViewActionItem
+        Inherits IUserSelectableActionItem
         ReadOnly Property AllowMultipleInstances() As Boolean
     End Interface
 
     ''' <summary>
     ''' A list is itself a selectable item, so menus can nest to any depth through Items.
     ''' </summary>
-    Public Interface CymeFenUserSelectableListofUserSelectableItems
-        Inherits CymeFenUserSelectableItem
+    Public Interface IUserSelectableListofUserSelectableItems
+        Inherits IUserSelectableItem
         ReadOnly Property Items() As IListUserSelectableItems
     End Interface
 
@@ -54,13 +54,13 @@ Namespace DW.DeskTop
     ''' Insert places an item at an index and Add places it at the end.
     ''' </summary>
     Public Interface IListUserSelectableItems
-        Inherits IEnumerable(Of CymeFenUserSelectableItem)
-        Sub Add(ByVal Item As CymeFenUserSelectableItem)
-        Sub Insert(ByVal Index As Integer, ByVal Item As CymeFenUserSelectableItem)
+        Inherits IEnumerable(Of IUserSelectableItem)
+        Sub Add(ByVal Item As IUserSelectableItem)
+        Sub Insert(ByVal Index As Integer, ByVal Item As IUserSelectableItem)
     End Interface
 
-    Public Interface CymeFenUserSelectableActionItem
-        Inherits CymeFenUserSelectableItem, IHaveADomainWorkFlowIdentity
+    Public Interface IUserSelectableActionItem
+        Inherits IUserSelectableItem, IHaveADomainWorkFlowIdentity
     End Interface
 
     Public Interface IListActivityGroupDescriptors

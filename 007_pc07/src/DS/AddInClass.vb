@@ -87,7 +87,7 @@ Namespace DS
 
         End Function
 
-        Public ReadOnly Property PavementUseNames(ByVal Category As CymeFenFeatureDataRecord.PavementUseCategories, _
+        Public ReadOnly Property PavementUseNames(ByVal Category As IFeatureDataRecord.PavementUseCategories, _
                                                   Optional ByVal AddDescription As Boolean = False) As ApplicationAddIns.ListItemMembers Implements IAmDaldaraDataContext.PavementUseNames
 
             Get
@@ -95,9 +95,9 @@ Namespace DS
                 Dim sql As String
 
                 Select Case Category
-                    Case CymeFenFeatureDataRecord.PavementUseCategories.Airfield
+                    Case IFeatureDataRecord.PavementUseCategories.Airfield
                         Use = "Airfield"
-                    Case CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
+                    Case IFeatureDataRecord.PavementUseCategories.Roadway_Parking
                         Use = "Roadway/Parking"
                     Case Else
                         Use = ""
@@ -145,7 +145,7 @@ Namespace DS
 
         End Property
 
-        Public ReadOnly Property PavementSurfaceTypeNames(Optional ByVal Category As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
+        Public ReadOnly Property PavementSurfaceTypeNames(Optional ByVal Category As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories = pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, _
                                                           Optional ByVal AddDescription As Boolean = True) As ApplicationAddIns.ListItemMembers Implements IAmDaldaraDataContext.PavementSurfaceTypeNames
 
             Get
@@ -154,13 +154,13 @@ Namespace DS
 
                 Select Case Category
 
-                    Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
+                    Case pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                         Surface_Cat = "Flexible"
-                    Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
+                    Case pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                         Surface_Cat = "Rigid"
-                    Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
+                    Case pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
                         Surface_Cat = "Unsurfaced"
-                    Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.[Structure]
+                    Case pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.[Structure]
                         ' The Structure category filters on this literal text, so only rows whose
                         ' category is exactly "NONE YET" are returned.
                         Surface_Cat = "NONE YET"
@@ -202,13 +202,13 @@ Namespace DS
             Get
 
                 Select Case Me.ContingencyMode
-                    Case SMS04AddIn.ORMapping.CymeFenDataContext.ContingencyModes.AlwaysInventory
+                    Case SMS04AddIn.ORMapping.IDataContext.ContingencyModes.AlwaysInventory
                         Return True
-                    Case SMS04AddIn.ORMapping.CymeFenDataContext.ContingencyModes.ConditionalInventory
+                    Case SMS04AddIn.ORMapping.IDataContext.ContingencyModes.ConditionalInventory
                         ' mNumSections only changes when SectionCount runs. Until then this reads
                         ' 0 or a stale count.
                         Return mNumSections > 0
-                    Case SMS04AddIn.ORMapping.CymeFenDataContext.ContingencyModes.NoInventory
+                    Case SMS04AddIn.ORMapping.IDataContext.ContingencyModes.NoInventory
                         Return False
                     Case Else
                         ' Any mode not listed above allows responding to selections.

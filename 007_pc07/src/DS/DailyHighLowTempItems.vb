@@ -6,7 +6,7 @@ Namespace DS
     ''' A project's daily high and low temperatures, the DailyHighLowTemp rows, from which the five-day means are taken.
     ''' </summary>
     Public Class DailyHighLowTempItems
-        Inherits ObjectCollectionWithOWner(Of DailyHighLowTempItem, pcToolsCore.CymeFenDailyHighLowTemp, pc07.IAmDaldaraProject)
+        Inherits ObjectCollectionWithOWner(Of DailyHighLowTempItem, pcToolsCore.IDailyHighLowTemp, pc07.IAmDaldaraProject)
 
         Public Sub New(ByVal Owner As IHaveIdentity, ByVal DataAdapter As IUpdateData)
             MyBase.New(Owner, DataAdapter, "DailyHighLowTemp", "UID_DailyHighLowTemp", "", "UID_DailyHighLowTempProject", "", "")
@@ -18,9 +18,9 @@ Namespace DS
     ''' </summary>
     Public Class DailyHighLowTempItem
         Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of pc07.IAmDaldaraProject)
-        Implements pcToolsCore.CymeFenDailyHighLowTemp
+        Implements pcToolsCore.IDailyHighLowTemp
 
-        Public Property UID_DailyHighLowTemp As String Implements pcToolsCore.CymeFenDailyHighLowTemp.UID_DailyHighLowTemp
+        Public Property UID_DailyHighLowTemp As String Implements pcToolsCore.IDailyHighLowTemp.UID_DailyHighLowTemp
             Get
                 Return StringValue("UID_DailyHighLowTemp")
             End Get
@@ -29,7 +29,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property UID_DailyHighLowTempProject As String Implements pcToolsCore.CymeFenDailyHighLowTemp.UID_DailyHighLowTempProject
+        Public Property UID_DailyHighLowTempProject As String Implements pcToolsCore.IDailyHighLowTemp.UID_DailyHighLowTempProject
             Get
                 Return StringValue("UID_DailyHighLowTempProject")
             End Get
@@ -38,7 +38,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property DateOfTemp As Date Implements pcToolsCore.CymeFenDailyHighLowTemp.DateOfTemp
+        Public Property DateOfTemp As Date Implements pcToolsCore.IDailyHighLowTemp.DateOfTemp
             Get
                 Return DateValue("DateOfTemp")
             End Get
@@ -47,7 +47,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property High As Double Implements pcToolsCore.CymeFenDailyHighLowTemp.High
+        Public Property High As Double Implements pcToolsCore.IDailyHighLowTemp.High
             Get
                 Return DoubleValue("High")
             End Get
@@ -56,7 +56,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property Low As Double Implements pcToolsCore.CymeFenDailyHighLowTemp.Low
+        Public Property Low As Double Implements pcToolsCore.IDailyHighLowTemp.Low
             Get
                 Return DoubleValue("Low")
             End Get
@@ -65,7 +65,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property uHigh As Double Implements pcToolsCore.CymeFenDailyHighLowTemp.uHigh
+        Public Property uHigh As Double Implements pcToolsCore.IDailyHighLowTemp.uHigh
             Get
                 Return uFarenheight2Celsius("High")
             End Get
@@ -74,7 +74,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property uLow As Double Implements pcToolsCore.CymeFenDailyHighLowTemp.uLow
+        Public Property uLow As Double Implements pcToolsCore.IDailyHighLowTemp.uLow
             Get
                 Return uFarenheight2Celsius("Low")
             End Get
@@ -83,7 +83,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property engHigh As Double Implements pcToolsCore.CymeFenDailyHighLowTemp.engHigh
+        Public Property engHigh As Double Implements pcToolsCore.IDailyHighLowTemp.engHigh
             Get
                 Return engFarenheight2Celsius("High")
             End Get
@@ -92,7 +92,7 @@ Namespace DS
             End Set
         End Property
 
-        Public Property engLow As Double Implements pcToolsCore.CymeFenDailyHighLowTemp.engLow
+        Public Property engLow As Double Implements pcToolsCore.IDailyHighLowTemp.engLow
             Get
                 Return engFarenheight2Celsius("Low")
             End Get

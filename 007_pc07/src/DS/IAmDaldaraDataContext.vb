@@ -40,12 +40,12 @@ Namespace DS
         ReadOnly Property AnalysisLoadFrequencyNames As ListItemMembers
 
 
-        ReadOnly Property PavementSurfaceTypeNames(Optional Category As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories = pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, Optional AddDescription As Boolean = True) As ListItemMembers
+        ReadOnly Property PavementSurfaceTypeNames(Optional Category As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories = pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN, Optional AddDescription As Boolean = True) As ListItemMembers
         ''' <summary>
         ''' This is the default property, so the context can be indexed by category directly. Unlike
         ''' surface type names, descriptions are off by default.
         ''' </summary>
-        Default ReadOnly Property PavementUseNames(Category As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories, Optional AddDescription As Boolean = False) As ListItemMembers
+        Default ReadOnly Property PavementUseNames(Category As pcToolsCore.IFeatureDataRecord.PavementUseCategories, Optional AddDescription As Boolean = False) As ListItemMembers
 #End Region
 
         ReadOnly Property PPDReportDefinitions As PPDReportDefinitionCollection

@@ -13,8 +13,8 @@ Namespace DS
     ''' Returns the column of the first foreign key flagged as the owner relationship. Returns an
     ''' empty string when the schema has no such key.
     ''' </summary>
-    Private Shared Function findOwnerColumnName(ByVal Schema As pc07.DD.pcSchema.CymeFenTableSchema) As String
-      For Each fk As pc07.DD.pcSchema.CymeFenForeignKeyConstraint In Schema.FKs
+    Private Shared Function findOwnerColumnName(ByVal Schema As pc07.DD.pcSchema.ITableSchema) As String
+      For Each fk As pc07.DD.pcSchema.IForeignKeyConstraint In Schema.FKs
         If fk.IsOwnerRelationship Then
           Return fk.ColumnName
         End If
@@ -24,7 +24,7 @@ Namespace DS
 #End Region
 
 #Region "Constructor"
-    Protected Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData, Schema As pc07.DD.pcSchema.CymeFenTableSchema, NameColumn As pc07.DD.pcSchema.CymeFenTableColumn)
+    Protected Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData, Schema As pc07.DD.pcSchema.ITableSchema, NameColumn As pc07.DD.pcSchema.ITableColumn)
       ' Table name, key, name column and owner column all come from the schema, so subclasses pass
       ' only the schema and the name column.
       MyBase.New(Owner, DataAdapter, Schema.TableNameAndPK.TableName, Schema.TableNameAndPK.PK, NameColumn.ColumnName, findOwnerColumnName(Schema), "", "")

@@ -59,7 +59,7 @@ Namespace DS
       ' Empty strings in any foreign-key field become Nothing before the base initializes, so an
       ' unset owner key is not held as an empty key. Values that are not strings, such as DBNull,
       ' are left alone.
-      For Each fk As pc07.DD.pcSchema.CymeFenForeignKeyConstraint In Schema.FKs
+      For Each fk As pc07.DD.pcSchema.IForeignKeyConstraint In Schema.FKs
         If row.Item(fk.ColumnName).GetType = GetType(String) Then
           If CStr(row.Item(fk.ColumnName)) = "" Then
             row.Item(fk.ColumnName) = Nothing

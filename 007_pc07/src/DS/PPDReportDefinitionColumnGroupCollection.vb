@@ -25,8 +25,8 @@ Namespace DS
     ''' Returns the first foreign key of the group table that references the owner's table, or an
     ''' empty string when none matches.
     ''' </summary>
-    Private Shared Function findOwnerColumnName(ByVal OwnerSchema As pc07.DD.pcSchema.CymeFenTableSchema) As String
-      For Each fk As pc07.DD.pcSchema.CymeFenForeignKeyConstraint In Schema.FKs
+    Private Shared Function findOwnerColumnName(ByVal OwnerSchema As pc07.DD.pcSchema.ITableSchema) As String
+      For Each fk As pc07.DD.pcSchema.IForeignKeyConstraint In Schema.FKs
         If fk.ForeignTableName = OwnerSchema.TableNameAndPK.TableName Then
           Return fk.ColumnName
         End If
@@ -36,7 +36,7 @@ Namespace DS
 #End Region
 
 #Region "Constructor"
-    Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData, OwnerSchema As pc07.DD.pcSchema.CymeFenTableSchema)
+    Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData, OwnerSchema As pc07.DD.pcSchema.ITableSchema)
       MyBase.New(Owner, DataAdapter, Schema.TableNameAndPK.TableName, Schema.TableNameAndPK.PK, Schema.StronglyTypedColumnCollection.NameColumn.ColumnName, findOwnerColumnName(OwnerSchema), "", "")
     End Sub
 #End Region

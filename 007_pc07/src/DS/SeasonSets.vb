@@ -4,7 +4,7 @@ Imports pcToolsCore
 
 Namespace DS
 Public Class SeasonSets
-    Inherits ObjectCollectionWithOWner(Of SeasonSet, CymeFenSeasonSet, IAmDaldaraProject)
+    Inherits ObjectCollectionWithOWner(Of SeasonSet, ISeasonSet, IAmDaldaraProject)
     Implements pcToolsCore.ICollectSeasonSets
     Public Sub New(ByVal Owner As IHaveIdentity, ByVal DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, "SeasonSets", "UID_SEASNSETUniqueID", "SeasonSetName", "UID_SEASNSETProject", "", "")
@@ -20,7 +20,7 @@ Public Class SeasonSets
         DirectCast(theSeasonSet, SeasonSet).SaveChanges()
     End Sub
     Public Function newSeasonSetObject(ByVal name As String, ByVal deletable As Boolean, ByVal IsAllYear As Boolean, ByVal includeDefaultSeason As Boolean) _
-        As CymeFenSeasonSet Implements ICollectSeasonSets.newSeasonSetObject
+        As ISeasonSet Implements ICollectSeasonSets.newSeasonSetObject
         Dim retval = AddNewItem("", True)
         retval.UID_SEASNSETProject = Owner.UniqueID
         retval.SeasonSetName = name
@@ -34,7 +34,7 @@ Public Class SeasonSets
         If includeDefaultSeason Then retval.newDefaultSeason()
         Return retval
     End Function
-    Public Sub VerifySeasonalValues(Optional ByVal LayerSet As CymeFenDesignLayerset = Nothing) Implements ICollectSeasonSets.VerifySeasonalValues
+    Public Sub VerifySeasonalValues(Optional ByVal LayerSet As IDesignLayerset = Nothing) Implements ICollectSeasonSets.VerifySeasonalValues
         ' When the project prevents changes, nothing is verified, not even a single named layer
         ' set.
         If CType(Owner, IHaveProjectProperties).PreventChanges Then Exit Sub
@@ -56,7 +56,7 @@ Public Class SeasonSets
         ' A HashSet collapses duplicate IDs. A project with no seasons gives an empty set.
         Dim retval As New HashSet(Of String)
         For Each theSeasonSet In Me.Members
-            For Each item As pcToolsCore.CymeFenSeason In theSeasonSet.SeasonItems
+            For Each item As pcToolsCore.ISeason In theSeasonSet.SeasonItems
                 retval.Add(item.UniqueID)
             Next
         Next
@@ -67,7 +67,7 @@ Public Class SeasonSets
     ''' keep their IDs, seasons whose number is missing from the table are deleted, and new numbers
     ''' get new seasons.
     ''' </summary>
-    Public Sub CreateOrAdjustSeasonsets(ByVal UID_SeasonSet As String, ByVal currentData As DataSet, ByVal affectedLayersets As IList(Of pcToolsCore.CymeFenDesignLayerset)) Implements pcToolsCore.ICollectSeasonSets.CreateOrAdjustSeasonsets
+    Public Sub CreateOrAdjustSeasonsets(ByVal UID_SeasonSet As String, ByVal currentData As DataSet, ByVal affectedLayersets As IList(Of pcToolsCore.IDesignLayerset)) Implements pcToolsCore.ICollectSeasonSets.CreateOrAdjustSeasonsets
         Dim theSeasonSet = Item(UID_SeasonSet)
         'easily see if we already have a season with that season number in the data set
         Dim datarowsBySeasonNumber As New Dictionary(Of Integer, System.Data.DataRow)
@@ -77,8 +77,8 @@ Public Class SeasonSets
             datarowsBySeasonNumber(seasonnumber) = row
         Next
         'check whether the existing seasons can be matched with a season with the same seasonnumber
-        Dim seasonsInCollectionBySeasonNumber As New Dictionary(Of Integer, pcToolsCore.CymeFenSeason)
-        Dim seasonsNoLongerToBeHere As New List(Of pcToolsCore.CymeFenSeason)
+        Dim seasonsInCollectionBySeasonNumber As New Dictionary(Of Integer, pcToolsCore.ISeason)
+        Dim seasonsNoLongerToBeHere As New List(Of pcToolsCore.ISeason)
         For Each datasetSeason In theSeasonSet.SeasonItems
             If datarowsBySeasonNumber.ContainsKey(datasetSeason.SeasonNumber) Then
                 seasonsInCollectionBySeasonNumber(datasetSeason.SeasonNumber) = datasetSeason
@@ -93,7 +93,7 @@ Public Class SeasonSets
                 .SeasonsCollection.Delete(oldseason, True)
             Next
             For Each keyvaluepair In datarowsBySeasonNumber
-                Dim theSeason As pcToolsCore.CymeFenSeason
+                Dim theSeason As pcToolsCore.ISeason
                 If seasonsInCollectionBySeasonNumber.ContainsKey(keyvaluepair.Key) Then
                     theSeason = seasonsInCollectionBySeasonNumber(keyvaluepair.Key)
                 Else
@@ -139,8 +139,8 @@ Public Class SeasonSets
         ' Seasons table, not Nothing.
         Dim seasonset_seasonitems = If(theSeasonSet Is Nothing, Nothing, (From x In theSeasonSet.SeasonItems Order By x.StartingDay).ToList)
         Dim allItems = seasonset_seasonitems
-        If allItems Is Nothing Then allItems = New List(Of pcToolsCore.CymeFenSeason)
-        For Each item As pcToolsCore.CymeFenSeason In allItems
+        If allItems Is Nothing Then allItems = New List(Of pcToolsCore.ISeason)
+        For Each item As pcToolsCore.ISeason In allItems
             ' The argument order must match the column order above, because Rows.Add fills the
             ' columns by position.
             dtSeasons.Rows.Add(item.EndingDay, item.EndingPoint, item.SeasonNumber, item.StartingDay, item.StartingPoint,
@@ -152,7 +152,7 @@ Public Class SeasonSets
         Return retval
 
     End Function
-    Private ReadOnly Property AllYear As pcToolsCore.CymeFenSeasonSet Implements ICollectSeasonSets.AllYear
+    Private ReadOnly Property AllYear As pcToolsCore.ISeasonSet Implements ICollectSeasonSets.AllYear
         Get
             For Each theSeasonSet In Members
                 ' Returns the first set flagged as all-year. When there is none, the project's
@@ -165,23 +165,23 @@ Public Class SeasonSets
 End Class
 Public Class SeasonSet
     Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of IAmDaldaraProject)
-    Implements pcToolsCore.CymeFenSeasonSet
+    Implements pcToolsCore.ISeasonSet
     Public Sub New()
     End Sub
-    Private Sub CymeFenSeasonSet_Delete() Implements pcToolsCore.CymeFenSeasonSet.Delete
+    Private Sub ISeasonSet_Delete() Implements pcToolsCore.ISeasonSet.Delete
         ' The set is removed through the owning project's collection, not through this set.
         CType(Owner, pcToolsCore.IHaveSeasonSets).SeasonSets.SeasonSetsCollection.Delete(Me, True)
     End Sub
-    Public Sub DeleteSeason(ByVal Season As pcToolsCore.CymeFenSeason) Implements pcToolsCore.CymeFenSeasonSet.DeleteSeason
+    Public Sub DeleteSeason(ByVal Season As pcToolsCore.ISeason) Implements pcToolsCore.ISeasonSet.DeleteSeason
         ' The deletion is saved at once, so the caller does not need to call SaveChanges.
         SeasonsCollection.Delete(Season, True)
         SeasonsCollection.SaveChanges()
     End Sub
     Private mSeasons As Seasons = Nothing
-    Public Function newSeason() As pcToolsCore.CymeFenSeason Implements pcToolsCore.CymeFenSeasonSet.newSeason
+    Public Function newSeason() As pcToolsCore.ISeason Implements pcToolsCore.ISeasonSet.newSeason
         Return SeasonsCollection.AddNewItem("", True)
     End Function
-    Public Function newDefaultSeason() As CymeFenSeason Implements CymeFenSeasonSet.newDefaultSeason
+    Public Function newDefaultSeason() As ISeason Implements ISeasonSet.newDefaultSeason
         ' The default season is number 1 and spans day 1 to 365 with points 0 to 100. It is built
         ' in memory first and then added to the collection.
         Dim retval = SeasonsCollection.NewItemInMemoryOnly("Default", Nothing, 50, "")
@@ -195,7 +195,7 @@ Public Class SeasonSet
         SeasonsCollection.AddItem(retval, True)
         Return retval
     End Function
-    Public Property SYS_IsAllYear As Boolean Implements pcToolsCore.CymeFenSeasonSet.SYS_IsAllYear
+    Public Property SYS_IsAllYear As Boolean Implements pcToolsCore.ISeasonSet.SYS_IsAllYear
         Get
             Return BooleanValue("SYS_IsAllYear")
         End Get
@@ -203,7 +203,7 @@ Public Class SeasonSet
             BooleanValue("SYS_IsAllYear") = value
         End Set
     End Property
-    Public Property UID_SEASNSETUniqueID() As String Implements pcToolsCore.CymeFenSeasonSet.UID_SEASNSETUniqueID
+    Public Property UID_SEASNSETUniqueID() As String Implements pcToolsCore.ISeasonSet.UID_SEASNSETUniqueID
         Get
             Return StringValue("UID_SEASNSETUniqueID")
         End Get
@@ -211,7 +211,7 @@ Public Class SeasonSet
             StringValue("UID_SEASNSETUniqueID") = value
         End Set
     End Property
-    Public Property UID_SEASNSETProject() As String Implements pcToolsCore.CymeFenSeasonSet.UID_SEASNSETProject
+    Public Property UID_SEASNSETProject() As String Implements pcToolsCore.ISeasonSet.UID_SEASNSETProject
         Get
             Return StringValue("UID_SEASNSETProject")
         End Get
@@ -219,7 +219,7 @@ Public Class SeasonSet
             StringValue("UID_SEASNSETProject") = value
         End Set
     End Property
-    Public Property SeasonSetName() As String Implements pcToolsCore.CymeFenSeasonSet.SeasonSetName
+    Public Property SeasonSetName() As String Implements pcToolsCore.ISeasonSet.SeasonSetName
         Get
             Return StringValue("SeasonSetName")
         End Get
@@ -227,7 +227,7 @@ Public Class SeasonSet
             StringValue("SeasonSetName") = value
         End Set
     End Property
-    Public Property UID_VerifyId() As String Implements pcToolsCore.CymeFenSeasonSet.UID_VerifyId
+    Public Property UID_VerifyId() As String Implements pcToolsCore.ISeasonSet.UID_VerifyId
         Get
             Return StringValue("UID_VerifyId")
         End Get
@@ -235,7 +235,7 @@ Public Class SeasonSet
             StringValue("UID_VerifyId") = value
         End Set
     End Property
-    Public Property Deleteable() As Boolean Implements pcToolsCore.CymeFenSeasonSet.Deleteable
+    Public Property Deleteable() As Boolean Implements pcToolsCore.ISeasonSet.Deleteable
         Get
             Return BooleanValue("Deleteable")
         End Get
@@ -243,19 +243,19 @@ Public Class SeasonSet
             BooleanValue("Deleteable") = value
         End Set
     End Property
-    Public ReadOnly Property SeasonItems() As IEnumerable(Of pcToolsCore.CymeFenSeason) Implements pcToolsCore.CymeFenSeasonSet.SeasonItems
+    Public ReadOnly Property SeasonItems() As IEnumerable(Of pcToolsCore.ISeason) Implements pcToolsCore.ISeasonSet.SeasonItems
         Get
             Return SeasonsCollection.Members
         End Get
     End Property
-    Friend ReadOnly Property SeasonsCollection() As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.CymeFenSeason) Implements pcToolsCore.CymeFenSeasonSet.SeasonsCollection
+    Friend ReadOnly Property SeasonsCollection() As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.ISeason) Implements pcToolsCore.ISeasonSet.SeasonsCollection
         Get
             ' The Seasons collection is created on first use, once per set, and then reused.
             If mSeasons Is Nothing Then mSeasons = New Seasons(Me, DataAdapter)
             Return mSeasons
         End Get
     End Property
-    Private ReadOnly Property SeasonUIDs As HashSet(Of String) Implements pcToolsCore.CymeFenSeasonSet.SeasonUIDs
+    Private ReadOnly Property SeasonUIDs As HashSet(Of String) Implements pcToolsCore.ISeasonSet.SeasonUIDs
         Get
             Dim retval As New HashSet(Of String)
             For Each item In SeasonsCollection
@@ -268,9 +268,9 @@ Public Class SeasonSet
         MyBase.CopyPropertiesFromSource(srcDataRow, srcObject)
         Me.SaveChanges() 'so that seasons know the correct UID
         ' Seasons are copied only after the save above, so they are attached to this set's UID.
-        CType(SeasonsCollection, Seasons).CopyFromOtherCollection(CType(srcObject, pcToolsCore.CymeFenSeasonSet).SeasonsCollection)
+        CType(SeasonsCollection, Seasons).CopyFromOtherCollection(CType(srcObject, pcToolsCore.ISeasonSet).SeasonsCollection)
     End Sub
-    Public Function ValueEquals(ByVal OtherSeasonSet As CymeFenSeasonSet) As Boolean Implements pcToolsCore.CymeFenSeasonSet.ValueEquals
+    Public Function ValueEquals(ByVal OtherSeasonSet As ISeasonSet) As Boolean Implements pcToolsCore.ISeasonSet.ValueEquals
         ' Seasons are compared by position, so the same seasons in a different order compare
         ' unequal. Deleteable and SYS_IsAllYear are not compared.
         If SeasonSetName <> OtherSeasonSet.SeasonSetName Or
@@ -285,24 +285,24 @@ Public Class SeasonSet
     End Function
 End Class
 Public Class Seasons
-    Inherits ObjectCollectionWithOWner(Of Season, pcToolsCore.CymeFenSeason, pcToolsCore.CymeFenSeasonSet)
+    Inherits ObjectCollectionWithOWner(Of Season, pcToolsCore.ISeason, pcToolsCore.ISeasonSet)
     Public Sub New(ByVal Owner As IHaveIdentity, ByVal DataAdapter As IUpdateData)
         MyBase.New(Owner, DataAdapter, "Seasons", "UID_SEASNUniqueID", "", "UID_SEASNSETUniqueID", "", "")
     End Sub
-    Friend Sub CopyFromOtherCollection(otherSeasons As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.CymeFenSeason))
-        For Each item As pcToolsCore.CymeFenSeason In otherSeasons.Members
+    Friend Sub CopyFromOtherCollection(otherSeasons As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.ISeason))
+        For Each item As pcToolsCore.ISeason In otherSeasons.Members
             Me.CopyAndAddNewItem("", item)
         Next
     End Sub
 
 End Class
 Public Class Season
-    Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of pcToolsCore.CymeFenSeasonSet)
-    Implements pcToolsCore.CymeFenSeason
+    Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of pcToolsCore.ISeasonSet)
+    Implements pcToolsCore.ISeason
 
     Public Sub New()
     End Sub
-    Public Property UID_SEASNUniqueID() As String Implements pcToolsCore.CymeFenSeason.UID_SEASNUniqueID
+    Public Property UID_SEASNUniqueID() As String Implements pcToolsCore.ISeason.UID_SEASNUniqueID
         Get
             Return StringValue("UID_SEASNUniqueID")
         End Get
@@ -310,7 +310,7 @@ Public Class Season
             StringValue("UID_SEASNUniqueID") = value
         End Set
     End Property
-    Public Property UID_SEASNSETUniqueID() As String Implements pcToolsCore.CymeFenSeason.UID_SEASNSETUniqueID
+    Public Property UID_SEASNSETUniqueID() As String Implements pcToolsCore.ISeason.UID_SEASNSETUniqueID
         Get
             Return StringValue("UID_SEASNSETUniqueID")
         End Get
@@ -318,7 +318,7 @@ Public Class Season
             StringValue("UID_SEASNSETUniqueID") = value
         End Set
     End Property
-    Public Property SeasonNumber() As Integer Implements pcToolsCore.CymeFenSeason.SeasonNumber
+    Public Property SeasonNumber() As Integer Implements pcToolsCore.ISeason.SeasonNumber
         Get
             Return IntegerValue("SeasonNumber")
         End Get
@@ -326,7 +326,7 @@ Public Class Season
             IntegerValue("SeasonNumber") = value
         End Set
     End Property
-    Public Property StartingPoint() As Double Implements pcToolsCore.CymeFenSeason.StartingPoint
+    Public Property StartingPoint() As Double Implements pcToolsCore.ISeason.StartingPoint
         Get
             Return DoubleValue("StartingPoint")
         End Get
@@ -334,7 +334,7 @@ Public Class Season
             DoubleValue("StartingPoint") = value
         End Set
     End Property
-    Public Property EndingPoint() As Double Implements pcToolsCore.CymeFenSeason.EndingPoint
+    Public Property EndingPoint() As Double Implements pcToolsCore.ISeason.EndingPoint
         Get
             Return DoubleValue("EndingPoint")
         End Get
@@ -342,7 +342,7 @@ Public Class Season
             DoubleValue("EndingPoint") = value
         End Set
     End Property
-    Public Property StartingDay() As Integer Implements pcToolsCore.CymeFenSeason.StartingDay
+    Public Property StartingDay() As Integer Implements pcToolsCore.ISeason.StartingDay
         Get
             Return IntegerValue("StartingDay")
         End Get
@@ -350,7 +350,7 @@ Public Class Season
             IntegerValue("StartingDay") = value
         End Set
     End Property
-    Public Property EndingDay() As Integer Implements pcToolsCore.CymeFenSeason.EndingDay
+    Public Property EndingDay() As Integer Implements pcToolsCore.ISeason.EndingDay
         Get
             Return IntegerValue("EndingDay")
         End Get
@@ -358,7 +358,7 @@ Public Class Season
             IntegerValue("EndingDay") = value
         End Set
     End Property
-    Public ReadOnly Property SeasonalValueItems() As IEnumerable(Of pcToolsCore.CymeFenSeasonalValue) Implements pcToolsCore.CymeFenSeason.SeasonalValueItems
+    Public ReadOnly Property SeasonalValueItems() As IEnumerable(Of pcToolsCore.ISeasonalValue) Implements pcToolsCore.ISeason.SeasonalValueItems
         Get
             Return SeasonalValues.Members
         End Get
@@ -374,7 +374,7 @@ Public Class Season
         End Get
     End Property
 
-    Public Function ValueEquals(ByVal OtherSeason As CymeFenSeason) As Boolean Implements pcToolsCore.CymeFenSeason.ValueEquals
+    Public Function ValueEquals(ByVal OtherSeason As ISeason) As Boolean Implements pcToolsCore.ISeason.ValueEquals
         ' UIDs are ignored, so a copied season equals its source. Points are compared as exact
         ' Double values.
         Return SeasonNumber = OtherSeason.SeasonNumber AndAlso

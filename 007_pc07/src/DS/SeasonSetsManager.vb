@@ -21,9 +21,9 @@ Namespace DS
     ''' <summary>
     ''' The project is saved first, and then the new "All Year" set is created and saved.
     ''' </summary>
-    Private Function CreateAllYearSeasonset() As CymeFenSeasonSet Implements IManageSeasonSets.CreateAllYearSeasonset
+    Private Function CreateAllYearSeasonset() As ISeasonSet Implements IManageSeasonSets.CreateAllYearSeasonset
       mProject.SaveChanges()
-      Dim ss As CymeFenSeasonSet = SeasonSetsCollection.newSeasonSetObject("All Year", False, True, True)
+      Dim ss As ISeasonSet = SeasonSetsCollection.newSeasonSetObject("All Year", False, True, True)
       ss.SaveChanges()
       Return ss
     End Function
@@ -38,7 +38,7 @@ Namespace DS
       End Get
     End Property
 
-    ReadOnly Property SeasonSets As IEnumerable(Of CymeFenSeasonSet) Implements IManageSeasonSets.SeasonSets
+    ReadOnly Property SeasonSets As IEnumerable(Of ISeasonSet) Implements IManageSeasonSets.SeasonSets
       Get
         Return Me.SeasonSetsCollection.Members
       End Get
@@ -48,12 +48,12 @@ Namespace DS
     ''' Copies each source set and records old-to-new identifiers for sets and seasons.
     ''' IDictionary.Add throws on a duplicate key, so a source identifier can be mapped only once.
     ''' </summary>
-    Public Sub CopyFromOtherCollection(otherSSCollection As System.Collections.Generic.IEnumerable(Of pcToolsCore.CymeFenSeasonSet), SeasonSetUIDMapping As System.Collections.Generic.IDictionary(Of String, String), SeasonUIDMapping As System.Collections.Generic.IDictionary(Of String, String)) Implements pcToolsCore.IManageSeasonSets.CopyFromOtherCollection
+    Public Sub CopyFromOtherCollection(otherSSCollection As System.Collections.Generic.IEnumerable(Of pcToolsCore.ISeasonSet), SeasonSetUIDMapping As System.Collections.Generic.IDictionary(Of String, String), SeasonUIDMapping As System.Collections.Generic.IDictionary(Of String, String)) Implements pcToolsCore.IManageSeasonSets.CopyFromOtherCollection
 
-      For Each ss As pcToolsCore.CymeFenSeasonSet In otherSSCollection
+      For Each ss As pcToolsCore.ISeasonSet In otherSSCollection
         If ss.SYS_IsAllYear Then
           'No Need to copy the all year SS as every project has one created at startup
-          For Each newSS As pcToolsCore.CymeFenSeasonSet In Me.SeasonSets
+          For Each newSS As pcToolsCore.ISeasonSet In Me.SeasonSets
             If newSS.SYS_IsAllYear Then
               ' Maps to this project's existing all-year set and pairs only the first season of
               ' each. Nothing is mapped if no all-year set is found.
@@ -63,13 +63,13 @@ Namespace DS
             End If
           Next
         Else
-          Dim newSS As pcToolsCore.CymeFenSeasonSet = mSeasonsets.CopyAndAddNewItem(ss.SeasonSetName, ss)
+          Dim newSS As pcToolsCore.ISeasonSet = mSeasonsets.CopyAndAddNewItem(ss.SeasonSetName, ss)
           newSS.SeasonSetName = ss.SeasonSetName
           SeasonSetUIDMapping.Add(ss.UniqueID, newSS.UniqueID)
-          For Each s As pcToolsCore.CymeFenSeason In ss.SeasonsCollection
+          For Each s As pcToolsCore.ISeason In ss.SeasonsCollection
             ' Seasons are matched by SeasonNumber. First throws if the copy has no season with
             ' that number.
-            Dim sNew As pcToolsCore.CymeFenSeason = newSS.SeasonsCollection.Where(Function(a) a.SeasonNumber = s.SeasonNumber).First
+            Dim sNew As pcToolsCore.ISeason = newSS.SeasonsCollection.Where(Function(a) a.SeasonNumber = s.SeasonNumber).First
             SeasonUIDMapping.Add(s.UniqueID, sNew.UniqueID)
           Next
           ' Saved only after all its season mappings are recorded.

@@ -33,7 +33,7 @@ Namespace DS
 #End Region
 
 #Region "Internal members"
-    Private mEvaluations As ICollectItems(Of CymeFenCalcPCI_Evaluation) = Nothing
+    Private mEvaluations As ICollectItems(Of ICalcPCI_Evaluation) = Nothing
     Private mWelleRia_Defaults As WelleRia_Defaults = Nothing
     Private mFeatureDataRecords As pc07.FeatureDataRecords = Nothing
     Private mCoreLogManager As IManageCoreLogs = Nothing
@@ -79,7 +79,7 @@ Namespace DS
       Return False
     End Function
 
-    ReadOnly Property Evaluations As ICollectItems(Of CymeFenCalcPCI_Evaluation) Implements IManageCalcPCI.Evaluations
+    ReadOnly Property Evaluations As ICollectItems(Of ICalcPCI_Evaluation) Implements IManageCalcPCI.Evaluations
       Get
         If mEvaluations Is Nothing Then
           ' Created on first access and kept for the life of this object.
@@ -97,7 +97,7 @@ Namespace DS
 
       ' Goes through CalcPCI, which returns this object, so the evaluation lands in this project's
       ' Evaluations.
-      Dim ce As pc07.CymeFenCalcPCI_Evaluation = CalcPCI.Evaluations.AddNewItem("", True)
+      Dim ce As pc07.ICalcPCI_Evaluation = CalcPCI.Evaluations.AddNewItem("", True)
       ce.FDRUniqueID = EvaluationFDR
       Return CType(ce, IHaveIdentity).UniqueID
     End Function
@@ -152,7 +152,7 @@ Namespace DS
       Dim SearchString As String = "SELECT * FROM  FeatureDataRecords WHERE UID_FDRProjectUniqueID = '" & SqlText(UniqueID) & "' AND UID_LocationUniqueID = 'UNASSIGNED'"
       Dim DS As DataSet = DataAdapter.OpenDataset(SearchString)
       If DS.Tables(0).Rows.Count = 0 Then 'We need to create the unassigned FDR
-        Dim NewFDR As CymeFenFeatureDataRecord = FeatureDataRecords.AddNewItem("Unassigned", True)
+        Dim NewFDR As IFeatureDataRecord = FeatureDataRecords.AddNewItem("Unassigned", True)
         ' "UNASSIGNED" is the location UID that marks this FDR. This query, FDRForUnassigned and
         ' SectionSelectionData all look for it.
         NewFDR.UID_LocationUniqueID = "UNASSIGNED"
@@ -190,8 +190,8 @@ Namespace DS
                                   Optional ByVal SectionUID As String = Nothing,
                                   Optional ByVal AllowUnsurfaced As Boolean = True,
                                   Optional ByVal AllowOnlyTheseEvaluationTypes As IList(Of String) = Nothing,
-                                  Optional ByVal UseCategory As CymeFenFeatureDataRecord.PavementUseCategories = CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN,
-                                  Optional ByVal SurfaceTypeCategory As CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN,
+                                  Optional ByVal UseCategory As IFeatureDataRecord.PavementUseCategories = IFeatureDataRecord.PavementUseCategories.UNKNOWN,
+                                  Optional ByVal SurfaceTypeCategory As IFeatureDataRecord.SurfaceOrStructureTypeCategories = IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN,
                                   Optional ByVal DisallowTheseDesignAnalysisTypes As IList(Of String) = Nothing) As DataSet Implements IAmDaldaraProject.AvailableLayerModels
 
 #Region "ShapeTable"
@@ -221,23 +221,23 @@ Namespace DS
       If Not AllowUnsurfaced Then
         SearchString += String.Format(" AND Evaluation_LayerSet.UID_SurfaceTypeCategory <> '{0}'", StaticLibraryTypes.SurfaceCategoryUIDs.UnsurfacedSurfaceCategory)
       End If
-      If UseCategory <> CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN Then
+      If UseCategory <> IFeatureDataRecord.PavementUseCategories.UNKNOWN Then
         SearchString += String.Format(" AND FeatureDataRecords.SYS_FDRUseCategoryUID = '{0}'", ORMappingLight.FeatureDataRecordAttributes.UseCategory2UseCategoryUID(UseCategory))
       End If
       ' Non-design evaluations match on the surface category UID. Design evaluations pass only
       ' when UID_DesignType is none of the listed types. Each block adds its types when the
       ' category is not the one it names; for example, Flexible runs the first and third blocks
       ' and excludes six types.
-      If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN Then
+      If SurfaceTypeCategory <> IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN Then
         'Create all the items for a given category
         Dim ListOfDesignStuctureTypes As New List(Of StaticLibraryTypes.PavementStructureType.IDs)
-        If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid Then
+        If SurfaceTypeCategory <> IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid Then
           'If we are NOT looking at rigid items then and unsurfaced, flexible and struner designs in
           ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.Flexible)
           ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.Unsurfaced)
           ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.UnsurfacedStabilized)
         End If
-        If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible Then
+        If SurfaceTypeCategory <> IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible Then
           'If we are NOT looking at flexible other the unsurfaced and structure, then add rigid items to the list
           ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.Rigid)
           ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC)
@@ -245,7 +245,7 @@ Namespace DS
           ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC)
           ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid)
         End If
-        If SurfaceTypeCategory <> CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.[Structure] Then
+        If SurfaceTypeCategory <> IFeatureDataRecord.SurfaceOrStructureTypeCategories.[Structure] Then
           'If we are NOT looking at the structure category, then add other types of flexible to list
           ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC)
           ListOfDesignStuctureTypes.Add(StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible)
@@ -311,7 +311,7 @@ Namespace DS
 
       Dim ExistingFDRs As New HashSet(Of String)
       'Add FDR section_uniqueids to the dataset
-      For Each FDR As pcToolsCore.CymeFenFeatureDataRecord In FeatureDataRecords
+      For Each FDR As pcToolsCore.IFeatureDataRecord In FeatureDataRecords
         Dim LocationUID As String = FDR.UID_LocationUniqueID
         ' A row is skipped only when its location UID is already in the table and AllowDuplicates
         ' is True; with AllowDuplicates False every FDR is added. UNASSIGNED locations are added
@@ -365,7 +365,7 @@ Namespace DS
       End With
       Data.Tables.Add(FDRTable)
 
-      For Each FDR As CymeFenFeatureDataRecord In FeatureDataRecords
+      For Each FDR As IFeatureDataRecord In FeatureDataRecords
         ExistingFDRs.Add(FDR.UID_LocationUniqueID)
         With FDR
           Data.Tables(0).Rows.Add(FDR.UniqueID, FDR.LocationName, FDR.UID_LocationUniqueID)
@@ -432,26 +432,26 @@ Namespace DS
       Design.CopyFromOtherProject(Source.Design, FDRMap, TrafficPatternMap, SeasonSetMap, SeasonMap)
     End Sub
 
-    Public Function FDR(ByVal UID As String) As pcToolsCore.CymeFenFeatureDataRecord Implements pcToolsCore.IHaveProjectProperties.FDR
-      Return CType(FeatureDataRecords, ICollectItems(Of pcToolsCore.CymeFenFeatureDataRecord))(UID)
+    Public Function FDR(ByVal UID As String) As pcToolsCore.IFeatureDataRecord Implements pcToolsCore.IHaveProjectProperties.FDR
+      Return CType(FeatureDataRecords, ICollectItems(Of pcToolsCore.IFeatureDataRecord))(UID)
     End Function
 
-    Public Function FDRNew() As pcToolsCore.CymeFenFeatureDataRecord Implements pcToolsCore.IHaveProjectProperties.FDRNew
-      Return CType(FeatureDataRecords, ICollectItems(Of pcToolsCore.CymeFenFeatureDataRecord)).AddNewItem("", True)
+    Public Function FDRNew() As pcToolsCore.IFeatureDataRecord Implements pcToolsCore.IHaveProjectProperties.FDRNew
+      Return CType(FeatureDataRecords, ICollectItems(Of pcToolsCore.IFeatureDataRecord)).AddNewItem("", True)
     End Function
 
-    Public Function FDRForUnassigned() As pcToolsCore.CymeFenFeatureDataRecord Implements pcToolsCore.IHaveProjectProperties.FDRForUnassigned
+    Public Function FDRForUnassigned() As pcToolsCore.IFeatureDataRecord Implements pcToolsCore.IHaveProjectProperties.FDRForUnassigned
       ' Searches the loaded collection. When none is found, CreateUnassignedFDR adds one and the
       ' search runs again, returning Nothing if it still finds none.
-      Dim Unassigned As pcToolsCore.CymeFenFeatureDataRecord = CType(FeatureDataRecords, IEnumerable(Of pcToolsCore.CymeFenFeatureDataRecord)).Where(Function(record) record.UID_LocationUniqueID = "UNASSIGNED").FirstOrDefault()
+      Dim Unassigned As pcToolsCore.IFeatureDataRecord = CType(FeatureDataRecords, IEnumerable(Of pcToolsCore.IFeatureDataRecord)).Where(Function(record) record.UID_LocationUniqueID = "UNASSIGNED").FirstOrDefault()
       If Unassigned Is Nothing Then
         CreateUnassignedFDR()
-        Unassigned = CType(FeatureDataRecords, IEnumerable(Of pcToolsCore.CymeFenFeatureDataRecord)).Where(Function(record) record.UID_LocationUniqueID = "UNASSIGNED").FirstOrDefault()
+        Unassigned = CType(FeatureDataRecords, IEnumerable(Of pcToolsCore.IFeatureDataRecord)).Where(Function(record) record.UID_LocationUniqueID = "UNASSIGNED").FirstOrDefault()
       End If
       Return Unassigned
     End Function
 
-    Public ReadOnly Property FDRs As IEnumerable(Of pcToolsCore.CymeFenFeatureDataRecord) Implements pcToolsCore.IHaveProjectProperties.FDRs
+    Public ReadOnly Property FDRs As IEnumerable(Of pcToolsCore.IFeatureDataRecord) Implements pcToolsCore.IHaveProjectProperties.FDRs
       Get
         Return FeatureDataRecords
       End Get
@@ -462,7 +462,7 @@ Namespace DS
     ''' NDTs, FWD data, DCP tests or DCP layersets. Evaluations that exist but are empty do not
     ''' count.
     ''' </summary>
-    Protected Overridable Function FDRHasEvaluationData(ByVal fdr As pcToolsCore.CymeFenFeatureDataRecord) As Boolean Implements IAmDaldaraProject.FDRHasEvaluationData
+    Protected Overridable Function FDRHasEvaluationData(ByVal fdr As pcToolsCore.IFeatureDataRecord) As Boolean Implements IAmDaldaraProject.FDRHasEvaluationData
       Dim fdrUID As String = CType(fdr, IHaveIdentity).UniqueID
       For Each Evaluation As pcToolsCore.IAmAnAPEEvaluation In APE_Leep.APEEvaluations
         If CType(Evaluation, IHaveCommonEvaluationFields).UID_EvaluationFDR = fdrUID Then
@@ -840,7 +840,7 @@ Namespace DS
       ''' <summary>The progress object</summary>
       Private ReadOnly mProgress As IProgress(Of Tuple(Of String, Integer))
 
-      Public Sub New(ByVal UserProfile As CymeFenUserProfile, _
+      Public Sub New(ByVal UserProfile As IUserProfile, _
                      ByVal copyClimate As Boolean, _
                      ByVal copyTraffic As Boolean, _
                      ByVal copySections As Boolean, _
@@ -1031,7 +1031,7 @@ Namespace DS
         Return Me
       End Get
     End Property
-    Public Sub UpdateDailyHighLowTemp(Data As List(Of pcToolsCore.CymeFenDailyHighLowTemp)) Implements pcToolsCore.IManageFiveDayMeanDailyHighLow.UpdateDailyHighLowTemp
+    Public Sub UpdateDailyHighLowTemp(Data As List(Of pcToolsCore.IDailyHighLowTemp)) Implements pcToolsCore.IManageFiveDayMeanDailyHighLow.UpdateDailyHighLowTemp
       ' Each item is cast to DailyHighLowTempItem, and any other implementation throws
       ' InvalidCastException.
       For Each Item As DailyHighLowTempItem In Data
@@ -1039,7 +1039,7 @@ Namespace DS
       Next
     End Sub
 
-    Public Function GetDailyHighLowTempForNDTDate(NDTDate As DateTime) As List(Of pcToolsCore.CymeFenDailyHighLowTemp) Implements pcToolsCore.IManageFiveDayMeanDailyHighLow.GetDailyHighLowTempForNDTDate
+    Public Function GetDailyHighLowTempForNDTDate(NDTDate As DateTime) As List(Of pcToolsCore.IDailyHighLowTemp) Implements pcToolsCore.IManageFiveDayMeanDailyHighLow.GetDailyHighLowTempForNDTDate
       Dim Range As New HashSet(Of DateTime)
       Range.Add(NDTDate)
 
@@ -1050,8 +1050,8 @@ Namespace DS
         Range.Add(DateAdd(DateInterval.Day, -t, NDTDate))
       Next
 
-      Dim Data As New List(Of pcToolsCore.CymeFenDailyHighLowTemp)
-      For Each Item As pcToolsCore.CymeFenDailyHighLowTemp In DailyHighLowTemperatures.Members.ToList()
+      Dim Data As New List(Of pcToolsCore.IDailyHighLowTemp)
+      For Each Item As pcToolsCore.IDailyHighLowTemp In DailyHighLowTemperatures.Members.ToList()
         If Range.Contains(Item.DateOfTemp) Then
           Data.Add(Item)
         End If
@@ -1112,7 +1112,7 @@ Namespace DS
       Return Me.NDTFWD.NDTFWDExists(featureDataRecordUID)
     End Function
 
-    Public Function DCPLayersets(featureDataRecordUID As String) As IEnumerable(Of pcToolsCore.CymeFenLayerSet) Implements pcToolsCore.IHaveAPE_Leep.DCPLayersets, pcToolsCore.IHaveProjectProperties.DCPLayersets
+    Public Function DCPLayersets(featureDataRecordUID As String) As IEnumerable(Of pcToolsCore.ILayerSet) Implements pcToolsCore.IHaveAPE_Leep.DCPLayersets, pcToolsCore.IHaveProjectProperties.DCPLayersets
 
       ' Only the first layer model evaluation for the FDR is used. Returns Nothing when there is
       ' none.
@@ -1129,7 +1129,7 @@ Namespace DS
       Return DCP.LayerModelEvaluations.Where(Function(e) e.UID_EvaluationFDR = fdrUID).Count > 0
     End Function
 
-    ReadOnly Property FiveDayMeanItems() As List(Of pcToolsCore.CymeFenDailyHighLowTemp) Implements pcToolsCore.IHaveAPE_Leep.FiveDayMeanItems
+    ReadOnly Property FiveDayMeanItems() As List(Of pcToolsCore.IDailyHighLowTemp) Implements pcToolsCore.IHaveAPE_Leep.FiveDayMeanItems
       Get
         Return (From r In FiveDayMean.DailyHighLowTemperatures.Members Select r).ToList
       End Get
@@ -1201,7 +1201,7 @@ Namespace DS
         Return WelleRia.pcFORTRAN.RTNs.P7EMDEFLECTIONRATIOFROMPERCENTLOADTRANSFER(InPercentLoadTransfer)
       End Function
 
-      Public Function CalculateACModulusFromMeanTempBackCalculation(Layer As pcToolsCore.CymeFenLayer, ByRef fiveDay() As Double, PavementTemp As Double, InLoadFrequency As Double) As Double Implements IHaveAPE_LEEPEngineering.CalculateACModulusFromMeanTempBackCalculation
+      Public Function CalculateACModulusFromMeanTempBackCalculation(Layer As pcToolsCore.ILayer, ByRef fiveDay() As Double, PavementTemp As Double, InLoadFrequency As Double) As Double Implements IHaveAPE_LEEPEngineering.CalculateACModulusFromMeanTempBackCalculation
 
         Dim strFiveDayMeanClimateData As WelleRia.Structures.strFiveDayMeanClimateData
         ' The array reference is stored, not copied, so the routine works on the caller's array.
@@ -1219,16 +1219,16 @@ Namespace DS
         Return strResultsACModulusTempBackCalc.AsphaltConcreteModulus
       End Function
 
-      Public Sub CalculatePCCModulusFromFlexStrength(Layer As pcToolsCore.CymeFenLayer) Implements IHaveAPE_LEEPEngineering.CalculatePCCModulusFromFlexStrength
+      Public Sub CalculatePCCModulusFromFlexStrength(Layer As pcToolsCore.ILayer) Implements IHaveAPE_LEEPEngineering.CalculatePCCModulusFromFlexStrength
         ' Writes the result into the layer instead of returning it.
         Layer.engModulus = WelleRia.pcFORTRAN.RTNs.P7EMPCCMODULUSFROMFLEXURALSTRENGTH(Layer.engFlexStrength)
       End Sub
 
-      Public Function DepthToBedrock(L As pcToolsCore.CymeFenLayerSet, pBedrockDepth As Double) As Boolean Implements IHaveAPE_LEEPEngineering.DepthToBedrock
+      Public Function DepthToBedrock(L As pcToolsCore.ILayerSet, pBedrockDepth As Double) As Boolean Implements IHaveAPE_LEEPEngineering.DepthToBedrock
         Return WelleRia.PCASE.Utilities.DepthToBedrock(L, pBedrockDepth)
       End Function
 
-      Public Sub GetACModulusFromTemperature(L As pcToolsCore.CymeFenLayerSet, DesignAirTemp As Double) Implements IHaveAPE_LEEPEngineering.GetACModulusFromTemperature
+      Public Sub GetACModulusFromTemperature(L As pcToolsCore.ILayerSet, DesignAirTemp As Double) Implements IHaveAPE_LEEPEngineering.GetACModulusFromTemperature
         ' Load frequency is 10 only for the exact text "10 - Runways"; anything else gives 2.
         Dim InLoadFrequency As Double = If(CType(CType(L, IHaveAnFDR).FDR, IHaveAnalysisLoadFrequency).AnalysisLoadFrequency = "10 - Runways", 10.0, 2.0)
         Dim MeanPavTemp As Double = CalculateMeanPavementTempFromDesignAirTemp(DesignAirTemp)
@@ -1239,25 +1239,25 @@ Namespace DS
         Return WelleRia.pcFORTRAN.RTNs.P7EMCALCULATEPAVEMENTDESIGNTEMPERATURE(designAirTemp)
       End Function
 
-      Public Function CalculateEnLayeredElasticModulus(Layer As pcToolsCore.CymeFenLayer, inEnPlus1 As Double) As Double Implements IHaveAPE_LEEPEngineering.CalculateEnLayeredElasticModulus
+      Public Function CalculateEnLayeredElasticModulus(Layer As pcToolsCore.ILayer, inEnPlus1 As Double) As Double Implements IHaveAPE_LEEPEngineering.CalculateEnLayeredElasticModulus
         ' 5 when LayerType is a BASE instance, otherwise 6.
         Return WelleRia.pcFORTRAN.RTNs.P7EMENLAYEREDELASTIC(If(TypeOf (Layer.LayerType) Is StaticLibraryTypes.LayerTypes.BASE, 5, 6),
                                                                          Layer.engThickness, inEnPlus1)
       End Function
 
-      Public Function CalculateControllingVehicle(L As pcToolsCore.CymeFenLayerSet, TP As pcToolsCore.CymeFenTrafficPattern, subgradeStrength As Double, Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle)) As pcToolsCore.OnTheFlyTrafficPatternResults Implements IHaveAPE_LEEPEngineering.CalculateControllingVehicle
+      Public Function CalculateControllingVehicle(L As pcToolsCore.ILayerSet, TP As pcToolsCore.ITrafficPattern, subgradeStrength As Double, Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle)) As pcToolsCore.OnTheFlyTrafficPatternResults Implements IHaveAPE_LEEPEngineering.CalculateControllingVehicle
         Return WelleRia.PCASE.TrafficPatterns.CalculateControllingForLeepOrAPE(L, TP, Vehicles, subgradeStrength)
       End Function
 
-      Public Function GetDepthOfFrostResults(engInMeanAnnualTemperature As Double, engInMeanAnnualFreezingDegreeDays As Double, ByRef engInStdDevMeanAnnualFreezingDays As Double, InMeanLengthFreezingSeason As Double, InStdDevMeanLengthFreezingSeason As Double, layerModel As pcToolsCore.CymeFenLayerSet) As Double Implements IHaveAPE_LEEPEngineering.GetDepthOfFrostResults
+      Public Function GetDepthOfFrostResults(engInMeanAnnualTemperature As Double, engInMeanAnnualFreezingDegreeDays As Double, ByRef engInStdDevMeanAnnualFreezingDays As Double, InMeanLengthFreezingSeason As Double, InStdDevMeanLengthFreezingSeason As Double, layerModel As pcToolsCore.ILayerSet) As Double Implements IHaveAPE_LEEPEngineering.GetDepthOfFrostResults
         Return WelleRia.Fortran.Frost.GetDepthOfFrostResults(engInMeanAnnualTemperature, engInMeanAnnualFreezingDegreeDays, engInStdDevMeanAnnualFreezingDays, InMeanLengthFreezingSeason, InStdDevMeanLengthFreezingSeason, layerModel)
       End Function
 
-      Public Sub APE_Calculation(Vehicles As IDictionary(Of String, CymeFenVehicle), Scenario As pcToolsCore.IAmAnAPE_LayerSet, Pattern As pcToolsCore.CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer))) Implements IHaveAPE_LEEPEngineering.APE_Calculation
+      Public Sub APE_Calculation(Vehicles As IDictionary(Of String, IVehicle), Scenario As pcToolsCore.IAmAnAPE_LayerSet, Pattern As pcToolsCore.ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer))) Implements IHaveAPE_LEEPEngineering.APE_Calculation
         WelleRia.PCASE.APE.Calculation(Vehicles, Scenario, Pattern, Progress)
       End Sub
 
-      Public Sub LEEP_Calculation(Vehicles As IDictionary(Of String, CymeFenVehicle), Scenario As pcToolsCore.IAmALEEP_LayerSet, Pattern As pcToolsCore.CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer))) Implements IHaveAPE_LEEPEngineering.LEEP_Calculation
+      Public Sub LEEP_Calculation(Vehicles As IDictionary(Of String, IVehicle), Scenario As pcToolsCore.IAmALEEP_LayerSet, Pattern As pcToolsCore.ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer))) Implements IHaveAPE_LEEPEngineering.LEEP_Calculation
         WelleRia.PCASE.Leep.Calculation(Vehicles, Scenario, Pattern, Progress)
       End Sub
 
@@ -1283,7 +1283,7 @@ Namespace DS
       Return New DailyHighLowTempItems(Me, DataAdapter)
     End Function
 
-    Public ReadOnly Property DailyHighLowTemperatures As ICollectItems(Of pcToolsCore.CymeFenDailyHighLowTemp) Implements pcToolsCore.IManageFiveDayMeanDailyHighLow.DailyHighLowTemperatures
+    Public ReadOnly Property DailyHighLowTemperatures As ICollectItems(Of pcToolsCore.IDailyHighLowTemp) Implements pcToolsCore.IManageFiveDayMeanDailyHighLow.DailyHighLowTemperatures
       Get
         Return FiveDayMeans()
       End Get
@@ -1310,7 +1310,7 @@ Namespace DS
         BooleanValue(ColumnnNames.EvidenceOfFrost, "EvidenceOfFrost") = value
         ' Only True is pushed to every FDR. Setting False leaves the FDR frost flags as they are.
         If value Then
-          For Each Record As pcToolsCore.CymeFenFeatureDataRecord In FDRs
+          For Each Record As pcToolsCore.IFeatureDataRecord In FDRs
             CType(Record, pcToolsCore.IHaveEvidenceOfFrost).EvidenceOfFrostDamage = True
           Next
         End If
@@ -1377,25 +1377,25 @@ Namespace DS
     End Property
 
     ''' <summary>The layer sets of every APE, LEEP or design evaluation of this project.</summary>
-    Friend Function Layersets(ByVal WhichType As Evaluation_Test_Types) As IEnumerable(Of CymeFenLayerSet)
+    Friend Function Layersets(ByVal WhichType As Evaluation_Test_Types) As IEnumerable(Of ILayerSet)
       Select Case WhichType
         Case Evaluation_Test_Types.APE
-          Return APE_Leep.APEEvaluations.SelectMany(Function(e) e.LayerSets).Cast(Of CymeFenLayerSet)()
+          Return APE_Leep.APEEvaluations.SelectMany(Function(e) e.LayerSets).Cast(Of ILayerSet)()
         Case Evaluation_Test_Types.LEEP
-          Return APE_Leep.LEEPEvaluations.SelectMany(Function(e) e.LayerSets).Cast(Of CymeFenLayerSet)()
+          Return APE_Leep.LEEPEvaluations.SelectMany(Function(e) e.LayerSets).Cast(Of ILayerSet)()
         Case Evaluation_Test_Types.Design
-          Return Design.Designs.SelectMany(Function(d) d.Layersets).Cast(Of CymeFenLayerSet)()
+          Return Design.Designs.SelectMany(Function(d) d.Layersets).Cast(Of ILayerSet)()
         Case Else
-          Return New List(Of CymeFenLayerSet)
+          Return New List(Of ILayerSet)
       End Select
     End Function
 
-    Private Function setLayerModelsUsingTrafficToDirty(ByVal layerSets As IEnumerable(Of CymeFenLayerSet), ByVal changedPatternUIDs As HashSet(Of String), Optional ByVal isDesign As Boolean = False) As Boolean
+    Private Function setLayerModelsUsingTrafficToDirty(ByVal layerSets As IEnumerable(Of ILayerSet), ByVal changedPatternUIDs As HashSet(Of String), Optional ByVal isDesign As Boolean = False) As Boolean
       Dim anyDirty As Boolean = False
       For Each layerSet In layerSets
-        ' OrElse reaches the cast to CymeFenDesignLayerset only when isDesign is True and the pattern
+        ' OrElse reaches the cast to IDesignLayerset only when isDesign is True and the pattern
         ' did not already match. With isDesign True, a non-design layerset throws at that cast.
-        If changedPatternUIDs.Contains(layerSet.UID_TrafficPattern) OrElse (isDesign AndAlso changedPatternUIDs.Contains(CType(layerSet, CymeFenDesignLayerset).UID_DSGNTPUniqueId)) Then
+        If changedPatternUIDs.Contains(layerSet.UID_TrafficPattern) OrElse (isDesign AndAlso changedPatternUIDs.Contains(CType(layerSet, IDesignLayerset).UID_DSGNTPUniqueId)) Then
           layerSet.SYS_Dirty = True
           ' Each match is saved at once.
           DirectCast(layerSet, ISaveChanges).SaveChanges()
@@ -2351,7 +2351,7 @@ Namespace DS
     End Function
 
 
-    Public Sub DeleteFDRAndAssociatedEvaluations(fdr As pcToolsCore.CymeFenFeatureDataRecord) Implements IAmDaldaraProject.DeleteFDRAndAssociatedEvaluations
+    Public Sub DeleteFDRAndAssociatedEvaluations(fdr As pcToolsCore.IFeatureDataRecord) Implements IAmDaldaraProject.DeleteFDRAndAssociatedEvaluations
       'Delete all evaluation items
       deleteEvaluationsWithFDR(Of pcToolsCore.IAmAnAPEEvaluation)(APE_Leep.APEEvaluationsCollection, fdr)
       deleteEvaluationsWithFDR(Of pcToolsCore.IAmALEEPEvaluation)(APE_Leep.LEEPEvaluationsCollection, fdr)
@@ -2377,7 +2377,7 @@ Namespace DS
     ''' <param name="collection"></param>
     ''' <param name="fdr"></param>
     ''' <remarks></remarks>
-    Private Sub deleteEvaluationsWithFDR(Of EvaluationType As pcToolsCore.IAmAnEvaluation)(collection As ICollectItems(Of EvaluationType), fdr As pcToolsCore.CymeFenFeatureDataRecord)
+    Private Sub deleteEvaluationsWithFDR(Of EvaluationType As pcToolsCore.IAmAnEvaluation)(collection As ICollectItems(Of EvaluationType), fdr As pcToolsCore.IFeatureDataRecord)
       Dim tbd As New List(Of pcToolsCore.IAmAnEvaluation)
       For Each anEvaluation As pcToolsCore.IAmAnEvaluation In collection
         ' Evaluations with no FDR are kept. Matches are deleted only after the loop, so the

@@ -23,7 +23,7 @@ Public Class pcProjects
             While ProjectEnumerator.MoveNext
                 Dim Project As IAmDaldaraProject = ProjectEnumerator.Current
                 If Project.UnAssigned_FDRUniqueID = "" Then
-                    Dim FDR As CymeFenFeatureDataRecord = Project.FeatureDataRecords.AddNewItem("", True)
+                    Dim FDR As IFeatureDataRecord = Project.FeatureDataRecords.AddNewItem("", True)
                     FDR.UID_LocationUniqueID = "UNASSIGNED"
                     ' The record is saved before the project, so the UID the project stores always
                     ' points at a saved record.
@@ -188,9 +188,9 @@ Public Class pcProjects
         If Not String.IsNullOrEmpty(DefaultEvaluationTrafficPattern) Then
             Dim L As New List(Of String)
             L.Add(DefaultEvaluationTrafficPattern)
-            p.Traffic.AddStandardTraffic(pcToolsCore.CymeFenTrafficPattern.StandardCopyModes.ReadOnlyCopy, L, ErrorLoggingKey)
+            p.Traffic.AddStandardTraffic(pcToolsCore.ITrafficPattern.StandardCopyModes.ReadOnlyCopy, L, ErrorLoggingKey)
             ' Whichever pattern comes first in the project's list becomes the default.
-            Dim TP As pcToolsCore.CymeFenTrafficPattern = p.Traffic.Patterns.FirstOrDefault
+            Dim TP As pcToolsCore.ITrafficPattern = p.Traffic.Patterns.FirstOrDefault
             If TP IsNot Nothing Then
                 p.UID_DefaultTrafficPattern = TP.UniqueID
             End If
@@ -221,7 +221,7 @@ Public Class pcProjects
     ''' The project UID must belong to this collection. Returns the UID of the new, saved record.
     ''' </summary>
     Private Function FDR_Create(ByVal ProjectUID As String, ByVal SUniqueID As String, ByVal PID As String, ByVal INSPUniqueID As String) As String Implements Import209.IManageDestinationDatabaseData.FDR_Create
-        Dim FDR As CymeFenFeatureDataRecord = Me(ProjectUID).FeatureDataRecords.AddNewItem("", True)
+        Dim FDR As IFeatureDataRecord = Me(ProjectUID).FeatureDataRecords.AddNewItem("", True)
         FDR.UID_LocationUniqueID = SUniqueID
         FDR.LocationName = PID
         FDR.SYS_FDRInspectionUID = INSPUniqueID
@@ -334,7 +334,7 @@ Public Class pcProjects
             ' DesignAirTemp is written to the project, not to the record, so each call overwrites
             ' the project-wide value with whatever this call passes, including the default 0.
             EvaluationProject.DesignAirTemp = DesignAirTemp
-            Dim FDR As CymeFenFeatureDataRecord = EvaluationProject.FeatureDataRecords(FDRUid)
+            Dim FDR As IFeatureDataRecord = EvaluationProject.FeatureDataRecords(FDRUid)
             FDR.Cr = Cr
             FDR.Cb = Cb
             FDR.SCIOverlay = SCI
@@ -368,13 +368,13 @@ Public Class pcProjects
             ' two exact labels is treated as Composite.
             If RigidOrFlex <> "" Then
                 If RigidOrFlex = "Pavement Type: Rigid" Then
-                    FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
+                    FDR.SYS_FDRSurfaceCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                     FDR.SYS_FDRSurfaceTypeUID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC.ToString
                 ElseIf RigidOrFlex = "Pavement Type: Flexible" Then
-                    FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
+                    FDR.SYS_FDRSurfaceCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                     FDR.SYS_FDRSurfaceTypeUID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC.ToString
                 Else
-                    FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Composite
+                    FDR.SYS_FDRSurfaceCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Composite
                     FDR.SYS_FDRSurfaceTypeUID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.ACOV.ToString
                 End If
             End If
@@ -383,10 +383,10 @@ Public Class pcProjects
             Select Case PavementUse
                 Case 0
                     FDR.SYS_FDRUseUID = "RUNWAY"
-                    FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Airfield
+                    FDR.SYS_FDRUseCategory = IFeatureDataRecord.PavementUseCategories.Airfield
                 Case 1
                     FDR.SYS_FDRUseUID = "ROADWAY"
-                    FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
+                    FDR.SYS_FDRUseCategory = IFeatureDataRecord.PavementUseCategories.Roadway_Parking
             End Select
             If PavementUse = 0 Then
                 ' A TrafficArea with no matching case leaves the existing value. The highway

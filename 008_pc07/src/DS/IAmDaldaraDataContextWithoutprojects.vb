@@ -4,7 +4,7 @@ Namespace DS
 ''' <summary>
 ''' Data context members that do not depend on an open project.
 ''' </summary>
-Public Interface IAmDaldaraDataContextWithoutProjects : Inherits CymeFenDataContext
+Public Interface IAmDaldaraDataContextWithoutProjects : Inherits IDataContext
     ReadOnly Property PCASEVersion As String
     ReadOnly Property InspectionConditions As IManageInspectionConditions
     ''' <summary>
@@ -14,7 +14,7 @@ Public Interface IAmDaldaraDataContextWithoutProjects : Inherits CymeFenDataCont
     Function CalculatePavementDesignTemperature(ByRef DesignAirTemperature As Double) As Double
     ReadOnly Property DropLists As IHaveDropLists
     ReadOnly Property Climate As IManageClimate
-    ReadOnly Property UserProfile As CymeFenUserProfile
+    ReadOnly Property UserProfile As IUserProfile
     Sub LaunchProjectsSelector()
 End Interface 'IAmDaldaraDataContextWithoutProjects
 End Namespace

@@ -26,7 +26,7 @@ Namespace DS
             End Try
         End Sub
 
-        Public Function PostConditions(FDR As pcToolsCore.CymeFenFeatureDataRecord,
+        Public Function PostConditions(FDR As pcToolsCore.IFeatureDataRecord,
                                        ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String Implements pcToolsCore.IManageInspectionConditions.PostConditions
             ' The record's DefaultDate serves as the inspection date, the same date used to find a
             ' matching inspection.
@@ -34,7 +34,7 @@ Namespace DS
         End Function
 
         Public Function PostConditions(InspectionDate As Date,
-                               FDRObject As pcToolsCore.CymeFenFeatureDataRecord,
+                               FDRObject As pcToolsCore.IFeatureDataRecord,
                                       ConditionValues As System.Collections.Generic.List(Of System.Collections.Generic.KeyValuePair(Of String, String))) As String Implements pcToolsCore.IManageInspectionConditions.PostConditions
             Dim UID_SUniqueID As String = ""
             Dim UID_INSPUniqueID As String = ""
@@ -66,12 +66,12 @@ Namespace DS
             Return UID_INSPUniqueID
         End Function
 
-        Public Function ConfirmOrCreateInspection(InspectionDate As Date, FDR As pcToolsCore.CymeFenFeatureDataRecord) As String Implements pcToolsCore.IManageInspectionConditions.ConfirmOrCreateInspection
+        Public Function ConfirmOrCreateInspection(InspectionDate As Date, FDR As pcToolsCore.IFeatureDataRecord) As String Implements pcToolsCore.IManageInspectionConditions.ConfirmOrCreateInspection
             ' The empty list means a newly created inspection holds no condition values, only the
             ' section and date.
             Return PostConditions(InspectionDate, FDR, New List(Of KeyValuePair(Of String, String))())
         End Function
-        Private Sub UpdateFDR(FDR As pcToolsCore.CymeFenFeatureDataRecord, ByVal UID_INSPUniqueID As String)
+        Private Sub UpdateFDR(FDR As pcToolsCore.IFeatureDataRecord, ByVal UID_INSPUniqueID As String)
             FDR.SYS_FDRInspectionUID = UID_INSPUniqueID
             CType(FDR, SMS04AddIn.ORMapping.ISaveChanges).SaveChanges()
         End Sub
@@ -88,7 +88,7 @@ Namespace DS
             mDataAdapter.CreateAdditionalMeasures()
         End Sub
 
-        Public Sub DeleteConditionMeasureValue(ByVal FDRObject As pcToolsCore.CymeFenFeatureDataRecord, UID_Measure As String) Implements pcToolsCore.IManageInspectionConditions.DeleteConditionMeasureValue
+        Public Sub DeleteConditionMeasureValue(ByVal FDRObject As pcToolsCore.IFeatureDataRecord, UID_Measure As String) Implements pcToolsCore.IManageInspectionConditions.DeleteConditionMeasureValue
             Dim UID_SUniqueID As String = ""
             Dim UID_InspUniqueID As String = ""
             GetFDRSectionAndInspectionUIDs(FDRObject, UID_SUniqueID, UID_InspUniqueID)
@@ -111,7 +111,7 @@ Namespace DS
             End If
         End Sub
 
-        Public Sub DeleteConditionMeasureValues(ByVal FDR As pcToolsCore.CymeFenFeatureDataRecord, ByVal measureUIDs As System.Collections.Generic.IList(Of String)) Implements pcToolsCore.IManageInspectionConditions.DeleteConditionMeasureValues
+        Public Sub DeleteConditionMeasureValues(ByVal FDR As pcToolsCore.IFeatureDataRecord, ByVal measureUIDs As System.Collections.Generic.IList(Of String)) Implements pcToolsCore.IManageInspectionConditions.DeleteConditionMeasureValues
             Dim UID_SUniqueID As String = ""
             Dim UID_INSPUniqueID As String = ""
             GetFDRSectionAndInspectionUIDs(FDR, UID_SUniqueID, UID_INSPUniqueID)
@@ -132,7 +132,7 @@ Namespace DS
             If UID_Measure <> "" Then SQLStatement += " AND UID_CMeasureUniqueID = '" & Replace(UID_Measure, "'", "''") & "'"
             Return mDataAdapter.OpenDataset(SQLStatement)
         End Function
-        Private Sub GetFDRSectionAndInspectionUIDs(ByVal FDRObject As pcToolsCore.CymeFenFeatureDataRecord,
+        Private Sub GetFDRSectionAndInspectionUIDs(ByVal FDRObject As pcToolsCore.IFeatureDataRecord,
             ByRef UID_SUniqueID As String, ByRef UID_INSPUniqueID As String)
             Dim SQLStatement As String
             ' Both outputs start blank, so a Nothing or AdHoc record, a blank location ID or no
@@ -169,14 +169,14 @@ Namespace DS
             'return with the inspection information.
         End Sub
 
-        Public Sub AddOrUpdateConditionMeasure(ByVal FDR As pcToolsCore.CymeFenFeatureDataRecord,
+        Public Sub AddOrUpdateConditionMeasure(ByVal FDR As pcToolsCore.IFeatureDataRecord,
                                      ByVal InspectionDate As Date,
                                      ByVal UID_Measure As String,
                                      ByVal MeasureValue As Double) Implements pcToolsCore.IManageInspectionConditions.AddOrUpdateConditionMeasure
             AddOrUpdateConditionMeasureInternal(FDR, InspectionDate, UID_Measure, MeasureValue)
         End Sub
 
-        Private Sub AddOrUpdateConditionMeasureInternal(ByVal FDRObject As pcToolsCore.CymeFenFeatureDataRecord,
+        Private Sub AddOrUpdateConditionMeasureInternal(ByVal FDRObject As pcToolsCore.IFeatureDataRecord,
                                      ByVal InspectionDate As Date,
                                      ByVal UID_Measure As String,
                                      ByVal MeasureValue As Object)
@@ -200,13 +200,13 @@ Namespace DS
                 End If
             End If
         End Sub
-        Public Sub AddOrUpdateConditionMeasure(ByVal FDR As pcToolsCore.CymeFenFeatureDataRecord,
+        Public Sub AddOrUpdateConditionMeasure(ByVal FDR As pcToolsCore.IFeatureDataRecord,
                              ByVal InspectionDate As Date,
                              ByVal UID_Measure As String,
                              ByVal MeasureValue As String) Implements pcToolsCore.IManageInspectionConditions.AddOrUpdateConditionMeasure
             AddOrUpdateConditionMeasureInternal(FDR, InspectionDate, UID_Measure, MeasureValue)
         End Sub
-        Public Sub AddOrUpdateConditionsForLEEPandAPE(ByVal FDR As pcToolsCore.CymeFenFeatureDataRecord,
+        Public Sub AddOrUpdateConditionsForLEEPandAPE(ByVal FDR As pcToolsCore.IFeatureDataRecord,
                                      ByVal InspectionDate As Date,
                                      ByVal ConditionValues As Dictionary(Of String, Object)) Implements pcToolsCore.IManageInspectionConditions.AddOrUpdateConditionsForLEEPandAPE
             For Each cond As String In ConditionValues.Keys
@@ -229,7 +229,7 @@ Namespace DS
             Next
         End Sub
 
-        Public Function SectionInspectionExists(ByVal FDRObject As pcToolsCore.CymeFenFeatureDataRecord) As Boolean Implements pcToolsCore.IManageInspectionConditions.SectionInspectionExists
+        Public Function SectionInspectionExists(ByVal FDRObject As pcToolsCore.IFeatureDataRecord) As Boolean Implements pcToolsCore.IManageInspectionConditions.SectionInspectionExists
             Dim UID_SUniqueID As String = ""
             Dim UID_INSPUniqueID As String = ""
 
@@ -262,7 +262,7 @@ Namespace DS
             End If
         End Sub
 
-        Public Function ConditionMeasureExistsForLocation(ByVal FDRObject As pcToolsCore.CymeFenFeatureDataRecord, UID_Measure As String) As Boolean Implements pcToolsCore.IManageInspectionConditions.ConditionMeasureExistsForLocation
+        Public Function ConditionMeasureExistsForLocation(ByVal FDRObject As pcToolsCore.IFeatureDataRecord, UID_Measure As String) As Boolean Implements pcToolsCore.IManageInspectionConditions.ConditionMeasureExistsForLocation
             Dim UID_SUniqueID As String = ""
             Dim UID_INSPUniqueID As String = ""
 

@@ -120,11 +120,11 @@ Namespace DS
 
 #Region " Collection Access "
 
-    Public ReadOnly Property Tires() As System.Collections.Generic.List(Of EngineeringModule.Traffic.CymeFenTire) Implements EngineeringModule.Traffic.IAmAnEMVehicle.Tires
+    Public ReadOnly Property Tires() As System.Collections.Generic.List(Of EngineeringModule.Traffic.ITire) Implements EngineeringModule.Traffic.IAmAnEMVehicle.Tires
       Get
         ' Returns a new list on each call, so adding or removing entries does not change
         ' GearTireList or EvaluationPointList.
-        Return (From pTRD As SMS04AddIn.ORMapping.IHaveADataRow In GearTireList Select CType(New DataContracts.Vehicles.GearTire(pTRD.ObjectRow, Me, mUnits), EngineeringModule.Traffic.CymeFenTire)).ToList
+        Return (From pTRD As SMS04AddIn.ORMapping.IHaveADataRow In GearTireList Select CType(New DataContracts.Vehicles.GearTire(pTRD.ObjectRow, Me, mUnits), EngineeringModule.Traffic.ITire)).ToList
       End Get
     End Property
     Public ReadOnly Property EvaluationPoints() As List(Of EngineeringModule.Traffic.IAmAnEvaluationPoint) Implements EngineeringModule.Traffic.IAmAnEMVehicle.EvaluationPoints
@@ -137,7 +137,7 @@ Namespace DS
     ''' The engine's new tire and evaluation point are new rows of this vehicle, seen through the
     ''' engine's interfaces.
     ''' </summary>
-    Public Function AddNewTire() As EngineeringModule.Traffic.CymeFenTire Implements EngineeringModule.Traffic.IAmAnEMVehicle.AddNewTire
+    Public Function AddNewTire() As EngineeringModule.Traffic.ITire Implements EngineeringModule.Traffic.IAmAnEMVehicle.AddNewTire
       Return New DataContracts.Vehicles.GearTire(CType(NewGearTire(), SMS04AddIn.ORMapping.IHaveADataRow).ObjectRow, Me, mUnits)
     End Function
 
@@ -197,7 +197,7 @@ Public Class UserDefinedVehicle
 
   Public Overloads Sub SaveChanges(ByVal AddIn As SMS04AddIn.ORMapping.IPersistVehicles)
     ' The whole DatasetForVehicle is saved under the base UniqueID.
-    AddIn.SaveUserDefinedVehicle(MyBase.UniqueID, CType(Me, SMS04AddIn.ORMapping.CymeFenVehicle).DatasetForVehicle)
+    AddIn.SaveUserDefinedVehicle(MyBase.UniqueID, CType(Me, SMS04AddIn.ORMapping.IVehicle).DatasetForVehicle)
   End Sub
 
 #End Region

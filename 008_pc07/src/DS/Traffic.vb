@@ -4,7 +4,7 @@ Imports SMS04AddIn.ORMapping
 
 Namespace DS
 Public Class TrafficItems
-    Inherits SMS04AddIn.ORMapping.ObjectCollectionWithOWner(Of TrafficItem, pcToolsCore.CymeFenTrafficItem, pcToolsCore.CymeFenTrafficPattern)
+    Inherits SMS04AddIn.ORMapping.ObjectCollectionWithOWner(Of TrafficItem, pcToolsCore.ITrafficItem, pcToolsCore.ITrafficPattern)
 
 #Region " Construction "
 
@@ -21,12 +21,12 @@ Public Class TrafficItems
 End Class
 
 Public Class TrafficItem
-    Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of pcToolsCore.CymeFenTrafficPattern)
-    Implements pcToolsCore.CymeFenTrafficItem
-    Implements CymeFenIndividualAirfieldTrafficDataItem
-    Implements CymeFenIndividualRoadTrafficDataItem
-    Implements CymeFenMixedAirfieldTrafficDataItem
-    Implements CymeFenMixedRoadTrafficDataItem
+    Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of pcToolsCore.ITrafficPattern)
+    Implements pcToolsCore.ITrafficItem
+    Implements IIndividualAirfieldTrafficDataItem
+    Implements IIndividualRoadTrafficDataItem
+    Implements IMixedAirfieldTrafficDataItem
+    Implements IMixedRoadTrafficDataItem
 
 
 #Region " Construction "
@@ -88,7 +88,7 @@ Public Class TrafficItem
 
 #Region " Data Properties "
 
-    Public ReadOnly Property Vehicle() As SMS04AddIn.ORMapping.CymeFenVehicle Implements pcToolsCore.CymeFenTrafficItem.Vehicle
+    Public ReadOnly Property Vehicle() As SMS04AddIn.ORMapping.IVehicle Implements pcToolsCore.ITrafficItem.Vehicle
         Get
             ' The vehicle is looked up by UID_Vehicle on every access, so VehicleName, Comments,
             ' SurfaceThickness and Custom all follow the current UID_Vehicle.
@@ -96,7 +96,7 @@ Public Class TrafficItem
         End Get
     End Property
 
-    Public Property UID_Vehicle() As String Implements pcToolsCore.CymeFenTrafficItem.UID_Vehicle, CymeFenTrafficDataItem.UID_Vehicle
+    Public Property UID_Vehicle() As String Implements pcToolsCore.ITrafficItem.UID_Vehicle, ITrafficDataItem.UID_Vehicle
         Get
             Return StringValue("UID_Vehicle", "UID_Vehicle")
         End Get
@@ -116,7 +116,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property Passes() As Double Implements pcToolsCore.CymeFenTrafficItem.Passes, CymeFenTrafficDataItem.Passes
+    Public Property Passes() As Double Implements pcToolsCore.ITrafficItem.Passes, ITrafficDataItem.Passes
         Get
             Return DoubleValue("Passes", "Passes")
         End Get
@@ -125,7 +125,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property ApplyInPeriod() As Integer Implements pcToolsCore.CymeFenTrafficItem.ApplyInPeriod
+    Public Property ApplyInPeriod() As Integer Implements pcToolsCore.ITrafficItem.ApplyInPeriod
         Get
             Return IntegerValue("ApplyInPeriod", "ApplyInPeriod")
         End Get
@@ -134,7 +134,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property StartInPeriod() As Double Implements pcToolsCore.CymeFenTrafficItem.StartInPeriod
+    Public Property StartInPeriod() As Double Implements pcToolsCore.ITrafficItem.StartInPeriod
         Get
             Return DoubleValue("StartInPeriod", "StartInPeriod")
         End Get
@@ -143,7 +143,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property StopInPeriod() As Double Implements pcToolsCore.CymeFenTrafficItem.StopInPeriod
+    Public Property StopInPeriod() As Double Implements pcToolsCore.ITrafficItem.StopInPeriod
         Get
             Return DoubleValue("StopInPeriod", "StopInPeriod")
         End Get
@@ -152,7 +152,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property GrowthRate() As Double Implements pcToolsCore.CymeFenTrafficItem.GrowthRate
+    Public Property GrowthRate() As Double Implements pcToolsCore.ITrafficItem.GrowthRate
         Get
             Return DoubleValue("GrowthRate", "GrowthRate")
         End Get
@@ -161,7 +161,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property TotalPasses() As Double Implements pcToolsCore.CymeFenTrafficItem.TotalPasses
+    Public Property TotalPasses() As Double Implements pcToolsCore.ITrafficItem.TotalPasses
         Get
             Return DoubleValue("TotalPasses", "TotalPasses")
         End Get
@@ -170,7 +170,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property EquivalentPasses() As Double Implements pcToolsCore.CymeFenTrafficItem.EquivalentPasses, CymeFenMixedTrafficDataItem.EquivalentPasses
+    Public Property EquivalentPasses() As Double Implements pcToolsCore.ITrafficItem.EquivalentPasses, IMixedTrafficDataItem.EquivalentPasses
         Get
             Return DoubleValue("EquivalentPasses", "EquivalentPasses")
         End Get
@@ -179,7 +179,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property UID_TRFCUniqueID() As String Implements pcToolsCore.CymeFenTrafficItem.UID_TRFCUniqueID
+    Public Property UID_TRFCUniqueID() As String Implements pcToolsCore.ITrafficItem.UID_TRFCUniqueID
         Get
             Return StringValue("UID_TRFCUniqueID", "UID_TRFCUniqueID")
         End Get
@@ -188,7 +188,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Property UID_TRFCPTRNUniqueID() As String Implements pcToolsCore.CymeFenTrafficItem.UID_TRFCPTRNUniqueID
+    Public Property UID_TRFCPTRNUniqueID() As String Implements pcToolsCore.ITrafficItem.UID_TRFCPTRNUniqueID
         Get
             Return StringValue("UID_TRFCPTRNUniqueID", "UID_TRFCPTRNUniqueID")
         End Get
@@ -201,7 +201,7 @@ Public Class TrafficItem
 
 #Region " Passes_D "
 
-    Public Property Passes_D() As Double Implements pcToolsCore.CymeFenTrafficItem.Passes_D, CymeFenIndividualAirfieldTrafficDataItem.Passes_D
+    Public Property Passes_D() As Double Implements pcToolsCore.ITrafficItem.Passes_D, IIndividualAirfieldTrafficDataItem.Passes_D
         Get
             ' One percent of TotalPasses, rounded to a whole number with Math.Round's default
             ' round-half-to-even. For example, 1,234 gives 12, 150 gives 2 and 250 gives 2.
@@ -223,7 +223,7 @@ Public Class TrafficItem
 
 #Region " uLoad_CD "
 
-    Public Overloads Property uLoad_CD() As Double Implements pcToolsCore.CymeFenTrafficItem.uLoad_CD, CymeFenIndividualAirfieldTrafficDataItem.uLoad_CD
+    Public Overloads Property uLoad_CD() As Double Implements pcToolsCore.ITrafficItem.uLoad_CD, IIndividualAirfieldTrafficDataItem.uLoad_CD
 
         Get
             Dim E As Double
@@ -257,7 +257,7 @@ Public Class TrafficItem
 
 #Region " Load "
 
-    Public Property Load() As Double Implements pcToolsCore.CymeFenTrafficItem.Load
+    Public Property Load() As Double Implements pcToolsCore.ITrafficItem.Load
         Get
             Load = DoubleValue("Load", "Load")
         End Get
@@ -266,7 +266,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Overloads Property engLoad() As Double Implements pcToolsCore.CymeFenTrafficItem.engLoad
+    Public Overloads Property engLoad() As Double Implements pcToolsCore.ITrafficItem.engLoad
         Get
             ' engLoad reads Load converted from kilograms to pounds, and its setter applies the
             ' reverse conversion.
@@ -279,7 +279,7 @@ Public Class TrafficItem
         End Set
     End Property
 
-    Public Overloads Property uLoad() As Double Implements pcToolsCore.CymeFenTrafficItem.uLoad, CymeFenTrafficDataItem.uLoad
+    Public Overloads Property uLoad() As Double Implements pcToolsCore.ITrafficItem.uLoad, ITrafficDataItem.uLoad
         Get
             Dim RetVal As Double
 
@@ -306,14 +306,14 @@ Public Class TrafficItem
 
 #End Region
 
-#Region " All of CymeFenTrafficItem "
+#Region " All of ITrafficItem "
 
 
     ''' <summary>
     ''' Owner is another name for UID_TRFCPTRNUniqueID, the same column name given to the
     ''' TrafficItems constructor.
     ''' </summary>
-    Public Property Owner() As String Implements pcToolsCore.CymeFenTrafficItem.Owner
+    Public Property Owner() As String Implements pcToolsCore.ITrafficItem.Owner
         Get
             Owner = UID_TRFCPTRNUniqueID
         End Get
@@ -329,7 +329,7 @@ Public Class TrafficItem
     ''' 10,000,000 for an airfield and 1 to 30,000,000 for a roadway. The parameter hides the Passes
     ''' property, so only the argument is checked.
     ''' </summary>
-    Public Function ValidatePasses(ByVal Passes As Double, ByVal IsAirfield As Boolean) As String Implements pcToolsCore.CymeFenTrafficItem.ValidatePasses
+    Public Function ValidatePasses(ByVal Passes As Double, ByVal IsAirfield As Boolean) As String Implements pcToolsCore.ITrafficItem.ValidatePasses
 
 
         Dim RetVal As String
@@ -347,7 +347,7 @@ Public Class TrafficItem
         Return RetVal
     End Function
 
-    Public Function ValidateLoad(ByVal Load As Double) As String Implements pcToolsCore.CymeFenTrafficItem.ValidateLoad
+    Public Function ValidateLoad(ByVal Load As Double) As String Implements pcToolsCore.ITrafficItem.ValidateLoad
 
         Dim Min As Double
         Dim Max As Double

@@ -11,12 +11,12 @@ Namespace DS
 ''' </summary>
 Public Class TrafficPattern
     Inherits ORMappingLight.CollectionMemberPCASE(Of IHaveTraffic)
-    Implements CymeFenTrafficPattern
+    Implements ITrafficPattern
 
 
 #Region " AutoGen"
 
-    Public Property UID_SRCpattern As String Implements CymeFenTrafficPattern.UID_SRCpattern
+    Public Property UID_SRCpattern As String Implements ITrafficPattern.UID_SRCpattern
         Get
             Return StringValue("UID_SRCpattern")
         End Get
@@ -24,7 +24,7 @@ Public Class TrafficPattern
             StringValue("UID_SRCpattern") = value
         End Set
     End Property
-    Public Property SYS_AllowChanges As Boolean Implements CymeFenTrafficPattern.SYS_AllowChanges
+    Public Property SYS_AllowChanges As Boolean Implements ITrafficPattern.SYS_AllowChanges
         Get
             Return BooleanValue("SYS_AllowChanges")
         End Get
@@ -32,7 +32,7 @@ Public Class TrafficPattern
             BooleanValue("SYS_AllowChanges") = value
         End Set
     End Property
-    Public Property SYS_AllowHeaderChanges As Boolean Implements CymeFenTrafficPattern.SYS_AllowHeaderChanges
+    Public Property SYS_AllowHeaderChanges As Boolean Implements ITrafficPattern.SYS_AllowHeaderChanges
         Get
             Return BooleanValue("SYS_AllowHeaderChanges")
         End Get
@@ -40,7 +40,7 @@ Public Class TrafficPattern
             BooleanValue("SYS_AllowHeaderChanges") = value
         End Set
     End Property
-    Public ReadOnly Property TrafficCollection As ICollectItems(Of CymeFenTrafficItem) Implements CymeFenTrafficPattern.TrafficCollection
+    Public ReadOnly Property TrafficCollection As ICollectItems(Of ITrafficItem) Implements ITrafficPattern.TrafficCollection
         Get
             If mTraffic Is Nothing Then
                 mTraffic = New TrafficItems(Me, DataAdapter)
@@ -53,7 +53,7 @@ Public Class TrafficPattern
     ''' Older coded values such as "0 - airfield" are mapped to the plain category names on both
     ''' read and write. Anything else passes through unchanged.
     ''' </summary>
-    Public Property UID_TPPavementUseCategory As String Implements CymeFenTrafficPattern.UID_PavementUseCategory, CymeFenTrafficPattern.UID_TPPavementUseCategory
+    Public Property UID_TPPavementUseCategory As String Implements ITrafficPattern.UID_PavementUseCategory, ITrafficPattern.UID_TPPavementUseCategory
         Get
             Dim result = StringValue("UID_TPPavementUseCategory")
             Select Case result
@@ -74,7 +74,7 @@ Public Class TrafficPattern
     ''' Codes are normalised the same way as the use category, so UpdateLoadTransfer can compare
     ''' against "Rigid".
     ''' </summary>
-    Public Property UID_TPPavementSurfaceCategory As String Implements CymeFenTrafficPattern.UID_TPPavementSurfaceCategory, CymeFenTrafficPattern.UID_TPPavementType
+    Public Property UID_TPPavementSurfaceCategory As String Implements ITrafficPattern.UID_TPPavementSurfaceCategory, ITrafficPattern.UID_TPPavementType
         Get
             Dim result = StringValue("UID_TPPavementSurfaceCategory")
             Select Case result
@@ -95,7 +95,7 @@ Public Class TrafficPattern
             UpdateLoadTransfer()
         End Set
     End Property
-    Public Property UID_TPPatternType As String Implements CymeFenTrafficPattern.UID_PatternType, CymeFenTrafficPattern.UID_TPPatternType
+    Public Property UID_TPPatternType As String Implements ITrafficPattern.UID_PatternType, ITrafficPattern.UID_TPPatternType
         Get
             Return StringValue("UID_TPPatternType")
         End Get
@@ -103,7 +103,7 @@ Public Class TrafficPattern
             StringValue("UID_TPPatternType") = value
         End Set
     End Property
-    Public Property UID_TPDesignPeriodType As String Implements CymeFenTrafficPattern.UID_TPDesignPeriodType
+    Public Property UID_TPDesignPeriodType As String Implements ITrafficPattern.UID_TPDesignPeriodType
         Get
             Return StringValue("UID_TPDesignPeriodType")
         End Get
@@ -111,7 +111,7 @@ Public Class TrafficPattern
             StringValue("UID_TPDesignPeriodType") = value
         End Set
     End Property
-    Public Property SYS_UseInDesign As Boolean Implements CymeFenTrafficPattern.SYS_UseInDesign
+    Public Property SYS_UseInDesign As Boolean Implements ITrafficPattern.SYS_UseInDesign
         Get
             Return BooleanValue("SYS_UseInDesign")
         End Get
@@ -119,7 +119,7 @@ Public Class TrafficPattern
             BooleanValue("SYS_UseInDesign") = value
         End Set
     End Property
-    Public Property SYS_UseInEvaluation As Boolean Implements CymeFenTrafficPattern.SYS_UseInEvaluation
+    Public Property SYS_UseInEvaluation As Boolean Implements ITrafficPattern.SYS_UseInEvaluation
         Get
             Return BooleanValue("SYS_UseInEvaluation")
         End Get
@@ -127,7 +127,7 @@ Public Class TrafficPattern
             BooleanValue("SYS_UseInEvaluation") = value
         End Set
     End Property
-    Public Property UID_TPSubgradeCategory As String Implements CymeFenTrafficPattern.UID_TPSubgradeCategory
+    Public Property UID_TPSubgradeCategory As String Implements ITrafficPattern.UID_TPSubgradeCategory
         Get
             Return StringValue("UID_TPSubgradeCategory")
         End Get
@@ -135,7 +135,7 @@ Public Class TrafficPattern
             StringValue("UID_TPSubgradeCategory") = value
         End Set
     End Property
-    Public Property UID_TPTrafficArea As String Implements CymeFenTrafficPattern.UID_TPTrafficArea
+    Public Property UID_TPTrafficArea As String Implements ITrafficPattern.UID_TPTrafficArea
         Get
             Return StringValue("UID_TPTrafficArea")
         End Get
@@ -148,7 +148,7 @@ Public Class TrafficPattern
             UpdateWanderWidth()
         End Set
     End Property
-    Public Property PatternName As String Implements CymeFenTrafficPattern.PatternName
+    Public Property PatternName As String Implements ITrafficPattern.PatternName
         Get
             Return StringValue("PatternName")
         End Get
@@ -156,7 +156,7 @@ Public Class TrafficPattern
             StringValue("PatternName") = value
         End Set
     End Property
-    Public Property EquivalentPasses As Double Implements CymeFenTrafficPattern.EquivalentPasses
+    Public Property EquivalentPasses As Double Implements ITrafficPattern.EquivalentPasses
         Get
             Return DoubleValue("EquivalentPasses")
         End Get
@@ -164,7 +164,7 @@ Public Class TrafficPattern
             DoubleValue("EquivalentPasses") = value
         End Set
     End Property
-    Public Property Load As Double Implements CymeFenTrafficPattern.Load
+    Public Property Load As Double Implements ITrafficPattern.Load
         Get
             Return DoubleValue("Load")
         End Get
@@ -172,7 +172,7 @@ Public Class TrafficPattern
             DoubleValue("Load") = value
         End Set
     End Property
-    Public Property UID_VehicleId As String Implements CymeFenTrafficPattern.UID_VehicleId
+    Public Property UID_VehicleId As String Implements ITrafficPattern.UID_VehicleId
         Get
             Return StringValue("UID_VehicleId")
         End Get
@@ -180,7 +180,7 @@ Public Class TrafficPattern
             StringValue("UID_VehicleId") = value
         End Set
     End Property
-    Public Property VehicleName As String Implements CymeFenTrafficPattern.VehicleName
+    Public Property VehicleName As String Implements ITrafficPattern.VehicleName
         Get
             Return StringValue("VehicleName")
         End Get
@@ -189,7 +189,7 @@ Public Class TrafficPattern
             StringValue("VehicleName") = Left(value, 35)
         End Set
     End Property
-    Public Property AutoDetect As Boolean Implements CymeFenTrafficPattern.AutoDetect
+    Public Property AutoDetect As Boolean Implements ITrafficPattern.AutoDetect
         Get
             Return BooleanValue("AutoDetect")
         End Get
@@ -197,7 +197,7 @@ Public Class TrafficPattern
             BooleanValue("AutoDetect") = value
         End Set
     End Property
-    Public Property UID_TPControllingTraffic As String Implements CymeFenTrafficPattern.UID_TPControllingTraffic
+    Public Property UID_TPControllingTraffic As String Implements ITrafficPattern.UID_TPControllingTraffic
         Get
             Return StringValue("UID_TPControllingTraffic")
         End Get
@@ -205,7 +205,7 @@ Public Class TrafficPattern
             StringValue("UID_TPControllingTraffic") = value
         End Set
     End Property
-    Public Property Passes As Double Implements CymeFenTrafficPattern.Passes
+    Public Property Passes As Double Implements ITrafficPattern.Passes
         Get
             Return DoubleValue("Passes")
         End Get
@@ -213,7 +213,7 @@ Public Class TrafficPattern
             DoubleValue("Passes") = value
         End Set
     End Property
-    Public Property DesignPeriods As Integer Implements CymeFenTrafficPattern.DesignPeriods
+    Public Property DesignPeriods As Integer Implements ITrafficPattern.DesignPeriods
         Get
             Return IntegerValue("DesignPeriods")
         End Get
@@ -221,7 +221,7 @@ Public Class TrafficPattern
             IntegerValue("DesignPeriods") = value
         End Set
     End Property
-    Public Property LoadTransfer As Double Implements CymeFenTrafficPattern.LoadTransfer
+    Public Property LoadTransfer As Double Implements ITrafficPattern.LoadTransfer
         Get
             Return DoubleValue("LoadTransfer")
         End Get
@@ -229,7 +229,7 @@ Public Class TrafficPattern
             DoubleValue("LoadTransfer") = value
         End Set
     End Property
-    Public Property WanderWidth As Double Implements CymeFenTrafficPattern.WanderWidth
+    Public Property WanderWidth As Double Implements ITrafficPattern.WanderWidth
         Get
             Return DoubleValue("WanderWidth")
         End Get
@@ -249,7 +249,7 @@ Public Class TrafficPattern
         MyBase.CopyPropertiesFromSource(srcDataRow, srcObject)
         ' The copied header is saved before the traffic items are added beneath it.
         SaveChanges()
-        Dim srcPattern = DirectCast(srcObject, CymeFenTrafficPattern)
+        Dim srcPattern = DirectCast(srcObject, ITrafficPattern)
 
         Dim UIDmap As New Dictionary(Of String, String)
         For Each srcItem In srcPattern.TrafficCollection
@@ -267,12 +267,12 @@ Public Class TrafficPattern
     ''' The optional subgrade and traffic area arguments shadow the properties of the same name and
     ''' are passed on as given, not replaced by this pattern's values.
     ''' </summary>
-    Public Function CalculateControllingTrafficForDesignLayerSet(D As CymeFenDesign, L As CymeFenDesignLayerset,
+    Public Function CalculateControllingTrafficForDesignLayerSet(D As IDesign, L As IDesignLayerset,
                                                                  Optional UID_TPSubgradeCategory As String = "",
-                                                                 Optional UID_TPTrafficArea As String = "") As OnTheFlyTrafficPatternResults Implements CymeFenTrafficPattern.CalculateControllingTrafficForDesignLayerSet
+                                                                 Optional UID_TPTrafficArea As String = "") As OnTheFlyTrafficPatternResults Implements ITrafficPattern.CalculateControllingTrafficForDesignLayerSet
         Return PCASE.TrafficPatterns.CalculateControllingForDesignLayerSet(D, L, Me, Vehicles, UID_TPSubgradeCategory, UID_TPTrafficArea)
     End Function
-    Public Function CalculateControllingTraffic() As Double Implements CymeFenTrafficPattern.CalculateControllingTraffic
+    Public Function CalculateControllingTraffic() As Double Implements ITrafficPattern.CalculateControllingTraffic
         ' Both derived values are recomputed on every call, so any LoadTransfer or WanderWidth
         ' entered by hand is overwritten here.
         UpdateLoadTransfer()  'This property is usually set only when switch between rigid and flexible
@@ -280,7 +280,7 @@ Public Class TrafficPattern
         Return PCASE.TrafficPatterns.CalculateControllingForTrafficPatternEdit(Me, Vehicles)
     End Function
 
-    Function GetVehiclesForChooseControlling() As List(Of pcToolsCore.VehicleListItems) Implements CymeFenTrafficPattern.GetVehiclesForChooseControlling
+    Function GetVehiclesForChooseControlling() As List(Of pcToolsCore.VehicleListItems) Implements ITrafficPattern.GetVehiclesForChooseControlling
         Dim myUID = UniqueID
         Dim dictVehicles = Vehicles()
 
@@ -325,7 +325,7 @@ Public Class TrafficPattern
     End Function
 
 
-    Function GetVehicleListItems() As List(Of pcToolsCore.VehicleListItems) Implements CymeFenTrafficPattern.GetVehicleListItems
+    Function GetVehicleListItems() As List(Of pcToolsCore.VehicleListItems) Implements ITrafficPattern.GetVehicleListItems
         Dim myUID = UniqueID
 
 
@@ -420,8 +420,8 @@ Public Class TrafficPattern
     ''' The clone copies traffic values but not identity. It exists only in memory and is not added
     ''' to the collection here.
     ''' </summary>
-    Public Function UnboundClone(patternTraffic As CymeFenTrafficItem) As CymeFenTrafficItem Implements CymeFenTrafficPattern.UnboundClone
-        Dim i As CymeFenTrafficItem = TrafficCollection.NewItemInMemoryOnly("", Nothing, 50, "")
+    Public Function UnboundClone(patternTraffic As ITrafficItem) As ITrafficItem Implements ITrafficPattern.UnboundClone
+        Dim i As ITrafficItem = TrafficCollection.NewItemInMemoryOnly("", Nothing, 50, "")
         i.UID_Vehicle = patternTraffic.UID_Vehicle
         i.ApplyInPeriod = patternTraffic.ApplyInPeriod
         i.GrowthRate = patternTraffic.GrowthRate
@@ -436,9 +436,9 @@ Public Class TrafficPattern
 #Region "Deserialize pattern"
     Function newTrafficItem(UID_Vehicle As String,
                             Save As Boolean,
-                            ErrorLoggingKey As Object) As CymeFenTrafficItem Implements CymeFenTrafficPattern.newTrafficItem
+                            ErrorLoggingKey As Object) As ITrafficItem Implements ITrafficPattern.newTrafficItem
         Try
-            Dim i As CymeFenTrafficItem
+            Dim i As ITrafficItem
 
             ' Save adds a stored item. Otherwise the item lives in memory only and joins the
             ' collection unsaved.
@@ -469,7 +469,7 @@ Public Class TrafficPattern
     ''' present, and the pattern table must hold a row. Nothing is saved, because items are added
     ''' with False.
     ''' </summary>
-    Shared Function Deserialize(xml As String, DataAdapter As IUpdateData) As CymeFenTrafficPattern
+    Shared Function Deserialize(xml As String, DataAdapter As IUpdateData) As ITrafficPattern
         If xml = "" Then
             Return Nothing
         End If
@@ -498,7 +498,7 @@ Public Class TrafficPattern
     End Function
 #End Region
 
-    Function SerializeTraffic(Results As OnTheFlyTrafficPatternResults) As String Implements CymeFenTrafficPattern.SerializeTraffic
+    Function SerializeTraffic(Results As OnTheFlyTrafficPatternResults) As String Implements ITrafficPattern.SerializeTraffic
         Dim ds = New DataSet
         Dim dtPattern = ObjectRow.Table.Clone
         Dim Equiv = Results.EquivalentPassesByTrafficUID
@@ -557,7 +557,7 @@ Public Class TrafficPattern
     End Function
 
 #Region "Interface-required methods"
-    Public ReadOnly Property ControllingTraffic As CymeFenTrafficItem Implements CymeFenTrafficPattern.ControllingTraffic
+    Public ReadOnly Property ControllingTraffic As ITrafficItem Implements ITrafficPattern.ControllingTraffic
         Get
             ' An empty controlling ID returns Nothing without a collection lookup.
             If UID_TPControllingTraffic <> "" Then
@@ -568,7 +568,7 @@ Public Class TrafficPattern
         End Get
     End Property
 
-    Public Property uLoad As Double Implements CymeFenTrafficPattern.uLoad
+    Public Property uLoad As Double Implements ITrafficPattern.uLoad
         Get
             ' This follows EnglishUnitsSelected, whereas uWanderWidth and uLoadText follow
             ' DataAdapter.IsEnglishUnitsUser.
@@ -584,7 +584,7 @@ Public Class TrafficPattern
         End Set
     End Property
 
-    Public Property engLoad As Double Implements CymeFenTrafficPattern.engLoad
+    Public Property engLoad As Double Implements ITrafficPattern.engLoad
         Get
             ' Load is stored in kilograms. The pound value is rounded to 2 places on read but
             ' stored unrounded on write, e.g. 1000 kg reads as 2204.62 lb.
@@ -595,7 +595,7 @@ Public Class TrafficPattern
         End Set
     End Property
 
-    Public Property Owner As String Implements CymeFenTrafficPattern.Owner
+    Public Property Owner As String Implements ITrafficPattern.Owner
         Get
             Return StringValue("UID_PTRNProjectUniqueID", "OwnerString")
         End Get
@@ -607,7 +607,7 @@ Public Class TrafficPattern
     ''' <summary>
     ''' Unlike uWanderWidth, this conversion is not rounded.
     ''' </summary>
-    Public Property engWanderWidth As Double Implements CymeFenTrafficPattern.engWanderWidth
+    Public Property engWanderWidth As Double Implements ITrafficPattern.engWanderWidth
         Get
             Return SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Millimeter, SMS04.pcLengthUnits.Inch, WanderWidth * 10)
         End Get
@@ -620,7 +620,7 @@ Public Class TrafficPattern
     ''' WanderWidth is stored in centimetres. Display rounding is 2 places in inches and whole
     ''' numbers in centimetres, e.g. 100 cm reads as 39.37 in, and 152.4 cm reads as 152.
     ''' </summary>
-    Public Property uWanderWidth As Double Implements CymeFenTrafficPattern.uWanderWidth
+    Public Property uWanderWidth As Double Implements ITrafficPattern.uWanderWidth
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Millimeter, SMS04.pcLengthUnits.Inch, WanderWidth * 10), 2)
@@ -637,7 +637,7 @@ Public Class TrafficPattern
         End Set
     End Property
 
-    Public ReadOnly Property uLoadText As String Implements CymeFenTrafficPattern.uLoadText
+    Public ReadOnly Property uLoadText As String Implements ITrafficPattern.uLoadText
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return SMS04.Main.Measurements().Mass.Symbol(SMS04.pcMassUnits.PoundAvoirdupois)

@@ -56,7 +56,7 @@ Namespace DS
             Return retv
         End Function
 
-        Public ReadOnly Property PatternsCollection As SMS04AddIn.ORMapping.ICollectItems(Of CymeFenTrafficPattern) Implements ICollectTrafficPatterns.PatternsCollection
+        Public ReadOnly Property PatternsCollection As SMS04AddIn.ORMapping.ICollectItems(Of ITrafficPattern) Implements ICollectTrafficPatterns.PatternsCollection
             Get
                 Return Me
             End Get
@@ -66,21 +66,21 @@ Namespace DS
         ''' Only the Airfield and Roadway/Parking category strings are matched; for any other
         ''' useCategory the list is empty.
         ''' </summary>
-        Function PatternsByUseCategory(ByVal useCategory As CymeFenFeatureDataRecord.PavementUseCategories) As IList(Of ListItem) Implements ICollectTrafficPatterns.PatternsByUseCategory
+        Function PatternsByUseCategory(ByVal useCategory As IFeatureDataRecord.PavementUseCategories) As IList(Of ListItem) Implements ICollectTrafficPatterns.PatternsByUseCategory
             Dim returnVal As New List(Of ListItem)
             Dim r As ListItem
             For Each r In Me.PatternsCollection.NamesPartNumberOrder
-                Dim p As CymeFenTrafficPattern = Me(r.UniqueID)
-                If p.UID_TPPavementUseCategory = "Airfield" And useCategory = CymeFenFeatureDataRecord.PavementUseCategories.AirField Then
+                Dim p As ITrafficPattern = Me(r.UniqueID)
+                If p.UID_TPPavementUseCategory = "Airfield" And useCategory = IFeatureDataRecord.PavementUseCategories.AirField Then
                     returnVal.Add(New ListItem(p.UniqueID, p.PatternName, ""))
-                ElseIf p.UID_TPPavementUseCategory = "Roadway/Parking" And useCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking Then
+                ElseIf p.UID_TPPavementUseCategory = "Roadway/Parking" And useCategory = IFeatureDataRecord.PavementUseCategories.Roadway_Parking Then
                     returnVal.Add(New ListItem(p.UniqueID, p.PatternName, ""))
                 End If
             Next
             Return returnVal
         End Function
 
-        Public ReadOnly Property Patterns As IEnumerable(Of CymeFenTrafficPattern) Implements ICollectTrafficPatterns.Patterns
+        Public ReadOnly Property Patterns As IEnumerable(Of ITrafficPattern) Implements ICollectTrafficPatterns.Patterns
             Get
                 Return Me.PatternsCollection.Members
             End Get
@@ -193,7 +193,7 @@ Namespace DS
             Return retv
         End Function
 
-        Public Function AddStandardTraffic(ByVal CopyMode As CymeFenTrafficPattern.StandardCopyModes, ByVal StandardPatternuids As IList(Of String), ByVal ErrorLoggingKey As Object) As List(Of String) Implements ICollectTrafficPatterns.AddStandardTraffic
+        Public Function AddStandardTraffic(ByVal CopyMode As ITrafficPattern.StandardCopyModes, ByVal StandardPatternuids As IList(Of String), ByVal ErrorLoggingKey As Object) As List(Of String) Implements ICollectTrafficPatterns.AddStandardTraffic
 
             Dim retv As New List(Of String)
             Dim projectOwner As IHaveTraffic = Me.Owner
@@ -210,15 +210,15 @@ Namespace DS
                 ' ReadOnlyCopy keeps the standard name and allows no changes. Any other
                 ' mode also allows no changes and adds no suffix.
                 Select Case CopyMode
-                    Case CymeFenTrafficPattern.StandardCopyModes.OnlyTrafficIsReadonly
+                    Case ITrafficPattern.StandardCopyModes.OnlyTrafficIsReadonly
                         allowheaderchanges = False
                         allowchanges = True
                         copySuffix = "-Copy"
-                    Case CymeFenTrafficPattern.StandardCopyModes.ReadOnlyCopy
+                    Case ITrafficPattern.StandardCopyModes.ReadOnlyCopy
                         allowheaderchanges = False
                         allowchanges = False
                         copySuffix = ""
-                    Case CymeFenTrafficPattern.StandardCopyModes.ReadWriteCopy
+                    Case ITrafficPattern.StandardCopyModes.ReadWriteCopy
                         allowheaderchanges = True
                         allowchanges = True
                         copySuffix = "-Editable Copy"
@@ -228,7 +228,7 @@ Namespace DS
                 End Select
                 ' Names are matched case-sensitively here, unlike in CopyNameForTrafficPattern.
                 Dim usedPatternNames As New HashSet(Of String)
-                For Each pattern As CymeFenTrafficPattern In projectOwner.Traffic.Patterns
+                For Each pattern As ITrafficPattern In projectOwner.Traffic.Patterns
                     If Not usedPatternNames.Contains(pattern.PatternName) Then
                         usedPatternNames.Add(pattern.PatternName)
                     End If
@@ -503,9 +503,9 @@ Namespace DS
         ''' characters. Tries "name Copy", then "name Copy 1", "name Copy 2" and so on.
         ''' </summary>
         Public Function CopyNameForTrafficPattern(name As String) As String Implements ICollectTrafficPatterns.CopyNameForTrafficPattern
-            Dim results As IEnumerable(Of CymeFenTrafficPattern) = Me.Owner.Traffic.PatternsCollection.Members.ToList()
+            Dim results As IEnumerable(Of ITrafficPattern) = Me.Owner.Traffic.PatternsCollection.Members.ToList()
             Dim namesCollection As New HashSet(Of String)(StringComparer.CurrentCultureIgnoreCase)
-            For Each tp As CymeFenTrafficPattern In results
+            For Each tp As ITrafficPattern In results
                 If Not namesCollection.Contains(tp.PatternName) Then
                     namesCollection.Add(tp.PatternName)
                 End If
@@ -524,8 +524,8 @@ Namespace DS
         ''' Saves a pattern with default header values. Controlling traffic and vehicle stay empty
         ''' because the pattern has no traffic yet.
         ''' </summary>
-        Public Function newTrafficPattern(PatternName As String, UID_TPPavementUseCategory As String) As CymeFenTrafficPattern Implements ICollectTrafficPatterns.newTrafficPattern
-            Dim retv As CymeFenTrafficPattern
+        Public Function newTrafficPattern(PatternName As String, UID_TPPavementUseCategory As String) As ITrafficPattern Implements ICollectTrafficPatterns.newTrafficPattern
+            Dim retv As ITrafficPattern
             retv = Me.Owner.Traffic.PatternsCollection.AddNewItem("", True)
 
             With retv
@@ -560,7 +560,7 @@ Namespace DS
         ''' Names are not made unique, and IDictionary.Add throws if a source uid is already a key.
         ''' </summary>
         Public Sub CopyFromOtherCollection(otherCollection As ICollectTrafficPatterns, TrafficPatternUIDMapping As IDictionary(Of String, String)) Implements ICollectTrafficPatterns.CopyFromOtherCollection
-            For Each p As CymeFenTrafficPattern In otherCollection.Patterns
+            For Each p As ITrafficPattern In otherCollection.Patterns
                 Dim newPattern As TrafficPattern
                 newPattern = Me.CopyAndAddNewItem(p.PatternName, p)
                 newPattern.PatternName = p.PatternName

@@ -11,7 +11,7 @@ Imports pcToolsCore.StaticLibraryTypes.pcStaticLibrary.Types
 Namespace DS
 Public Class pcAddInBase
     Inherits SMS04AddIn.ORMapping.AddIn
-    Implements ORMapping.IGetStaticData, IAmDaldaraDataContextWithoutProjects, CymeFenUserProfile, IManageClimate,
+    Implements ORMapping.IGetStaticData, IAmDaldaraDataContextWithoutProjects, IUserProfile, IManageClimate,
         IHaveDropLists, ORMapping.IPersistVehicles, ExtendedEvaluatorMethods, DesignerMethods
 
     Protected mPersistence As pc07.Import209.XMLorSQLData
@@ -144,33 +144,33 @@ Public Class pcAddInBase
         End Get
     End Property
 
-    Public ReadOnly Property UserProfile As CymeFenUserProfile Implements IAmDaldaraDataContextWithoutProjects.UserProfile
+    Public ReadOnly Property UserProfile As IUserProfile Implements IAmDaldaraDataContextWithoutProjects.UserProfile
         Get
             Return Me
         End Get
     End Property
 
-    Public Property ToolRole As CymeFenUserProfile.ToolRoles Implements CymeFenUserProfile.ToolRole
+    Public Property ToolRole As IUserProfile.ToolRoles Implements IUserProfile.ToolRole
         Get
             ' The role is stored by enum name. An empty or unknown value falls back to
             ' BothDesignAndEvaluation.
             Select Case Preference("UserProfileRoles")
-                Case CymeFenUserProfile.ToolRoles.BothDesignAndEvaluation.ToString
-                    Return CymeFenUserProfile.ToolRoles.BothDesignAndEvaluation
-                Case CymeFenUserProfile.ToolRoles.DesignOnly.ToString
-                    Return CymeFenUserProfile.ToolRoles.DesignOnly
-                Case CymeFenUserProfile.ToolRoles.EvaluationOnly.ToString
-                    Return CymeFenUserProfile.ToolRoles.EvaluationOnly
+                Case IUserProfile.ToolRoles.BothDesignAndEvaluation.ToString
+                    Return IUserProfile.ToolRoles.BothDesignAndEvaluation
+                Case IUserProfile.ToolRoles.DesignOnly.ToString
+                    Return IUserProfile.ToolRoles.DesignOnly
+                Case IUserProfile.ToolRoles.EvaluationOnly.ToString
+                    Return IUserProfile.ToolRoles.EvaluationOnly
                 Case Else
-                    Return CymeFenUserProfile.ToolRoles.BothDesignAndEvaluation
+                    Return IUserProfile.ToolRoles.BothDesignAndEvaluation
             End Select
         End Get
-        Set(value As CymeFenUserProfile.ToolRoles)
+        Set(value As IUserProfile.ToolRoles)
             Preference("UserProfileRoles") = value.ToString
         End Set
     End Property
 
-    Public Property Service As String Implements CymeFenUserProfile.Service
+    Public Property Service As String Implements IUserProfile.Service
         Get
             ' Combo preferences return the default whenever the stored text is empty.
             Return RawPreferenceCombo("DesignService", "0 - Air Force")
@@ -180,7 +180,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property DefaultEvaluationService As String Implements CymeFenUserProfile.DefaultEvaluationService
+    Public Property DefaultEvaluationService As String Implements IUserProfile.DefaultEvaluationService
         Get
             Return RawPreferenceCombo("EvaluationService", "0 - Air Force")
         End Get
@@ -189,7 +189,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property DefaultPavementUseCategory As String Implements CymeFenUserProfile.DefaultPavementUseCategory
+    Public Property DefaultPavementUseCategory As String Implements IUserProfile.DefaultPavementUseCategory
         Get
             Return RawPreferenceCombo("DesignDefaultPavementType", "Airfield")
         End Get
@@ -198,7 +198,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property DefaultAnalysisCategory As String Implements CymeFenUserProfile.DefaultAnalysisCategory
+    Public Property DefaultAnalysisCategory As String Implements IUserProfile.DefaultAnalysisCategory
         Get
             Return RawPreferenceCombo("DesignDefaultAnalysisCategory", "CBROrK")
         End Get
@@ -207,7 +207,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property DefaultEvaluationTrafficPattern As String Implements CymeFenUserProfile.DefaultEvaluationTrafficPattern
+    Public Property DefaultEvaluationTrafficPattern As String Implements IUserProfile.DefaultEvaluationTrafficPattern
         Get
             Return RawPreferenceCombo("DefaultEvaluationTrafficPattern", "")
         End Get
@@ -216,7 +216,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property DesignerName As String Implements CymeFenUserProfile.DesignerName
+    Public Property DesignerName As String Implements IUserProfile.DesignerName
         Get
             Return RawPreferenceString("DesignerName", "")
         End Get
@@ -225,7 +225,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property IncludeDrainage As Boolean Implements CymeFenUserProfile.IncludeDrainage
+    Public Property IncludeDrainage As Boolean Implements IUserProfile.IncludeDrainage
         Get
             Return RawPreferenceBoolean("IncludeDrainage", False)
         End Get
@@ -236,7 +236,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property UseFWD As Boolean Implements CymeFenUserProfile.UseFWD
+    Public Property UseFWD As Boolean Implements IUserProfile.UseFWD
         Get
             Return RawPreferenceBoolean("UseFWD", True)
         End Get
@@ -245,7 +245,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property UseCalcPCI As Boolean Implements CymeFenUserProfile.UseCalcPCI
+    Public Property UseCalcPCI As Boolean Implements IUserProfile.UseCalcPCI
         Get
             Return RawPreferenceBoolean("UseCalcPCI", True)
         End Get
@@ -254,7 +254,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property UseDCP As Boolean Implements CymeFenUserProfile.UseDCP
+    Public Property UseDCP As Boolean Implements IUserProfile.UseDCP
         Get
             Return RawPreferenceBoolean("UseDCP", True)
         End Get
@@ -263,7 +263,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property UseAPE As Boolean Implements CymeFenUserProfile.UseAPE
+    Public Property UseAPE As Boolean Implements IUserProfile.UseAPE
         Get
             Return RawPreferenceBoolean("UseAPE", True)
         End Get
@@ -272,7 +272,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property UseLEEP As Boolean Implements CymeFenUserProfile.UseLEEP
+    Public Property UseLEEP As Boolean Implements IUserProfile.UseLEEP
         Get
             Return RawPreferenceBoolean("UseLEEP", True)
         End Get
@@ -281,7 +281,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property UseCoreLog As Boolean Implements CymeFenUserProfile.UseCoreLog
+    Public Property UseCoreLog As Boolean Implements IUserProfile.UseCoreLog
         Get
             Return RawPreferenceBoolean("UseCorelog", True)
         End Get
@@ -290,7 +290,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property UsePPD As Boolean Implements CymeFenUserProfile.UsePPD
+    Public Property UsePPD As Boolean Implements IUserProfile.UsePPD
         Get
             Return RawPreferenceBoolean("UsePPD", True)
         End Get
@@ -303,7 +303,7 @@ Public Class pcAddInBase
     ''' The value is always stored in MPa, whatever unit the caller's Pressure uses. The caller
     ''' picks the preference key.
     ''' </summary>
-    Public Property DefaultModulus(preferenceID As String, defaultValue As ORMapping.Pressure) As ORMapping.Pressure Implements CymeFenUserProfile.DefaultModulus
+    Public Property DefaultModulus(preferenceID As String, defaultValue As ORMapping.Pressure) As ORMapping.Pressure Implements IUserProfile.DefaultModulus
         Get
             Return New ORMapping.Pressure(RawPreferenceDouble(preferenceID, defaultValue.MPa), SMS04.pcPressureUnits.MegaPascal)
         End Get
@@ -384,7 +384,7 @@ Public Class pcAddInBase
         End Get
     End Property
 
-    Public Property AutoCreateEvaluationForEvaluationManager As Boolean Implements CymeFenUserProfile.AutoCreateEvaluationForEvaluationManager
+    Public Property AutoCreateEvaluationForEvaluationManager As Boolean Implements IUserProfile.AutoCreateEvaluationForEvaluationManager
         Get
             Return RawPreferenceBoolean("AutoCreateEvaluationMode", False)
         End Get
@@ -393,7 +393,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property FocusOnSelectedSection As Boolean Implements CymeFenUserProfile.FocusOnSelectedSection
+    Public Property FocusOnSelectedSection As Boolean Implements IUserProfile.FocusOnSelectedSection
         Get
             Return RawPreferenceBoolean("FocusOnSelectedSection", False)
         End Get
@@ -402,7 +402,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property IncludeFrost As Boolean Implements CymeFenUserProfile.IncludeFrost
+    Public Property IncludeFrost As Boolean Implements IUserProfile.IncludeFrost
         Get
             Return RawPreferenceBoolean("IncludeFrost", False)
         End Get
@@ -411,7 +411,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property WeatherState As String Implements CymeFenUserProfile.WeatherState
+    Public Property WeatherState As String Implements IUserProfile.WeatherState
         Get
             Return Preference("WeatherState")
         End Get
@@ -420,7 +420,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property WeatherStation As String Implements CymeFenUserProfile.WeatherStation
+    Public Property WeatherStation As String Implements IUserProfile.WeatherStation
         Get
             Return Preference("WeatherStation")
         End Get
@@ -429,7 +429,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property ThawFrom As String Implements CymeFenUserProfile.ThawFrom
+    Public Property ThawFrom As String Implements IUserProfile.ThawFrom
         Get
             Return Preference("ThawFrom")
         End Get
@@ -438,7 +438,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property ThawTo As String Implements CymeFenUserProfile.ThawTo
+    Public Property ThawTo As String Implements IUserProfile.ThawTo
         Get
             Return Preference("ThawTo")
         End Get
@@ -447,7 +447,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property RigidCriteria As String Implements CymeFenUserProfile.RigidCriteria
+    Public Property RigidCriteria As String Implements IUserProfile.RigidCriteria
         Get
             Return RawPreferenceCombo("RigidCriteria", "First Crack")
         End Get
@@ -456,7 +456,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property RigidFailure As String Implements CymeFenUserProfile.RigidFailure
+    Public Property RigidFailure As String Implements IUserProfile.RigidFailure
         Get
             Return RawPreferenceCombo("RigidFailure", "0")
         End Get
@@ -465,7 +465,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property CalculateOverlays As Boolean Implements CymeFenUserProfile.CalculateOverlays
+    Public Property CalculateOverlays As Boolean Implements IUserProfile.CalculateOverlays
         Get
             Return RawPreferenceBoolean("CalculateOverlays", False)
         End Get
@@ -474,7 +474,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property UseAlpha As Boolean Implements CymeFenUserProfile.UseAlpha
+    Public Property UseAlpha As Boolean Implements IUserProfile.UseAlpha
         Get
             Return RawPreferenceBoolean("UseAlpha", False)
         End Get
@@ -483,7 +483,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property MaxIterations As Integer Implements CymeFenUserProfile.MaxIterations
+    Public Property MaxIterations As Integer Implements IUserProfile.MaxIterations
         Get
             ' CInt throws for text that is not numeric and rounds halves to even, so "20.5"
             ' becomes 20. An empty preference gives 20.
@@ -494,7 +494,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property RMSEBasin As Double Implements CymeFenUserProfile.RMSEBasin
+    Public Property RMSEBasin As Double Implements IUserProfile.RMSEBasin
         Get
             ' CDbl throws for text that is not numeric. An empty preference gives 3.
             Return CDbl(RawPreferenceString("RMSEBasin", "3"))
@@ -504,7 +504,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property RMSEModulus As Double Implements CymeFenUserProfile.RMSEModulus
+    Public Property RMSEModulus As Double Implements IUserProfile.RMSEModulus
         Get
             Return CDbl(RawPreferenceString("RMSEModulus", "3"))
         End Get
@@ -513,7 +513,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property RMSELimits As String Implements CymeFenUserProfile.RMSELimits
+    Public Property RMSELimits As String Implements IUserProfile.RMSELimits
         Get
             Return RawPreferenceString("RMSELimits", "1|1|1")
         End Get
@@ -522,7 +522,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property UseRMSE As Boolean Implements CymeFenUserProfile.UseRMSE
+    Public Property UseRMSE As Boolean Implements IUserProfile.UseRMSE
         Get
             ' Unlike the other flags, this one is stored with value.ToString, as "True" or
             ' "False", not upper-cased. CBool reads either form, but other text throws.
@@ -537,7 +537,7 @@ Public Class pcAddInBase
     ''' Blanking these keys makes their getters fall back to their defaults: MaxIterations 20,
     ''' RMSEModulus 3, RMSEBasin 3, RMSELimits "1|1|1", and UseRMSE True.
     ''' </summary>
-    Private Sub ResetBackcalculationParameters() Implements CymeFenUserProfile.ResetBackcalculationParameters
+    Private Sub ResetBackcalculationParameters() Implements IUserProfile.ResetBackcalculationParameters
         Preference("RMSELimits") = ""
         Preference("RMSEModulus") = ""
         Preference("RMSEBasin") = ""
@@ -545,16 +545,16 @@ Public Class pcAddInBase
         Preference("UseRMSE") = ""
     End Sub
 
-    Public Sub ShowEvaluationManager() Implements CymeFenUserProfile.ShowEvaluationManager
+    Public Sub ShowEvaluationManager() Implements IUserProfile.ShowEvaluationManager
         MyBase.PerformDesktopAction("ProjectValues")
     End Sub
 
-    Public Sub ShowDesignWizard() Implements CymeFenUserProfile.ShowDesignWizard
+    Public Sub ShowDesignWizard() Implements IUserProfile.ShowDesignWizard
         MyBase.PerformDesktopAction("DesignWizard")
 
     End Sub
 
-    Private Property ShowEvaluationManagerByDefault As Boolean Implements CymeFenUserProfile.ShowEvaluationManagerByDefault
+    Private Property ShowEvaluationManagerByDefault As Boolean Implements IUserProfile.ShowEvaluationManagerByDefault
         Get
             ' Same rule as RawPreferenceBoolean with a default of False, except that a Nothing
             ' preference throws at ToUpper.
@@ -574,7 +574,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Overloads Property FullPAVER As Boolean Implements CymeFenUserProfile.FullPAVER
+    Public Overloads Property FullPAVER As Boolean Implements IUserProfile.FullPAVER
         Get
             Dim Options As New List(Of KeyValuePair(Of String, String))
             Dim V As IList(Of KeyValuePair(Of String, String)) = Nothing
@@ -1148,7 +1148,7 @@ Public Class pcAddInBase
         End Get
     End Property
 
-    Public Property DesignDefaultFailureSCI As Integer Implements CymeFenUserProfile.DesignDefaultFailureSCI
+    Public Property DesignDefaultFailureSCI As Integer Implements IUserProfile.DesignDefaultFailureSCI
         Get
             ' Integer.Parse throws a FormatException on text that is not an integer, such as
             ' "50.0". Empty gives 50.
@@ -1159,44 +1159,44 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property DesignCBRCriteria As CymeFenUserProfile.DesignCBRCriteriaValues Implements CymeFenUserProfile.DesignCBRCriteria
+    Public Property DesignCBRCriteria As IUserProfile.DesignCBRCriteriaValues Implements IUserProfile.DesignCBRCriteria
         Get
             Dim S As String = RawPreferenceString("DesignCBRCriteria", "")
-            Dim Result As CymeFenUserProfile.DesignCBRCriteriaValues
+            Dim Result As IUserProfile.DesignCBRCriteriaValues
             ' Enum.TryParse also accepts any integer string, such as "7", even when no enum member
             ' has that value. An empty or unparsable preference is replaced with BetaCriteria and
             ' written back, so the stored value is repaired on read.
             If [Enum].TryParse(S, Result) Then
                 Return Result
             Else
-                Preference("DesignCBRCriteria") = CymeFenUserProfile.DesignCBRCriteriaValues.BetaCriteria.ToString
-                Return CymeFenUserProfile.DesignCBRCriteriaValues.BetaCriteria
+                Preference("DesignCBRCriteria") = IUserProfile.DesignCBRCriteriaValues.BetaCriteria.ToString
+                Return IUserProfile.DesignCBRCriteriaValues.BetaCriteria
             End If
         End Get
-        Set(value As CymeFenUserProfile.DesignCBRCriteriaValues)
+        Set(value As IUserProfile.DesignCBRCriteriaValues)
             Preference("DesignCBRCriteria") = value.ToString
         End Set
     End Property
 
-    Public Property BackcalcDefaultRepBasin As CymeFenUserProfile.BackcalcDefaultRepBasinOptions Implements CymeFenUserProfile.BackcalcDefaultRepBasin
+    Public Property BackcalcDefaultRepBasin As IUserProfile.BackcalcDefaultRepBasinOptions Implements IUserProfile.BackcalcDefaultRepBasin
         Get
             Dim S As String = RawPreferenceString("BackcalcDefaultRepBasin", "")
-            Dim Result As CymeFenUserProfile.BackcalcDefaultRepBasinOptions
+            Dim Result As IUserProfile.BackcalcDefaultRepBasinOptions
             ' As with DesignCBRCriteria, a bad or empty value is overwritten with MeanModulus, so
             ' a plain read can change the stored preference.
             If [Enum].TryParse(S, Result) Then
                 Return Result
             Else
-                Preference("BackcalcDefaultRepBasin") = CymeFenUserProfile.BackcalcDefaultRepBasinOptions.MeanModulus.ToString
-                Return CymeFenUserProfile.BackcalcDefaultRepBasinOptions.MeanModulus
+                Preference("BackcalcDefaultRepBasin") = IUserProfile.BackcalcDefaultRepBasinOptions.MeanModulus.ToString
+                Return IUserProfile.BackcalcDefaultRepBasinOptions.MeanModulus
             End If
         End Get
-        Set(value As CymeFenUserProfile.BackcalcDefaultRepBasinOptions)
+        Set(value As IUserProfile.BackcalcDefaultRepBasinOptions)
             Preference("BackcalcDefaultRepBasin") = value.ToString
         End Set
     End Property
 
-    Public Property ModulusReduction As String Implements CymeFenUserProfile.ModulusReduction
+    Public Property ModulusReduction As String Implements IUserProfile.ModulusReduction
         Get
             Dim S As String = RawPreferenceString("ModulusReduction", "")
             ' An empty preference is filled with the default method id and saved, so later reads
@@ -1218,7 +1218,7 @@ Public Class pcAddInBase
         End Get
     End Property
 
-    Public Property DesignDefaultPCCFlexStrength As ORMapping.Pressure Implements CymeFenUserProfile.DesignDefaultPCCFlexStrength
+    Public Property DesignDefaultPCCFlexStrength As ORMapping.Pressure Implements IUserProfile.DesignDefaultPCCFlexStrength
         Get
             ' The default is taken in MPa, matching the setters, which store MPa, so the stored
             ' number is always read back as MPa.
@@ -1229,7 +1229,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property APEDefaultPCCFlexStrength As ORMapping.Pressure Implements CymeFenUserProfile.APEDefaultPCCFlexStrength
+    Public Property APEDefaultPCCFlexStrength As ORMapping.Pressure Implements IUserProfile.APEDefaultPCCFlexStrength
         Get
             Return New ORMapping.Pressure(RawPreferenceDouble("APEDefaultPCCFlexStrength", defaultPCCFlexStrength.MPa), False)
         End Get
@@ -1238,7 +1238,7 @@ Public Class pcAddInBase
         End Set
     End Property
 
-    Public Property LEEPDefaultPCCFlexStrength As ORMapping.Pressure Implements CymeFenUserProfile.LEEPDefaultPCCFlexStrength
+    Public Property LEEPDefaultPCCFlexStrength As ORMapping.Pressure Implements IUserProfile.LEEPDefaultPCCFlexStrength
         Get
             Return New ORMapping.Pressure(RawPreferenceDouble("LEEPDefaultPCCFlexStrength", defaultPCCFlexStrength.MPa), False)
         End Get

@@ -776,7 +776,7 @@ Namespace ORMappingLight
             End Get
         End Property
 
-        Protected ReadOnly Property MatTypeRow(ByVal UID_MaterialType As String) As CymeFenMaterialType
+        Protected ReadOnly Property MatTypeRow(ByVal UID_MaterialType As String) As IMaterialType
             Get
                 Return MaterialTypes.List.Item(UID_MaterialType)
             End Get
@@ -792,7 +792,7 @@ Namespace ORMappingLight
 #Region " Parent table relationships "
         Public Sub CheckStoreConditions(ByVal LayerModel As pcToolsCore.IHaveStructuralConditions, ByVal oldFinal As String, ByVal NewFinal As String, ByVal oldDirty As Boolean, ByVal NewDirty As Boolean)
             ' LayerModel must not be Nothing; its FeatureDataRecord is read before any check.
-            Dim FDR As CymeFenFeatureDataRecord = LayerModel.FeatureDataRecord
+            Dim FDR As IFeatureDataRecord = LayerModel.FeatureDataRecord
 
             ' A missing feature data record, or an ad hoc one, leaves the stored inspection
             ' conditions untouched in both directions.
@@ -1142,7 +1142,7 @@ Namespace ORMappingLight
 #Region "Vehicle Information"
 
         'This is used only for doing calculations
-        Protected ReadOnly Property Vehicles() As IDictionary(Of String, CymeFenVehicle)
+        Protected ReadOnly Property Vehicles() As IDictionary(Of String, IVehicle)
             Get
                 Return DataContext.Vehicles.Dictionary
             End Get
@@ -1353,11 +1353,11 @@ Namespace ORMappingLight
         ''' before saving and AfterSave for copying their own children.
         ''' </summary>
         Public MustInherit Class ChildElementCopier(Of T As SMS04.ApplicationAddIns.IHaveIdentity)
-            Protected _UserProfile As pc07.DS.CymeFenUserProfile
+            Protected _UserProfile As pc07.DS.IUserProfile
             Protected MustOverride ReadOnly Property UniqueIDField() As String
             Protected MustOverride ReadOnly Property OwnerField() As String
             Protected MustOverride ReadOnly Property NameField() As String
-            Sub New(ByVal UserProfile As pc07.DS.CymeFenUserProfile)
+            Sub New(ByVal UserProfile As pc07.DS.IUserProfile)
                 MyBase.New()
                 Me._UserProfile = UserProfile
             End Sub
@@ -1448,18 +1448,18 @@ Namespace ORMappingLight
         ''' <typeparam name="LayersetType"></typeparam>
         ''' <remarks>All Layer sets have a collection of layers in common; copying these layers
         ''' is done here once for all layer set types.</remarks>
-        Private MustInherit Class LayersetCopier(Of LayersetType As CymeFenLayerSet)
-            Inherits ChildElementCopier(Of CymeFenLayerSet)
+        Private MustInherit Class LayersetCopier(Of LayersetType As ILayerSet)
+            Inherits ChildElementCopier(Of ILayerSet)
 
             Private ReadOnly mPatternUIDs As Dictionary(Of String, String)
 
-            Protected MustOverride Function GetLayersCollection(layerset As LayersetType) As ICollectItems(Of CymeFenLayer)
+            Protected MustOverride Function GetLayersCollection(layerset As LayersetType) As ICollectItems(Of ILayer)
 
             ''' <summary>
             ''' The DataAdapter argument is not stored. Only the user profile and pattern map reach
             ''' the copier.
             ''' </summary>
-            Public Sub New(UserProfile As pc07.DS.CymeFenUserProfile, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, PatternUIDs As Dictionary(Of String, String))
+            Public Sub New(UserProfile As pc07.DS.IUserProfile, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, PatternUIDs As Dictionary(Of String, String))
                 MyBase.New(UserProfile)
                 ' NOTE:  Normally the collection classes keep a reference to their owner,
                 ' in this case their parent FDR.  But this object's UI runs before the
@@ -1483,7 +1483,7 @@ Namespace ORMappingLight
                     Return "Name"
                 End Get
             End Property
-            Protected Overrides Sub OnCopy(source As CymeFenLayerSet, destination As CymeFenLayerSet)
+            Protected Overrides Sub OnCopy(source As ILayerSet, destination As ILayerSet)
                 ' If the source has a pattern then update UID to the new copied
                 ' pattern.
                 Dim p As String = GetDataRow(source)("UID_TrafficPattern").ToString
@@ -1494,7 +1494,7 @@ Namespace ORMappingLight
                     GetDataRow(destination)("UID_TrafficPattern") = mPatternUIDs(GetDataRow(source)("UID_TrafficPattern").ToString)
                 End If
             End Sub
-            Protected Overrides Sub AfterSave(source As CymeFenLayerSet, destination As CymeFenLayerSet)
+            Protected Overrides Sub AfterSave(source As ILayerSet, destination As ILayerSet)
                 Dim copier As New LayerCopier(_UserProfile)
                 ' Layers are copied only after the layer set is saved, and each copied layer's
                 ' owner is set to the new layer set's UID.
@@ -1505,14 +1505,14 @@ Namespace ORMappingLight
             Inherits LayersetCopier(Of IAmAnAPE_LayerSet)
             Private ReadOnly mUpdateEvaluationSettings As Boolean
 
-            Public Sub New(UserProfile As pc07.DS.CymeFenUserProfile, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, PatternUIDs As Dictionary(Of String, String), updateEvaluationSettings As Boolean)
+            Public Sub New(UserProfile As pc07.DS.IUserProfile, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, PatternUIDs As Dictionary(Of String, String), updateEvaluationSettings As Boolean)
                 MyBase.New(UserProfile, DataAdapter, PatternUIDs)
                 Me.mUpdateEvaluationSettings = updateEvaluationSettings
             End Sub
-            Protected Overrides Function GetLayersCollection(layerset As IAmAnAPE_LayerSet) As ICollectItems(Of CymeFenLayer)
+            Protected Overrides Function GetLayersCollection(layerset As IAmAnAPE_LayerSet) As ICollectItems(Of ILayer)
                 Return layerset.LayersCollection
             End Function
-            Protected Overrides Sub OnCopy(source As CymeFenLayerSet, destination As CymeFenLayerSet)
+            Protected Overrides Sub OnCopy(source As ILayerSet, destination As ILayerSet)
                 ' The base class copies pattern UIDs; after that the
                 ' evaluation options are set when requested.
                 MyBase.OnCopy(source, destination)
@@ -1528,11 +1528,11 @@ Namespace ORMappingLight
                         EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactPressure
                 End If
             End Sub
-            Protected Overrides Sub AfterSave(source As CymeFenLayerSet, destination As CymeFenLayerSet)
+            Protected Overrides Sub AfterSave(source As ILayerSet, destination As ILayerSet)
                 MyBase.AfterSave(source, destination)
                 ' The base call copies the layers first, so UpdateSubgradeLayersIfNeeded sees the
                 ' copied layers. Reversing the two calls would run it on an empty layer set.
-                CType(destination, CymeFenLayerSet).UpdateSubgradeLayersIfNeeded()
+                CType(destination, ILayerSet).UpdateSubgradeLayersIfNeeded()
             End Sub
         End Class
 
@@ -1540,14 +1540,14 @@ Namespace ORMappingLight
             Inherits LayersetCopier(Of IAmALEEP_LayerSet)
             Private ReadOnly mUpdateEvaluationSettings As Boolean
 
-            Public Sub New(UserProfile As pc07.DS.CymeFenUserProfile, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, PatternUIDs As Dictionary(Of String, String), updateEvaluationSettings As Boolean)
+            Public Sub New(UserProfile As pc07.DS.IUserProfile, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, PatternUIDs As Dictionary(Of String, String), updateEvaluationSettings As Boolean)
                 MyBase.New(UserProfile, DataAdapter, PatternUIDs)
                 Me.mUpdateEvaluationSettings = updateEvaluationSettings
             End Sub
-            Protected Overrides Function GetLayersCollection(layerset As IAmALEEP_LayerSet) As ICollectItems(Of CymeFenLayer)
+            Protected Overrides Function GetLayersCollection(layerset As IAmALEEP_LayerSet) As ICollectItems(Of ILayer)
                 Return layerset.LayersCollection
             End Function
-            Protected Overrides Sub OnCopy(source As CymeFenLayerSet, destination As CymeFenLayerSet)
+            Protected Overrides Sub OnCopy(source As ILayerSet, destination As ILayerSet)
                 ' The base class copies pattern UIDs; after that the
                 ' evaluation options are set when requested.
                 MyBase.OnCopy(source, destination)
@@ -1561,11 +1561,11 @@ Namespace ORMappingLight
                         .UID_VehicleCalculationOption = EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactPressure
                 End If
             End Sub
-            Protected Overrides Sub AfterSave(source As CymeFenLayerSet, destination As CymeFenLayerSet)
+            Protected Overrides Sub AfterSave(source As ILayerSet, destination As ILayerSet)
                 MyBase.AfterSave(source, destination)
                 ' Layers are copied by the base call before the subgrade update, for the same
                 ' reason as in the APE copier.
-                CType(destination, CymeFenLayerSet).UpdateSubgradeLayersIfNeeded()
+                CType(destination, ILayerSet).UpdateSubgradeLayersIfNeeded()
             End Sub
         End Class
         ''' <summary>
@@ -1581,7 +1581,7 @@ Namespace ORMappingLight
             Private ReadOnly mPatternUIDs As Dictionary(Of String, String)
             Private ReadOnly mUpdateEvaluationSettings As Boolean
 
-            Public Sub New(UserProfile As pc07.DS.CymeFenUserProfile, newFDRUID As String, updateEvaluationSettings As Boolean, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, PatternUIDs As Dictionary(Of String, String))
+            Public Sub New(UserProfile As pc07.DS.IUserProfile, newFDRUID As String, updateEvaluationSettings As Boolean, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, PatternUIDs As Dictionary(Of String, String))
                 MyBase.New(UserProfile)
                 Me.mNewFDRUID = newFDRUID
                 Me.mDataAdapter = DataAdapter
@@ -1642,9 +1642,9 @@ Namespace ORMappingLight
         ''' the new item rather than copied with the other columns.
         ''' </summary>
         Private Class LayerCopier
-            Inherits ChildElementCopier(Of CymeFenLayer)
+            Inherits ChildElementCopier(Of ILayer)
 
-            Sub New(UserProfile As pc07.DS.CymeFenUserProfile)
+            Sub New(UserProfile As pc07.DS.IUserProfile)
                 MyBase.New(UserProfile)
             End Sub
             Protected Overrides ReadOnly Property UniqueIDField() As String
@@ -1667,7 +1667,7 @@ Namespace ORMappingLight
             ''' Layers keep their source LayerNumber with no " - Copy" suffix, so copied layers keep
             ''' their order and numbering.
             ''' </summary>
-            Protected Overrides Function GenerateNameForCopy(source As CymeFenLayer) As String
+            Protected Overrides Function GenerateNameForCopy(source As ILayer) As String
                 Dim _result As String = ""
                 If Not String.IsNullOrEmpty(Me.NameField) Then
                     _result = GetDataRow(source)(NameField).ToString
@@ -1681,7 +1681,7 @@ Namespace ORMappingLight
         ''' layers.
         ''' </summary>
         Public Class FDRCopier
-            Inherits ChildElementCopier(Of CymeFenFeatureDataRecord)
+            Inherits ChildElementCopier(Of IFeatureDataRecord)
 
             ' Fields
             Private ReadOnly mCopyAPE As Boolean
@@ -1692,7 +1692,7 @@ Namespace ORMappingLight
             Private ReadOnly mPatternUIDs As Dictionary(Of String, String)
             Private ReadOnly mUpdateEvaluationSettings As Boolean
 
-            Public Sub New(UserProfile As pc07.DS.CymeFenUserProfile, copyAPE As Boolean, copyLEEP As Boolean, updateEvaluationSettings As Boolean, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, sourceProject As IHaveAPE_Leep, destinationProject As IHaveAPE_Leep, PatternUIDs As Dictionary(Of String, String))
+            Public Sub New(UserProfile As pc07.DS.IUserProfile, copyAPE As Boolean, copyLEEP As Boolean, updateEvaluationSettings As Boolean, DataAdapter As SMS04AddIn.ORMapping.IUpdateData, sourceProject As IHaveAPE_Leep, destinationProject As IHaveAPE_Leep, PatternUIDs As Dictionary(Of String, String))
                 MyBase.New(UserProfile)
                 Me.mCopyAPE = copyAPE
                 Me.mCopyLEEP = copyLEEP
@@ -1729,7 +1729,7 @@ Namespace ORMappingLight
                 Return From item As IHaveFDR In items Where CType(item, IHaveAnFDR).FDR IsNot Nothing AndAlso CType(item, IHaveAnFDR).FDR.UniqueID = correctUID
             End Function
 
-            Protected Overrides Sub AfterSave(source As CymeFenFeatureDataRecord, destination As CymeFenFeatureDataRecord)
+            Protected Overrides Sub AfterSave(source As IFeatureDataRecord, destination As IFeatureDataRecord)
                 ' One EvaluationsCopier serves both APE and LEEP, so both share the same new FDR
                 ' UID and pattern map.
                 Dim copier = New EvaluationsCopier(_UserProfile, CType(destination, SMS04.ApplicationAddIns.IHaveIdentity).UniqueID, Me.mUpdateEvaluationSettings, Me.mDataAdapter, Me.mPatternUIDs)
@@ -1758,7 +1758,7 @@ Namespace ORMappingLight
         End Property
         Private mDataContext As IAmDaldaraDataContextWithoutProjects = Nothing
 
-        Protected ReadOnly Property UserProfile() As pc07.DS.CymeFenUserProfile
+        Protected ReadOnly Property UserProfile() As pc07.DS.IUserProfile
             Get
                 Return DataContext.UserProfile
             End Get

@@ -1,12 +1,12 @@
 Imports pcToolsCore
 
 Namespace ORMappingLight
-Public MustInherit Class EvaluationLayer(Of OwnerType As CymeFenLayerSet)
+Public MustInherit Class EvaluationLayer(Of OwnerType As ILayerSet)
     Inherits Layer(Of OwnerType)
 
 
 #Region "Construction Support"
-    Protected Overrides Sub SetDefaultValues(ByVal seasonset As CymeFenSeasonSet, ByVal ErrorLoggingKey As Object)
+    Protected Overrides Sub SetDefaultValues(ByVal seasonset As ISeasonSet, ByVal ErrorLoggingKey As Object)
         MyBase.SetDefaultValues(seasonset, ErrorLoggingKey)
     End Sub
 

@@ -280,7 +280,7 @@ Namespace ORMappingLight
             End Get
         End Property
 
-        Public ReadOnly Property DCPLayersets As IEnumerable(Of CymeFenLayerSet) Implements IAmAnEvaluation.DCPLayersets
+        Public ReadOnly Property DCPLayersets As IEnumerable(Of ILayerSet) Implements IAmAnEvaluation.DCPLayersets
             Get
                 ' Layersets are looked up by the stored FDR UID without the unassigned fallback
                 ' used by FDR.
@@ -309,7 +309,7 @@ Namespace ORMappingLight
                 Return CType(Owner, IHaveSeasonSets).SeasonSets.SeasonSetsCollection.SeasonUIDs
             End Get
         End Property
-        Public ReadOnly Property AllYear As CymeFenSeasonSet Implements IAmAnEvaluation.AllYear
+        Public ReadOnly Property AllYear As ISeasonSet Implements IAmAnEvaluation.AllYear
             Get
                 Return CType(Owner, IHaveSeasonSets).SeasonSets.SeasonSetsCollection.AllYear
             End Get
@@ -355,11 +355,11 @@ Namespace ORMappingLight
         ''' Reading this property has a side effect. An empty UID_EvaluationFDR is replaced with the
         ''' project's unassigned record, and the change is saved at once.
         ''' </summary>
-        Public ReadOnly Property FDR As CymeFenFeatureDataRecord Implements IAmAnEvaluation.FDR
+        Public ReadOnly Property FDR As IFeatureDataRecord Implements IAmAnEvaluation.FDR
             Get
                 Dim feat As String = UID_EvaluationFDR
                 If feat = "" Then feat = Owner.FDRForUnassigned.UniqueID : UID_EvaluationFDR = feat : SaveChanges()
-                Dim result As CymeFenFeatureDataRecord = Owner.FDR(feat)
+                Dim result As IFeatureDataRecord = Owner.FDR(feat)
                 Return result
             End Get
         End Property
@@ -461,7 +461,7 @@ Namespace ORMappingLight
 #End Region
     End Class
 
-    Public Class Layers(Of MemberType As {New, ORMapping.InstanceInterfaceTypeWithInitialize}, InstanceInterfaceType As CymeFenLayer, OwnerInstanceInterfaceType As CymeFenLayerSet)
+    Public Class Layers(Of MemberType As {New, ORMapping.InstanceInterfaceTypeWithInitialize}, InstanceInterfaceType As ILayer, OwnerInstanceInterfaceType As ILayerSet)
         Inherits ORMapping.ObjectCollectionWithOWner(Of MemberType, InstanceInterfaceType, OwnerInstanceInterfaceType)
         Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData, Optional fldNameFIeld As String = "")
             ' Layers are tied to their layerset through UID_LayerLayerset and have no type filter.

@@ -17,14 +17,14 @@ Namespace ORMappingLight
         ''' Unmatched text, including Nothing, falls back to Airfield. An unrecognised code
         ''' therefore cannot be told apart from a real airfield record.
         ''' </summary>
-        Public Shared Function UseCategoryUID2UseCategory(UID_UseCategory As String) As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories
+        Public Shared Function UseCategoryUID2UseCategory(UID_UseCategory As String) As pcToolsCore.IFeatureDataRecord.PavementUseCategories
             Select UID_UseCategory
                 Case UID_Airfield
-                    Return pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield
+                    Return pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield
                 Case UID_RoadParking
-                    Return pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
+                    Return pcToolsCore.IFeatureDataRecord.PavementUseCategories.Roadway_Parking
                 Case Else
-                    Return pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield
+                    Return pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield
             End Select
         End Function
 
@@ -32,11 +32,11 @@ Namespace ORMappingLight
         ''' Categories other than Airfield and Roadway_Parking give Nothing, not a default code, so
         ''' callers must handle a missing code.
         ''' </summary>
-        Public Shared Function UseCategory2UseCategoryUID(Use As pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories) As String
+        Public Shared Function UseCategory2UseCategoryUID(Use As pcToolsCore.IFeatureDataRecord.PavementUseCategories) As String
             Select Case Use
-                Case pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield
+                Case pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield
                     Return UID_Airfield
-                Case pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
+                Case pcToolsCore.IFeatureDataRecord.PavementUseCategories.Roadway_Parking
                     Return UID_RoadParking
                 Case Else
                     Return Nothing
@@ -47,13 +47,13 @@ Namespace ORMappingLight
         ''' Any category without a text of its own is written as "Flexible". UNKNOWN
         ''' therefore goes out as "Flexible" and comes back as Flexible.
         ''' </summary>
-        Public Shared Function SurfaceOrStructureCategory2SurfaceOrStructurecategoryUID(SurfaceCategory As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories) As String
+        Public Shared Function SurfaceOrStructureCategory2SurfaceOrStructurecategoryUID(SurfaceCategory As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories) As String
             Select Case SurfaceCategory
-                Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
+                Case pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                     Return UID_Rigid
-                Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
+                Case pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                     Return UID_Flexible
-                Case pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
+                Case pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
                     Return uid_Unsurfaced
                 Case Else 'default to flexible
                     Return UID_Flexible
@@ -64,16 +64,16 @@ Namespace ORMappingLight
         ''' Unmatched text gives UNKNOWN rather than a default. This is the opposite
         ''' policy from the use-category reader above.
         ''' </summary>
-        Public Shared Function SurfaceOrStructureCategoryUID2SurfaceOrStructureCategory(CategoryUID As String) As pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories
+        Public Shared Function SurfaceOrStructureCategoryUID2SurfaceOrStructureCategory(CategoryUID As String) As pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories
             Select CategoryUID
                 Case UID_Rigid
-                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
+                    Return pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid
                 Case UID_Flexible
-                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
+                    Return pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible
                 Case uid_Unsurfaced
-                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
+                    Return pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced
                 Case Else
-                    Return pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN
+                    Return pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN
             End Select
         End Function
 

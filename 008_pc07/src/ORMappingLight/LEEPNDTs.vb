@@ -8,7 +8,7 @@ Namespace ORMappingLight
 ''' UID_LEEPNDTLayerset.
 ''' </summary>
 Public Class LEEPNDTS
-	Inherits ObjectCollectionWithOWner(Of LEEPNDT, IAmALEEP_NDT, CymeFenLayerSet)
+	Inherits ObjectCollectionWithOWner(Of LEEPNDT, IAmALEEP_NDT, ILayerSet)
 
 	Public Sub New(ByVal Owner As IHaveIdentity, ByVal DataAdapter As IUpdateData)
 		MyBase.New(Owner, DataAdapter, "LEEP_NDT", _

@@ -4,16 +4,16 @@ Imports pc07.Import209
 
 Namespace ORMappingLight
 
-    Partial Public MustInherit Class Layer(Of OwnerType As {pcToolsCore.CymeFenLayerSet})
+    Partial Public MustInherit Class Layer(Of OwnerType As {pcToolsCore.ILayerSet})
         Inherits pc07.ORMappingLight.CollectionMemberPCASE(Of OwnerType)
-        Implements pcToolsCore.CymeFenLayer, EngineeringModule.LayerModels.CymeFenLayer
+        Implements pcToolsCore.ILayer, EngineeringModule.LayerModels.ILayer
 
         ''' <summary>
         ''' An omitted layer type means the current layer type. An omitted material means that
         ''' type's default material, not the layer's current material. Pass UID_MaterialType
         ''' explicitly to get the layer's own material, as SetModulusToDefault does.
         ''' </summary>
-        Public Function GetDefaultModulusInMPa(Optional layerTypeValue As pcToolsCore.StaticLibraryTypes.LayerType = Nothing, Optional materialTypeUID As String = Nothing) As Double Implements pcToolsCore.CymeFenLayer.GetDefaultModulusInMPa
+        Public Function GetDefaultModulusInMPa(Optional layerTypeValue As pcToolsCore.StaticLibraryTypes.LayerType = Nothing, Optional materialTypeUID As String = Nothing) As Double Implements pcToolsCore.ILayer.GetDefaultModulusInMPa
             If layerTypeValue Is Nothing Then layerTypeValue = LayerType
             If materialTypeUID Is Nothing Then materialTypeUID = layerTypeValue.UID_DefaultMaterialType
             Return GetDefaultModulusInMPaImplementation(layerTypeValue, materialTypeUID)
@@ -22,7 +22,7 @@ Namespace ORMappingLight
         ''' <summary>
         ''' In MPa
         ''' </summary>
-        Public Overridable Function GetDefaultPCCFlexStrengthInMPa() As Double Implements CymeFenLayer.GetDefaultPCCFlexStrengthInMPa
+        Public Overridable Function GetDefaultPCCFlexStrengthInMPa() As Double Implements ILayer.GetDefaultPCCFlexStrengthInMPa
             Return New SMS04AddIn.ORMapping.Pressure(650.0, True).MPa
         End Function
 
@@ -30,7 +30,7 @@ Namespace ORMappingLight
             Return layerTypeValue.DefModulus(materialTypeUID)
         End Function
 
-        Public Sub SetModulusToDefault() Implements CymeFenLayer.SetModulusToDefault
+        Public Sub SetModulusToDefault() Implements ILayer.SetModulusToDefault
             ' This goes through the Modulus setter, so with a season selected only that season's
             ' record changes. The layer above is notified.
             Modulus = GetDefaultModulusInMPa(LayerType, UID_MaterialType)
@@ -46,7 +46,7 @@ Namespace ORMappingLight
         ''' <summary>
         '''  ver2.0.7
         ''' </summary>
-        Private Sub CymeFenLayer_SetNotAllowed() Implements pcToolsCore.CymeFenLayer.SetNotAllowed
+        Private Sub ILayer_SetNotAllowed() Implements pcToolsCore.ILayer.SetNotAllowed
             SetNotAllowed()
         End Sub
 
@@ -57,7 +57,7 @@ Namespace ORMappingLight
         Private mLayerPositionInCategory As Integer = 0
 
         Private mSYS_AllowTypeChange As Boolean = True
-        Public Property SYS_AllowTypeChange() As Boolean Implements pcToolsCore.CymeFenLayer.SYS_AllowTypeChange
+        Public Property SYS_AllowTypeChange() As Boolean Implements pcToolsCore.ILayer.SYS_AllowTypeChange
             Get
                 Return mSYS_AllowTypeChange
             End Get
@@ -66,7 +66,7 @@ Namespace ORMappingLight
             End Set
         End Property
         Private mSYS_AllowMoveUp As Boolean = True
-        Public Property SYS_AllowMoveUp() As Boolean Implements pcToolsCore.CymeFenLayer.SYS_AllowMoveUp
+        Public Property SYS_AllowMoveUp() As Boolean Implements pcToolsCore.ILayer.SYS_AllowMoveUp
             Get
                 Return mSYS_AllowMoveUp
             End Get
@@ -75,7 +75,7 @@ Namespace ORMappingLight
             End Set
         End Property
         Private mSYS_AllowMoveDown As Boolean = True
-        Public Property SYS_AllowMoveDown() As Boolean Implements pcToolsCore.CymeFenLayer.SYS_AllowMoveDown
+        Public Property SYS_AllowMoveDown() As Boolean Implements pcToolsCore.ILayer.SYS_AllowMoveDown
             Get
                 Return mSYS_AllowMoveDown
             End Get
@@ -84,7 +84,7 @@ Namespace ORMappingLight
             End Set
         End Property
         Private mSYS_AllowDelete As Boolean = True
-        Public Property SYS_AllowDelete() As Boolean Implements pcToolsCore.CymeFenLayer.SYS_AllowDelete
+        Public Property SYS_AllowDelete() As Boolean Implements pcToolsCore.ILayer.SYS_AllowDelete
             Get
                 Return mSYS_AllowDelete
             End Get
@@ -93,45 +93,45 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public ReadOnly Property IsAsphalt() As Boolean Implements pcToolsCore.CymeFenLayer.IsAsphalt
+        Public ReadOnly Property IsAsphalt() As Boolean Implements pcToolsCore.ILayer.IsAsphalt
             Get
                 ' A Nothing material counts as neither asphalt nor PCC.
                 Return If(MaterialType Is Nothing, False, MaterialType.IsAsphalt)
             End Get
         End Property
 
-        Public ReadOnly Property IsPCC() As Boolean Implements pcToolsCore.CymeFenLayer.IsPCC
+        Public ReadOnly Property IsPCC() As Boolean Implements pcToolsCore.ILayer.IsPCC
             Get
                 Return If(MaterialType Is Nothing, False, MaterialType.IsPCC)
             End Get
         End Property
 
-        Public ReadOnly Property IsSurface() As Boolean Implements pcToolsCore.CymeFenLayer.IsSurface
+        Public ReadOnly Property IsSurface() As Boolean Implements pcToolsCore.ILayer.IsSurface
             Get
                 ' Returns False when there is no layer type.
                 Return (LayerType IsNot Nothing AndAlso LayerType.Category.CategoryID = LayerTypeCategories.CategorySurface.ID)
             End Get
         End Property
 
-        Public ReadOnly Property IsOverlay() As Boolean Implements pcToolsCore.CymeFenLayer.IsOverlay
+        Public ReadOnly Property IsOverlay() As Boolean Implements pcToolsCore.ILayer.IsOverlay
             Get
                 Return (LayerType IsNot Nothing AndAlso LayerType.Category.CategoryID = LayerTypeCategories.CategoryOverlay.ID)
             End Get
         End Property
 
-        Public ReadOnly Property IsBase() As Boolean Implements pcToolsCore.CymeFenLayer.IsBase
+        Public ReadOnly Property IsBase() As Boolean Implements pcToolsCore.ILayer.IsBase
             Get
                 Return LayerType.Category.CategoryID = LayerTypeCategories.CategoryBase.ID
             End Get
         End Property
 
-        Public ReadOnly Property IsSubbase() As Boolean Implements pcToolsCore.CymeFenLayer.IsSubbase
+        Public ReadOnly Property IsSubbase() As Boolean Implements pcToolsCore.ILayer.IsSubbase
             Get
                 Return LayerType.Category.CategoryID = LayerTypeCategories.CategorySubbase.ID
             End Get
         End Property
 
-        Public ReadOnly Property IsSubgrade() As Boolean Implements pcToolsCore.CymeFenLayer.IsSubgrade
+        Public ReadOnly Property IsSubgrade() As Boolean Implements pcToolsCore.ILayer.IsSubgrade
             Get
                 Return LayerType.Category.CategoryID = LayerTypeCategories.CategorySubgrade.ID
             End Get
@@ -142,8 +142,8 @@ Namespace ORMappingLight
         ''' material. The record is saved to the collection immediately. When LayerType is Nothing,
         ''' the fields are left as the collection created them.
         ''' </summary>
-        Protected Function AddNewSeasonalValue(SeasonUID As String) As pcToolsCore.CymeFenSeasonalValue
-            Dim SV As pcToolsCore.CymeFenSeasonalValue
+        Protected Function AddNewSeasonalValue(SeasonUID As String) As pcToolsCore.ISeasonalValue
+            Dim SV As pcToolsCore.ISeasonalValue
 
             SV = SeasonalValuesCollection.AddNewItem("", True)
             SV.UID_SEASNVSEANSUniqueID = SeasonUID
@@ -165,13 +165,13 @@ Namespace ORMappingLight
         ''' second A and C, then adds B. An empty set deletes every record. The layer is saved only
         ''' when something was deleted or added.
         ''' </summary>
-        Public Sub VerifySeasonalValues(SeasonUIDs As HashSet(Of String)) Implements CymeFenLayer.VerifySeasonalValues
-            Dim todelete As New List(Of pcToolsCore.CymeFenSeasonalValue)
+        Public Sub VerifySeasonalValues(SeasonUIDs As HashSet(Of String)) Implements ILayer.VerifySeasonalValues
+            Dim todelete As New List(Of pcToolsCore.ISeasonalValue)
             Dim missing As New List(Of String)
             Dim existingAndOk As New HashSet(Of String)
             Dim Save As Boolean = False
             Dim uid As String
-            For Each sv As pcToolsCore.CymeFenSeasonalValue In SeasonalValues
+            For Each sv As pcToolsCore.ISeasonalValue In SeasonalValues
                 uid = sv.UID_SEASNVSEANSUniqueID
                 If SeasonUIDs.Contains(uid) Then
                     If existingAndOk.Contains(uid) Then
@@ -198,17 +198,17 @@ Namespace ORMappingLight
             If Save Then SaveChanges()
         End Sub
 
-        Protected Overridable Sub SetDefaultValues(seasonset As pcToolsCore.CymeFenSeasonSet, ByVal ErrorLoggingKey As Object)
+        Protected Overridable Sub SetDefaultValues(seasonset As pcToolsCore.ISeasonSet, ByVal ErrorLoggingKey As Object)
         End Sub
         ''' <summary>
         '''  ver2.0.7
         ''' </summary>
-        Private Sub CymeFenLayer_SetDefaultValues(seasonset As pcToolsCore.CymeFenSeasonSet, ByVal ErrorLoggingKey As Object) Implements pcToolsCore.CymeFenLayer.SetDefaultValues
+        Private Sub ILayer_SetDefaultValues(seasonset As pcToolsCore.ISeasonSet, ByVal ErrorLoggingKey As Object) Implements pcToolsCore.ILayer.SetDefaultValues
             SetDefaultValues(seasonset, ErrorLoggingKey)
         End Sub
 
         Protected mUID_Season As String '-- The uid of the season
-        Protected mCurrentSeasonalValues As pcToolsCore.CymeFenSeasonalValue
+        Protected mCurrentSeasonalValues As pcToolsCore.ISeasonalValue
 
         Private mSeasonalValues As SeasonalValues = Nothing
 
@@ -217,7 +217,7 @@ Namespace ORMappingLight
         ''' Poisson's ratio read and write from then on. With no record selected, these use the
         ''' layer's own fields.
         ''' </summary>
-        Public Property UID_Season() As String Implements pcToolsCore.CymeFenLayer.UID_Season
+        Public Property UID_Season() As String Implements pcToolsCore.ILayer.UID_Season
             Get
                 Return mUID_Season
             End Get
@@ -230,7 +230,7 @@ Namespace ORMappingLight
                 mCurrentSeasonalValues = Nothing
                 ' This is a linear search, so when a season has several records the first one
                 ' found is used.
-                For Each sv As pcToolsCore.CymeFenSeasonalValue In SeasonalValues
+                For Each sv As pcToolsCore.ISeasonalValue In SeasonalValues
                     If sv.UID_SEASNVSEANSUniqueID = mUID_Season Then
                         mCurrentSeasonalValues = sv
                         Exit For
@@ -244,12 +244,12 @@ Namespace ORMappingLight
                 End If
             End Set
         End Property
-        Public ReadOnly Property SeasonalValues As IEnumerable(Of pcToolsCore.CymeFenSeasonalValue) Implements pcToolsCore.CymeFenLayer.SeasonalValues
+        Public ReadOnly Property SeasonalValues As IEnumerable(Of pcToolsCore.ISeasonalValue) Implements pcToolsCore.ILayer.SeasonalValues
             Get
                 Return SeasonalValuesCollection.Members
             End Get
         End Property
-        Protected Friend ReadOnly Property SeasonalValuesCollection As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.CymeFenSeasonalValue) Implements CymeFenLayer.SeasonalValuesCollection
+        Protected Friend ReadOnly Property SeasonalValuesCollection As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.ISeasonalValue) Implements ILayer.SeasonalValuesCollection
             Get
                 If mSeasonalValues Is Nothing Then
                     ' Created on first access and kept afterwards. All seasonal reads and writes
@@ -262,7 +262,7 @@ Namespace ORMappingLight
         ''' <summary>
         '''  ver2.0.7 -- create a new SeasonalValue
         ''' </summary>
-        Public Function newSeasonalValue() As pcToolsCore.CymeFenSeasonalValue Implements pcToolsCore.CymeFenLayer.newSeasonalValue
+        Public Function newSeasonalValue() As pcToolsCore.ISeasonalValue Implements pcToolsCore.ILayer.newSeasonalValue
             ' Unlike AddNewSeasonalValue, this sets no season UID, fills no defaults and does not
             ' save.
             Return SeasonalValuesCollection.AddNewItem("", True)
@@ -418,7 +418,7 @@ Namespace ORMappingLight
         ''' <summary>
         ''' Is this controlling?
         ''' </summary>
-        Public ReadOnly Property Result_ControllingResult() As Boolean Implements CymeFenLayer.Result_ControllingResult
+        Public ReadOnly Property Result_ControllingResult() As Boolean Implements ILayer.Result_ControllingResult
             Get
                 Return (Owner.UID_ControllingLayer = UniqueID)
             End Get
@@ -428,7 +428,7 @@ Namespace ORMappingLight
         ''' Is this the frost controlling layer?
         ''' </summary>
         ''' <remarks>Sect 52</remarks>
-        Public ReadOnly Property Result_FrostControllingResult() As Boolean Implements CymeFenLayer.Result_FrostControllingResult
+        Public ReadOnly Property Result_FrostControllingResult() As Boolean Implements ILayer.Result_FrostControllingResult
             Get
                 Return (Owner.UID_FrostControllingLayer = UniqueID)
             End Get
@@ -438,7 +438,7 @@ Namespace ORMappingLight
         ''' A stored flag, independent of Result_ControllingResult, which compares the owner's
         ''' controlling-layer UID on every read. Nothing here keeps the two in step.
         ''' </summary>
-        Public Property LayerResultIsControllingLayer() As Boolean Implements CymeFenLayer.LayerResultIsControllingLayer
+        Public Property LayerResultIsControllingLayer() As Boolean Implements ILayer.LayerResultIsControllingLayer
             Get
                 Return BooleanValue("LayerResultIsControllingLayer")
             End Get
@@ -447,7 +447,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultIsControllingLayerFrost() As Boolean Implements CymeFenLayer.LayerResultIsControllingLayerFrost
+        Public Property LayerResultIsControllingLayerFrost() As Boolean Implements ILayer.LayerResultIsControllingLayerFrost
             Get
                 Return BooleanValue("LayerResultIsControllingLayerFrost")
             End Get
@@ -492,7 +492,7 @@ Namespace ORMappingLight
         ''' override applies, then the layer field when no season is selected, otherwise the current
         ''' seasonal record. engModulus and uModulus use the same order.
         ''' </summary>
-        Protected Property Modulus() As Double Implements CymeFenLayer.Modulus
+        Protected Property Modulus() As Double Implements ILayer.Modulus
             Get
                 FixInvalidBedrockModulusValue()
                 If OverrideAnalysisZeroModulusValue Then
@@ -521,7 +521,7 @@ Namespace ORMappingLight
 
             End Set
         End Property
-        Protected Property engModulus() As Double Implements pcToolsCore.CymeFenLayer.engModulus, EngineeringModule.LayerModels.CymeFenLayer.engModulus
+        Protected Property engModulus() As Double Implements pcToolsCore.ILayer.engModulus, EngineeringModule.LayerModels.ILayer.engModulus
             Get
                 FixInvalidBedrockModulusValue()
                 If OverrideAnalysisZeroModulusValue Then
@@ -547,7 +547,7 @@ Namespace ORMappingLight
                 Owner.LayerAbove(Me)?.OnLayerBelowModulusChanged(Me)
             End Set
         End Property
-        Public Property uModulus() As Double Implements pcToolsCore.CymeFenLayer.uModulus
+        Public Property uModulus() As Double Implements pcToolsCore.ILayer.uModulus
             Get
                 FixInvalidBedrockModulusValue()
                 If OverrideAnalysisZeroModulusValue Then
@@ -613,7 +613,7 @@ Namespace ORMappingLight
             Return metricValue
         End Function
 
-        Public ReadOnly Property LayerType() As pcToolsCore.StaticLibraryTypes.LayerType Implements pcToolsCore.CymeFenLayer.LayerType
+        Public ReadOnly Property LayerType() As pcToolsCore.StaticLibraryTypes.LayerType Implements pcToolsCore.ILayer.LayerType
             Get
                 ' A UID missing from the library falls back to the "99 - Unknown" entry.
                 If pcStaticLibrary.Types.LayerTypes(UID_LayerType) Is Nothing Then
@@ -624,7 +624,7 @@ Namespace ORMappingLight
             End Get
         End Property
 
-        Public ReadOnly Property MaterialType() As pcToolsCore.StaticLibraryTypes.CymeFenMaterialType Implements pcToolsCore.CymeFenLayer.MaterialType
+        Public ReadOnly Property MaterialType() As pcToolsCore.StaticLibraryTypes.IMaterialType Implements pcToolsCore.ILayer.MaterialType
             Get
                 ' A UID missing from the library falls back to the Unknown material entry.
                 If pcStaticLibrary.Types.MaterialTypes(UID_MaterialType) Is Nothing Then
@@ -636,7 +636,7 @@ Namespace ORMappingLight
             End Get
         End Property
 
-        Public Property MaterialTypeName() As String Implements pcToolsCore.CymeFenLayer.MaterialTypeName
+        Public Property MaterialTypeName() As String Implements pcToolsCore.ILayer.MaterialTypeName
             Get
                 Return StringValue("MaterialType")
             End Get
@@ -645,7 +645,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property MaterialTypeID() As StaticLibraryTypes.MaterialTypes.TypeIDs Implements pcToolsCore.CymeFenLayer.MaterialTypeID
+        Public Property MaterialTypeID() As StaticLibraryTypes.MaterialTypes.TypeIDs Implements pcToolsCore.ILayer.MaterialTypeID
             Get
                 Return pcToolsCore.StaticLibraryTypes.MaterialTypes.DBUID2Id(UID_MaterialType)
             End Get
@@ -655,7 +655,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property UID_FrostCode() As String Implements pcToolsCore.CymeFenLayer.UID_FrostCode
+        Public Property UID_FrostCode() As String Implements pcToolsCore.ILayer.UID_FrostCode
             Get
                 Return StringValue("UID_FrostCode")
             End Get
@@ -665,7 +665,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property UID_LayerType() As String Implements pcToolsCore.CymeFenLayer.UID_LayerType
+        Public Property UID_LayerType() As String Implements pcToolsCore.ILayer.UID_LayerType
             Get
                 Return StringValue("UID_LayerType")
             End Get
@@ -697,7 +697,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property SubbaseEquivalencyFactor() As Double Implements pcToolsCore.CymeFenLayer.SubbaseEquivalencyFactor
+        Public Property SubbaseEquivalencyFactor() As Double Implements pcToolsCore.ILayer.SubbaseEquivalencyFactor
             Get
                 Return DoubleValue("SubbaseEquivalencyFactor")
             End Get
@@ -706,7 +706,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property BaseEquivalencyFactor() As Double Implements pcToolsCore.CymeFenLayer.BaseEquivalencyFactor
+        Public Property BaseEquivalencyFactor() As Double Implements pcToolsCore.ILayer.BaseEquivalencyFactor
             Get
                 Return DoubleValue("BaseEquivalencyFactor")
             End Get
@@ -715,7 +715,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Overridable Property UID_MaterialType() As String Implements pcToolsCore.CymeFenLayer.UID_MaterialType
+        Public Overridable Property UID_MaterialType() As String Implements pcToolsCore.ILayer.UID_MaterialType
             Get
                 Return StringValue("UID_MaterialType")
             End Get
@@ -746,7 +746,7 @@ Namespace ORMappingLight
                 ' Defaults are applied only when the UID really changes, so assigning the same
                 ' material again leaves every value alone.
                 If UpdateStringPropertyIfChanged(AddressOf StringValueGetDelegateWithName, AddressOf StringValueSetDelegateWithName, "UID_MaterialType", value) Then
-                    Dim matRow As StaticLibraryTypes.CymeFenMaterialType = MatTypeRow(value)
+                    Dim matRow As StaticLibraryTypes.IMaterialType = MatTypeRow(value)
 
                     ' A material not found in the library is marked with the description "Invalid"
                     ' and equivalency factors of -1.
@@ -781,7 +781,7 @@ Namespace ORMappingLight
 
         End Sub
 
-        Public Property MoistureContent() As Double Implements CymeFenLayer.MoistureContent
+        Public Property MoistureContent() As Double Implements ILayer.MoistureContent
             Get
                 Return DoubleValue("MoistureContent")
             End Get
@@ -792,7 +792,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uDryWeight() As Double Implements pcToolsCore.CymeFenLayer.uDryWeight
+        Public Property uDryWeight() As Double Implements pcToolsCore.ILayer.uDryWeight
             Get
                 Return uDryWeightValue
             End Get
@@ -804,7 +804,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property DryWeight() As Double Implements CymeFenLayer.DryWeight
+        Public Property DryWeight() As Double Implements ILayer.DryWeight
             Get
                 Return DryWeightValue
             End Get
@@ -815,7 +815,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engDryWeight() As Double Implements CymeFenLayer.engDryWeight
+        Public Property engDryWeight() As Double Implements ILayer.engDryWeight
             Get
                 Return engDryWeightValue
             End Get
@@ -826,7 +826,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property Bond() As Double Implements pcToolsCore.CymeFenLayer.Bond
+        Public Property Bond() As Double Implements pcToolsCore.ILayer.Bond
             Get
                 Return DoubleValue("Bond")
             End Get
@@ -835,7 +835,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engFlexStrength() As Double Implements CymeFenLayer.engFlexStrength
+        Public Property engFlexStrength() As Double Implements ILayer.engFlexStrength
             Get
                 Return engFlexStrengthValue
             End Get
@@ -845,7 +845,7 @@ Namespace ORMappingLight
                                                                                End Sub, value, 2)
             End Set
         End Property
-        Public Property uFlexStrength() As Double Implements CymeFenLayer.uFlexStrength
+        Public Property uFlexStrength() As Double Implements ILayer.uFlexStrength
             Get
                 Return uFlexStrengthValue
             End Get
@@ -855,7 +855,7 @@ Namespace ORMappingLight
                                                                              End Sub, value, 2)
             End Set
         End Property
-        Public Property FlexStrength() As Double Implements CymeFenLayer.FlexStrength
+        Public Property FlexStrength() As Double Implements ILayer.FlexStrength
             Get
                 Return FlexStrengthValue
             End Get
@@ -866,7 +866,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerModulusHitUpperLimit() As Boolean Implements pcToolsCore.CymeFenLayer.LayerModulusHitUpperLimit
+        Public Property LayerModulusHitUpperLimit() As Boolean Implements pcToolsCore.ILayer.LayerModulusHitUpperLimit
             Get
                 Return BooleanValue("LayerModulusHitUpperLimit")
             End Get
@@ -875,7 +875,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerModulusHitLowerLimit() As Boolean Implements pcToolsCore.CymeFenLayer.LayerModulusHitLowerLimit
+        Public Property LayerModulusHitLowerLimit() As Boolean Implements pcToolsCore.ILayer.LayerModulusHitLowerLimit
             Get
                 Return BooleanValue("LayerModulusHitLowerLimit")
             End Get
@@ -884,7 +884,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property BackCalcMode() As String Implements pcToolsCore.CymeFenLayer.BackCalcMode
+        Public Property BackCalcMode() As String Implements pcToolsCore.ILayer.BackCalcMode
             Get
                 Return StringValue("BackCalc")
             End Get
@@ -901,7 +901,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property MinModulus() As Double Implements CymeFenLayer.MinModulus
+        Public Property MinModulus() As Double Implements ILayer.MinModulus
             Get
                 Return DoubleValue("MinModulus")
             End Get
@@ -910,7 +910,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engMinModulus() As Double Implements CymeFenLayer.engMinModulus
+        Public Property engMinModulus() As Double Implements ILayer.engMinModulus
             Get
                 Return PoundForcePerSquareInch2MegaPascal("MinModulus")
             End Get
@@ -922,7 +922,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property MaxModulus() As Double Implements CymeFenLayer.MaxModulus
+        Public Property MaxModulus() As Double Implements ILayer.MaxModulus
             Get
                 Return DoubleValue("MaxModulus")
             End Get
@@ -930,7 +930,7 @@ Namespace ORMappingLight
                 DoubleValue("MaxModulus") = value
             End Set
         End Property
-        Public Property engMaxModulus() As Double Implements CymeFenLayer.engMaxModulus
+        Public Property engMaxModulus() As Double Implements ILayer.engMaxModulus
             Get
                 Return PoundForcePerSquareInch2MegaPascal("MaxModulus")
             End Get
@@ -940,7 +940,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property SeedModulus() As Double Implements pcToolsCore.CymeFenLayer.SeedModulus
+        Public Property SeedModulus() As Double Implements pcToolsCore.ILayer.SeedModulus
             Get
                 Return DoubleValue("SeedModulus")
             End Get
@@ -950,7 +950,7 @@ Namespace ORMappingLight
 
             End Set
         End Property
-        Public Property engSeedModulus() As Double Implements pcToolsCore.CymeFenLayer.engSeedModulus
+        Public Property engSeedModulus() As Double Implements pcToolsCore.ILayer.engSeedModulus
             Get
                 Return PoundForcePerSquareInch2MegaPascal("SeedModulus")
             End Get
@@ -961,7 +961,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uBackCalcModulus() As Double Implements CymeFenLayer.uBackCalcModulus
+        Public Property uBackCalcModulus() As Double Implements ILayer.uBackCalcModulus
             Get
                 Return uBackCalcValue
             End Get
@@ -969,7 +969,7 @@ Namespace ORMappingLight
                 uBackCalcValue = value
             End Set
         End Property
-        Public Property BackCalcModulus() As Double Implements CymeFenLayer.BackCalcModulus
+        Public Property BackCalcModulus() As Double Implements ILayer.BackCalcModulus
             Get
                 Return DoubleValue("BackCalcModulus")
             End Get
@@ -982,7 +982,7 @@ Namespace ORMappingLight
 
             End Set
         End Property
-        Public Property engBackCalcModulus() As Double Implements CymeFenLayer.engBackCalcModulus
+        Public Property engBackCalcModulus() As Double Implements ILayer.engBackCalcModulus
             Get
                 Return PoundForcePerSquareInch2MegaPascal("BackCalcModulus")
             End Get
@@ -991,7 +991,7 @@ Namespace ORMappingLight
                 If AnalysisMode = "BackCalc" Then engModulus = engBackCalcModulus
             End Set
         End Property
-        Public Property uMinModulus() As Double Implements CymeFenLayer.uMinModulus
+        Public Property uMinModulus() As Double Implements ILayer.uMinModulus
             Get
 
                 Return uPoundForcePerSquareInch2MegaPascal("MinModulus")
@@ -1012,7 +1012,7 @@ Namespace ORMappingLight
                 uPoundForcePerSquareInch2MegaPascal("MinModulus") = value
             End Set
         End Property
-        Public Property uMaxModulus() As Double Implements CymeFenLayer.uMaxModulus
+        Public Property uMaxModulus() As Double Implements ILayer.uMaxModulus
             Get
                 Return uPoundForcePerSquareInch2MegaPascal("MaxModulus")
             End Get
@@ -1029,7 +1029,7 @@ Namespace ORMappingLight
                 uPoundForcePerSquareInch2MegaPascal("MaxModulus") = value
             End Set
         End Property
-        Public Property uSeedModulus() As Double Implements CymeFenLayer.uSeedModulus
+        Public Property uSeedModulus() As Double Implements ILayer.uSeedModulus
             Get
                 Return uPoundForcePerSquareInch2MegaPascal("SeedModulus")
             End Get
@@ -1049,7 +1049,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property AnalysisMode() As String Implements pcToolsCore.CymeFenLayer.AnalysisMode
+        Public Property AnalysisMode() As String Implements pcToolsCore.ILayer.AnalysisMode
             Get
                 Dim currentAnalysisMode = StringValue("Analysis")
                 ' With NDT off, a stored BackCalc is reported as Manual but kept in storage.
@@ -1075,13 +1075,13 @@ Namespace ORMappingLight
                 ElseIf value = "EN1" Then
                     ' EN1 recomputes from the layer below right away, just as a later change to
                     ' that layer's modulus would.
-                    Dim layerBelow As pcToolsCore.CymeFenLayer = Owner.LayerBelow(Me)
+                    Dim layerBelow As pcToolsCore.ILayer = Owner.LayerBelow(Me)
                     If layerBelow IsNot Nothing Then OnLayerBelowModulusChanged(layerBelow)
                 End If
             End Set
         End Property
 
-        Private Sub OnUseBackcalcChanged() Implements pcToolsCore.CymeFenLayer.OnUseBackcalcChanged
+        Private Sub OnUseBackcalcChanged() Implements pcToolsCore.ILayer.OnUseBackcalcChanged
             ' The modulus is copied only when NDT is on, BackCalcMode is "BackCalc" and the layer
             ' is not bedrock.
             If Owner.UseNDT And BackCalcMode = "BackCalc" And LayerTypeID <> LayerTypes.TypeIDs.Bedrock Then
@@ -1091,7 +1091,7 @@ Namespace ORMappingLight
             RaisePropertyChanged("AnalysisMode")
         End Sub
 
-        Public Property uCBR() As String Implements pcToolsCore.CymeFenLayer.uCBR
+        Public Property uCBR() As String Implements pcToolsCore.ILayer.uCBR
             Get
                 ' Shown with one decimal. Math.Round rounds halves to even, so 7.25 shows as
                 ' "7.2".
@@ -1114,7 +1114,7 @@ Namespace ORMappingLight
                 Return mCurrentSeasonalValues Is Nothing
             End Get
         End Property
-        Public Property CBR() As Double Implements pcToolsCore.CymeFenLayer.CBR, EngineeringModule.LayerModels.CymeFenLayer.CBR
+        Public Property CBR() As Double Implements pcToolsCore.ILayer.CBR, EngineeringModule.LayerModels.ILayer.CBR
             Get
                 If SeasonalDataDoesNotExist Then
                     Return DoubleValue("CBR")
@@ -1140,7 +1140,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engKValue() As Double Implements pcToolsCore.CymeFenLayer.engKValue, EngineeringModule.LayerModels.CymeFenLayer.engKValue
+        Public Property engKValue() As Double Implements pcToolsCore.ILayer.engKValue, EngineeringModule.LayerModels.ILayer.engKValue
             Get
                 If SeasonalDataDoesNotExist Then
                     Return engPoundsPerCubicInch2KiloPascalsPerMillimeter("KValue")
@@ -1164,7 +1164,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uKValue() As Double Implements CymeFenLayer.uKValue
+        Public Property uKValue() As Double Implements ILayer.uKValue
             Get
                 If SeasonalDataDoesNotExist Then
                     Return uPoundsPerCubicInch2KiloPascalsPerMillimeter("KValue")
@@ -1184,7 +1184,7 @@ Namespace ORMappingLight
                 End If
             End Set
         End Property
-        Public Property KValue() As Double Implements CymeFenLayer.KValue
+        Public Property KValue() As Double Implements ILayer.KValue
             Get
                 If SeasonalDataDoesNotExist Then
                     Return KValueValue
@@ -1205,7 +1205,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engEffectiveK() As Double Implements pcToolsCore.CymeFenLayer.engEffectiveK
+        Public Property engEffectiveK() As Double Implements pcToolsCore.ILayer.engEffectiveK
             Get
                 If SeasonalDataDoesNotExist Then
                     Return engPoundsPerCubicInch2KiloPascalsPerMillimeter("EffectiveK")
@@ -1228,7 +1228,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uEffectiveK() As Double Implements pcToolsCore.CymeFenLayer.uEffectiveK
+        Public Property uEffectiveK() As Double Implements pcToolsCore.ILayer.uEffectiveK
             Get
                 If SeasonalDataDoesNotExist Then
                     ' Rounded to a whole number on read, so 152.6 reads back as 153, and halves go
@@ -1249,7 +1249,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property EffectiveK() As Double Implements pcToolsCore.CymeFenLayer.EffectiveK
+        Public Property EffectiveK() As Double Implements pcToolsCore.ILayer.EffectiveK
             Get
                 If SeasonalDataDoesNotExist Then
                     Return EffectiveKValue
@@ -1266,7 +1266,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engFrostEffectiveK() As Double Implements CymeFenLayer.engFrostEffectiveK
+        Public Property engFrostEffectiveK() As Double Implements ILayer.engFrostEffectiveK
             Get
                 Return engPoundsPerCubicInch2KiloPascalsPerMillimeter("FrostEffectiveK")
             End Get
@@ -1275,7 +1275,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uFrostEffectiveK() As Double Implements pcToolsCore.CymeFenLayer.uFrostEffectiveK
+        Public Property uFrostEffectiveK() As Double Implements pcToolsCore.ILayer.uFrostEffectiveK
             Get
                 ' Rounded to a whole number on read, as with uEffectiveK.
                 Return Math.Round(uPoundsPerCubicInch2KiloPascalsPerMillimeter("FrostEffectiveK"), 0)
@@ -1285,7 +1285,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property FrostEffectiveK() As Double Implements CymeFenLayer.FrostEffectiveK
+        Public Property FrostEffectiveK() As Double Implements ILayer.FrostEffectiveK
             Get
                 Return FrostEffectiveKValue
             End Get
@@ -1294,7 +1294,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property PoissonsRatio() As Double Implements pcToolsCore.CymeFenLayer.PoissonsRatio
+        Public Property PoissonsRatio() As Double Implements pcToolsCore.ILayer.PoissonsRatio
             Get
                 If SeasonalDataDoesNotExist Then
                     Return DoubleValue("PoisRatio")
@@ -1316,7 +1316,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerTypeName() As String Implements pcToolsCore.CymeFenLayer.LayerTypeName
+        Public Property LayerTypeName() As String Implements pcToolsCore.ILayer.LayerTypeName
             Get
                 Return StringValue("LayerType")
             End Get
@@ -1324,7 +1324,7 @@ Namespace ORMappingLight
                 StringValue("LayerType") = value
             End Set
         End Property
-        Public Property LayerTypeID() As StaticLibraryTypes.LayerTypes.TypeIDs Implements pcToolsCore.CymeFenLayer.LayerTypeID
+        Public Property LayerTypeID() As StaticLibraryTypes.LayerTypes.TypeIDs Implements pcToolsCore.ILayer.LayerTypeID
             Get
                 Return pcToolsCore.StaticLibraryTypes.LayerTypes.DBUID2Id(UID_LayerType)
             End Get
@@ -1334,7 +1334,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Private Property EngineeringLayerTypeID() As EngineeringModule.LayerModels.LayerType Implements EngineeringModule.LayerModels.CymeFenLayer.LayerTypeID
+        Private Property EngineeringLayerTypeID() As EngineeringModule.LayerModels.LayerType Implements EngineeringModule.LayerModels.ILayer.LayerTypeID
             Get
                 Return pcToolsCore.StaticLibraryTypes.LayerTypes.DBUID2Id(UID_LayerType)
             End Get
@@ -1343,7 +1343,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Private Property EngineeringMaterialTypeID() As EngineeringModule.LayerModels.MaterialType Implements EngineeringModule.LayerModels.CymeFenLayer.MaterialTypeID
+        Private Property EngineeringMaterialTypeID() As EngineeringModule.LayerModels.MaterialType Implements EngineeringModule.LayerModels.ILayer.MaterialTypeID
             Get
                 Return pcToolsCore.StaticLibraryTypes.MaterialTypes.DBUID2Id(UID_MaterialType)
             End Get
@@ -1352,7 +1352,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Protected ReadOnly Property LayerNumber() As Integer Implements CymeFenLayer.LayerNumber
+        Protected ReadOnly Property LayerNumber() As Integer Implements ILayer.LayerNumber
             Get
                 ' This is the absolute position in the whole layer set, taken from the owner, not
                 ' LayerPositionInCategory.
@@ -1360,7 +1360,7 @@ Namespace ORMappingLight
             End Get
         End Property
 
-        Protected Property LayerNumberForEngineering() As Integer Implements EngineeringModule.LayerModels.CymeFenLayer.LayerNumber
+        Protected Property LayerNumberForEngineering() As Integer Implements EngineeringModule.LayerModels.ILayer.LayerNumber
             Get
                 Return LayerNumber
             End Get
@@ -1371,7 +1371,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property Thickness() As Double Implements pcToolsCore.CymeFenLayer.Thickness, EngineeringModule.LayerModels.CymeFenLayer.Thickness
+        Public Property Thickness() As Double Implements pcToolsCore.ILayer.Thickness, EngineeringModule.LayerModels.ILayer.Thickness
             Get
                 Return Me("Thickness")
             End Get
@@ -1384,7 +1384,7 @@ Namespace ORMappingLight
                                                                             End Sub, value, 2, "uThickness")
             End Set
         End Property
-        Public Property engThickness() As Double Implements CymeFenLayer.engThickness
+        Public Property engThickness() As Double Implements ILayer.engThickness
             Get
                 Return engThicknessLikeValue("Thickness")
             End Get
@@ -1395,7 +1395,7 @@ Namespace ORMappingLight
                                                                                              End Sub, value, 2, "uThickness")
             End Set
         End Property
-        Public Property uThickness() As Double Implements pcToolsCore.CymeFenLayer.uThickness
+        Public Property uThickness() As Double Implements pcToolsCore.ILayer.uThickness
             Get
                 Return uThicknessLikeValue("Thickness")
             End Get
@@ -1410,7 +1410,7 @@ Namespace ORMappingLight
 
         End Sub
 
-        Public Sub OnLayerBelowSeedModulusChanged(ByVal layerBelow As pcToolsCore.CymeFenLayer) Implements pcToolsCore.CymeFenLayer.OnLayerBelowSeedModulusChanged
+        Public Sub OnLayerBelowSeedModulusChanged(ByVal layerBelow As pcToolsCore.ILayer) Implements pcToolsCore.ILayer.OnLayerBelowSeedModulusChanged
         End Sub
 
         ''' <summary>
@@ -1419,7 +1419,7 @@ Namespace ORMappingLight
         ''' layers stacked on each other therefore recomputes from the bottom up within a single
         ''' call.
         ''' </summary>
-        Public Sub OnLayerBelowModulusChanged(ByVal layerBelow As pcToolsCore.CymeFenLayer) Implements pcToolsCore.CymeFenLayer.OnLayerBelowModulusChanged
+        Public Sub OnLayerBelowModulusChanged(ByVal layerBelow As pcToolsCore.ILayer) Implements pcToolsCore.ILayer.OnLayerBelowModulusChanged
             If AnalysisMode = "EN1" Then
                 engModulus = CalculateEn1Modulus(layerBelow.engModulus)
             Else
@@ -1435,7 +1435,7 @@ Namespace ORMappingLight
             Return InputEngModulus 'none reference layers, dont do anything
         End Function
 
-        Public Property LayerResultPseudoThickness() As Double Implements CymeFenLayer.LayerResultPseudoThickness
+        Public Property LayerResultPseudoThickness() As Double Implements ILayer.LayerResultPseudoThickness
             Get
                 Return LayerResultPseudothicknessValue
             End Get
@@ -1443,7 +1443,7 @@ Namespace ORMappingLight
                 LayerResultPseudothicknessValue = value
             End Set
         End Property
-        Public Property uLayerResultPseudoThickness() As Double Implements CymeFenLayer.uLayerResultPseudoThickness
+        Public Property uLayerResultPseudoThickness() As Double Implements ILayer.uLayerResultPseudoThickness
             Get
                 Return uLayerResultPseudothicknessValue
             End Get
@@ -1451,7 +1451,7 @@ Namespace ORMappingLight
                 uLayerResultPseudothicknessValue = value
             End Set
         End Property
-        Public Property engLayerResultPseudoThickness() As Double Implements CymeFenLayer.engLayerResultPseudoThickness
+        Public Property engLayerResultPseudoThickness() As Double Implements ILayer.engLayerResultPseudoThickness
             Get
                 Return engLayerResultPseudothicknessValue
             End Get
@@ -1463,7 +1463,7 @@ Namespace ORMappingLight
         ''' <summary>
         ''' This displays in the results view and is the computed CBR
         ''' </summary>
-        Public Property LayerResultCBR() As Double Implements CymeFenLayer.LayerResultCBR
+        Public Property LayerResultCBR() As Double Implements ILayer.LayerResultCBR
             Get
                 Return LayerResultCBRValue
             End Get
@@ -1472,7 +1472,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultAllowableLoad() As Double Implements CymeFenLayer.LayerResultAllowableLoad
+        Public Property LayerResultAllowableLoad() As Double Implements ILayer.LayerResultAllowableLoad
             Get
                 Return LayerResultAllowableLoadValue
             End Get
@@ -1480,7 +1480,7 @@ Namespace ORMappingLight
                 LayerResultAllowableLoadValue = value
             End Set
         End Property
-        Public Property uLayerResultAllowableLoad() As Double Implements CymeFenLayer.uLayerResultAllowableLoad
+        Public Property uLayerResultAllowableLoad() As Double Implements ILayer.uLayerResultAllowableLoad
             Get
                 Return uLayerResultAllowableLoadValue
             End Get
@@ -1488,7 +1488,7 @@ Namespace ORMappingLight
                 uLayerResultAllowableLoadValue = value
             End Set
         End Property
-        Public Property engLayerResultAllowableLoad() As Double Implements CymeFenLayer.engLayerResultAllowableLoad
+        Public Property engLayerResultAllowableLoad() As Double Implements ILayer.engLayerResultAllowableLoad
             Get
                 Return engLayerResultAllowableLoadValue
             End Get
@@ -1497,7 +1497,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultAllowablePasses() As Double Implements CymeFenLayer.LayerResultAllowablePasses
+        Public Property LayerResultAllowablePasses() As Double Implements ILayer.LayerResultAllowablePasses
             Get
                 Return LayerResultAllowablePassesValue
             End Get
@@ -1506,7 +1506,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultFrostAllowablePasses() As Double Implements pcToolsCore.CymeFenLayer.LayerResultFrostAllowablePasses
+        Public Property LayerResultFrostAllowablePasses() As Double Implements pcToolsCore.ILayer.LayerResultFrostAllowablePasses
             Get
                 Return LayerResultFrostAllowablePassesValue
             End Get
@@ -1515,7 +1515,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultFrostAllowableLoad() As Double Implements pcToolsCore.CymeFenLayer.LayerResultFrostAllowableLoad
+        Public Property LayerResultFrostAllowableLoad() As Double Implements pcToolsCore.ILayer.LayerResultFrostAllowableLoad
             Get
                 Return LayerResultFrostAllowableLoadValue
             End Get
@@ -1524,7 +1524,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uLayerResultFrostAllowableLoad() As Double Implements pcToolsCore.CymeFenLayer.uLayerResultFrostAllowableLoad
+        Public Property uLayerResultFrostAllowableLoad() As Double Implements pcToolsCore.ILayer.uLayerResultFrostAllowableLoad
             Get
                 Return uLayerResultFrostAllowableLoadValue
             End Get
@@ -1533,7 +1533,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engLayerResultFrostAllowableLoad() As Double Implements pcToolsCore.CymeFenLayer.engLayerResultFrostAllowableLoad
+        Public Property engLayerResultFrostAllowableLoad() As Double Implements pcToolsCore.ILayer.engLayerResultFrostAllowableLoad
             Get
                 Return engLayerResultFrostAllowableLoadValue
             End Get
@@ -1542,7 +1542,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultMinimumThickness() As Double Implements CymeFenLayer.LayerResultMinimumThickness
+        Public Property LayerResultMinimumThickness() As Double Implements ILayer.LayerResultMinimumThickness
             Get
                 Return LayerResultMinimumThicknessValue
             End Get
@@ -1550,7 +1550,7 @@ Namespace ORMappingLight
                 LayerResultMinimumThicknessValue = value
             End Set
         End Property
-        Public Property uLayerResultMinimumThickness() As Double Implements CymeFenLayer.uLayerResultMinimumThickness
+        Public Property uLayerResultMinimumThickness() As Double Implements ILayer.uLayerResultMinimumThickness
             Get
                 Return uLayerResultMinimumThicknessValue
             End Get
@@ -1558,7 +1558,7 @@ Namespace ORMappingLight
                 uLayerResultMinimumThicknessValue = value
             End Set
         End Property
-        Public Property engLayerResultMinimumThickness() As Double Implements CymeFenLayer.engLayerResultMinimumThickness
+        Public Property engLayerResultMinimumThickness() As Double Implements ILayer.engLayerResultMinimumThickness
             Get
                 Return engLayerResultMinimumThicknessValue
             End Get
@@ -1566,7 +1566,7 @@ Namespace ORMappingLight
                 engLayerResultMinimumThicknessValue = value
             End Set
         End Property
-        Public Property LayerResultEquivalencyFactor() As Double Implements CymeFenLayer.LayerResultEquivalencyFactor
+        Public Property LayerResultEquivalencyFactor() As Double Implements ILayer.LayerResultEquivalencyFactor
             Get
                 Return LayerResultEquivalencyFactorValue
             End Get
@@ -1575,7 +1575,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerResultExtraBase() As Double Implements CymeFenLayer.LayerResultExtraBase
+        Public Property LayerResultExtraBase() As Double Implements ILayer.LayerResultExtraBase
             Get
                 Return LayerResultExtraBaseValue
             End Get
@@ -1583,7 +1583,7 @@ Namespace ORMappingLight
                 LayerResultExtraBaseValue = value
             End Set
         End Property
-        Public Property uLayerResultExtraBase() As Double Implements CymeFenLayer.uLayerResultExtraBase
+        Public Property uLayerResultExtraBase() As Double Implements ILayer.uLayerResultExtraBase
             Get
                 Return uLayerResultExtraBaseValue
             End Get
@@ -1591,7 +1591,7 @@ Namespace ORMappingLight
                 uLayerResultExtraBaseValue = value
             End Set
         End Property
-        Public Property engLayerResultExtraBase() As Double Implements CymeFenLayer.engLayerResultExtraBase
+        Public Property engLayerResultExtraBase() As Double Implements ILayer.engLayerResultExtraBase
             Get
                 Return engLayerResultExtraBaseValue
             End Get
@@ -1599,7 +1599,7 @@ Namespace ORMappingLight
                 engLayerResultExtraBaseValue = value
             End Set
         End Property
-        Public Property LayerResultExtraAsphalt() As Double Implements CymeFenLayer.LayerResultExtraAsphalt
+        Public Property LayerResultExtraAsphalt() As Double Implements ILayer.LayerResultExtraAsphalt
             Get
                 Return LayerResultExtraAsphaltValue
             End Get
@@ -1607,7 +1607,7 @@ Namespace ORMappingLight
                 LayerResultExtraAsphaltValue = value
             End Set
         End Property
-        Public Property uLayerResultExtraAsphalt() As Double Implements CymeFenLayer.uLayerResultExtraAsphalt
+        Public Property uLayerResultExtraAsphalt() As Double Implements ILayer.uLayerResultExtraAsphalt
             Get
                 Return uLayerResultExtraAsphaltValue
             End Get
@@ -1615,7 +1615,7 @@ Namespace ORMappingLight
                 uLayerResultExtraAsphaltValue = value
             End Set
         End Property
-        Public Property engLayerResultExtraAsphalt() As Double Implements CymeFenLayer.engLayerResultExtraAsphalt
+        Public Property engLayerResultExtraAsphalt() As Double Implements ILayer.engLayerResultExtraAsphalt
             Get
                 Return engLayerResultExtraAsphaltValue
             End Get
@@ -1624,7 +1624,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property LayerPositionInCategory() As Integer Implements CymeFenLayer.LayerPositionInCategory
+        Public Property LayerPositionInCategory() As Integer Implements ILayer.LayerPositionInCategory
             Get
                 Return IntegerValue("LayerNumber")
             End Get
@@ -1641,7 +1641,7 @@ Namespace ORMappingLight
         ''' that represents the layer's vertical position
         ''' in CompAnalysis, considering the position weighting system
         ''' </summary>
-        Public ReadOnly Property RelativeLayerNumber() As Integer Implements pcToolsCore.CymeFenLayer.RelativeLayerNumber
+        Public ReadOnly Property RelativeLayerNumber() As Integer Implements pcToolsCore.ILayer.RelativeLayerNumber
             Get
                 If LayerType Is Nothing OrElse LayerType.Category Is Nothing Then
                     Return 10000 + LayerPositionInCategory
@@ -1657,7 +1657,7 @@ Namespace ORMappingLight
         ''' <summary>
         ''' used in sect 61, determines if frost resistance method can be applied
         ''' </summary>
-        Protected Overridable ReadOnly Property IsFrostSusceptible() As Boolean Implements pcToolsCore.CymeFenLayer.IsFrostSusceptible
+        Protected Overridable ReadOnly Property IsFrostSusceptible() As Boolean Implements pcToolsCore.ILayer.IsFrostSusceptible
             Get
                 ' An empty code or "0-NFS" means not frost-susceptible; any other code means
                 ' susceptible.
@@ -1677,7 +1677,7 @@ Namespace ORMappingLight
         '''  End Select
         ''' return true
         ''' </summary>
-        Protected Overridable ReadOnly Property IsNonCohesiveSoil() As Boolean Implements CymeFenLayer.IsNonCohesiveSoil
+        Protected Overridable ReadOnly Property IsNonCohesiveSoil() As Boolean Implements ILayer.IsNonCohesiveSoil
             Get
                 ' Only cohesive cut or fill in a natural, modified or compacted subgrade layer
                 ' returns False. Every other combination, including all other layer types, returns

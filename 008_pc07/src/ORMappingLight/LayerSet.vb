@@ -8,8 +8,8 @@ Namespace ORMappingLight
 ''' <summary>
 ''' Fixes the base's third type argument to the engineering module's layer interface.
 ''' </summary>
-Public MustInherit Class LayerSet(Of OwnerType As pcToolsCore.IAmAnEvaluation, MemberType As pcToolsCore.CymeFenLayer)
-    Inherits LayerSet(Of OwnerType, MemberType, EngineeringModule.LayerModels.CymeFenLayer)
+Public MustInherit Class LayerSet(Of OwnerType As pcToolsCore.IAmAnEvaluation, MemberType As pcToolsCore.ILayer)
+    Inherits LayerSet(Of OwnerType, MemberType, EngineeringModule.LayerModels.ILayer)
 
     Protected Sub New()
     End Sub

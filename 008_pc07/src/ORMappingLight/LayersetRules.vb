@@ -7,12 +7,12 @@ Imports SMS04AddIn.ORMapping
 
 
 Namespace ORMappingLight
-Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, MemberType As CymeFenLayer, EngineeringMemberType As EngineeringModule.LayerModels.CymeFenLayer)
+Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, MemberType As ILayer, EngineeringMemberType As EngineeringModule.LayerModels.ILayer)
     Inherits CollectionMemberPCASE(Of OwnerType)
-    Implements CymeFenLayerSet
+    Implements ILayerSet
     Implements IHaveLayersThatCanReadWriteXML
     Implements IHaveAnInspectionDate
-    Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType)
+    Implements EngineeringModule.LayerModels.ILayerset(Of EngineeringMemberType)
 
     ''' <summary>
     ''' Parameterless constructor required by the generic collection infrastructure. All setup
@@ -21,32 +21,32 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     Public Sub New()
     End Sub
 
-    Protected MustOverride Sub DeleteThisLayer(Layer As CymeFenLayer)
-    Protected MustOverride Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As CymeFenLayer Implements IHaveLayerSetProperties.AddNewItemLayersetSpecific
-    Protected MustOverride Sub RemoveItem(Layer As CymeFenLayer) Implements IHaveLayerSetProperties.RemoveItem
-    Public MustOverride Sub Layers_Clear() Implements CymeFenLayerSet.Layers_Clear, EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).ClearLayers
+    Protected MustOverride Sub DeleteThisLayer(Layer As ILayer)
+    Protected MustOverride Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As ILayer Implements IHaveLayerSetProperties.AddNewItemLayersetSpecific
+    Protected MustOverride Sub RemoveItem(Layer As ILayer) Implements IHaveLayerSetProperties.RemoveItem
+    Public MustOverride Sub Layers_Clear() Implements ILayerSet.Layers_Clear, EngineeringModule.LayerModels.ILayerset(Of EngineeringMemberType).ClearLayers
     Protected MustOverride ReadOnly Property OrderedLayerMembers As IEnumerable(Of MemberType)
-    Default Protected MustOverride ReadOnly Property Layer(UID_Layer As String) As CymeFenLayer Implements IHaveLayerSetProperties.Layer
+    Default Protected MustOverride ReadOnly Property Layer(UID_Layer As String) As ILayer Implements IHaveLayerSetProperties.Layer
     Protected MustOverride ReadOnly Property IsMat As Boolean
-    Public MustOverride Function Copy() As CymeFenLayerSet Implements CymeFenLayerSet.Copy
-    Public MustOverride Sub Delete() Implements CymeFenLayerSet.Delete
-    Protected MustOverride Sub PatternCalculation(Vehicles As IDictionary(Of String, CymeFenVehicle), Scenario As CymeFenLayerSet, Pattern As CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+    Public MustOverride Function Copy() As ILayerSet Implements ILayerSet.Copy
+    Public MustOverride Sub Delete() Implements ILayerSet.Delete
+    Protected MustOverride Sub PatternCalculation(Vehicles As IDictionary(Of String, IVehicle), Scenario As ILayerSet, Pattern As ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
     Protected MustOverride Sub OnSYS_DirtyChange(OldDirty As Boolean, NewDirty As Boolean)
 
     ''' <summary>
     ''' The engineering routine that APE and LEEP evaluations register finds the controlling
     ''' vehicle of the pattern for this layer set's subgrade strength.
     ''' </summary>
-    Protected Overridable Function CalculateControllingVehicle(L As CymeFenLayerSet, TP As CymeFenTrafficPattern, subgradeStrength As Double, Vehicles As IDictionary(Of String, CymeFenVehicle)) As OnTheFlyTrafficPatternResults
+    Protected Overridable Function CalculateControllingVehicle(L As ILayerSet, TP As ITrafficPattern, subgradeStrength As Double, Vehicles As IDictionary(Of String, IVehicle)) As OnTheFlyTrafficPatternResults
         Return IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.CalculateControllingVehicle(L, TP, subgradeStrength, Vehicles)
     End Function
 
     '-----------------------------------------------------------------------------------------------------------
     'Initialize a new layerset from the project defaults
     '-----------------------------------------------------------------------------------------------------------
-    Protected Overridable Sub LEEP_Or_APE_Or_Design_Layerset_Initialize(Count As Integer, Owner As IHaveFDR, NewLayerset As CymeFenLayerSet)
+    Protected Overridable Sub LEEP_Or_APE_Or_Design_Layerset_Initialize(Count As Integer, Owner As IHaveFDR, NewLayerset As ILayerSet)
         Dim ProjectProperties As IHaveProjectProperties
-        Dim NewLayerSet1 As CymeFenLayerSet = NewLayerset
+        Dim NewLayerSet1 As ILayerSet = NewLayerset
         ProjectProperties = Owner.ProjectProperties
         'Initialize properties
         With NewLayerSet1
@@ -79,7 +79,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Returns the 1-based position of the layer in OrderedLayers, matched by UniqueID, or -1 when
     ''' the layer is not in this layerset.
     ''' </summary>
-    Protected Function AbsoluteLayerPosition(whichLayer As CymeFenLayer) As Integer Implements CymeFenLayerSet.AbsoluteLayerPosition
+    Protected Function AbsoluteLayerPosition(whichLayer As ILayer) As Integer Implements ILayerSet.AbsoluteLayerPosition
         Dim loopCounter As Integer = 1
 
         For Each l In OrderedLayers
@@ -93,13 +93,13 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Function
 
 
-    Public ReadOnly Property LocationName As String Implements CymeFenLayerSet.LocationName
+    Public ReadOnly Property LocationName As String Implements ILayerSet.LocationName
         Get
             Return FDR.LocationName
         End Get
     End Property
 
-    Public ReadOnly Property LocationNameBySectionID As String Implements CymeFenLayerSet.LocationNameBySectionID
+    Public ReadOnly Property LocationNameBySectionID As String Implements ILayerSet.LocationNameBySectionID
         Get
             Return FDR.LocationNameBySectionID
         End Get
@@ -117,7 +117,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' delete. The layer type is captured first because AfterLayerDeleted runs once the layer is
     ''' gone. The surface type is recomputed from the remaining stack before saving.
     ''' </summary>
-    Public Sub DeleteLayer(Layer As CymeFenLayer) Implements CymeFenLayerSet.DeleteLayer
+    Public Sub DeleteLayer(Layer As ILayer) Implements ILayerSet.DeleteLayer
         Dim Category As StaticLibraryTypes.LayerType
         'Delete the Layer.
         Category = Layer.LayerType
@@ -133,20 +133,20 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Sub
 
     ''' <summary>
-    ''' Every layer is cast to CymeFenDesignLayer, so this overload only works for layersets whose
+    ''' Every layer is cast to IDesignLayer, so this overload only works for layersets whose
     ''' layers are design layers. The cast throws otherwise.
     ''' </summary>
-    Public Sub VerifySeasonalValues(SeasonUIDs As HashSet(Of String)) Implements CymeFenLayerSet.VerifySeasonalValues
-        For Each Layer As CymeFenLayer In OrderedLayers
-            CType(Layer, CymeFenDesignLayer).VerifySeasonalValues(SeasonUIDs)
+    Public Sub VerifySeasonalValues(SeasonUIDs As HashSet(Of String)) Implements ILayerSet.VerifySeasonalValues
+        For Each Layer As ILayer In OrderedLayers
+            CType(Layer, IDesignLayer).VerifySeasonalValues(SeasonUIDs)
         Next
     End Sub
 
-    Public Sub VerifySeasonalValues() Implements CymeFenLayerSet.VerifySeasonalValues
+    Public Sub VerifySeasonalValues() Implements ILayerSet.VerifySeasonalValues
         ' Uses the season UIDs of the owning evaluation, and the owner must be an IAmAnEvaluation.
         VerifySeasonalValues(CType(Owner, IAmAnEvaluation).SeasonUIDs)
     End Sub
-    Public ReadOnly Property DrainageCalculatedLayerThickness() As Double Implements CymeFenLayerSet.DrainageCalculatedLayerThickness
+    Public ReadOnly Property DrainageCalculatedLayerThickness() As Double Implements ILayerSet.DrainageCalculatedLayerThickness
         Get
             Return Owner.DrainageCalculatedLayerThickness
         End Get
@@ -156,9 +156,9 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Returns the strength of the first SG layer: CBR for flexible or unsurfaced, k for rigid. It
     ''' returns 0 when there is no SG layer or no surface category is set.
     ''' </summary>
-    Public Function GetSubgradeStrength() As Double Implements CymeFenLayerSet.GetSubgradeStrength
+    Public Function GetSubgradeStrength() As Double Implements ILayerSet.GetSubgradeStrength
         GetSubgradeStrength = 0
-        For Each Layer As CymeFenLayer In OrderedLayers
+        For Each Layer As ILayer In OrderedLayers
             With Layer
                 If .LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then
                     If IsFlexible Or IsUnsurfaced Then
@@ -175,7 +175,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Copies every layer into the rigid pavement structure, zero-based and in order, and lets the
     ''' engineering routine compute an effective k per layer.
     ''' </summary>
-    Public Sub GetEffectiveKValues() Implements CymeFenLayerSet.GetEffectiveKValues
+    Public Sub GetEffectiveKValues() Implements ILayerSet.GetEffectiveKValues
         Dim APERigidPavement As New WelleRia.Structures.strAPERigidPavement(1)
         Dim LayerCtr As Integer
 
@@ -229,12 +229,12 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             ' Initialize, when the project's PreventChanges flag differs from the one the rules
             ' were created with.
             If mLayersetRules Is Nothing Then
-                If TypeOf Me Is CymeFenDesignLayerset Then
+                If TypeOf Me Is IDesignLayerset Then
                     ' Design layersets use the design constructor with empty extra strings. All
                     ' other layersets use the evaluation constructor with False.
-                    mLayersetRules = New LayersetRules(Owner.ProjectProperties.PreventChanges, CType(Me, CymeFenDesignLayerset), "", "", Me.IsRigid)
+                    mLayersetRules = New LayersetRules(Owner.ProjectProperties.PreventChanges, CType(Me, IDesignLayerset), "", "", Me.IsRigid)
                 Else
-                    mLayersetRules = New LayersetRules(Owner.ProjectProperties.PreventChanges, CType(Me, CymeFenLayerSet), False, Me.IsRigid)
+                    mLayersetRules = New LayersetRules(Owner.ProjectProperties.PreventChanges, CType(Me, ILayerSet), False, Me.IsRigid)
                 End If
             ElseIf mLayersetRules.PreventChanges <> Owner.ProjectProperties.PreventChanges Then
                 mLayersetRules.Initialize(Owner.ProjectProperties.PreventChanges, Me, Me.IsRigid)
@@ -242,7 +242,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             Return mLayersetRules
         End Get
     End Property
-    Public Sub LimitUserActions() Implements CymeFenLayerSet.LimitUserActions
+    Public Sub LimitUserActions() Implements ILayerSet.LimitUserActions
         ' Have the layer rules decide the current action controls
         LayersetRules().LimitUserActions()
     End Sub
@@ -252,7 +252,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' The pavement type comes from the layerset itself when it carries one, otherwise from the
     ''' owner. It is NA when neither does.
     ''' </summary>
-    Public ReadOnly Property PavementStructureType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs Implements CymeFenLayerSet.PavementStructureType
+    Public ReadOnly Property PavementStructureType As pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs Implements ILayerSet.PavementStructureType
         Get
             If TypeOf Me Is IHaveDesignTypeAndPavementType Then
                 Return CType(Me, IHaveDesignTypeAndPavementType).PavementTypeDesignOrEvaluation
@@ -264,11 +264,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Get
     End Property
 
-    Public Function LayerTypesAllowed(ID As StaticLibraryTypes.PavementStructureType.IDs, IsRigid As Boolean, IsDesign As Boolean, AllowUnsurfaced As Boolean) As IEnumerable(Of StaticLibraryTypes.LayerType) Implements CymeFenLayerSet.LayerTypesAllowed
+    Public Function LayerTypesAllowed(ID As StaticLibraryTypes.PavementStructureType.IDs, IsRigid As Boolean, IsDesign As Boolean, AllowUnsurfaced As Boolean) As IEnumerable(Of StaticLibraryTypes.LayerType) Implements ILayerSet.LayerTypesAllowed
         Return LayersetRules.LayerTypesAllowed(ID, IsRigid, IsDesign, AllowUnsurfaced)
     End Function
 
-    Public Function LayerTypeChangesAllowed(layerToChange As CymeFenLayer, ID As StaticLibraryTypes.PavementStructureType.IDs, IsRigid As Boolean, IsDesign As Boolean) As IEnumerable(Of StaticLibraryTypes.LayerType) Implements CymeFenLayerSet.LayerTypeChangesAllowed
+    Public Function LayerTypeChangesAllowed(layerToChange As ILayer, ID As StaticLibraryTypes.PavementStructureType.IDs, IsRigid As Boolean, IsDesign As Boolean) As IEnumerable(Of StaticLibraryTypes.LayerType) Implements ILayerSet.LayerTypeChangesAllowed
         Return LayersetRules.LayerTypeChangesAllowed(layerToChange, ID, IsRigid, IsDesign)
     End Function
 
@@ -276,7 +276,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Returns the modulus of the Final back-calculated layer with the given layer number for the
     ''' first NDT with this UID. It returns 0 when no NDT or final layer matches.
     ''' </summary>
-    Protected Function getLayerBackCalcMod(LEEP_NDTuid As String, LayerNumber As Integer) As Double Implements CymeFenLayerSet.getLayerBackCalcMod
+    Protected Function getLayerBackCalcMod(LEEP_NDTuid As String, LayerNumber As Integer) As Double Implements ILayerSet.getLayerBackCalcMod
         For Each ndt In NDTs
             If ndt.UID_LEEPNDT = LEEP_NDTuid Then
                 ' Only layers flagged Final count. Intermediate iterations with the same layer
@@ -296,7 +296,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Returns Nothing when there are no NDT drops, when no results are produced, or when any
     ''' exception occurs. Exceptions are logged to the user and not rethrown.
     ''' </summary>
-    Public Function RunBackCalculation(Progress As IProgress(Of Tuple(Of String, Integer)), errorLoggingKey As Object) As IEnumerable(Of IAmALEEP_NDT) Implements CymeFenLayerSet.RunBackCalculation
+    Public Function RunBackCalculation(Progress As IProgress(Of Tuple(Of String, Integer)), errorLoggingKey As Object) As IEnumerable(Of IAmALEEP_NDT) Implements ILayerSet.RunBackCalculation
         Dim filedropinfoFiles As IEnumerable(Of Tuple(Of IAmAnNDTFWDDropRaw, IAmALEEP_NDT))
         Dim uniquefiles As IEnumerable(Of IAmAnNDTFWDFileRaw)
         Dim CalculationResults As WelleRia.PCASE.BackCalculation.CalculationResults = Nothing
@@ -304,7 +304,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         Try
             ' RMSE iteration is requested only when the user profile's default representative
             ' basin option is MeanModulus.
-            Dim CalculateRMSEsAndIterate As Boolean = UserProfile.BackcalcDefaultRepBasin = pc07.DS.CymeFenUserProfile.BackcalcDefaultRepBasinOptions.MeanModulus
+            Dim CalculateRMSEsAndIterate As Boolean = UserProfile.BackcalcDefaultRepBasin = pc07.DS.IUserProfile.BackcalcDefaultRepBasinOptions.MeanModulus
             filedropinfoFiles = NDTs.Select(Function(ndt) New Tuple(Of IAmAnNDTFWDDropRaw, IAmALEEP_NDT)(ndt.Drop, ndt)).ToList()
 
             uniquefiles = filedropinfoFiles.Select(Function(d_ndt) d_ndt.Item1.Station.File).Distinct
@@ -318,7 +318,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 Dim sensors As List(Of IAmAnNDTFWDSensorRaw)
                 sensors = uniquefiles.First.Sensors.ToList()
                 CalculationResults = WelleRia.PCASE.BackCalculation.CalculatePerformAndDo((plateradius),
-                                                                                          sensors, CType(Me, CymeFenLayerSet),
+                                                                                          sensors, CType(Me, ILayerSet),
                                                                                           NDTs(),
                                                                                           CalculateRMSEsAndIterate, Progress)
 
@@ -335,11 +335,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                     Dim filedropinfo = filedropinfoFiles.Where(Function(d_ndt) d_ndt.Item1.Station.File Is ndtFile).Select(Function(d_ndt2) d_ndt2.Item2)
 
                     If CalculationResults Is Nothing Then
-                        CalculationResults = WelleRia.PCASE.BackCalculation.CalculatePerformAndDo(plateradius, sensors, CType(Me, CymeFenLayerSet),
+                        CalculationResults = WelleRia.PCASE.BackCalculation.CalculatePerformAndDo(plateradius, sensors, CType(Me, ILayerSet),
                                                                                                   filedropinfo,
                                                                                                   CalculateRMSEsAndIterate, Progress)
                     Else
-                        Dim currentCalculationResults = WelleRia.PCASE.BackCalculation.CalculatePerformAndDo(plateradius, sensors, CType(Me, CymeFenLayerSet),
+                        Dim currentCalculationResults = WelleRia.PCASE.BackCalculation.CalculatePerformAndDo(plateradius, sensors, CType(Me, ILayerSet),
                                                                                                              filedropinfo,
                                                                                                              CalculateRMSEsAndIterate, Progress)
                         ' Results from later files are appended to the first file's results,
@@ -375,7 +375,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Returns the layers of the first NDT with the given UID. The list is empty when none matches.
     ''' </summary>
-    Protected Function GetLEEP_BackCalculationLayer(LEEP_NDTuid As String) As IEnumerable(Of IAmALEEP_BackCalculationLayer) Implements CymeFenLayerSet.GetLEEP_BackCalculationLayer
+    Protected Function GetLEEP_BackCalculationLayer(LEEP_NDTuid As String) As IEnumerable(Of IAmALEEP_BackCalculationLayer) Implements ILayerSet.GetLEEP_BackCalculationLayer
         Dim results As New List(Of IAmALEEP_BackCalculationLayer)
         For Each ndt In NDTs
             If ndt.UID_LEEPNDT = LEEP_NDTuid Then
@@ -392,7 +392,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Unlike the layer lookup, this collects RMSE rows from every NDT with the given UID, not only
     ''' the first.
     ''' </summary>
-    Protected Function GetLEEP_BackCalculationRMSE(LEEP_NDTUID As String) As IEnumerable(Of IAmALEEP_BackCalculationRMSE) Implements CymeFenLayerSet.GetLEEP_BackCalculationRMSE
+    Protected Function GetLEEP_BackCalculationRMSE(LEEP_NDTUID As String) As IEnumerable(Of IAmALEEP_BackCalculationRMSE) Implements ILayerSet.GetLEEP_BackCalculationRMSE
         Dim results = New List(Of IAmALEEP_BackCalculationRMSE)
         For Each ndt In NDTs
             If ndt.UID_LEEPNDT = LEEP_NDTUID Then
@@ -408,7 +408,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Replaces all NDT links of this layerset with the given drops and saves at once. An empty
     ''' list leaves the layerset with no NDTs.
     ''' </summary>
-    Public Sub SaveLEEP_NDTs(drops As List(Of IAmAnNDTFWDDropRaw)) Implements CymeFenLayerSet.SaveLEEP_NDTs
+    Public Sub SaveLEEP_NDTs(drops As List(Of IAmAnNDTFWDDropRaw)) Implements ILayerSet.SaveLEEP_NDTs
         ' Clear out any previous FWD for this layerset
         ' Replace it with NDT data for this layerset
         NDTsCollection.Clear()
@@ -424,13 +424,13 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         SaveChanges()
     End Sub
 
-    Public ReadOnly Property NDTs() As IEnumerable(Of IAmALEEP_NDT) Implements CymeFenLayerSet.NDTs
+    Public ReadOnly Property NDTs() As IEnumerable(Of IAmALEEP_NDT) Implements ILayerSet.NDTs
         Get
             Return NDTsCollection.Members()
         End Get
     End Property
 
-    Private ReadOnly Property NDTsCollection As SMS04AddIn.ORMapping.ICollectItems(Of IAmALEEP_NDT) Implements CymeFenLayerSet.NDTsCollection
+    Private ReadOnly Property NDTsCollection As SMS04AddIn.ORMapping.ICollectItems(Of IAmALEEP_NDT) Implements ILayerSet.NDTsCollection
         Get
             Return LEEPNDTsCollectionObject()
         End Get
@@ -460,7 +460,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Dictionary.Add throws if two NDTs share a UniqueID, so NDT UIDs must be unique within the
     ''' layerset.
     ''' </summary>
-    Private Function LEEP_NDTsByUID(Scenario As CymeFenLayerSet) As Dictionary(Of String, IAmALEEP_NDT)
+    Private Function LEEP_NDTsByUID(Scenario As ILayerSet) As Dictionary(Of String, IAmALEEP_NDT)
         LEEP_NDTsByUID = New Dictionary(Of String, IAmALEEP_NDT)
         For Each NDT In Scenario.NDTsCollection()
             LEEP_NDTsByUID.Add(NDT.UniqueID, NDT)
@@ -470,7 +470,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Each deflection row is attached to its NDT by UID_LEEPNDT. Rows whose NDT is not in this
     ''' layerset are skipped.
     ''' </summary>
-    Public Sub CreateLEEP_BackCalculationDefl(BackCalculationDeflectionList As List(Of IAmALEEP_BackCalculationDefl)) Implements CymeFenLayerSet.CreateLEEP_BackCalculationDefl
+    Public Sub CreateLEEP_BackCalculationDefl(BackCalculationDeflectionList As List(Of IAmALEEP_BackCalculationDefl)) Implements ILayerSet.CreateLEEP_BackCalculationDefl
         Dim LEEP_BackCalculationDeflCollection As ICollectItems(Of IAmALEEP_BackCalculationDefl)
         Dim LEEP_NDT As IAmALEEP_NDT
         Dim LEEP_NDTsByUID As Dictionary(Of String, IAmALEEP_NDT)
@@ -488,7 +488,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Back-calculated layers are attached to their NDT by UID_LEEPNDT. Layers for NDTs outside
     ''' this layerset are skipped.
     ''' </summary>
-    Public Sub CreateLEEP_BackCalculationLayer(BackCalculationLayers As List(Of IAmALEEP_BackCalculationLayer)) Implements CymeFenLayerSet.CreateLEEP_BackCalculationLayer
+    Public Sub CreateLEEP_BackCalculationLayer(BackCalculationLayers As List(Of IAmALEEP_BackCalculationLayer)) Implements ILayerSet.CreateLEEP_BackCalculationLayer
         Dim LEEP_BackCalculationLayerCollection As ICollectItems(Of IAmALEEP_BackCalculationLayer)
         Dim LEEP_NDT As IAmALEEP_NDT
 
@@ -507,7 +507,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' RMSE rows are attached to their NDT by UID_LEEPNDT. Rows for unknown NDTs are skipped.
     ''' </summary>
-    Public Sub CreateLEEP_BackCalculationRMSE(BackCalculationrmse As List(Of IAmALEEP_BackCalculationRMSE)) Implements CymeFenLayerSet.CreateLEEP_BackCalculationRMSE
+    Public Sub CreateLEEP_BackCalculationRMSE(BackCalculationrmse As List(Of IAmALEEP_BackCalculationRMSE)) Implements ILayerSet.CreateLEEP_BackCalculationRMSE
         Dim LEEP_BackCalculationRMSECollection As ICollectItems(Of IAmALEEP_BackCalculationRMSE)
         Dim LEEP_NDT As IAmALEEP_NDT
         Dim LEEP_NDTsByUID As Dictionary(Of String, IAmALEEP_NDT)
@@ -529,7 +529,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Get
     End Property
 
-    Public Overridable Property Name As String Implements CymeFenLayerSet.Name, EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).Name
+    Public Overridable Property Name As String Implements ILayerSet.Name, EngineeringModule.LayerModels.ILayerset(Of EngineeringMemberType).Name
         Get
             Return MyBase.Name
         End Get
@@ -538,7 +538,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Function AddNewLayer() As EngineeringMemberType Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).AddNewLayer
+    Public Function AddNewLayer() As EngineeringMemberType Implements EngineeringModule.LayerModels.ILayerset(Of EngineeringMemberType).AddNewLayer
         ' Adds a layer of the NULL type with no defaults applied. The caller sets the type and
         ' values.
         Return CType(CObj(AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN)), EngineeringMemberType)
@@ -552,9 +552,9 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Creates a layer of the given type. Type and material are filled only if the new item has
     ''' none yet, and the season only when one is given.
     ''' </summary>
-    Public Overridable Function AddNewLayer(UID_LayerType As String, UID_MaterialType As String, isDesign As Boolean, Optional UID_Season As String = "", Optional ServiceType As String = "", Optional TrafficPattern As CymeFenTrafficPattern = Nothing, Optional PavementUseCategory As CymeFenFeatureDataRecord.PavementUseCategories = CymeFenFeatureDataRecord.PavementUseCategories.Airfield, Optional CompactionString As String = "", Optional pavementtype As String = "") As CymeFenLayer Implements CymeFenLayerSet.AddNewLayer
+    Public Overridable Function AddNewLayer(UID_LayerType As String, UID_MaterialType As String, isDesign As Boolean, Optional UID_Season As String = "", Optional ServiceType As String = "", Optional TrafficPattern As ITrafficPattern = Nothing, Optional PavementUseCategory As IFeatureDataRecord.PavementUseCategories = IFeatureDataRecord.PavementUseCategories.Airfield, Optional CompactionString As String = "", Optional pavementtype As String = "") As ILayer Implements ILayerSet.AddNewLayer
         Dim LayerType As StaticLibraryTypes.LayerType
-        Dim Layer As CymeFenLayer
+        Dim Layer As ILayer
         LayerType = StaticLibraryTypes.LayerTypes.Item(UID_LayerType)
         Layer = AddNewItemLayersetSpecific(LayerType.TypeID)
         With Layer
@@ -581,7 +581,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Does nothing when the layer has no layer type. Values from the type replace whatever the
     ''' layer held.
     ''' </summary>
-    Public Overridable Sub InitializeNewLayerFromLayerTypeDefaults(NewLayer As CymeFenLayer, IsDesign As Boolean)
+    Public Overridable Sub InitializeNewLayerFromLayerTypeDefaults(NewLayer As ILayer, IsDesign As Boolean)
         If NewLayer.LayerType IsNot Nothing Then
             With NewLayer.LayerType
                 NewLayer.KValue = .DefaultKValue
@@ -608,7 +608,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                     NewLayer.BackCalcModulus = 0
                     NewLayer.UID_FrostCode = "0-NFS"
                 Else
-                    CType(NewLayer, CymeFenDesignLayer).UID_LYFrostType = "0-NFS"
+                    CType(NewLayer, IDesignLayer).UID_LYFrostType = "0-NFS"
                 End If
             End With
         End If
@@ -620,7 +620,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Expects UID_LayerType to already hold the new type. Modulus, seed modulus, range and
     ''' Poisson's ratio are reset to that type's defaults.
     ''' </summary>
-    Public Function ChangeLayer(ChangedLayer As CymeFenLayer, isDesign As Boolean, isLeep As Boolean) As CymeFenLayer Implements CymeFenLayerSet.ChangeLayer
+    Public Function ChangeLayer(ChangedLayer As ILayer, isDesign As Boolean, isLeep As Boolean) As ILayer Implements ILayerSet.ChangeLayer
         Dim LayerType As StaticLibraryTypes.LayerType
         Dim NewLayerType As StaticLibraryTypes.LayerType
         NewLayerType = StaticLibraryTypes.LayerTypes.Item(ChangedLayer.UID_LayerType)
@@ -679,7 +679,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' NumberVehicles must equal the number of items in Traffic, because both arrays are sized from
     ''' it. VehicleArray(0) is passed as the start of the packed vehicle buffer.
     ''' </summary>
-    Public Function GetAASHTOEsals(NumberVehicles As Integer, Traffic As IEnumerable(Of CymeFenTrafficItem), SubgradeCBROrK As Double, Optional topLayerFlexStrength As Double = -1) As Double
+    Public Function GetAASHTOEsals(NumberVehicles As Integer, Traffic As IEnumerable(Of ITrafficItem), SubgradeCBROrK As Double, Optional topLayerFlexStrength As Double = -1) As Double
         Dim Passes(NumberVehicles - 1) As Double
         Dim VehicleData(NumberVehicles - 1) As WelleRia.Structures.strVehicleData
 
@@ -730,15 +730,15 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Remove the layer from the current layerset.
     ''' </summary>
     ''' <param name="Layer"></param>
-    Public Sub RemoveLayer(Layer As EngineeringMemberType) Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).RemoveLayer
-        RemoveItem(CType(CObj(Layer), CymeFenLayer))
+    Public Sub RemoveLayer(Layer As EngineeringMemberType) Implements EngineeringModule.LayerModels.ILayerset(Of EngineeringMemberType).RemoveLayer
+        RemoveItem(CType(CObj(Layer), ILayer))
     End Sub
 #End Region
 
     ''' <summary>
     ''' Get the layers of the current layerset ordered by their position
     ''' </summary>
-    Public ReadOnly Property Layers As IList(Of EngineeringMemberType) Implements EngineeringModule.LayerModels.CymeFenLayerset(Of EngineeringMemberType).Layers
+    Public ReadOnly Property Layers As IList(Of EngineeringMemberType) Implements EngineeringModule.LayerModels.ILayerset(Of EngineeringMemberType).Layers
         Get
             ' Returns a new list on each call, so adding to or removing from it does not change
             ' the layerset.
@@ -746,14 +746,14 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Get
     End Property
 
-    Public Overridable Sub ImportLayers(Source As CymeFenLayerSet) Implements CymeFenLayerSet.ImportLayers
+    Public Overridable Sub ImportLayers(Source As ILayerSet) Implements ILayerSet.ImportLayers
         ' Existing layers are cleared before import, so the result holds only the source's layers
         ' plus any surface layer added below.
         Layers_Clear()
-        Dim DesignSourceScenario As CymeFenDesignLayerset = Nothing
+        Dim DesignSourceScenario As IDesignLayerset = Nothing
         Dim CurrentSeasonNumber = 0
-        If TypeOf Source Is CymeFenDesignLayerset Then
-            DesignSourceScenario = CType(Source, CymeFenDesignLayerset)
+        If TypeOf Source Is IDesignLayerset Then
+            DesignSourceScenario = CType(Source, IDesignLayerset)
             ' Seasonal handling applies only when the design source has layers and at least one
             ' season. The source's active season is noted when it has more than one season. The
             ' source is then switched to season 1 so the imported values come from the first
@@ -784,11 +784,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End If
 
         For Each SourceLayer In Source.OrderedLayers()
-            Dim NewLayer As CymeFenLayer = Nothing
+            Dim NewLayer As ILayer = Nothing
             ' Load transfer layers are carried over only into LEEP or design layersets. Other
             ' targets skip them, and NewLayer stays Nothing.
             If SourceLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK Then
-                If TypeOf Me Is IAmALEEP_LayerSet Or TypeOf Me Is CymeFenDesignLayerset Then
+                If TypeOf Me Is IAmALEEP_LayerSet Or TypeOf Me Is IDesignLayerset Then
                     ' The layer is created as NULL and its type is assigned afterwards. Type
                     ' defaults are then applied by InitializeNewLayerFromLayerTypeDefaults and
                     ' overwritten by the source values below.
@@ -829,12 +829,12 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                         .PoissonsRatio = SourceLayer.PoissonsRatio
                     End If
                     ' LEEP and APE layers carry Bond directly. Design layers are read through
-                    ' CymeFenDesignLayer. Any other source falls back to the layer type's default
+                    ' IDesignLayer. Any other source falls back to the layer type's default
                     ' bond.
                     If TypeOf SourceLayer Is IAmALEEP_Layer Or TypeOf SourceLayer Is IAmAnAPE_Layer Then
                         .Bond = SourceLayer.Bond
-                    ElseIf TypeOf SourceLayer Is CymeFenDesignLayer Then
-                        .Bond = CType(SourceLayer, CymeFenDesignLayer).Bond
+                    ElseIf TypeOf SourceLayer Is IDesignLayer Then
+                        .Bond = CType(SourceLayer, IDesignLayer).Bond
                     Else
                         .Bond = .LayerType.DefBond
                     End If
@@ -843,10 +843,10 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                     Dim SourceFlexStrength As Double
                     Dim SourceFrostCode As String
                     ' Design layers keep flexural strength and frost type under different members
-                    ' than evaluation layers, so both are read through CymeFenDesignLayer.
-                    If TypeOf SourceLayer Is CymeFenDesignLayer Then
-                        SourceFlexStrength = CType(SourceLayer, CymeFenDesignLayer).FlexuralStrength
-                        SourceFrostCode = CType(SourceLayer, CymeFenDesignLayer).UID_LYFrostType
+                    ' than evaluation layers, so both are read through IDesignLayer.
+                    If TypeOf SourceLayer Is IDesignLayer Then
+                        SourceFlexStrength = CType(SourceLayer, IDesignLayer).FlexuralStrength
+                        SourceFrostCode = CType(SourceLayer, IDesignLayer).UID_LYFrostType
                     Else
                         SourceFlexStrength = SourceLayer.FlexStrength
                         SourceFrostCode = SourceLayer.UID_FrostCode
@@ -884,7 +884,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
     End Sub
 
-    Public ReadOnly Property LayersetName() As String Implements CymeFenLayerSet.LayersetName
+    Public ReadOnly Property LayersetName() As String Implements ILayerSet.LayersetName
         Get
             Return MyBase.Name
         End Get
@@ -917,7 +917,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 Dim MeanAnnualFreezingDegreeDays = .engMeanAnnualFreezingDegreeDays
                 Dim SDOfMeanAnnualFreezingDegreeDays = .engSDOfMeanAnnualFreezingDegreeDays
                 FDOF = WelleRia.Fortran.Frost.GetDepthOfFrostResults(MeanAnnualTemperature, MeanAnnualFreezingDegreeDays, SDOfMeanAnnualFreezingDegreeDays,
-                                                                    .MeanLengthOfFreezingSeason, .SDOfLengthOfFreezingSeason, CType(Me, CymeFenLayerSet))
+                                                                    .MeanLengthOfFreezingSeason, .SDOfLengthOfFreezingSeason, CType(Me, ILayerSet))
                 Return FDOF
             End With
 
@@ -991,7 +991,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
         Return DataAdapter.OpenDataset(sqlString2)
     End Function
-    Public Function engMeanPavementTemp() As Double Implements CymeFenLayerSet.engMeanPavementTemp
+    Public Function engMeanPavementTemp() As Double Implements ILayerSet.engMeanPavementTemp
         ' Averages only stations that have a pavement temperature. It returns -99 when the
         ' layerset has no NDTs.
         If NDTs.Count > 0 Then Return (NDTs.Where(Function(ndt1) ndt1.Drop.Station.engPavementTemp.HasValue).Select(Function(ndt2) ndt2.Drop.Station.engPavementTemp.Value).Average(Function(dbl) dbl))
@@ -1000,7 +1000,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' The unit label follows the user's unit system: mils for English, microns for metric.
     ''' </summary>
-    Public ReadOnly Property uDeflectionText As String Implements CymeFenLayerSet.uDeflectionText
+    Public ReadOnly Property uDeflectionText As String Implements ILayerSet.uDeflectionText
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Measurements.Length.Symbol(pcLengthUnits.Mil)
@@ -1009,14 +1009,14 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             End If
         End Get
     End Property
-    Public ReadOnly Property UID_ServiceCode As String Implements CymeFenLayerSet.UID_ServiceCode
+    Public ReadOnly Property UID_ServiceCode As String Implements ILayerSet.UID_ServiceCode
         Get
             ' Always read from the owner, so the layerset never holds its own service code.
             Return (Owner().UID_ServiceCode)  'always pull from project record
         End Get
 
     End Property
-    Public Property CalculateOverlays As Boolean Implements CymeFenLayerSet.CalculateOverlays
+    Public Property CalculateOverlays As Boolean Implements ILayerSet.CalculateOverlays
         Get
             Return BooleanValue("CalculateOverlays", "CalculateOverlays")
         End Get
@@ -1028,11 +1028,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             SYS_Dirty = True
         End Set
     End Property
-    Public Function Area_BySection(SectionName As String, ProjDefault As String, ErrorLoggingKey As Object) As String Implements CymeFenLayerSet.Area_BySection
+    Public Function Area_BySection(SectionName As String, ProjDefault As String, ErrorLoggingKey As Object) As String Implements ILayerSet.Area_BySection
         Return Area_BySectionInternal(SectionName, ProjDefault, ErrorLoggingKey)
     End Function
 
-    Public Function PercentLoadTransferFromDeflectionRatio(InDeflectionRatio As Double) As Double Implements CymeFenLayerSet.PercentLoadTransferFromDeflectionRatio
+    Public Function PercentLoadTransferFromDeflectionRatio(InDeflectionRatio As Double) As Double Implements ILayerSet.PercentLoadTransferFromDeflectionRatio
         Return WelleRia.pcFORTRAN.RTNs.P7EMPERCENTLOADTRANSFERFROMDEFLECTIONRATIO(InDeflectionRatio)
     End Function
 
@@ -1042,7 +1042,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' layer modulus, taken as psi. Otherwise the stored k or CBR is used. Unsurfaced layersets
     ''' return 0.
     ''' </summary>
-    Public Function CalculateMissionVehicleACN(UID_MissionVehicle As String, Load As Double, type As String) As Double Implements CymeFenLayerSet.CalculateMissionVehicleACN
+    Public Function CalculateMissionVehicleACN(UID_MissionVehicle As String, Load As Double, type As String) As Double Implements ILayerSet.CalculateMissionVehicleACN
 
         Dim vehicle = WelleRia.PCASE.Vehicles.GetVehicleStructure(Vehicles.Item(UID_MissionVehicle))
 
@@ -1083,10 +1083,10 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' True if the mission aircraft is used in the allowable load calculation, false if otherwise
     ''' </summary>
 
-    Public Property UseMissionAircraft As Boolean Implements CymeFenLayerSet.UseMissionAircraft
+    Public Property UseMissionAircraft As Boolean Implements ILayerSet.UseMissionAircraft
         Get
             ' Outside airfield use this always reads False, whatever is stored.
-            Return If(FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Airfield, BooleanValue("UseMissionAircraft", "UseMissionAircraft"), False)
+            Return If(FDR.SYS_FDRUseCategory = IFeatureDataRecord.PavementUseCategories.Airfield, BooleanValue("UseMissionAircraft", "UseMissionAircraft"), False)
         End Get
         Set(value As Boolean)
             If BooleanValue("UseMissionAircraft", "UseMissionAircraft") = value Then Exit Property
@@ -1097,7 +1097,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Command identifier of mission aircraft. This is an LEEP specific property.
     ''' </summary>
-    Public Property UID_MissionVehicle As String Implements CymeFenLayerSet.UID_MissionVehicle
+    Public Property UID_MissionVehicle As String Implements ILayerSet.UID_MissionVehicle
         Get
             Return StringValue("UID_MissionVehicle", "UID_MissionVehicle")
         End Get
@@ -1111,7 +1111,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Mission aircraft ACN value. This is an LEEP specific property.
     ''' </summary>
-    Public Property MissionACN As Double Implements CymeFenLayerSet.MissionACN
+    Public Property MissionACN As Double Implements ILayerSet.MissionACN
         Get
             ' Read rounded to one decimal. The setter stores the value as given and does not mark
             ' the layerset dirty.
@@ -1125,7 +1125,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Mission aircraft allowable load value. This is an LEEP specific property.
     ''' </summary>
-    Public Property MissionLoad As Double Implements CymeFenLayerSet.MissionLoad
+    Public Property MissionLoad As Double Implements ILayerSet.MissionLoad
         Get
             Return DoubleValue("MissionLoad", "MissionLoad")
         End Get
@@ -1142,7 +1142,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Mission aircraft allowable load value in English units. This is an LEEP specific property.
     ''' </summary>
-    Public Property engMissionLoad As Double Implements CymeFenLayerSet.engMissionLoad
+    Public Property engMissionLoad As Double Implements ILayerSet.engMissionLoad
         Get
             Return engPoundAvoirdupois2Kilogram("MissionLoad", "engMissionLoad")
         End Get
@@ -1158,7 +1158,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Mission aircraft allowable load value in User's choice of Units. This is an LEEP specific property.
     ''' </summary>
-    Public Property uMissionLoad As Double Implements CymeFenLayerSet.uMissionLoad
+    Public Property uMissionLoad As Double Implements ILayerSet.uMissionLoad
         Get
             ' Routes to pounds or kilograms by the user's unit system. Both paths share the same
             ' stored MissionLoad field.
@@ -1178,7 +1178,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
     '' these are not LEEP only properties but is handled for backward compatibility
-    Public Property JointDeflectionRatio As Double Implements CymeFenLayerSet.JointDeflectionRatio
+    Public Property JointDeflectionRatio As Double Implements ILayerSet.JointDeflectionRatio
         Get
             Return DoubleValue("JointDeflectionRatio", "JointDeflectionRatio")
         End Get
@@ -1189,12 +1189,12 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public ReadOnly Property uJointDeflectionRatio As Double Implements CymeFenLayerSet.uJointDeflectionRatio
+    Public ReadOnly Property uJointDeflectionRatio As Double Implements ILayerSet.uJointDeflectionRatio
         Get
             Return Math.Round(JointDeflectionRatio, 2)
         End Get
     End Property
-    Public Property PassesPercent As Double Implements CymeFenLayerSet.PassesPercent
+    Public Property PassesPercent As Double Implements ILayerSet.PassesPercent
         Get
             Return DoubleValue("PassesPercent", "PassesPercent")
         End Get
@@ -1207,7 +1207,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' design air temperature in english units as input by user or calculated by app
     ''' </summary>
-    Public Property DesignAirTemp As Double Implements CymeFenLayerSet.DesignAirTemp
+    Public Property DesignAirTemp As Double Implements ILayerSet.DesignAirTemp
         Get
             Return DoubleValue("DesignAirTemp", "DesignAirTemp")
         End Get
@@ -1218,7 +1218,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     '''  user input/displayed design air temp values in the units the user chooses
     ''' </summary>
-    Public Property uDesignAirTemp As Double Implements CymeFenLayerSet.uDesignAirTemp
+    Public Property uDesignAirTemp As Double Implements ILayerSet.uDesignAirTemp
         Get
             Return uFarenheight2Celsius("DesignAirTemp", "uDesignAirTemp")
         End Get
@@ -1228,7 +1228,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
 
-    Public ReadOnly Property uDesignPavementTemp As Double Implements CymeFenLayerSet.uDesignPavementTemp
+    Public ReadOnly Property uDesignPavementTemp As Double Implements ILayerSet.uDesignPavementTemp
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(DesignPavementTemp, 0)
@@ -1238,14 +1238,14 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Get
 
     End Property
-    Public ReadOnly Property DesignPavementTemp As Double Implements CymeFenLayerSet.DesignPavementTemp
+    Public ReadOnly Property DesignPavementTemp As Double Implements ILayerSet.DesignPavementTemp
         Get
             ' Recomputed on every read from the current design air temperature in Fahrenheit.
             ' Nothing is stored.
             Return WelleRia.pcFORTRAN.RTNs.P7EMCALCULATEPAVEMENTDESIGNTEMPERATURE(engDesignAirTemp)
         End Get
     End Property
-    Public Property engDesignAirTemp As Double Implements CymeFenLayerSet.engDesignAirTemp
+    Public Property engDesignAirTemp As Double Implements ILayerSet.engDesignAirTemp
         Get
             Return engFarenheight2Celsius("DesignAirTemp", "engDesignAirTemp")
         End Get
@@ -1253,7 +1253,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             engFarenheight2Celsius("DesignAirTemp", "engDesignAirTemp") = value
         End Set
     End Property
-    Public ReadOnly Property uDesignAirTempText() As String Implements CymeFenLayerSet.uDesignAirTempText
+    Public ReadOnly Property uDesignAirTempText() As String Implements ILayerSet.uDesignAirTempText
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Measurements.Temperature.Symbol(pcTemperatureUnits.Fahrenheit)
@@ -1262,7 +1262,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             End If
         End Get
     End Property
-    Public Property UseNDT As Boolean Implements CymeFenLayerSet.UseNDT
+    Public Property UseNDT As Boolean Implements ILayerSet.UseNDT
         Get
             Return BooleanValue("UseNDT", "UseNDT")
         End Get
@@ -1273,12 +1273,12 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 BooleanValue("UseNDT", "UseNDT") = value
                 SYS_Dirty = True
             End If
-            For Each layer As CymeFenLayer In OrderedLayers()
+            For Each layer As ILayer In OrderedLayers()
                 layer.OnUseBackcalcChanged()
             Next
         End Set
     End Property
-    Public Property BCLoadFrequency As Double Implements CymeFenLayerSet.BCLoadFrequency
+    Public Property BCLoadFrequency As Double Implements ILayerSet.BCLoadFrequency
         Get
             Return DoubleValue("BCLoadFrequency", "BCLoadFrequency")
         End Get
@@ -1289,7 +1289,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property AverageETemp As Double Implements CymeFenLayerSet.AverageETemp
+    Public Property AverageETemp As Double Implements ILayerSet.AverageETemp
         Get
             Return DoubleValue("AverageETemp", "AverageETemp")
         End Get
@@ -1301,7 +1301,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property uAverageETemp As Double Implements CymeFenLayerSet.uAverageETemp
+    Public Property uAverageETemp As Double Implements ILayerSet.uAverageETemp
         Get
             Return uPoundForcePerSquareInch2MegaPascal("AverageETemp", "uAverageETemp")
 
@@ -1313,7 +1313,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property engAverageETemp As Double Implements CymeFenLayerSet.engAverageETemp
+    Public Property engAverageETemp As Double Implements ILayerSet.engAverageETemp
         Get
             Return PoundForcePerSquareInch2MegaPascal("AverageETemp", "engAverageETemp")
 
@@ -1333,14 +1333,14 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Get
 
     End Property
-    Public Function uLayerAGL(agl As Double) As Double Implements CymeFenLayerSet.uLayerAGL
+    Public Function uLayerAGL(agl As Double) As Double Implements ILayerSet.uLayerAGL
         If DataAdapter.IsEnglishUnitsUser Then
             Return Math.Round(agl, 0)
         Else
             Return Math.Round(Measurements.Mass.Convert(pcMassUnits.PoundAvoirdupois, pcMassUnits.Kilogram, agl), 0)
         End If
     End Function
-    Public Function uLayerMinThickness(minThickness As Double) As Double Implements CymeFenLayerSet.uLayerMinThickness
+    Public Function uLayerMinThickness(minThickness As Double) As Double Implements ILayerSet.uLayerMinThickness
         If DataAdapter.IsEnglishUnitsUser Then
             Return Math.Round(minThickness, 2)
         Else
@@ -1349,14 +1349,14 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, minThickness) / 10), 1)
         End If
     End Function
-    Public Function uPseudothickness(pseudothickness As Double) As Double Implements CymeFenLayerSet.uPseudothickness
+    Public Function uPseudothickness(pseudothickness As Double) As Double Implements ILayerSet.uPseudothickness
         If DataAdapter.IsEnglishUnitsUser Then
             Return Math.Round(pseudothickness, 2)
         Else
             Return Math.Round((Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, pseudothickness) / 10), 1)
         End If
     End Function
-    Public Function uExtraBase(extraBase As Double) As Double Implements CymeFenLayerSet.uExtraBase
+    Public Function uExtraBase(extraBase As Double) As Double Implements ILayerSet.uExtraBase
         If DataAdapter.IsEnglishUnitsUser Then
             Return Math.Round(extraBase, 2)
         Else
@@ -1364,7 +1364,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End If
 
     End Function
-    Public Function uExtraAsphault(extraAsphault As Double) As Double Implements CymeFenLayerSet.uExtraAsphault
+    Public Function uExtraAsphault(extraAsphault As Double) As Double Implements ILayerSet.uExtraAsphault
         If DataAdapter.IsEnglishUnitsUser Then
             Return Math.Round(extraAsphault, 2)
         Else
@@ -1433,7 +1433,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property FiveDayMeanValue As Double Implements CymeFenLayerSet.FiveDayMeanValue
+    Public Property FiveDayMeanValue As Double Implements ILayerSet.FiveDayMeanValue
         Get
             Return DoubleValue("Mean5Day", "FiveDayMeanValue")
         End Get
@@ -1441,7 +1441,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             DoubleValue("Mean5Day", "FiveDayMeanValue") = value
         End Set
     End Property
-    Public Property uFiveDayMeanValue As Double Implements CymeFenLayerSet.uFiveDayMeanValue
+    Public Property uFiveDayMeanValue As Double Implements ILayerSet.uFiveDayMeanValue
         Get
             Return uFarenheight2Celsius("Mean5Day", "uFiveDayMeanValue")
         End Get
@@ -1451,7 +1451,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             SYS_Dirty = True
         End Set
     End Property
-    Public Property engFiveDayMeanValue As Double Implements CymeFenLayerSet.engFiveDayMeanValue
+    Public Property engFiveDayMeanValue As Double Implements ILayerSet.engFiveDayMeanValue
         Get
             Return engFarenheight2Celsius("Mean5Day", "engFiveDayMeanValue")
         End Get
@@ -1459,7 +1459,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             engFarenheight2Celsius("Mean5Day", "engFiveDayMeanValue") = value
         End Set
     End Property
-    Public Property UseAverageETemp As Boolean Implements CymeFenLayerSet.UseAverageETemp
+    Public Property UseAverageETemp As Boolean Implements ILayerSet.UseAverageETemp
         Get
             Return BooleanValue("UseAverageETemp", "UseAverageETemp")
         End Get
@@ -1477,7 +1477,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             SYS_Dirty = True
         End Set
     End Property
-    Public Property BackCalcCurrentLimits As IHaveLayerSetProperties.BackCalcLimits Implements CymeFenLayerSet.BackCalcCurrentLimits
+    Public Property BackCalcCurrentLimits As IHaveLayerSetProperties.BackCalcLimits Implements ILayerSet.BackCalcCurrentLimits
         Get
             ' An empty stored value falls back to the project's RMSE limits. An unrecognized
             ' string reads as both limits.
@@ -1517,13 +1517,13 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
         End Set
     End Property
-    Public ReadOnly Property BackCalcCurrentUseYULEA As Boolean Implements CymeFenLayerSet.BackCalcCurrentUseYULEA
+    Public ReadOnly Property BackCalcCurrentUseYULEA As Boolean Implements ILayerSet.BackCalcCurrentUseYULEA
         Get
             Return UID_LECalculationOption = StaticLibraryTypes.EMLECalculationOptions.UniqueIDs.YULEAMethod
         End Get
     End Property
 
-    Public Property BackCalcCurrentUseRMSE As Boolean Implements CymeFenLayerSet.BackCalcCurrentUseRMSE
+    Public Property BackCalcCurrentUseRMSE As Boolean Implements ILayerSet.BackCalcCurrentUseRMSE
         Get
             ' RMSE use is only reported when the YULEA method is selected. With any other method
             ' it reads False whatever is stored.
@@ -1537,7 +1537,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' RMSE limits used by the previous back calculation
     ''' </summary>
-    Public Property BackCalcPreviousLimits As IHaveLayerSetProperties.BackCalcLimits Implements CymeFenLayerSet.BackCalcPreviousLimits
+    Public Property BackCalcPreviousLimits As IHaveLayerSetProperties.BackCalcLimits Implements ILayerSet.BackCalcPreviousLimits
         Get
             ' An empty or unrecognized history falls back to the current limits, so a layerset
             ' that was never back-calculated reports its present settings.
@@ -1569,7 +1569,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property BackCalcPreviousUseYULEA As Boolean Implements CymeFenLayerSet.BackCalcPreviousUseYULEA
+    Public Property BackCalcPreviousUseYULEA As Boolean Implements ILayerSet.BackCalcPreviousUseYULEA
         Get
             Dim myOption As String
             myOption = StringValue("UID_HistoryLECalculationOption", "BackCalcPreviousUseYULEA")
@@ -1588,7 +1588,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property BackCalcPreviousUseRMSE As Boolean Implements CymeFenLayerSet.BackCalcPreviousUseRMSE
+    Public Property BackCalcPreviousUseRMSE As Boolean Implements ILayerSet.BackCalcPreviousUseRMSE
         Get
             Return BackCalcPreviousUseYULEA And BooleanValue("SYS_UseRMSE", "BackCalcPreviousUseRMSE")
         End Get
@@ -1597,7 +1597,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
 
     End Property
-    Public Property BackCalcPreviousBasinError As Double Implements CymeFenLayerSet.BackCalcPreviousBasinError
+    Public Property BackCalcPreviousBasinError As Double Implements ILayerSet.BackCalcPreviousBasinError
         Get
             Dim hist As Double = DoubleValue("HistoryRMSEDeflectionBasin", "BackCalcPreviousBasinError")
             ' A history value of zero or less means no previous run, so the current setting is
@@ -1614,7 +1614,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property BackCalcPreviousModuliError As Double Implements CymeFenLayerSet.BackCalcPreviousModuliError
+    Public Property BackCalcPreviousModuliError As Double Implements ILayerSet.BackCalcPreviousModuliError
         Get
             Dim hist As Double = DoubleValue("HistoryRMSEModulusValues", "BackCalcPreviousModuliError")
             If hist <= 0 Then
@@ -1628,7 +1628,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property BackCalcPreviousIterations As Integer Implements CymeFenLayerSet.BackCalcPreviousIterations
+    Public Property BackCalcPreviousIterations As Integer Implements ILayerSet.BackCalcPreviousIterations
         Get
             Dim hist As Integer = IntegerValue("HistoryMaxIterationsIn", "BackCalcPreviousIterations")
             If hist <= 0 Then
@@ -1641,7 +1641,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             IntegerValue("HistoryMaxIterationsIn", "BackCalcPreviousIterations") = value
         End Set
     End Property
-    Public Property SYS_CalculationResultInformation As String Implements CymeFenLayerSet.SYS_CalculationResultInformation
+    Public Property SYS_CalculationResultInformation As String Implements ILayerSet.SYS_CalculationResultInformation
         Get
             Return StringValue("SYS_CalculationResultInformation", "SYS_CalculationResultInformation")
         End Get
@@ -1721,7 +1721,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         saveCalculationResultDS()
     End Sub
 
-    Public ReadOnly Property CalculationResultInformationMessage_DataSet As DataSet Implements CymeFenLayerSet.CalculationResultInformationMessage_DataSet
+    Public ReadOnly Property CalculationResultInformationMessage_DataSet As DataSet Implements ILayerSet.CalculationResultInformationMessage_DataSet
         Get
             Return calculationResultInformationDS
         End Get
@@ -1730,7 +1730,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' minimum value is always 1
     ''' </summary>
-    Public Property RMSEModulusValues As Double Implements CymeFenLayerSet.RMSEModulusValues
+    Public Property RMSEModulusValues As Double Implements ILayerSet.RMSEModulusValues
         Get
             ' Reads are clamped to at least 1. For example, a stored 0 or 0.5 reads as 1. The same
             ' holds for the basin RMSE and the iteration count below.
@@ -1746,7 +1746,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' DEFAULT Root-Mean-Square Epsilon for Deflection Basin Compare must be greater than zero
     ''' </summary>
-    Public Property RMSEDeflectionBasin As Double Implements CymeFenLayerSet.RMSEDeflectionBasin
+    Public Property RMSEDeflectionBasin As Double Implements ILayerSet.RMSEDeflectionBasin
         Get
             Return Math.Max(1, DoubleValue("RMSEDeflectionBasin", "RMSEDeflectionBasin"))
         End Get
@@ -1760,7 +1760,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' DEFAULT Maximum Allowable Iterations must be an integer value greater than or equal to 1
     ''' </summary>
-    Public Property MaxIterationsIn As Integer Implements CymeFenLayerSet.MaxIterationsIn
+    Public Property MaxIterationsIn As Integer Implements ILayerSet.MaxIterationsIn
         Get
             Return Math.Max(1, IntegerValue("MaxIterationsIn", "MaxIterationsIn"))
         End Get
@@ -1775,7 +1775,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Unique identifer of the modulus reduction method option used in the back-calculation of modulus values.
     ''' </summary>
     ''' <remarks>  The default is Use Modulus Reduction Factors</remarks>
-    Public Overridable Property UID_ThawModulusReductionMethod As String Implements CymeFenLayerSet.UID_ThawModulusReductionMethod
+    Public Overridable Property UID_ThawModulusReductionMethod As String Implements ILayerSet.UID_ThawModulusReductionMethod
         Get
             ' When empty, the default method is written and saved during the read. A read can
             ' therefore trigger a save. The option getters below follow the same rule.
@@ -1795,7 +1795,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Load transfer from PCC slabs in percent.  
     ''' </summary>
-    Public Property LoadTransfer As Double Implements CymeFenLayerSet.LoadTransfer
+    Public Property LoadTransfer As Double Implements ILayerSet.LoadTransfer
         Get
             Return DoubleValue("LoadTransfer", "LoadTransfer")
         End Get
@@ -1808,22 +1808,22 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
 
     End Property
-    Public ReadOnly Property uLoadTransfer As Double Implements CymeFenLayerSet.uLoadTransfer
+    Public ReadOnly Property uLoadTransfer As Double Implements ILayerSet.uLoadTransfer
         Get
             ' Rounded to one decimal for display. The stored value stays unrounded.
             Return Math.Round(LoadTransfer, 1)
         End Get
     End Property
-    Public Function JointDeflectionRatioFromLoadTransfer(InPercentLoadTransfer As Double) As Double Implements CymeFenLayerSet.JointDeflectionRatioFromLoadTransfer
+    Public Function JointDeflectionRatioFromLoadTransfer(InPercentLoadTransfer As Double) As Double Implements ILayerSet.JointDeflectionRatioFromLoadTransfer
         Return WelleRia.pcFORTRAN.RTNs.P7EMDEFLECTIONRATIOFROMPERCENTLOADTRANSFER(InPercentLoadTransfer)
     End Function
 
-#Region "CymeFenLayerSet Implementation"
+#Region "ILayerSet Implementation"
 
     ''' <summary>
     ''' Reference to the Evaluation object that relates to the current layerset.
     ''' </summary>
-    Public ReadOnly Property Evaluation As IAmAnEvaluation Implements CymeFenLayerSet.Evaluation
+    Public ReadOnly Property Evaluation As IAmAnEvaluation Implements ILayerSet.Evaluation
         Get
             Return Owner
         End Get
@@ -1832,7 +1832,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' The section record and the inspection date are those of the owning evaluation.
     ''' </summary>
-    Public ReadOnly Property FDR As CymeFenFeatureDataRecord Implements IHaveAnFDR.FDR
+    Public ReadOnly Property FDR As IFeatureDataRecord Implements IHaveAnFDR.FDR
         Get
             Return Owner.FDR
         End Get
@@ -1928,7 +1928,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Month that ends the thaw weakened season
     ''' </summary>
 
-    Public Overloads Property ThawSeasonEndMonth As Integer Implements CymeFenLayerSet.ThawSeasonEndMonth
+    Public Overloads Property ThawSeasonEndMonth As Integer Implements ILayerSet.ThawSeasonEndMonth
         Get
             Return MyBase.ThawSeasonEndMonth
         End Get
@@ -1940,7 +1940,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             End If
         End Set
     End Property
-    Public Overloads Property ThawSeasonStartMonth As Integer Implements CymeFenLayerSet.ThawSeasonStartMonth
+    Public Overloads Property ThawSeasonStartMonth As Integer Implements ILayerSet.ThawSeasonStartMonth
         Get
             Return MyBase.ThawSeasonStartMonth
         End Get
@@ -2044,7 +2044,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Function ControllingResultsFromLayerModel(TP As CymeFenTrafficPattern) As OnTheFlyTrafficPatternResults Implements pcToolsCore.IHaveTraffic.ControllingResultsFromLayerModel
+    Public Function ControllingResultsFromLayerModel(TP As ITrafficPattern) As OnTheFlyTrafficPatternResults Implements pcToolsCore.IHaveTraffic.ControllingResultsFromLayerModel
         Dim SubgradeValue As Double
         Dim thisvalue As Double = 0.0
         ' Effective k values are refreshed first, so the comparison below uses current values.
@@ -2081,7 +2081,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
     End Function
 
-    Private Sub getOnTheFlyResults(pattern As CymeFenTrafficPattern, ByRef controllingVehicleUID As String,
+    Private Sub getOnTheFlyResults(pattern As ITrafficPattern, ByRef controllingVehicleUID As String,
                                    ByRef engControllingVehicleLoad As Double, ByRef equivalentPasses As Double)
         Dim Results = ControllingResultsFromLayerModel(pattern)
         controllingVehicleUID = Results.UID_VehicleId
@@ -2097,7 +2097,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <param name="controllingVehicleUID">controlling vehicle UID</param>
     ''' <param name="engControllingVehicleLoad">controlling vehicle gross weight</param>
     ''' <param name="equivalentPasses">equivalent passes by controlling vehicle</param>
-    Public Sub GetControllingVehicleForEvaluation(pattern As CymeFenTrafficPattern, ByRef controllingVehicleUID As String,
+    Public Sub GetControllingVehicleForEvaluation(pattern As ITrafficPattern, ByRef controllingVehicleUID As String,
                                   ByRef engControllingVehicleLoad As Double, ByRef equivalentPasses As Double) Implements pcToolsCore.IHaveTraffic.GetControllingVehicleForEvaluation
         '== == == == == == == == == == == == 
         'The coding convention is this:
@@ -2190,13 +2190,13 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     '''  Get the collection of layers explicitly ordered by the value of their LayerPosition property
     ''' </summary>
-    Public ReadOnly Property OrderedLayers As IEnumerable(Of CymeFenLayer) Implements CymeFenLayerSet.OrderedLayers
+    Public ReadOnly Property OrderedLayers As IEnumerable(Of ILayer) Implements ILayerSet.OrderedLayers
         Get
             Return OrderedLayerMembers()
         End Get
     End Property
 
-    Public Property UID_TrafficMode As String Implements CymeFenLayerSet.UID_TrafficMode
+    Public Property UID_TrafficMode As String Implements ILayerSet.UID_TrafficMode
         Get
             Return StringValue("UID_TrafficMode", "UID_TrafficMode")
         End Get
@@ -2206,7 +2206,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             SYS_Dirty = True
         End Set
     End Property
-    Public Overridable Property UID_ControllingVehicle As String Implements CymeFenLayerSet.UID_ControllingVehicle
+    Public Overridable Property UID_ControllingVehicle As String Implements ILayerSet.UID_ControllingVehicle
         Get
             Return StringValue("UID_ControllingVehicle", "UID_ControllingVehicle")
         End Get
@@ -2216,7 +2216,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             SYS_Dirty = True
         End Set
     End Property
-    Public Property FailureSCI As Double Implements CymeFenLayerSet.FailureSCI
+    Public Property FailureSCI As Double Implements ILayerSet.FailureSCI
         Get
             Return DoubleValue("FailureSCI", "FailureSCI")
         End Get
@@ -2229,7 +2229,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public ReadOnly Property UID_SubgradeCategoryForTrafficForm As String Implements CymeFenLayerSet.UID_SubgradeCategoryForTrafficForm
+    Public ReadOnly Property UID_SubgradeCategoryForTrafficForm As String Implements ILayerSet.UID_SubgradeCategoryForTrafficForm
         Get
             'the subgrade values are taken from the layers of this layerset
             Dim lastLayer = OrderedLayers.Where(Function(l) l.IsSubgrade()).Last
@@ -2247,7 +2247,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
 
-    Public Property UID_TrafficPattern As String Implements CymeFenLayerSet.UID_TrafficPattern
+    Public Property UID_TrafficPattern As String Implements ILayerSet.UID_TrafficPattern
         Get
             Return StringValue("UID_TrafficPattern", "UID_TrafficPattern")
         End Get
@@ -2258,7 +2258,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property UID_CBRCalculationOption As String Implements CymeFenLayerSet.UID_CBRCalculationOption
+    Public Property UID_CBRCalculationOption As String Implements ILayerSet.UID_CBRCalculationOption
         Get
             Dim PreferredOption = StringValue("UID_CBRCalculationOption", "UID_CBRCalculationOption")
             If PreferredOption = "" Then
@@ -2282,7 +2282,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property UID_KCalculationOption As String Implements CymeFenLayerSet.UID_KCalculationOption
+    Public Property UID_KCalculationOption As String Implements ILayerSet.UID_KCalculationOption
         Get
             'PCASE7 is the default
             Dim PreferredOption = StringValue("UID_KCalculationOption", "UID_KCalculationOption")
@@ -2299,7 +2299,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property UID_LECalculationOption As String Implements CymeFenLayerSet.UID_LECalculationOption
+    Public Property UID_LECalculationOption As String Implements ILayerSet.UID_LECalculationOption
         Get
             Dim PreferredOption = StringValue("UID_LECalculationOption", "UID_LECalculationOption")
             If PreferredOption = "" Then
@@ -2320,7 +2320,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     Protected Overridable Sub OnLECalculationOptionChanged()
     End Sub
 
-    Public Property UID_VehicleCalculationOption As String Implements CymeFenLayerSet.UID_VehicleCalculationOption
+    Public Property UID_VehicleCalculationOption As String Implements ILayerSet.UID_VehicleCalculationOption
         Get
             Dim PreferredOption = StringValue("UID_VehicleCalculationOption", "UID_VehicleCalculationOption")
             If PreferredOption = "" Then
@@ -2336,7 +2336,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property UID_ControllingLayer As String Implements CymeFenLayerSet.UID_ControllingLayer
+    Public Property UID_ControllingLayer As String Implements ILayerSet.UID_ControllingLayer
         Get
             Return StringValue("UID_ControllingLayer", "UID_ControllingLayer")
         End Get
@@ -2346,7 +2346,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
     ' Controlling layer for the thaw weakened season, stored at the layerset level.
-    Public Property UID_FrostControllingLayer As String Implements CymeFenLayerSet.UID_FrostControllingLayer
+    Public Property UID_FrostControllingLayer As String Implements ILayerSet.UID_FrostControllingLayer
         Get
             Return StringValue("UID_FrostControllingLayer", "UID_FrostControllingLayer")
         End Get
@@ -2360,7 +2360,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' </summary>
     ''' <param name="Progress"></param>
     ''' <param name="ErrorLoggingKey"></param>
-    Public Sub Calculate(pattern As CymeFenTrafficPattern, progress As IProgress(Of Tuple(Of String, Integer)), ErrorLoggingKey As Object) Implements CymeFenLayerSet.Calculate
+    Public Sub Calculate(pattern As ITrafficPattern, progress As IProgress(Of Tuple(Of String, Integer)), ErrorLoggingKey As Object) Implements ILayerSet.Calculate
         Try
             Dim Vehicles = Me.Vehicles
             PatternCalculation(Vehicles, Me, pattern, progress)
@@ -2432,7 +2432,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         If Not String.IsNullOrEmpty(uidOriginalCategory) Then
 
             '-- Delete any overlay layers that do not fit the new category
-            Dim layersToDelete As New List(Of CymeFenLayer)
+            Dim layersToDelete As New List(Of ILayer)
 
             For Each existingLayer In OrderedLayers
                 ' Overlay layers that do not fit the new category are dropped. Flexible keeps only
@@ -2510,7 +2510,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End If
         Return False
     End Function
-    Private Function surfaceLayerMatchesCategory(l As CymeFenLayer, uidSurfaceCategory As String) As Boolean
+    Private Function surfaceLayerMatchesCategory(l As ILayer, uidSurfaceCategory As String) As Boolean
         Select Case uidSurfaceCategory
             Case StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
                 Return l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.AC
@@ -2544,7 +2544,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Select
     End Function
     Private Sub deleteSurfaceLayersThatDontMatchSurfaceCategory(uidSurfaceCategory As String)
-        Dim layersToDelete As New List(Of CymeFenLayer)
+        Dim layersToDelete As New List(Of ILayer)
         For Each lyr In OrderedLayers
             If lyr.LayerType.Category.CategoryID = StaticLibraryTypes.LayerTypeCategories.CategorySurface.ID AndAlso
              Not surfaceLayerMatchesCategory(lyr, uidSurfaceCategory) Then
@@ -2594,7 +2594,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property UID_RigidCriteria As String Implements CymeFenLayerSet.UID_RigidCriteria
+    Public Property UID_RigidCriteria As String Implements ILayerSet.UID_RigidCriteria
         Get
             Return StringValue("UID_RigidCriteria", "UID_RigidCriteria")
         End Get
@@ -2605,19 +2605,19 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Function CalculateACModulusBasedOnAverageETemp(ACThickness As Double, PavementSurfaceTemp As Double, FiveDayMeanAirTemperature As Double) As Double Implements CymeFenLayerSet.CalculateACModulusBasedOnAverageETemp
+    Public Function CalculateACModulusBasedOnAverageETemp(ACThickness As Double, PavementSurfaceTemp As Double, FiveDayMeanAirTemperature As Double) As Double Implements ILayerSet.CalculateACModulusBasedOnAverageETemp
         ' The AC temperature is derived from thickness, surface temperature and five-day mean air
         ' temperature, then turned into a modulus at the layerset's back-calculation load
         ' frequency.
         Dim ACTemperature As Double = WelleRia.pcFORTRAN.RTNs.P7EMCALCULATEBACKCALCULATIONACTEMPERATURE(ACThickness, PavementSurfaceTemp, FiveDayMeanAirTemperature)
         Return WelleRia.pcFORTRAN.RTNs.P7EMCALCULATEACMODULUSFROMMEANTEMPERATURE(ACTemperature, BCLoadFrequency)
     End Function
-    Public Function CalculateACModulusBasedOnAverageETemp(ACThickness As Double, PavementSurfaceTemp As Double) As Double Implements CymeFenLayerSet.CalculateACModulusBasedOnAverageETemp
+    Public Function CalculateACModulusBasedOnAverageETemp(ACThickness As Double, PavementSurfaceTemp As Double) As Double Implements ILayerSet.CalculateACModulusBasedOnAverageETemp
         ' Uses the stored five-day mean air temperature in Fahrenheit.
         Return CalculateACModulusBasedOnAverageETemp(ACThickness, PavementSurfaceTemp, engFiveDayMeanValue)
     End Function
 
-    Public ReadOnly Property GetSelectedBasinCount As Integer Implements CymeFenLayerSet.GetSelectedBasinCount
+    Public ReadOnly Property GetSelectedBasinCount As Integer Implements ILayerSet.GetSelectedBasinCount
         Get
             'get all NDTs associated with this layerset
             Dim SQLString = "SELECT Count(LEEP_NDT.UID_LEEPNDT) As CountOfUID_LEEPNDT, LEEP_NDT.UID_LEEPNDTLayerset FROM LEEP_NDT GROUP BY LEEP_NDT.UID_LEEPNDTLayerset "
@@ -2635,7 +2635,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' for a given feature data record, count all available NDT drops
     ''' </summary>
-    Public ReadOnly Property GetAvailableBasinCount As Integer Implements CymeFenLayerSet.GetAvailableBasinCount
+    Public ReadOnly Property GetAvailableBasinCount As Integer Implements ILayerSet.GetAvailableBasinCount
         Get
             Dim fdruid As String = CType(FDR, IHaveIdentity).UniqueID
             Dim sqlstring As String = ""
@@ -2657,24 +2657,24 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Returns true if this layerset has back calculation data in the defl table.
     ''' </summary>
-    Public Function HasBackcalculationDefl() As Boolean Implements CymeFenLayerSet.HasBackcalculationDefl
+    Public Function HasBackcalculationDefl() As Boolean Implements ILayerSet.HasBackcalculationDefl
         ' True as soon as one NDT of this layerset has at least one stored deflection row.
         Dim sqlstring As String = String.Format("Select top 1 LEEP_NDT.[uid_leepndt] FROM [LEEP_NDT] inner join [leep_backcalculationdefl] on [leep_ndt].[uid_leepndt] = [leep_backcalculationdefl].[uid_leepndt]  WHERE [UID_LEEPNDTLayerset] = '{0}'", SqlText(UniqueID))
         Return DataAdapter.OpenDataset(sqlstring).Tables(0).Rows.Count() > 0
     End Function
 
-    Public Function HasRepresentativeBasin() As Boolean Implements CymeFenLayerSet.HasRepresentativeBasin
+    Public Function HasRepresentativeBasin() As Boolean Implements ILayerSet.HasRepresentativeBasin
         Return GetRepresentativeBasin IsNot Nothing
     End Function
 
-    Public Function GetRepresentativeStation() As String Implements CymeFenLayerSet.GetRepresentativeStation
+    Public Function GetRepresentativeStation() As String Implements ILayerSet.GetRepresentativeStation
         Dim rep = GetRepresentativeBasin
         ' Without a representative basin, N/A is returned instead of a station or drop number.
         If rep Is Nothing Then Return "N/A"
         Return rep.StationDMI.ToString
     End Function
 
-    Public Function GetRepresentativeDrop() As String Implements CymeFenLayerSet.GetRepresentativeDrop
+    Public Function GetRepresentativeDrop() As String Implements ILayerSet.GetRepresentativeDrop
         Dim rep = GetRepresentativeBasin
         If rep Is Nothing Then Return "N/A"
         Return rep.DropNumber.ToString
@@ -2689,7 +2689,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
     'this property only concerns if the top most layer is AC
-    Public ReadOnly Property TopSurfaceLayerIsAsphalt As Boolean Implements CymeFenLayerSet.TopSurfaceLayerIsAsphalt
+    Public ReadOnly Property TopSurfaceLayerIsAsphalt As Boolean Implements ILayerSet.TopSurfaceLayerIsAsphalt
         Get
             Dim l = OrderedLayers.FirstOrDefault
             If l Is Nothing Then Return False
@@ -2698,7 +2698,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Get
     End Property
 
-    Public ReadOnly Property CanBeEvaluatedAsFlexibleOrRigid As Boolean Implements CymeFenLayerSet.CanBeEvaluatedAsFlexibleOrRigid
+    Public ReadOnly Property CanBeEvaluatedAsFlexibleOrRigid As Boolean Implements ILayerSet.CanBeEvaluatedAsFlexibleOrRigid
         'true if layer 1 is AC and there is PCC in any layer
 
         Get
@@ -2712,7 +2712,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' always a user input value
     ''' </summary>
-    Public Property AvgDepthOfBedrock As Double Implements CymeFenLayerSet.AvgDepthOfBedrock
+    Public Property AvgDepthOfBedrock As Double Implements ILayerSet.AvgDepthOfBedrock
         Get
             Return DoubleValue("AvgDepthOfBedrock", "AvgDepthOfBedrock")
         End Get
@@ -2724,7 +2724,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
 
     End Property
-    Public Property MaxDepthOfBedrock As Double Implements CymeFenLayerSet.MaxDepthOfBedrock
+    Public Property MaxDepthOfBedrock As Double Implements ILayerSet.MaxDepthOfBedrock
         Get
             Return DoubleValue("MaxDepthOfBedrock", "MaxDepthOfBedrock")
         End Get
@@ -2736,7 +2736,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property uMaxDepthOfBedrock As Double Implements CymeFenLayerSet.uMaxDepthOfBedrock
+    Public Property uMaxDepthOfBedrock As Double Implements ILayerSet.uMaxDepthOfBedrock
         Get
             Dim rounding = 0
             If DataAdapter.IsEnglishUnitsUser Then rounding = 0
@@ -2748,7 +2748,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
 
-    Public Property uAvgDepthOfBedrock As Double Implements CymeFenLayerSet.uAvgDepthOfBedrock
+    Public Property uAvgDepthOfBedrock As Double Implements ILayerSet.uAvgDepthOfBedrock
         Get
             Dim rounding = 0
             If DataAdapter.IsEnglishUnitsUser Then rounding = 0
@@ -2761,7 +2761,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Maximum depth of bedrock in inches.
     ''' </summary>
-    Public Property engMaxDepthOfBedrock As Double Implements CymeFenLayerSet.engMaxDepthOfBedrock
+    Public Property engMaxDepthOfBedrock As Double Implements ILayerSet.engMaxDepthOfBedrock
         Get
             Return Inch2Millimeter("MaxDepthOfBedrock", "engMaxDepthOfBedrock")
         End Get
@@ -2772,7 +2772,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Minimum depth of bedrock in inches.
     ''' </summary>
-    Public Property engMinDepthOfBedrock As Double Implements CymeFenLayerSet.engMinDepthOfBedrock
+    Public Property engMinDepthOfBedrock As Double Implements ILayerSet.engMinDepthOfBedrock
         Get
             Return Inch2Millimeter("MinDepthOfBedrock", "engMinDepthOfBedrock")
         End Get
@@ -2783,7 +2783,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Average depth of bedrock in inches.
     ''' </summary>
-    Public Property engAvgDepthOfBedrock As Double Implements CymeFenLayerSet.engAvgDepthOfBedrock
+    Public Property engAvgDepthOfBedrock As Double Implements ILayerSet.engAvgDepthOfBedrock
         Get
             Return Inch2Millimeter("AvgDepthOfBedrock", "engAvgDepthOfBedrock")
         End Get
@@ -2791,7 +2791,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             Inch2Millimeter("AvgDepthOfBedrock", "engAvgDepthOfBedrock") = value
         End Set
     End Property
-    Public Property MinDepthOfBedrock As Double Implements CymeFenLayerSet.MinDepthOfBedrock
+    Public Property MinDepthOfBedrock As Double Implements ILayerSet.MinDepthOfBedrock
         Get
             Return DoubleValue("MinDepthOfBedrock", "MinDepthOfBedrock")
         End Get
@@ -2805,7 +2805,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
 
-    Public Property uMinDepthOfBedrock As Double Implements CymeFenLayerSet.uMinDepthOfBedrock
+    Public Property uMinDepthOfBedrock As Double Implements ILayerSet.uMinDepthOfBedrock
         Get
             Dim rounding = 0
             If DataAdapter.IsEnglishUnitsUser Then rounding = 0
@@ -2816,7 +2816,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End Set
     End Property
 
-    Public Property SYS_Dirty As Boolean Implements CymeFenLayerSet.SYS_Dirty
+    Public Property SYS_Dirty As Boolean Implements ILayerSet.SYS_Dirty
         Get
             Return BooleanValue("SYS_Dirty", "SYS_Dirty")
         End Get
@@ -2832,7 +2832,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Property
 
     Protected Overridable Sub CreateNewEvaluationLayers(SurfaceLayerTypeID As String, AllowUnsurfaced As Boolean, defaultFlexStrength As Double,
-                                                        SurfaceCategory As StaticLibraryTypes.PavementStructureType.IDs) Implements CymeFenLayerSet.CreateNewEvaluationLayers
+                                                        SurfaceCategory As StaticLibraryTypes.PavementStructureType.IDs) Implements ILayerSet.CreateNewEvaluationLayers
         ' Surface types arrive as string codes. GR, ST and MB build unsurfaced stacks only when
         ' unsurfaced is allowed, and otherwise fall back to the flexible default.
         Select Case SurfaceLayerTypeID
@@ -2859,7 +2859,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
     Protected Function AddEvaluationLayerOfType(layerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs,
                                                 layerPositionInCategory As Integer,
-                                                defaultFlexStrength As Double) As CymeFenLayer
+                                                defaultFlexStrength As Double) As ILayer
         ' Created as NULL and retyped afterwards, so the defaults below come from the final layer
         ' type.
         Dim layer = AddNewItemLayersetSpecific(StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN)
@@ -2868,7 +2868,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         SetEvaluationLayerDefaults(layer, defaultFlexStrength)
         Return layer
     End Function
-    Private Sub SetEvaluationLayerDefaults(layer As CymeFenLayer, defaultFlexStrength As Double)
+    Private Sub SetEvaluationLayerDefaults(layer As ILayer, defaultFlexStrength As Double)
         Dim layerType = StaticLibraryTypes.LayerTypes.Item(layer.UID_LayerType)
         ' Flex strength is set to the caller's value first. PCC layers then get the default PCC
         ' flex strength instead.
@@ -2943,7 +2943,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Moves a layer down by one position within the layer structure
     ''' </summary>
     ''' <param name="whichOne">Layer to move down</param>
-    Protected Sub MoveLayerDown(whichOne As CymeFenLayer) Implements CymeFenLayerSet.MoveLayerDown
+    Protected Sub MoveLayerDown(whichOne As ILayer) Implements ILayerSet.MoveLayerDown
         ' Swap whichOne with the next layer of the same category
         Dim categorySubstance = whichOne.LayerType.Category.UniqueID
         Dim positionInCategory = whichOne.LayerPositionInCategory
@@ -2969,7 +2969,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' Moves a layer up by one position within the layer stucture
     ''' </summary>
     ''' <param name="whichOne">Layer to move up</param>
-    Protected Sub MoveLayerUp(whichOne As CymeFenLayer) Implements CymeFenLayerSet.MoveLayerUp
+    Protected Sub MoveLayerUp(whichOne As ILayer) Implements ILayerSet.MoveLayerUp
         ' Swap whichOne with the previous layer of the same category
         Dim categorySubstance = whichOne.LayerType.Category.UniqueID
         Dim positionInCategory = whichOne.LayerPositionInCategory
@@ -2990,12 +2990,12 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Sub
 
     ' Reset the layer rankings from top to bottom based on their current relative position
-    Protected Sub NormalizeLayerPositions() Implements CymeFenLayerSet.NormalizeLayerPositions
+    Protected Sub NormalizeLayerPositions() Implements ILayerSet.NormalizeLayerPositions
         ' Renumbers each category from 0 in current order. For example, positions 0, 3 and 7
         ' become 0, 1 and 2. Categories are matched by reference.
         For Each category In StaticLibraryTypes.pcStaticLibrary.Types.LayerTypeCategories
             Dim i = 0
-            For Each layer As CymeFenLayer In OrderedLayers.Where(Function(l) l.LayerType.Category Is category).OrderBy(Function(l) l.LayerPositionInCategory).ToList
+            For Each layer As ILayer In OrderedLayers.Where(Function(l) l.LayerType.Category Is category).OrderBy(Function(l) l.LayerPositionInCategory).ToList
                 layer.LayerPositionInCategory = i
                 i += 1
             Next
@@ -3003,7 +3003,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         SaveChanges()
     End Sub
 
-    Public Property IsRepresentative As Boolean Implements CymeFenLayerSet.IsRepresentative
+    Public Property IsRepresentative As Boolean Implements ILayerSet.IsRepresentative
         Get
             ' A lone layerset in its evaluation is always representative.
             If Owner().MemberCount() = 1 Then Return True
@@ -3023,19 +3023,19 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     End Sub
 
     ' Used by Frost evaluation forms
-    Public ReadOnly Property FrostStateOrCountryName As String Implements CymeFenLayerSet.FrostStateOrCountryName
+    Public ReadOnly Property FrostStateOrCountryName As String Implements ILayerSet.FrostStateOrCountryName
         Get
             Return Owner.ProjectProperties.FrostStateOrCountryName
         End Get
     End Property
     ' Used by Frost evaluation forms
-    Public ReadOnly Property FrostWeatherStationName As String Implements CymeFenLayerSet.FrostWeatherStationName
+    Public ReadOnly Property FrostWeatherStationName As String Implements ILayerSet.FrostWeatherStationName
         Get
             Return Owner.ProjectProperties.FrostWeatherStationName
         End Get
     End Property
     ' Used by Frost evaluation forms
-    Public ReadOnly Property EvidenceOfFrostProject As Boolean Implements CymeFenLayerSet.EvidenceOfFrostProject
+    Public ReadOnly Property EvidenceOfFrostProject As Boolean Implements ILayerSet.EvidenceOfFrostProject
         Get
             Return Owner.ProjectProperties.EvidenceOfFrost
         End Get
@@ -3043,16 +3043,16 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Returns the number of layers in the category with the specified Category ID value
     ''' </summary>
-    Public Function NumberOfLayersInCategory(CategoryID As Integer) As Integer Implements CymeFenLayerSet.NumberOfLayersInCategory
+    Public Function NumberOfLayersInCategory(CategoryID As Integer) As Integer Implements ILayerSet.NumberOfLayersInCategory
         Dim n = 0
-        For Each layer As CymeFenLayer In OrderedLayers()
+        For Each layer As ILayer In OrderedLayers()
             If layer.LayerType.Category.CategoryID = CategoryID Then n += 1
         Next
         Return n
     End Function
-    Public Function LayerTypeList(Optional CategoryID As Integer = -1) As IList(Of StaticLibraryTypes.LayerType) Implements CymeFenLayerSet.LayerTypeList
+    Public Function LayerTypeList(Optional CategoryID As Integer = -1) As IList(Of StaticLibraryTypes.LayerType) Implements ILayerSet.LayerTypeList
         LayerTypeList = New List(Of StaticLibraryTypes.LayerType)
-        For Each layer As CymeFenLayer In OrderedLayers()
+        For Each layer As ILayer In OrderedLayers()
             ' A CategoryID of -1 lists every layer type. Each type appears once, in first-seen
             ' order.
             If layer.LayerType.Category.CategoryID = CategoryID Or CategoryID = -1 Then
@@ -3060,12 +3060,12 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             End If
         Next
     End Function
-    Public Function LayerAbove(myLayer As CymeFenLayer) As CymeFenLayer Implements CymeFenLayerSet.LayerAbove
+    Public Function LayerAbove(myLayer As ILayer) As ILayer Implements ILayerSet.LayerAbove
         ' Layers are matched by reference. The result is Nothing for the top layer or for a layer
         ' not in this layerset.
         Return OrderedLayers.Reverse.SkipWhile(Function(l) l IsNot myLayer).Skip(1).FirstOrDefault
     End Function
-    Public Function LayerBelow(myLayer As CymeFenLayer) As CymeFenLayer Implements CymeFenLayerSet.LayerBelow
+    Public Function LayerBelow(myLayer As ILayer) As ILayer Implements ILayerSet.LayerBelow
         ' Layers are matched by reference. The result is Nothing for the bottom layer or for a
         ' layer not in this layerset.
         Return OrderedLayers.SkipWhile(Function(l) l IsNot myLayer).Skip(1).FirstOrDefault
@@ -3095,7 +3095,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <param name="uidTrafficArea"></param>
     ''' <param name="isLayeredElastic">Boolean that determines if LayeredElastic ran or not</param>
     ''' <returns></returns>
-    Public Function FFactors(pattern As CymeFenTrafficPattern, uidTrafficArea As String, isLayeredElastic As Boolean) As DataSet Implements CymeFenLayerSet.FFactors
+    Public Function FFactors(pattern As ITrafficPattern, uidTrafficArea As String, isLayeredElastic As Boolean) As DataSet Implements ILayerSet.FFactors
         Dim ds = createNewFFactorsDataSet()
         Dim tbl = ds.Tables(0)
         ' The subgrade k is computed once and used for every traffic item in the pattern.
@@ -3112,7 +3112,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' is found, returns the last layer.
     ''' </summary>
     ''' <value>ReadOnly property</value>
-    Protected ReadOnly Property SubgradeLayer As CymeFenLayer
+    Protected ReadOnly Property SubgradeLayer As ILayer
         Get
             ' Last throws when there are no layers. The result is the last SG layer if one exists,
             ' otherwise the bottom layer.
@@ -3135,7 +3135,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <param name="uidTrafficArea"></param>
     ''' <param name="subgradeKValue">Subgrade K-value in metric</param>
     ''' <param name="fFactorsTable">the target data table</param>
-    Private Sub addVehicleEntryToFFactorsTable(vehicle As CymeFenVehicle, load As Double, passes As Double, uidTrafficArea As String, subgradeKValue As Double, fFactorsTable As DataTable)
+    Private Sub addVehicleEntryToFFactorsTable(vehicle As IVehicle, load As Double, passes As Double, uidTrafficArea As String, subgradeKValue As Double, fFactorsTable As DataTable)
         Dim vehicleStruct = WelleRia.PCASE.Vehicles.GetVehicleStructure(vehicle)
         Dim TrafficArea = pcToolsCore.StaticLibraryTypes.TrafficArea.ConvertAirfieldOrRoadway(uidTrafficArea)
         Dim FacilityType = WelleRia.PCASE.Enumerations.GetPavementUseCategoryEnumeration(FDR.SYS_FDRUseCategory.ToString())
@@ -3179,7 +3179,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' implementation simply returns the given layer's modulus value; derived layersets may override it.
     ''' </summary>
     ''' <param name="subgradeLayer"></param>
-    Protected Overridable Function OnGetLESubgradeModulusForFFactor(subgradeLayer As CymeFenLayer) As Pressure
+    Protected Overridable Function OnGetLESubgradeModulusForFFactor(subgradeLayer As ILayer) As Pressure
         ' Default constant implemenation
         Return New Pressure(subgradeLayer.Modulus, pcPressureUnits.PoundForcePerSquareInch)
     End Function
@@ -3193,7 +3193,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <param name="uidTrafficArea"></param>
     ''' <param name="isLayeredElastic">Boolean to indicate whether LayeredElastic vs. BELBEVIO5</param>
     ''' <returns></returns>
-    Public Function FFactors(vehicle As CymeFenVehicle, load As Double, passes As Double, uidTrafficArea As String, isLayeredElastic As Boolean) As DataSet Implements CymeFenLayerSet.FFactors
+    Public Function FFactors(vehicle As IVehicle, load As Double, passes As Double, uidTrafficArea As String, isLayeredElastic As Boolean) As DataSet Implements ILayerSet.FFactors
         Dim ds As DataSet = createNewFFactorsDataSet()
         Dim tbl As DataTable = ds.Tables(0)
         addVehicleEntryToFFactorsTable(vehicle, load, passes, uidTrafficArea, getSubgradeKValue(isLayeredElastic), tbl)
@@ -3210,7 +3210,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         End With
         Return ds
     End Function
-    Private Sub addVehicleEntryToPCRTable(vehicle As CymeFenVehicle, passes As Double, uidTrafficArea As String, pcrTable As DataTable)
+    Private Sub addVehicleEntryToPCRTable(vehicle As IVehicle, passes As Double, uidTrafficArea As String, pcrTable As DataTable)
         Dim vehicleStruct = WelleRia.PCASE.Vehicles.GetVehicleStructure(vehicle)
         Dim TrafficArea = pcToolsCore.StaticLibraryTypes.TrafficArea.ConvertAirfieldOrRoadway(uidTrafficArea)
         'Pavement Type Code(0 = APEFA, 1 = APERP)
@@ -3234,7 +3234,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         row("Coverage") = passes / PCR
         pcrTable.Rows.Add(row)
     End Sub
-    Protected Overridable Function PassToCoverageRatioAndCoverage(pattern As CymeFenTrafficPattern, uidTrafficArea As String) As DataSet Implements pcToolsCore.IHaveTraffic.PassToCoverageRatioAndCoverage
+    Protected Overridable Function PassToCoverageRatioAndCoverage(pattern As ITrafficPattern, uidTrafficArea As String) As DataSet Implements pcToolsCore.IHaveTraffic.PassToCoverageRatioAndCoverage
         Dim ds As DataSet = createNewPassToCoverageRatioAndCoveragesDataSet()
         Dim tbl As DataTable = ds.Tables(0)
         For Each trafficItem In pattern.TrafficCollection
@@ -3244,14 +3244,14 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         tbl.AcceptChanges()
         Return ds
     End Function
-    Protected Overridable Function PassToCoverageRatioAndCoverage(vehicle As CymeFenVehicle, passes As Double, uidTrafficArea As String) As DataSet Implements pcToolsCore.IHaveTraffic.PassToCoverageRatioAndCoverage
+    Protected Overridable Function PassToCoverageRatioAndCoverage(vehicle As IVehicle, passes As Double, uidTrafficArea As String) As DataSet Implements pcToolsCore.IHaveTraffic.PassToCoverageRatioAndCoverage
         Dim ds As DataSet = createNewPassToCoverageRatioAndCoveragesDataSet()
         Dim tbl As DataTable = ds.Tables(0)
         addVehicleEntryToPCRTable(vehicle, passes, uidTrafficArea, tbl)
         tbl.AcceptChanges()
         Return ds
     End Function
-    Public Function ThereIsAFrostSusceptibleLayer() As Boolean Implements CymeFenLayerSet.ThereIsAFrostSusceptibleLayer
+    Public Function ThereIsAFrostSusceptibleLayer() As Boolean Implements ILayerSet.ThereIsAFrostSusceptibleLayer
         For Each lyr In OrderedLayers
             If lyr.IsFrostSusceptible Then Return True
         Next
@@ -3261,14 +3261,14 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' If the layer is PCC layer part of a fully bonded PCC block or a layer below the PCC block where the loss in temp and thus strength of the daldara below the block needs to be considered
     ''' </summary>
-    Protected Function LayerIsPartOfFullyBondedPCCStructure(whichLayer As CymeFenLayer) As Tuple(Of Boolean, Double) Implements CymeFenLayerSet.LayerIsPartOfFullyBondedPCCStructure
+    Protected Function LayerIsPartOfFullyBondedPCCStructure(whichLayer As ILayer) As Tuple(Of Boolean, Double) Implements ILayerSet.LayerIsPartOfFullyBondedPCCStructure
         ''As per APEFA calculations, PCC below fully bonded PCC is effectively part of the PCC layer 
         ''and temperature is not reduced due to it - therefore we don't check anything below the fully bonded PCC
         ''and don't adjust based on anything below
         ''PCC block thickness also doesn't consider anything below it when fully bonded.									
         Dim isPartOfPCCPlusLayer As Boolean = False
         Dim PCCPlusTHK As Double = 0
-        Dim adjLayer As CymeFenLayer
+        Dim adjLayer As ILayer
 
         ' Only layers with CC material take part. Any other material returns False with zero
         ' thickness.
@@ -3299,7 +3299,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         Return New Tuple(Of Boolean, Double)(isPartOfPCCPlusLayer, PCCPlusTHK)
     End Function
 
-    Public Sub SetLayerModulusFromTemperature(engNewModulus As Double) Implements CymeFenLayerSet.SetLayerModulusFromTemperature
+    Public Sub SetLayerModulusFromTemperature(engNewModulus As Double) Implements ILayerSet.SetLayerModulusFromTemperature
         ' A modulus set from temperature must not count as a user change, so the previous dirty
         ' state is restored after the assignment.
         Dim oldvalue = SYS_Dirty
@@ -3314,7 +3314,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' become frost design subgrade layers, a missing natural subgrade is added or converted from the lowest subgrade
     ''' layer, and the layers below the natural subgrade (except load transfer layers) are removed.
     ''' </summary>
-    Public Sub UpdateSubgradeLayersIfNeeded() Implements CymeFenLayerSet.UpdateSubgradeLayersIfNeeded
+    Public Sub UpdateSubgradeLayersIfNeeded() Implements ILayerSet.UpdateSubgradeLayersIfNeeded
         ' Walks the layers top to bottom with 1-based positions to locate the natural subgrade,
         ' the lowest layer of any subgrade type and the lowest layer other than a load transfer
         ' layer. The later steps use these positions to decide what to convert, add or delete.
@@ -3323,10 +3323,10 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         Dim subgradeIsAtLevel As Integer = 0                ' Location of the lowest natural subgrade layer in the structure
         Dim lastSubgradeIsAtLevel As Integer = 0            ' Location of the lowest layer of any subgrade type in the structure
         Dim lastLayerIsAtLevel As Integer = 0               ' Location of the lowest layer other than a load transfer layer
-        Dim layerAtLastSubgradeLevel As CymeFenLayer = Nothing
+        Dim layerAtLastSubgradeLevel As ILayer = Nothing
         Dim firstPositionToDelete As Integer
         ' Categorize the layers
-        For Each layer As CymeFenLayer In OrderedLayers
+        For Each layer As ILayer In OrderedLayers
             Select Case layer.LayerTypeID
                 Case StaticLibraryTypes.LayerTypes.TypeIDs.SUBG
                     subgradeLayersCount += 1
@@ -3374,11 +3374,11 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
                 End If
             ElseIf subgradeLayersCount = 0 And lastSubgradeIsAtLevel = 0 Then
                 ' No subgrade layer at all, add one
-                AddNewLayer(StaticLibraryTypes.LayerTypes.Id2DBUID(StaticLibraryTypes.LayerTypes.TypeIDs.SUBG), StaticLibraryTypes.MaterialTypes.Id2DBUID(StaticLibraryTypes.MaterialTypes.TypeIDs.COHCUT), False, "", "", Nothing, CymeFenFeatureDataRecord.PavementUseCategories.Airfield, "", "")
+                AddNewLayer(StaticLibraryTypes.LayerTypes.Id2DBUID(StaticLibraryTypes.LayerTypes.TypeIDs.SUBG), StaticLibraryTypes.MaterialTypes.Id2DBUID(StaticLibraryTypes.MaterialTypes.TypeIDs.COHCUT), False, "", "", Nothing, IFeatureDataRecord.PavementUseCategories.Airfield, "", "")
             Else
                 ' More than one natural subgrade layer: only the lowest one stays a natural subgrade
                 positionCounter = 1
-                For Each layer As CymeFenLayer In OrderedLayers
+                For Each layer As ILayer In OrderedLayers
                     If layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG And positionCounter < subgradeIsAtLevel Then
                         layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.MSUBG
                     End If
@@ -3395,9 +3395,9 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         If firstPositionToDelete > 0 Then
             ' Layers are collected first and deleted afterwards, so OrderedLayers is not modified
             ' while it is being enumerated.
-            Dim ListofBases As New List(Of CymeFenLayer)
+            Dim ListofBases As New List(Of ILayer)
             positionCounter = 1
-            For Each layer As CymeFenLayer In OrderedLayers
+            For Each layer As ILayer In OrderedLayers
                 ' Positions are recounted from 1 here because the type changes above do not move
                 ' any layer.
                 If positionCounter > firstPositionToDelete And Not (layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.BEDROCK) Then
@@ -3415,7 +3415,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Returns a value that determines if the control should be editable.
     ''' </summary>
-    Public ReadOnly Property LayersetIsRigid As Boolean Implements CymeFenLayerSet.LayersetIsRigid
+    Public ReadOnly Property LayersetIsRigid As Boolean Implements ILayerSet.LayersetIsRigid
         Get
             Return IsRigid
         End Get
@@ -3425,7 +3425,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Returns a value that determines if the control should be visible.
     ''' </summary>
-    Public ReadOnly Property LayersetIsUnsurOrfMat() As Boolean Implements CymeFenLayerSet.LayersetIsUnsurOrfMat
+    Public ReadOnly Property LayersetIsUnsurOrfMat() As Boolean Implements ILayerSet.LayersetIsUnsurOrfMat
         Get
             Return IsUnsurfaced
         End Get
@@ -3433,7 +3433,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Returns a value that determines if the control should be visible.
     ''' </summary>
-    Public ReadOnly Property LayersetIsMat() As Boolean Implements CymeFenLayerSet.LayersetIsMat
+    Public ReadOnly Property LayersetIsMat() As Boolean Implements ILayerSet.LayersetIsMat
         Get
             Return IsMat
         End Get
@@ -3442,7 +3442,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
     ''' <summary>
     ''' Determines if the layerset supports a bedrock layer.
     ''' </summary>
-    Public Overridable ReadOnly Property LayersetSupportsBedrockLayer As Boolean Implements CymeFenLayerSet.LayersetSupportsBedrockLayer
+    Public Overridable ReadOnly Property LayersetSupportsBedrockLayer As Boolean Implements ILayerSet.LayersetSupportsBedrockLayer
         Get
             '  layerset of a given type will override to return true if the bedrock layer is supported
             Return False

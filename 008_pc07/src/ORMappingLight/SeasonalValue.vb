@@ -142,7 +142,7 @@ Namespace ORMappingLight
     End Class
 
     Public Class SeasonalValues
-        Inherits ObjectCollectionWithOWner(Of SeasonalValue, CymeFenSeasonalValue, CymeFenDesignLayer)
+        Inherits ObjectCollectionWithOWner(Of SeasonalValue, ISeasonalValue, IDesignLayer)
 
 
         Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
@@ -159,10 +159,10 @@ Namespace ORMappingLight
     ''' PoissonsRatio and Bond are stored as given, with no conversion or range check here.
     ''' </summary>
     Public Class SeasonalValue
-        Inherits CollectionMemberPCASE(Of CymeFenSeason)
-        Implements CymeFenSeasonalValue
+        Inherits CollectionMemberPCASE(Of ISeason)
+        Implements ISeasonalValue
 
-        Public Property UID_SEASNVUniqueID As String Implements CymeFenSeasonalValue.UID_SEASNVUniqueID
+        Public Property UID_SEASNVUniqueID As String Implements ISeasonalValue.UID_SEASNVUniqueID
             Get
                 Return Me.StringValue("UID_SEASNVUniqueID", "UID_SEASNVUniqueID")
             End Get
@@ -171,7 +171,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property UID_SEASNVSEANSUniqueID As String Implements CymeFenSeasonalValue.UID_SEASNVSEANSUniqueID
+        Public Property UID_SEASNVSEANSUniqueID As String Implements ISeasonalValue.UID_SEASNVSEANSUniqueID
             Get
                 Return Me.StringValue("UID_SEASNVSEANSUniqueID", "UID_SEASNVSEANSUniqueID")
             End Get
@@ -180,7 +180,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Overloads Property UID_SEASNVLYRUniqueID As String Implements CymeFenSeasonalValue.UID_SEASNVLYRUniqueID
+        Public Overloads Property UID_SEASNVLYRUniqueID As String Implements ISeasonalValue.UID_SEASNVLYRUniqueID
             Get
                 Return Me.StringValue("UID_SEASNVLYRUniqueID", "UID_SEASNVLYRUniqueID")
             End Get
@@ -189,7 +189,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property EffectiveK As Double Implements CymeFenSeasonalValue.EffectiveK
+        Public Property EffectiveK As Double Implements ISeasonalValue.EffectiveK
             Get
                 Return Me.DoubleValue("EffectiveK", "EffectiveK")
             End Get
@@ -202,7 +202,7 @@ Namespace ORMappingLight
         ''' EffectiveK, engEffectiveK and uEffectiveK all read and write the same stored
         ''' "EffectiveK" field. Setting any one of them changes what the other two return.
         ''' </summary>
-        Public Property engEffectiveK As Double Implements CymeFenSeasonalValue.engEffectiveK
+        Public Property engEffectiveK As Double Implements ISeasonalValue.engEffectiveK
             Get
                 Return Me.engPoundsPerCubicInch2KiloPascalsPerMillimeter("EffectiveK", "engEffectiveK")
             End Get
@@ -211,7 +211,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property uEffectiveK As Double Implements CymeFenSeasonalValue.uEffectiveK
+        Public Property uEffectiveK As Double Implements ISeasonalValue.uEffectiveK
             Get
                 Return Me.uPoundsPerCubicInch2KiloPascalsPerMillimeter("EffectiveK", "uEffectiveK")
             End Get
@@ -220,7 +220,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property KValue As Double Implements CymeFenSeasonalValue.KValue
+        Public Property KValue As Double Implements ISeasonalValue.KValue
             Get
                 Return Me.DoubleValue("KValue", "KValue")
             End Get
@@ -233,7 +233,7 @@ Namespace ORMappingLight
         ''' Same shared-field rule as EffectiveK: the three KValue properties are views of the one
         ''' stored "KValue" field.
         ''' </summary>
-        Public Property uKValue As Double Implements CymeFenSeasonalValue.uKValue
+        Public Property uKValue As Double Implements ISeasonalValue.uKValue
             Get
                 Return Me.uPoundsPerCubicInch2KiloPascalsPerMillimeter("KValue", "uKValue")
             End Get
@@ -242,7 +242,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property engKValue As Double Implements CymeFenSeasonalValue.engKValue
+        Public Property engKValue As Double Implements ISeasonalValue.engKValue
             Get
                 Return Me.engPoundsPerCubicInch2KiloPascalsPerMillimeter("KValue", "engKValue")
             End Get
@@ -255,7 +255,7 @@ Namespace ORMappingLight
         ''' Delegates to the base class so seasonal moduli share its storage and unit conversion
         ''' with the other modulus properties.
         ''' </summary>
-        Public Overloads Property Modulus As Double Implements CymeFenSeasonalValue.Modulus
+        Public Overloads Property Modulus As Double Implements ISeasonalValue.Modulus
             Get
                 Return MyBase.ModulusValue
             End Get
@@ -264,7 +264,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Overloads Property engModulus As Double Implements CymeFenSeasonalValue.engModulus
+        Public Overloads Property engModulus As Double Implements ISeasonalValue.engModulus
             Get
                 Return MyBase.engModulusValue
             End Get
@@ -273,7 +273,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Overloads Property uModulus As Double Implements CymeFenSeasonalValue.uModulus
+        Public Overloads Property uModulus As Double Implements ISeasonalValue.uModulus
             Get
                 Return MyBase.uModulusValue
             End Get
@@ -282,7 +282,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property CBR As Double Implements CymeFenSeasonalValue.CBR
+        Public Property CBR As Double Implements ISeasonalValue.CBR
             Get
                 Return Me.DoubleValue("CBR", "CBR")
             End Get
@@ -291,7 +291,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property PoissonsRatio As Double Implements CymeFenSeasonalValue.PoissonsRatio
+        Public Property PoissonsRatio As Double Implements ISeasonalValue.PoissonsRatio
             Get
                 Return Me.DoubleValue("PoissonsRatio", "PoissonsRatio")
             End Get
@@ -300,7 +300,7 @@ Namespace ORMappingLight
             End Set
         End Property
 
-        Public Property Bond As Double Implements CymeFenSeasonalValue.Bond
+        Public Property Bond As Double Implements ISeasonalValue.Bond
             Get
                 ' Bond is stored under the "Slip_Double" field rather than a field named after the
                 ' property. Renaming the property must not change the first argument, or existing
@@ -317,7 +317,7 @@ Namespace ORMappingLight
         ''' used here; the FDR, traffic pattern and season set mappings are accepted for the shared
         ''' interface but never read.
         ''' </summary>
-        Protected Sub ApplyUIDMappingsAfterCopy(FDRUIDMapping As IDictionary(Of String, String), TrafficPatternUIDMapping As IDictionary(Of String, String), SeasonSetUIDMapping As IDictionary(Of String, String), SeasonUIDMapping As IDictionary(Of String, String)) Implements CymeFenSeasonalValue.ApplyUIDMappingsAfterCopy
+        Protected Sub ApplyUIDMappingsAfterCopy(FDRUIDMapping As IDictionary(Of String, String), TrafficPatternUIDMapping As IDictionary(Of String, String), SeasonSetUIDMapping As IDictionary(Of String, String), SeasonUIDMapping As IDictionary(Of String, String)) Implements ISeasonalValue.ApplyUIDMappingsAfterCopy
             ' An empty season reference means this value has no season, so there is nothing to
             ' look up and it stays empty.
             If UID_SEASNVSEANSUniqueID <> "" Then

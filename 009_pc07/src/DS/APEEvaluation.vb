@@ -56,7 +56,7 @@ Namespace DS
             End Get
         End Property
 
-        Private ReadOnly Property FDRLayersets As IEnumerable(Of CymeFenLayerSet) Implements IHaveFDR.Layersets
+        Private ReadOnly Property FDRLayersets As IEnumerable(Of ILayerSet) Implements IHaveFDR.Layersets
             Get
                 Return LayerSets
             End Get
@@ -68,7 +68,7 @@ Namespace DS
             End Get
         End Property
 
-        Public Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet Implements IHaveFDR.NewLayerset
+        Public Function NewLayerset(Optional newName As String = "") As ILayerSet Implements IHaveFDR.NewLayerset
             Return LayerSetsCollection.AddNewItem(newName, True)
         End Function
 
@@ -76,7 +76,7 @@ Namespace DS
             If Not FDR.SYS_FDRAPESelected Then FDR.SYS_FDRAPESelected = True
         End Sub
 
-        Private ReadOnly Property APE_DCPLayersets As IEnumerable(Of CymeFenLayerSet) Implements IAmAnAPEEvaluation.DCPLayersets
+        Private ReadOnly Property APE_DCPLayersets As IEnumerable(Of ILayerSet) Implements IAmAnAPEEvaluation.DCPLayersets
             Get
                 Return DCPLayersets
             End Get

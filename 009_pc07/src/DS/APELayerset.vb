@@ -7,7 +7,7 @@ Public Class APELayerset
     Inherits pc07.APEOrLEEPLayersetBase(Of pcToolsCore.IAmAnAPEEvaluation, pcToolsCore.IAmAnAPE_Layer, pcToolsCore.IAmAnAPE_Result)
     Implements pcToolsCore.IAmAnAPE_LayerSet
 
-    Protected Overrides Sub DeleteThisLayer(ByVal Layer As pcToolsCore.CymeFenLayer)
+    Protected Overrides Sub DeleteThisLayer(ByVal Layer As pcToolsCore.ILayer)
         LayersCollection.Delete(Layer, True)
     End Sub
 
@@ -16,7 +16,7 @@ Public Class APELayerset
         LEEP_Or_APE_Or_Design_Layerset_Initialize(Owner.LayerSets.Count, Owner, Me)
     End Sub
 
-    Public Overrides Sub InitializeNewLayerFromLayerTypeDefaults(ByVal NewLayer As pcToolsCore.CymeFenLayer, ByVal IsDesign As Boolean)
+    Public Overrides Sub InitializeNewLayerFromLayerTypeDefaults(ByVal NewLayer As pcToolsCore.ILayer, ByVal IsDesign As Boolean)
         MyBase.InitializeNewLayerFromLayerTypeDefaults(NewLayer, IsDesign)
         ' This runs after the base defaults, so a PCC layer's flex strength always ends up as the
         ' layer-type default.
@@ -118,9 +118,9 @@ Public Class APELayerset
 #Region "Story-specific Code"
 #Region "Overrides"
 
-    Protected Overrides Function CalculateControllingVehicle(L As pcToolsCore.CymeFenLayerSet, TP As pcToolsCore.CymeFenTrafficPattern,
+    Protected Overrides Function CalculateControllingVehicle(L As pcToolsCore.ILayerSet, TP As pcToolsCore.ITrafficPattern,
                                                              subgradeStrength As Double,
-                                                             Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle)) As pcToolsCore.OnTheFlyTrafficPatternResults
+                                                             Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle)) As pcToolsCore.OnTheFlyTrafficPatternResults
         Return IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.CalculateControllingVehicle(Me, TP, subgradeStrength, Vehicles)
     End Function
 
@@ -149,11 +149,11 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public Overrides Function Copy() As pcToolsCore.CymeFenLayerSet
+    Public Overrides Function Copy() As pcToolsCore.ILayerSet
         Return Owner.LayerSetsCollection.CopyAndAddNewItem(Name, Me)
     End Function
 
-    Protected Overrides Sub PatternCalculation(ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle), ByVal Scenario As pcToolsCore.CymeFenLayerSet, ByVal Pattern As pcToolsCore.CymeFenTrafficPattern, ByVal Progress As IProgress(Of Tuple(Of String, Integer)))
+    Protected Overrides Sub PatternCalculation(ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle), ByVal Scenario As pcToolsCore.ILayerSet, ByVal Pattern As pcToolsCore.ITrafficPattern, ByVal Progress As IProgress(Of Tuple(Of String, Integer)))
         ' The thaw-weakened season is refreshed before APE_Calculation runs.
         CalculateThawWeakenedSeasonFromWeatherStation()
         IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.APE_Calculation(Vehicles, Me, Pattern, Progress)
@@ -210,7 +210,7 @@ Public Class APELayerset
             ' Flexible models are left alone.
             If MyBase.OrderedLayers.Any(Function(l) l.EffectiveK < 0) Then
                 GetEffectiveKValues()
-                For Each l As pcToolsCore.CymeFenLayer In MyBase.OrderedLayers.Where(Function(m) m.EffectiveK < 0)
+                For Each l As pcToolsCore.ILayer In MyBase.OrderedLayers.Where(Function(m) m.EffectiveK < 0)
                     l.EffectiveK = 0
                 Next l
             End If
@@ -314,13 +314,13 @@ Public Class APELayerset
         End Set
     End Property
 
-    Public ReadOnly Property APEControllingTraffic As pcToolsCore.CymeFenTrafficPattern Implements pcToolsCore.IAmAnAPE_LayerSet.APEControllingTraffic
+    Public ReadOnly Property APEControllingTraffic As pcToolsCore.ITrafficPattern Implements pcToolsCore.IAmAnAPE_LayerSet.APEControllingTraffic
         Get
             Return TrafficPattern.Deserialize(SYS_ControllingTrafficData, DataAdapter)
         End Get
     End Property
 
-    Public Sub SetAPEControllingTraffic(ByVal TP As pcToolsCore.CymeFenTrafficPattern, ByVal Results As pcToolsCore.OnTheFlyTrafficPatternResults) Implements pcToolsCore.IAmAnAPE_LayerSet.SetAPEControllingTraffic
+    Public Sub SetAPEControllingTraffic(ByVal TP As pcToolsCore.ITrafficPattern, ByVal Results As pcToolsCore.OnTheFlyTrafficPatternResults) Implements pcToolsCore.IAmAnAPE_LayerSet.SetAPEControllingTraffic
         Dim serializedTraffic As String = TP.SerializeTraffic(Results)
         SYS_ControllingTrafficData = serializedTraffic
     End Sub
@@ -356,23 +356,23 @@ Public Class APELayerset
         End Get
     End Property
 
-    Public ReadOnly Property OrderedLayers As IEnumerable(Of pcToolsCore.CymeFenLayer) Implements pcToolsCore.CymeFenLayerSet.OrderedLayers
+    Public ReadOnly Property OrderedLayers As IEnumerable(Of pcToolsCore.ILayer) Implements pcToolsCore.ILayerSet.OrderedLayers
         Get
-            Dim l As New List(Of pcToolsCore.CymeFenLayer)
+            Dim l As New List(Of pcToolsCore.ILayer)
             ' Sorted by LayerNumber and copied into a new list each call. Changing the returned
             ' list does not touch the collection.
-            For Each lyr As pcToolsCore.CymeFenLayer In LayersCollection.Members.OrderBy(Function(f) f.LayerNumber).ToList
+            For Each lyr As pcToolsCore.ILayer In LayersCollection.Members.OrderBy(Function(f) f.LayerNumber).ToList
                 l.Add(lyr)
             Next lyr
             Return l
         End Get
     End Property
 
-    Protected Overrides Function AddNewItemLayersetSpecific(Optional ByVal newLayerTypeID As pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs = 99) As pcToolsCore.CymeFenLayer
+    Protected Overrides Function AddNewItemLayersetSpecific(Optional ByVal newLayerTypeID As pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs = 99) As pcToolsCore.ILayer
         Return LayersCollection.AddNewItem("", True)
     End Function
 
-    Protected Overrides Sub RemoveItem(Layer As pcToolsCore.CymeFenLayer)
+    Protected Overrides Sub RemoveItem(Layer As pcToolsCore.ILayer)
         LayersCollection.Delete(Layer, True)
     End Sub
 
@@ -405,7 +405,7 @@ Public Class APELayerset
         End Get
     End Property
 
-    Protected Overrides ReadOnly Property Layer(UID_Layer As String) As pcToolsCore.CymeFenLayer
+    Protected Overrides ReadOnly Property Layer(UID_Layer As String) As pcToolsCore.ILayer
         Get
             Return LayersCollection.Item(UID_Layer)
         End Get
@@ -496,7 +496,7 @@ Public Class APELayerset
     End Property
     Protected Overrides ReadOnly Property IsMat As Boolean
         Get
-            Dim l As pcToolsCore.CymeFenLayer = MyBase.OrderedLayers.First
+            Dim l As pcToolsCore.ILayer = MyBase.OrderedLayers.First
             ' Only the first layer decides whether the model counts as a mat.
             Return If(l Is Nothing, False, l.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.MAT)
         End Get
@@ -591,7 +591,7 @@ Public Class APELayerset
         ' by other keys, so positions taken from them could point at different layers. Each
         ' boundary keeps the last matching position, so layer order decides which layer of a
         ' category counts.
-        For Each lyr As pcToolsCore.CymeFenLayer In MyBase.OrderedLayers
+        For Each lyr As pcToolsCore.ILayer In MyBase.OrderedLayers
             Dim cat As Integer = lyr.LayerType.Category.CategoryID
             Select Case cat
                 Case pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySurface.ID
@@ -666,10 +666,10 @@ Public Class APELayerset
 
     ' Obtain the ordered layer at the indicated index.  Don't use OrderLayerMembers because
     ' we need the raw layers at the highest level.
-    Private Function layerAtIdx(ByVal idx As Integer) As pcToolsCore.CymeFenLayer
-        Dim theLayer As pcToolsCore.CymeFenLayer
+    Private Function layerAtIdx(ByVal idx As Integer) As pcToolsCore.ILayer
+        Dim theLayer As pcToolsCore.ILayer
         Dim theIdx As Integer = 0
-        For Each lyr As pcToolsCore.CymeFenLayer In MyBase.OrderedLayers
+        For Each lyr As pcToolsCore.ILayer In MyBase.OrderedLayers
             ' A negative idx or one past the last layer finds nothing and returns Nothing, and
             ' callers skip that position.
             If theIdx = idx Then
@@ -681,15 +681,15 @@ Public Class APELayerset
         Return theLayer
     End Function
 
-    Private Function getLayerAndStructureRow(ByVal idx As Integer, ByVal structureTable As DataTable) As Tuple(Of pcToolsCore.CymeFenLayer, DataRow)
-        Dim theLayer As pcToolsCore.CymeFenLayer = layerAtIdx(idx)
+    Private Function getLayerAndStructureRow(ByVal idx As Integer, ByVal structureTable As DataTable) As Tuple(Of pcToolsCore.ILayer, DataRow)
+        Dim theLayer As pcToolsCore.ILayer = layerAtIdx(idx)
         If theLayer Is Nothing = False Then
             Dim layerUID As String = theLayer.UniqueID
             For Each r As DataRow In structureTable.Rows
                 ' The first structure row whose ID equals the layer's UniqueID is used, and any
                 ' later duplicates are ignored.
                 If AllowNull.StringValue(r.Item("ID")) = layerUID Then
-                    Return New Tuple(Of pcToolsCore.CymeFenLayer, DataRow)(theLayer, r)
+                    Return New Tuple(Of pcToolsCore.ILayer, DataRow)(theLayer, r)
                 End If
             Next
         End If
@@ -709,15 +709,15 @@ Public Class APELayerset
 
     Private Sub fillPseudoStructureTable(ByVal table As DataTable, ByVal haveStabilizedBase As Boolean, ByVal lastIdxAboveBase As Integer, ByVal lastIdxAboveSubbase As Integer, ByVal lastIdxAboveSubgrade As Integer, ByVal structureTable As DataTable)
         If haveStabilizedBase = False And lastIdxAboveBase >= 0 Then
-            Dim layerAndStructureRow As Tuple(Of pcToolsCore.CymeFenLayer, DataRow) = getLayerAndStructureRow(lastIdxAboveBase, structureTable)
+            Dim layerAndStructureRow As Tuple(Of pcToolsCore.ILayer, DataRow) = getLayerAndStructureRow(lastIdxAboveBase, structureTable)
             If layerAndStructureRow Is Nothing = False Then addPseudoStructureRow(table, "Base", engRowThicknessToCurrentUnits(layerAndStructureRow.Item2, "PseudoThickness"))
         End If
         If lastIdxAboveSubbase >= 0 Then
-            Dim layerAndStructureRow As Tuple(Of pcToolsCore.CymeFenLayer, DataRow) = getLayerAndStructureRow(lastIdxAboveSubbase, structureTable)
+            Dim layerAndStructureRow As Tuple(Of pcToolsCore.ILayer, DataRow) = getLayerAndStructureRow(lastIdxAboveSubbase, structureTable)
             If layerAndStructureRow Is Nothing = False Then addPseudoStructureRow(table, "Subbase", engRowThicknessToCurrentUnits(layerAndStructureRow.Item2, "PseudoThickness"))
         End If
         If lastIdxAboveSubgrade >= 0 Then
-            Dim layerAndStructureRow As Tuple(Of pcToolsCore.CymeFenLayer, DataRow) = getLayerAndStructureRow(lastIdxAboveSubgrade, structureTable)
+            Dim layerAndStructureRow As Tuple(Of pcToolsCore.ILayer, DataRow) = getLayerAndStructureRow(lastIdxAboveSubgrade, structureTable)
             If layerAndStructureRow Is Nothing = False Then addPseudoStructureRow(table, "Subgrade", engRowThicknessToCurrentUnits(layerAndStructureRow.Item2, "PseudoThickness"))
         End If
     End Sub
@@ -741,7 +741,7 @@ Public Class APELayerset
     Private Sub fillBaseCalculationTable(ByVal table As DataTable, ByVal haveStabilizedBase As Boolean, ByVal lastIdxAboveBase As Integer, ByVal structureTable As DataTable)
         If lastIdxAboveBase >= 0 And haveStabilizedBase = False Then
             Dim idx As Integer = 0
-            For Each lyr As pcToolsCore.CymeFenLayer In MyBase.OrderedLayers
+            For Each lyr As pcToolsCore.ILayer In MyBase.OrderedLayers
                 If lyr.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.AC Then
                     Dim layerUID As String = lyr.UniqueID
                     For Each r As DataRow In structureTable.Rows
@@ -768,7 +768,7 @@ Public Class APELayerset
         Return If(DataAdapter.IsEnglishUnitsUser, l.Inches, l.Millimeters)
     End Function
 
-    Private Sub addBaseCalculationRow(ByVal table As DataTable, ByVal layer As pcToolsCore.CymeFenLayer, ByVal structureRow As DataRow)
+    Private Sub addBaseCalculationRow(ByVal table As DataTable, ByVal layer As pcToolsCore.ILayer, ByVal structureRow As DataRow)
         Dim r As DataRow = table.NewRow
         table.Rows.Add(r)
 
@@ -821,7 +821,7 @@ Public Class APELayerset
         If lastIdx >= 0 And firstIdx <= lastIdx Then
             Dim total As Double = 0
             For idx As Integer = firstIdx To lastIdx
-                Dim layerAndStructureRow As Tuple(Of pcToolsCore.CymeFenLayer, DataRow) = getLayerAndStructureRow(idx, structureTable)
+                Dim layerAndStructureRow As Tuple(Of pcToolsCore.ILayer, DataRow) = getLayerAndStructureRow(idx, structureTable)
                 If layerAndStructureRow Is Nothing = False Then
                     total += addSubbaseOrSubgradeCalculationRow(table, layerAndStructureRow.Item1, layerAndStructureRow.Item2)
                 End If
@@ -841,7 +841,7 @@ Public Class APELayerset
         End If
     End Sub
 
-    Private Function addSubbaseOrSubgradeCalculationRow(ByVal table As DataTable, ByVal layer As pcToolsCore.CymeFenLayer, ByVal structureRow As DataRow) As Double
+    Private Function addSubbaseOrSubgradeCalculationRow(ByVal table As DataTable, ByVal layer As pcToolsCore.ILayer, ByVal structureRow As DataRow) As Double
         Dim r As DataRow = table.NewRow
         table.Rows.Add(r)
 
@@ -896,7 +896,7 @@ Public Class APELayerset
     Public Overrides ReadOnly Property SubGradeStrengthCategory As String Implements pcToolsCore.IAmAnAPE_LayerSet.SubGradeStrengthCategory
         Get
             ' Only the first SG layer is classified. A model with no SG layer reports "Unknown".
-            Dim l As pcToolsCore.CymeFenLayer = MyBase.OrderedLayers.Where(Function(m) m.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).FirstOrDefault()
+            Dim l As pcToolsCore.ILayer = MyBase.OrderedLayers.Where(Function(m) m.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).FirstOrDefault()
             If l Is Nothing Then Return "Unknown"
 
             ' Rigid models classify by engKValue and others by CBR. Lower bounds are strict except

@@ -57,7 +57,7 @@ Namespace DS
             End Get
         End Property
 
-        Private ReadOnly Property FDRLayersets As IEnumerable(Of CymeFenLayerSet) Implements IHaveFDR.Layersets
+        Private ReadOnly Property FDRLayersets As IEnumerable(Of ILayerSet) Implements IHaveFDR.Layersets
             Get
                 Return LayerSets
             End Get
@@ -69,7 +69,7 @@ Namespace DS
             End Get
         End Property
 
-        Public Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet Implements IHaveFDR.NewLayerset
+        Public Function NewLayerset(Optional newName As String = "") As ILayerSet Implements IHaveFDR.NewLayerset
             Return LayerSetsCollection.AddNewItem(newName, True)
         End Function
 

@@ -27,12 +27,12 @@ Public Class LEEPLayerSet
 
 #End Region
 
-#Region "CymeFenLayerSet"
-    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As TypeIDs = 99) As CymeFenLayer
+#Region "ILayerSet"
+    Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As TypeIDs = 99) As ILayer
         Return Me.LayersCollection.AddNewItem("", True)
     End Function
 
-    Protected Overrides Sub DeleteThisLayer(Layer As CymeFenLayer)
+    Protected Overrides Sub DeleteThisLayer(Layer As ILayer)
         LayersCollection.Delete(Layer, True)
     End Sub
 #End Region
@@ -65,7 +65,7 @@ Public Class LEEPLayerSet
 
         'copy ndt
         For Each srcNDT As IAmALEEP_NDT In src.NDTs
-            CType(Me, CymeFenLayerSet).NDTsCollection.CopyAndAddNewItem("", srcNDT)
+            CType(Me, ILayerSet).NDTsCollection.CopyAndAddNewItem("", srcNDT)
         Next
 
         'copy results
@@ -82,7 +82,7 @@ Public Class LEEPLayerSet
 
 #Region "Layer related"
 
-    Public Overrides Sub InitializeNewLayerFromLayerTypeDefaults(NewLayer As CymeFenLayer, IsDesign As Boolean)
+    Public Overrides Sub InitializeNewLayerFromLayerTypeDefaults(NewLayer As ILayer, IsDesign As Boolean)
         MyBase.InitializeNewLayerFromLayerTypeDefaults(NewLayer, IsDesign)
         If NewLayer.IsPCC Then NewLayer.FlexStrength = NewLayer.GetDefaultPCCFlexStrengthInMPa
 
@@ -98,7 +98,7 @@ Public Class LEEPLayerSet
         End Get
     End Property
 
-    Protected Overrides ReadOnly Property Layer(UID_Layer As String) As CymeFenLayer
+    Protected Overrides ReadOnly Property Layer(UID_Layer As String) As ILayer
         Get
             Return LayersCollection(UID_Layer)
         End Get
@@ -108,7 +108,7 @@ Public Class LEEPLayerSet
         Return IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.CalculateACModulusFromMeanTempBackCalculation(Layer, fiveDay, surfaceTemp, InLoadFrequency)
     End Function
 
-    Protected Overrides Function CalculateControllingVehicle(L As CymeFenLayerSet, TP As CymeFenTrafficPattern, subgradeStrength As Double, Vehicles As IDictionary(Of String, CymeFenVehicle)) As OnTheFlyTrafficPatternResults
+    Protected Overrides Function CalculateControllingVehicle(L As ILayerSet, TP As ITrafficPattern, subgradeStrength As Double, Vehicles As IDictionary(Of String, IVehicle)) As OnTheFlyTrafficPatternResults
         Return IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.CalculateControllingVehicle(Me, TP, subgradeStrength, Vehicles)
     End Function
 
@@ -171,11 +171,11 @@ Public Class LEEPLayerSet
         DirectCast(LEEPEval, SMS04AddIn.ORMapping.CollectionMemberWithoutOwner).SaveChanges()
     End Sub
 
-    Public Overrides Function Copy() As CymeFenLayerSet
+    Public Overrides Function Copy() As ILayerSet
         Return Owner.LayerSetsCollection.CopyAndAddNewItem(Name, Me)
     End Function
 
-    Protected Overrides Sub PatternCalculation(Vehicles As IDictionary(Of String, CymeFenVehicle), Scenario As CymeFenLayerSet, Pattern As CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+    Protected Overrides Sub PatternCalculation(Vehicles As IDictionary(Of String, IVehicle), Scenario As ILayerSet, Pattern As ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
         'PCASE / LEEP have the same Layer Leveling conditions
         CalculateThawWeakenedSeasonFromWeatherStation()
         IHaveAPE_LEEPEngineering.EngineeringModule.Rtns.LEEP_Calculation(Vehicles, Me, Pattern, Progress)
@@ -214,14 +214,14 @@ Public Class LEEPLayerSet
             MyBase.StringValue("SYS_DrainageSummary", "SYS_DrainageSummary") = value
         End Set
     End Property
-    Public ReadOnly Property LEEPControllingTraffic As CymeFenTrafficPattern Implements IAmALEEP_LayerSet.LEEPControllingTraffic
+    Public ReadOnly Property LEEPControllingTraffic As ITrafficPattern Implements IAmALEEP_LayerSet.LEEPControllingTraffic
         Get
             ' The pattern is rebuilt from the stored text on each read and is not cached here. It
             ' is stored back only through SetLEEPControllingTraffic.
             Return TrafficPattern.Deserialize(Me.SYS_ControllingTrafficData, DataAdapter)
         End Get
     End Property
-    Public Sub SetLEEPControllingTraffic(TP As CymeFenTrafficPattern, Results As OnTheFlyTrafficPatternResults) Implements IAmALEEP_LayerSet.SetLEEPControllingTraffic
+    Public Sub SetLEEPControllingTraffic(TP As ITrafficPattern, Results As OnTheFlyTrafficPatternResults) Implements IAmALEEP_LayerSet.SetLEEPControllingTraffic
         ' The controlling results are serialized together with the pattern into one text column.
         Dim xmlString As String = TP.SerializeTraffic(Results)
         SYS_ControllingTrafficData = xmlString
@@ -295,7 +295,7 @@ Public Class LEEPLayerSet
     End Property
 
 
-    Protected Overrides Sub RemoveItem(Layer As CymeFenLayer)
+    Protected Overrides Sub RemoveItem(Layer As ILayer)
         Me.LayersCollection.Delete(Layer, True)
     End Sub
 
@@ -644,8 +644,8 @@ Public Class LEEPLayerSet
                 Dim lTopLayer As IAmALEEP_Layer = DirectCast(OrderedLayers.First, IAmALEEP_Layer)
                 If lTopLayer.IsOverlay Or Not LayerTypes.IsPCC(lTopLayer.LayerTypeID) Then
                     'top layer is something other than rigid find the rigid layer and set the rigid layer as the surface
-                    Dim lPCC As CymeFenLayer = Nothing
-                    For Each ls As CymeFenLayer In OrderedLayers
+                    Dim lPCC As ILayer = Nothing
+                    For Each ls As ILayer In OrderedLayers
                         If LayerTypes.IsPCC(ls.LayerTypeID) Then
                             lPCC = ls
                             Exit For
@@ -700,7 +700,7 @@ Public Class LEEPLayerSet
             Dim bHasClean As Boolean = False
             Dim surfaceCategory As String = UID_SurfaceTypeCategory
             If surfaceLayers.Count = 1 Then
-                Dim oL As CymeFenLayer = surfaceLayers.First
+                Dim oL As ILayer = surfaceLayers.First
                 Select Case surfaceCategory
                     Case SurfaceCategoryUIDs.FlexSurfaceCategory
                         bHasClean = LayerTypes.IsAC(oL.LayerTypeID)
@@ -729,7 +729,7 @@ Public Class LEEPLayerSet
                 Next
                 If bHasSurface = False Then
                     'use the top layer
-                    Dim P As CymeFenLayer = OrderedLayers.First
+                    Dim P As ILayer = OrderedLayers.First
                     If P IsNot Nothing Then CType(P, IAmALEEP_Layer).Surface = True
                 End If
             End If
@@ -831,7 +831,7 @@ Public Class LEEPLayerSet
     End Sub
 
     Private Sub addBedrockLayer()
-        Dim bedrockLayer As CymeFenLayer = OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = LayerTypeCategories.CategoryBedrock.ID).FirstOrDefault
+        Dim bedrockLayer As ILayer = OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = LayerTypeCategories.CategoryBedrock.ID).FirstOrDefault
         If bedrockLayer Is Nothing Then
             ' Bedrock goes in with zero thickness and an engineering modulus of 1,000,000.
             AddEvaluationLayerOfType(TypeIDs.BEDROCK, 0, 0.0).engModulus = 1000000
@@ -847,10 +847,10 @@ Public Class LEEPLayerSet
     Private Sub setSubgradeDepthToBedrock()
         'first set bedrock to 240, but if there is anything other than a subgrade layer on the bedrock
         'set depth to bedrock to 240 - the depths of those other layers
-        Dim sg As CymeFenLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = TypeIDs.SUBG).LastOrDefault
+        Dim sg As ILayer = OrderedLayers.Where(Function(l) l.LayerTypeID = TypeIDs.SUBG).LastOrDefault
         If sg IsNot Nothing Then
             Dim NonbedrockThickness As Double = 0
-            For Each l As CymeFenLayer In OrderedLayers
+            For Each l As ILayer In OrderedLayers
                 If l.LayerTypeID <> TypeIDs.SUBG Then
                     NonbedrockThickness += l.engThickness
                 End If
@@ -879,7 +879,7 @@ Public Class LEEPLayerSet
     Public Overrides ReadOnly Property SubGradeStrengthCategory As String
         Get
             Dim sBR As String
-            Dim oSubgradeLayer As CymeFenLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = LayerTypes.TypeIDs.SUBG).FirstOrDefault()
+            Dim oSubgradeLayer As ILayer = OrderedLayers.Where(Function(l) l.LayerTypeID = LayerTypes.TypeIDs.SUBG).FirstOrDefault()
             If oSubgradeLayer Is Nothing Then
                 sBR = "Unknown"
             Else
@@ -907,7 +907,7 @@ Public Class LEEPLayerSet
     ''' </summary>
     Protected Overrides Sub OnLECalculationOptionChanged()
         MyBase.OnLECalculationOptionChanged()
-        Dim bedrockLayer As CymeFenLayer = OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = LayerTypeCategories.CategoryBedrock.ID).FirstOrDefault
+        Dim bedrockLayer As ILayer = OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = LayerTypeCategories.CategoryBedrock.ID).FirstOrDefault
 
         If Not LayersetSupportsBedrockLayer Then
             If bedrockLayer IsNot Nothing Then
@@ -924,7 +924,7 @@ Public Class LEEPLayerSet
     End Sub
 
 #Region "system stress strain results"
-    Public Function LESystemStressStrainResults(vehicle As CymeFenVehicle,
+    Public Function LESystemStressStrainResults(vehicle As IVehicle,
                                                 grossWeight As Mass,
                                                 calcDepths() As Length,
                                                 calcMethod As EngineeringModule.LayeredElasticSystemImplementations) As DataTable Implements IAmALEEP_LayerSet.LESystemStressStrainResults

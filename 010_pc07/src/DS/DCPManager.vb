@@ -30,7 +30,7 @@ Namespace DS
         ''' <summary>
         ''' Whether a section is marked as having a DCP test or a DCP layer model.
         ''' </summary>
-        Public Shared Property Selected(FDR As CymeFenFeatureDataRecord, WhichType As Evaluation_Test_Types) As Boolean
+        Public Shared Property Selected(FDR As IFeatureDataRecord, WhichType As Evaluation_Test_Types) As Boolean
             Get
                 Return If(WhichType = Evaluation_Test_Types.DCPTest, FDR.SYS_FDRDCPTestSelected, FDR.SYS_FDRDCPLayerModelSelected)
             End Get
@@ -105,7 +105,7 @@ Namespace DS
         ''' <summary>
         ''' A section that has no evaluation of this type gets one; True tells that it was made.
         ''' </summary>
-        Public Function CreateNewLayerSetRequired(whichone As Evaluation_Test_Types, FDR As CymeFenFeatureDataRecord, FeatureDataRecordUID As String, ByRef EvaluationOut As IHaveFDR) As Boolean Implements IManageDCP.CreateNewLayerSetRequired
+        Public Function CreateNewLayerSetRequired(whichone As Evaluation_Test_Types, FDR As IFeatureDataRecord, FeatureDataRecordUID As String, ByRef EvaluationOut As IHaveFDR) As Boolean Implements IManageDCP.CreateNewLayerSetRequired
             EvaluationOut = EvaluationForBen(whichone, mProject.UniqueID, FeatureDataRecordUID)
             If EvaluationOut IsNot Nothing Then Return False
             Dim EvaluationUID As String = AddEvaluationOrTestForFDR(mProject.UniqueID, whichone, FeatureDataRecordUID)
@@ -132,7 +132,7 @@ Namespace DS
         ''' The section no longer shows the deleted kind of DCP evaluation.
         ''' </summary>
         Public Sub DeleteEvaluation(WhichType As Evaluation_Test_Types, Evaluation As IHaveFDR) Implements IManageDCP.DeleteEvaluation
-            Dim FDR As CymeFenFeatureDataRecord = Evaluation.FDR
+            Dim FDR As IFeatureDataRecord = Evaluation.FDR
             Select Case WhichType
                 Case Evaluation_Test_Types.DCPTest
                     TestEvaluationsCollection.Delete(Evaluation, True)

@@ -39,7 +39,7 @@ Public Class DCP_Test
 
 #Region "IHaveAnFDR Implementation"
 
-    Private ReadOnly Property FDR As pcToolsCore.CymeFenFeatureDataRecord Implements pcToolsCore.IHaveAnFDR.FDR
+    Private ReadOnly Property FDR As pcToolsCore.IFeatureDataRecord Implements pcToolsCore.IHaveAnFDR.FDR
         Get
             ' Returns Nothing when the owning evaluation has no FDR id. Both casts require the
             ' owner to implement these interfaces; otherwise they throw.

@@ -16,7 +16,7 @@ Namespace DS
 		Protected Overrides Function XMLReadEntityRowShouldBeSkipped(entityRow As DataRow, resultsCollection As ICollectXMLReadResults) As Boolean
 			Dim matchingMember As IAmADCPTestEvaluation = MyBase.MemberWithMatchingEvaluationTypeAndFDRUID(entityRow, Evaluation_Test_Types.DCPTest)
 			If matchingMember IsNot Nothing Then
-				Dim owner As pcToolsCore.CymeFenFeatureDataRecord = matchingMember.FDR
+				Dim owner As pcToolsCore.IFeatureDataRecord = matchingMember.FDR
 				If owner Is Nothing Then
 					resultsCollection.AddResult("DCP Test", "Missing section", "Not imported because a DCP test for this section already exists in this database")
 				Else
@@ -60,7 +60,7 @@ Namespace DS
 		Protected Overrides Function XMLReadEntityRowShouldBeSkipped(entityRow As DataRow, resultsCollection As ICollectXMLReadResults) As Boolean
 			Dim matchingMember As IAmADCPLayerModelEvaluation = MyBase.MemberWithMatchingEvaluationTypeAndFDRUID(entityRow, Evaluation_Test_Types.DCPLayerSet)
 			If matchingMember IsNot Nothing Then
-				Dim owner As pcToolsCore.CymeFenFeatureDataRecord = matchingMember.FDR
+				Dim owner As pcToolsCore.IFeatureDataRecord = matchingMember.FDR
 				If owner Is Nothing Then
 					resultsCollection.AddResult("DCP Layer Model", "Missing section", "Not imported because a DCP layer model for this section already exists in this database")
 				Else
@@ -76,9 +76,9 @@ Namespace DS
 		Inherits ORMappingLight.Evaluation(Of IHaveProjectProperties)
 		Implements IHaveFDR
 
-		Protected MustOverride Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet Implements IHaveFDR.NewLayerset
+		Protected MustOverride Function NewLayerset(Optional newName As String = "") As ILayerSet Implements IHaveFDR.NewLayerset
 		Protected MustOverride Sub VerifyToolSpecificBooleanIsSet() Implements IHaveFDR.VerifyToolSpecificBooleanIsSet
-		Public ReadOnly Property Layersets As IEnumerable(Of CymeFenLayerSet) Implements IHaveFDR.Layersets
+		Public ReadOnly Property Layersets As IEnumerable(Of ILayerSet) Implements IHaveFDR.Layersets
 			Get
 				Throw New NotImplementedException()
 			End Get
@@ -104,7 +104,7 @@ Namespace DS
 		Protected Overrides Sub VerifyToolSpecificBooleanIsSet()
 			If Not FDR.SYS_FDRDCPTestSelected Then FDR.SYS_FDRDCPTestSelected = True
 		End Sub
-		Protected Overrides Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet
+		Protected Overrides Function NewLayerset(Optional newName As String = "") As ILayerSet
 			Return Nothing
 		End Function
 		Public Function ProjectUIDFromEvaluationUID(ByRef UID_FeatureDataRecord As String) As String Implements IAmADCPTestEvaluation.ProjectUIDFromEvaluationUID
@@ -212,7 +212,7 @@ Namespace DS
 			End Get
 		End Property
 		Private mDCPLayersets As DCPLayerSets = Nothing
-		Protected Overrides Function NewLayerset(Optional newName As String = "") As CymeFenLayerSet
+		Protected Overrides Function NewLayerset(Optional newName As String = "") As ILayerSet
 			Return DCP_LayersetsObject.AddNewItem("", True)
 		End Function
 
@@ -264,7 +264,7 @@ Namespace DS
 		''' to hide it behind the IAmADCPLayerModelEvaluation.LayersCollection
 		''' </summary>
 
-		Private ReadOnly Property Layersets As IEnumerable(Of CymeFenLayerSet) Implements IHaveFDR.Layersets
+		Private ReadOnly Property Layersets As IEnumerable(Of ILayerSet) Implements IHaveFDR.Layersets
 			Get
 				Return DCP_LayersetsObject.Members
 			End Get

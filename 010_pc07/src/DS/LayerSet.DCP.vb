@@ -17,7 +17,7 @@ Namespace DS
         ''' </summary>
         Private _JoinTolerance As Double = 0
 
-        Protected Overrides Sub DeleteThisLayer(Layer As CymeFenLayer)
+        Protected Overrides Sub DeleteThisLayer(Layer As ILayer)
             LayersCollection.Delete(Layer, True)
         End Sub
 
@@ -33,7 +33,7 @@ Namespace DS
         ''' <summary>
         ''' New layers start with -1 strengths, the same marker ClearSurfaceStrengths writes.
         ''' </summary>
-        Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As LayerTypes.TypeIDs = 99) As pcToolsCore.CymeFenLayer
+        Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As LayerTypes.TypeIDs = 99) As pcToolsCore.ILayer
             Dim newLayer As IAmADCPLayer
             newLayer = LayersCollection.AddNewItem("", True)
             newLayer.CBR = -1.0#
@@ -43,15 +43,15 @@ Namespace DS
             Return newLayer
         End Function
 
-        Protected Overrides Sub RemoveItem(Layer As CymeFenLayer)
+        Protected Overrides Sub RemoveItem(Layer As ILayer)
             LayersCollection.Delete(Layer, True)
         End Sub
 
-        Protected Overloads Overrides Function CalculateControllingVehicle(L As pcToolsCore.CymeFenLayerSet, TP As pcToolsCore.CymeFenTrafficPattern, subgradeStrength As Double, Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.CymeFenVehicle)) As pcToolsCore.OnTheFlyTrafficPatternResults
+        Protected Overloads Overrides Function CalculateControllingVehicle(L As pcToolsCore.ILayerSet, TP As pcToolsCore.ITrafficPattern, subgradeStrength As Double, Vehicles As System.Collections.Generic.IDictionary(Of String, SMS04AddIn.ORMapping.IVehicle)) As pcToolsCore.OnTheFlyTrafficPatternResults
             Throw New NotImplementedException()
         End Function
 
-        Protected Overrides Sub PatternCalculation(Vehicles As IDictionary(Of String, CymeFenVehicle), Scenario As CymeFenLayerSet, Pattern As CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+        Protected Overrides Sub PatternCalculation(Vehicles As IDictionary(Of String, IVehicle), Scenario As ILayerSet, Pattern As ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
         End Sub
 
         Protected Overrides Sub InitializeCreateNewItemDefaultProperties()
@@ -173,19 +173,19 @@ Namespace DS
         ''' Returns the material types compatible with the layer type, in the order of
         ''' MaterialTypes.List.
         ''' </summary>
-        Private Function Materials(LayerTypeUID As String) As List(Of CymeFenMaterialType)
+        Private Function Materials(LayerTypeUID As String) As List(Of IMaterialType)
             Dim compatibleMaterialIDs As List(Of String) = LayerTypes.GetLayerMaterials(LayerTypes.DBUID2Id(LayerTypeUID), False, False)
-            Return MaterialTypes.List.Where(Function(ByVal f As CymeFenMaterialType) compatibleMaterialIDs.Contains(f.UniqueID)).ToList
+            Return MaterialTypes.List.Where(Function(ByVal f As IMaterialType) compatibleMaterialIDs.Contains(f.UniqueID)).ToList
         End Function
 
         ''' <summary>
         ''' Only layers without a type get defaults, so types already chosen are kept.
         ''' </summary>
         Private Sub SetLayerTypesAndMaterialsToDefault(SurfaceCategoryID As String, hasSurface As Boolean)
-            Dim layers As IEnumerable(Of CymeFenLayer) = OrderedLayers
-            Dim firstLayer As CymeFenLayer = layers.FirstOrDefault
-            Dim lastLayer As CymeFenLayer = layers.LastOrDefault
-            Dim eightInchLayer As CymeFenLayer = Nothing
+            Dim layers As IEnumerable(Of ILayer) = OrderedLayers
+            Dim firstLayer As ILayer = layers.FirstOrDefault
+            Dim lastLayer As ILayer = layers.LastOrDefault
+            Dim eightInchLayer As ILayer = Nothing
             ' A single layer is both first and last and has no second layer.
             If layers.Count >= 2 Then
                 eightInchLayer = layers.ElementAt(1)
@@ -477,7 +477,7 @@ Namespace DS
             DataAdapter.UpdateTableData(dsLayerToTestMapping, "", tableName, PK)
         End Sub
 
-        Protected Overloads Overrides ReadOnly Property Layer(UID_Layer As String) As CymeFenLayer
+        Protected Overloads Overrides ReadOnly Property Layer(UID_Layer As String) As ILayer
             Get
                 Return LayersCollection.Item(UID_Layer)
             End Get
@@ -515,7 +515,7 @@ Namespace DS
             LayersCollection.Delete(toDelete, True)
         End Sub
 
-        Public Overrides Function Copy() As CymeFenLayerSet
+        Public Overrides Function Copy() As ILayerSet
             'Since the project has only one layerset (i.e. the raw layerset), just copy that one. The method to copy is in the LayerSet base class so this function is rarely overidden
             Dim scenarioName = ""
             ' The copy is added to the owner's collection with an empty name.

@@ -11,7 +11,7 @@ Namespace EditVehicles
     Public Class EditVehiclesController
 #Region "CTOR"
 
-        Inherits pcFormControllerBase(Of SMS04AddIn.ORMapping.CymeFenDataContext)
+        Inherits pcFormControllerBase(Of SMS04AddIn.ORMapping.IDataContext)
         Implements SMS04AddIn.UI.IOpenExcelReportData
 
         Friend Sub New()
@@ -51,7 +51,7 @@ Namespace EditVehicles
         ''' Keyed by UniqueID. It holds every vehicle that was edited and then left, so its edits
         ''' can still be saved after the list moves on.
         ''' </summary>
-        Private mDirtyVehicles As New Dictionary(Of String, CymeFenVehicle)
+        Private mDirtyVehicles As New Dictionary(Of String, IVehicle)
 
 #End Region
 
@@ -60,7 +60,7 @@ Namespace EditVehicles
         ''' them for saving.
         ''' </summary>
         Friend RevertChanges As Boolean = False
-        Private mSelectedVehicle As CymeFenVehicle = Nothing
+        Private mSelectedVehicle As IVehicle = Nothing
 
 #End Region
 
@@ -98,7 +98,7 @@ Namespace EditVehicles
         ''' </summary>
         Private Function thereAreChangedStandardVehicles() As Boolean
 
-            Dim x As CymeFenVehicle
+            Dim x As IVehicle
 
             For Each x In Me.mDirtyVehicles.Values
                 If x.InitialCustomState = False Then Return True
@@ -111,7 +111,7 @@ Namespace EditVehicles
 
 #End Region
 
-        Friend ReadOnly Property SelectedVehicle As CymeFenVehicle
+        Friend ReadOnly Property SelectedVehicle As IVehicle
             Get
                 Return Me.mSelectedVehicle
             End Get
@@ -203,7 +203,7 @@ Namespace EditVehicles
 
         Friend Sub AddNewVehicle(ByVal Name As String, ByVal IsAircraft As Boolean)
 
-            Dim aVehicle As CymeFenVehicle
+            Dim aVehicle As IVehicle
 
             aVehicle = Me.DataContext.Vehicles.Create(True)
 
@@ -227,7 +227,7 @@ Namespace EditVehicles
         End Sub
 
         Friend Sub CopySelectedVehicle()
-            Dim v As CymeFenVehicle
+            Dim v As IVehicle
 
             v = Me.DataContext.Vehicles.Copy(Me.SelectedVehicle)
             Me.DataContext.Vehicles.Add(v)
@@ -284,7 +284,7 @@ Namespace EditVehicles
                 Dim ic As DataColumnCollection
                 ' Returns contact area in square inches in either unit system. It converts from
                 ' square millimetres only when metric units are selected.
-                Dim ImperialOffTheTire = Function(IsEnglish As Boolean, Tire As CymeFenGearTire) If(IsEnglish, Tire.uContactAreaForTire, SMS04.Main.Measurements.Area.Convert(SMS04.pcAreaUnits.SquareMillimeter, SMS04.pcAreaUnits.SquareInch, Tire.uContactAreaForTire))
+                Dim ImperialOffTheTire = Function(IsEnglish As Boolean, Tire As IGearTire) If(IsEnglish, Tire.uContactAreaForTire, SMS04.Main.Measurements.Area.Convert(SMS04.pcAreaUnits.SquareMillimeter, SMS04.pcAreaUnits.SquareInch, Tire.uContactAreaForTire))
 
                 'All right. Use a clone of the table. It will save a litte time and have the proper columns.
                 dt = Me.SelectedVehicle.GearTires.ToTable.Clone
@@ -307,7 +307,7 @@ Namespace EditVehicles
                 ic("UseForBeta").SetOrdinal(13)
                 ic("NoseGearTire").SetOrdinal(14)
 
-                For Each t As CymeFenGearTire In Me.SelectedVehicle.GearTireList
+                For Each t As IGearTire In Me.SelectedVehicle.GearTireList
                     ' Values are positional, so their order must match the ordinals set above.
                     ' Math.Max clamps a negative contact area or shape ratio to 0 for plotting.
                     dt.Rows.Add(t.TireNumber, t.uX, t.uY, t.PercentLoad, t.uPressureForTire, Math.Max(ImperialOffTheTire(Me.DataContext.EnglishUnitsSelected, t), 0), t.ShapeType, Math.Max(t.ShapeRatioForTire, 0), t.UseInStress, t.UseInEswl, t.UseInPcr, t.UseInAcn, t.UseInLed, t.UseInBeta, t.IsNoseGearTire)
@@ -426,7 +426,7 @@ Namespace EditVehicles
             '2. Move any vehicles moved from standard to custom...
             '3. Move any vehicles moved from custom to standard...
 
-            Dim v As CymeFenVehicle
+            Dim v As IVehicle
 
             ' Now custom and formerly standard: move it to custom, but only with permission and
             ' intent. Otherwise, if custom, update it as user defined. Now standard and formerly
@@ -569,7 +569,7 @@ Namespace EditVehicles
         Friend Function TireLoadsSumTo100() As Boolean
 
             Dim v As Double
-            Dim t As CymeFenGearTire
+            Dim t As IGearTire
 
             If Me.SelectedVehicle Is Nothing Then Return True
             v = 0
@@ -591,27 +591,27 @@ Namespace EditVehicles
 
             ' Static keeps these lists across calls on the same controller instance, so they are
             ' built only once.
-            Static AircraftTests As IList(Of Predicate(Of CymeFenGearTire)) = New List(Of Predicate(Of CymeFenGearTire)) From _
+            Static AircraftTests As IList(Of Predicate(Of IGearTire)) = New List(Of Predicate(Of IGearTire)) From _
             {
-               Function(x As CymeFenGearTire) x.IsNoseGearTire,
-                Function(x As CymeFenGearTire) x.UseInAcn,
-               Function(x As CymeFenGearTire) x.UseInBeta,
-               Function(x As CymeFenGearTire) x.UseInEswl,
-                Function(x As CymeFenGearTire) x.UseInLed,
-                Function(x As CymeFenGearTire) x.UseInPcr,
-                Function(x As CymeFenGearTire) x.UseInStress
+               Function(x As IGearTire) x.IsNoseGearTire,
+                Function(x As IGearTire) x.UseInAcn,
+               Function(x As IGearTire) x.UseInBeta,
+               Function(x As IGearTire) x.UseInEswl,
+                Function(x As IGearTire) x.UseInLed,
+                Function(x As IGearTire) x.UseInPcr,
+                Function(x As IGearTire) x.UseInStress
             }
 
             ' Skipping the first predicate drops the nose gear test, so only aircraft need a nose
             ' gear tire.
-            Static PavementTests As IList(Of Predicate(Of CymeFenGearTire)) = AircraftTests.Skip(1).ToList()
+            Static PavementTests As IList(Of Predicate(Of IGearTire)) = AircraftTests.Skip(1).ToList()
             Dim i As Boolean
 
             ' Any flag that no tire carries fails the whole check.
-            For Each t As Predicate(Of CymeFenGearTire) In If(Me.SelectedVehicle.IsAircraft, AircraftTests, PavementTests)
+            For Each t As Predicate(Of IGearTire) In If(Me.SelectedVehicle.IsAircraft, AircraftTests, PavementTests)
                 i = False
 
-                For Each e As CymeFenGearTire In Me.SelectedVehicle.GearTireList
+                For Each e As IGearTire In Me.SelectedVehicle.GearTireList
                     If t(e) = True Then
                         i = True
                         Exit For

@@ -86,7 +86,7 @@ Namespace EditVehicles
         ''' spacer, label in 5-8 and value in 9-10.
         ''' </summary>
         Private Sub addGeneralVehicleInformation(ByRef currentRow As Integer)
-            Dim vehicle As CymeFenVehicle = _controller.SelectedVehicle
+            Dim vehicle As IVehicle = _controller.SelectedVehicle
             createMergedCells(currentRow, currentRow, startCol:=0, endCol:=1)
             AddRightAlignedItem(currentRow, 0, "Vehicle Type:", Nothing)
             createMergedCells(currentRow, currentRow, startCol:=2, endCol:=3)
@@ -183,7 +183,7 @@ Namespace EditVehicles
             mergedCellsOnRowWithStyleAndValue(currentRow, 8, 9, styleToApply, "Slope")
             currentRow = currentRow + 1
 
-            Dim vehicle As CymeFenVehicle = _controller.SelectedVehicle
+            Dim vehicle As IVehicle = _controller.SelectedVehicle
             ' Only the first row of each view is read. Each view must hold at least one row, with
             ' columns InterceptA to InterceptD and SlopeA to SlopeD, or the lookups below fail.
             Dim rigidSubgradeSlopeIntercepts As DataRowView = vehicle.RigidACNSlopeIntercepts()(0)
@@ -313,7 +313,7 @@ Namespace EditVehicles
             currentRow = currentRow + 1
             Dim units As String = If(_controller.EnglishUnitsSelected, "(in.)", "(mm)")
 
-            Dim vehicle As CymeFenVehicle = _controller.SelectedVehicle
+            Dim vehicle As IVehicle = _controller.SelectedVehicle
 
             ' Inches are shown to two decimals and millimetres as whole numbers.
             Dim dpUnits = If(_controller.EnglishUnitsSelected, "F2", "F0")
@@ -378,7 +378,7 @@ Namespace EditVehicles
             ' Skips past the three-row merged header cells.
             currentRow = currentRow + 3
 
-            Dim vehicle As CymeFenVehicle = _controller.SelectedVehicle
+            Dim vehicle As IVehicle = _controller.SelectedVehicle
 
             For Each gearTire In vehicle.GearTireList.OrderByDescending(Function(gt) gt.uX * 1000 + gt.uY)
                 setCellStyleAndValue(currentRow, 0, styleToUse, gearTire.uX.ToString(dpUnits))
@@ -414,7 +414,7 @@ Namespace EditVehicles
 
             Dim currentRow As Integer = 0
             writeReportHeader(currentRow)
-            Dim vehicle As CymeFenVehicle = _controller.SelectedVehicle
+            Dim vehicle As IVehicle = _controller.SelectedVehicle
 
             currentRow = currentRow + 1
             addGeneralVehicleInformation(currentRow)

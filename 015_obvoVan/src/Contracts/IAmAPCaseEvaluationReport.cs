@@ -14,7 +14,7 @@ namespace obvoVan
     {
         string ReportName { get; }
         IList<string> SubReportNames { get; }
-        bool LayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, CymeFenLayerSet layerModel, string subReportID);
+        bool LayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ILayerSet layerModel, string subReportID);
         void GenerateReport(ProgressForAsync progressIndicator, IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ReportInput input, string whichSubReport);
         void SaveAndOpenReport(IAmDaldaraDataContext dataContext, string reportFileName);
 

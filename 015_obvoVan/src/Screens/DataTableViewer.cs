@@ -6,7 +6,7 @@ namespace obvoVan
 {
     /// <summary>
     /// Shows a table of calculated values (F factors, pass-to-coverage ratios, calculation
-    /// messages) in a read-only grid; a CymeFenDataTableViewHelper fills it.
+    /// messages) in a read-only grid; an IDataTableViewHelper fills it.
     /// </summary>
     public partial class DataTableViewer : Form
     {
@@ -33,7 +33,7 @@ namespace obvoVan
         /// <summary>
         /// The viewer is shown only when the helper's PrepareFormForDisplay returns true.
         /// </summary>
-        private static void ShowTable(CymeFenDataTableViewHelper helper, DataTable theData)
+        private static void ShowTable(IDataTableViewHelper helper, DataTable theData)
         {
             using (var form = new DataTableViewer())
             {

@@ -14,7 +14,7 @@ namespace obvoVan
         /// <summary>
         /// The layer model may belong to another project than the one whose traffic is used.
         /// </summary>
-        public DetailedLEResults(IAmDaldaraProject project, CymeFenLayerSet layerModel)
+        public DetailedLEResults(IAmDaldaraProject project, ILayerSet layerModel)
         {
             InitializeComponent();
             var controller = new DetailedLEResultsController(project, layerModel);

@@ -66,7 +66,7 @@ namespace peldeNia
     /// The layer models of the project's APE or LEEP evaluations, grouped by location; selecting one
     /// shows it in the bindings made here.
     /// </summary>
-    internal class EvaluationLEEP_APELayersets : LayerSetsListBaseForApeLeepPpd<EvaluationLEEP_APE_Controller, EvaluationLEEP_APE, CymeFenLayerSet>
+    internal class EvaluationLEEP_APELayersets : LayerSetsListBaseForApeLeepPpd<EvaluationLEEP_APE_Controller, EvaluationLEEP_APE, ILayerSet>
     {
         internal EvaluationLEEP_APELayersets(EvaluationLEEP_APE_Controller controller, EvaluationLEEP_APE form, BindingBase evalDates)
             : base(controller, form, evalDates, "APE/LEEP Eval Form", null)
@@ -108,7 +108,7 @@ namespace peldeNia
 
         protected override bool IncludeLEEP => controller.IsLEEP;
 
-        protected override bool IsSelectedByFDR(CymeFenFeatureDataRecord FDR)
+        protected override bool IsSelectedByFDR(IFeatureDataRecord FDR)
         {
             return controller.IsLEEP ? FDR.SYS_FDRLEEPSelected : FDR.SYS_FDRAPESelected;
         }
@@ -123,7 +123,7 @@ namespace peldeNia
             return controller.NewEvaluation();
         }
 
-        protected override void SetSelectedBit(CymeFenFeatureDataRecord FDR)
+        protected override void SetSelectedBit(IFeatureDataRecord FDR)
         {
             if (controller.IsLEEP)
                 FDR.SYS_FDRLEEPSelected = true;
@@ -131,7 +131,7 @@ namespace peldeNia
                 FDR.SYS_FDRAPESelected = true;
         }
 
-        protected override void OnEvaluationStatusChanged(CymeFenFeatureDataRecord fdr)
+        protected override void OnEvaluationStatusChanged(IFeatureDataRecord fdr)
         {
             if (controller.IsLEEP)
                 fdr.RaiseLEEPStatusChanged();
@@ -144,13 +144,13 @@ namespace peldeNia
     /// The layers of the selected layer model: type, material, frost code, thickness and the values
     /// the evaluation reads (CBR and k-value for APE, modulus, Poisson's ratio and bond for LEEP).
     /// </summary>
-    internal class EvaluationLEEP_APELayersGrid : DesignEvaluationSharedLayersGrid<EvaluationLEEP_APE_Controller, CymeFenLayer, EvaluationLEEP_APE>
+    internal class EvaluationLEEP_APELayersGrid : DesignEvaluationSharedLayersGrid<EvaluationLEEP_APE_Controller, ILayer, EvaluationLEEP_APE>
     {
         internal EvaluationLEEP_APELayersGrid(EvaluationLEEP_APE_Controller controller, EvaluationLEEP_APE form, BindingBase parent)
             : base(controller, form.grdLayers, "Layers of the selected layer model", "APE/LEEP Eval Form", parent,
                   form.cmdAddLayer, null, null, form.cmdDeleteLayer, form.cmdMoveLayerUp, form.cmdMoveLayerDown)
         {
-            columnValidators = new List<pc07.UI.Common.IValidateGridColumn<CymeFenLayer, CymeFenLayerSet>> { new ThicknessColumnValidator(controller.DataContext),
+            columnValidators = new List<pc07.UI.Common.IValidateGridColumn<ILayer, ILayerSet>> { new ThicknessColumnValidator(controller.DataContext),
                 new FlexuralStrengthColumnValidator(controller.DataContext), new ModulusColumnValidator(controller.DataContext) };
             AddLayerAndMaterialColumns();
             ctl.Columns.Add(new DataGridViewComboBoxColumn { Name = "FrostCode", DataPropertyName = "UID_FrostCode", HeaderText = "Frost Code", ValueMember = "UniqueID", DisplayMember = "Name", DataSource = controller.FrostCodes });
@@ -185,7 +185,7 @@ namespace peldeNia
         }
 
         /// <summary>The checks of the layer columns that the grid shows.</summary>
-        private readonly List<pc07.UI.Common.IValidateGridColumn<CymeFenLayer, CymeFenLayerSet>> columnValidators;
+        private readonly List<pc07.UI.Common.IValidateGridColumn<ILayer, ILayerSet>> columnValidators;
 
         /// <summary>
         /// Each cell of a layer shows the first message of the checks that apply to it, as the vehicle editor's tire grid
@@ -194,7 +194,7 @@ namespace peldeNia
         protected override void ValidateCellValues()
         {
             foreach (DataGridViewRow row in ctl.Rows)
-                if (row.DataBoundItem is CymeFenLayer layer)
+                if (row.DataBoundItem is ILayer layer)
                     foreach (DataGridViewCell cell in row.Cells)
                         cell.ErrorText = columnValidators.Where(v => v.AppliesTo(cell, controller.SelectedLayerset, layer))
                             .Select(v => v.ValidationError(cell, controller.SelectedLayerset, layer)).FirstOrDefault(m => m != "") ?? "";

@@ -71,7 +71,7 @@ namespace peldeNia
         /// The layer types a new layer may take in the selected layer model, or that the given layer
         /// may be changed to.
         /// </summary>
-        public override IEnumerable<LayerType> GetLayerTypes(CymeFenLayer seletedLayer = null, bool isAdd = true)
+        public override IEnumerable<LayerType> GetLayerTypes(ILayer seletedLayer = null, bool isAdd = true)
         {
             var layerset = SelectedLayerset;
             if (isAdd)

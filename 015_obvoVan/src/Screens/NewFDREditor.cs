@@ -17,7 +17,7 @@ namespace obvoVan
         private readonly NewFDREditorController _controller;
         private readonly NewFDREditorFormHelper _helper;
 
-        private NewFDREditor(CymeFenFeatureDataRecord FDR, IAmDaldaraProject project)
+        private NewFDREditor(IFeatureDataRecord FDR, IAmDaldaraProject project)
         {
             InitializeComponent();
             // The base controller allows changes, and so checks the values typed, only with its project set.
@@ -37,7 +37,7 @@ namespace obvoVan
         /// the others that the location's data changed.
         /// </summary>
         /// <returns>True when the dialog closed with OK (something changed).</returns>
-        internal static bool EditFDR(CymeFenFeatureDataRecord FDR, IAmDaldaraProject project, FormControllerBase parentController)
+        internal static bool EditFDR(IFeatureDataRecord FDR, IAmDaldaraProject project, FormControllerBase parentController)
         {
             // Saved first, so that only edits made in the dialog make it return OK.
             if (FDR.HasChanges)
@@ -54,13 +54,13 @@ namespace obvoVan
                     string surfaceCategoryUID = "";
                     switch (FDR.SYS_FDRSurfaceCategory)
                     {
-                        case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible:
+                        case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible:
                             surfaceCategoryUID = SurfaceCategoryUIDs.FlexSurfaceCategory;
                             break;
-                        case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid:
+                        case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid:
                             surfaceCategoryUID = SurfaceCategoryUIDs.RigidSurfaceCategory;
                             break;
-                        case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced:
+                        case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced:
                             surfaceCategoryUID = SurfaceCategoryUIDs.UnsurfacedSurfaceCategory;
                             break;
                     }

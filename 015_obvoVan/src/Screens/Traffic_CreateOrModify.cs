@@ -37,7 +37,7 @@ namespace obvoVan.TrafficForms
 
         public PatternValues DataContext { get; } = new PatternValues();
 
-        public Traffic_CreateOrModify(TrafficController controller, OperatingModes mode, CymeFenTrafficPattern pattern)
+        public Traffic_CreateOrModify(TrafficController controller, OperatingModes mode, ITrafficPattern pattern)
         {
             _controller = controller;
             _mode = mode;

@@ -16,7 +16,7 @@ using Fortran = WelleRia.Fortran;
 
 namespace obvoVan
 {
-	public class ACNACRController : pcFormControllerBase<CymeFenDataContext>, IOpenExcelReportData
+	public class ACNACRController : pcFormControllerBase<IDataContext>, IOpenExcelReportData
 	{
 		/// <summary>
 		/// Upper bound of the displayed load range, as a factor on the vehicle's maximum load. With
@@ -35,7 +35,7 @@ namespace obvoVan
 		private Mass _loadToPlot;
 		private DataView _flexibleResultView;
 		private DataView _rigidResultView;
-		private CymeFenVehicle _selectedVehicle;
+		private IVehicle _selectedVehicle;
 		private Vehicle _engVehicleCache;
 		private bool _engVehicleCacheIsFlexible;
 		private bool _surfaceTypeIsFlexible;
@@ -147,7 +147,7 @@ namespace obvoVan
 			}
 		}
 
-		internal CymeFenVehicle SelectedVehicle
+		internal IVehicle SelectedVehicle
 		{
 			get { return _selectedVehicle; }
 		}
@@ -242,7 +242,7 @@ namespace obvoVan
 
 			toReturn.VehicleType = VehicleType.Air;
 
-			foreach(CymeFenGearTire gtComponent in SelectedVehicle.GearTireList)
+			foreach(IGearTire gtComponent in SelectedVehicle.GearTireList)
 			{
 				var convShapeType = (Shape)gtComponent.ShapeType;
 				// Any FixType other than exactly "Pressure" is treated as a fixed contact area.
@@ -855,7 +855,7 @@ namespace obvoVan
 			report.GenerateReport();
 		}
 
-		internal void ComputeRigidACNFortran(CymeFenVehicle vehicle, double engGrossWeight, out double catAResult, out double catBResult, out double catCResult, out double catDResult)
+		internal void ComputeRigidACNFortran(IVehicle vehicle, double engGrossWeight, out double catAResult, out double catBResult, out double catCResult, out double catDResult)
 		{
 			var strVehicleData = Common.GetVehicleStructure(vehicle, false);
 			// Overrides are zero for every call and passed by ref to the external routines.
@@ -873,7 +873,7 @@ namespace obvoVan
 			catDResult = Fortran.Rigid.GetRigidACN(ref strVehicleData, ref engGrossWeight, ref kvalue, ref rigidACNOverride, ref rigidLbrOverride);
 		}
 
-		internal void ComputeFlexACNFortran(CymeFenVehicle vehicle, double engGrossWeight, out double catAResult, out double catBResult, out double catCResult, out double catDResult)
+		internal void ComputeFlexACNFortran(IVehicle vehicle, double engGrossWeight, out double catAResult, out double catBResult, out double catCResult, out double catDResult)
 		{
 			var strVehicleData = Common.GetVehicleStructure(vehicle, false);
 			double flexACNOverride = 0, flexLbrOverride = 0;

@@ -31,7 +31,7 @@ namespace obvoVan
 
         internal TrafficForms.ACNACRCharts TheForm { get { return Form; } }
 
-        public void Startup(CymeFenTrafficItem controllingTraffic = null, bool surfaceTypeIsFlexible = true)
+        public void Startup(ITrafficItem controllingTraffic = null, bool surfaceTypeIsFlexible = true)
         {
             // Get the starting vehicle data
             var controllingVehicle = controllingTraffic?.Vehicle;

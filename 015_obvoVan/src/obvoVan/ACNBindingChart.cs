@@ -288,7 +288,7 @@ namespace obvoVan
     class ACNPCNBindingChart : BindingHelperBase<TrafficController, C1Chart, Traffic_Plots>
     {
         private C1.Win.C1Chart.C1Chart myChart;
-        internal IEnumerable<pcToolsCore.CymeFenTrafficItem> vehiclesList;
+        internal IEnumerable<pcToolsCore.ITrafficItem> vehiclesList;
         public ACNPCNBindingChart(TrafficController controller, C1Chart trafficChart, BindingBase parent) :
            base(controller,
                       trafficChart,
@@ -334,7 +334,7 @@ namespace obvoVan
         {
         }
 
-        internal void ReplotVehicle(CymeFenVehicle OnlyThisVehicle = null)
+        internal void ReplotVehicle(IVehicle OnlyThisVehicle = null)
         {
         }
     }

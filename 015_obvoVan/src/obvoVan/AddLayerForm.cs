@@ -17,7 +17,7 @@ namespace obvoVan
     /// </summary>
     public class AddLayerForm : Form
     {
-        CymeFenLayer _selectedLayer;
+        ILayer _selectedLayer;
         LayerMaterialSelectionGrid _gridHelper;
         EvaluationWithLayerset_ControllerBase _controller;
         public bool OkSelected = false;
@@ -30,7 +30,7 @@ namespace obvoVan
         bool _isAdd = true;
         List<BindingBase> Bindings = new List<BindingBase>();
 
-        public AddLayerForm(EvaluationWithLayerset_ControllerBase controller, CymeFenLayer selectedLayer = null, bool isAdd = true)
+        public AddLayerForm(EvaluationWithLayerset_ControllerBase controller, ILayer selectedLayer = null, bool isAdd = true)
         {
             _controller = controller;
             _isAdd = isAdd;

@@ -9,7 +9,7 @@ namespace obvoVan
     /// with a default derived from the section's use.
     /// </summary>
     internal class AnalysisLoadFrequency<ControllerType, FormType> : ComboBox<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         bool _needsRecalc = false;
@@ -23,7 +23,7 @@ namespace obvoVan
         protected override void OnEnableAndVisibleCheck()
         {
             base.OnEnableAndVisibleCheck();
-            var enabled = this.controller.FDR != null && this.controller.FDR.SYS_FDRSurfaceCategory != pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN;
+            var enabled = this.controller.FDR != null && this.controller.FDR.SYS_FDRSurfaceCategory != pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN;
             this.AssociatedControl.Visible = enabled;
             this.ctl.Enabled = enabled;
         }

@@ -18,7 +18,7 @@ namespace obvoVan {
         }
 
         #region Members
-		private pc07.DS.CymeFenUserProfile _UserProfile;
+		private pc07.DS.IUserProfile _UserProfile;
         private backcalcParams _parentValues = null;
         private backcalcParams _myValues = null;
         private System.IO.MemoryStream _memoryStream;
@@ -42,7 +42,7 @@ namespace obvoVan {
         #region Constructors
 
 
-        public BackcalculationParameters(backcalcParams parentValues, backcalcParams myValues, pc07.DS.CymeFenUserProfile UserProfile, bool allowApply) {
+        public BackcalculationParameters(backcalcParams parentValues, backcalcParams myValues, pc07.DS.IUserProfile UserProfile, bool allowApply) {
             InitializeComponent();
             _parentValues = parentValues;
             _myValues = myValues;

@@ -10,7 +10,7 @@ using pcToolsCore;
 
 namespace obvoVan
 {
-    public class ClimateDataController : pcFormControllerBase<CymeFenDataContext>
+    public class ClimateDataController : pcFormControllerBase<IDataContext>
     {
         public double CalculatePavementDesignTemperature(double DesignAirTemperature)
         {

@@ -73,7 +73,7 @@ namespace obvoVan
         /// <summary>
         /// Relevance is decided by the layer set having NDTs, the same rule used by the ISM report.
         /// </summary>
-        bool IAmAPCaseEvaluationReport.LayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, CymeFenLayerSet layerModel, string subReportID)
+        bool IAmAPCaseEvaluationReport.LayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ILayerSet layerModel, string subReportID)
         {
             if (!(layerModel is IAmALEEP_LayerSet)) return false;
             var layerSet = layerModel as IAmALEEP_LayerSet;

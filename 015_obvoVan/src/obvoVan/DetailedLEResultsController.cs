@@ -14,21 +14,21 @@ namespace obvoVan
     /// Provides control over the UI for the <see cref="DetailedLEResults"/> form, enforcing the rules of the UI and synchronizing
     /// the many components of the UI
     /// </summary>
-    class DetailedLEResultsController : pcFormControllerBase<CymeFenDataContext>
+    class DetailedLEResultsController : pcFormControllerBase<IDataContext>
     {
         /// <summary>
         /// String used in <c>try-catch</c> blocks to identify general form exceptions.
         /// </summary>
         /// <remarks>Must be internal so as to be accessible from the event handler.</remarks>
         internal const string ErrorString = "Detailed LE Results";
-        private readonly CymeFenLayerSet _layerModel;
+        private readonly ILayerSet _layerModel;
         private readonly IAmDaldaraProject _project;
         /// <summary>
         /// Filled lazily by VehiclesAndMasses and then kept, so later traffic edits are not
         /// reflected while this controller lives.
         /// </summary>
-        internal IList<Tuple<CymeFenVehicle, Mass>> _vehiclesAndMasses;
-        private Tuple<CymeFenVehicle, Mass> _selectedVehicleAndMass;
+        internal IList<Tuple<IVehicle, Mass>> _vehiclesAndMasses;
+        private Tuple<IVehicle, Mass> _selectedVehicleAndMass;
         private HashSet<Length> _depthValues;
         private DataTable _results;
         private LayeredElasticSystemImplementations _selectedMethod;
@@ -37,10 +37,10 @@ namespace obvoVan
         /// Initialize the controller with the project and layer model of interest
         /// </summary>
         /// <param name="project">The <see cref="IAmDaldaraProject"/> which has traffic properties </param>
-        /// <param name="layerModel">The <see cref="CymeFenLayerSet"/> against which the LE calculations are performed.
+        /// <param name="layerModel">The <see cref="ILayerSet"/> against which the LE calculations are performed.
         /// The <see cref="IAmDaldaraProject"/> does not have this information because it is possible the user will select an
         /// alternate project layer model, one not actually associated with the <paramref name="project"/>.</param>
-        internal DetailedLEResultsController(IAmDaldaraProject project, CymeFenLayerSet layerModel)
+        internal DetailedLEResultsController(IAmDaldaraProject project, ILayerSet layerModel)
         {
             _project = project;
             _layerModel = layerModel;
@@ -48,25 +48,25 @@ namespace obvoVan
             _selectedMethod = LayeredElasticSystemImplementations.YULEA;
         }
 
-        internal CymeFenLayerSet LayerModel => _layerModel;
+        internal ILayerSet LayerModel => _layerModel;
         /// <summary>
         /// Design layer sets always read their design traffic pattern as individual items. Other
         /// layer sets do so only when the pattern type is exactly "0 - individual"; any other type
         /// yields a single controlling vehicle.
         /// </summary>
-        internal IList<Tuple<CymeFenVehicle, Mass>> VehiclesAndMasses
+        internal IList<Tuple<IVehicle, Mass>> VehiclesAndMasses
         {
             get
             {
                 if (_vehiclesAndMasses is null)
                 {
-                    _vehiclesAndMasses = new List<Tuple<CymeFenVehicle, Mass>>();
+                    _vehiclesAndMasses = new List<Tuple<IVehicle, Mass>>();
 
-                    CymeFenTrafficPattern pattern;
+                    ITrafficPattern pattern;
                     bool isIndividual;
-                    if (_layerModel is CymeFenDesignLayerset)
+                    if (_layerModel is IDesignLayerset)
                     {
-                        pattern = _project.Traffic.PatternsCollection[((CymeFenDesignLayerset)_layerModel).UID_DSGNTPUniqueId];
+                        pattern = _project.Traffic.PatternsCollection[((IDesignLayerset)_layerModel).UID_DSGNTPUniqueId];
                         isIndividual = true;
                     }
                     else
@@ -80,9 +80,9 @@ namespace obvoVan
                     {
                         // use only the vehicle and load to prevent duplicates
                         HashSet<string> uidVehicleLoad = new HashSet<string>();
-                        List<Tuple<CymeFenVehicle, Mass>> t = new List<Tuple<CymeFenVehicle, Mass>>();
+                        List<Tuple<IVehicle, Mass>> t = new List<Tuple<IVehicle, Mass>>();
 
-                        foreach (CymeFenTrafficItem ti in pattern.TrafficCollection)
+                        foreach (ITrafficItem ti in pattern.TrafficCollection)
                         {
                             // The key is the vehicle UID plus the raw load, so repeated traffic
                             // items with the same vehicle and load collapse to the first one seen.
@@ -90,13 +90,13 @@ namespace obvoVan
                             if (!uidVehicleLoad.Contains(str))
                             {
                                 uidVehicleLoad.Add(str);
-                                t.Add(new Tuple<CymeFenVehicle, Mass>(ti.Vehicle, new Mass(ti.Load, false)));
+                                t.Add(new Tuple<IVehicle, Mass>(ti.Vehicle, new Mass(ti.Load, false)));
                             }
                         }
 
                         // The list is ordered by vehicle name, then by gross weight in kips, so
                         // combo indexes follow this order.
-                        foreach (Tuple<CymeFenVehicle, Mass> v in t.OrderBy(vm => vm.Item1.Name).ThenBy(vm => vm.Item2.Kips))
+                        foreach (Tuple<IVehicle, Mass> v in t.OrderBy(vm => vm.Item1.Name).ThenBy(vm => vm.Item2.Kips))
                         {
                             _vehiclesAndMasses.Add(v);
                         }
@@ -111,7 +111,7 @@ namespace obvoVan
                         _layerModel.GetControllingVehicleForEvaluation(pattern, ref vid, ref theLoad, ref la);
 
                         // vid must name a vehicle present in the data context's vehicle list.
-                        _vehiclesAndMasses.Add(new Tuple<CymeFenVehicle, Mass>(DataContext.Vehicles.Item(vid), new Mass(theLoad, true)));
+                        _vehiclesAndMasses.Add(new Tuple<IVehicle, Mass>(DataContext.Vehicles.Item(vid), new Mass(theLoad, true)));
                     }
                 }
 
@@ -122,12 +122,12 @@ namespace obvoVan
         /// False when there is no project.
         /// </summary>
         internal bool IsDesign => _project?.SYS_ShowInDesign ?? false;
-        internal Tuple<CymeFenVehicle, Mass> SelectedVehicleAndMass => _selectedVehicleAndMass;
+        internal Tuple<IVehicle, Mass> SelectedVehicleAndMass => _selectedVehicleAndMass;
         /// <summary>
         /// Every setter recalculates at once, so Results always matches the latest vehicle, depths
         /// and method.
         /// </summary>
-        internal void SetSelectedVehicleAndMass(Tuple<CymeFenVehicle, Mass> selectedItem)
+        internal void SetSelectedVehicleAndMass(Tuple<IVehicle, Mass> selectedItem)
         {
             _selectedVehicleAndMass = selectedItem;
             Recalculate();

@@ -11,7 +11,7 @@ using pcToolsCore;
 namespace obvoVan
 {
 	public class EditFDRHelper<ControllerType, FormType> : SMS04AddIn.UI.BindingHelperBase<ControllerType, uscEditFDR, FormType>
-		where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+		where ControllerType : FormControllerBase, IControllerWithAnFDR
 		where FormType : Form
 	{
 		/// <summary>
@@ -117,7 +117,7 @@ namespace obvoVan
 	/// Base for numeric boxes limited to the range 0 to 100, using the shared error key.
 	/// </summary>
 	public abstract class TextBoxZeroTo100<ControllerType, FormType> : TextBoxDouble<ControllerType, FormType>
-	where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+	where ControllerType : FormControllerBase, IControllerWithAnFDR
 	where FormType : Form
 	{
 		internal TextBoxZeroTo100(ControllerType c, TextBox ctl, string toolTipText, BindingBase parent)
@@ -135,7 +135,7 @@ namespace obvoVan
 	}
 
 	internal abstract class PropertiesTextBox<ControllerType, FormType> : TextBox<ControllerType, FormType>
-		where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+		where ControllerType : FormControllerBase, IControllerWithAnFDR
 		where FormType : Form
 	{
 		internal PropertiesTextBox(ControllerType c, TextBox ctl, string toolTip, BindingBase parent)
@@ -143,7 +143,7 @@ namespace obvoVan
 		{ }
 	}
 	public abstract class PropertiesCheckBox<ControllerType, FormType> : CheckBox<ControllerType, FormType>
-		where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+		where ControllerType : FormControllerBase, IControllerWithAnFDR
 		where FormType : Form
 	{
 		internal PropertiesCheckBox(ControllerType c, CheckBox ctl, string toolTip, BindingBase parent)
@@ -151,7 +151,7 @@ namespace obvoVan
 	}
 
 	internal class RefreshPropertiesButtonHelper<ControllerType, FormType> : Button<ControllerType, FormType>
-		where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+		where ControllerType : FormControllerBase, IControllerWithAnFDR
 		where FormType : Form
 	{
 		private DataSet					_differences;
@@ -231,7 +231,7 @@ namespace obvoVan
 
             // Frost evidence is hidden for unsurfaced sections. EvidenceOfFrost also sets Visible
             // from ProjectHasFrost, so whichever check runs last decides what is shown.
-            if (controller.FDR.SYS_FDRSurfaceCategory != CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced)
+            if (controller.FDR.SYS_FDRSurfaceCategory != IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced)
             {
                 _baseControl.chkEvidenceOfFrost.Visible = true;
             }
@@ -244,7 +244,7 @@ namespace obvoVan
     }
     internal class PercentLoad<ControllerType, FormType>
         : TextBoxZeroTo100<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         internal PercentLoad(ControllerType c, uscEditFDR baseControl, BindingBase parent)
@@ -271,7 +271,7 @@ namespace obvoVan
     }
     internal class Name<ControllerType, FormType>
         : TextBox<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         internal Name(ControllerType controller, uscEditFDR rootControl, BindingBase parent)
@@ -308,7 +308,7 @@ namespace obvoVan
     }
     internal class PavementUseCategory<ControllerType, FormType>
         : NominalValueRadioButtons<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         private readonly uscEditFDR _baseControl;
@@ -354,10 +354,10 @@ namespace obvoVan
 
             switch (controller.FDR.SYS_FDRUseCategory)
             {
-                case CymeFenFeatureDataRecord.PavementUseCategories.Airfield:
+                case IFeatureDataRecord.PavementUseCategories.Airfield:
                     ctl = _baseControl.optAirfield;
                     break;
-                case CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking:
+                case IFeatureDataRecord.PavementUseCategories.Roadway_Parking:
                     ctl = _baseControl.optRoadway;
                     break;
             }
@@ -396,17 +396,17 @@ namespace obvoVan
             // against the new category's list.
             oldItem.Add(controller.FDR.SYS_FDRUseUID, controller.FDR.BranchUseName);
 #pragma warning restore CS0618 // Type or member is obsolete
-            CymeFenFeatureDataRecord.PavementUseCategories? category = null;
+            IFeatureDataRecord.PavementUseCategories? category = null;
             string defaultUse = null;
 
             if (_baseControl.optAirfield.Checked)
             {
-                category = CymeFenFeatureDataRecord.PavementUseCategories.Airfield;
+                category = IFeatureDataRecord.PavementUseCategories.Airfield;
                 defaultUse = "RUNWAY";
             }
             else if (_baseControl.optRoadway.Checked)
             {
-                category = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking;
+                category = IFeatureDataRecord.PavementUseCategories.Roadway_Parking;
                 defaultUse = "ROADWAY";
             }
 
@@ -419,7 +419,7 @@ namespace obvoVan
 #pragma warning restore CS0618 // Type or member is obsolete
                 { 
 #pragma warning disable CS0618 // Type or member is obsolete
-                    controller.FDR.SYS_FDRUseCategory = (CymeFenFeatureDataRecord.PavementUseCategories)category;
+                    controller.FDR.SYS_FDRUseCategory = (IFeatureDataRecord.PavementUseCategories)category;
                     // The default use is assigned only when the old use UID is absent from the new
                     // category's list. If the old use also belongs to the new category, it is
                     // kept.
@@ -443,7 +443,7 @@ namespace obvoVan
     }
     internal class PavementUses<ControllerType, FormType> 
         : ComboBox<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         private readonly AnalysisLoadFrequency<ControllerType, FormType>    _analysisFrequencyHelper;
@@ -512,7 +512,7 @@ namespace obvoVan
     }
     internal class PavementSurfaceCategory<ControllerType, FormType> 
         : NominalValueRadioButtons<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         private readonly uscEditFDR _baseControl;
@@ -538,25 +538,25 @@ namespace obvoVan
             switch (controller.FDR.SYS_FDRSurfaceCategory)
 #pragma warning restore CS0618 // Type or member is obsolete
             {
-                case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible:
+                case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible:
                     _baseControl.optFlexibleSurface.Checked = true;
                     _baseControl.grpInspection.Visible = true;
                     NotifyInterestedParties();
                     break;
 
-                case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid:
+                case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid:
                     _baseControl.optRigidSurface.Checked = true;
                     _baseControl.grpInspection.Visible = true;
                     NotifyInterestedParties();
                     break;
-                case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced:
+                case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced:
                     _baseControl.optUnsurfaced.Checked = true;
                     _baseControl.grpInspection.Visible = true;
                     NotifyInterestedParties();
                     break;
                 // Structure has no radio button here, so no option is checked. Only the inspection
                 // group is hidden, and dependents are still notified.
-                case CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Structure:
+                case IFeatureDataRecord.SurfaceOrStructureTypeCategories.Structure:
                     _baseControl.grpInspection.Visible = false;
                     NotifyInterestedParties();
                     break;
@@ -590,11 +590,11 @@ namespace obvoVan
         {
             if (_baseControl.optFlexibleSurface.Checked)
 #pragma warning disable CS0618 // Type or member is obsolete
-                controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible;
+                controller.FDR.SYS_FDRSurfaceCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Flexible;
             else if (_baseControl.optRigidSurface.Checked)
-                controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid;
+                controller.FDR.SYS_FDRSurfaceCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid;
             else if (_baseControl.optUnsurfaced.Checked)
-                controller.FDR.SYS_FDRSurfaceCategory = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced;
+                controller.FDR.SYS_FDRSurfaceCategory = IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced;
 #pragma warning restore CS0618 // Type or member is obsolete
 
             // Calling the change handler directly re-checks the option, shows inspection and
@@ -605,7 +605,7 @@ namespace obvoVan
     }
 
     internal class PavementSurfaceTypes<ControllerType, FormType> : ComboBox<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         internal PavementSurfaceTypes(ControllerType c, uscEditFDR baseControl, BindingBase parent)
@@ -651,7 +651,7 @@ namespace obvoVan
 
     internal class ConditionPCI<ControllerType, FormType>
         : TextBoxZeroTo100<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         internal ConditionPCI(ControllerType c, uscEditFDR baseControl, BindingBase parent)
@@ -693,7 +693,7 @@ namespace obvoVan
     }
     public class EvidenceOfFrost<ControllerType, FormType>
             : PropertiesCheckBox<ControllerType, FormType>
-            where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+            where ControllerType : FormControllerBase, IControllerWithAnFDR
             where FormType : Form
     {
         internal EvidenceOfFrost(ControllerType c, uscEditFDR baseControl, BindingBase parent)
@@ -722,7 +722,7 @@ namespace obvoVan
 
     internal class CalcSCICbCr<ControllerType, FormType>
             : Button<ControllerType, FormType>
-            where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+            where ControllerType : FormControllerBase, IControllerWithAnFDR
             where FormType : Form
     {
         internal CalcSCICbCr(ControllerType c, uscEditFDR baseControl, BindingBase parent)

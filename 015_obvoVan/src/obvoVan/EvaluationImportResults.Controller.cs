@@ -5,7 +5,7 @@ using System.Data;
 
 namespace obvoVan
 {
-    class EvaluationImportResultsController : pc07.UI.Common.pcFormControllerBase<CymeFenDataContext>
+    class EvaluationImportResultsController : pc07.UI.Common.pcFormControllerBase<IDataContext>
     {
         internal EvaluationImportResultsController() { }
 

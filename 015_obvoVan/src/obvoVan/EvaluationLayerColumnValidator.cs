@@ -2,7 +2,7 @@ using System;
 using System.Linq;
 using System.Windows.Forms;
 using pcToolsCore;
-using IValidateAnEvaluationLayerColumn = pc07.UI.Common.IValidateGridColumn<pcToolsCore.CymeFenLayer, pcToolsCore.CymeFenLayerSet>;
+using IValidateAnEvaluationLayerColumn = pc07.UI.Common.IValidateGridColumn<pcToolsCore.ILayer, pcToolsCore.ILayerSet>;
 
 namespace obvoVan
 {
@@ -27,24 +27,24 @@ namespace obvoVan
 			get { return _columnName; }
 		}
 
-		bool IValidateAnEvaluationLayerColumn.AppliesTo(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		bool IValidateAnEvaluationLayerColumn.AppliesTo(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			// Read-only cells are skipped unless the validator was built to cover them.
 			if (whichCell.ReadOnly && !AppliesToReadOnlyCells) return false;
 			return OnAppliesTo(whichCell, whichLayerModel, whichLayer);
 		}
 
-		protected virtual bool OnAppliesTo(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected virtual bool OnAppliesTo(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			return whichCell.OwningColumn.Name.ToUpper() == _columnName.ToUpper();
 		}
 
-		string IValidateAnEvaluationLayerColumn.ValidationError(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		string IValidateAnEvaluationLayerColumn.ValidationError(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			return OnValidationError(whichCell, whichLayerModel, whichLayer);
 		}
 
-		protected abstract string OnValidationError(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer);
+		protected abstract string OnValidationError(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer);
 	}
 
 
@@ -54,9 +54,9 @@ namespace obvoVan
 		private readonly double _engMinimumValue;
 		private readonly double _engMaximumValue;
 		private readonly int _roundingDigitsForComparison;
-        private readonly CymeFenColumnValidatorUnitsHelper _unitsHelper;
+        private readonly IColumnValidatorUnitsHelper _unitsHelper;
 
-		public EvaluationLayerDoubleColumnValidator(string columnName, string columnNameForUserErrorMessages, double engMinimumValue, double engMaximumValue, int roundingDigitsForComparison = -1, CymeFenColumnValidatorUnitsHelper unitsHelper = null, bool appliesToReadOnlyCells = false):
+		public EvaluationLayerDoubleColumnValidator(string columnName, string columnNameForUserErrorMessages, double engMinimumValue, double engMaximumValue, int roundingDigitsForComparison = -1, IColumnValidatorUnitsHelper unitsHelper = null, bool appliesToReadOnlyCells = false):
             base(columnName, columnNameForUserErrorMessages, appliesToReadOnlyCells)
 		{
 			_engMinimumValue = engMinimumValue;
@@ -65,19 +65,19 @@ namespace obvoVan
 		    _unitsHelper = unitsHelper;
 		}
 
-        protected CymeFenColumnValidatorUnitsHelper UnitsHelper
+        protected IColumnValidatorUnitsHelper UnitsHelper
         {
             get { return _unitsHelper; }
         }
 
-		protected override bool OnAppliesTo(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override bool OnAppliesTo(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			// Layers whose type IsGeoOrBedrockOrMat reports are never range-checked by any
 			// double-column validator.
 			return base.OnAppliesTo(whichCell, whichLayerModel, whichLayer) && !StaticLibraryTypes.LayerTypes.IsGeoOrBedrockOrMat(whichLayer.LayerTypeID);
 		}
 
-		protected override string OnValidationError(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override string OnValidationError(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			var v = 0.0;
 			string rVal;
@@ -125,7 +125,7 @@ namespace obvoVan
 	{
 		public FlexuralStrengthColumnValidator(pc07.DS.IAmDaldaraDataContext dataContext) : base("Flex", "PCC Flexural Strength", 100, 1200, 2, new PressureUnitsHelper(dataContext)) { }
 
-		protected override bool OnAppliesTo(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override bool OnAppliesTo(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			return base.OnAppliesTo(whichCell, whichLayerModel, whichLayer) && whichLayer.MaterialTypeID == StaticLibraryTypes.MaterialTypes.TypeIDs.PCC;
 		}
@@ -133,10 +133,10 @@ namespace obvoVan
 
 	public class ModulusColumnValidatorBase : EvaluationLayerDoubleColumnValidator
 	{
-		public ModulusColumnValidatorBase(string columnName, string messageString, double engMin, double engMax, int rounding = -1, CymeFenColumnValidatorUnitsHelper unitsHelper = null) : 
+		public ModulusColumnValidatorBase(string columnName, string messageString, double engMin, double engMax, int rounding = -1, IColumnValidatorUnitsHelper unitsHelper = null) : 
 			base(columnName, messageString, engMin, engMax, rounding, unitsHelper) {}
 
-		protected override bool OnAppliesTo(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override bool OnAppliesTo(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			if (base.OnAppliesTo(whichCell, whichLayerModel, whichLayer))
 			{
@@ -160,7 +160,7 @@ namespace obvoVan
 			return false;
 		}
 
-		protected override string OnValidationError(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override string OnValidationError(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			var v = 0.0;
 			string rVal;
@@ -181,12 +181,12 @@ namespace obvoVan
 	{
 		public SeedModulusColumnValidator(pc07.DS.IAmDaldaraDataContext dataContext) : base("SeedMod", "Seed Modulus", 500, 2.9E7, 2, new PressureUnitsHelper(dataContext)) { }
 
-		protected override bool OnAppliesTo(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override bool OnAppliesTo(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			return base.OnAppliesTo(whichCell, whichLayerModel, whichLayer);
 		}
 
-		protected override string OnValidationError(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override string OnValidationError(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			string msg = base.OnValidationError(whichCell, whichLayerModel, whichLayer);
 
@@ -206,12 +206,12 @@ namespace obvoVan
 	{
 		public MinMaxModulusColumnValidator(pc07.DS.IAmDaldaraDataContext dataContext, string columnName, string columnString): base(columnName, columnString, 500, 2.9E7, 2, new PressureUnitsHelper(dataContext)) { }
 
-		protected override bool OnAppliesTo(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override bool OnAppliesTo(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			return base.OnAppliesTo(whichCell, whichLayerModel, whichLayer);
 		}
 
-		protected override string OnValidationError(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override string OnValidationError(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			return base.OnValidationError(whichCell, whichLayerModel, whichLayer);
 		}
@@ -222,12 +222,12 @@ namespace obvoVan
 	{
 		public ModulusColumnValidator(pc07.DS.IAmDaldaraDataContext dataContext) : base("Mod", "Modulus", 1000, 2.0E7, 2, new PressureUnitsHelper(dataContext)) { }
 
-		protected override bool OnAppliesTo(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override bool OnAppliesTo(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			return base.OnAppliesTo(whichCell, whichLayerModel, whichLayer);
 		}
 
-		protected override string OnValidationError(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override string OnValidationError(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			return base.OnValidationError(whichCell, whichLayerModel, whichLayer);
 		}
@@ -238,7 +238,7 @@ namespace obvoVan
 		public ThicknessColumnValidator(pc07.DS.IAmDaldaraDataContext dataContext) : base("Thickness", "Thickness", 1, 120, 2, new ThicknessUnitsHelper(dataContext))
 		{ }
 
-		protected override bool OnAppliesTo(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override bool OnAppliesTo(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 		    if (base.OnAppliesTo(whichCell, whichLayerModel, whichLayer))
 		    {
@@ -270,7 +270,7 @@ namespace obvoVan
 			return false;
 		}
 
-		protected override string OnValidationError(DataGridViewCell whichCell, CymeFenLayerSet whichLayerModel, CymeFenLayer whichLayer)
+		protected override string OnValidationError(DataGridViewCell whichCell, ILayerSet whichLayerModel, ILayer whichLayer)
 		{
 			var v = 0.0;
 			if (Double.TryParse(whichCell.Value.ToString(), out v))
@@ -344,7 +344,7 @@ namespace obvoVan
 	/// <summary>
 	/// Simple type to help validator manage units conversion stuff.
 	/// </summary>
-	public abstract class ColumnValidatorUnitsHelperBase : CymeFenColumnValidatorUnitsHelper
+	public abstract class ColumnValidatorUnitsHelperBase : IColumnValidatorUnitsHelper
 	{
 		protected readonly pc07.DS.IAmDaldaraDataContext DataContext;
 
@@ -356,12 +356,12 @@ namespace obvoVan
 		protected abstract string EnglishUnitsName { get; }
 		protected abstract string MetricUnitsName { get; }
 
-		string CymeFenColumnValidatorUnitsHelper.uValueUnitForMessage
+		string IColumnValidatorUnitsHelper.uValueUnitForMessage
 		{
 			get { return !DataContext.EnglishUnitsSelected ? MetricUnitsName : EnglishUnitsName; }
 		}
 
-		string CymeFenColumnValidatorUnitsHelper.uValueStringForErrorMessage(double englishValue)
+		string IColumnValidatorUnitsHelper.uValueStringForErrorMessage(double englishValue)
 		{
 			return OnValueStringForErrorMessage(englishValue);
 		}
@@ -369,7 +369,7 @@ namespace obvoVan
 		protected abstract string OnValueStringForErrorMessage(double englishValue);
 
 
-		bool CymeFenColumnValidatorUnitsHelper.ValueIsInEnglishRange(double uValue, double engMinimumValue, double engMaximumValue)
+		bool IColumnValidatorUnitsHelper.ValueIsInEnglishRange(double uValue, double engMinimumValue, double engMaximumValue)
 		{
 			return OnValueIsInEnglishRange(uValue, engMinimumValue, engMaximumValue);
 		}

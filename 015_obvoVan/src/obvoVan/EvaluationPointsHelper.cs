@@ -77,7 +77,7 @@ namespace obvoVan
             base.Rebind();
 
             // A vehicle must already be selected, or this dereference throws.
-            CymeFenVehicle theVehicle = controller.SelectedVehicleAndMass.Item1;
+            IVehicle theVehicle = controller.SelectedVehicleAndMass.Item1;
 
             DataTable table = newEvalPointTable();
 

@@ -39,11 +39,11 @@ namespace obvoVan {
             get { return _subReportNames; }
         }
 
-        Boolean IAmAPCaseEvaluationReport.LayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, CymeFenLayerSet layerModel, String subReportID) {
+        Boolean IAmAPCaseEvaluationReport.LayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ILayerSet layerModel, String subReportID) {
             return OnLayerModelIsRelevantToMe(dataContext, project, layerModel, subReportID);
         }
 
-        protected abstract Boolean OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, CymeFenLayerSet layerModel, String subReportID);
+        protected abstract Boolean OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ILayerSet layerModel, String subReportID);
 
         void IAmAPCaseEvaluationReport.GenerateReport(SMS04AddIn.UI.ProgressForAsync progressIndicator, IAmDaldaraDataContext dataContext, IAmDaldaraProject project, IAmAPCaseEvaluationReport.ReportInput input, String whichSubReport) {
             // Clears the workbook before every run, so generating again never appends to an
@@ -136,7 +136,7 @@ namespace obvoVan {
             progressIndicator.Report(new Tuple<String, Int32>(itemToDisplay, (Int32)(_progressCurrentStep)));
         }
 
-        protected internal void AddEvaluationResultMessages(ref Int32 startRow, CymeFenLayerSet layerModel) {
+        protected internal void AddEvaluationResultMessages(ref Int32 startRow, ILayerSet layerModel) {
             AddCalculationMessages(ref startRow, 1, "Result Messages", layerModel);
         }
 

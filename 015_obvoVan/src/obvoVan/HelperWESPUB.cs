@@ -447,7 +447,7 @@ namespace obvoVan
                 // sets untouched.
                 if ((ev.FDR != null) && (ev.FDR.EvidenceOfFrostDamage))
                 {
-                    foreach (CymeFenLayerSet layerSet in ev.Layersets)
+                    foreach (ILayerSet layerSet in ev.Layersets)
                     {
                         // Only clean layer sets are written, so sets already dirty are not
                         // assigned again.

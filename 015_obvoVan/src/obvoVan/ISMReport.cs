@@ -331,7 +331,7 @@ namespace obvoVan
 
         }
 
-        bool IAmAPCaseEvaluationReport.LayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, CymeFenLayerSet layerModel, string subReportID)
+        bool IAmAPCaseEvaluationReport.LayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ILayerSet layerModel, string subReportID)
         {
             if (!(layerModel is IAmALEEP_LayerSet)) return false;
             var layerSet = layerModel as IAmALEEP_LayerSet;

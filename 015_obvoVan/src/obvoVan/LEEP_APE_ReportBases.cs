@@ -49,19 +49,19 @@ namespace obvoVan
         /// The checks run from cheapest to most costly. A layer model with no FDR, or one marked
         /// dirty, is always skipped before the traffic pattern is looked up.
         /// </summary>
-        protected override bool OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, CymeFenLayerSet layerModel, string subReportID)
+        protected override bool OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ILayerSet layerModel, string subReportID)
         {
             if (layerModel.FDR == null) return false;
             if (layerModel.SYS_Dirty) return false;
             // Airfield-category FDRs are dropped only when the report is not relevant to airfields,
             // and roadway/parking FDRs only when it is not relevant to roadways. Other categories
             // pass this step.
-            if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield && !RelevantToAirfields) return false;
-            if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking && !RelevantToRoadways) return false;
+            if (layerModel.FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Airfield && !RelevantToAirfields) return false;
+            if (layerModel.FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Roadway_Parking && !RelevantToRoadways) return false;
             if (!RelevantForFrostState(project.EvidenceOfFrost, layerModel.FDR.EvidenceOfFrostDamage, subReportID)) return false;
 
             // check traffic pattern relevance here in the derived class
-            CymeFenTrafficPattern tp = project.Traffic.PatternsCollection[layerModel.UID_TrafficPattern];
+            ITrafficPattern tp = project.Traffic.PatternsCollection[layerModel.UID_TrafficPattern];
             if (!TrafficPatternIsRelevant(tp)) return false;
 
             // When results are required, only LEEP or APE layer sets with at least one result
@@ -86,7 +86,7 @@ namespace obvoVan
         /// A null pattern is never relevant. An individual pattern is relevant only when its source
         /// pattern is one of the listed UIDs. Every other pattern type is relevant.
         /// </summary>
-        protected virtual bool TrafficPatternIsRelevant(CymeFenTrafficPattern tp)
+        protected virtual bool TrafficPatternIsRelevant(ITrafficPattern tp)
         {
             if (tp == null) return false;
             if (tp.UID_TPPatternType == "0 - individual")
@@ -298,7 +298,7 @@ namespace obvoVan
         /// </summary>
         private void parseFDRLocation(Dictionary<string,TabularReportSectionProperties> suidToReportSectionProperties,
             Dictionary<string, TabularReportBranchProperties> branchUIDToReportBranchProperties,
-            CymeFenFeatureDataRecord fdr, out string sectionID, out string branchUID)
+            IFeatureDataRecord fdr, out string sectionID, out string branchUID)
         {
             string suid = fdr.UID_LocationUniqueID;
             sectionID = null;
@@ -383,14 +383,14 @@ namespace obvoVan
         /// Each layer model is assigned to exactly one branch list. For a repeated layer model UID,
         /// the section ID from the first occurrence is kept.
         /// </summary>
-        private void fillLayerModelMaps(List<CymeFenLayerSet> combinedList,
+        private void fillLayerModelMaps(List<ILayerSet> combinedList,
             Dictionary<string, TabularReportSectionProperties> suidToReportSectionProperties,
             Dictionary<string, TabularReportBranchProperties> branchUIDToReportBranchProperties,
             Dictionary<string,string> layerModelUIDToSectionID,
-            Dictionary<string,List<CymeFenLayerSet>> branchUIDToLayerModels)
+            Dictionary<string,List<ILayerSet>> branchUIDToLayerModels)
         {
             // now fill the layer model UID to section ID map, and the branch to vector list maps
-            foreach (CymeFenLayerSet layerModel in combinedList)
+            foreach (ILayerSet layerModel in combinedList)
             {
                 string sectionID, branchUID;
                 parseFDRLocation(suidToReportSectionProperties, branchUIDToReportBranchProperties,
@@ -406,7 +406,7 @@ namespace obvoVan
                 }
                 else
                 {
-                    branchUIDToLayerModels.Add(branchUID, new List<CymeFenLayerSet>() { layerModel });
+                    branchUIDToLayerModels.Add(branchUID, new List<ILayerSet>() { layerModel });
                 }
             }
         }
@@ -463,17 +463,17 @@ namespace obvoVan
                 SheetAdd(ReportSheetName, "");
                 GenerateHeader(dataContext, project.DefaultDate, ref currentRow);
 
-                List<CymeFenLayerSet> combinedList = new List<CymeFenLayerSet>();
+                List<ILayerSet> combinedList = new List<ILayerSet>();
                 if (castInput.LEEPLayerModels != null && castInput.LEEPLayerModels.Count > 0)
                 {
-                    foreach (CymeFenLayerSet leepLayerSet in castInput.LEEPLayerModels)
+                    foreach (ILayerSet leepLayerSet in castInput.LEEPLayerModels)
                     {
                         combinedList.Add(leepLayerSet);
                     }
                 }
                 if (castInput.APELayerModels != null && castInput.APELayerModels.Count > 0)
                 {
-                    foreach (CymeFenLayerSet apeLayerSet in castInput.APELayerModels)
+                    foreach (ILayerSet apeLayerSet in castInput.APELayerModels)
                     {
                         combinedList.Add(apeLayerSet);
                     }
@@ -484,7 +484,7 @@ namespace obvoVan
                 {
                     Dictionary<string, TabularReportSectionProperties> suidToReportSectionProperties = new Dictionary<string, TabularReportSectionProperties>();
                     Dictionary<string, TabularReportBranchProperties> branchUIDToReportBranchProperties = new Dictionary<string, TabularReportBranchProperties>();
-                    Dictionary<string, List<CymeFenLayerSet>> branchUIDToLayerModels = new Dictionary<string, List<CymeFenLayerSet>>();
+                    Dictionary<string, List<ILayerSet>> branchUIDToLayerModels = new Dictionary<string, List<ILayerSet>>();
                     Dictionary<string, string> layerModelUIDToSectionID = new Dictionary<string, string>();
 
                     // The section and branch maps must be filled before fillLayerModelMaps runs,
@@ -499,7 +499,7 @@ namespace obvoVan
                     // sort our branch unique IDs so the report is generated in a favorable order
                     foreach (string branchUID in branchUIDToLayerModels.Keys.OrderBy(s => branchUIDToReportBranchProperties[s], branchComparer))
                     {
-                        List<CymeFenLayerSet> layerModelsForThisBranch = branchUIDToLayerModels[branchUID];
+                        List<ILayerSet> layerModelsForThisBranch = branchUIDToLayerModels[branchUID];
 
                         // generate the branch level items for each report column
                         foreach (TabularReportColumnBase colDef in ColumnDefinitions)
@@ -511,7 +511,7 @@ namespace obvoVan
                         }
 
                         // now loop through our layer models which are sorted by section
-                        foreach (CymeFenLayerSet layerModel in layerModelsForThisBranch.OrderBy(l=>layerModelUIDToSectionID[l.UniqueID]))
+                        foreach (ILayerSet layerModel in layerModelsForThisBranch.OrderBy(l=>layerModelUIDToSectionID[l.UniqueID]))
                         {
                             // Unlike the relevance check, the helper is chosen by the runtime
                             // layer set type.
@@ -633,7 +633,7 @@ namespace obvoVan
         /// <summary>
         /// the LEEP or APE layer model we are generating information for
         /// </summary>
-        private readonly CymeFenLayerSet _layerModel;
+        private readonly ILayerSet _layerModel;
         /// <summary>
         /// the data context we will need to use when quieries need to be made to pull additional data from the DB
         /// example: ASTM_5340-11_FDRs.vb which queries for the latest sufficient inspections (DATE) that have had
@@ -692,7 +692,7 @@ namespace obvoVan
             Dictionary<string, string> layerModelUIDToSectionID,
             Dictionary<string, TabularReportSectionProperties> suidToReportSectionProperties,
             Dictionary<string, TabularReportBranchProperties> branchUIDToReportBranchProperties,
-            CymeFenLayerSet layerModel)
+            ILayerSet layerModel)
         {
             _layerModel = layerModel;
             _project = project;
@@ -711,7 +711,7 @@ namespace obvoVan
         {
             get { return _suidToReportSectionProperties; }
         }
-        internal CymeFenLayerSet LayerModel
+        internal ILayerSet LayerModel
         {
             get { return _layerModel; }
         }

@@ -42,7 +42,7 @@ namespace obvoVan
             table.Columns.Add(poissonsRatioColumnName, typeof(string));
             table.Columns.Add(bondColumnName, typeof(string));
 
-            foreach (CymeFenLayer aLayer in controller.LayerModel.OrderedLayers)
+            foreach (ILayer aLayer in controller.LayerModel.OrderedLayers)
                 if(!LayerTypes.IsGeotextile(aLayer.LayerTypeID))
             {
                 DataRow row = table.NewRow();
@@ -57,8 +57,8 @@ namespace obvoVan
                     row[bondColumnName] = "N/A";
                 else
                 {
-                    // In design mode every layer must be an CymeFenDesignLayer, or the cast throws.
-                    double aBond = controller.IsDesign ? ((CymeFenDesignLayer)aLayer).Bond : aLayer.Bond;
+                    // In design mode every layer must be an IDesignLayer, or the cast throws.
+                    double aBond = controller.IsDesign ? ((IDesignLayer)aLayer).Bond : aLayer.Bond;
                     // A bond of 1 or more shows as fully bonded, exactly 0 shows as unbonded, and
                     // anything else shows as partially bonded.
                     if (aBond >= 1)

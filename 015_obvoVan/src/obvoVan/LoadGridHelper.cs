@@ -99,13 +99,13 @@ namespace obvoVan
         {
             base.Rebind();
 
-            CymeFenVehicle theVehicle = controller.SelectedVehicleAndMass.Item1;
+            IVehicle theVehicle = controller.SelectedVehicleAndMass.Item1;
             // Pounds in English units and kilograms otherwise, to match the Load header.
             double vehicleMass = controller.DataContext.EnglishUnitsSelected ? controller.SelectedVehicleAndMass.Item2.PoundsAvoirdupois : controller.SelectedVehicleAndMass.Item2.Kg;
 
             DataTable table = newLoadTable();
 
-            foreach (CymeFenGearTire aGearTire in theVehicle.GearTireList.OrderBy(t => t.TireNumber))
+            foreach (IGearTire aGearTire in theVehicle.GearTireList.OrderBy(t => t.TireNumber))
                 if (aGearTire.UseInLed)
                 {
                     DataRow loadRow = table.NewRow();

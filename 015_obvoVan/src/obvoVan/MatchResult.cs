@@ -87,7 +87,7 @@ namespace obvoVan
         }
     }
 
-    internal class MatchResult : SMS04AddIn.UI.CymeFenTreeNode
+    internal class MatchResult : SMS04AddIn.UI.ITreeNode
     {
         public Dictionary<string, MatchResult> ChildMatches { get; } = new Dictionary<string, MatchResult>();
 
@@ -171,7 +171,7 @@ namespace obvoVan
             }
         }
 
-        SMS04AddIn.UI.TreeNodes CymeFenTreeNode.ChildNodes
+        SMS04AddIn.UI.TreeNodes ITreeNode.ChildNodes
         {
             get
             {
@@ -203,7 +203,7 @@ namespace obvoVan
 
         public MatchResult Parent { get; private set; }
 
-        IDictionary<string, object> CymeFenTreeNode.AdditionalData
+        IDictionary<string, object> ITreeNode.AdditionalData
         {
             get
             {

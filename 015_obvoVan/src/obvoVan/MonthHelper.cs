@@ -49,7 +49,7 @@ namespace obvoVan
 
     /// <summary>
     /// Handles loading of combobox options with months, and ensuring selected month maps to
-    /// and is loaded from a single int property of a single CymeFenDataClass object
+    /// and is loaded from a single int property of a single IDataClass object
     /// </summary>
     /// <typeparam name="ControllerType">
     /// FormController instance type that will be passed in

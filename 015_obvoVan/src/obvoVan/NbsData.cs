@@ -255,7 +255,7 @@ namespace obvoVan
         public override LocationType Level => LocationType.Section;
         public override IEnumerable<Location> Children => new System.Collections.Generic.List<Location>();
         protected override IEnumerable<Section> AllSections => new System.Collections.Generic.List<Section>() { this };
-        public pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories SurfaceCategory { get; set; }
+        public pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories SurfaceCategory { get; set; }
         public string SurfaceCategoryUID => pc07.ORMappingLight.FeatureDataRecordAttributes.SurfaceOrStructureCategory2SurfaceOrStructurecategoryUID(SurfaceCategory);
         public string SurfaceTypeName { get; set; }
         public string SurfaceTypeUID { get; set; }
@@ -276,7 +276,7 @@ namespace obvoVan
         }
     }
 
-    internal abstract class LocationNode : IEnumerable<Section>, IHaveAParent<LocationNode>, SMS04AddIn.UI.CymeFenTreeNode
+    internal abstract class LocationNode : IEnumerable<Section>, IHaveAParent<LocationNode>, SMS04AddIn.UI.ITreeNode
     {
         public abstract Location Location { get; }
         public abstract LocationType Level { get; }
@@ -288,7 +288,7 @@ namespace obvoVan
         protected LocationNode()
         { }
         public virtual string MatchingProperty => "";
-        string SMS04AddIn.UI.CymeFenTreeNode.ID
+        string SMS04AddIn.UI.ITreeNode.ID
         {
             get
             {
@@ -301,8 +301,8 @@ namespace obvoVan
                 return id;
             }
         }
-        IDictionary<string, object> SMS04AddIn.UI.CymeFenTreeNode.AdditionalData => new Dictionary<string, object>();
-        SMS04AddIn.UI.TreeNodes SMS04AddIn.UI.CymeFenTreeNode.ChildNodes
+        IDictionary<string, object> SMS04AddIn.UI.ITreeNode.AdditionalData => new Dictionary<string, object>();
+        SMS04AddIn.UI.TreeNodes SMS04AddIn.UI.ITreeNode.ChildNodes
         {
             get
             {
@@ -461,7 +461,7 @@ namespace obvoVan
         public override IEnumerable<LocationNode> Children => new System.Collections.Generic.List<LocationNode>();
         protected override IEnumerable<Section> AllSections => new System.Collections.Generic.List<Section>() { StronglyTypedLocation };
 
-        public pcToolsCore.CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories SurfaceCategory => StronglyTypedLocation.SurfaceCategory;
+        public pcToolsCore.IFeatureDataRecord.SurfaceOrStructureTypeCategories SurfaceCategory => StronglyTypedLocation.SurfaceCategory;
         public string SurfaceCategoryUID => StronglyTypedLocation.SurfaceCategoryUID;
         public string SurfaceTypeName => StronglyTypedLocation.SurfaceTypeName;
         public string SurfaceTypeUID => StronglyTypedLocation.SurfaceTypeUID;

@@ -15,9 +15,9 @@ namespace obvoVan
 	/// Handles communication between the controller and the FDR Editor form.
 	/// Also acts as a store for data between forms.
 	/// </summary>
-	internal class NewFDREditorController : pcFormControllerBase<SMS04AddIn.ORMapping.CymeFenDataContext>, CymeFenControllerWithAnFDR
+	internal class NewFDREditorController : pcFormControllerBase<SMS04AddIn.ORMapping.IDataContext>, IControllerWithAnFDR
     {
-        readonly pcToolsCore.CymeFenFeatureDataRecord _theFDR;
+        readonly pcToolsCore.IFeatureDataRecord _theFDR;
         readonly pc07.IAmDaldaraProject _theProject;
         bool _propertiesRefreshed;
         #region Construction
@@ -25,28 +25,28 @@ namespace obvoVan
         /// <summary>
         /// A constructor.
         /// </summary>
-        /// <param name="theFDR">The <code>CymeFenFeatureDataRecord</code> being edited.</param>
-        /// <param name="proj">The <code>IAmDaldaraProject</code> to which this <code>CymeFenFeatureDataRecord</code> belongs.</param>
-        internal NewFDREditorController(pcToolsCore.CymeFenFeatureDataRecord theFDR, pc07.IAmDaldaraProject proj)
+        /// <param name="theFDR">The <code>IFeatureDataRecord</code> being edited.</param>
+        /// <param name="proj">The <code>IAmDaldaraProject</code> to which this <code>IFeatureDataRecord</code> belongs.</param>
+        internal NewFDREditorController(pcToolsCore.IFeatureDataRecord theFDR, pc07.IAmDaldaraProject proj)
         {
             _theFDR = theFDR;
             _theProject = proj;
         }
         #endregion
 
-        #region CymeFenControllerWithAnFDR members
+        #region IControllerWithAnFDR members
 
-        pcToolsCore.CymeFenFeatureDataRecord CymeFenControllerWithAnFDR.FDR
+        pcToolsCore.IFeatureDataRecord IControllerWithAnFDR.FDR
         {
             get { return _theFDR; }
         }
 
-        IAmDaldaraDataContext CymeFenControllerWithAnFDR.DataContext
+        IAmDaldaraDataContext IControllerWithAnFDR.DataContext
         {
             get { return base.DataContext; }
         }
 
-        internal pcToolsCore.CymeFenFeatureDataRecord FDR
+        internal pcToolsCore.IFeatureDataRecord FDR
         {
             get { return _theFDR; }
         }
@@ -60,7 +60,7 @@ namespace obvoVan
             _propertiesRefreshed = true;
         }
 
-        void CymeFenControllerWithAnFDR.SetPropertiesRefreshed()
+        void IControllerWithAnFDR.SetPropertiesRefreshed()
         {
             SetPropertiesRefreshed();
         }
@@ -70,7 +70,7 @@ namespace obvoVan
         /// or LEEP evaluation that names it. A null FDR also returns false, so the form keeps the
         /// category locked when there is no section.
         /// </summary>
-        bool CymeFenControllerWithAnFDR.AllowSurfaceCategoryChange()
+        bool IControllerWithAnFDR.AllowSurfaceCategoryChange()
         {
             if (_theFDR == null)
                 return false;
@@ -115,12 +115,12 @@ namespace obvoVan
             get { return _propertiesRefreshed; }
         }
 
-        pcToolsCore.ICollectFeatureDataRecords CymeFenControllerWithAnFDR.FDRCollection
+        pcToolsCore.ICollectFeatureDataRecords IControllerWithAnFDR.FDRCollection
         {
             get { return _theProject.FeatureDataRecords; }
         }
 
-        bool CymeFenControllerWithAnFDR.ProjectHasFrost
+        bool IControllerWithAnFDR.ProjectHasFrost
         {
             get { return _theProject.EvidenceOfFrost; }
         }

@@ -48,7 +48,7 @@ namespace obvoVan
             if (enabled && controller.IsDesign)
             {
                 // if any designs, then not allowed to change, the design service has to match.
-                foreach (CymeFenDesign design in controller.Project.Design.DesignsCollection)
+                foreach (IDesign design in controller.Project.Design.DesignsCollection)
                 {
                     if (design.LayersetsCollection.Count() > 0)
                     {

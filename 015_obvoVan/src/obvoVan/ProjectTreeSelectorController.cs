@@ -56,7 +56,7 @@ namespace obvoVan
 
                 // Any one FDR that is neither AdHoc nor unassigned is enough, so the loop stops at
                 // the first match; an empty FDRs list gives false.
-                foreach (CymeFenFeatureDataRecord IAAFDR in Project.FDRs)
+                foreach (IFeatureDataRecord IAAFDR in Project.FDRs)
                 {
                     if (!IAAFDR.AdHoc && (!IAAFDR.IsUnassigned))
                     {

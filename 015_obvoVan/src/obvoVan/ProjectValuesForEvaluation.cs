@@ -62,8 +62,8 @@ namespace obvoVan
         internal String LastSelectedProjectUID
         {
             // ProjectUID is read through the base controller type
-            // pcFormControllerBase<CymeFenDataContext, pc07.IAmDaldaraProject>.
-            get { return ((pcFormControllerBase<CymeFenDataContext, pc07.IAmDaldaraProject>)_controller).ProjectUID; }
+            // pcFormControllerBase<IDataContext, pc07.IAmDaldaraProject>.
+            get { return ((pcFormControllerBase<IDataContext, pc07.IAmDaldaraProject>)_controller).ProjectUID; }
         }
 
         IEvaluationEditUI IEvaluationUI.EvaluationMain

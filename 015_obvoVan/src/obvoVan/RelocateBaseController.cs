@@ -8,7 +8,7 @@ namespace obvoVan
     using static SMS04AddIn.UI.FormControllerBase;
     using pcToolsCore;
     using SMS04AddIn;
-    class RelocateBaseController : pc07.UI.Common.pcFormControllerBase<SMS04AddIn.ORMapping.CymeFenDataContext>
+    class RelocateBaseController : pc07.UI.Common.pcFormControllerBase<SMS04AddIn.ORMapping.IDataContext>
     {
         Form Form { get; set; }
 
@@ -43,7 +43,7 @@ namespace obvoVan
         {
             var fromSectionSurfCat = GetSectionSurfaceCategory(anNBSData);
             var toSectionSurfCat = GetSectionSurfaceCategory(anotherNBSData);
-            var otherSectionTypeCat = CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN;
+            var otherSectionTypeCat = IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN;
             // Other on either side suppresses the warning, and non-section nodes always report
             // Other.
             if (fromSectionSurfCat != toSectionSurfCat
@@ -64,11 +64,11 @@ namespace obvoVan
             }
             return "a " + str.ToLower();
         }
-        protected CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories GetSectionSurfaceCategory(LocationNode node)
+        protected IFeatureDataRecord.SurfaceOrStructureTypeCategories GetSectionSurfaceCategory(LocationNode node)
         {
             if (node.Level != LocationType.Section)
             {
-                return CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN;
+                return IFeatureDataRecord.SurfaceOrStructureTypeCategories.UNKNOWN;
             }
             var section = (SectionNode)node;
             return section.SurfaceCategory;

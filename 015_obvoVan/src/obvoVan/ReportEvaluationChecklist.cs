@@ -38,7 +38,7 @@ namespace obvoVan
         // Filter the layers
         protected override bool OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext,
                                                             IAmDaldaraProject project,
-                                                            CymeFenLayerSet layerModel,
+                                                            ILayerSet layerModel,
                                                             string subReportID)
         {
             // We want to print all the layers regardless of their Layerset Evaluation Status, as long as they are not dirty.
@@ -58,7 +58,7 @@ namespace obvoVan
             {
                 // LEEP models are added before APE models, but the list is sorted by location name
                 // before printing, so this order does not show.
-                var finalLayerSetCollection = new List<CymeFenLayerSet>();                
+                var finalLayerSetCollection = new List<ILayerSet>();                
 
                 // Setup this report                
                 SheetAdd("Evaluation Status", "");

@@ -25,7 +25,7 @@ namespace obvoVan {
         /// <summary>
         /// Only layer models whose SYS_Dirty flag is false are offered to this report.
         /// </summary>
-        protected override Boolean OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, CymeFenLayerSet layerModel, String subReportID) {
+        protected override Boolean OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ILayerSet layerModel, String subReportID) {
             return layerModel.SYS_Dirty == false;
         }
 
@@ -58,7 +58,7 @@ namespace obvoVan {
         /// Shared base for the LEEP and APE helpers. It writes the results table under each
         /// section's layer data, and subclasses decide how rows are ordered through AddResults.
         /// </summary>
-        abstract private class APELEEPEvalSectionListHelperBase<LayerModelType, LayerType> : SectionListReportHelper<LayerModelType, LayerType> where LayerModelType : CymeFenLayerSet where LayerType : CymeFenLayer {
+        abstract private class APELEEPEvalSectionListHelperBase<LayerModelType, LayerType> : SectionListReportHelper<LayerModelType, LayerType> where LayerModelType : ILayerSet where LayerType : ILayer {
             internal APELEEPEvalSectionListHelperBase(ReportEvaluationResults owner, IAmDaldaraDataContext dataContext) : base(owner, dataContext) {
             }
 
@@ -74,7 +74,7 @@ namespace obvoVan {
                 results.Add(r.EvaluationPasses);
                 // ACN and PCN String appear only for airfield sections. The header list checks
                 // the same condition.
-                if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield) {
+                if (layerModel.FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Airfield) {
                     results.Add(r.ACN);
                     results.Add(r.PCNString);
                 }
@@ -108,7 +108,7 @@ namespace obvoVan {
                 currentRow++;
                 List<Object> columnNameList = new List<Object>() { // parallels AddResultRow
                     "Vehicle", "Load", "Passes"};
-                if (layerModel.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield) {
+                if (layerModel.FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Airfield) {
                     columnNameList.Add("ACN");
                     columnNameList.Add("PCN String");
                 }

@@ -72,7 +72,7 @@ namespace obvoVan
       parent.AddBoxedMergedColumn(currentRow, currentRow + (this.NumberHeaderRows - 1), this.StartCol, this.StartCol + (this.NumberCols - 1), this.WordWrapHeader, HeaderText);
     }
 
-    internal virtual void AddBranchLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, List<CymeFenLayerSet> layerModels, string branchName, string branchID)
+    internal virtual void AddBranchLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, List<ILayerSet> layerModels, string branchName, string branchID)
     {
       if (!IsHeaderOnlyColumn)
       {
@@ -80,7 +80,7 @@ namespace obvoVan
       }
     }
 
-    internal virtual void OnAddBranchLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, List<CymeFenLayerSet> layerModels, string branchName, string branchID)
+    internal virtual void OnAddBranchLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, List<ILayerSet> layerModels, string branchName, string branchID)
     {
 
     }
@@ -128,7 +128,7 @@ namespace obvoVan
       _numberCols = numberCols;
      }
 
-    internal override void OnAddBranchLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, List<CymeFenLayerSet> layerModels, string branchName, string branchID)
+    internal override void OnAddBranchLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, List<ILayerSet> layerModels, string branchName, string branchID)
     {
       // The facility cell is merged down one row per layer model, so an empty list gives an end
       // row above the start row. It always starts at sheet column 0 rather than StartCol, so this
@@ -249,7 +249,7 @@ namespace obvoVan
         protected override void OnAddSectionLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, LEEP_APETabularReportHelperBase helper, string subReportID)
         {
           string currentTest;
-          CymeFenLayerSet _layerModel = helper.LayerModel;
+          ILayerSet _layerModel = helper.LayerModel;
           // A missing field data record, an empty location ID or a location with no section
           // properties all leave the cell blank.
           if (_layerModel.FDR != null)
@@ -296,7 +296,7 @@ namespace obvoVan
           // An empty vehicle ID and an ID not found in the vehicle collection both show "Unknown".
           if (!string.IsNullOrEmpty(vehiclesUID))
           {
-            CymeFenVehicle foundVehicle = helper.DataContext.Vehicles.Item(vehiclesUID);
+            IVehicle foundVehicle = helper.DataContext.Vehicles.Item(vehiclesUID);
             //if we are unable to find the vehicle associated with a given result, report the name as unknown - else, use the vehicle name associated with the found vehicle 
             if (foundVehicle == null)
             {

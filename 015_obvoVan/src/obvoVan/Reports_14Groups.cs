@@ -47,7 +47,7 @@ namespace obvoVan
         /// </summary>
         protected override bool OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext,
                                                     IAmDaldaraProject project,
-                                                    CymeFenLayerSet layerModel,
+                                                    ILayerSet layerModel,
                                                     string subReportID)
         {
             // Check layerset if the layer set has the traffic pattern, union the 14-Group vehicles
@@ -243,7 +243,7 @@ namespace obvoVan
                     // Therefore, there is no need to generated the vehicleUIDToNameAndRating info;
                     // instead, simply add the relevent pass coverage info to its corresponding Dictionary<string, List<double>>
 
-                    // Here, "item" "name" is an CymeFenTrafficItem within an CymeFenLayerSet's traffic pattern
+                    // Here, "item" "name" is an ITrafficItem within an ILayerSet's traffic pattern
                     // We already know the current item's pass intenisty level:
                     // the pass intenisty level is key to the vehiclesUIDToCoverageDetails dictionary
 

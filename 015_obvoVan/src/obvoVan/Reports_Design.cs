@@ -13,8 +13,8 @@ namespace obvoVan
     public class Reports_Design : pcExcelReportBase
     {
         private pc07.IHaveDesigns mProject;
-        private CymeFenDesign mDesign;
-        private CymeFenDesignLayerset mLayerset;
+        private IDesign mDesign;
+        private IDesignLayerset mLayerset;
         private pc07.DS.IAmDaldaraDataContextWithoutProjects mDataContext;
 
         public Reports_Design(SMS04AddIn.UI.IOpenExcelReportData DataContext)
@@ -30,13 +30,13 @@ namespace obvoVan
         {
             var sheetNamesUsed = new HashSet<string>();
             int cnt = 0;
-            var projectDesigns = new List<Tuple<CymeFenDesign, CymeFenDesignLayerset>>();
+            var projectDesigns = new List<Tuple<IDesign, IDesignLayerset>>();
 
             foreach (var d in selectedProject.Design.Designs)
                 foreach (var l in d.Layersets)
                     if (l.IsReportable)
                     {
-                        projectDesigns.Add(new Tuple<CymeFenDesign, CymeFenDesignLayerset>(d, l));
+                        projectDesigns.Add(new Tuple<IDesign, IDesignLayerset>(d, l));
                         cnt++;
                     }
 
@@ -66,7 +66,7 @@ namespace obvoVan
         /// the section writers read through the private properties, so those fields must be set
         /// before any section is written.
         /// </summary>
-        private void reportOneDesignCommon(pc07.IAmDaldaraProject selectedProject, CymeFenDesign selectedDesign, CymeFenDesignLayerset selectedLayerset, pc07.DS.IAmDaldaraDataContext DataContext, bool isForProject, HashSet<string> sheetNamesUsed)
+        private void reportOneDesignCommon(pc07.IAmDaldaraProject selectedProject, IDesign selectedDesign, IDesignLayerset selectedLayerset, pc07.DS.IAmDaldaraDataContext DataContext, bool isForProject, HashSet<string> sheetNamesUsed)
         {
             mProject = selectedProject;
             mDataContext = DataContext;
@@ -135,7 +135,7 @@ namespace obvoVan
         /// The sheetNamesUsed argument is ignored. A fresh set is passed, so a single report never
         /// gets a suffixed sheet name.
         /// </summary>
-        public void ReportOneDesign(pc07.IAmDaldaraProject selectedProject, CymeFenDesign selectedDesign, CymeFenDesignLayerset selectedLayerset, pc07.DS.IAmDaldaraDataContext DataContext, HashSet<string> sheetNamesUsed = null)
+        public void ReportOneDesign(pc07.IAmDaldaraProject selectedProject, IDesign selectedDesign, IDesignLayerset selectedLayerset, pc07.DS.IAmDaldaraDataContext DataContext, HashSet<string> sheetNamesUsed = null)
         {
             reportOneDesignCommon(selectedProject, selectedDesign, selectedLayerset, DataContext, false, new HashSet<string>());
         }
@@ -156,7 +156,7 @@ namespace obvoVan
             }
         }
         
-        private CymeFenDesign Design
+        private IDesign Design
         {
             get
             {
@@ -164,7 +164,7 @@ namespace obvoVan
             }
         }
         
-        private CymeFenDesignLayerset Layerset
+        private IDesignLayerset Layerset
         {
             get
             {
@@ -361,20 +361,20 @@ namespace obvoVan
         /// Any solution other than the first two, including NoSelectedFrostSolution and the default case, is
         /// described as based on the non-frost thickness.
         /// </summary>
-        public static string FormatChosenFrostSolutionForDisplay(CymeFenDesignLayerset.PossibleFrostSolutions chosenFrostSolution)
+        public static string FormatChosenFrostSolutionForDisplay(IDesignLayerset.PossibleFrostSolutions chosenFrostSolution)
         {
             switch (chosenFrostSolution)
             {
-                case CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength:
+                case IDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength:
                     return "Joint/dowel information based on RSS PCC thickness";
 
-                case CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration:
+                case IDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration:
                     return "Joint/dowel information based on LSFP PCC thickness";
 
-                case CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost:
+                case IDesignLayerset.PossibleFrostSolutions.NonFrost:
                     return "Joint/dowel information based on non-frost PCC thickness";
 
-                case CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution:    
+                case IDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution:    
                     return "Joint/dowel information based on non-frost PCC thickness";
 
                 default:
@@ -492,7 +492,7 @@ namespace obvoVan
             {
                 // Joint, dowel, load transfer and steel values come from the first layer in
                 // OrderedLayers. First() throws if the layerset has no layers.
-                pcToolsCore.CymeFenDesignLayer tempLayer = (CymeFenDesignLayer)Layerset.OrderedLayers.First();
+                pcToolsCore.IDesignLayer tempLayer = (IDesignLayer)Layerset.OrderedLayers.First();
                 AddRightAlignedItem(StartingRow++, 0, "% Load Transfer:", Math.Round(tempLayer.LoadTransfer, 0));
                 AddRightAlignedItem(StartingRow++, 0, "% Steel:", Math.Round(tempLayer.PercentSteel, 2));
                 double tempjts = 0;
@@ -505,8 +505,8 @@ namespace obvoVan
                 string UOM2 = "";
                 double displayLengthUnitConversionValue = 1.0;
                 double displayDiameterUnitConversionValue = 1.0;
-                CymeFenDesignLayerset.PossibleFrostSolutions chosenReportFrostSolution;
-                chosenReportFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution;
+                IDesignLayerset.PossibleFrostSolutions chosenReportFrostSolution;
+                chosenReportFrostSolution = IDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution;
 
                 if (EnglishUnitsSelected == true)
                 {
@@ -621,7 +621,7 @@ namespace obvoVan
             // cells must be added in the same order as the headers built above.
             bool showFrostData = (Layerset.DepthOfFrostPenetration != 0) && (Layerset.UID_DSAnalysisTypeCode != "LE_CalculationModel");
 
-            foreach (CymeFenDesignLayer l in Layerset.OrderedLayers)
+            foreach (IDesignLayer l in Layerset.OrderedLayers)
             {
                 var rowData = new List<object>();
                 rowData.Add(l.LayerType.Name);
@@ -776,7 +776,7 @@ namespace obvoVan
             startingRow = startingRow + 2;
 
             //Use default pattern unless desig, then use controlling
-            pcToolsCore.CymeFenTrafficPattern TrafficPattern;
+            pcToolsCore.ITrafficPattern TrafficPattern;
 
 
 
@@ -813,7 +813,7 @@ namespace obvoVan
             }
 
             ////flexible flex roads, runways has dfferent format
-            if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking)
+            if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Roadway_Parking)
             {
                 columnHeaders = new List<object>() { "", "Weight " + displayWeightUnits, "Weight " + displayWeightUnits, "Passes", "Passes" };
                 columnHeaders2 = new List<object>() { "Vehicles", "Traffic Area A,B", "Traffic Area C,D", "Traffic Area A,B,C", "Traffic Area D" };
@@ -849,7 +849,7 @@ namespace obvoVan
                         {
                             rowData.Add(Math.Round(ti.uLoad, MidpointRounding.AwayFromZero));
                         }
-                        if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking)
+                        if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Roadway_Parking)
                         {
                             if (EnglishUnitsSelected == true)
                             {
@@ -861,7 +861,7 @@ namespace obvoVan
                             }
                         }
                         rowData.Add(ti.TotalPasses);
-                        if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking)
+                        if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Roadway_Parking)
                             rowData.Add(ti.Passes_D);
                         if (Layerset.UID_DSAnalysisTypeCode != "LE_CalculationModel")
                             rowData.Add(ti.EquivalentPasses);
@@ -894,7 +894,7 @@ namespace obvoVan
                     rowData.Add(Math.Round(TrafficPattern.uLoad, MidpointRounding.AwayFromZero));
                 }
                 rowData.Add("");
-                if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking)
+                if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Roadway_Parking)
                 {
                     rowData.Add("");
                     rowData.Add("");
@@ -905,7 +905,7 @@ namespace obvoVan
 
             // ESALs are reported only for runways under non-elastic analyses, one row after the
             // traffic table.
-            if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield && Layerset.UID_DSAnalysisTypeCode != "LE_CalculationModel")
+            if (((IHaveAnFDR)Design).FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Airfield && Layerset.UID_DSAnalysisTypeCode != "LE_CalculationModel")
             {
                 startingRow = startingRow + 1;
                 AddRightAlignedItem(startingRow, 0, "Estimated AASHTO ESALS:", Layerset.AASHTO_ESALs.ToString("0"));
@@ -935,7 +935,7 @@ namespace obvoVan
         /// <summary>
         /// Sort key for traffic rows: the vehicle name looked up by id.
         /// </summary>
-        private string fa(pcToolsCore.CymeFenTrafficItem ti)
+        private string fa(pcToolsCore.ITrafficItem ti)
         {
             return DataContext.Vehicles.Item(ti.UID_Vehicle).Name;
         }

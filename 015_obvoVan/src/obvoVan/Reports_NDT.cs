@@ -132,7 +132,7 @@ namespace obvoVan
         /// <param name="project"></param>
         /// <param name="layerModel"></param>
         /// <returns></returns>
-        protected override bool OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, CymeFenLayerSet layerModel, string subReportID)
+        protected override bool OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ILayerSet layerModel, string subReportID)
         {
             // Only LEEP layer sets with at least one NDT apply. The representative-basin report
             // also needs a flagged basin, and every report needs an NDT that has iterated and
@@ -264,7 +264,7 @@ namespace obvoVan
         // Army's naming convention for FWD locaitons is branchUseName::branchID::sectionID
         // Normal naming convention for FWD locations is branchID::sectionID
         // sectID appears to be where things are sorted - runways, taxiways, aprons, taxilanes, etc., but for other users it doesn't do this.
-        private string repBasinOrderingString(CymeFenFeatureDataRecord fdr, Dictionary<string, string> fdrUIDToBranchName, bool isArmy)
+        private string repBasinOrderingString(IFeatureDataRecord fdr, Dictionary<string, string> fdrUIDToBranchName, bool isArmy)
         {
             // set ordering for Army reports
             string sectID = fdr.BranchUseName.ToUpper();
@@ -471,7 +471,7 @@ namespace obvoVan
             currentRow++;
         }
 
-        private void generateSectionModulusRow(Tuple<string, string> branchAndSectionIDs, int maxLayers, CymeFenLayerSet ls, bool isNavy, ref int currentRow)
+        private void generateSectionModulusRow(Tuple<string, string> branchAndSectionIDs, int maxLayers, ILayerSet ls, bool isNavy, ref int currentRow)
         {
             var theRow = new List<object>();
             int layerOffset = isNavy ? 2 : 1;
@@ -484,7 +484,7 @@ namespace obvoVan
             else
                 theRow.Add(branchAndSectionIDs.Item2); // just section name
 
-            List<CymeFenLayer> layersNotUserDefinedLayer = new List<CymeFenLayer>();
+            List<ILayer> layersNotUserDefinedLayer = new List<ILayer>();
             foreach(IAmALEEP_Layer curLayer in ls.OrderedLayers)
             {
                 // Only BEDROCK is dropped here, while maxLayers also drops
@@ -630,7 +630,7 @@ namespace obvoVan
             }
         }
 
-        private void generateSectionBackcalculationRow(string locationName, CymeFenLayerSet ls, ref int currentRow)
+        private void generateSectionBackcalculationRow(string locationName, ILayerSet ls, ref int currentRow)
         {
             var theRow = new List<object>();
             theRow.Add(locationName);

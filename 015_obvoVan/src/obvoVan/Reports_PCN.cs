@@ -48,7 +48,7 @@ namespace obvoVan
         /// <summary>
         /// Filter the layers in layer models for the specific sub-case 
         /// </summary>
-        protected override bool OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, CymeFenLayerSet layerModel, string subReportID)
+        protected override bool OnLayerModelIsRelevantToMe(IAmDaldaraDataContext dataContext, IAmDaldaraProject project, ILayerSet layerModel, string subReportID)
         {            
             // A layer model qualifies only if its traffic pattern carries a vehicle with one of
             // the two group-10 UIDs.
@@ -68,7 +68,7 @@ namespace obvoVan
             }
 
             // Case 2, check traffic pattern
-            CymeFenTrafficPattern trafficPattern;
+            ITrafficPattern trafficPattern;
             // A traffic UID that the pattern collection cannot resolve makes the indexer throw;
             // that layer model is then treated as not relevant.
             try

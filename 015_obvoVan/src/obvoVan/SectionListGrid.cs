@@ -14,7 +14,7 @@ namespace obvoVan
     /// <summary>
     /// Class to manage the list of available evaluations for inclusion in a report
     /// </summary>
-    internal class SectionListGrid : C1FlexGridForListItems<APELEEPReportsController, Reports, CymeFenLayerSet>
+    internal class SectionListGrid : C1FlexGridForListItems<APELEEPReportsController, Reports, ILayerSet>
     {
         private ReportListBox _parent;
         private const string RLS_TABLE = "ReportableLayersets";
@@ -50,7 +50,7 @@ namespace obvoVan
             return ds;
         }
 
-        private void AddToReportLayersetsTable(DataTable rlsTable, IAmAnEvaluation eval, CymeFenLayerSet layerModel)
+        private void AddToReportLayersetsTable(DataTable rlsTable, IAmAnEvaluation eval, ILayerSet layerModel)
         {
             // Every new row starts included; any earlier selection is applied afterwards in
             // LoadItemsIntoGrid.

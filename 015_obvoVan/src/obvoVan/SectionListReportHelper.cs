@@ -12,8 +12,8 @@ namespace obvoVan
 	/// below it.
 	/// </summary>
 	internal class SectionListReportHelper<LayerModelType, LayerType> 
-		where LayerModelType:CymeFenLayerSet
-		where LayerType:CymeFenLayer
+		where LayerModelType:ILayerSet
+		where LayerType:ILayer
 	{
 		private EvaluationReportBase _owner;
 		private pc07.DS.IAmDaldaraDataContext _dataContext;
@@ -145,7 +145,7 @@ namespace obvoVan
 			Owner.AddColumnHeaders(ref currentRow, 1, layerColumns, true);
 
 			var orderedLayers = layerModel.OrderedLayers;
-			foreach (CymeFenLayer aLayer in orderedLayers)
+			foreach (ILayer aLayer in orderedLayers)
 			{
 				//Cast layer to the APE layer type and make a list
 				LayerType apeLayer = (LayerType)(object)aLayer;

@@ -13,7 +13,7 @@ namespace obvoVan
     /// Combo box for the section's traffic area, limited to the options the record allows.
     /// </summary>
     internal class TrafficAreas<ControllerType, FormType> : ComboBox<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         internal TrafficAreas(ControllerType c, uscEditFDR baseControl, PavementSurfaceCategory<ControllerType, FormType> surfaceCatHelper,  PavementUses<ControllerType, FormType> parent)
@@ -64,7 +64,7 @@ namespace obvoVan
         protected override void OnSelectedIndexChanged()
         {
             // Assumes the selected item is a traffic area type; a null or other item throws here.
-            controller.FDR.UID_TrafficArea = (this.SelectedItem as CymeFenTrafficAreaType).UniqueID;
+            controller.FDR.UID_TrafficArea = (this.SelectedItem as ITrafficAreaType).UniqueID;
         }
     }
 }

@@ -13,7 +13,7 @@ namespace obvoVan
    using System.Data;
    using TrafficForm = pc07.UI.Common.Forms.Traffic_Form;
 
-   public class TrafficController : pcFormControllerBase<CymeFenDataContext>
+   public class TrafficController : pcFormControllerBase<IDataContext>
    {
       public enum Operating_Modes
       {
@@ -79,7 +79,7 @@ namespace obvoVan
          _uidSubgradeCategory = subgradeCategoryUID;
       }
 
-      public TrafficController(string SelectedPattern, IAmDaldaraProject project, CymeFenDesign design, CymeFenDesignLayerset designLayerset, string UID_TrafficArea, string UID_SubgradeCategory, bool forceRigid, bool forceFlexible, bool forceMat, PatternTypeModes patternTypeMode = PatternTypeModes.UseTrafficPatternValue) 
+      public TrafficController(string SelectedPattern, IAmDaldaraProject project, IDesign design, IDesignLayerset designLayerset, string UID_TrafficArea, string UID_SubgradeCategory, bool forceRigid, bool forceFlexible, bool forceMat, PatternTypeModes patternTypeMode = PatternTypeModes.UseTrafficPatternValue) 
          :this(Operating_Modes.Design_LayerSet_Data, SelectedPattern, project, patternTypeMode ,forceRigid, forceFlexible,  forceMat)        
       {
          _design = design;
@@ -92,13 +92,13 @@ namespace obvoVan
       /// The design and design layer set fields stay null through this constructor, so
       /// CalculateControllingTraffic passes null for them in this mode.
       /// </summary>
-      public TrafficController(IAmDaldaraProject project, CymeFenLayerSet L, PatternTypeModes patternTypeMode = PatternTypeModes.UseTrafficPatternValue)
+      public TrafficController(IAmDaldaraProject project, ILayerSet L, PatternTypeModes patternTypeMode = PatternTypeModes.UseTrafficPatternValue)
          : this(Operating_Modes.Design_LayerSet_Data, L.UID_TrafficPattern, project, L.FDR.UID_TrafficArea, L.UID_SubgradeCategoryForTrafficForm, L.IsRigid, L.IsFlexible, L.LayersetIsMat, patternTypeMode)
       {
       }
 
 
-      public TrafficController(IAmDaldaraProject project, CymeFenLayerSet L, OnTheFlyTrafficPatternResults EvaluationCalculatedControllingResults)
+      public TrafficController(IAmDaldaraProject project, ILayerSet L, OnTheFlyTrafficPatternResults EvaluationCalculatedControllingResults)
        : this(Operating_Modes.Evaluation_ViewCalculatedResult, L.UID_TrafficPattern, project, L.FDR.UID_TrafficArea, L.UID_SubgradeCategoryForTrafficForm, L.IsRigid, L.IsFlexible, L.LayersetIsMat)
       {
          _controllingVehicleFromEvaluation = EvaluationCalculatedControllingResults;
@@ -118,7 +118,7 @@ namespace obvoVan
          _trafficGUI.ShowDialog();
          if (_patternListChanged || _changedPatterns.Count > 0)
          {
-            CymeFenDataContext dc = this.GetAddInController() as CymeFenDataContext;
+            IDataContext dc = this.GetAddInController() as IDataContext;
             if (_patternListChanged)
             {
                dc.RaiseEventTrafficPatternsListChanged(this.Project.UniqueID);
@@ -234,8 +234,8 @@ namespace obvoVan
       #endregion
 
       #region Layer Properties
-      private readonly CymeFenDesign _design;
-      private readonly CymeFenDesignLayerset _designLayerModel;
+      private readonly IDesign _design;
+      private readonly IDesignLayerset _designLayerModel;
       private readonly string _uidTrafficArea;
       private readonly string _uidSubgradeCategory;
       private readonly bool _forceFlexible;
@@ -243,7 +243,7 @@ namespace obvoVan
       private readonly bool _forceMat;
       private readonly PatternTypeModes _patternTypeMode;
 
-      internal CymeFenTrafficPattern SelectedTrafficPattern
+      internal ITrafficPattern SelectedTrafficPattern
       {
          get { return _selectedTrafficPattern; }
          // Header-change permission follows the selected pattern and becomes false when the
@@ -327,7 +327,7 @@ namespace obvoVan
          }
       }
 
-      internal CymeFenTrafficItem ControllingTraffic
+      internal ITrafficItem ControllingTraffic
       {
          // A stored calculation result takes precedence over the pattern's own controlling traffic
          // UID, so this getter and ControllingTraffic agree with the last
@@ -369,13 +369,13 @@ namespace obvoVan
       /// passes overwritten before the collection is returned. Items missing from the result keep
       /// their previous value, so reading this property changes the bound items.
       /// </summary>
-      internal IEnumerable<CymeFenTrafficItem> Traffic
+      internal IEnumerable<ITrafficItem> Traffic
       {
          get
          {
             if (mResult != null)
             {
-               foreach (CymeFenTrafficItem ti in SelectedTrafficPattern.TrafficCollection.Members)
+               foreach (ITrafficItem ti in SelectedTrafficPattern.TrafficCollection.Members)
                {
                   if (mResult.EquivalentPassesByTrafficUID.ContainsKey(ti.UniqueID))
                   {
@@ -496,7 +496,7 @@ namespace obvoVan
       #endregion
 
       #region Traffic
-      private CymeFenTrafficPattern _selectedTrafficPattern;
+      private ITrafficPattern _selectedTrafficPattern;
       private OnTheFlyTrafficPatternResults mResult;
       public string selectedTrafficPatternUID
       {
@@ -520,7 +520,7 @@ namespace obvoVan
             }
             try
             {
-               foreach (CymeFenTrafficPattern p in this.Project.Traffic.PatternsCollection)
+               foreach (ITrafficPattern p in this.Project.Traffic.PatternsCollection)
                {
                   if (p.UniqueID == value)
                   {
@@ -648,7 +648,7 @@ namespace obvoVan
          {
             if (this.selectedTrafficPatternUID != "")
             {
-               nif.CymeFenPavementUseCategory pu = nif.pcStaticLibrary.Types.PavementUseCategories
+               nif.IPavementUseCategory pu = nif.pcStaticLibrary.Types.PavementUseCategories
                                                         .Where(f => f.UniqueID == this.SelectedTrafficPattern.UID_TPPavementUseCategory)
                                                         .FirstOrDefault();
                if (pu != null)
@@ -881,7 +881,7 @@ namespace obvoVan
       /// </summary>
       public string xNewTrafficPattern(string PatternName, string UID_PavementUse)
       {
-         CymeFenTrafficPattern p = this.Project.Traffic.newTrafficPattern(PatternName, UID_PavementUse);
+         ITrafficPattern p = this.Project.Traffic.newTrafficPattern(PatternName, UID_PavementUse);
 
          p.UID_TPPavementSurfaceCategory = "Flexible";
          p.UID_TPPatternType = "0 - individual";
@@ -918,7 +918,7 @@ namespace obvoVan
       
       public string NewTrafficPattern(string PatternName, string UID_PavementUse)
       {
-         CymeFenTrafficPattern p = this.Project.Traffic.newTrafficPattern(PatternName, UID_PavementUse);
+         ITrafficPattern p = this.Project.Traffic.newTrafficPattern(PatternName, UID_PavementUse);
 
          p.UID_TPPavementSurfaceCategory = "Flexible";
          p.UID_TPPatternType = "1 - mixed";
@@ -958,7 +958,7 @@ namespace obvoVan
       /// The list is marked changed before the add. If the add returns nothing, listeners are still
       /// notified.
       /// </summary>
-      public List<string> NewTrafficPatternStandard(CymeFenTrafficPattern.StandardCopyModes CopyMode, IList<string> uids)
+      public List<string> NewTrafficPatternStandard(ITrafficPattern.StandardCopyModes CopyMode, IList<string> uids)
       {
          if (uids.Count > 0)
          {
@@ -1091,7 +1091,7 @@ namespace obvoVan
          string answer = null;
          if (this.selectedTrafficPatternUID != "")
          {
-            CymeFenTrafficPattern newPattern = this.Project.Traffic.newTrafficPattern(patternName, 
+            ITrafficPattern newPattern = this.Project.Traffic.newTrafficPattern(patternName, 
                                                                                      this.SelectedTrafficPattern.UID_TPPavementUseCategory);
 
             newPattern.UID_SRCpattern = this.SelectedTrafficPattern.UniqueID;
@@ -1113,12 +1113,12 @@ namespace obvoVan
             newPattern.LoadTransfer = this.SelectedTrafficPattern.LoadTransfer;
             newPattern.WanderWidth = this.SelectedTrafficPattern.WanderWidth;
 
-            List<CymeFenTrafficItem> outList = new List<CymeFenTrafficItem>();
+            List<ITrafficItem> outList = new List<ITrafficItem>();
             // The members are snapshotted with ToList, so adding items to the new pattern does not
             // disturb the enumeration.
-            foreach (CymeFenTrafficItem item in this.SelectedTrafficPattern.TrafficCollection.Members.ToList())
+            foreach (ITrafficItem item in this.SelectedTrafficPattern.TrafficCollection.Members.ToList())
             {
-               CymeFenTrafficItem newitem = newPattern.newTrafficItem(item.UID_Vehicle, true, this.ErrorLoggingKey);
+               ITrafficItem newitem = newPattern.newTrafficItem(item.UID_Vehicle, true, this.ErrorLoggingKey);
                newitem.ApplyInPeriod = item.ApplyInPeriod;
                newitem.EquivalentPasses = item.EquivalentPasses;
                newitem.GrowthRate = item.GrowthRate;
@@ -1209,7 +1209,7 @@ namespace obvoVan
          }
       }
 
-      public CymeFenVehicle getVehicle(string vehicleUID)
+      public IVehicle getVehicle(string vehicleUID)
       {
          return this.DataContext.Vehicles.Item(vehicleUID);
       }
@@ -1270,7 +1270,7 @@ namespace obvoVan
       /// item is an unbound clone, so setting its equivalent passes to the pattern or result total
       /// does not write back to the stored traffic item.
       /// </summary>
-      public List<CymeFenTrafficItem> getControllingTraffic()
+      public List<ITrafficItem> getControllingTraffic()
       {
          if (this.selectedTrafficPatternUID != "")
          {
@@ -1287,12 +1287,12 @@ namespace obvoVan
                if (SelectedTrafficPattern.UID_TPPatternType == "1 - mixed" ||
                      this.PatternTypeMode == PatternTypeModes.ForceMixed)
                {
-                  List<CymeFenTrafficItem> newHolder = new List<CymeFenTrafficItem>();
+                  List<ITrafficItem> newHolder = new List<ITrafficItem>();
 
                   // FirstOrDefault can return null here if the controlling UID no longer matches a
                   // member. The clone call then receives null.
-                  CymeFenTrafficItem crazyLoop = SelectedTrafficPattern.TrafficCollection.Members.Where(f => f.UID_TRFCUniqueID == controllingTrafficID).FirstOrDefault();
-                  CymeFenTrafficItem clone = SelectedTrafficPattern.UnboundClone(crazyLoop);
+                  ITrafficItem crazyLoop = SelectedTrafficPattern.TrafficCollection.Members.Where(f => f.UID_TRFCUniqueID == controllingTrafficID).FirstOrDefault();
+                  ITrafficItem clone = SelectedTrafficPattern.UnboundClone(crazyLoop);
                   clone.EquivalentPasses = SelectedTrafficPattern.EquivalentPasses;
                   if (mResult != null)
                   {

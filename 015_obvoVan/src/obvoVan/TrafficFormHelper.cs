@@ -391,7 +391,7 @@ namespace obvoVan
 
                 // The read-only option decides whether standard patterns are copied as ReadOnly or
                 // Editable.
-                var mode = frmTraffic.optReadOnly.Checked ? CymeFenTrafficPattern.StandardCopyModes.ReadOnlyCopy : CymeFenTrafficPattern.StandardCopyModes.ReadWriteCopy;
+                var mode = frmTraffic.optReadOnly.Checked ? ITrafficPattern.StandardCopyModes.ReadOnlyCopy : ITrafficPattern.StandardCopyModes.ReadWriteCopy;
 
                 var newUIDs = controller.NewTrafficPatternStandard(mode, listUIDs);
 

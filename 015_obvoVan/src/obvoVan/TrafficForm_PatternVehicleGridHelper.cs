@@ -220,7 +220,7 @@ namespace obvoVan
 
             // Validate passes
             int rowIdx = e.Row;
-            var obj = ctl.Rows[rowIdx].DataSource as CymeFenTrafficItem;
+            var obj = ctl.Rows[rowIdx].DataSource as ITrafficItem;
 
             if (e.Col == totalPassesColIdx)
             {
@@ -341,7 +341,7 @@ namespace obvoVan
             {
                 ctl.Rows.Remove(ctl.Rows.Count - 1);
             }
-            List<CymeFenTrafficItem> mg = new List<CymeFenTrafficItem>();
+            List<ITrafficItem> mg = new List<ITrafficItem>();
 
             int mgMissingCount = 0;
 
@@ -523,7 +523,7 @@ namespace obvoVan
         #endregion
     }
 
-    internal class CompareVehicles : IComparer<CymeFenTrafficItem>
+    internal class CompareVehicles : IComparer<ITrafficItem>
     {
         private IDictionary<string, string> _dictVehicleNames;
 
@@ -536,7 +536,7 @@ namespace obvoVan
         /// Sorts by vehicle name with PartNumberStringSort, then by passes, highest first. For
         /// example, two rows of the same vehicle with 500 and 1000 passes list 1000 first.
         /// </summary>
-        public int Compare(CymeFenTrafficItem x, CymeFenTrafficItem y)
+        public int Compare(ITrafficItem x, ITrafficItem y)
         {
             string uidX = x.UID_Vehicle;
             string uidY = y.UID_Vehicle;

@@ -18,7 +18,7 @@ namespace obvoVan
             : base(controller, form.cboTrafficItem, "Select the vehicle/gross weight for analysis", DetailedLEResultsController.ErrorString, parent)
         {
             _loading = true;
-            foreach (Tuple<CymeFenVehicle, Mass> aVehicleMass in controller.VehiclesAndMasses)
+            foreach (Tuple<IVehicle, Mass> aVehicleMass in controller.VehiclesAndMasses)
             {
                 if (controller.DataContext.EnglishUnitsSelected)
                     ctl.Items.Add(string.Format("{0} - {1} kips", aVehicleMass.Item1.Name, Math.Round(aVehicleMass.Item2.Kips, 1)));

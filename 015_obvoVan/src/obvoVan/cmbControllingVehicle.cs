@@ -48,9 +48,9 @@ namespace obvoVan
             if (!controller.AutoDetectControlling)
             {
                 // Traffic of a vehicle not in this database (Unknown-N in the grid) is not used in calculations, so it is not offered.
-                List<pcToolsCore.CymeFenTrafficItem> traffic = controller.Traffic.Where(t => controller.DataContext.Vehicles.Dictionary().ContainsKey(t.UID_Vehicle)).ToList();
+                List<pcToolsCore.ITrafficItem> traffic = controller.Traffic.Where(t => controller.DataContext.Vehicles.Dictionary().ContainsKey(t.UID_Vehicle)).ToList();
                 ListItemMembers itemMembers = new ListItemMembers();
-                foreach (pcToolsCore.CymeFenTrafficItem t in traffic)
+                foreach (pcToolsCore.ITrafficItem t in traffic)
                 {
                     // Display text is the vehicle name with its load in "N" format, e.g. a load of
                     // 1234.5 shows as "(1,234.50)" under an English culture.

@@ -244,7 +244,7 @@ namespace obvoVan
 	/// <summary>
 	/// Control helper for G2_FDR_List
 	/// </summary>
-	internal class FDRListHelper : C1FlexGridForListItems<ProjectTreeSelectorController, ProjectTreeSelector, CymeFenFeatureDataRecord>
+	internal class FDRListHelper : C1FlexGridForListItems<ProjectTreeSelectorController, ProjectTreeSelector, IFeatureDataRecord>
 	{
 		//Set up the grid cell styles
 		private CellStyle _style1;
@@ -408,7 +408,7 @@ namespace obvoVan
 		{
 			// Edits only the first selected row even when several are selected; AllowEdit ensures
 			// at least one data row is selected.
-			return NewFDREditor.EditFDR(ctl.Rows.Selected[0].DataSource as CymeFenFeatureDataRecord, controller.Project, controller);
+			return NewFDREditor.EditFDR(ctl.Rows.Selected[0].DataSource as IFeatureDataRecord, controller.Project, controller);
 		}
 
 				/// <summary>
@@ -482,15 +482,15 @@ namespace obvoVan
 			if (msgBoxResult==MsgBoxResult.Ok)
 			{
 				//First, iterate over all selected rows!
-				List<CymeFenFeatureDataRecord> fdrsToRemove = new List<CymeFenFeatureDataRecord>();
+				List<IFeatureDataRecord> fdrsToRemove = new List<IFeatureDataRecord>();
 				foreach (Row row in Form.grdSections.Rows.Selected)
 				{
-					CymeFenFeatureDataRecord fdr = (CymeFenFeatureDataRecord)row.DataSource;
+					IFeatureDataRecord fdr = (IFeatureDataRecord)row.DataSource;
 					//First compile a list, since we're inside the base version of the return datasource
 					fdrsToRemove.Add(fdr);
 				}
 
-				foreach (CymeFenFeatureDataRecord fdr in fdrsToRemove)
+				foreach (IFeatureDataRecord fdr in fdrsToRemove)
 				{
 					controller.RemoveSectionFromEvaluation(fdr);
 				}
@@ -530,11 +530,11 @@ namespace obvoVan
 		protected override void OnAux2_Click()
 		{
 			//Create a new AD-hoc project, and the evaluation data.
-			List<CymeFenFeatureDataRecord> evalFDRs = AddEvaluationToProject.AddEvaluationForNewAdHocSection(controller.Project, controller.DataContext, pc07.Evaluation_Test_Types.NONE, true, true, true);
+			List<IFeatureDataRecord> evalFDRs = AddEvaluationToProject.AddEvaluationForNewAdHocSection(controller.Project, controller.DataContext, pc07.Evaluation_Test_Types.NONE, true, true, true);
 			// The UIDs of the new records are collected so the matching grid row can be found
 			// after the list refreshes. Only the first match is selected and broadcast.
 			HashSet<string> evalFDRUIDs=new HashSet<string>();
-			foreach (CymeFenFeatureDataRecord evalFDR in evalFDRs)
+			foreach (IFeatureDataRecord evalFDR in evalFDRs)
 			{
 				evalFDRUIDs.Add(evalFDR.UniqueID);
 
@@ -546,7 +546,7 @@ namespace obvoVan
 				//And now highlight it.
 				foreach (Row row in Form.grdSections.Rows)
 				{
-					CymeFenFeatureDataRecord fdr = (CymeFenFeatureDataRecord) row.DataSource;
+					IFeatureDataRecord fdr = (IFeatureDataRecord) row.DataSource;
 					if (fdr != null && evalFDRUIDs.Contains(fdr.UniqueID))
 					{
 						Form.grdSections.Select(row.SafeIndex, 0);
@@ -574,7 +574,7 @@ namespace obvoVan
 		public override void OnUserFocusChanged(string ClassUniqueID, string ItemUniqueID, string UserText)
 		{
 			// only update the selected section if the event is a section
-			CymeFenFeatureDataRecord currentSelected = controller.SetSelectedSectionAfterBroadcast(ClassUniqueID, ItemUniqueID);
+			IFeatureDataRecord currentSelected = controller.SetSelectedSectionAfterBroadcast(ClassUniqueID, ItemUniqueID);
 			if (ClassUniqueID == "Section" || ClassUniqueID == "FeatureDataRecord")
 			// The FeatureDataRecord case shouldn't actually apply now, but the VB.net equivalent had it. 
 			{
@@ -594,14 +594,14 @@ namespace obvoVan
 
 		public bool CurrentRowMatches(string SectionUID)
 		{
-			CymeFenFeatureDataRecord fdr=CurrentFDR;
+			IFeatureDataRecord fdr=CurrentFDR;
 			if (fdr == null)
 			{
 				return SectionUID == "";
 			}
 			return SectionUID == fdr.UID_LocationUniqueID;
 		}
-		public CymeFenFeatureDataRecord CurrentFDR
+		public IFeatureDataRecord CurrentFDR
 		{
 			get
 			{
@@ -702,7 +702,7 @@ namespace obvoVan
 
 				if (!CurrentRowMatches(controller.GetSelectedSection()))
 				{
-					CymeFenFeatureDataRecord fdr = CurrentFDR;
+					IFeatureDataRecord fdr = CurrentFDR;
 					if (fdr != null)
 					{
 						controller.SetSelectedSection(fdr);
@@ -724,18 +724,18 @@ namespace obvoVan
 		/// Lets the bound list raise its changes on the grid's UI thread when it is changed from a
 		/// worker thread.
 		/// </summary>
-		class BindingListInvokeHelper : CymeFenBindingListInvokeHelper
+		class BindingListInvokeHelper : IBindingListInvokeHelper
 		{
 			private readonly Control _ctl;
 			internal BindingListInvokeHelper(Control ctl)
 			{
 				_ctl = ctl;
 			}
-			void CymeFenBindingListInvokeHelper.Invoke(Action a)
+			void IBindingListInvokeHelper.Invoke(Action a)
 			{
 				_ctl.Invoke(a);
 			}
-			bool CymeFenBindingListInvokeHelper.InvokeRequired()
+			bool IBindingListInvokeHelper.InvokeRequired()
 			{
 				return _ctl.InvokeRequired;
 			}

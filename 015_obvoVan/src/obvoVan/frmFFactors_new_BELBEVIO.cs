@@ -13,7 +13,7 @@ namespace obvoVan
     /// Fills the shared viewer with one row per vehicle and pass count, showing passes, F Factor
     /// and coverage.
     /// </summary>
-    internal class FFactorFormHelper : CymeFenDataTableViewHelper
+    internal class FFactorFormHelper : IDataTableViewHelper
     {
         private const string vehicleColumnName = "Vehicle";
         private const string loadColumnName = "Load";
@@ -23,7 +23,7 @@ namespace obvoVan
 
         private readonly bool _isEnglishUnits;
 
-        bool CymeFenDataTableViewHelper.AutosizeFormColumns
+        bool IDataTableViewHelper.AutosizeFormColumns
         {
             get { return true; }
         }
@@ -92,7 +92,7 @@ namespace obvoVan
             return result;
         }
 
-        bool CymeFenDataTableViewHelper.PrepareFormForDisplay(DataTableViewer form, DataTable theData)
+        bool IDataTableViewHelper.PrepareFormForDisplay(DataTableViewer form, DataTable theData)
         {
             HashSet<string> uniqueCheck = new HashSet<string>();
             form.Text = "Vehicle F Factors for projecting cracking in AC/PCC overlays";
@@ -126,7 +126,7 @@ namespace obvoVan
             return true;
         }
 
-        void CymeFenDataTableViewHelper.AfterFormShown()
+        void IDataTableViewHelper.AfterFormShown()
         {
             // do nothing
         }
@@ -136,14 +136,14 @@ namespace obvoVan
     /// Fills the shared viewer with one row per vehicle and pass count, showing passes,
     /// pass-to-coverage ratio and coverage.
     /// </summary>
-    internal class PCRFormHelper : CymeFenDataTableViewHelper
+    internal class PCRFormHelper : IDataTableViewHelper
     {
         private const string vehicleColumnName = "Vehicle";
         private const string passesColumnName = "Passes";
         private const string ratioColumnName = "Pass to Coverage Ratio";
         private const string coverageColumnName = "Coverage";
 
-        bool CymeFenDataTableViewHelper.AutosizeFormColumns
+        bool IDataTableViewHelper.AutosizeFormColumns
         {
             get { return true; }
         }
@@ -185,7 +185,7 @@ namespace obvoVan
             return result;
         }
 
-        bool CymeFenDataTableViewHelper.PrepareFormForDisplay(DataTableViewer form, DataTable theData)
+        bool IDataTableViewHelper.PrepareFormForDisplay(DataTableViewer form, DataTable theData)
         {
             HashSet<string> uniqueCheck = new HashSet<string>();
             form.Text = "Vehicle Pass-to-Coverage Ratios and Coverages";
@@ -215,7 +215,7 @@ namespace obvoVan
             return true;
         }
 
-        void CymeFenDataTableViewHelper.AfterFormShown()
+        void IDataTableViewHelper.AfterFormShown()
         {
             // do nothing
         }
@@ -225,7 +225,7 @@ namespace obvoVan
     /// Shows calculation messages: a single row appears in a message box, and any other row count
     /// fills the grid sorted by type.
     /// </summary>
-    internal class ResultCalculationMessageFormHelper : CymeFenDataTableViewHelper
+    internal class ResultCalculationMessageFormHelper : IDataTableViewHelper
     {
         private readonly string _formCaption;
         private const string messageTypeColumnName = "Type";
@@ -236,17 +236,17 @@ namespace obvoVan
             _formCaption = formCaption;
         }
 
-        bool CymeFenDataTableViewHelper.AutosizeFormColumns
+        bool IDataTableViewHelper.AutosizeFormColumns
         {
             get { return true; }
         }
 
-        void CymeFenDataTableViewHelper.AfterFormShown()
+        void IDataTableViewHelper.AfterFormShown()
         {
             // do nothing
         }
 
-        bool CymeFenDataTableViewHelper.PrepareFormForDisplay(DataTableViewer form, DataTable theData)
+        bool IDataTableViewHelper.PrepareFormForDisplay(DataTableViewer form, DataTable theData)
         {
             bool result = false;
             // A table with exactly one row is taken to be a single status line. It is shown in a

@@ -96,7 +96,7 @@ namespace obvoVan {
         /// blank rows, writes a titled table and one trailing blank row, and moves startingRow past
         /// all of it.
         /// </summary>
-        protected void AddCalculationMessages(ref Int32 startingRow, Int32 startingCol, String sectionTitle, CymeFenLayerSet layerModel) {
+        protected void AddCalculationMessages(ref Int32 startingRow, Int32 startingCol, String sectionTitle, ILayerSet layerModel) {
             if (layerModel.CalculationResultInformationMessage_Count > 0) {
                 startingRow += 2;
                 AddSectionHeader(startingRow, startingCol, sectionTitle);

@@ -9,7 +9,7 @@ namespace obvoVan
     /// Text box for the structural condition index, held in the record's SCIOverlay field.
     /// </summary>
     public class SCI<ControllerType, FormType> : TextBoxZeroTo100<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         internal SCI(ControllerType c, uscEditFDR baseControl, BindingBase parent)
@@ -44,7 +44,7 @@ namespace obvoVan
     /// Text box for the Cb coefficient; the base is given the bounds 0.5 and 1.
     /// </summary>
     public class Cb<ControllerType, FormType> : TextBoxDouble<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         internal Cb(ControllerType c, uscEditFDR baseControl, BindingBase parent) : base(c, baseControl.txtCB, 
@@ -85,7 +85,7 @@ namespace obvoVan
     /// Cb.
     /// </summary>
     public class Cr<ControllerType, FormType> : TextBoxDouble<ControllerType, FormType>
-        where ControllerType : FormControllerBase, CymeFenControllerWithAnFDR
+        where ControllerType : FormControllerBase, IControllerWithAnFDR
         where FormType : Form
     {
         internal Cr(ControllerType c, uscEditFDR baseControl, BindingBase parent) : base(c, baseControl.txtCR, 

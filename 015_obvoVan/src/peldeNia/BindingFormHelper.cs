@@ -125,7 +125,7 @@ namespace peldeNia {
         }
 
 
-        #region Implementation of CymeFenBindingHelper
+        #region Implementation of IBindingHelper
 
         public override void OnUserFocusChanged(string classUniqueID, string itemUniqueID, string itemName)
         {

@@ -6,7 +6,7 @@ namespace peldeNia
     /// Check box column whose header shows the info button when HasClickAction is true, otherwise
     /// the info icon.
     /// </summary>
-    public class CheckboxColumnWithInfoHeader : DataGridViewCheckBoxColumn, CymeFenColumnWithInfoHeader
+    public class CheckboxColumnWithInfoHeader : DataGridViewCheckBoxColumn, IColumnWithInfoHeader
     {
         private bool hasClickAction;
 

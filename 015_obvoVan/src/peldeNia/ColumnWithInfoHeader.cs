@@ -6,7 +6,7 @@ namespace peldeNia
     /// Text column whose header shows the "?" button when HasClickAction is true, otherwise the
     /// info icon.
     /// </summary>
-    public class ColumnWithInfoHeader : DataGridViewTextBoxColumn, CymeFenColumnWithInfoHeader
+    public class ColumnWithInfoHeader : DataGridViewTextBoxColumn, IColumnWithInfoHeader
     {
         private bool hasClickAction;
 

@@ -6,7 +6,7 @@ namespace peldeNia
     /// Drop-down column whose header shows the "?" button when HasClickAction is true, otherwise
     /// the info icon.
     /// </summary>
-    public class ComboBoxColumnWithInfoHeader : DataGridViewComboBoxColumn, CymeFenColumnWithInfoHeader
+    public class ComboBoxColumnWithInfoHeader : DataGridViewComboBoxColumn, IColumnWithInfoHeader
     {
         private bool hasClickAction;
 

@@ -18,9 +18,9 @@ namespace peldeNia
         {
             get
             {
-                // Throws if the owning column does not implement CymeFenColumnWithInfoHeader, and
+                // Throws if the owning column does not implement IColumnWithInfoHeader, and
                 // fails if OwningColumn is still null.
-                return ((CymeFenColumnWithInfoHeader)OwningColumn).HasClickAction;
+                return ((IColumnWithInfoHeader)OwningColumn).HasClickAction;
             }
         }
 

@@ -43,13 +43,13 @@ namespace peldeNia
         /// The layer bound to the focused row, or null when no row is current or the row is not
         /// bound to a layer.
         /// </summary>
-        protected CymeFenLayer CurrentLayer
+        protected ILayer CurrentLayer
         {
             get
             {
                 if (ctl.CurrentRow != null)
                 {
-                    return ctl.CurrentRow.DataBoundItem as CymeFenLayer;
+                    return ctl.CurrentRow.DataBoundItem as ILayer;
                 }
 
                 return null;
@@ -201,7 +201,7 @@ namespace peldeNia
             //special coloring
             if (ctl.Columns.Contains("Flex") && ctl.Columns["Flex"].Index == e.ColumnIndex)
             {
-                CymeFenLayer layer = cell.OwningRow.DataBoundItem as CymeFenLayer;
+                ILayer layer = cell.OwningRow.DataBoundItem as ILayer;
 
                 if (layer != null)
                 {
@@ -299,13 +299,13 @@ namespace peldeNia
 
             if (column.Name == "Bond")
             {
-                CymeFenLayer layer = cell.OwningRow.DataBoundItem as CymeFenLayer;
+                ILayer layer = cell.OwningRow.DataBoundItem as ILayer;
                 if (layer != null)
                 {
-                    CymeFenLayerSet layerSet = controller.SelectedLayerset;
+                    ILayerSet layerSet = controller.SelectedLayerset;
                     // The last entry of OrderedLayers has no layer under it to bond to, so its
                     // bond cell is left blank.
-                    CymeFenLayer firstLayer = layerSet?.OrderedLayers.LastOrDefault();
+                    ILayer firstLayer = layerSet?.OrderedLayers.LastOrDefault();
 
                     if (layer == firstLayer)
                     {
@@ -322,7 +322,7 @@ namespace peldeNia
 
             if (controller.SelectedLayerset != null)
             {
-                foreach (CymeFenLayer layer in controller.SelectedLayerset.OrderedLayers)
+                foreach (ILayer layer in controller.SelectedLayerset.OrderedLayers)
                 {
                     // The cast goes through object because the compiler cannot convert an
                     // interface to an unconstrained type parameter directly; it throws at run time
@@ -497,7 +497,7 @@ namespace peldeNia
             if (!ctl.Columns.Contains(kColumnName) || !ctl.Columns.Contains(effectiveKColumnName)) { return; }
             foreach (DataGridViewRow gridRow in ctl.Rows)
             {
-                CymeFenLayer ll = gridRow.DataBoundItem as CymeFenLayer;
+                ILayer ll = gridRow.DataBoundItem as ILayer;
                 MaterialTypes.TypeIDs material_type = ll.MaterialTypeID;
                 LayerTypes.TypeIDs layer_type = ll.LayerTypeID;
                 DataGridViewCellStyle infoColorStyle = new DataGridViewCellStyle();
@@ -530,7 +530,7 @@ namespace peldeNia
             }
         }
 
-        protected virtual bool OnEffectiveKRelevant(CymeFenLayer layer)
+        protected virtual bool OnEffectiveKRelevant(ILayer layer)
         {
             return true;
         }
@@ -627,7 +627,7 @@ namespace peldeNia
 
             foreach (DataGridViewRow row in ctl.Rows)
             {
-                CymeFenLayer ll = row.DataBoundItem as CymeFenLayer;
+                ILayer ll = row.DataBoundItem as ILayer;
 
                 if (ll != null)
                 {
@@ -636,7 +636,7 @@ namespace peldeNia
                     // Each row gets its own material list, because the allowed materials depend on
                     // that row's layer type.
                     DataGridViewComboBoxCell materialCell = (DataGridViewComboBoxCell)row.Cells["UID_MaterialType"];
-                    BindingBase.LoadDataGridViewComboBoxCell<CymeFenMaterialType>("Description", "UniqueID", (DataGridViewComboBoxCell)row.Cells["UID_MaterialType"], controller.MaterialTypes(layer_type.TypeID));
+                    BindingBase.LoadDataGridViewComboBoxCell<IMaterialType>("Description", "UniqueID", (DataGridViewComboBoxCell)row.Cells["UID_MaterialType"], controller.MaterialTypes(layer_type.TypeID));
 
                     materialCell.FlatStyle = FlatStyle.Flat;
                     
@@ -654,7 +654,7 @@ namespace peldeNia
 
             foreach (DataGridViewRow gridRow in ctl.Rows)
             {
-                CymeFenLayer ll = gridRow.DataBoundItem as CymeFenLayer;
+                ILayer ll = gridRow.DataBoundItem as ILayer;
 
                 if (ll != null)
                 {
@@ -713,7 +713,7 @@ namespace peldeNia
 
         protected override bool AllowEdit()
         {
-            CymeFenLayer layer = CurrentLayer;
+            ILayer layer = CurrentLayer;
 
             bool retval = false;
             if (layer != null && layer.SYS_AllowTypeChange)
@@ -728,7 +728,7 @@ namespace peldeNia
 
         protected override bool AllowDelete()
         {
-            CymeFenLayer layer = CurrentLayer;
+            ILayer layer = CurrentLayer;
 
             bool retval = false;
             if (layer != null && layer.SYS_AllowDelete)
@@ -742,7 +742,7 @@ namespace peldeNia
 
         protected override bool AllowAux1()
         {
-            CymeFenLayer the_layer = CurrentLayer;
+            ILayer the_layer = CurrentLayer;
 
             bool retval = false;
             if (the_layer != null && the_layer.SYS_AllowMoveUp)
@@ -761,7 +761,7 @@ namespace peldeNia
 
         protected override bool AllowAux2()
         {
-            CymeFenLayer the_layer = CurrentLayer;
+            ILayer the_layer = CurrentLayer;
 
             bool retval = false;
             if (the_layer != null && the_layer.SYS_AllowMoveDown)
@@ -781,7 +781,7 @@ namespace peldeNia
 
         protected override void OnAux1_Click()
         {
-            CymeFenLayer the_layer = CurrentLayer;
+            ILayer the_layer = CurrentLayer;
 
             if (the_layer != null && the_layer.SYS_AllowMoveUp)
             {
@@ -798,14 +798,14 @@ namespace peldeNia
             }
         }
 
-        protected virtual void OnAfterLayerMoveUp(CymeFenLayer movedLayer)
+        protected virtual void OnAfterLayerMoveUp(ILayer movedLayer)
         {
             /* do nothing */
         }
 
         protected override void OnAux2_Click()
         {
-            CymeFenLayer the_layer = CurrentLayer;
+            ILayer the_layer = CurrentLayer;
 
             if (the_layer != null && the_layer.SYS_AllowMoveDown)
             {
@@ -820,19 +820,19 @@ namespace peldeNia
             }
         }
 
-        protected virtual void OnAfterLayerMoveDown(CymeFenLayer movedLayer)
+        protected virtual void OnAfterLayerMoveDown(ILayer movedLayer)
         {
             /* do nothing */
         }
 
-        public virtual IEnumerable<CymeFenLayer> GetLayers()
+        public virtual IEnumerable<ILayer> GetLayers()
         {
             return controller.SelectedLayerset.OrderedLayers;
         }
 
         protected override void OnDeleteClick()
         {
-            CymeFenLayer the_layer = CurrentLayer;
+            ILayer the_layer = CurrentLayer;
 
             if (the_layer == null)
             {
@@ -844,7 +844,7 @@ namespace peldeNia
                 _ = the_layer.LayerNumber;
                 _ = the_layer.LayerTypeID;
                 int subgradeCount = 0;
-                foreach (CymeFenLayer layer in controller.SelectedLayerset.OrderedLayers)
+                foreach (ILayer layer in controller.SelectedLayerset.OrderedLayers)
                 {
                     if (layer.LayerType.Category.IsSubgrade)
                     {
@@ -877,7 +877,7 @@ namespace peldeNia
 
         protected void OnDeleteClickDesign()
         {
-            CymeFenLayer the_layer = CurrentLayer;
+            ILayer the_layer = CurrentLayer;
 
             if (the_layer != null && the_layer.SYS_AllowDelete)
             {
@@ -887,7 +887,7 @@ namespace peldeNia
                     // relies on the layer's own delete flag.
                     ctl.DataSource = null;
 
-                    ((CymeFenDesignLayerset)controller.SelectedLayerset).DeleteLayer(the_layer);
+                    ((IDesignLayerset)controller.SelectedLayerset).DeleteLayer(the_layer);
 
                     controller.ChangesExist = true;
                     controller.Save();

@@ -15,7 +15,7 @@ namespace peldeNia
         /// <summary>
         /// The traffic pattern of the selected layer model, or null when there is none.
         /// </summary>
-        public CymeFenTrafficPattern TrafficPattern
+        public ITrafficPattern TrafficPattern
         {
             get
             {

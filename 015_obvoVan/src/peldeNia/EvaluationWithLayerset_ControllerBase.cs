@@ -37,7 +37,7 @@ namespace peldeNia
 		/// <summary>
 		/// Returns null here; callers must handle null unless a subclass overrides it.
 		/// </summary>
-		public virtual IEnumerable<LayerType> GetLayerTypes(CymeFenLayer seletedLayer = null, bool isAdd = true)
+		public virtual IEnumerable<LayerType> GetLayerTypes(ILayer seletedLayer = null, bool isAdd = true)
 		{
 			return null;
 		}
@@ -51,7 +51,7 @@ namespace peldeNia
 			get
 			{
 				List<ListItem> frosts = new List<ListItem>();
-				foreach (CymeFenFrostType type in pcStaticLibrary.Types.FrostTypes)
+				foreach (IFrostType type in pcStaticLibrary.Types.FrostTypes)
 				{
 					if (type.UniqueID == "0-NFS")
 					{
@@ -66,13 +66,13 @@ namespace peldeNia
 		/// <summary>
 		/// Each move is saved at once, so layer order in storage always follows the last move.
 		/// </summary>
-		public void MoveLayerDown(CymeFenLayer currentLayer)
+		public void MoveLayerDown(ILayer currentLayer)
 		{
 			SelectedLayerset.MoveLayerDown(currentLayer);
 			SelectedLayerset.SaveChanges();
 		}
 
-		public void MoveLayerUp(CymeFenLayer currentLayer)
+		public void MoveLayerUp(ILayer currentLayer)
 		{
 			SelectedLayerset.MoveLayerUp(currentLayer);
 			SelectedLayerset.SaveChanges();
@@ -86,7 +86,7 @@ namespace peldeNia
 		/// A layer with no type gets the restricted list. Only unbound layers whose category has
 		/// frost codes get the full list.
 		/// </summary>
-		public void LoadFrostCodesForLayer(DataGridViewComboBoxCell FrostCodeCell, CymeFenLayer layer)
+		public void LoadFrostCodesForLayer(DataGridViewComboBoxCell FrostCodeCell, ILayer layer)
 		{
 			if (layer.LayerType == null)
 			{
@@ -106,7 +106,7 @@ namespace peldeNia
 			get
 			{
 				List<ListItem> frosts = new List<ListItem>();
-				foreach (CymeFenFrostType type in pcStaticLibrary.Types.FrostTypes)
+				foreach (IFrostType type in pcStaticLibrary.Types.FrostTypes)
 				{
 					frosts.Add(new ListItem(type.UniqueID, type.Name, ""));
 				}
@@ -229,7 +229,7 @@ namespace peldeNia
 		/// Fills a new layer set from the project defaults and the record's surface and use. It
 		/// sets ChangesExist and SYS_Dirty so the result counts as unsaved until the caller saves.
 		/// </summary>
-		protected void InitializeEvaluation_Layerset(IHaveFDR Evaluation, CymeFenLayerSet scenario)
+		protected void InitializeEvaluation_Layerset(IHaveFDR Evaluation, ILayerSet scenario)
 		{
 			IHaveProjectProperties p = Evaluation.ProjectProperties;
 			ChangesExist = true;
@@ -278,7 +278,7 @@ namespace peldeNia
 		/// Initialisation comes before layers are created or imported, because setNewLayers reads
 		/// BasicStructureType from the initialised set.
 		/// </summary>
-		public CymeFenLayerSet CreateNewLayerSet(IHaveFDR Evaluation, string Name = "", CymeFenLayerSet importSource = null)
+		public ILayerSet CreateNewLayerSet(IHaveFDR Evaluation, string Name = "", ILayerSet importSource = null)
 		{
 			var newScenario = Evaluation.NewLayerset(Name);
 
@@ -306,7 +306,7 @@ namespace peldeNia
 		/// <summary>
 		/// Clears existing layers first so repeated calls never stack a second structure.
 		/// </summary>
-		public virtual void setNewLayers(string SurfaceCategoryUID, CymeFenLayerSet scenario)
+		public virtual void setNewLayers(string SurfaceCategoryUID, ILayerSet scenario)
 		{
 			scenario.Layers_Clear();
 			scenario.CreateNewEvaluationLayers(SurfaceCategoryUID, AllowUnsurfaced, defaultIDs.PCCFlexStrength, scenario.BasicStructureType);
@@ -333,7 +333,7 @@ namespace peldeNia
 		/// <summary>
 		/// Every assignment, including null, raises OnAfterSelectedLayersetChanged.
 		/// </summary>
-		public CymeFenLayerSet SelectedLayerset
+		public ILayerSet SelectedLayerset
 		{
 			get { return _selectedLayerset; }
 			set
@@ -342,7 +342,7 @@ namespace peldeNia
 				OnAfterSelectedLayersetChanged();
 			}
 		}
-		private CymeFenLayerSet _selectedLayerset;
+		private ILayerSet _selectedLayerset;
 
 		/// <summary>
 		/// Clearing the selection first keeps the base handler from seeing a layer set from the old
@@ -381,11 +381,11 @@ namespace peldeNia
 			{
 				// No selection, rigid surfaces and unknown use all give an empty list
 				// instead of a guess.
-				if (SelectedLayerset == null || SelectedLayerset.FDR.SYS_FDRSurfaceCategory == CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid || SelectedLayerset.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN)
+				if (SelectedLayerset == null || SelectedLayerset.FDR.SYS_FDRSurfaceCategory == IFeatureDataRecord.SurfaceOrStructureTypeCategories.Rigid || SelectedLayerset.FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.UNKNOWN)
 					return new List<ListItem>();
-				if (SelectedLayerset.FDR.SYS_FDRUseCategory == CymeFenFeatureDataRecord.PavementUseCategories.Airfield)
+				if (SelectedLayerset.FDR.SYS_FDRUseCategory == IFeatureDataRecord.PavementUseCategories.Airfield)
 				{
-					if (SelectedLayerset.FDR.SYS_FDRSurfaceCategory == CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced)
+					if (SelectedLayerset.FDR.SYS_FDRSurfaceCategory == IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced)
 					{
 						return pcStaticLibrary.Types.TrafficAreaTypes.UnsurfacedTrafficAreaTypes.Select(a => new ListItem(a.UniqueID, a.Name, "")).ToList();
 					}
@@ -426,7 +426,7 @@ namespace peldeNia
 			SelectedLayerset.Delete();
 		}
 
-		public CymeFenLayerSet Copy()
+		public ILayerSet Copy()
 		{
 			return SelectedLayerset.Copy();
 		}
@@ -517,13 +517,13 @@ namespace peldeNia
 			Tooltip.SetToolTip(drainageInfoPictureBox, ttMsg);
 		}
 
-		public CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories SurfaceCategory
+		public IFeatureDataRecord.SurfaceOrStructureTypeCategories SurfaceCategory
 		{
 			get
 			{
 				// With no selection this reports Unsurfaced, so callers cannot tell "none" from a
 				// real unsurfaced record.
-				return SelectedLayerset?.FDR.SYS_FDRSurfaceCategory ?? CymeFenFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced;
+				return SelectedLayerset?.FDR.SYS_FDRSurfaceCategory ?? IFeatureDataRecord.SurfaceOrStructureTypeCategories.Unsurfaced;
 			}
 		}
 

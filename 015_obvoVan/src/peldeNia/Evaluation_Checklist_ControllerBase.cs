@@ -222,7 +222,7 @@ namespace peldeNia
 
                             // The record is created whether or not the lookup found the section
                             // row.
-                            pcToolsCore.CymeFenFeatureDataRecord newFDR = CurrentEvaluationProject.FeatureDataRecords.AddNewFeatureDataRecord(sectionUID);
+                            pcToolsCore.IFeatureDataRecord newFDR = CurrentEvaluationProject.FeatureDataRecords.AddNewFeatureDataRecord(sectionUID);
 
                             newFDR.SYS_FDRLEEPSelected = true;
                             newFDR.SYS_FDRAPESelected = true;
@@ -256,7 +256,7 @@ namespace peldeNia
         {
             HashSet<String> HashSet = new HashSet<String>();
 
-            foreach (pcToolsCore.CymeFenFeatureDataRecord F in Project.FeatureDataRecords)
+            foreach (pcToolsCore.IFeatureDataRecord F in Project.FeatureDataRecords)
             {
                 string uid = F.UID_LocationUniqueID;
 
@@ -294,7 +294,7 @@ namespace peldeNia
         #region Remove Sections
 
 
-        public void RemoveSectionFromEvaluation(pcToolsCore.CymeFenFeatureDataRecord fdr)
+        public void RemoveSectionFromEvaluation(pcToolsCore.IFeatureDataRecord fdr)
         {
             this.Project.DeleteFDRAndAssociatedEvaluations(fdr);
         }

@@ -39,7 +39,7 @@ namespace peldeNia
         public const string LastReportProjectSelection = "LastRepProj";
     } // end class EvaluationPreferenceIDs 
 
-    public abstract class Evaluation_ControllerBase : pcFormControllerBase<CymeFenDataContext>
+    public abstract class Evaluation_ControllerBase : pcFormControllerBase<IDataContext>
     {
 
         public enum SelectionModes {DesktopSelection, InternalSelection};
@@ -100,7 +100,7 @@ namespace peldeNia
         /// </summary>
         protected void SetSelectedProjectAndSectionHelper(
                                                 string projectUID, 
-                                                CymeFenFeatureDataRecord FDR, 
+                                                IFeatureDataRecord FDR, 
                                                 SelectionModes selectionMode, 
                                                 string projectPreferenceID, 
                                                 string sectionPreferenceID)
@@ -122,7 +122,7 @@ namespace peldeNia
 
         }
 
-        public void SetIndependentModeSelectedProjectAndSection(string projectUID, CymeFenFeatureDataRecord FDR)
+        public void SetIndependentModeSelectedProjectAndSection(string projectUID, IFeatureDataRecord FDR)
         {
             SetSelectedProjectAndSectionHelper(projectUID,
                                                FDR,
@@ -138,7 +138,7 @@ namespace peldeNia
         /// </summary>
         /// <param name="projectUID"></param>
         /// <param name="FDR"></param>
-        public void SetSelectorModeSelectedProjectAndSection(string projectUID, CymeFenFeatureDataRecord FDR)
+        public void SetSelectorModeSelectedProjectAndSection(string projectUID, IFeatureDataRecord FDR)
         {
             SetSelectedProjectAndSectionHelper(projectUID, 
                                                FDR, 
@@ -147,7 +147,7 @@ namespace peldeNia
                                                EvaluationPreferenceIDs.LastDesktopSectionSelection);
         }
 
-        public void SaveSelectorModePreferences(CymeFenFeatureDataRecord FDR)
+        public void SaveSelectorModePreferences(IFeatureDataRecord FDR)
         {
             SetSelectorModeSelectedProjectAndSection(this.Project?.UniqueID,FDR);
         }
@@ -180,7 +180,7 @@ namespace peldeNia
             }
         }
 
-        public void SetSelectedSection(CymeFenFeatureDataRecord FDR)
+        public void SetSelectedSection(IFeatureDataRecord FDR)
         {
             // Shared project is being adjusted 25-sept-2018
             // there are 2 features in many of the IO tools (ape , leep, ndt) a FDR is a section for the intersection of a project and section.
@@ -214,7 +214,7 @@ namespace peldeNia
                 else
                 {
                     // Look up the selected FDR
-                    CymeFenFeatureDataRecord FDR =
+                    IFeatureDataRecord FDR =
                         base.DataContext.Projects.SharedEvaluationProject
                                 .FeatureDataRecords[base.DataContext.SelectedFDRUID];
 
@@ -236,9 +236,9 @@ namespace peldeNia
             }
         }
 
-        public CymeFenFeatureDataRecord SetSelectedSectionAfterBroadcast(string classUID, string itemUID)
+        public IFeatureDataRecord SetSelectedSectionAfterBroadcast(string classUID, string itemUID)
         {
-            Func<CymeFenFeatureDataRecord, bool> lambda = null;
+            Func<IFeatureDataRecord, bool> lambda = null;
             // Only the "Section" and "FeatureDataRecord" class UIDs are recognised; any other
             // broadcast returns null without touching the selection.
             if (classUID == "Section")
@@ -254,7 +254,7 @@ namespace peldeNia
             {
                 // The search is limited to the current Project's FDRs, so a broadcast item outside
                 // that project returns null and leaves the selection unchanged.
-                CymeFenFeatureDataRecord FDR = this.Project.FDRs.Where(lambda).FirstOrDefault();
+                IFeatureDataRecord FDR = this.Project.FDRs.Where(lambda).FirstOrDefault();
                 if (FDR != null)
                 {
                     string oldLocationUniqueID = GetSelectedSection();
@@ -289,7 +289,7 @@ namespace peldeNia
             }
 
             // Get the FDR
-            CymeFenFeatureDataRecord fdr =
+            IFeatureDataRecord fdr =
                 DataContext.Projects
                     .SharedEvaluationProject.FeatureDataRecords.Where(
                         fdr1 => fdr1?.UID_LocationUniqueID == savedPreferences.SelectedSectionUID).FirstOrDefault();
@@ -533,7 +533,7 @@ namespace peldeNia
 
 
         #region "Material type classes..."
-        public List<CymeFenMaterialType> MaterialTypes(LayerTypes.TypeIDs layerType)
+        public List<IMaterialType> MaterialTypes(LayerTypes.TypeIDs layerType)
         {
             System.Collections.Generic.List<string> temp = LayerTypes.GetLayerMaterials(layerType, false, false);
             return pcStaticLibrary.Types.MaterialTypes.Where(f => temp.Contains(f.UniqueID)).ToList();

@@ -52,8 +52,8 @@ namespace peldeNia
         {
             try
             {
-                CymeFenLayerSet ls = controller.SelectedLayerset;
-                CymeFenTrafficPattern tp = controller.Project.Traffic.PatternsCollection[ls.UID_TrafficPattern];
+                ILayerSet ls = controller.SelectedLayerset;
+                ITrafficPattern tp = controller.Project.Traffic.PatternsCollection[ls.UID_TrafficPattern];
                 DataSet results;
                 // An individual traffic pattern is evaluated per vehicle in the pattern; any other
                 // pattern type is reduced to its single controlling vehicle.

@@ -1,4 +1,4 @@
-using CymeFenDataContextORMapping = SMS04AddIn.ORMapping.CymeFenDataContext;
+using IDataContextORMapping = SMS04AddIn.ORMapping.IDataContext;
 using pc07.UI.Common;
 using pcToolsCore;
 using SMS04AddIn.UI;
@@ -12,7 +12,7 @@ using System.Windows.Forms;
 
 namespace peldeNia
 {
-    public class FiveDayMeanController : pc07.UI.Common.pcFormControllerBase<CymeFenDataContextORMapping>
+    public class FiveDayMeanController : pc07.UI.Common.pcFormControllerBase<IDataContextORMapping>
     {
         internal DateTime? _TestDate;
 
@@ -213,16 +213,16 @@ namespace peldeNia
 
     internal class DailyReadingUI
     {
-        private SMS04AddIn.ORMapping.ICollectItems<CymeFenDailyHighLowTemp> _dhlCollection;
+        private SMS04AddIn.ORMapping.ICollectItems<IDailyHighLowTemp> _dhlCollection;
         private DateTime _myDate;
-        private CymeFenDailyHighLowTemp _dhl;
+        private IDailyHighLowTemp _dhl;
         private double? _tempHigh;
         private double? _tempLow;
         private double? _fiveDayMean;
         private DailyReadingUI _PreviousDay;
         private DailyReadingUI _NextDay;
 
-        public DailyReadingUI(DateTime myDate, SMS04AddIn.ORMapping.ICollectItems<CymeFenDailyHighLowTemp> dhlCollection)
+        public DailyReadingUI(DateTime myDate, SMS04AddIn.ORMapping.ICollectItems<IDailyHighLowTemp> dhlCollection)
         {
             _myDate = myDate;
             _dhlCollection = dhlCollection;

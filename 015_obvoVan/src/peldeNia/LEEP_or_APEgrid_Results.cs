@@ -124,7 +124,7 @@ namespace peldeNia
             // or flexible pavement.
             bool showTypeColumn = controller.SelectedLayerset.FDR.AnalysisShouldConsiderFrost && HasPavement;
             // ACN/PCN apply to airfields, not to roadways and parking
-            bool showPassToFailColumns = controller.SelectedLayerset.FDR.SYS_FDRUseCategory != CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking ;
+            bool showPassToFailColumns = controller.SelectedLayerset.FDR.SYS_FDRUseCategory != IFeatureDataRecord.PavementUseCategories.Roadway_Parking ;
 
             ctl.Columns["PCC_Unbonded_Overlay"].Visible = showPCCOverlays;
             ctl.Columns["PCC_Partially_Bonded_Overlay"].Visible = showPCCOverlays;
@@ -315,7 +315,7 @@ namespace peldeNia
         protected override void OnSelectionChanged(object sender, EventArgs e)
         {
             base.OnSelectionChanged(sender, e);
-            CymeFenLayerSet lyrSet = controller.SelectedLayerset;
+            ILayerSet lyrSet = controller.SelectedLayerset;
             if ((lyrSet != null) && (!lyrSet.SYS_Dirty) && (_parent.SelectedItem != null)
                 && (ctl.CurrentRow != null) && ctl.CurrentRow.Index >= 0)
             {

@@ -13,7 +13,7 @@ namespace peldeNia {
         public LayerMaterialSelectionGrid(EvaluationWithLayerset_ControllerBase controller, Form form, 
             C1FlexGridExtended grid,  
             Button addButton, 
-            CymeFenLayer selectedLayer = null,
+            ILayer selectedLayer = null,
             bool isAdd = true) :
             base(controller, grid, "Select a layer and material type", "", true, (BindingBase)null,  addButton, (Button)null, (Button)null, (Button)null, (Button)null, (Button)null, (Button)null, (Button)null) {
                         
@@ -81,7 +81,7 @@ namespace peldeNia {
         /// Yields one row per layer type and material pair, so a layer type with no materials adds
         /// no rows.
         /// </summary>
-        private IEnumerable<LayerMaterialType> MakeList(CymeFenLayer selectedLayer, bool isAdd) {
+        private IEnumerable<LayerMaterialType> MakeList(ILayer selectedLayer, bool isAdd) {
             var c = new List<LayerMaterialType>();
 
             // Rows are ordered by category number, so groups appear in that order rather than by

@@ -21,12 +21,12 @@ namespace peldeNia
 		protected BindingBase CalculateButton;
 
 
-		protected abstract bool IsSelectedByFDR(CymeFenFeatureDataRecord FDR);
+		protected abstract bool IsSelectedByFDR(IFeatureDataRecord FDR);
 		protected abstract IEnumerable<IHaveFDR> Evaluations();
 		protected abstract IHaveFDR NewEvaluation();
 		protected abstract void LoadLayersets();
 		protected abstract void LoadLayersets(string SectionUID);
-		protected abstract void SetSelectedBit(CymeFenFeatureDataRecord FDR);
+		protected abstract void SetSelectedBit(IFeatureDataRecord FDR);
 		protected abstract void OnEvaluationStatusChanged();
 
 		protected TrafficPatterns TrafficPatterns;
@@ -112,8 +112,8 @@ namespace peldeNia
 		/// </summary>
 		private void AddEvaluations()
 		{
-			Dictionary<string, CymeFenFeatureDataRecord> CoresToAdd = new Dictionary<string, CymeFenFeatureDataRecord>();
-			foreach (CymeFenFeatureDataRecord FDR in controller.Project.FeatureDataRecords)
+			Dictionary<string, IFeatureDataRecord> CoresToAdd = new Dictionary<string, IFeatureDataRecord>();
+			foreach (IFeatureDataRecord FDR in controller.Project.FeatureDataRecords)
 			{
 				if (IsSelectedByFDR(FDR))
 				{
@@ -162,11 +162,11 @@ namespace peldeNia
 			{
 				controller.SelectedLayerset = null;
 			}
-			else if (controller.SelectedLayerset != (CymeFenLayerSet)ctl.Rows[ctl.CurrentCell.RowIndex].DataBoundItem)
+			else if (controller.SelectedLayerset != (ILayerSet)ctl.Rows[ctl.CurrentCell.RowIndex].DataBoundItem)
 			{
 				// The Start/Stop pair brackets the layer-model load triggered by the assignment.
 				controller.StartLoadLayerModel();
-				controller.SelectedLayerset = (CymeFenLayerSet)ctl.Rows[ctl.CurrentCell.RowIndex].DataBoundItem;
+				controller.SelectedLayerset = (ILayerSet)ctl.Rows[ctl.CurrentCell.RowIndex].DataBoundItem;
 				controller.StopLoadLayerModel();
 
 				NotifyInterestedParties();
@@ -226,7 +226,7 @@ namespace peldeNia
 				{
 					// Every row is cast without a null check; the last row matching the section
 					// becomes current.
-					if (((IHaveAnFDR)(OneRow.DataBoundItem as CymeFenLayerSet)).FDR.UID_LocationUniqueID == CurrentSectionUID)
+					if (((IHaveAnFDR)(OneRow.DataBoundItem as ILayerSet)).FDR.UID_LocationUniqueID == CurrentSectionUID)
 					{
 						ctl.CurrentCell = OneRow.Cells[0];
 					}
@@ -290,12 +290,12 @@ namespace peldeNia
 
 		protected virtual bool AllowDuplicates { get { return true; } }
 
-		protected virtual IEnumerable<CymeFenFeatureDataRecord> GetFDRs()
+		protected virtual IEnumerable<IFeatureDataRecord> GetFDRs()
 		{
 			throw new Exception("This is for PPD and corelog. move to the C1 grid, because it's more complete.");
 		}
 
-		protected virtual IHaveFDR GetEvaluationWithFDR(CymeFenFeatureDataRecord FDR)
+		protected virtual IHaveFDR GetEvaluationWithFDR(IFeatureDataRecord FDR)
 		{
 			IHaveFDR Core = null;
 			foreach (var OneEvaluation in Evaluations())
@@ -336,7 +336,7 @@ namespace peldeNia
 		protected override void OnDeleteClick()
 		{
 			// Relies on AllowDelete requiring at least one selected row.
-			CymeFenLayerSet MyLayerSet = ctl.SelectedRows[0].DataBoundItem as CymeFenLayerSet;
+			ILayerSet MyLayerSet = ctl.SelectedRows[0].DataBoundItem as ILayerSet;
 
 			if (MyLayerSet != null)
 			{

@@ -12,7 +12,7 @@ namespace peldeNia {
 	public abstract class LayerSetsListBaseForApeLeepPpd<ControllerType, FormType, DataType> : LayerSetsListBaseForC1<ControllerType, FormType, DataType>
 		where ControllerType : EvaluationWithLayerset_ControllerBase
 		where FormType : System.Windows.Forms.Form, obvoVan.IHaveGridLayersets
-		where DataType : class, CymeFenLayerSet {
+		where DataType : class, ILayerSet {
 
 		public LayerSetsListBaseForApeLeepPpd (ControllerType controller, FormType form, BindingBase evalDates, string errorContext, System.Collections.Generic.IEnumerable<System.Windows.Forms.Control> unboundDependentControls, Button importButton = null)
 			: base(controller, form.GridLayersets, "", errorContext, evalDates, unboundDependentControls,

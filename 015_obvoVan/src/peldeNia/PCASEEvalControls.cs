@@ -148,7 +148,7 @@ namespace peldeNia
             // Airfield use category. A null layer set compares as null, so the panel
             // hides.
             ctl.Visible = (controller as EvaluationLEEP_APE_ControllerBase).SelectedLayerset?.FDR.SYS_FDRUseCategory ==
-                          pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield;
+                          pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield;
                           
         }
     }

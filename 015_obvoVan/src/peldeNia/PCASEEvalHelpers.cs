@@ -107,7 +107,7 @@ namespace peldeNia
     /// to read-only.
     /// </summary>
     public abstract class PCASEGridHelper<ControllerType, FormType> : DataGridViewHelper<ControllerType, FormType> where
-        ControllerType : pc07.UI.Common.pcFormControllerBase<CymeFenDataContext> where
+        ControllerType : pc07.UI.Common.pcFormControllerBase<IDataContext> where
         FormType : Form
     {
         protected class CellColor

@@ -42,8 +42,8 @@ namespace peldeNia
         {
             try
             {
-                CymeFenLayerSet ls = controller.SelectedLayerset;
-                CymeFenTrafficPattern tp = controller.Project.Traffic.PatternsCollection[ls.UID_TrafficPattern];
+                ILayerSet ls = controller.SelectedLayerset;
+                ITrafficPattern tp = controller.Project.Traffic.PatternsCollection[ls.UID_TrafficPattern];
                 DataSet results;
                 // An individual pattern is evaluated as a whole; any other pattern type uses only
                 // its controlling vehicle.

@@ -16,7 +16,7 @@ namespace peldeNia
 	public abstract class LayerSetsListBaseForC1<ControllerType, FormType, DataType> : C1FlexGridForListItems<ControllerType, FormType, DataType>
 		where ControllerType : EvaluationWithLayerset_ControllerBase
 		where FormType : Form
-		where DataType : class, CymeFenLayerSet
+		where DataType : class, ILayerSet
 	{
 		IEnumerable<Control> _unboundDependentControls;
 		System.Windows.Forms.CheckBox _CheckboxOrderBySectionID;
@@ -68,8 +68,8 @@ namespace peldeNia
 		{
 			get
 			{
-				if (OrderBySectionID == false) return nameof(CymeFenFeatureDataRecord.LocationName);
-				return nameof(CymeFenFeatureDataRecord.LocationNameBySectionID);
+				if (OrderBySectionID == false) return nameof(IFeatureDataRecord.LocationName);
+				return nameof(IFeatureDataRecord.LocationNameBySectionID);
 			}
 		}
 
@@ -89,7 +89,7 @@ namespace peldeNia
 		{
 			if (Item.IsUnassignedLocation == false || AllowUnassigned)
 			{
-				foreach (CymeFenLayerSet ls in Item.Layersets.OrderBy(e => e.Name, new PartNumberIComparer()))
+				foreach (ILayerSet ls in Item.Layersets.OrderBy(e => e.Name, new PartNumberIComparer()))
 				{
 					DataType Lset = ls as DataType;
 					L.Add(Lset);
@@ -99,7 +99,7 @@ namespace peldeNia
 				// has been added yet.
 				if (IsSelectedByFDR(Item.FDR) && L.Count == 0)
 				{
-					foreach (CymeFenLayerSet ls in Item.Layersets)
+					foreach (ILayerSet ls in Item.Layersets)
 					{
 						DataType Lset = ls as DataType;
 						L.Add(Lset);
@@ -172,10 +172,10 @@ namespace peldeNia
 		/// </summary>
 		private void AddEvaluations()
 		{
-			Dictionary<string, CymeFenFeatureDataRecord> FDR = new Dictionary<string, CymeFenFeatureDataRecord>();
+			Dictionary<string, IFeatureDataRecord> FDR = new Dictionary<string, IFeatureDataRecord>();
 			using (controller.BusyMouse(Form, true))
 			{
-				foreach (CymeFenFeatureDataRecord f in controller.Project.FeatureDataRecords)
+				foreach (IFeatureDataRecord f in controller.Project.FeatureDataRecords)
 				{
 					if (IsSelectedByFDR(f)) FDR.Add(f.UniqueID, f);
 				}
@@ -191,7 +191,7 @@ namespace peldeNia
 				{
 					int Ctr=0;
 					int Ctrmax = FDR.Count;
-					foreach (CymeFenFeatureDataRecord f in FDR.Values)
+					foreach (IFeatureDataRecord f in FDR.Values)
 					{
 						IHaveFDR Item = this.NewEvaluation();
 						Ctr++;
@@ -274,7 +274,7 @@ namespace peldeNia
 
 				if (controller.SelectionMode == EvaluationWithLayerset_ControllerBase.SelectionModes.InternalSelection && controller.SelectedLayerset != null && controller.SelectedLayerset.FDR != null)
 				{
-					CymeFenFeatureDataRecord fdr = controller.SelectedLayerset.FDR;
+					IFeatureDataRecord fdr = controller.SelectedLayerset.FDR;
 					// Only sections that are real, assigned and have a location ID get sent to the
 					// map selection. The & operators evaluate every operand.
 					if (!fdr.AdHoc & !fdr.IsUnassigned & !string.IsNullOrEmpty(fdr.UID_LocationUniqueID))
@@ -302,7 +302,7 @@ namespace peldeNia
 		protected abstract bool AllowUnassigned { get; }
 		protected abstract bool AllowUnsurfaced { get; }
 
-		protected abstract bool IsSelectedByFDR(CymeFenFeatureDataRecord FDR);
+		protected abstract bool IsSelectedByFDR(IFeatureDataRecord FDR);
 
 		protected abstract IEnumerable<IHaveFDR> Evaluations();
 
@@ -314,9 +314,9 @@ namespace peldeNia
 
 		protected abstract void LoadLayersets(string SectionUID);
 
-		protected abstract void SetSelectedBit(CymeFenFeatureDataRecord FDR);
+		protected abstract void SetSelectedBit(IFeatureDataRecord FDR);
 
-		protected abstract void OnEvaluationStatusChanged(CymeFenFeatureDataRecord fdr);
+		protected abstract void OnEvaluationStatusChanged(IFeatureDataRecord fdr);
 
 		public void RefreshLayersetListWithDefault(DataType specificItemToSelect = null)
 		{
@@ -434,14 +434,14 @@ namespace peldeNia
 
 		protected override async Task OnCreateClickAsync()
 		{
-			CymeFenLayerSet Layerset = null;
+			ILayerSet Layerset = null;
 			// Nothing is awaited, so this method runs synchronously.
 			await Task.CompletedTask;
 
 			if (IsDesktopSelection)
 			{
 				string fdrUID = controller.Project.FeatureDataRecords.FeatureDataRecordUIDfromSectionUID(controller.GetSelectedSection(), true, "");
-				CymeFenFeatureDataRecord fdr = ((ICollectItems<CymeFenFeatureDataRecord>)controller.Project.FeatureDataRecords)[fdrUID];
+				IFeatureDataRecord fdr = ((ICollectItems<IFeatureDataRecord>)controller.Project.FeatureDataRecords)[fdrUID];
 				IHaveFDR Item = GetEvaluationWithFDR(fdr);
 				Layerset = controller.CreateNewLayerSet(Item, "");
 			}
@@ -474,13 +474,13 @@ namespace peldeNia
 			}
 		}
 
-		public CymeFenLayerSet CreateNewLayerSetWithSectionSelection()
+		public ILayerSet CreateNewLayerSetWithSectionSelection()
 		{
-			CymeFenLayerSet Layerset = null;
+			ILayerSet Layerset = null;
 			string LayersetName = "Default model";
 			// LayersetName is passed by ref, so the dialog can replace "Default model" with a name
 			// the user enters.
-			IEnumerable<CymeFenFeatureDataRecord> FDRs = Section_SelectForLayerset.GetFDRs(ref LayersetName, controller.Project, controller.DataContext, AllowDuplicates, AllowUnassigned, AllowUnsurfaced, true, IncludeAPE, IncludeLEEP, Form);
+			IEnumerable<IFeatureDataRecord> FDRs = Section_SelectForLayerset.GetFDRs(ref LayersetName, controller.Project, controller.DataContext, AllowDuplicates, AllowUnassigned, AllowUnsurfaced, true, IncludeAPE, IncludeLEEP, Form);
 
 			if (FDRs.Count() > 0)
 			{
@@ -488,7 +488,7 @@ namespace peldeNia
 				{
 					int Ctr = 0;
 					int Ctrmax = FDRs.Count();
-					foreach (CymeFenFeatureDataRecord f in FDRs)
+					foreach (IFeatureDataRecord f in FDRs)
 					{
 						IHaveFDR Item = GetEvaluationWithFDR(f);
 						Ctr++;
@@ -512,7 +512,7 @@ namespace peldeNia
 		/// Finds the evaluation for the record or creates one. A new evaluation marks the record as
 		/// selected, and both are saved immediately.
 		/// </summary>
-		protected virtual IHaveFDR GetEvaluationWithFDR(CymeFenFeatureDataRecord FDR)
+		protected virtual IHaveFDR GetEvaluationWithFDR(IFeatureDataRecord FDR)
 		{
 			IHaveFDR Evaluation = null;
 			foreach (IHaveFDR Item in Evaluations())
@@ -537,7 +537,7 @@ namespace peldeNia
 
 		protected override void OnCopyClick()
 		{
-			CymeFenLayerSet Layerset = controller.Copy();
+			ILayerSet Layerset = controller.Copy();
 			RefreshLayersetListWithDefault(Layerset as DataType);
 			OnEvaluationStatusChanged(Layerset.FDR);
 		}
@@ -547,7 +547,7 @@ namespace peldeNia
 			DataType Item = SelectedItem;
 			if (Item != null)
 			{
-				CymeFenFeatureDataRecord fdr = Item.FDR;
+				IFeatureDataRecord fdr = Item.FDR;
 				// The selection is cleared before deleting, so the controller never keeps a
 				// reference to the deleted set.
 				controller.SelectedLayerset = null;

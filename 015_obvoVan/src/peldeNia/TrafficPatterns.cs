@@ -97,9 +97,9 @@ namespace peldeNia
 
 				_trafficPatternLabel.Visible = true;
 				string Label = "";
-				if (controller.SelectedLayerset?.FDR?.SYS_FDRUseCategory == pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Airfield) {
+				if (controller.SelectedLayerset?.FDR?.SYS_FDRUseCategory == pcToolsCore.IFeatureDataRecord.PavementUseCategories.Airfield) {
 					Label = "Airfield";
-				} else if (controller.SelectedLayerset?.FDR?.SYS_FDRUseCategory == pcToolsCore.CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking) {
+				} else if (controller.SelectedLayerset?.FDR?.SYS_FDRUseCategory == pcToolsCore.IFeatureDataRecord.PavementUseCategories.Roadway_Parking) {
 					Label = "Roadway";
 				}
 				// The label names the use category; with neither category it reads just " Traffic
@@ -154,7 +154,7 @@ namespace peldeNia
 
 		protected override void OnAux1_Click()
 		{
-			CymeFenLayerSet layerSet = controller.SelectedLayerset;
+			ILayerSet layerSet = controller.SelectedLayerset;
 			string TrafficPatternUID = "";
             if (layerSet.UID_TrafficPattern != null) { TrafficPatternUID = layerSet.UID_TrafficPattern; }
 

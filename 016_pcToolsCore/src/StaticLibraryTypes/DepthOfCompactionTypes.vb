@@ -6,7 +6,7 @@ Namespace pcToolsCore.StaticLibraryTypes
 ''' </summary>
 ''' <remarks></remarks>
 Public NotInheritable Class DepthOfCompactionTypes
-    Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenDepthOfCompactionType)
+    Inherits DefICollectObjectsWithAReadonlyName(Of IDepthOfCompactionType)
     Implements IListDepthOfCompactionTypes
 
     ''' <summary>
@@ -57,7 +57,7 @@ Public NotInheritable Class DepthOfCompactionTypes
     ''' </summary>
     Public MustInherit Class EMDepthOfCompactionClasses
         Inherits DefCommon
-        Implements CymeFenDepthOfCompactionType
+        Implements IDepthOfCompactionType
 
         ''' <summary>
         ''' UniqueID takes the form "&lt;ID number&gt; - &lt;name&gt;". For example,
@@ -77,7 +77,7 @@ Public NotInheritable Class DepthOfCompactionTypes
 
         End Sub
 
-#Region "CymeFenDepthOfCompactionType Implementation"
+#Region "IDepthOfCompactionType Implementation"
 
         Private mLongName As String
         Private mShortName As String
@@ -87,7 +87,7 @@ Public NotInheritable Class DepthOfCompactionTypes
         ''' Overloads hides the base Enumeration by name. Code that holds this type sees the IDs
         ''' enum, while code that holds the base type still reaches the base property.
         ''' </summary>
-        Public Overloads ReadOnly Property Enumeration As IDs Implements CymeFenDepthOfCompactionType.Enumeration
+        Public Overloads ReadOnly Property Enumeration As IDs Implements IDepthOfCompactionType.Enumeration
             Get
                 Return CType(MyBase.Enumeration, IDs)
             End Get
@@ -100,17 +100,17 @@ Public NotInheritable Class DepthOfCompactionTypes
         Public Overrides Function ToString() As String
             Return ShortName
         End Function
-        Public ReadOnly Property LongName As String Implements CymeFenDepthOfCompactionType.LongName
+        Public ReadOnly Property LongName As String Implements IDepthOfCompactionType.LongName
             Get
                 Return mLongName
             End Get
         End Property
-        Public ReadOnly Property ShortName As String Implements CymeFenDepthOfCompactionType.ShortName
+        Public ReadOnly Property ShortName As String Implements IDepthOfCompactionType.ShortName
             Get
                 Return mShortName
             End Get
         End Property
-        Public ReadOnly Property UID_Service As String Implements CymeFenDepthOfCompactionType.UID_Service
+        Public ReadOnly Property UID_Service As String Implements IDepthOfCompactionType.UID_Service
             Get
                 Return mUID_Service
             End Get
@@ -357,14 +357,14 @@ Public NotInheritable Class DepthOfCompactionTypes
 
         ' The branch lists are created here and filled only by the loop below. Nothing outside the
         ' constructor adds to them.
-        mAirForceClassTypes = New List(Of CymeFenDepthOfCompactionType)
-        mArmyClassTypes = New List(Of CymeFenDepthOfCompactionType)
-        mNavyClassTypes = New List(Of CymeFenDepthOfCompactionType)
-        mRoadClassTypes = New List(Of CymeFenDepthOfCompactionType)
+        mAirForceClassTypes = New List(Of IDepthOfCompactionType)
+        mArmyClassTypes = New List(Of IDepthOfCompactionType)
+        mNavyClassTypes = New List(Of IDepthOfCompactionType)
+        mRoadClassTypes = New List(Of IDepthOfCompactionType)
 
         ' The lists are filled in the order this collection enumerates its items, not in the order
         ' the Case labels are written.
-        For Each i As CymeFenDepthOfCompactionType In Me
+        For Each i As IDepthOfCompactionType In Me
             ' Grouping matches on the UniqueID text, so each string here must be identical to the
             ' one passed in that category's constructor. If a UniqueID is changed in one place but
             ' not the other, the category stays in the main collection but drops out of every
@@ -390,203 +390,203 @@ Public NotInheritable Class DepthOfCompactionTypes
 
     End Sub
 
-    Dim mAirforceLight As CymeFenDepthOfCompactionType
-    Dim mAirforceMedium As CymeFenDepthOfCompactionType
-    Dim mAirforceModifiedHeavy As CymeFenDepthOfCompactionType
-    Dim mAirforceShortField As CymeFenDepthOfCompactionType
+    Dim mAirforceLight As IDepthOfCompactionType
+    Dim mAirforceMedium As IDepthOfCompactionType
+    Dim mAirforceModifiedHeavy As IDepthOfCompactionType
+    Dim mAirforceShortField As IDepthOfCompactionType
 
-    Dim mAirforceAuxiliary As CymeFenDepthOfCompactionType
-    Dim mAirforceHeavy As CymeFenDepthOfCompactionType
-
-
-
-    Dim mArmyClassIA As CymeFenDepthOfCompactionType
-    Dim mArmyClassIB As CymeFenDepthOfCompactionType
-    Dim mArmyClassIIA As CymeFenDepthOfCompactionType
-    Dim mArmyClassIIB As CymeFenDepthOfCompactionType
-    Dim mArmyClassIIC As CymeFenDepthOfCompactionType
-    Dim mArmyClassIID As CymeFenDepthOfCompactionType
-    Dim mArmyClassIIIA As CymeFenDepthOfCompactionType
-    Dim mArmyClassIVA As CymeFenDepthOfCompactionType
-    Dim mArmyClassIVB As CymeFenDepthOfCompactionType
-    Dim mArmyClassIVC As CymeFenDepthOfCompactionType
-    Dim mArmyClassV As CymeFenDepthOfCompactionType
-
-    Dim mNavySingle As CymeFenDepthOfCompactionType
-    Dim mNavyP3 As CymeFenDepthOfCompactionType
-    Dim mNavyC130 As CymeFenDepthOfCompactionType
-    Dim mNavyC141C17 As CymeFenDepthOfCompactionType
-    Dim mNavyC5A As CymeFenDepthOfCompactionType
-    Dim mNavyPrimary As CymeFenDepthOfCompactionType
-    Dim mNavySecondary As CymeFenDepthOfCompactionType
+    Dim mAirforceAuxiliary As IDepthOfCompactionType
+    Dim mAirforceHeavy As IDepthOfCompactionType
 
 
-    Dim mRoadStructural As CymeFenDepthOfCompactionType
-    Dim mRoadsNonStructural As CymeFenDepthOfCompactionType
+
+    Dim mArmyClassIA As IDepthOfCompactionType
+    Dim mArmyClassIB As IDepthOfCompactionType
+    Dim mArmyClassIIA As IDepthOfCompactionType
+    Dim mArmyClassIIB As IDepthOfCompactionType
+    Dim mArmyClassIIC As IDepthOfCompactionType
+    Dim mArmyClassIID As IDepthOfCompactionType
+    Dim mArmyClassIIIA As IDepthOfCompactionType
+    Dim mArmyClassIVA As IDepthOfCompactionType
+    Dim mArmyClassIVB As IDepthOfCompactionType
+    Dim mArmyClassIVC As IDepthOfCompactionType
+    Dim mArmyClassV As IDepthOfCompactionType
+
+    Dim mNavySingle As IDepthOfCompactionType
+    Dim mNavyP3 As IDepthOfCompactionType
+    Dim mNavyC130 As IDepthOfCompactionType
+    Dim mNavyC141C17 As IDepthOfCompactionType
+    Dim mNavyC5A As IDepthOfCompactionType
+    Dim mNavyPrimary As IDepthOfCompactionType
+    Dim mNavySecondary As IDepthOfCompactionType
+
+
+    Dim mRoadStructural As IDepthOfCompactionType
+    Dim mRoadsNonStructural As IDepthOfCompactionType
     ''' <summary>
     ''' These four lists are built once, in the constructor, and the group properties below return
     ''' these same instances on every call.
     ''' </summary>
-    Dim mAirForceClassTypes As List(Of CymeFenDepthOfCompactionType)
-    Dim mArmyClassTypes As List(Of CymeFenDepthOfCompactionType)
-    Dim mNavyClassTypes As List(Of CymeFenDepthOfCompactionType)
-    Dim mRoadClassTypes As List(Of CymeFenDepthOfCompactionType)
+    Dim mAirForceClassTypes As List(Of IDepthOfCompactionType)
+    Dim mArmyClassTypes As List(Of IDepthOfCompactionType)
+    Dim mNavyClassTypes As List(Of IDepthOfCompactionType)
+    Dim mRoadClassTypes As List(Of IDepthOfCompactionType)
 
     ''' <summary>
     ''' Each property returns the single instance created in the constructor. A category can
     ''' therefore be recognised by reference for as long as the catalogue exists.
     ''' </summary>
-    Public ReadOnly Property CompactionClassAirforceAirforceAuxilliary As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceAirforceAuxilliary
+    Public ReadOnly Property CompactionClassAirforceAirforceAuxilliary As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceAirforceAuxilliary
         Get
             Return mAirforceAuxiliary
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassAirforceHeavy As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceHeavy
+    Public ReadOnly Property CompactionClassAirforceHeavy As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceHeavy
         Get
             Return mAirforceHeavy
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassAirforceLight As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceLight
+    Public ReadOnly Property CompactionClassAirforceLight As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceLight
         Get
             Return mAirforceLight
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassAirforceMedium As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceMedium
+    Public ReadOnly Property CompactionClassAirforceMedium As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceMedium
         Get
             Return mAirforceMedium
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassAirforceModifiedHeavy As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceModifiedHeavy
+    Public ReadOnly Property CompactionClassAirforceModifiedHeavy As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceModifiedHeavy
         Get
             Return mAirforceModifiedHeavy
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassAirforceShortField As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceShortField
+    Public ReadOnly Property CompactionClassAirforceShortField As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassAirforceShortField
         Get
             Return mAirforceShortField
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIA As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIA
+    Public ReadOnly Property CompactionClassArmyClassIA As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIA
         Get
             Return mArmyClassIA
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIB As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIB
+    Public ReadOnly Property CompactionClassArmyClassIB As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIB
         Get
             Return mArmyClassIB
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIIA As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIIA
+    Public ReadOnly Property CompactionClassArmyClassIIA As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIIA
         Get
             Return mArmyClassIIA
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIIB As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIIB
+    Public ReadOnly Property CompactionClassArmyClassIIB As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIIB
         Get
             Return mArmyClassIIB
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIIC As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIIC
+    Public ReadOnly Property CompactionClassArmyClassIIC As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIIC
         Get
             Return mArmyClassIIC
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIID As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIID
+    Public ReadOnly Property CompactionClassArmyClassIID As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIID
         Get
             Return mArmyClassIID
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIII As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIII
+    Public ReadOnly Property CompactionClassArmyClassIII As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIII
         Get
             Return mArmyClassIIIA
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIVA As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIVA
+    Public ReadOnly Property CompactionClassArmyClassIVA As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIVA
         Get
             Return mArmyClassIVA
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIVB As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIVB
+    Public ReadOnly Property CompactionClassArmyClassIVB As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIVB
         Get
             Return mArmyClassIVB
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassIVC As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIVC
+    Public ReadOnly Property CompactionClassArmyClassIVC As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassIVC
         Get
             Return mArmyClassIVC
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassV As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassV
+    Public ReadOnly Property CompactionClassArmyClassV As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassArmyClassV
         Get
             Return mArmyClassV
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassNavySingle As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavySingle
+    Public ReadOnly Property CompactionClassNavySingle As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavySingle
         Get
             Return mNavySingle
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassNavyP3 As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyP3
+    Public ReadOnly Property CompactionClassNavyP3 As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyP3
         Get
             Return mNavyP3
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassNavyC130 As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyC130
+    Public ReadOnly Property CompactionClassNavyC130 As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyC130
         Get
             Return mNavyC130
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassNavyC141C17 As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyC141C17
+    Public ReadOnly Property CompactionClassNavyC141C17 As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyC141C17
         Get
             Return mNavyC141C17
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassNavyC5A As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyC5A
+    Public ReadOnly Property CompactionClassNavyC5A As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyC5A
         Get
             Return mNavyC5A
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassNavyPrimary As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyPrimary
+    Public ReadOnly Property CompactionClassNavyPrimary As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavyPrimary
         Get
             Return mNavyPrimary
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassNavySecondary As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavySecondary
+    Public ReadOnly Property CompactionClassNavySecondary As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassNavySecondary
         Get
             Return mNavySecondary
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassRoadsNonStructural As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassRoadsNonStructural
+    Public ReadOnly Property CompactionClassRoadsNonStructural As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassRoadsNonStructural
         Get
             Return mRoadsNonStructural
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassRoadStructural As CymeFenDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassRoadStructural
+    Public ReadOnly Property CompactionClassRoadStructural As IDepthOfCompactionType Implements IListDepthOfCompactionTypes.CompactionClassRoadStructural
         Get
             Return mRoadStructural
         End Get
@@ -596,25 +596,25 @@ Public NotInheritable Class DepthOfCompactionTypes
     ''' Returns the stored list itself as an IEnumerable, not a snapshot, so each call yields the
     ''' same object.
     ''' </summary>
-    Public ReadOnly Property CompactionClassAirforceClassTypes As IEnumerable(Of CymeFenDepthOfCompactionType) Implements IListDepthOfCompactionTypes.CompactionClassAirforceClassTypes
+    Public ReadOnly Property CompactionClassAirforceClassTypes As IEnumerable(Of IDepthOfCompactionType) Implements IListDepthOfCompactionTypes.CompactionClassAirforceClassTypes
         Get
             Return mAirForceClassTypes
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassArmyClassTypes As IEnumerable(Of CymeFenDepthOfCompactionType) Implements IListDepthOfCompactionTypes.CompactionClassArmyClassTypes
+    Public ReadOnly Property CompactionClassArmyClassTypes As IEnumerable(Of IDepthOfCompactionType) Implements IListDepthOfCompactionTypes.CompactionClassArmyClassTypes
         Get
             Return mArmyClassTypes
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassNavyClassTypes As IEnumerable(Of CymeFenDepthOfCompactionType) Implements IListDepthOfCompactionTypes.CompactionClassNavyClassTypes
+    Public ReadOnly Property CompactionClassNavyClassTypes As IEnumerable(Of IDepthOfCompactionType) Implements IListDepthOfCompactionTypes.CompactionClassNavyClassTypes
         Get
             Return mNavyClassTypes
         End Get
     End Property
 
-    Public ReadOnly Property CompactionClassRoadClassTypes As IEnumerable(Of CymeFenDepthOfCompactionType) Implements IListDepthOfCompactionTypes.CompactionClassRoadClassTypes
+    Public ReadOnly Property CompactionClassRoadClassTypes As IEnumerable(Of IDepthOfCompactionType) Implements IListDepthOfCompactionTypes.CompactionClassRoadClassTypes
         Get
             Return mRoadClassTypes
         End Get

@@ -3,10 +3,10 @@ Imports SMS04.ApplicationAddIns
 Namespace pcToolsCore.StaticLibraryTypes
     ''' <summary>
     ''' Modulus calculation methods. The group properties return ListItemMembers rather than
-    ''' CymeFenModulusCalculationType items, so they are read differently from the lists this interface
+    ''' IModulusCalculationType items, so they are read differently from the lists this interface
     ''' inherits.
     ''' </summary>
-    Public Interface IListModulusCalculationTypes : Inherits ICollectObjectsWithAReadonlyName(Of CymeFenModulusCalculationType)
+    Public Interface IListModulusCalculationTypes : Inherits ICollectObjectsWithAReadonlyName(Of IModulusCalculationType)
 #Region "Properties"
         'Lists of modulus calculation types that have something in common
         ReadOnly Property AllModulusCalculationTypes As ListItemMembers

@@ -1,8 +1,8 @@
 Namespace pcToolsCore.StaticLibraryTypes
-    Public Interface IListPavementSurfaceCategories : Inherits ICollectObjectsWithAReadonlyName(Of CymeFenPavementSurfaceCategory)
+    Public Interface IListPavementSurfaceCategories : Inherits ICollectObjectsWithAReadonlyName(Of IPavementSurfaceCategory)
 
         ''' <summary>
-        ''' Returns the category name as a string, not an CymeFenPavementSurfaceCategory item.
+        ''' Returns the category name as a string, not an IPavementSurfaceCategory item.
         ''' </summary>
         Function PavementSurfaceCategoryFromSurfaceType(SurfaceType As String) As String
 

@@ -3,20 +3,20 @@ Namespace pcToolsCore.StaticLibraryTypes
     ''' Traffic areas are exposed one by letter and also in groups. The groups are IEnumerable, so
     ''' callers enumerate them rather than index them.
     ''' </summary>
-    Public Interface IListTrafficAreaTypes : Inherits ICollectObjectsWithAReadonlyName(Of CymeFenTrafficAreaType)
+    Public Interface IListTrafficAreaTypes : Inherits ICollectObjectsWithAReadonlyName(Of ITrafficAreaType)
 #Region "Properties"
         'The individual traffic area types
-        ReadOnly Property TrafficAreaA As CymeFenTrafficAreaType
-        ReadOnly Property TrafficAreaB As CymeFenTrafficAreaType
-        ReadOnly Property TrafficAreaC As CymeFenTrafficAreaType
-        ReadOnly Property TrafficAreaD As CymeFenTrafficAreaType
-        ReadOnly Property TrafficAreaR As CymeFenTrafficAreaType
-        ReadOnly Property TrafficAreaP As CymeFenTrafficAreaType
+        ReadOnly Property TrafficAreaA As ITrafficAreaType
+        ReadOnly Property TrafficAreaB As ITrafficAreaType
+        ReadOnly Property TrafficAreaC As ITrafficAreaType
+        ReadOnly Property TrafficAreaD As ITrafficAreaType
+        ReadOnly Property TrafficAreaR As ITrafficAreaType
+        ReadOnly Property TrafficAreaP As ITrafficAreaType
 
         'Lists of traffic area types having something in common
-        ReadOnly Property UnsurfacedTrafficAreaTypes As IEnumerable(Of CymeFenTrafficAreaType)
-        ReadOnly Property AirfieldTrafficAreaTypes As IEnumerable(Of CymeFenTrafficAreaType)
-        ReadOnly Property RoadAreaTypes As IEnumerable(Of CymeFenTrafficAreaType)
+        ReadOnly Property UnsurfacedTrafficAreaTypes As IEnumerable(Of ITrafficAreaType)
+        ReadOnly Property AirfieldTrafficAreaTypes As IEnumerable(Of ITrafficAreaType)
+        ReadOnly Property RoadAreaTypes As IEnumerable(Of ITrafficAreaType)
 
 #End Region
 

@@ -44,7 +44,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         Private mLayerMaterials As List(Of MaterialTypes.TypeIDs)
         Private mEnumerator As LayerTypes.TypeIDs
         Private mIsNaturalSubgrade As Boolean
-        Private mCategory As CymeFenLayerTypeCategory
+        Private mCategory As ILayerTypeCategory
         Private mCBRCategory As LayerTypes.CBRRangeCategory
         Private mDefaultCBRValue As Double
         Private mDefaultNewLayerThickness As Double
@@ -66,7 +66,7 @@ Namespace pcToolsCore.StaticLibraryTypes
            ByVal DefDryWeight As Double, _
            ByVal DefPercentMoistureContent As Double, ByVal DefLayerPosition As Integer, _
            ByVal DefUID_MaterialType As MaterialTypes.TypeIDs, _
-           ByVal Enumerator As LayerTypes.TypeIDs, ByVal Category As CymeFenLayerTypeCategory, ByVal LayerMaterials As MaterialTypes.TypeIDs(), ByVal SurfaceCategory As SurfaceCategoryUIDs.SurfaceTypeCategory, _
+           ByVal Enumerator As LayerTypes.TypeIDs, ByVal Category As ILayerTypeCategory, ByVal LayerMaterials As MaterialTypes.TypeIDs(), ByVal SurfaceCategory As SurfaceCategoryUIDs.SurfaceTypeCategory, _
            ByVal cbrCategory As LayerTypes.CBRRangeCategory, ByVal defaultCBRValue As Double, ByVal isUnboundLayerType As Boolean, Optional ByVal defaultNewLayerThickness As Double = 0, Optional ByVal IsNaturalSubgrade As Boolean = False, Optional ByVal defFlexStrength As Double = 0)
             MyBase.New(UniqueID, Description, Enumerator)
 
@@ -224,7 +224,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         End Property
 
         ' HERE WE CAN GET DEFAULT MODULUS VARIES BY STRUCTURAL DESIGN METHOD AND BY USER PREFERENCE
-        Protected MustOverride ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(ByVal material As CymeFenMaterialType) As Double
+        Protected MustOverride ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(ByVal material As IMaterialType) As Double
 
         ''' <summary>
         ''' Conversion goes through the application's global measurement service. For example,
@@ -239,7 +239,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' UID.
         ''' </summary>
         Overridable Function DefDryWeight(ByVal materialTypeUID As String) As Double
-            Dim materialType As CymeFenMaterialType = MaterialTypes.List.Item(materialTypeUID)
+            Dim materialType As IMaterialType = MaterialTypes.List.Item(materialTypeUID)
             If materialType IsNot Nothing Then
                 Return materialType.DefaultDryUnitWeight
             Else
@@ -251,7 +251,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' Same fallback rule as DefDryWeight, applied to the moisture percentage.
         ''' </summary>
         Overridable Function DefPercentMoistureContent(ByVal materialTypeUID As String) As Double
-            Dim materialType As CymeFenMaterialType = MaterialTypes.List.Item(materialTypeUID)
+            Dim materialType As IMaterialType = MaterialTypes.List.Item(materialTypeUID)
             If materialType IsNot Nothing Then
                 Return materialType.DefaultMoistureContent
             Else
@@ -263,7 +263,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' Default property, so callers can write layerType(material). The subclass value is taken
         ''' to be in psi and is wrapped with that unit.
         ''' </summary>
-        Default Public ReadOnly Property DefaultValueForDefaultModulusPreference(ByVal material As CymeFenMaterialType) As Pressure
+        Default Public ReadOnly Property DefaultValueForDefaultModulusPreference(ByVal material As IMaterialType) As Pressure
             Get
                 Return New Pressure(DefaultValueInPSIForDefaultModulusPreference(material), SMS04.pcPressureUnits.PoundForcePerSquareInch)
             End Get
@@ -353,7 +353,7 @@ Namespace pcToolsCore.StaticLibraryTypes
             End Get
         End Property
 
-        Public ReadOnly Property Category() As CymeFenLayerTypeCategory
+        Public ReadOnly Property Category() As ILayerTypeCategory
             Get
                 Return Me.mCategory
             End Get

@@ -6,7 +6,7 @@ Namespace pcToolsCore.StaticLibraryTypes
    ''' </summary>
    Public MustInherit Class LayerTypeCategory
       Inherits DefCommon
-      Implements CymeFenLayerTypeCategory
+      Implements ILayerTypeCategory
 #Region "Private Fields"
 
       Private mCategoryNumber As UInt16
@@ -39,7 +39,7 @@ Namespace pcToolsCore.StaticLibraryTypes
 #End Region
 #Region "Protected Properties"
 
-      Protected ReadOnly Property CategoryNumber() As UInt16 Implements CymeFenLayerTypeCategory.CategoryNumber
+      Protected ReadOnly Property CategoryNumber() As UInt16 Implements ILayerTypeCategory.CategoryNumber
          Get
             Return mCategoryNumber
          End Get
@@ -65,18 +65,18 @@ Namespace pcToolsCore.StaticLibraryTypes
       ''' Recomputed from UniqueID on every access. It is the key used for all layerSet queries in
       ''' this class.
       ''' </summary>
-      Protected ReadOnly Property CategoryID() As Integer Implements CymeFenLayerTypeCategory.CategoryID
+      Protected ReadOnly Property CategoryID() As Integer Implements ILayerTypeCategory.CategoryID
          Get
             Return CInt(LayerTypeCategories.DBUID2Id(UniqueID))
          End Get
       End Property
 
-      Protected ReadOnly Property IsSubgrade() As Boolean Implements CymeFenLayerTypeCategory.IsSubgrade
+      Protected ReadOnly Property IsSubgrade() As Boolean Implements ILayerTypeCategory.IsSubgrade
          Get
             Return mIsSubgrade
          End Get
       End Property
-      Protected ReadOnly Property HasFrostCode() As Boolean Implements CymeFenLayerTypeCategory.HasFrostCode
+      Protected ReadOnly Property HasFrostCode() As Boolean Implements ILayerTypeCategory.HasFrostCode
          Get
             Return mHasFrostCode
          End Get
@@ -90,7 +90,7 @@ Namespace pcToolsCore.StaticLibraryTypes
       ''' nor already in the target list. Each must also pass OnAddLayerTypeToChangeFor. The target
       ''' list may already hold entries from other categories, and those are kept.
       ''' </summary>
-      Protected Overridable Sub AddMyLayerTypesThatCanBeChangedFor(layerTypeToChange As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs, layerTypesThatCanBeSelected As IList(Of LayerType)) Implements CymeFenLayerTypeCategory.AddMyLayerTypesThatCanBeChangedFor
+      Protected Overridable Sub AddMyLayerTypesThatCanBeChangedFor(layerTypeToChange As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs, layerTypesThatCanBeSelected As IList(Of LayerType)) Implements ILayerTypeCategory.AddMyLayerTypesThatCanBeChangedFor
 
          Dim curList As IList(Of LayerType) = layerSet.LayerTypeList(CategoryID)
          Dim addList As IList(Of LayerType) = MyLayerTypesNotInList(layerTypesThatCanBeSelected, curList)
@@ -118,7 +118,7 @@ Namespace pcToolsCore.StaticLibraryTypes
       ''' <param name="PavementOrDesignType"></param>
       ''' <param name="layerTypesThatCanBeInserted"></param>
       ''' <remarks></remarks>
-      Protected Overridable Sub AddMyLayerTypesThatCanBeInserted(layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs, layerTypesThatCanBeInserted As IList(Of LayerType)) Implements CymeFenLayerTypeCategory.AddMyLayerTypesThatCanBeInserted
+      Protected Overridable Sub AddMyLayerTypesThatCanBeInserted(layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs, layerTypesThatCanBeInserted As IList(Of LayerType)) Implements ILayerTypeCategory.AddMyLayerTypesThatCanBeInserted
          ' Insertion is offered only while the count is below the maximum. With a maximum of 2, a
          ' layer set holding 2 layers of this category gets nothing added.
          If layerSet.NumberOfLayersInCategory(CategoryID) < MaximumNumberOfLayersInThisCategory Then
@@ -189,7 +189,7 @@ Namespace pcToolsCore.StaticLibraryTypes
       ''' <param name="layerSet">Returns number of layers in this category</param>
       ''' <returns></returns>
       ''' <remarks></remarks>
-      Protected Overridable Function AllowLayerDelete(layerTypeAbove As LayerType, layerTypeToDelete As LayerType, layerTypeBelow As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs, SurfaceThickness As Double) As Boolean Implements CymeFenLayerTypeCategory.AllowLayerDelete
+      Protected Overridable Function AllowLayerDelete(layerTypeAbove As LayerType, layerTypeToDelete As LayerType, layerTypeBelow As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs, SurfaceThickness As Double) As Boolean Implements ILayerTypeCategory.AllowLayerDelete
          ' The minimum is enforced only for design. With a minimum of 1 and one layer present,
          ' design deletion is refused. Outside design, the same case goes to OnAllowLayerDelete,
          ' which alone decides.
@@ -223,7 +223,7 @@ Namespace pcToolsCore.StaticLibraryTypes
       ''' <param name="PavementOrDesignType"></param>
       ''' <returns></returns>
       ''' <remarks></remarks>
-      Protected Overridable Function AllowLayerTypeChange(layerTypeToChange As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs) As Boolean Implements CymeFenLayerTypeCategory.AllowLayerTypeChange
+      Protected Overridable Function AllowLayerTypeChange(layerTypeToChange As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs) As Boolean Implements ILayerTypeCategory.AllowLayerTypeChange
          ' Two gates. The hook must allow a change, and at least one replacement type must exist.
          ' A category whose types are all already used in the layer set returns False even when
          ' the flag allows change.
@@ -263,7 +263,7 @@ Namespace pcToolsCore.StaticLibraryTypes
       ''' <param name="PavementOrDesignType"></param>
       ''' <returns></returns>
       ''' <remarks></remarks>
-      Protected Overridable Function AllowLayerMoveUp(layerTypeAbove As LayerType, layerTypeToMoveUp As LayerType, layerTypeBelow As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs) As Boolean Implements CymeFenLayerTypeCategory.AllowLayerMoveUp
+      Protected Overridable Function AllowLayerMoveUp(layerTypeAbove As LayerType, layerTypeToMoveUp As LayerType, layerTypeBelow As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs) As Boolean Implements ILayerTypeCategory.AllowLayerMoveUp
          ' Layers only move within their own category. The top layer (nothing above) and a layer
          ' whose upper neighbour is in another category both return False without calling the
          ' hook.
@@ -288,7 +288,7 @@ Namespace pcToolsCore.StaticLibraryTypes
       ''' <param name="PavementOrDesignType"></param>
       ''' <returns></returns>
       ''' <remarks></remarks>
-      Protected Overridable Function AllowLayerMoveDown(layerTypeAbove As LayerType, layerTypeToMoveUp As LayerType, layerTypeBelow As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs) As Boolean Implements CymeFenLayerTypeCategory.AllowLayerMoveDown
+      Protected Overridable Function AllowLayerMoveDown(layerTypeAbove As LayerType, layerTypeToMoveUp As LayerType, layerTypeBelow As LayerType, layerSet As IProvideLayersetSupportToCategoryRules, isDesign As Boolean, PavementOrDesignType As PavementStructureType.IDs) As Boolean Implements ILayerTypeCategory.AllowLayerMoveDown
          ' The count is read before the neighbour check, so the layer set is queried even when the
          ' result is False.
          Dim numberOfLayersInLayerSet As Integer = layerSet.NumberOfLayersInCategory(CategoryID)

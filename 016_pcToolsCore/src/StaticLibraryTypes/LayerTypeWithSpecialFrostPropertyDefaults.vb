@@ -20,7 +20,7 @@ Namespace pcToolsCore.StaticLibraryTypes
            ByVal DefDryWeight As Double, _
            ByVal DefPercentMoistureContent As Double, ByVal DefLayerPosition As Integer, _
            ByVal DefUID_MaterialType As MaterialTypes.TypeIDs, _
-           ByVal Enumerator As LayerTypes.TypeIDs, ByVal Category As CymeFenLayerTypeCategory, ByVal LayerMaterials As MaterialTypes.TypeIDs(), ByVal SurfaceCategory As SurfaceCategoryUIDs.SurfaceTypeCategory, _
+           ByVal Enumerator As LayerTypes.TypeIDs, ByVal Category As ILayerTypeCategory, ByVal LayerMaterials As MaterialTypes.TypeIDs(), ByVal SurfaceCategory As SurfaceCategoryUIDs.SurfaceTypeCategory, _
            ByVal cbrCategory As LayerTypes.CBRRangeCategory, ByVal defaultCBRValue As Double, ByVal isUnboundLayerType As Boolean, Optional ByVal defaultNewLayerThickness As Double = 0, Optional ByVal IsNaturalSubgrade As Boolean = False)
 
             MyBase.New(IsOverlay, SurfaceRequiredForOverlay, UniqueID, Description, DefKValue, DefModulus, MinModulus, MaxModulus, DefPoissonsRatio, DefBond, DefDryWeight, DefPercentMoistureContent, DefLayerPosition, DefUID_MaterialType, Enumerator, Category, LayerMaterials, SurfaceCategory, cbrCategory, defaultCBRValue, isUnboundLayerType, defaultNewLayerThickness, IsNaturalSubgrade)

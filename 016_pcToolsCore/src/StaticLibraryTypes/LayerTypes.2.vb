@@ -59,7 +59,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 200000
                 End Get
@@ -121,7 +121,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 200000
                 End Get
@@ -182,7 +182,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 4000000
                 End Get
@@ -244,7 +244,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -305,7 +305,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -366,7 +366,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -427,7 +427,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -489,7 +489,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -574,7 +574,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 1000000
                 End Get
@@ -659,7 +659,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 2000000
                 End Get
@@ -744,7 +744,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 61000
                 End Get
@@ -805,7 +805,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 45000
                 End Get
@@ -867,7 +867,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 45000
                 End Get
@@ -929,7 +929,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -991,7 +991,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 45000
                 End Get
@@ -1054,7 +1054,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 45000
                 End Get
@@ -1118,7 +1118,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -1180,7 +1180,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 700000
                 End Get
@@ -1243,7 +1243,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 24000
                 End Get
@@ -1306,7 +1306,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 24000
                 End Get
@@ -1368,7 +1368,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Dim o As Double
                     If material.Coarse Then
@@ -1460,7 +1460,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 24000
                 End Get
@@ -1523,7 +1523,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 24000
                 End Get
@@ -1586,7 +1586,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -1647,7 +1647,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 4000000
                 End Get
@@ -1708,7 +1708,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 4000000
                 End Get
@@ -1769,7 +1769,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -1830,7 +1830,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get
@@ -1891,7 +1891,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 24000
                 End Get
@@ -1953,7 +1953,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Return 100000
                 End Get
@@ -2016,7 +2016,7 @@ Namespace pcToolsCore.StaticLibraryTypes
                 End Get
             End Property
 
-            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As CymeFenMaterialType) As Double
+            Protected Overrides ReadOnly Property DefaultValueInPSIForDefaultModulusPreference(material As IMaterialType) As Double
                 Get
                     Throw New NotImplementedException
                 End Get

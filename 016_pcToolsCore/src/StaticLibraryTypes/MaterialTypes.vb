@@ -11,7 +11,7 @@ Namespace pcToolsCore.StaticLibraryTypes
     ''' is the shared one that List returns.
     ''' </summary>
     Public NotInheritable Class MaterialTypes
-        Inherits List(Of CymeFenMaterialType)
+        Inherits List(Of IMaterialType)
         Implements ICollectMaterialTypes
         ''' <summary>
         ''' Built when the class is first used. An exception from any material constructor, such as
@@ -132,7 +132,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' </summary>
         Public MustInherit Class EMMaterialType
             Inherits DefCommon
-            Implements CymeFenMaterialType
+            Implements IMaterialType
             Private mCoarse As Boolean
             Private mBaseEFactor As Double
             Private mSubbaseEFactor As Double
@@ -158,45 +158,45 @@ Namespace pcToolsCore.StaticLibraryTypes
             Public Overrides Function ToString() As String
                 Return Description
             End Function
-            ReadOnly Property IsAsphalt As Boolean Implements CymeFenMaterialType.IsAsphalt
+            ReadOnly Property IsAsphalt As Boolean Implements IMaterialType.IsAsphalt
                 Get
                     ' Counts the stabilized AC kinds as asphalt, as well as plain AC.
                     Return {TypeIDs.AC, TypeIDs.ACALLBIT, TypeIDs.ACG, TypeIDs.ACS}.Any(Function(tid) mTypeID = tid)
                 End Get
             End Property
-            ReadOnly Property IsPCC As Boolean Implements CymeFenMaterialType.IsPCC
+            ReadOnly Property IsPCC As Boolean Implements IMaterialType.IsPCC
                 Get
                     ' LEANCONCRETE is in neither this list nor the asphalt list, so it is neither
                     ' PCC nor asphalt.
                     Return {TypeIDs.PCC, TypeIDs.PCCGC, TypeIDs.PCCGW, TypeIDs.PCCML, TypeIDs.PCCSC}.Any(Function(tid) mTypeID = tid)
                 End Get
             End Property
-            ReadOnly Property TypeID As TypeIDs Implements CymeFenMaterialType.TypeID
+            ReadOnly Property TypeID As TypeIDs Implements IMaterialType.TypeID
                 Get
                     Return mTypeID
                 End Get
             End Property
-            ReadOnly Property Description As String Implements CymeFenMaterialType.Description
+            ReadOnly Property Description As String Implements IMaterialType.Description
                 Get
                     Return Name
                 End Get
             End Property
-            ReadOnly Property BaseEFactor As Double Implements CymeFenMaterialType.BaseEFactor
+            ReadOnly Property BaseEFactor As Double Implements IMaterialType.BaseEFactor
                 Get
                     Return mBaseEFactor
                 End Get
             End Property
-            ReadOnly Property Coarse As Boolean Implements CymeFenMaterialType.Coarse
+            ReadOnly Property Coarse As Boolean Implements IMaterialType.Coarse
                 Get
                     Return mCoarse
                 End Get
             End Property
-            ReadOnly Property SubbaseEFactor As Double Implements CymeFenMaterialType.SubbaseEFactor
+            ReadOnly Property SubbaseEFactor As Double Implements IMaterialType.SubbaseEFactor
                 Get
                     Return mSubbaseEFactor
                 End Get
             End Property
-            ReadOnly Property UniqueID As String Implements CymeFenMaterialType.UniqueID
+            ReadOnly Property UniqueID As String Implements IMaterialType.UniqueID
                 Get
                     Return MyBase.UniqueID
                 End Get
@@ -206,18 +206,18 @@ Namespace pcToolsCore.StaticLibraryTypes
             ''' -1 rather than zero.
             ''' </summary>
             ReadOnly Property DefaultDryUnitWeight As Double _
-                Implements CymeFenMaterialType.DefaultDryUnitWeight
+                Implements IMaterialType.DefaultDryUnitWeight
                 Get
                     Return mDefaultDryUnitWeight
                 End Get
             End Property
             ReadOnly Property DefaultMoistureContent As Double _
-                Implements CymeFenMaterialType.DefaultMoistureContent
+                Implements IMaterialType.DefaultMoistureContent
                 Get
                     Return mDefaultMoistureContent
                 End Get
             End Property
-            ReadOnly Property DefaultModulus As Double Implements CymeFenMaterialType.DefaultModulus
+            ReadOnly Property DefaultModulus As Double Implements IMaterialType.DefaultModulus
                 Get
                     Return mDefaultModulus
                 End Get
@@ -472,7 +472,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ReadOnly Property Names As ListItemMembers Implements ICollectMaterialTypes.Names
             Get
                 Dim rv As New ListItemMembers
-                For Each item As CymeFenMaterialType In Me
+                For Each item As IMaterialType In Me
                     rv.Add(item.UniqueID, item.Description)
                 Next
                 Return rv
@@ -484,7 +484,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' cast to EMMaterialType holds because the constructor adds only EMMaterialType
         ''' subclasses.
         ''' </summary>
-        Default ReadOnly Property Item(UniqueID As String) As CymeFenMaterialType _
+        Default ReadOnly Property Item(UniqueID As String) As IMaterialType _
             Implements ICollectMaterialTypes.Item
             Get
                 For Each materialType As EMMaterialType In Me
@@ -496,7 +496,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' <summary>
         ''' A TypeIDs value that no material uses returns Nothing.
         ''' </summary>
-        Default ReadOnly Property Item(TypeID As TypeIDs) As CymeFenMaterialType
+        Default ReadOnly Property Item(TypeID As TypeIDs) As IMaterialType
             Get
                 For Each materialType As EMMaterialType In Me
                     If materialType.TypeID = TypeID Then Return materialType
@@ -511,31 +511,31 @@ Namespace pcToolsCore.StaticLibraryTypes
         Public Shared Function List() As MaterialTypes
             Return mMaterialTypes
         End Function
-        Private Shared mMaterialTypesByUID As Dictionary(Of String, CymeFenMaterialType) = Nothing
+        Private Shared mMaterialTypesByUID As Dictionary(Of String, IMaterialType) = Nothing
         ''' <summary>
         ''' Built from the shared list on first read and then kept. A repeated UniqueID in the list
         ''' would throw ArgumentException here.
         ''' </summary>
-        Shared ReadOnly Property MaterialTypesByUID As Dictionary(Of String, CymeFenMaterialType)
+        Shared ReadOnly Property MaterialTypesByUID As Dictionary(Of String, IMaterialType)
             Get
                 If mMaterialTypesByUID Is Nothing Then
-                    mMaterialTypesByUID = New Dictionary(Of String, CymeFenMaterialType)
-                    For Each item As CymeFenMaterialType In mMaterialTypes
+                    mMaterialTypesByUID = New Dictionary(Of String, IMaterialType)
+                    For Each item As IMaterialType In mMaterialTypes
                         mMaterialTypesByUID.Add(item.UniqueID, item)
                     Next
                 End If
                 Return mMaterialTypesByUID
             End Get
         End Property
-        Private Shared mMaterialTypesByTypeID As Dictionary(Of TypeIDs, CymeFenMaterialType) = Nothing
+        Private Shared mMaterialTypesByTypeID As Dictionary(Of TypeIDs, IMaterialType) = Nothing
         ''' <summary>
         ''' Built once, like MaterialTypesByUID. A repeated TypeID would throw here.
         ''' </summary>
-        Shared ReadOnly Property MaterialTypesByTypeID As Dictionary(Of TypeIDs, CymeFenMaterialType)
+        Shared ReadOnly Property MaterialTypesByTypeID As Dictionary(Of TypeIDs, IMaterialType)
             Get
                 If mMaterialTypesByTypeID Is Nothing Then
-                    mMaterialTypesByTypeID = New Dictionary(Of TypeIDs, CymeFenMaterialType)
-                    For Each item As CymeFenMaterialType In mMaterialTypes
+                    mMaterialTypesByTypeID = New Dictionary(Of TypeIDs, IMaterialType)
+                    For Each item As IMaterialType In mMaterialTypes
                         mMaterialTypesByTypeID.Add(item.TypeID, item)
                     Next
                 End If
@@ -547,7 +547,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' A Nothing UID throws ArgumentNullException from ContainsKey, unlike Item(UniqueID). An
         ''' unknown UID returns Nothing.
         ''' </summary>
-        Shared Function ItemByUID(materialTypeUID As String) As CymeFenMaterialType
+        Shared Function ItemByUID(materialTypeUID As String) As IMaterialType
             If MaterialTypesByUID.ContainsKey(materialTypeUID) Then
                 Return MaterialTypesByUID.Item(materialTypeUID)
             Else
@@ -555,7 +555,7 @@ Namespace pcToolsCore.StaticLibraryTypes
             End If
         End Function
 
-        Shared Function ItemByTypeID(typeID As TypeIDs) As CymeFenMaterialType
+        Shared Function ItemByTypeID(typeID As TypeIDs) As IMaterialType
             If MaterialTypesByTypeID.ContainsKey(typeID) Then
                 Return MaterialTypesByTypeID.Item(typeID)
             Else
@@ -566,10 +566,10 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' The result follows list order, not the order of WhichOnes. Unknown or repeated IDs add
         ''' nothing. A Nothing WhichOnes throws NullReferenceException.
         ''' </summary>
-        Public Function Items(WhichOnes As List(Of String)) As List(Of CymeFenMaterialType) _
+        Public Function Items(WhichOnes As List(Of String)) As List(Of IMaterialType) _
             Implements ICollectMaterialTypes.Items
-            Dim rv As New List(Of CymeFenMaterialType)
-            For Each item As CymeFenMaterialType In Me
+            Dim rv As New List(Of IMaterialType)
+            For Each item As IMaterialType In Me
                 If WhichOnes.Contains(item.UniqueID) Then rv.Add(item)
             Next
             Return rv

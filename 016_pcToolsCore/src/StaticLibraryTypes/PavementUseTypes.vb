@@ -1,6 +1,6 @@
 Namespace pcToolsCore.StaticLibraryTypes
 Public NotInheritable Class PavementUseTypes
-    Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenPavementUseCategory)
+    Inherits DefICollectObjectsWithAReadonlyName(Of IPavementUseCategory)
     Implements IListPavementUses
 
     ''' <summary>
@@ -23,7 +23,7 @@ Public NotInheritable Class PavementUseTypes
 
     Public MustInherit Class EMPavementUseType
         Inherits DefCommon
-        Implements CymeFenPavementUseCategory
+        Implements IPavementUseCategory
 
 #Region " Constructor "
         Sub New(ByVal UniqueID As String, ByVal Description As String, ByVal Enumeration As Integer)
@@ -37,11 +37,11 @@ Public NotInheritable Class PavementUseTypes
         End Function
 #End Region
 
-#Region " CymeFenPaveMentUseCategory Implementation"
+#Region " IPaveMentUseCategory Implementation"
         ''' <summary>
         ''' Every use type must state IsAirfield. Only Airfield returns True.
         ''' </summary>
-        Public MustOverride ReadOnly Property IsAirfield As Boolean Implements CymeFenPavementUseCategory.IsAirfield
+        Public MustOverride ReadOnly Property IsAirfield As Boolean Implements IPavementUseCategory.IsAirfield
 #End Region
     End Class
 

@@ -360,7 +360,7 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' Only exact string matches are recognised. Any other input falls back to TrafficAreaA
         ''' instead of failing, and that includes the shoulders UID, which has no case here.
         ''' </summary>
-        Public Shared Function ConvertTrafficAreaUIDtoTrafficAreaType(ByVal UID_TrafficArea As String) As CymeFenTrafficAreaType
+        Public Shared Function ConvertTrafficAreaUIDtoTrafficAreaType(ByVal UID_TrafficArea As String) As ITrafficAreaType
             Select Case UID_TrafficArea
                 Case "0-A-RunwayEndsPrimaryTaxiways"
                     Return pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA

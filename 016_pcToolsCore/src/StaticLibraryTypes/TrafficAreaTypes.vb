@@ -4,7 +4,7 @@ Namespace pcToolsCore.StaticLibraryTypes
     ''' Read-only split lists are kept for each group.
     ''' </summary>
     Public NotInheritable Class TrafficAreaTypes
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenTrafficAreaType)
+        Inherits DefICollectObjectsWithAReadonlyName(Of ITrafficAreaType)
         Implements IListTrafficAreaTypes
 
         ''' <summary>
@@ -31,8 +31,8 @@ Namespace pcToolsCore.StaticLibraryTypes
             Add(mAreaR)
 
             ' now load the subcollections
-            mAirfieldTrafficAreaTypes = New List(Of CymeFenTrafficAreaType)
-            mRoadTrafficAreaTypes = New List(Of CymeFenTrafficAreaType)
+            mAirfieldTrafficAreaTypes = New List(Of ITrafficAreaType)
+            mRoadTrafficAreaTypes = New List(Of ITrafficAreaType)
             ' The split matches on UniqueID strings, which must equal the literals passed in the
             ' Area constructors exactly. A type whose ID matches no case ends up in neither list.
             For Each trafficAreaType In Me
@@ -62,7 +62,7 @@ Namespace pcToolsCore.StaticLibraryTypes
 
         Public MustInherit Class EMTrafficAreaType
             Inherits DefCommon
-            Implements CymeFenTrafficAreaType
+            Implements ITrafficAreaType
             ''' <summary>
             ''' Min is always 0 and max always 140 for every type; only the default varies (70, 140
             ''' or 33.35), and each default lies in that range. LongName is passed as the base
@@ -80,7 +80,7 @@ Namespace pcToolsCore.StaticLibraryTypes
             ''' Hides the Integer Enumeration of DefCommon. Code holding a DefCommon reference still
             ''' gets the Integer.
             ''' </summary>
-            Public Overloads ReadOnly Property Enumeration As IDs Implements CymeFenTrafficAreaType.Enumeration
+            Public Overloads ReadOnly Property Enumeration As IDs Implements ITrafficAreaType.Enumeration
                 Get
                     Return CType(MyBase.Enumeration, IDs)
                 End Get
@@ -88,27 +88,27 @@ Namespace pcToolsCore.StaticLibraryTypes
             Public Overrides Function ToString() As String
                 Return ShortName
             End Function
-            ReadOnly Property LongName As String Implements CymeFenTrafficAreaType.LongName
+            ReadOnly Property LongName As String Implements ITrafficAreaType.LongName
                 Get
                     Return mLongName
                 End Get
             End Property
-            ReadOnly Property ShortName As String Implements CymeFenTrafficAreaType.ShortName
+            ReadOnly Property ShortName As String Implements ITrafficAreaType.ShortName
                 Get
                     Return mShortName
                 End Get
             End Property
-            ReadOnly Property MinWanderWidth As Double Implements CymeFenTrafficAreaType.MinWanderWidth
+            ReadOnly Property MinWanderWidth As Double Implements ITrafficAreaType.MinWanderWidth
                 Get
                     Return mMinWanderWidth
                 End Get
             End Property
-            ReadOnly Property DefWanderWidth As Double Implements CymeFenTrafficAreaType.DefWanderWidth
+            ReadOnly Property DefWanderWidth As Double Implements ITrafficAreaType.DefWanderWidth
                 Get
                     Return mDefWanderWidth
                 End Get
             End Property
-            ReadOnly Property MaxWanderWidth As Double Implements CymeFenTrafficAreaType.MaxWanderWidth
+            ReadOnly Property MaxWanderWidth As Double Implements ITrafficAreaType.MaxWanderWidth
                 Get
                     Return mMaxWanderWidth
                 End Get
@@ -167,37 +167,37 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' Builds a new one-item list holding only Area A on every call, so changing the result
         ''' leaves this collection untouched.
         ''' </summary>
-        ReadOnly Property UnsurfacedTrafficAreaTypes As IEnumerable(Of CymeFenTrafficAreaType) Implements IListTrafficAreaTypes.UnsurfacedTrafficAreaTypes
+        ReadOnly Property UnsurfacedTrafficAreaTypes As IEnumerable(Of ITrafficAreaType) Implements IListTrafficAreaTypes.UnsurfacedTrafficAreaTypes
             Get
-                Return New List(Of CymeFenTrafficAreaType) From {pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA}
+                Return New List(Of ITrafficAreaType) From {pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA}
             End Get
         End Property
-        ReadOnly Property TrafficAreaA As CymeFenTrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaA
+        ReadOnly Property TrafficAreaA As ITrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaA
             Get
                 Return mAreaA
             End Get
         End Property
-        ReadOnly Property TrafficAreaB As CymeFenTrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaB
+        ReadOnly Property TrafficAreaB As ITrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaB
             Get
                 Return mAreaB
             End Get
         End Property
-        ReadOnly Property TrafficAreaC As CymeFenTrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaC
+        ReadOnly Property TrafficAreaC As ITrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaC
             Get
                 Return mAreaC
             End Get
         End Property
-        ReadOnly Property TrafficAreaD As CymeFenTrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaD
+        ReadOnly Property TrafficAreaD As ITrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaD
             Get
                 Return mAreaD
             End Get
         End Property
-        ReadOnly Property TrafficAreaR As CymeFenTrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaR
+        ReadOnly Property TrafficAreaR As ITrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaR
             Get
                 Return mAreaR
             End Get
         End Property
-        ReadOnly Property TrafficAreaP As CymeFenTrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaP
+        ReadOnly Property TrafficAreaP As ITrafficAreaType Implements IListTrafficAreaTypes.TrafficAreaP
             Get
                 Return mAreaP
             End Get
@@ -206,25 +206,25 @@ Namespace pcToolsCore.StaticLibraryTypes
         ''' <summary>
         ''' Order is A, B, C, D, from the constructor's add order.
         ''' </summary>
-        ReadOnly Property AirfieldTrafficAreaTypes As IEnumerable(Of CymeFenTrafficAreaType) Implements IListTrafficAreaTypes.AirfieldTrafficAreaTypes
+        ReadOnly Property AirfieldTrafficAreaTypes As IEnumerable(Of ITrafficAreaType) Implements IListTrafficAreaTypes.AirfieldTrafficAreaTypes
             Get
                 Return mAirfieldTrafficAreaTypes
             End Get
         End Property
-        ReadOnly Property RoadAreaTypes As IEnumerable(Of CymeFenTrafficAreaType) Implements IListTrafficAreaTypes.RoadAreaTypes
+        ReadOnly Property RoadAreaTypes As IEnumerable(Of ITrafficAreaType) Implements IListTrafficAreaTypes.RoadAreaTypes
             Get
                 Return mRoadTrafficAreaTypes
             End Get
         End Property
 
-        Private mAirfieldTrafficAreaTypes As List(Of CymeFenTrafficAreaType)
-        Private mRoadTrafficAreaTypes As List(Of CymeFenTrafficAreaType)
+        Private mAirfieldTrafficAreaTypes As List(Of ITrafficAreaType)
+        Private mRoadTrafficAreaTypes As List(Of ITrafficAreaType)
 
-        Private mAreaA As CymeFenTrafficAreaType
-        Private mAreaB As CymeFenTrafficAreaType
-        Private mAreaC As CymeFenTrafficAreaType
-        Private mAreaD As CymeFenTrafficAreaType
-        Private mAreaR As CymeFenTrafficAreaType
-        Private mAreaP As CymeFenTrafficAreaType
+        Private mAreaA As ITrafficAreaType
+        Private mAreaB As ITrafficAreaType
+        Private mAreaC As ITrafficAreaType
+        Private mAreaD As ITrafficAreaType
+        Private mAreaR As ITrafficAreaType
+        Private mAreaP As ITrafficAreaType
     End Class
 End Namespace

@@ -1,7 +1,7 @@
 Namespace pcToolsCore.StaticLibraryTypes
 Public NotInheritable Class LayerTypeCategories
 
-    Private Shared mCategories As IList(Of CymeFenLayerTypeCategory)
+    Private Shared mCategories As IList(Of ILayerTypeCategory)
 
     ''' <summary>
     ''' An unlisted id comes back as its number in text. That text matches no UID, so DBUID2Id maps
@@ -50,11 +50,11 @@ Public NotInheritable Class LayerTypeCategories
     ''' creates mCategories. Assigning through the indexer means a repeated UniqueID keeps the last
     ''' category instead of raising an error.
     ''' </summary>
-    Friend Shared ReadOnly Property LayerTypeCategoryByUID As IDictionary(Of String, CymeFenLayerTypeCategory)
+    Friend Shared ReadOnly Property LayerTypeCategoryByUID As IDictionary(Of String, ILayerTypeCategory)
         Get
             If (mCategoryByUID Is Nothing) Then
-                mCategoryByUID = New Dictionary(Of String, CymeFenLayerTypeCategory)
-                mCategories = New List(Of CymeFenLayerTypeCategory)
+                mCategoryByUID = New Dictionary(Of String, ILayerTypeCategory)
+                mCategories = New List(Of ILayerTypeCategory)
                 With mCategories
                     .Add(New CategoryBase)
                     .Add(New CategoryDrainage)
@@ -68,7 +68,7 @@ Public NotInheritable Class LayerTypeCategories
                     .Add(New CategoryBedrock)
                     .Add(New CategoryUnknown)
                 End With
-                For Each cat As CymeFenLayerTypeCategory In mCategories
+                For Each cat As ILayerTypeCategory In mCategories
                     mCategoryByUID(cat.UniqueID) = cat
                 Next
             End If
@@ -79,12 +79,12 @@ Public NotInheritable Class LayerTypeCategories
     ''' mCategories is filled only inside the LayerTypeCategoryByUID getter. Until that property has
     ''' been read once, Categories returns Nothing and Item throws on its For Each.
     ''' </summary>
-    Public Shared Function Categories() As IList(Of CymeFenLayerTypeCategory)
+    Public Shared Function Categories() As IList(Of ILayerTypeCategory)
         Return mCategories
     End Function
 
-    Public Shared Function Item(ByVal UID As String) As CymeFenLayerTypeCategory
-        For Each category As CymeFenLayerTypeCategory In mCategories
+    Public Shared Function Item(ByVal UID As String) As ILayerTypeCategory
+        For Each category As ILayerTypeCategory In mCategories
             If (category.UniqueID = UID) Then Return category
         Next
         Return Nothing
@@ -108,7 +108,7 @@ Public NotInheritable Class LayerTypeCategories
         UNKNOWN = 99
     End Enum
 
-    Private Shared mCategoryByUID As IDictionary(Of String, CymeFenLayerTypeCategory) = Nothing
+    Private Shared mCategoryByUID As IDictionary(Of String, ILayerTypeCategory) = Nothing
 
 #Region " Categories "
 

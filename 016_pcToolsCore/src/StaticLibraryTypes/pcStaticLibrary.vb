@@ -35,7 +35,7 @@ Public NotInheritable Class pcStaticLibrary
     ''' cell becomes an empty string through ToString.
     ''' </summary>
     Private Class BaseThicknessNumbersList
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenBaseThicknessNumber)
+        Inherits DefICollectObjectsWithAReadonlyName(Of IBaseThicknessNumber)
         Implements IListBaseThicknessNumbers
         Public Sub New(ByVal tbl As DataTable)
             For Each row As DataRow In tbl.Rows
@@ -45,7 +45,7 @@ Public NotInheritable Class pcStaticLibrary
     End Class
     Private Class BaseThicknessNumber
         Inherits DefIHaveAReadonlyName
-        Implements CymeFenBaseThicknessNumber
+        Implements IBaseThicknessNumber
         Public Sub New(ByVal Row As DataRow)
             MyBase.New(Row("UniqueId").ToString, Row("Description").ToString)
         End Sub
@@ -53,7 +53,7 @@ Public NotInheritable Class pcStaticLibrary
 #End Region
 #Region "Frost"
     Private Class FrostTypesAvailable
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenFrostType)
+        Inherits DefICollectObjectsWithAReadonlyName(Of IFrostType)
         Implements IListFrostTypes
         Public Sub New(tbl As DataTable)
             For Each Row As DataRow In tbl.Rows
@@ -64,7 +64,7 @@ Public NotInheritable Class pcStaticLibrary
 
     Private Class Frost
         Inherits DefIHaveAReadonlyName
-        Implements CymeFenFrostType
+        Implements IFrostType
         Private mFrostStrength As Double
         Private mConstant As Double
         Private mMultiplier As Double
@@ -86,7 +86,7 @@ Public NotInheritable Class pcStaticLibrary
         ''' Frost-period strength for a flexible layer; it is never higher than the non-frost
         ''' strength passed in.
         ''' </summary>
-        Public Function FlexibleFrostStrength(pNonFrostStrength As Double) As Double Implements CymeFenFrostType.FlexibleFrostStrength
+        Public Function FlexibleFrostStrength(pNonFrostStrength As Double) As Double Implements IFrostType.FlexibleFrostStrength
             ' A FrostStrength of -1 or below means no cap. Otherwise the result is the smaller of
             ' the two values. For example, FrostStrength 10 turns 15 into 10 but leaves 8 as 8.
             ' Equal values return the input.
@@ -101,7 +101,7 @@ Public NotInheritable Class pcStaticLibrary
         ''' Frost-period strength for a rigid layer, driven by the thickness of material above it.
         ''' </summary>
         Public Function RigidFrostStrength(ByVal pNonFrostStrength As Double, ByVal pThicknessAbove As Double) As Double _
-                                    Implements CymeFenFrostType.RigidFrostStrength
+                                    Implements IFrostType.RigidFrostStrength
             ' A Constant of -1 marks a frost type with no rigid reduction. The input strength is
             ' returned unchanged, and Multiplier and DefaultValue are not read.
             If mConstant = -1 Then Return pNonFrostStrength
@@ -118,11 +118,11 @@ Public NotInheritable Class pcStaticLibrary
 #End Region
 #Region "LayerTypeCategories"
     Private Class LayerTypeCategoriesList
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenLayerTypeCategory)
+        Inherits DefICollectObjectsWithAReadonlyName(Of ILayerTypeCategory)
         Implements IListLayerTypeCategories
         Public Sub New()
             ' Entries come from the shared LayerTypeCategoryByUID map, not from the data set.
-            For Each item As CymeFenLayerTypeCategory In pcToolsCore.StaticLibraryTypes.LayerTypeCategories.LayerTypeCategoryByUID.Values
+            For Each item As ILayerTypeCategory In pcToolsCore.StaticLibraryTypes.LayerTypeCategories.LayerTypeCategoryByUID.Values
                 Add(item)
             Next
         End Sub
@@ -141,7 +141,7 @@ Public NotInheritable Class pcStaticLibrary
     End Class
 #End Region
     Private Class ModulusCalculationTypesList
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenModulusCalculationType)
+        Inherits DefICollectObjectsWithAReadonlyName(Of IModulusCalculationType)
         Implements IListModulusCalculationTypes
         ''' <summary>
         ''' The sub-list fields below are declared after this constructor, but their initializers
@@ -288,13 +288,13 @@ Public NotInheritable Class pcStaticLibrary
     End Class
     Private Class ModulusCalculationType
         Inherits DefIHaveAReadonlyName
-        Implements CymeFenModulusCalculationType
+        Implements IModulusCalculationType
         Public Sub New(Row As DataRow)
             MyBase.New(Row("UniqueId").ToString, Row("Description").ToString)
         End Sub
     End Class
     Private Class PavementSurfaceCategoriesList
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenPavementSurfaceCategory)
+        Inherits DefICollectObjectsWithAReadonlyName(Of IPavementSurfaceCategory)
         Implements IListPavementSurfaceCategories
         Public Sub New(tbl As DataTable)
             For Each Row As DataRow In tbl.Rows
@@ -318,13 +318,13 @@ Public NotInheritable Class pcStaticLibrary
     End Class
     Private Class PavementSurfaceCategory
         Inherits DefIHaveAReadonlyName
-        Implements CymeFenPavementSurfaceCategory
+        Implements IPavementSurfaceCategory
         Public Sub New(ByVal Row As DataRow)
             MyBase.New(Row("UniqueId").ToString, Row("Description").ToString)
         End Sub
     End Class
     Private Class ShapeTypesList
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenShapeType)
+        Inherits DefICollectObjectsWithAReadonlyName(Of IShapeType)
         Implements IListShapeTypes
         Public Sub New(tbl As DataTable)
             For Each Row As DataRow In tbl.Rows
@@ -334,13 +334,13 @@ Public NotInheritable Class pcStaticLibrary
     End Class
     Private Class ShapeType
         Inherits DefIHaveAReadonlyName
-        Implements CymeFenShapeType
+        Implements IShapeType
         Public Sub New(ByVal Row As DataRow)
             MyBase.New(Row("UniqueId").ToString, Row("Description").ToString)
         End Sub
     End Class
     Private Class SubgradeCategoryTypesList
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenSubgradeCategoryType)
+        Inherits DefICollectObjectsWithAReadonlyName(Of ISubgradeCategoryType)
         Implements IListSubgradeCategoryTypes
         Public Sub New(tbl As DataTable)
             For Each Row As DataRow In tbl.Rows
@@ -350,7 +350,7 @@ Public NotInheritable Class pcStaticLibrary
     End Class
     Private Class SubgradeCategoryType
         Inherits DefIHaveAReadonlyName
-        Implements CymeFenSubgradeCategoryType
+        Implements ISubgradeCategoryType
         Public Sub New(ByVal Row As DataRow)
             ' The display name is taken from ShortName, not Description as in most types here.
             MyBase.New(Row("UniqueId").ToString, Row("ShortName").ToString)
@@ -361,14 +361,14 @@ Public NotInheritable Class pcStaticLibrary
         Private mShortName As String
         ''' <summary>
         ''' These are Private yet implement interface members, so they are reachable only through an
-        ''' CymeFenSubgradeCategoryType reference.
+        ''' ISubgradeCategoryType reference.
         ''' </summary>
-        Private ReadOnly Property LongName As String Implements CymeFenSubgradeCategoryType.LongName
+        Private ReadOnly Property LongName As String Implements ISubgradeCategoryType.LongName
             Get
                 Return mLongName
             End Get
         End Property
-        Private ReadOnly Property ShortName As String Implements CymeFenSubgradeCategoryType.ShortName
+        Private ReadOnly Property ShortName As String Implements ISubgradeCategoryType.ShortName
             Get
                 Return mShortName
             End Get
@@ -377,7 +377,7 @@ Public NotInheritable Class pcStaticLibrary
     End Class
 
     Private Class SurfaceThicknessNumbersList
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenSurfaceThicknessNumber)
+        Inherits DefICollectObjectsWithAReadonlyName(Of ISurfaceThicknessNumber)
         Implements IListSurfaceThicknessNumbers
         Public Sub New(tbl As DataTable)
             For Each Row As DataRow In tbl.Rows
@@ -388,14 +388,14 @@ Public NotInheritable Class pcStaticLibrary
     End Class
     Private Class SurfaceThicknessNumber
         Inherits DefIHaveAReadonlyName
-        Implements CymeFenSurfaceThicknessNumber
+        Implements ISurfaceThicknessNumber
         Public Sub New(ByVal Row As DataRow)
             MyBase.New(Row("UniqueId").ToString, Row("Description").ToString)
         End Sub
     End Class
 
     Private Class TrafficPatternTypesList
-        Inherits DefICollectObjectsWithAReadonlyName(Of CymeFenTrafficPatternType)
+        Inherits DefICollectObjectsWithAReadonlyName(Of ITrafficPatternType)
         Implements IListTrafficPatternTypes
         Public Sub New(tbl As DataTable)
             For Each Row As DataRow In tbl.Rows
@@ -406,7 +406,7 @@ Public NotInheritable Class pcStaticLibrary
     End Class
     Private Class TrafficPatternType
         Inherits DefIHaveAReadonlyName
-        Implements CymeFenTrafficPatternType
+        Implements ITrafficPatternType
         Public Sub New(ByVal Row As DataRow)
             MyBase.New(Row("UniqueId").ToString, Row("Description").ToString)
         End Sub
@@ -630,7 +630,7 @@ Public NotInheritable Class pcStaticLibrary
     ''' </summary>
     Public Function MaterialTypeNames(LayerMaterials As List(Of String)) As ListItemMembers
         Dim res As New ListItemMembers
-        For Each matt As CymeFenMaterialType In MaterialTypes
+        For Each matt As IMaterialType In MaterialTypes
             If LayerMaterials.Contains(matt.UniqueID) Then
                 With res
                     .Add(New ListItem(matt.UniqueID, matt.Name, ""))
@@ -666,7 +666,7 @@ Public NotInheritable Class pcStaticLibrary
     Public ReadOnly Property PavementUseCategoryNames() As ListItemMembers
         Get
             Dim res As New ListItemMembers
-            For Each mat As CymeFenPavementUseCategory In PavementUseCategories
+            For Each mat As IPavementUseCategory In PavementUseCategories
                 With res
                     .Add(New ListItem(mat.UniqueID, mat.Name, ""))
                 End With

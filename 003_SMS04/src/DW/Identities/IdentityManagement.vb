@@ -1,5 +1,5 @@
 Namespace DW.Identities
-    Public Interface CymeFenStructuredIdentity
+    Public Interface IStructuredIdentity
         ''' <summary>
         ''' Implementers must map a method to this member with Implements. Overriding
         ''' Object.ToString alone does not satisfy it.

@@ -20,8 +20,8 @@ Namespace DW.User
     Public MustInherit Class ReflectionViewDescriptor
     End Class
 
-    Public Interface CymeFenResponsesProxy
-        ReadOnly Property Item() As DW.Identities.CymeFenStructuredIdentity
+    Public Interface IResponsesProxy
+        ReadOnly Property Item() As DW.Identities.IStructuredIdentity
         ''' <summary>
         ''' Marked Obsolete, so any call compiles with a warning. New code uses the overload without
         ''' Controller.
@@ -30,7 +30,7 @@ Namespace DW.User
         Sub AddShowView(ByVal LoadDescriptor As ReflectionViewDescriptor, Optional ByVal Modal As Boolean = False)
     End Interface
 
-    Public Interface CymeFenUserProfileProxy
+    Public Interface IUserProfileProxy
 
         '****************************************************
         '*                  Properties                      *
@@ -45,7 +45,7 @@ Namespace DW.User
                     ByVal Image As Image, Optional ByVal RequiresGeoSpatialData As Boolean = False, Optional ByVal RequiresAdminStatus As Boolean = False, Optional ByVal RequiresReadwriteInventory As Boolean = False, Optional ByVal RequiresAssetMgt As Boolean = False, _
                                                              Optional ByVal RequiresEditUsersForCurrentDSPortal As Boolean = False, Optional ByVal RequiresAnOpenInventory As Boolean = True, Optional ByVal AllowInCompositeDatabase As Boolean = True, Optional ByVal ParticipatesInRoles As Boolean = True, Optional ByVal RoleGroupName As String = "", _
                     Optional ByVal RequiresLocalDatabase As Boolean = False, Optional ByVal RequiresSQLServerData As Boolean = False, Optional ByVal IsAllowedInReadonlyRole As Boolean = True, _
-                    Optional ByVal AdditionalOptions As IList(Of KeyValuePair(Of String, Object)) = Nothing) As DeskTop.CymeFenUserSelectableListofUserSelectableItems
+                    Optional ByVal AdditionalOptions As IList(Of KeyValuePair(Of String, Object)) = Nothing) As DeskTop.IUserSelectableListofUserSelectableItems
         ''' <summary>
         ''' Unlike the other two Add methods, every flag here is required and only AdditionalOptions
         ''' is optional. Positional calls break if a flag is inserted into the list.
@@ -57,7 +57,7 @@ Namespace DW.User
                     ByVal ParticipatesInRoles As Boolean, ByVal RoleGroupName As String, _
                     ByVal RequiresLocalDatabase As Boolean, ByVal RequiresSQLServerData As Boolean, _
                     ByVal IsAllowedInReadonlyRole As Boolean, _
-                    Optional ByVal AdditionalOptions As IList(Of KeyValuePair(Of String, Object)) = Nothing) As DeskTop.CymeFenUserSelectableActionItem
+                    Optional ByVal AdditionalOptions As IList(Of KeyValuePair(Of String, Object)) = Nothing) As DeskTop.IUserSelectableActionItem
 
         ''' <summary>
         ''' AllowMultipleInstances comes before the shared flags, so positional arguments do not
@@ -68,7 +68,7 @@ Namespace DW.User
                                                      Optional ByVal RequiresAssetMgt As Boolean = False, Optional ByVal RequiresEditUsersForCurrentDSPortal As Boolean = False, Optional ByVal RequiresAnOpenInventory As Boolean = True, Optional ByVal AllowInCompositeDatabase As Boolean = True, Optional ByVal ParticipatesInRoles As Boolean = True, _
                                                      Optional ByVal RoleGroupName As String = "", _
                                           Optional ByVal RequiresLocalDatabase As Boolean = False, Optional ByVal RequiresSQLServerData As Boolean = False, Optional ByVal IsAllowedInReadonlyRole As Boolean = True, _
-                                          Optional ByVal AdditionalOptions As IList(Of KeyValuePair(Of String, Object)) = Nothing) As DeskTop.CymeFenUserSelectableActionItem
+                                          Optional ByVal AdditionalOptions As IList(Of KeyValuePair(Of String, Object)) = Nothing) As DeskTop.IUserSelectableActionItem
 
         Function AddAnActivityGroup(ByVal Parent As DeskTop.IListActivityGroupDescriptors, ByVal Text As String, ByVal UniqueID As String) As DeskTop.IDescribeAnActivityGroup
         'Used in specialized situations where the user, by invoking one thing, indirectly causes other activities to be added.
@@ -82,13 +82,13 @@ Namespace DW.User
         Sub OnProgramLoadEnds(ByVal Controller As IAmAnAddInController)
         Sub OnFileOpenEnds(ByVal Controller As IAmAnAddInController)
         Property ConnectionString() As String
-        Sub Configure(ByVal ProfileToModify As CymeFenUserProfileProxy)
-        Sub OnRequestAction(ByVal Responses As CymeFenResponsesProxy, ByVal AddInController As IAmAnAddInController)
+        Sub Configure(ByVal ProfileToModify As IUserProfileProxy)
+        Sub OnRequestAction(ByVal Responses As IResponsesProxy, ByVal AddInController As IAmAnAddInController)
     End Interface
 
     Public Interface IDescribeAUserProfile
         ReadOnly Property Activities() As DeskTop.IListUserSelectableItems
-        ReadOnly Property Item(ByVal UniqueID As String) As DeskTop.CymeFenUserSelectableItem
+        ReadOnly Property Item(ByVal UniqueID As String) As DeskTop.IUserSelectableItem
         ReadOnly Property ActivityGroups() As DeskTop.IListActivityGroupDescriptors
     End Interface
 

@@ -42,7 +42,7 @@ Namespace DW.User
         Function SectionID(ByVal UID_Section As String) As String
     End Interface
 
-    Public Interface CymeFenLightWeightPavementInventory
+    Public Interface ILightWeightPavementInventory
         Function PIDs() As IDictionary(Of String, String)
         Function PID(ByVal SectionUniqueID As String) As String
 

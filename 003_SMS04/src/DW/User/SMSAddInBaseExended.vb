@@ -8,7 +8,7 @@ Namespace DW.User
 ''' </summary>
 Public MustInherit Class SMSAddInBaseExended
     Inherits AddInBase
-    Implements IAmAnAddInController, IManageNetworks, IManageBranches, IManageSections, CymeFenLightWeightPavementInventory
+    Implements IAmAnAddInController, IManageNetworks, IManageBranches, IManageSections, ILightWeightPavementInventory
 
 
 #Region "Construction"
@@ -207,27 +207,27 @@ Public MustInherit Class SMSAddInBaseExended
 
 #End Region
 #Region "IManageLWBNS"
-    Protected ReadOnly Property Inventory As CymeFenLightWeightPavementInventory
+    Protected ReadOnly Property Inventory As ILightWeightPavementInventory
         Get
             Return Me
         End Get
     End Property
 
 
-    Private ReadOnly Property Networks As IManageNetworks Implements CymeFenLightWeightPavementInventory.Networks
+    Private ReadOnly Property Networks As IManageNetworks Implements ILightWeightPavementInventory.Networks
         Get
             Return Me
         End Get
     End Property
 
-    Private ReadOnly Property Branches As IManageBranches Implements CymeFenLightWeightPavementInventory.Branches
+    Private ReadOnly Property Branches As IManageBranches Implements ILightWeightPavementInventory.Branches
         Get
             Return Me
         End Get
     End Property
 
 
-    Private ReadOnly Property Sections As IManageSections Implements CymeFenLightWeightPavementInventory.Sections
+    Private ReadOnly Property Sections As IManageSections Implements ILightWeightPavementInventory.Sections
         Get
             Return Me
         End Get
@@ -382,10 +382,10 @@ Public MustInherit Class SMSAddInBaseExended
         Next
         Return PIDsList
     End Function
-    Private Function PIDs1() As IDictionary(Of String, String) Implements CymeFenLightWeightPavementInventory.PIDs
+    Private Function PIDs1() As IDictionary(Of String, String) Implements ILightWeightPavementInventory.PIDs
         Return PIDs()
     End Function
-    Protected Function PID(SectionUniqueID As String) As String Implements CymeFenLightWeightPavementInventory.PID
+    Protected Function PID(SectionUniqueID As String) As String Implements ILightWeightPavementInventory.PID
         Dim PIDsList = PIDs()
         If PIDsList.ContainsKey(SectionUniqueID) Then Return PIDsList(SectionUniqueID)
         Return ""
@@ -396,7 +396,7 @@ Public MustInherit Class SMSAddInBaseExended
     ''' sections, because each level looks up its parents in the dictionary filled by the level
     ''' before. The root is stored under "" so that top-level networks can find it.
     ''' </summary>
-    Private ReadOnly Property NBS_Tree As System.Windows.Forms.TreeNode Implements CymeFenLightWeightPavementInventory.NBS_Tree
+    Private ReadOnly Property NBS_Tree As System.Windows.Forms.TreeNode Implements ILightWeightPavementInventory.NBS_Tree
         Get
             Dim RootNode As New System.Windows.Forms.TreeNode("")
             RootNode.Name = "Root"

@@ -794,7 +794,7 @@ Namespace Global.SMS04AddIn.ORMapping
         End Sub
 #End Region
 
-        Public Function MembersForUIWitInvokeHelper(helper As CymeFenBindingListInvokeHelper) As IBindingList Implements ICollectItems(Of InstanceInterfaceType).MembersForUIWitInvokeHelper
+        Public Function MembersForUIWitInvokeHelper(helper As IBindingListInvokeHelper) As IBindingList Implements ICollectItems(Of InstanceInterfaceType).MembersForUIWitInvokeHelper
             ' The helper is set before the list is returned, so the caller gets a list that uses
             ' it.
             mDictionary.BindingListInvokeHelper = helper

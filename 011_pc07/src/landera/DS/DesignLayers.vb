@@ -5,7 +5,7 @@ Imports pcToolsCore
 
 Namespace pc07.DS
 Public Class DesignLayers
-    Inherits Layers(Of DesignLayer, CymeFenDesignLayer, CymeFenDesignLayerset)
+    Inherits Layers(Of DesignLayer, IDesignLayer, IDesignLayerset)
     
     Public Sub New(Owner As IHaveIdentity, DataAdapter As IUpdateData)
 	' Passed as a string literal, so the compiler will not catch misspellings.

@@ -13,7 +13,7 @@ Namespace pc07.DS
 ''' </summary>
 Public Class Design
     Inherits ORMappingLight.Evaluation(Of IHaveDesigns)
-    Implements CymeFenDesign
+    Implements IDesign
     Private mDesignLayersets As DesignLayerSets = Nothing
 
     ''' <summary>
@@ -27,7 +27,7 @@ Public Class Design
         ' category is set through it.
         UID_EvaluationFDR = Owner.FDRNew.UniqueID
         ' UpdateWanderWidth reads this use category, so this line must come first.
-        FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.UNKNOWN
+        FDR.SYS_FDRUseCategory = IFeatureDataRecord.PavementUseCategories.UNKNOWN
 
         ' Without owner drainage data, the storm index keeps whatever the record already holds.
         If Not Owner.Drainage Is Nothing Then
@@ -65,23 +65,23 @@ Public Class Design
         End Get
     End Property
 
-    Public ReadOnly Property EvidenceOfFrost() As Boolean Implements CymeFenDesign.EvidenceOfFrost
+    Public ReadOnly Property EvidenceOfFrost() As Boolean Implements IDesign.EvidenceOfFrost
         Get
             Return Owner.EvidenceOfFrost
         End Get
     End Property
 
-    Public ReadOnly Property AccountForDrainage As Boolean Implements CymeFenDesign.AccountForDrainage
+    Public ReadOnly Property AccountForDrainage As Boolean Implements IDesign.AccountForDrainage
         Get
             Return Owner.AccountForDrainage
         End Get
     End Property
 
-    Public Function TrafficPatternForLayerSet(ByVal UID As String) As CymeFenTrafficPattern Implements CymeFenDesign.TrafficPatternForLayerSet
+    Public Function TrafficPatternForLayerSet(ByVal UID As String) As ITrafficPattern Implements IDesign.TrafficPatternForLayerSet
         Return Owner.Traffic.PatternsCollection.Item(UID)
     End Function
 
-    Public Overloads Sub UpdateWanderWidth(ByVal UID_TrafficArea As String) Implements CymeFenDesign.UpdateWanderWidth
+    Public Overloads Sub UpdateWanderWidth(ByVal UID_TrafficArea As String) Implements IDesign.UpdateWanderWidth
         UpdateWanderWidth(Me, UID_TrafficArea)
     End Sub
 
@@ -89,7 +89,7 @@ Public Class Design
     ''' Takes the standard wander width, in inches, for the design's use category and the given
     ''' traffic area. It overwrites any width already entered.
     ''' </summary>
-    Private Overloads Sub UpdateWanderWidth(ByVal Design As CymeFenDesign, ByVal UID_TrafficArea As String)
+    Private Overloads Sub UpdateWanderWidth(ByVal Design As IDesign, ByVal UID_TrafficArea As String)
         Dim PavementUseCategoryID As Integer = CInt(Design.FDR.SYS_FDRUseCategory)
         Dim TrafficAreaID As Integer = WelleRia.PCASE.Enumerations.GetTrafficAreaEnumeration(UID_TrafficArea)
 
@@ -106,7 +106,7 @@ Public Class Design
     ''' and the whole set is saved. The enumerator is disposed even if a flag assignment throws.
     ''' </summary>
     Protected Overrides Sub MarkDesignLayersetsDirty()
-        Dim E As IEnumerator(Of CymeFenDesignLayerset) = Nothing
+        Dim E As IEnumerator(Of IDesignLayerset) = Nothing
         Try
             E = Layersets.GetEnumerator
 
@@ -134,7 +134,7 @@ Public Class Design
         End Get
     End Property
 
-    Public Property SYS_AirfieldDesignType() As String Implements CymeFenDesign.SYS_AirfieldDesignType
+    Public Property SYS_AirfieldDesignType() As String Implements IDesign.SYS_AirfieldDesignType
         Get
             Return MyBase.StringValue("SYS_AirfieldDesignType", "SYS_AirfieldDesignType")
         End Get
@@ -144,7 +144,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property UID_DSGNSSVUniqueID() As String Implements CymeFenDesign.UID_DSGNSSVUniqueID
+    Public Property UID_DSGNSSVUniqueID() As String Implements IDesign.UID_DSGNSSVUniqueID
         Get
             Return MyBase.StringValue("UID_DSGNSSVUniqueID", "UID_DSGNSSVUniqueID")
         End Get
@@ -160,7 +160,7 @@ Public Class Design
         End Get
     End Property
 
-    Public Property UID_DesignOverlayType() As String Implements CymeFenDesign.UID_DesignOverlayType
+    Public Property UID_DesignOverlayType() As String Implements IDesign.UID_DesignOverlayType
         Get
             Return MyBase.StringValue("UID_DesignOverlayType", "UID_DesignOverlayType")
         End Get
@@ -170,7 +170,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property Name() As String Implements CymeFenDesign.Name
+    Public Property Name() As String Implements IDesign.Name
         Get
             Return MyBase.StringValue("Name", "Name")
         End Get
@@ -181,7 +181,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property Information() As String Implements CymeFenDesign.Information
+    Public Property Information() As String Implements IDesign.Information
         Get
             Return MyBase.StringValue("Information", "Information")
         End Get
@@ -190,7 +190,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property EffectiveK() As Double Implements CymeFenDesign.EffectiveK
+    Public Property EffectiveK() As Double Implements IDesign.EffectiveK
         Get
             Return MyBase.DoubleValue("EffectiveK", "EffectiveK")
         End Get
@@ -198,7 +198,7 @@ Public Class Design
             MyBase.DoubleValue("EffectiveK", "EffectiveK") = Value
         End Set
     End Property
-    Public Property engEffectiveK() As Double Implements CymeFenDesign.engEffectiveK
+    Public Property engEffectiveK() As Double Implements IDesign.engEffectiveK
         Get
             Return MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("EffectiveK", "engEffectiveK")
         End Get
@@ -210,7 +210,7 @@ Public Class Design
     ''' English users see whole units, metric users two decimals. The setter stores the value as
     ''' entered, unrounded.
     ''' </summary>
-    Public Property uEffectiveK() As Double Implements CymeFenDesign.uEffectiveK
+    Public Property uEffectiveK() As Double Implements IDesign.uEffectiveK
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engEffectiveK, 0)
@@ -227,7 +227,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property FrostEffectiveK() As Double Implements CymeFenDesign.FrostEffectiveK
+    Public Property FrostEffectiveK() As Double Implements IDesign.FrostEffectiveK
         Get
             Return MyBase.DoubleValue("FrostEffectiveK", "FrostEffectiveK")
         End Get
@@ -235,7 +235,7 @@ Public Class Design
             MyBase.DoubleValue("FrostEffectiveK", "FrostEffectiveK") = Value
         End Set
     End Property
-    Public Property engFrostEffectiveK() As Double Implements CymeFenDesign.engFrostEffectiveK
+    Public Property engFrostEffectiveK() As Double Implements IDesign.engFrostEffectiveK
         Get
             Return MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("FrostEffectiveK", "engFrostEffectiveK")
         End Get
@@ -243,7 +243,7 @@ Public Class Design
             MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("FrostEffectiveK", "engFrostEffectiveK") = Value
         End Set
     End Property
-    Public Property uFrostEffectiveK() As Double Implements CymeFenDesign.uFrostEffectiveK
+    Public Property uFrostEffectiveK() As Double Implements IDesign.uFrostEffectiveK
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engFrostEffectiveK, 0)
@@ -260,7 +260,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property ReducedSubgradeEffectiveK() As Double Implements CymeFenDesign.ReducedSubgradeEffectiveK
+    Public Property ReducedSubgradeEffectiveK() As Double Implements IDesign.ReducedSubgradeEffectiveK
         Get
             Return MyBase.DoubleValue("ReducedSubgradeEffectiveK", "ReducedSubgradeEffectiveK")
         End Get
@@ -268,7 +268,7 @@ Public Class Design
             MyBase.DoubleValue("ReducedSubgradeEffectiveK", "ReducedSubgradeEffectiveK") = Value
         End Set
     End Property
-    Public Property engReducedSubgradeEffectiveK() As Double Implements CymeFenDesign.engReducedSubgradeEffectiveK
+    Public Property engReducedSubgradeEffectiveK() As Double Implements IDesign.engReducedSubgradeEffectiveK
         Get
             Return MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("ReducedSubgradeEffectiveK", "engReducedSubgradeEffectiveK")
         End Get
@@ -276,7 +276,7 @@ Public Class Design
             MyBase.engPoundsPerCubicInch2KiloPascalsPerMillimeter("ReducedSubgradeEffectiveK", "engReducedSubgradeEffectiveK") = Value
         End Set
     End Property
-    Public Property uReducedSubgradeEffectiveK() As Double Implements CymeFenDesign.uReducedSubgradeEffectiveK
+    Public Property uReducedSubgradeEffectiveK() As Double Implements IDesign.uReducedSubgradeEffectiveK
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engReducedSubgradeEffectiveK, 0)
@@ -293,7 +293,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property DesignStormIndex() As Double Implements CymeFenDesign.DesignStormIndex
+    Public Property DesignStormIndex() As Double Implements IDesign.DesignStormIndex
         Get
             Return MyBase.DoubleValue("DesignStormIndex", "DesignStormIndex")
         End Get
@@ -302,7 +302,7 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engDesignStormIndex() As Double Implements CymeFenDesign.engDesignStormIndex
+    Public Property engDesignStormIndex() As Double Implements IDesign.engDesignStormIndex
         Get
             ' Stored in millimeters and shown in inches, at 25.4 mm per inch.
             Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, DesignStormIndex)
@@ -314,7 +314,7 @@ Public Class Design
     ''' <summary>
     ''' English users see inches to two decimals, metric users whole millimeters.
     ''' </summary>
-    Public Property uDesignStormIndex() As Double Implements CymeFenDesign.uDesignStormIndex
+    Public Property uDesignStormIndex() As Double Implements IDesign.uDesignStormIndex
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engDesignStormIndex, 2)
@@ -333,7 +333,7 @@ Public Class Design
     ''' <summary>
     ''' The lower bound is 1 mm, shown to English users as about 0.039 in.
     ''' </summary>
-    Public ReadOnly Property uDesignStormIndexMinimum() As Double Implements CymeFenDesign.uDesignStormIndexMinimum
+    Public ReadOnly Property uDesignStormIndexMinimum() As Double Implements IDesign.uDesignStormIndexMinimum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return ORMapping.Units.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, 1)
@@ -345,7 +345,7 @@ Public Class Design
     ''' <summary>
     ''' The upper bound is 3000 mm, about 118.11 in for English users.
     ''' </summary>
-    Public ReadOnly Property uDesignStormIndexMaximum() As Double Implements CymeFenDesign.uDesignStormIndexMaximum
+    Public ReadOnly Property uDesignStormIndexMaximum() As Double Implements IDesign.uDesignStormIndexMaximum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Dim MaximumCoverSoilPercentM As Double = 3000
@@ -356,7 +356,7 @@ Public Class Design
         End Get
     End Property
 
-    Public Property LengthOfDrainagePath() As Double Implements CymeFenDesign.LengthOfDrainagePath
+    Public Property LengthOfDrainagePath() As Double Implements IDesign.LengthOfDrainagePath
         Get
             Return MyBase.DoubleValue("LengthOfDrainagePath", "LengthOfDrainagePath")
         End Get
@@ -365,7 +365,7 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engLengthOfDrainagePath() As Double Implements CymeFenDesign.engLengthOfDrainagePath
+    Public Property engLengthOfDrainagePath() As Double Implements IDesign.engLengthOfDrainagePath
         Get
             Return MyBase.engLength("LengthOfDrainagePath")
         End Get
@@ -373,7 +373,7 @@ Public Class Design
             MyBase.engLength("LengthOfDrainagePath") = Value
         End Set
     End Property
-    Public Property uLengthOfDrainagePath() As Double Implements CymeFenDesign.uLengthOfDrainagePath
+    Public Property uLengthOfDrainagePath() As Double Implements IDesign.uLengthOfDrainagePath
         Get
             Return MyBase.uLength("LengthOfDrainagePath")
         End Get
@@ -384,7 +384,7 @@ Public Class Design
     ''' <summary>
     ''' The bounds are defined in feet. Metric users get 5 ft as 1.524 m and 1500 ft as 457.2 m.
     ''' </summary>
-    Public ReadOnly Property uLengthOfDrainagePathMinimum() As Double Implements CymeFenDesign.uLengthOfDrainagePathMinimum
+    Public ReadOnly Property uLengthOfDrainagePathMinimum() As Double Implements IDesign.uLengthOfDrainagePathMinimum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 5
@@ -393,7 +393,7 @@ Public Class Design
             End If
         End Get
     End Property
-    Public ReadOnly Property uLengthOfDrainagePathMaximum() As Double Implements CymeFenDesign.uLengthOfDrainagePathMaximum
+    Public ReadOnly Property uLengthOfDrainagePathMaximum() As Double Implements IDesign.uLengthOfDrainagePathMaximum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 1500
@@ -403,7 +403,7 @@ Public Class Design
         End Get
     End Property
 
-    Public Property LengthofTransverseSlope() As Double Implements CymeFenDesign.LengthofTransverseSlope
+    Public Property LengthofTransverseSlope() As Double Implements IDesign.LengthofTransverseSlope
         Get
             Return MyBase.DoubleValue("LengthofTransverseSlope", "LengthofTransverseSlope")
         End Get
@@ -415,7 +415,7 @@ Public Class Design
     ''' <summary>
     ''' Stored in meters and shown in feet.
     ''' </summary>
-    Public Property engLengthofTransverseSlope() As Double Implements CymeFenDesign.engLengthofTransverseSlope
+    Public Property engLengthofTransverseSlope() As Double Implements IDesign.engLengthofTransverseSlope
         Get
             Return Main.Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Foot, LengthofTransverseSlope)
         End Get
@@ -428,7 +428,7 @@ Public Class Design
     ''' <summary>
     ''' The English value is not rounded; the metric value is rounded to one decimal.
     ''' </summary>
-    Public Property uLengthofTransverseSlope() As Double Implements CymeFenDesign.uLengthofTransverseSlope
+    Public Property uLengthofTransverseSlope() As Double Implements IDesign.uLengthofTransverseSlope
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return engLengthofTransverseSlope
@@ -447,7 +447,7 @@ Public Class Design
     ''' <summary>
     ''' The bounds are 5 to 1000 ft, or 1.524 to 304.8 m for metric users.
     ''' </summary>
-    Public ReadOnly Property uLengthOfTransverseSlopeMinimum() As Double Implements CymeFenDesign.uLengthOfTransverseSlopeMinimum
+    Public ReadOnly Property uLengthOfTransverseSlopeMinimum() As Double Implements IDesign.uLengthOfTransverseSlopeMinimum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 5
@@ -456,7 +456,7 @@ Public Class Design
             End If
         End Get
     End Property
-    Public ReadOnly Property uLengthOfTransverseSlopeMaximum() As Double Implements CymeFenDesign.uLengthOfTransverseSlopeMaximum
+    Public ReadOnly Property uLengthOfTransverseSlopeMaximum() As Double Implements IDesign.uLengthOfTransverseSlopeMaximum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 1000
@@ -466,7 +466,7 @@ Public Class Design
         End Get
     End Property
 
-    Public Property DrainageLayerThickness() As Double Implements CymeFenDesign.DrainageLayerThickness
+    Public Property DrainageLayerThickness() As Double Implements IDesign.DrainageLayerThickness
         Get
             Return MyBase.DoubleValue("DrainageLayerThickness", "DrainageLayerThickness")
         End Get
@@ -478,7 +478,7 @@ Public Class Design
     ''' <summary>
     ''' Stored in millimeters; inches are derived at 25.4 mm per inch.
     ''' </summary>
-    Public Property engDrainageLayerThickness() As Double Implements CymeFenDesign.engDrainageLayerThickness
+    Public Property engDrainageLayerThickness() As Double Implements IDesign.engDrainageLayerThickness
         Get
             Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, DrainageLayerThickness)
         End Get
@@ -489,7 +489,7 @@ Public Class Design
     ''' <summary>
     ''' English users see two decimals, metric users whole millimeters.
     ''' </summary>
-    Public Property uDrainageLayerThickness() As Double Implements CymeFenDesign.uDrainageLayerThickness
+    Public Property uDrainageLayerThickness() As Double Implements IDesign.uDrainageLayerThickness
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engDrainageLayerThickness, 2)
@@ -510,7 +510,7 @@ Public Class Design
     ''' The calculated thickness uses the same millimeter storage and inch view as the entered
     ''' thickness.
     ''' </summary>
-    Public Property engDrainageCalculatedLayerThickness() As Double Implements CymeFenDesign.engDrainageCalculatedLayerThickness
+    Public Property engDrainageCalculatedLayerThickness() As Double Implements IDesign.engDrainageCalculatedLayerThickness
         Get
             Return Main.Measurements().Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, DrainageCalculatedLayerThickness)
         End Get
@@ -519,7 +519,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property uDrainageCalculatedLayerThickness() As Double Implements CymeFenDesign.uDrainageCalculatedLayerThickness
+    Public Property uDrainageCalculatedLayerThickness() As Double Implements IDesign.uDrainageCalculatedLayerThickness
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engDrainageCalculatedLayerThickness, 2)
@@ -536,7 +536,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property DrainageMinimumThickness() As Double Implements CymeFenDesign.DrainageMinimumThickness
+    Public Property DrainageMinimumThickness() As Double Implements IDesign.DrainageMinimumThickness
         Get
             Return MyBase.DoubleValue("DrainageMinimumThickness", "DrainageMinimumThickness")
         End Get
@@ -545,7 +545,7 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engDrainageMinimumThickness() As Double Implements CymeFenDesign.engDrainageMinimumThickness
+    Public Property engDrainageMinimumThickness() As Double Implements IDesign.engDrainageMinimumThickness
         Get
             Return MyBase.Inch2Millimeter("DrainageMinimumThickness", "engDrainageMinimumThickness")
         End Get
@@ -556,7 +556,7 @@ Public Class Design
     ''' <summary>
     ''' English users see two decimals, metric users whole millimeters.
     ''' </summary>
-    Public Property uDrainageMinimumThickness() As Double Implements CymeFenDesign.uDrainageMinimumThickness
+    Public Property uDrainageMinimumThickness() As Double Implements IDesign.uDrainageMinimumThickness
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engDrainageMinimumThickness, 2)
@@ -573,7 +573,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property LengthOfSlope() As Double Implements CymeFenDesign.LengthOfSlope
+    Public Property LengthOfSlope() As Double Implements IDesign.LengthOfSlope
         Get
             Return MyBase.DoubleValue("LengthOfSlope", "LengthOfSlope")
         End Get
@@ -582,7 +582,7 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engLengthOfSlope() As Double Implements CymeFenDesign.engLengthOfSlope
+    Public Property engLengthOfSlope() As Double Implements IDesign.engLengthOfSlope
         Get
             Return Main.Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Foot, LengthOfSlope)
         End Get
@@ -593,7 +593,7 @@ Public Class Design
     ''' <summary>
     ''' The English value is not rounded; the metric value is rounded to one decimal.
     ''' </summary>
-    Public Property uLengthOfSlope() As Double Implements CymeFenDesign.uLengthOfSlope
+    Public Property uLengthOfSlope() As Double Implements IDesign.uLengthOfSlope
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return engLengthOfSlope
@@ -610,7 +610,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property PermeabilityOfDrainageMaterial() As Double Implements CymeFenDesign.PermeabilityOfDrainageMaterial
+    Public Property PermeabilityOfDrainageMaterial() As Double Implements IDesign.PermeabilityOfDrainageMaterial
         Get
             Return MyBase.DoubleValue("PermeabilityOfDrainageMaterial", "PermeabilityOfDrainageMaterial")
         End Get
@@ -622,7 +622,7 @@ Public Class Design
     ''' <summary>
     ''' Stored in the metric form and shown to English users using the feet-to-meters length factor.
     ''' </summary>
-    Public Property engPermeabilityOfDrainageMaterial() As Double Implements CymeFenDesign.engPermeabilityOfDrainageMaterial
+    Public Property engPermeabilityOfDrainageMaterial() As Double Implements IDesign.engPermeabilityOfDrainageMaterial
         Get
             Return Main.Measurements.Length.Convert(pcLengthUnits.Meter, pcLengthUnits.Foot, PermeabilityOfDrainageMaterial)
         End Get
@@ -630,7 +630,7 @@ Public Class Design
             PermeabilityOfDrainageMaterial = Main.Measurements.Length.Convert(pcLengthUnits.Foot, pcLengthUnits.Meter, Value)
         End Set
     End Property
-    Public Property uPermeabilityOfDrainageMaterial() As Double Implements CymeFenDesign.uPermeabilityOfDrainageMaterial
+    Public Property uPermeabilityOfDrainageMaterial() As Double Implements IDesign.uPermeabilityOfDrainageMaterial
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engPermeabilityOfDrainageMaterial, 0)
@@ -650,7 +650,7 @@ Public Class Design
     ''' The bounds are 100 to 7000 in English units. Metric users get them rounded to one decimal:
     ''' 30.5 and 2133.6.
     ''' </summary>
-    Protected ReadOnly Property uPermeabilityOfDrainageMaterialMinimum() As Double Implements CymeFenDesign.uPermeabilityOfDrainageMaterialMinimum
+    Protected ReadOnly Property uPermeabilityOfDrainageMaterialMinimum() As Double Implements IDesign.uPermeabilityOfDrainageMaterialMinimum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 100
@@ -659,7 +659,7 @@ Public Class Design
             End If
         End Get
     End Property
-    Protected ReadOnly Property uPermeabilityOfDrainageMaterialMaximum() As Double Implements CymeFenDesign.uPermeabilityOfDrainageMaterialMaximum
+    Protected ReadOnly Property uPermeabilityOfDrainageMaterialMaximum() As Double Implements IDesign.uPermeabilityOfDrainageMaterialMaximum
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return 7000
@@ -672,7 +672,7 @@ Public Class Design
     ''' <summary>
     ''' Stored in millimeters. UpdateWanderWidth sets it through engWanderWidth in inches.
     ''' </summary>
-    Public Property WanderWidth() As Double Implements CymeFenDesign.WanderWidth
+    Public Property WanderWidth() As Double Implements IDesign.WanderWidth
         Get
             Return MyBase.DoubleValue("WanderWidth", "WanderWidth")
         End Get
@@ -681,7 +681,7 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property engWanderWidth() As Double Implements CymeFenDesign.engWanderWidth
+    Public Property engWanderWidth() As Double Implements IDesign.engWanderWidth
         Get
             Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, WanderWidth)
         End Get
@@ -692,7 +692,7 @@ Public Class Design
     ''' <summary>
     ''' English users see whole inches, metric users one decimal of millimeters.
     ''' </summary>
-    Public Property uWanderWidth() As Double Implements CymeFenDesign.uWanderWidth
+    Public Property uWanderWidth() As Double Implements IDesign.uWanderWidth
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Math.Round(engWanderWidth, 0)
@@ -713,7 +713,7 @@ Public Class Design
     ''' PCI and load distress live on the feature data record, not on the evaluation row. Changing
     ''' them still dirties this design's layer sets.
     ''' </summary>
-    Public Property PCI() As Double Implements CymeFenDesign.PCI
+    Public Property PCI() As Double Implements IDesign.PCI
         Get
             Return FDR.PCI
         End Get
@@ -722,7 +722,7 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public Property LoadDistress() As Double Implements CymeFenDesign.LoadDistress
+    Public Property LoadDistress() As Double Implements IDesign.LoadDistress
         Get
             Return FDR.LoadDistress
         End Get
@@ -732,7 +732,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property StructuralConditionIndex() As Double Implements CymeFenDesign.StructuralConditionIndex
+    Public Property StructuralConditionIndex() As Double Implements IDesign.StructuralConditionIndex
         Get
             Return MyBase.DoubleValue("StructuralConditionIndex", "StructuralConditionIndex")
         End Get
@@ -742,7 +742,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property Recalculate() As Boolean Implements CymeFenDesign.Recalculate
+    Public Property Recalculate() As Boolean Implements IDesign.Recalculate
         Get
             Return MyBase.BooleanValue("Recalculate", "Recalculate")
         End Get
@@ -756,7 +756,7 @@ Public Class Design
     ''' The stored column names differ from the property names, so the first argument names the
     ''' column and the second the property.
     ''' </summary>
-    Public Property DefaultRigidOverlayCSubB() As Double Implements CymeFenDesign.DefaultRigidOverlayCSubB
+    Public Property DefaultRigidOverlayCSubB() As Double Implements IDesign.DefaultRigidOverlayCSubB
         Get
             Return MyBase.DoubleValue("CalcFactRigidOverlayCb", "DefaultRigidOverlayCSubB")
         End Get
@@ -764,7 +764,7 @@ Public Class Design
             MyBase.DoubleValue("CalcFactRigidOverlayCb", "DefaultRigidOverlayCSubB") = Value
         End Set
     End Property
-    Public Property DefaultRigidOverlayCSubR() As Double Implements CymeFenDesign.DefaultRigidOverlayCSubR
+    Public Property DefaultRigidOverlayCSubR() As Double Implements IDesign.DefaultRigidOverlayCSubR
         Get
             Return MyBase.DoubleValue("CalcFactRigidOverlayCr", "DefaultRigidOverlayCSubR")
         End Get
@@ -773,7 +773,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property EffectivePorosity() As Double Implements CymeFenDesign.EffectivePorosity
+    Public Property EffectivePorosity() As Double Implements IDesign.EffectivePorosity
         Get
             Return MyBase.DoubleValue("EffectivePorosity", "EffectivePorosity")
         End Get
@@ -785,18 +785,18 @@ Public Class Design
     ''' <summary>
     ''' Porosity bounds are fractions from 0.1 to 0.5 and are the same in both unit systems.
     ''' </summary>
-    Public ReadOnly Property EffectivePorosityMinimum() As Double Implements CymeFenDesign.EffectivePorosityMinimum
+    Public ReadOnly Property EffectivePorosityMinimum() As Double Implements IDesign.EffectivePorosityMinimum
         Get
             Return 0.1
         End Get
     End Property
-    Public ReadOnly Property EffectivePorosityMaximum() As Double Implements CymeFenDesign.EffectivePorosityMaximum
+    Public ReadOnly Property EffectivePorosityMaximum() As Double Implements IDesign.EffectivePorosityMaximum
         Get
             Return 0.5
         End Get
     End Property
 
-    Public Property PercentSlopeOfDrainagePath() As Double Implements CymeFenDesign.PercentSlopeOfDrainagePath
+    Public Property PercentSlopeOfDrainagePath() As Double Implements IDesign.PercentSlopeOfDrainagePath
         Get
             Return MyBase.DoubleValue("PercentSlopeOfDrainagePath", "PercentSlopeOfDrainagePath")
         End Get
@@ -809,18 +809,18 @@ Public Class Design
     ''' Slope percentages need no unit conversion. The drainage-path slope must be at least 0.1
     ''' percent, while the transverse and longitudinal slopes may be zero.
     ''' </summary>
-    Public ReadOnly Property PercentSlopeOfDrainagePathMinimum() As Double Implements CymeFenDesign.PercentSlopeOfDrainagePathMinimum
+    Public ReadOnly Property PercentSlopeOfDrainagePathMinimum() As Double Implements IDesign.PercentSlopeOfDrainagePathMinimum
         Get
             Return 0.1
         End Get
     End Property
-    Public ReadOnly Property PercentSlopeOfDrainagePathMaximum() As Double Implements CymeFenDesign.PercentSlopeOfDrainagePathMaximum
+    Public ReadOnly Property PercentSlopeOfDrainagePathMaximum() As Double Implements IDesign.PercentSlopeOfDrainagePathMaximum
         Get
             Return 10
         End Get
     End Property
 
-    Public Property InfiltrationCoefficient() As Double Implements CymeFenDesign.InfiltrationCoefficient
+    Public Property InfiltrationCoefficient() As Double Implements IDesign.InfiltrationCoefficient
         Get
             Return MyBase.DoubleValue("InfiltrationCoefficient", "InfiltrationCoefficient")
         End Get
@@ -832,12 +832,12 @@ Public Class Design
     ''' <summary>
     ''' The infiltration coefficient is a fraction from 0.1 to 0.9 in either unit system.
     ''' </summary>
-    Public ReadOnly Property InfiltrationCoefficientMinimum() As Double Implements CymeFenDesign.InfiltrationCoefficientMinimum
+    Public ReadOnly Property InfiltrationCoefficientMinimum() As Double Implements IDesign.InfiltrationCoefficientMinimum
         Get
             Return 0.1
         End Get
     End Property
-    Public ReadOnly Property InfiltrationCoefficientMaximum() As Double Implements CymeFenDesign.InfiltrationCoefficientMaximum
+    Public ReadOnly Property InfiltrationCoefficientMaximum() As Double Implements IDesign.InfiltrationCoefficientMaximum
         Get
             Return 0.9
         End Get
@@ -846,7 +846,7 @@ Public Class Design
     ''' <summary>
     ''' This integer flag is set to 1 for new designs.
     ''' </summary>
-    Public Property EnableDrainagePathCalculations() As Integer Implements CymeFenDesign.EnableDrainagePathCalculations
+    Public Property EnableDrainagePathCalculations() As Integer Implements IDesign.EnableDrainagePathCalculations
         Get
             Return MyBase.IntegerValue("EnableDrainagePathCalculations", "EnableDrainagePathCalculations")
         End Get
@@ -856,7 +856,7 @@ Public Class Design
         End Set
     End Property
 
-    Public Property PercentTransverseSlope() As Double Implements CymeFenDesign.PercentTransverseSlope
+    Public Property PercentTransverseSlope() As Double Implements IDesign.PercentTransverseSlope
         Get
             Return MyBase.DoubleValue("PercentTransverseSlope", "PercentTransverseSlope")
         End Get
@@ -865,18 +865,18 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public ReadOnly Property PercentTransverseSlopeMinimum() As Double Implements CymeFenDesign.PercentTransverseSlopeMinimum
+    Public ReadOnly Property PercentTransverseSlopeMinimum() As Double Implements IDesign.PercentTransverseSlopeMinimum
         Get
             Return 0
         End Get
     End Property
-    Public ReadOnly Property PercentTransverseSlopeMaximum() As Double Implements CymeFenDesign.PercentTransverseSlopeMaximum
+    Public ReadOnly Property PercentTransverseSlopeMaximum() As Double Implements IDesign.PercentTransverseSlopeMaximum
         Get
             Return 10
         End Get
     End Property
 
-    Public Property PercentLongitudinalSlope() As Double Implements CymeFenDesign.PercentLongitudinalSlope
+    Public Property PercentLongitudinalSlope() As Double Implements IDesign.PercentLongitudinalSlope
         Get
             Return MyBase.DoubleValue("PercentLongitudinalSlope", "PercentLongitudinalSlope")
         End Get
@@ -885,12 +885,12 @@ Public Class Design
             MarkDesignLayersetsDirty()
         End Set
     End Property
-    Public ReadOnly Property PercentLongitudinalSlopeMinimum() As Double Implements CymeFenDesign.PercentLongitudinalSlopeMinimum
+    Public ReadOnly Property PercentLongitudinalSlopeMinimum() As Double Implements IDesign.PercentLongitudinalSlopeMinimum
         Get
             Return 0
         End Get
     End Property
-    Public ReadOnly Property PercentLongitudinalSlopeMaximum() As Double Implements CymeFenDesign.PercentLongitudinalSlopeMaximum
+    Public ReadOnly Property PercentLongitudinalSlopeMaximum() As Double Implements IDesign.PercentLongitudinalSlopeMaximum
         Get
             Return 10
         End Get
@@ -899,7 +899,7 @@ Public Class Design
     ''' <summary>
     ''' Reads are rounded to two decimals, while writes keep full precision.
     ''' </summary>
-    Public Property TimeFor85PercentDrainage() As Double Implements CymeFenDesign.TimeFor85PercentDrainage
+    Public Property TimeFor85PercentDrainage() As Double Implements IDesign.TimeFor85PercentDrainage
         Get
             Return Math.Round(MyBase.DoubleValue("TimeFor85PercentDrainage", "TimeFor85PercentDrainage"), 2)
         End Get
@@ -911,19 +911,19 @@ Public Class Design
 
 #End Region ' Properties
 
-    Public ReadOnly Property Layersets() As IEnumerable(Of CymeFenDesignLayerset) Implements CymeFenDesign.Layersets
+    Public ReadOnly Property Layersets() As IEnumerable(Of IDesignLayerset) Implements IDesign.Layersets
         Get
             Return LayersetsCollection.Members
         End Get
     End Property
 
-    Private ReadOnly Property FDRLayersets() As IEnumerable(Of CymeFenLayerSet) Implements IHaveFDR.Layersets
+    Private ReadOnly Property FDRLayersets() As IEnumerable(Of ILayerSet) Implements IHaveFDR.Layersets
         Get
             Return Layersets
         End Get
     End Property
 
-    Private Function NewLayerset(Optional ByVal newName As String = "") As CymeFenLayerSet Implements IHaveFDR.NewLayerset
+    Private Function NewLayerset(Optional ByVal newName As String = "") As ILayerSet Implements IHaveFDR.NewLayerset
         Return LayersetsCollection.AddNewItem(newName, True)
     End Function
 
@@ -956,7 +956,7 @@ Public Class Design
     ''' <summary>
     ''' Built lazily on first access and cached until RefreshLayerSets clears it.
     ''' </summary>
-    Friend ReadOnly Property LayersetsCollection() As ORMapping.ICollectItems(Of CymeFenDesignLayerset) Implements CymeFenDesign.LayersetsCollection
+    Friend ReadOnly Property LayersetsCollection() As ORMapping.ICollectItems(Of IDesignLayerset) Implements IDesign.LayersetsCollection
         Get
             If mDesignLayersets Is Nothing Then
                 mDesignLayersets = New DesignLayerSets(Me, DataAdapter)
@@ -969,21 +969,21 @@ Public Class Design
     ''' <summary>
     ''' Copies the design fields first and then the source's layer sets. Each copy is renamed to the
     ''' source name afterward, which covers whatever name CopyAndAddNewItem assigned. The source
-    ''' must be an CymeFenDesign or the cast throws.
+    ''' must be an IDesign or the cast throws.
     ''' </summary>
     Protected Overrides Sub CopyPropertiesFromSource(ByVal srcDataRow As System.Data.DataRow, ByVal srcObject As ApplicationAddIns.IHaveIdentity)
         MyBase.CopyPropertiesFromSource(srcDataRow, srcObject)
 
         SaveChanges()   ' Save changes to the design so the drainage layer gets created.
 
-        Dim srcDesign As CymeFenDesign = CType(srcObject, CymeFenDesign)
+        Dim srcDesign As IDesign = CType(srcObject, IDesign)
 
-        Dim E As IEnumerator(Of CymeFenDesignLayerset) = Nothing
+        Dim E As IEnumerator(Of IDesignLayerset) = Nothing
         Try
             E = srcDesign.LayersetsCollection.GetEnumerator
 
             Do While E.MoveNext = True
-                Dim Lset As CymeFenDesignLayerset = E.Current
+                Dim Lset As IDesignLayerset = E.Current
                 Dim NewSet As ApplicationAddIns.IHaveAName = CType(LayersetsCollection.CopyAndAddNewItem(Lset.Name, Lset), ApplicationAddIns.IHaveAName)
                 NewSet.Name = Lset.Name
             Loop
@@ -998,8 +998,8 @@ Public Class Design
     ''' Creates a layer set, sets its compaction class and default structure, saves it, then
     ''' finishes setup. Later steps read what the earlier ones wrote, so keep the order.
     ''' </summary>
-    Public Function AddLayerModel(ByVal Name As String, ByVal PavementStructureType As String, ByVal AnalysisTypeUID As String, ByVal TrafficAreaUID As String, ByVal UID_TrafficPattern As String, ByVal UseDrainage As Boolean, ByVal FacilityType As Integer) As CymeFenDesignLayerset Implements CymeFenDesign.AddLayerModel
-        Dim newLayerModel As CymeFenDesignLayerset = LayersetsCollection.AddNewItem(Name, True)
+    Public Function AddLayerModel(ByVal Name As String, ByVal PavementStructureType As String, ByVal AnalysisTypeUID As String, ByVal TrafficAreaUID As String, ByVal UID_TrafficPattern As String, ByVal UseDrainage As Boolean, ByVal FacilityType As Integer) As IDesignLayerset Implements IDesign.AddLayerModel
+        Dim newLayerModel As IDesignLayerset = LayersetsCollection.AddNewItem(Name, True)
 
         Dim newset As DesignLayerSet = DirectCast(newLayerModel, DesignLayerSet)
         ' Layersets.Count already includes the item just added, so the first layer set passes 1.
@@ -1043,9 +1043,9 @@ Public Class Design
     ''' source standard pattern gives a suggested class, which is used only if it belongs to the
     ''' design's service. This always returns a non-empty ID.
     ''' </summary>
-    Private Function GetDefaultAirfieldCompactionTrafficClass(ByVal newLayerModel As CymeFenDesignLayerset) As String
+    Private Function GetDefaultAirfieldCompactionTrafficClass(ByVal newLayerModel As IDesignLayerset) As String
         Dim theCompactionTrafficClass As String
-        Dim theTrafficPattern As CymeFenTrafficPattern = Nothing
+        Dim theTrafficPattern As ITrafficPattern = Nothing
         Dim DefaultPatternName As String = ""
         Dim DefaultCompactionClassID As String = ""
         Dim DefaultServiceType As String = ""
@@ -1187,11 +1187,11 @@ Public Class Design
     ''' design's drainage thickness, analysis exclusions, default moduli and the PCC
     ''' flexural-strength preference to each layer.
     ''' </summary>
-    Private Function GetDefaultPavementStructure(ByVal FacilityType As Integer, ByVal Design As CymeFenDesign, ByVal L As CymeFenDesignLayerset, ByVal PavementType As StaticLibraryTypes.PavementStructureType.IDs, ByVal ConsiderDrainage As Integer, ByVal Service As Integer) As List(Of CymeFenDesignLayer)
+    Private Function GetDefaultPavementStructure(ByVal FacilityType As Integer, ByVal Design As IDesign, ByVal L As IDesignLayerset, ByVal PavementType As StaticLibraryTypes.PavementStructureType.IDs, ByVal ConsiderDrainage As Integer, ByVal Service As Integer) As List(Of IDesignLayer)
 
-        Dim DefaultStructure As List(Of CymeFenDesignLayer) = WelleRia.PCASE.Design.GetDefaultPavementStructure(FacilityType, Design, L, PavementType, ConsiderDrainage, Service)
+        Dim DefaultStructure As List(Of IDesignLayer) = WelleRia.PCASE.Design.GetDefaultPavementStructure(FacilityType, Design, L, PavementType, ConsiderDrainage, Service)
 
-        For Each DesignLayer As CymeFenDesignLayer In DefaultStructure
+        For Each DesignLayer As IDesignLayer In DefaultStructure
 
             ' NOT ANALYZE LAYER RULES
             If DesignLayer.LayerType.Category.CategoryID = StaticLibraryTypes.LayerTypeCategories.CategoryDrainage.ID Then
@@ -1260,7 +1260,7 @@ Public Class Design
         ' The remapped FDR ID is saved before the layer sets are processed.
         SaveChanges()
 
-        Dim E As IEnumerator(Of CymeFenDesignLayerset) = Nothing
+        Dim E As IEnumerator(Of IDesignLayerset) = Nothing
 
         Try
             E = LayersetsCollection.GetEnumerator
@@ -1281,12 +1281,12 @@ Public Class Design
     ''' The explicit interface member forwards to the protected overload so both entry points share
     ''' one path.
     ''' </summary>
-    Private Sub CymeFenDesign_ApplyUIDMappingsAfterCopy(ByVal FDRUIDMapping As System.Collections.Generic.IDictionary(Of String, String), ByVal TrafficPatternUIDMapping As System.Collections.Generic.IDictionary(Of String, String), ByVal SeasonSetUIDMapping As System.Collections.Generic.IDictionary(Of String, String), ByVal SeasonUIDMapping As System.Collections.Generic.IDictionary(Of String, String)) Implements CymeFenDesign.ApplyUIDMappingsAfterCopy
+    Private Sub IDesign_ApplyUIDMappingsAfterCopy(ByVal FDRUIDMapping As System.Collections.Generic.IDictionary(Of String, String), ByVal TrafficPatternUIDMapping As System.Collections.Generic.IDictionary(Of String, String), ByVal SeasonSetUIDMapping As System.Collections.Generic.IDictionary(Of String, String), ByVal SeasonUIDMapping As System.Collections.Generic.IDictionary(Of String, String)) Implements IDesign.ApplyUIDMappingsAfterCopy
         ApplyUIDMappingsAfterCopy(FDRUIDMapping, TrafficPatternUIDMapping, SeasonSetUIDMapping, SeasonUIDMapping)
 
     End Sub
 
-    Public Overloads ReadOnly Property Vehicles() As System.Collections.Generic.IDictionary(Of String, ORMapping.CymeFenVehicle) Implements CymeFenDesign.Vehicles
+    Public Overloads ReadOnly Property Vehicles() As System.Collections.Generic.IDictionary(Of String, ORMapping.IVehicle) Implements IDesign.Vehicles
         Get
             Return MyBase.Vehicles
         End Get
@@ -1296,7 +1296,7 @@ Public Class Design
     ''' Returns the inch or millimeter symbol to match the thickness values the u* properties
     ''' return.
     ''' </summary>
-    Public ReadOnly Property uDrainageLayerThicknessUnits() As String Implements CymeFenDesign.uDrainageLayerThicknessUnits
+    Public ReadOnly Property uDrainageLayerThicknessUnits() As String Implements IDesign.uDrainageLayerThicknessUnits
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Main.Measurements().Length.Symbol(pcLengthUnits.Inch)
@@ -1306,7 +1306,7 @@ Public Class Design
         End Get
     End Property
 
-    Public ReadOnly Property FootMeterUnit() As String Implements CymeFenDesign.FootMeterUnit
+    Public ReadOnly Property FootMeterUnit() As String Implements IDesign.FootMeterUnit
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Main.Measurements().Length.Symbol(pcLengthUnits.Foot)
@@ -1316,7 +1316,7 @@ Public Class Design
         End Get
     End Property
 
-    Public ReadOnly Property InchMillimeterUnit() As String Implements CymeFenDesign.InchMillimeterUnit
+    Public ReadOnly Property InchMillimeterUnit() As String Implements IDesign.InchMillimeterUnit
         Get
             If DataAdapter.IsEnglishUnitsUser Then
                 Return Main.Measurements().Length.Symbol(pcLengthUnits.Inch)

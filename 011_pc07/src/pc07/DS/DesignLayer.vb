@@ -13,8 +13,8 @@ Namespace pc07.DS
 ''' millimetres and strengths in MPa, and the eng and u properties convert them for display.
 ''' </summary>
 Public Class DesignLayer
-    Inherits pc07.ORMappingLight.Layer(Of CymeFenDesignLayerset)
-    Implements CymeFenDesignLayer
+    Inherits pc07.ORMappingLight.Layer(Of IDesignLayerset)
+    Implements IDesignLayer
 #Region " shared methods "
 
     Protected Overrides Function GetDefaultModulusInMPaImplementation( _
@@ -28,7 +28,7 @@ Public Class DesignLayer
             ' Only a natural subgrade splits its preference by coarse or fine material. If the
             ' material type UID is not found, no preference is read and the layer type default
             ' applies.
-            Dim materialType As CymeFenMaterialType = StaticLibraryTypes.MaterialTypes.ItemByUID(materialTypeUID)
+            Dim materialType As IMaterialType = StaticLibraryTypes.MaterialTypes.ItemByUID(materialTypeUID)
             If materialType Is Nothing = False Then
                 If materialType.Coarse Then
                     strModulus = DataAdapter.Preference(PCASEPreferences.ModulusPreferenceUIDs.DesignModulusPreferenceID(layerType.TypeID, PCASEPreferences.ModulusPreferenceUIDs.LayerMaterialCategoryForSubgrade.Coarse))
@@ -68,7 +68,7 @@ Public Class DesignLayer
         ' rather than zero. Callers must treat that as "no value".
         Dim TheModulus As Double = Double.MaxValue
         ' take the minimum modulus for now, though we should ask
-        For Each sv As CymeFenSeasonalValue In SeasonalValues
+        For Each sv As ISeasonalValue In SeasonalValues
             If sv.Modulus < TheModulus Then
                 TheModulus = sv.Modulus
             End If
@@ -105,7 +105,7 @@ Public Class DesignLayer
         Me.SaveChanges()
     End Sub
 
-    Private Sub CymeFenDesignLayer_AfterLayerTypeChange() Implements CymeFenDesignLayer.AfterLayerTypeChange
+    Private Sub IDesignLayer_AfterLayerTypeChange() Implements IDesignLayer.AfterLayerTypeChange
         Me.AfterLayerTypeChange()
     End Sub
 
@@ -143,13 +143,13 @@ Public Class DesignLayer
 
     Protected Overridable Function MinimumThicknessForAirfield( _
                        ByVal pavementStructureType As PavementStructureType.IDs, _
-                       ByVal vehicle As CymeFenVehicle, _
+                       ByVal vehicle As IVehicle, _
                        ByVal trafficAreaID As Integer, _
                        ByVal baseCBR As Double, _
                        ByVal service As Integer, _
                        ByVal depthOfCompactionID As Integer, _
                        ByVal pavementType As Integer, _
-                       ByVal materialType As Integer) As Double Implements pcToolsCore.CymeFenDesignLayer.MinimumThicknessForAirfield
+                       ByVal materialType As Integer) As Double Implements pcToolsCore.IDesignLayer.MinimumThicknessForAirfield
 
         ' Only overlay structures can take the constructable minimum, and it depends on the layer
         ' type alone. Traffic, CBR and compaction inputs are ignored on that path.
@@ -174,7 +174,7 @@ Public Class DesignLayer
                         ByVal esals As Double, _
                         ByVal baseCBR As Double, _
                         ByVal maximumTirePressure As Double, _
-                        ByVal iStructural As Integer) As Double Implements pcToolsCore.CymeFenDesignLayer.MinimumThicknessForRoadway
+                        ByVal iStructural As Integer) As Double Implements pcToolsCore.IDesignLayer.MinimumThicknessForRoadway
 
         ' Roads follow the same rule as airfields: the constructable minimum for overlay layers,
         ' and otherwise the minimum computed from ESALs, base CBR and tire pressure.
@@ -192,8 +192,8 @@ Public Class DesignLayer
         ' after.
         Me.SaveChanges()
         ' need objects
-        Dim srcObjectLayer As CymeFenDesignLayer = CType(srcObject, CymeFenDesignLayer)
-        For Each sv As CymeFenSeasonalValue In srcObjectLayer.SeasonalValuesCollection
+        Dim srcObjectLayer As IDesignLayer = CType(srcObject, IDesignLayer)
+        For Each sv As ISeasonalValue In srcObjectLayer.SeasonalValuesCollection
             ' Source seasonal values are appended. Any seasonal values the target already holds
             ' are kept, so copying onto a layer that already has them leaves both sets.
             SeasonalValuesCollection.CopyAndAddNewItem("", sv)
@@ -201,16 +201,16 @@ Public Class DesignLayer
         Me.SaveChanges()
     End Sub
 
-    Protected Overrides Sub SetDefaultValues(ByVal seasonset As CymeFenSeasonSet, ByVal ErrorLoggingKey As Object)
+    Protected Overrides Sub SetDefaultValues(ByVal seasonset As ISeasonSet, ByVal ErrorLoggingKey As Object)
         Try
-            Dim trafficItems As List(Of CymeFenTrafficItem) = Owner.TrafficPattern.TrafficCollection.Members.ToList
+            Dim trafficItems As List(Of ITrafficItem) = Owner.TrafficPattern.TrafficCollection.Members.ToList
             ' vehicles collection has storage for the base pcase vehicle
-            Dim service As Integer = pcToolsCore.StaticLibraryTypes.pcStaticLibrary.Types.ServiceTypeConvert(CType(Owner, pcToolsCore.CymeFenLayerSet).UID_ServiceCode)
+            Dim service As Integer = pcToolsCore.StaticLibraryTypes.pcStaticLibrary.Types.ServiceTypeConvert(CType(Owner, pcToolsCore.ILayerSet).UID_ServiceCode)
             ' Hands the traffic list, service type, traffic area, layer type and pavement
-            ' structure to the engineering defaults routine. Owner must also be an CymeFenLayerSet,
+            ' structure to the engineering defaults routine. Owner must also be an ILayerSet,
             ' or the casts throw and are caught below.
             WelleRia.PCASE.Design.SetDefaultValues(Vehicles, Owner, Me, _
-                                            pcToolsCore.StaticLibraryTypes.TrafficArea.ConvertAirfieldOrRoadway(Owner.UID_TrafficArea), trafficItems.Count, trafficItems, service, CInt(LayerTypeID), CType(Owner, CymeFenLayerSet).PavementStructureType, seasonset)
+                                            pcToolsCore.StaticLibraryTypes.TrafficArea.ConvertAirfieldOrRoadway(Owner.UID_TrafficArea), trafficItems.Count, trafficItems, service, CInt(LayerTypeID), CType(Owner, ILayerSet).PavementStructureType, seasonset)
             ' The modulus is reset only if the call above did not throw.
             SetModulusToDefault()
 
@@ -247,15 +247,15 @@ Public Class DesignLayer
         ' The layer's own season UIDs are saved before each seasonal value applies the same
         ' mappings to itself.
         Me.SaveChanges()
-        For Each sv As CymefenSeasonalValue In Me.SeasonalValuesCollection
+        For Each sv As ISeasonalValue In Me.SeasonalValuesCollection
             sv.ApplyUIDMappingsAfterCopy(FDRUIDMapping, TrafficPatternUIDMapping, SeasonSetUIDMapping, SeasonUIDMapping)
         Next
     End Sub
-    Private Sub CymeFenDesignLayer_ApplyUIDMappingsAfterCopy( _
+    Private Sub IDesignLayer_ApplyUIDMappingsAfterCopy( _
         ByVal FDRUIDMapping As IDictionary(Of String, String), _
         ByVal TrafficPatternUIDMapping As IDictionary(Of String, String), _
         ByVal SeasonSetUIDMapping As IDictionary(Of String, String), _
-        ByVal SeasonUIDMapping As IDictionary(Of String, String)) Implements CymeFenDesignLayer.ApplyUIDMappingsAfterCopy
+        ByVal SeasonUIDMapping As IDictionary(Of String, String)) Implements IDesignLayer.ApplyUIDMappingsAfterCopy
         Me.ApplyUIDMappingsAfterCopy(FDRUIDMapping, TrafficPatternUIDMapping, SeasonSetUIDMapping, SeasonUIDMapping)
     End Sub
 
@@ -280,7 +280,7 @@ Public Class DesignLayer
     Private mMoveDownIcon As System.Drawing.Bitmap = Nothing
 
 
-    Public Property DeleteIcon() As System.Drawing.Bitmap Implements CymeFenDesignLayer.DeleteIcon
+    Public Property DeleteIcon() As System.Drawing.Bitmap Implements IDesignLayer.DeleteIcon
         Get
             ' A per-layer icon overrides the shared default. Setting it back to Nothing returns to
             ' the default.
@@ -292,7 +292,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property MoveUpIcon() As System.Drawing.Bitmap Implements CymeFenDesignLayer.MoveUpIcon
+    Public Property MoveUpIcon() As System.Drawing.Bitmap Implements IDesignLayer.MoveUpIcon
         Get
             If mMoveUPIcon IsNot Nothing Then Return mMoveUPIcon
             Return DefaultMoveUpIcon
@@ -302,7 +302,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property MoveDownIcon() As System.Drawing.Bitmap Implements CymeFenDesignLayer.MoveDownIcon
+    Public Property MoveDownIcon() As System.Drawing.Bitmap Implements IDesignLayer.MoveDownIcon
         Get
             ' Same rule as the other icons, written the other way round.
             If mMoveDownIcon Is Nothing Then Return DefaultMoveDownIcon
@@ -314,7 +314,7 @@ Public Class DesignLayer
     End Property
 
 #End Region
-    Public Property DepthOfCompactionPercent() As Double Implements CymeFenDesignLayer.DepthOfCompactionPercent
+    Public Property DepthOfCompactionPercent() As Double Implements IDesignLayer.DepthOfCompactionPercent
         Get
             Return DoubleValue( _
             "DepthOfCompactionPercent", _
@@ -326,7 +326,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property DepthOfCompaction() As Double Implements CymeFenDesignLayer.DepthOfCompaction
+    Public Property DepthOfCompaction() As Double Implements IDesignLayer.DepthOfCompaction
         Get
             Return DoubleValue( _
             "DepthOfCompaction", _
@@ -338,7 +338,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property CompactionString() As String Implements CymeFenDesignLayer.CompactionString
+    Public Property CompactionString() As String Implements IDesignLayer.CompactionString
         Get
             Return Me.ParseCompactionString(StringValue( _
             "CompactionString", _
@@ -363,8 +363,8 @@ Public Class DesignLayer
             If LayerTypeID = LayerTypes.TypeIDs.SUBG AndAlso _
             Not String.IsNullOrEmpty(oldValue) AndAlso _
             CType(Owner, IHaveDesignTypeAndPavementType).UID_DSAnalysisTypeCode = "LE_CalculationModel" Then
-                Dim OldMatType As CymeFenMaterialType = StaticLibraryTypes.MaterialTypes.ItemByUID(oldValue)
-                Dim NewMatType As CymeFenMaterialType = StaticLibraryTypes.MaterialTypes.ItemByUID(Value)
+                Dim OldMatType As IMaterialType = StaticLibraryTypes.MaterialTypes.ItemByUID(oldValue)
+                Dim NewMatType As IMaterialType = StaticLibraryTypes.MaterialTypes.ItemByUID(Value)
 
                 ' If either material type is unknown, or both are coarse or both are fine, the
                 ' modulus is left alone. Only a coarse-to-fine or fine-to-coarse switch resets it.
@@ -379,7 +379,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property UID_LYFrostType() As String Implements CymeFenDesignLayer.UID_LYFrostType
+    Public Property UID_LYFrostType() As String Implements IDesignLayer.UID_LYFrostType
         Get
             Return StringValue( _
       "UID_LYFrostType", _
@@ -392,7 +392,7 @@ Public Class DesignLayer
                                         "UID_LYFrostType", Value, False, "")
         End Set
     End Property
-    Public Property Analyze() As Boolean Implements CymeFenDesignLayer.Analyze
+    Public Property Analyze() As Boolean Implements IDesignLayer.Analyze
         Get
             Return Me.BooleanValue("Analyze", _
                                     "Analyze")
@@ -406,7 +406,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property BaseEFactor() As Double Implements CymeFenDesignLayer.BaseEFactor
+    Public Property BaseEFactor() As Double Implements IDesignLayer.BaseEFactor
         Get
             Return Me.DoubleValue( _
                         "BaseEFactor", _
@@ -419,7 +419,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property SubbaseEFactor() As Double Implements CymeFenDesignLayer.SubbaseEFactor
+    Public Property SubbaseEFactor() As Double Implements IDesignLayer.SubbaseEFactor
         Get
             Return Me.DoubleValue( _
                         "SubbaseEFactor", _
@@ -432,7 +432,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property CanBeDeleted() As Boolean Implements CymeFenDesignLayer.CanBeDeleted
+    Public Property CanBeDeleted() As Boolean Implements IDesignLayer.CanBeDeleted
         Get
             Return Me.BooleanValue("CanBeDeleted", _
                                 "CanBeDeleted")
@@ -442,7 +442,7 @@ Public Class DesignLayer
                                     "CanBeDeleted") = value
         End Set
     End Property
-    Public Property PercentSteel() As Double Implements CymeFenDesignLayer.PercentSteel
+    Public Property PercentSteel() As Double Implements IDesignLayer.PercentSteel
         Get
             Return Me.DoubleValue("PercentSteel", _
                                     "PercentSteel")
@@ -456,7 +456,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property Depth() As Boolean Implements CymeFenDesignLayer.Depth
+    Public Property Depth() As Boolean Implements IDesignLayer.Depth
         Get
             Return Me.BooleanValue("Depth", _
                                             "Depth")
@@ -467,7 +467,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property CrCb() As Double Implements CymeFenDesignLayer.CrCb
+    Public Property CrCb() As Double Implements IDesignLayer.CrCb
         Get
             Return Me.DoubleValue("CrCb", _
                                 "CrCb")
@@ -478,7 +478,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property LoadTransfer() As Double Implements CymeFenDesignLayer.LoadTransfer
+    Public Property LoadTransfer() As Double Implements IDesignLayer.LoadTransfer
         Get
             Return Me.DoubleValue("LoadTransfer", _
                                     "LoadTransfer")
@@ -491,7 +491,7 @@ Public Class DesignLayer
                                             value, 2, "LoadTransfer")
         End Set
     End Property
-    Public Property Bond() As Double Implements CymeFenDesignLayer.Bond
+    Public Property Bond() As Double Implements IDesignLayer.Bond
         Get
             If mCurrentSeasonalValues Is Nothing Then
                 ' With no current seasonal values, Bond is kept on the layer row under "Slip".
@@ -519,7 +519,7 @@ Public Class DesignLayer
             End If
         End Set
     End Property
-    Public Property MinimumThickness() As Double Implements CymeFenDesignLayer.MinimumThickness
+    Public Property MinimumThickness() As Double Implements IDesignLayer.MinimumThickness
         Get
             Return DoubleValue("MinimumThickness", _
                             "minimumThickness")
@@ -532,7 +532,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property engMinimumThickness() As Double Implements CymeFenDesignLayer.engMinimumThickness
+    Public Property engMinimumThickness() As Double Implements IDesignLayer.engMinimumThickness
         Get
             ' Stored in millimetres and converted on every read, so 25.4 mm reads as 1 in.
             Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, Me.MinimumThickness)
@@ -541,7 +541,7 @@ Public Class DesignLayer
             Me.MinimumThickness = Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, value)
         End Set
     End Property
-    Public Property uMinimumThickness() As Double Implements CymeFenDesignLayer.uMinimumThickness
+    Public Property uMinimumThickness() As Double Implements IDesignLayer.uMinimumThickness
         Get
             If CType(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
                 ' English users see inches to 2 decimals and metric users whole millimetres. For
@@ -562,7 +562,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property RequiredThickness() As Double Implements CymeFenDesignLayer.RequiredThickness
+    Public Property RequiredThickness() As Double Implements IDesignLayer.RequiredThickness
         Get
             Return Me.DoubleValue("RequiredThickness", _
                                     "RequiredThickness")
@@ -573,7 +573,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property engRequiredThickness() As Double Implements CymeFenDesignLayer.engRequiredThickness
+    Public Property engRequiredThickness() As Double Implements IDesignLayer.engRequiredThickness
         Get
             Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, Me.RequiredThickness)
         End Get
@@ -581,7 +581,7 @@ Public Class DesignLayer
             Me.RequiredThickness = Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, value)
         End Set
     End Property
-    Public Property uRequiredThickness() As Double Implements CymeFenDesignLayer.uRequiredThickness
+    Public Property uRequiredThickness() As Double Implements IDesignLayer.uRequiredThickness
         Get
             If CType(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
                 ' Same display rule as uMinimumThickness: 2 decimals in inches, whole millimetres
@@ -599,7 +599,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property EquivalentThickness() As Double Implements CymeFenDesignLayer.EquivalentThickness
+    Public Property EquivalentThickness() As Double Implements IDesignLayer.EquivalentThickness
         Get
             Return Me.DoubleValue("EquivalentThickness", _
                                     "EquivalentThickness")
@@ -610,7 +610,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property engEquivalentThickness() As Double Implements CymeFenDesignLayer.engEquivalentThickness
+    Public Property engEquivalentThickness() As Double Implements IDesignLayer.engEquivalentThickness
         Get
             Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, Me.EquivalentThickness)
         End Get
@@ -618,7 +618,7 @@ Public Class DesignLayer
             Me.EquivalentThickness = Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, value)
         End Set
     End Property
-    Public Property uEquivalentThickness() As Double Implements CymeFenDesignLayer.uEquivalentThickness
+    Public Property uEquivalentThickness() As Double Implements IDesignLayer.uEquivalentThickness
         Get
             If CType(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
                 ' Same display rule as uMinimumThickness: 2 decimals in inches, whole millimetres
@@ -636,7 +636,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property ReducedSubgradeStrengthThickness() As Double Implements CymeFenDesignLayer.ReducedSubgradeStrengthThickness
+    Public Property ReducedSubgradeStrengthThickness() As Double Implements IDesignLayer.ReducedSubgradeStrengthThickness
         Get
             Return Me.DoubleValue("ReducedSubgradeStrengthThickness", _
                                     "ReducedSubgradeStrengthThickness")
@@ -647,7 +647,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property engReducedSubgradeStrengthThickness() As Double Implements CymeFenDesignLayer.engReducedSubgradeStrengthThickness
+    Public Property engReducedSubgradeStrengthThickness() As Double Implements IDesignLayer.engReducedSubgradeStrengthThickness
         Get
             Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, Me.ReducedSubgradeStrengthThickness)
         End Get
@@ -655,7 +655,7 @@ Public Class DesignLayer
             Me.ReducedSubgradeStrengthThickness = Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, value)
         End Set
     End Property
-    Public Property uReducedSubgradeStrengthThickness() As Double Implements CymeFenDesignLayer.uReducedSubgradeStrengthThickness
+    Public Property uReducedSubgradeStrengthThickness() As Double Implements IDesignLayer.uReducedSubgradeStrengthThickness
         Get
             If CType(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
                 ' Same display rule as uMinimumThickness: 2 decimals in inches, whole millimetres
@@ -673,7 +673,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property LimitedSubgradePenetrationThickness() As Double Implements CymeFenDesignLayer.LimitedSubgradePenetrationThickness
+    Public Property LimitedSubgradePenetrationThickness() As Double Implements IDesignLayer.LimitedSubgradePenetrationThickness
         Get
             Return Me.DoubleValue("LimitedSubgradePenetrationThickness", _
                                     "LimitedSubgradePenetrationThickness")
@@ -684,7 +684,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property engLimitedSubgradePenetrationThickness() As Double Implements CymeFenDesignLayer.engLimitedSubgradePenetrationThickness
+    Public Property engLimitedSubgradePenetrationThickness() As Double Implements IDesignLayer.engLimitedSubgradePenetrationThickness
         Get
             Return Main.Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, Me.LimitedSubgradePenetrationThickness)
         End Get
@@ -692,7 +692,7 @@ Public Class DesignLayer
             Me.LimitedSubgradePenetrationThickness = Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, value)
         End Set
     End Property
-    Public Property uLimitedSubgradePenetrationThickness() As Double Implements CymeFenDesignLayer.uLimitedSubgradePenetrationThickness
+    Public Property uLimitedSubgradePenetrationThickness() As Double Implements IDesignLayer.uLimitedSubgradePenetrationThickness
         Get
             If CType(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
                 ' Same display rule as uMinimumThickness: 2 decimals in inches, whole millimetres
@@ -709,7 +709,7 @@ Public Class DesignLayer
             End If
         End Set
     End Property
-    Public Property FlexuralStrength() As Double Implements CymeFenDesignLayer.FlexuralStrength
+    Public Property FlexuralStrength() As Double Implements IDesignLayer.FlexuralStrength
         Get
             Return Me.DoubleValue( _
                 "FlexuralStrength", _
@@ -724,7 +724,7 @@ Public Class DesignLayer
         End Set
     End Property
 
-    Public Property engFlexuralStrength() As Double Implements CymeFenDesignLayer.engFlexuralStrength
+    Public Property engFlexuralStrength() As Double Implements IDesignLayer.engFlexuralStrength
         Get
             ' Stored in MPa and converted to psi on each read.
             Return Main.Measurements.Pressure.Convert(pcPressureUnits.MegaPascal, pcPressureUnits.PoundForcePerSquareInch, Me.FlexuralStrength)
@@ -733,7 +733,7 @@ Public Class DesignLayer
             Me.FlexuralStrength = Main.Measurements.Pressure.Convert(pcPressureUnits.PoundForcePerSquareInch, pcPressureUnits.MegaPascal, value)
         End Set
     End Property
-    Public Property uFlexuralStrength() As Double Implements CymeFenDesignLayer.uFlexuralStrength
+    Public Property uFlexuralStrength() As Double Implements IDesignLayer.uFlexuralStrength
         Get
             If CType(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
                 ' Rounding is the reverse of the thickness properties: whole psi for English users

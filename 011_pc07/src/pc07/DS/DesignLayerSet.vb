@@ -8,8 +8,8 @@ Imports EngineeringModule
 
 Namespace pc07.DS
     Public Class DesignLayerSet
-        Inherits pc07.ORMappingLight.LayerSet(Of CymeFenDesign, CymeFenDesignLayer)
-        Implements CymeFenDesignLayerset
+        Inherits pc07.ORMappingLight.LayerSet(Of IDesign, IDesignLayer)
+        Implements IDesignLayerset
 
         Private mSurfaceDamageResults As DataSet = Nothing
         Private mSugradeDamageResults As DataSet = Nothing
@@ -68,7 +68,7 @@ Namespace pc07.DS
         End Sub
 
         Public Property UID_TrafficArea As String _
-            Implements CymeFenDesignLayerset.UID_TrafficArea
+            Implements IDesignLayerset.UID_TrafficArea
             Get
                 Return StringValue("UID_TrafficArea", "UID_TrafficArea")
             End Get
@@ -80,7 +80,7 @@ Namespace pc07.DS
                 ' Changing the traffic area of a rigid, rigid overlay or expedient rigid roadway
                 ' resets the top layer's load transfer to its default. This needs at least one
                 ' layer, because Item(0) is read.
-                If Me.OrderedLayersList.Count > 0 AndAlso ((Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC) And Owner.FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking) Then
+                If Me.OrderedLayersList.Count > 0 AndAlso ((Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC) And Owner.FDR.SYS_FDRUseCategory = IFeatureDataRecord.PavementUseCategories.Roadway_Parking) Then
                     WelleRia.PCASE.Design.SetLoadTransferPercentToDefault(Me, Me.OrderedLayersList.Item(0))
                 End If
                 MarkDesignLayersetDirty()
@@ -94,7 +94,7 @@ Namespace pc07.DS
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Property UID_DSGNTPUniqueId As String _
-            Implements CymeFenDesignLayerset.UID_DSGNTPUniqueId
+            Implements IDesignLayerset.UID_DSGNTPUniqueId
             Get
                 Return StringValue("UID_DSGNTPUniqueId", "UID_DSGNTPUniqueId")
             End Get
@@ -111,7 +111,7 @@ Namespace pc07.DS
         ''' <value></value>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public ReadOnly Property SeasonSet As CymeFenSeasonSet Implements CymeFenDesignLayerset.SeasonSet
+        Public ReadOnly Property SeasonSet As ISeasonSet Implements IDesignLayerset.SeasonSet
             Get
                 ' Returns Nothing only when no season set can be resolved, since reading
                 ' UID_SeasonSetUniqueID may fill it in first.
@@ -128,7 +128,7 @@ Namespace pc07.DS
         ''' <value></value>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Property UID_SeasonSetUniqueID As String Implements CymeFenDesignLayerset.UID_SeasonSetUniqueID
+        Public Property UID_SeasonSetUniqueID As String Implements IDesignLayerset.UID_SeasonSetUniqueID
             Get
                 ' Reading this property can write to the record. An empty season set is filled in
                 ' and persisted: the design's season set for layered elastic, and the all-year set
@@ -162,7 +162,7 @@ Namespace pc07.DS
         End Property
 
         Public Property WanderWidth As Double _
-            Implements CymeFenDesignLayerset.WanderWidth
+            Implements IDesignLayerset.WanderWidth
             Get
                 Return DoubleValue("WanderWidth", "WanderWidth")
             End Get
@@ -173,7 +173,7 @@ Namespace pc07.DS
         End Property
 
         Public Property engWanderWidth As Double _
-            Implements CymeFenDesignLayerset.engWanderWidth
+            Implements IDesignLayerset.engWanderWidth
             Get
                 ' The getter and setter apply opposite conversions, so setting a value and then
                 ' reading it back returns the same value up to floating-point rounding.
@@ -189,7 +189,7 @@ Namespace pc07.DS
         ''' Display values are rounded, to 2 decimals for English units and to whole numbers
         ''' otherwise. Values set through here are stored unrounded.
         ''' </summary>
-        Public Property uWanderWidth As Double Implements CymeFenDesignLayerset.uWanderWidth
+        Public Property uWanderWidth As Double Implements IDesignLayerset.uWanderWidth
             Get
                 If DataAdapter.IsEnglishUnitsUser Then
                     Return Math.Round(Me.engWanderWidth, 2)
@@ -212,9 +212,9 @@ Namespace pc07.DS
         ''' also points this set at an equal season set, copying the source's set into the project
         ''' when none matches.
         ''' </summary>
-        Public Overrides Sub ImportLayers(Source As CymeFenLayerSet)
+        Public Overrides Sub ImportLayers(Source As ILayerSet)
             Layers_Clear()
-            Dim sourceLayerset As CymeFenDesignLayerset = Source
+            Dim sourceLayerset As IDesignLayerset = Source
             ' The source must have a season set, because its season count drives the copy loop.
             Dim nSeasons As Integer = sourceLayerset.SeasonSet.SeasonsCollection.Count
 
@@ -235,15 +235,15 @@ Namespace pc07.DS
                     'Paste to a different season set
                     Dim seasonSetUIDMap As New Dictionary(Of String, String)
                     Dim seasonUIDMap As New Dictionary(Of String, String)
-                    Dim seasonSetList As New List(Of CymeFenSeasonSet) From {sourceLayerset.SeasonSet}
+                    Dim seasonSetList As New List(Of ISeasonSet) From {sourceLayerset.SeasonSet}
                     Owner.ProjectProperties.SeasonSets.CopyFromOtherCollection(seasonSetList, seasonSetUIDMap, seasonUIDMap)
                     ' The map is keyed by the source season set's UID and gives the UID of the
                     ' copy just added.
                     UID_SeasonSetUniqueID = seasonSetUIDMap(sourceLayerset.UID_SeasonSetUniqueID)
                 End If
             End If
-            For Each sourceLayer As CymeFenDesignLayer In sourceLayerset.OrderedLayers
-                Dim newLayer As CymeFenDesignLayer = AddNewItemLayersetSpecific()
+            For Each sourceLayer As IDesignLayer In sourceLayerset.OrderedLayers
+                Dim newLayer As IDesignLayer = AddNewItemLayersetSpecific()
                 ' Season numbers are 1-based. Both sets are switched to the same season so that
                 ' the per-season properties of each season are copied. The remaining properties
                 ' are simply copied again on each pass. With zero seasons the new layer keeps its
@@ -280,19 +280,19 @@ Namespace pc07.DS
         End Sub
 
 
-        Public Function LESystemStressStrainResults(vehicle As CymeFenVehicle, grossWeight As Mass, calcDepths() As Length, calcMethod As EngineeringModule.LayeredElasticSystemImplementations) As DataTable _
-            Implements CymeFenDesignLayerset.LESystemStressStrainResults
+        Public Function LESystemStressStrainResults(vehicle As IVehicle, grossWeight As Mass, calcDepths() As Length, calcMethod As EngineeringModule.LayeredElasticSystemImplementations) As DataTable _
+            Implements IDesignLayerset.LESystemStressStrainResults
             Return WelleRia.PCASE.Leep.GetLayeredElasticSystem(vehicle, grossWeight, Me, calcDepths, calcMethod)
         End Function
 
 
-        Public Sub UpdateWanderWidth(SYS_FDRUseCategory As String, UID_TrafficArea As String) Implements CymeFenDesignLayerset.UpdateWanderWidth
+        Public Sub UpdateWanderWidth(SYS_FDRUseCategory As String, UID_TrafficArea As String) Implements IDesignLayerset.UpdateWanderWidth
             Dim FDRType As Integer = WelleRia.PCASE.Enumerations.GetPavementUseCategoryEnumeration(SYS_FDRUseCategory)
             Dim TrArea As Integer = WelleRia.PCASE.Enumerations.GetTrafficAreaEnumeration(UID_TrafficArea)
             Me.engWanderWidth = WelleRia.Fortran.Flexible.GetStandardWanderWidth(FDRType, TrArea)
         End Sub
         Public Property CalcFactRigidOverlayCb As Double _
-            Implements CymeFenDesignLayerset.CalcFactRigidOverlayCb
+            Implements IDesignLayerset.CalcFactRigidOverlayCb
             Get
                 Return DoubleValue("CalcFactRigidOverlayCb", "CalcFactRigidOverlayCb")
             End Get
@@ -305,7 +305,7 @@ Namespace pc07.DS
         End Property
 
         Public Property CalcFactRigidOverlayCr As Double _
-            Implements CymeFenDesignLayerset.CalcFactRigidOverlayCr
+            Implements IDesignLayerset.CalcFactRigidOverlayCr
             Get
                 Return DoubleValue("CalcFactRigidOverlayCr", "CalcFactRigidOverlayCr")
             End Get
@@ -317,7 +317,7 @@ Namespace pc07.DS
         End Property
 
         Property SYS_DepthOfCompactionClass As String _
-          Implements CymeFenDesignLayerset.SYS_DepthOfCompactionClass
+          Implements IDesignLayerset.SYS_DepthOfCompactionClass
             Get
                 Return StringValue("SYS_DepthOfCompactionClass", "SYS_DepthOfCompactionClass")
             End Get
@@ -332,7 +332,7 @@ Namespace pc07.DS
         ''' empty stored string yields an empty DataSet rather than Nothing.
         ''' </summary>
         Public Property SYS_SurfaceDamageResults() As DataSet _
-            Implements CymeFenDesignLayerset.SYS_SurfaceDamageResults
+            Implements IDesignLayerset.SYS_SurfaceDamageResults
             Get
                 If mSurfaceDamageResults Is Nothing Then
                     Dim damageResults As New DataSet
@@ -361,7 +361,7 @@ Namespace pc07.DS
         ''' DataSet.
         ''' </summary>
         Public Property SYS_SubgradeDamageResults() As DataSet _
-            Implements CymeFenDesignLayerset.SYS_SubgradeDamageResults
+            Implements IDesignLayerset.SYS_SubgradeDamageResults
             Get
                 If (mSugradeDamageResults Is Nothing) Then
                     Dim damageResults As New DataSet
@@ -385,7 +385,7 @@ Namespace pc07.DS
         End Property
 
         Public Property UseDrainage() As Boolean _
-            Implements CymeFenDesignLayerset.UseDrainage
+            Implements IDesignLayerset.UseDrainage
             Get
                 Return BooleanValue("UseDrainage", "UseDrainage")
             End Get
@@ -399,7 +399,7 @@ Namespace pc07.DS
         ''' Only rigid surface categories get a standard load transfer. Any other surface leaves
         ''' LoadTransfer unchanged.
         ''' </summary>
-        Public Sub UpdateLoadTransfer(ByVal SYS_FDRUseCategory As String) Implements CymeFenDesignLayerset.UpdateLoadTransfer
+        Public Sub UpdateLoadTransfer(ByVal SYS_FDRUseCategory As String) Implements IDesignLayerset.UpdateLoadTransfer
             Dim pvtpc As String
             pvtpc = StaticLibraryTypes.pcStaticLibrary.Types.PavementSurfaceCategories.PavementSurfaceCategoryFromSurfaceType(StaticLibraryTypes.PavementStructureType.ConvertID2String(Me.PavementTypeDesignOrEvaluation))
             If pvtpc = "Rigid" Then
@@ -411,13 +411,13 @@ Namespace pc07.DS
             End If
         End Sub
 
-        Public ReadOnly Property PavementTypeName As String Implements CymeFenDesignLayerset.PavementTypeName
+        Public ReadOnly Property PavementTypeName As String Implements IDesignLayerset.PavementTypeName
             Get
                 Return PavementTypeDesignOrEvaluation.ToString
             End Get
         End Property
 
-        Public ReadOnly Property TrafficPatternName As String Implements CymeFenDesignLayerset.TrafficPatternName
+        Public ReadOnly Property TrafficPatternName As String Implements IDesignLayerset.TrafficPatternName
             Get
                 If TrafficPattern Is Nothing Then
                     Return ""
@@ -427,7 +427,7 @@ Namespace pc07.DS
             End Get
         End Property
 
-        Public ReadOnly Property TrafficAreaName As String Implements CymeFenDesignLayerset.TrafficAreaName
+        Public ReadOnly Property TrafficAreaName As String Implements IDesignLayerset.TrafficAreaName
             Get
                 Return TrafficArea.Name
             End Get
@@ -438,7 +438,7 @@ Namespace pc07.DS
         ''' Unknown or empty traffic area UIDs resolve to area A. The setter goes through
         ''' UID_TrafficArea, so the rigid roadway load-transfer reset applies there too.
         ''' </summary>
-        Public Property TrafficArea As StaticLibraryTypes.CymeFenTrafficAreaType Implements CymeFenDesignLayerset.TrafficArea
+        Public Property TrafficArea As StaticLibraryTypes.ITrafficAreaType Implements IDesignLayerset.TrafficArea
             Get
                 Select Case UID_TrafficArea
                     Case StaticLibraryTypes.pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA.UniqueID
@@ -457,14 +457,14 @@ Namespace pc07.DS
                         Return StaticLibraryTypes.pcStaticLibrary.Types.TrafficAreaTypes.TrafficAreaA
                 End Select
             End Get
-            Set(value As StaticLibraryTypes.CymeFenTrafficAreaType)
+            Set(value As StaticLibraryTypes.ITrafficAreaType)
                 Me.UID_TrafficArea = value.UniqueID
                 MarkDesignLayersetDirty()
             End Set
         End Property
 
 
-        Public ReadOnly Property AnalysisTypeName As String Implements CymeFenDesignLayerset.AnalysisTypeName
+        Public ReadOnly Property AnalysisTypeName As String Implements IDesignLayerset.AnalysisTypeName
             Get
                 If String.IsNullOrEmpty(Me.UID_DSAnalysisTypeCode) Then
                     Return ""
@@ -479,7 +479,7 @@ Namespace pc07.DS
         End Sub
 
         Public Property AASHTO_ESALs() As Double _
-            Implements CymeFenDesignLayerset.AASHTO_ESALs
+            Implements IDesignLayerset.AASHTO_ESALs
             Get
                 Return DoubleValue("AASHTO_ESALs", "AASHTO_ESALs")
             End Get
@@ -489,7 +489,7 @@ Namespace pc07.DS
         End Property
 
         Public Property FrostLimitedSubgradePrep() As Double _
-            Implements CymeFenDesignLayerset.FrostLimitedSubgradePrep
+            Implements IDesignLayerset.FrostLimitedSubgradePrep
             Get
                 Return DoubleValue("FrostLimitedSubgradePrep", "FrostLimitedSubgradePrep")
             End Get
@@ -499,7 +499,7 @@ Namespace pc07.DS
         End Property
 
         Public Property engFrostLimitedSubgradePrep() As Double _
-            Implements CymeFenDesignLayerset.engFrostLimitedSubgradePrep
+            Implements IDesignLayerset.engFrostLimitedSubgradePrep
             Get
                 Return Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Foot, Me.FrostLimitedSubgradePrep)
             End Get
@@ -508,7 +508,7 @@ Namespace pc07.DS
             End Set
         End Property
         Public Property uFrostLimitedSubgradePrep() As Double _
-            Implements CymeFenDesignLayerset.uFrostLimitedSubgradePrep
+            Implements IDesignLayerset.uFrostLimitedSubgradePrep
             Get
                 If DataAdapter.IsEnglishUnitsUser Then
                     Return Math.Round(Me.engFrostLimitedSubgradePrep, 0)
@@ -526,7 +526,7 @@ Namespace pc07.DS
         End Property
 
         Public Property FrostReducedSubgradePrep() As Double _
-            Implements CymeFenDesignLayerset.FrostReducedSubgradePrep
+            Implements IDesignLayerset.FrostReducedSubgradePrep
             Get
                 Return DoubleValue("FrostReducedSubgradePrep", "FrostReducedSubgradePrep")
             End Get
@@ -536,7 +536,7 @@ Namespace pc07.DS
         End Property
 
         Public Property engFrostReducedSubgradePrep() As Double _
-        Implements CymeFenDesignLayerset.engFrostReducedSubgradePrep
+        Implements IDesignLayerset.engFrostReducedSubgradePrep
             Get
                 Return Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Foot, Me.FrostReducedSubgradePrep)
             End Get
@@ -545,7 +545,7 @@ Namespace pc07.DS
             End Set
         End Property
         Public Property uFrostReducedSubgradePrep() As Double _
-            Implements CymeFenDesignLayerset.uFrostReducedSubgradePrep
+            Implements IDesignLayerset.uFrostReducedSubgradePrep
             Get
                 If DataAdapter.IsEnglishUnitsUser Then
                     Return Math.Round(Me.engFrostReducedSubgradePrep, 0)
@@ -564,7 +564,7 @@ Namespace pc07.DS
 
 
         Public Property UID_DSAnalysisTypeCode() As String _
-            Implements CymeFenDesignLayerset.UID_DSAnalysisTypeCode
+            Implements IDesignLayerset.UID_DSAnalysisTypeCode
             Get
                 Return StringValue("UID_DSAnalysisTypeCode", "UID_DSAnalysisTypeCode")
             End Get
@@ -574,7 +574,7 @@ Namespace pc07.DS
         End Property
 
 
-        Public Property PavementTypeDesignOrEvaluation As StaticLibraryTypes.PavementStructureType.IDs Implements CymeFenDesignLayerset.PavementTypeDesignOrEvaluation
+        Public Property PavementTypeDesignOrEvaluation As StaticLibraryTypes.PavementStructureType.IDs Implements IDesignLayerset.PavementTypeDesignOrEvaluation
             Get
                 Return StaticLibraryTypes.PavementStructureType.ConvertString2ID(Me.UID_DesignType)
             End Get
@@ -584,7 +584,7 @@ Namespace pc07.DS
         End Property
 
         Public Property UID_DesignType() As String _
-            Implements CymeFenDesignLayerset.UID_DesignType
+            Implements IDesignLayerset.UID_DesignType
             Get
                 Return StringValue("UID_DesignType", "UID_DesignType")
             End Get
@@ -597,8 +597,8 @@ Namespace pc07.DS
         ''' Adding a drainage layer also adds its paired separation layer. DeleteThisLayer removes
         ''' the pair together, so the two must stay in step.
         ''' </summary>
-        Public Overrides Function AddNewLayer(UID_LayerType As String, UID_MaterialType As String, isDesign As Boolean, Optional UID_Season As String = "", Optional ServiceType As String = "", Optional TrafficPattern As CymeFenTrafficPattern = Nothing, Optional PavementUseCategory As CymeFenFeatureDataRecord.PavementUseCategories = Nothing, Optional CompactionString As String = "", Optional pavementtype As String = "") As CymeFenLayer
-            Dim layer As CymeFenLayer = MyBase.AddNewLayer(UID_LayerType, UID_MaterialType, isDesign, UID_Season, ServiceType, TrafficPattern, PavementUseCategory, CompactionString, pavementtype)
+        Public Overrides Function AddNewLayer(UID_LayerType As String, UID_MaterialType As String, isDesign As Boolean, Optional UID_Season As String = "", Optional ServiceType As String = "", Optional TrafficPattern As ITrafficPattern = Nothing, Optional PavementUseCategory As IFeatureDataRecord.PavementUseCategories = Nothing, Optional CompactionString As String = "", Optional pavementtype As String = "") As ILayer
+            Dim layer As ILayer = MyBase.AddNewLayer(UID_LayerType, UID_MaterialType, isDesign, UID_Season, ServiceType, TrafficPattern, PavementUseCategory, CompactionString, pavementtype)
             Dim layerTypeID As Integer = layer.LayerType.TypeID
             If StaticLibraryTypes.LayerTypes.IsDrainage(layerTypeID) Then
                 Dim sep As StaticLibraryTypes.LayerType
@@ -619,7 +619,7 @@ Namespace pc07.DS
                     Dim modifiedOrStabilizedSubgradeLayers = Me.OrderedLayers.Where(Function(l) l.LayerType.TypeID = StaticLibraryTypes.LayerTypes.Modified_Subgrade.ID Or l.LayerType.TypeID = StaticLibraryTypes.LayerTypes.Stabilized_Subgrade.ID)
                     If modifiedOrStabilizedSubgradeLayers.Count > 0 Then
                         Dim otherPosition As Integer = modifiedOrStabilizedSubgradeLayers.Last.LayerPositionInCategory
-                        For Each otherLayer As CymeFenLayer In Me.OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = StaticLibraryTypes.LayerTypeCategories.CategorySubgrade.ID)
+                        For Each otherLayer As ILayer In Me.OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = StaticLibraryTypes.LayerTypeCategories.CategorySubgrade.ID)
                             If otherLayer.LayerPositionInCategory <= otherPosition Then
                                 otherLayer.LayerPositionInCategory -= 1
                             End If
@@ -632,7 +632,7 @@ Namespace pc07.DS
             End If
             ' Existing PCC and AC layers are never analyzed when added.
             If layerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Existing_PCC Or layerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.Existing_AC Then
-                CType(layer, CymeFenDesignLayer).Analyze = False
+                CType(layer, IDesignLayer).Analyze = False
             End If
             Return layer
         End Function
@@ -641,8 +641,8 @@ Namespace pc07.DS
         ''' 99 is the "no layer type" sentinel. Analyze defaults to False, and only the flexible,
         ''' flexible mat, full-depth and composite branch turns it on.
         ''' </summary>
-        Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = 99) As CymeFenLayer
-            Dim l As CymeFenDesignLayer = LayersCollection.AddNewItem("", True)
+        Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = 99) As ILayer
+            Dim l As IDesignLayer = LayersCollection.AddNewItem("", True)
             l.Analyze = False
             If newLayerTypeID <> 99 Then
                 l.LayerTypeID = newLayerTypeID
@@ -655,7 +655,7 @@ Namespace pc07.DS
                     l.Analyze = False
                     ' Adding bedrock sets Bond to 1 on the last subgrade layer. It also replaces a
                     ' negative subgrade thickness with an engThickness of 240.
-                    Dim subgradeLayer As CymeFenLayer = (From dLayer As CymeFenLayer In Me.OrderedLayers
+                    Dim subgradeLayer As ILayer = (From dLayer As ILayer In Me.OrderedLayers
                                                       Where dLayer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).Last
                     If subgradeLayer IsNot Nothing Then
                         subgradeLayer.Bond = 1
@@ -705,7 +705,7 @@ Namespace pc07.DS
         ''' match exactly. Navy always gets 24, and any other non-Air Force service uses the
         ''' enumeration of the selected compaction traffic type.
         ''' </summary>
-        Private Function DepthOfCompactionIDForMinThickness(ServiceType As String, isShoulder As Boolean, compactionTrafficUID As String, Optional TrafficPattern As CymeFenTrafficPattern = Nothing) As Integer
+        Private Function DepthOfCompactionIDForMinThickness(ServiceType As String, isShoulder As Boolean, compactionTrafficUID As String, Optional TrafficPattern As ITrafficPattern = Nothing) As Integer
             If ServiceType = "0 - Air Force" Then
                 ' A shoulder, or a missing traffic pattern, uses 0, the most severe case according
                 ' to the comment below. Otherwise the pattern's traffic area enumeration is used.
@@ -728,7 +728,7 @@ Namespace pc07.DS
         ''' <param name="l">A layer</param>
         ''' <param name="isLayeredElastic">Whether this is a layered elastic calculation.  If true, then the layer must be the subgrade</param>
         ''' <returns>The layer's CBR or K</returns>
-        Private Function determineLayerCBRFromContext(l As CymeFenLayer, isLayeredElastic As Boolean) As Double
+        Private Function determineLayerCBRFromContext(l As ILayer, isLayeredElastic As Boolean) As Double
             ' The layered elastic model converts the lowest modulus across seasons to a CBR, so
             ' the weakest season controls. Non-flexible surfaces outside layered elastic always
             ' use 80.
@@ -752,7 +752,7 @@ Namespace pc07.DS
         ''' <param name="pavementtype">Flexible, Rigid, or Composite (moot for Air Force)</param>
         ''' <param name="PavementUseCategory">Airfield or Roadway</param>
         ''' <remarks></remarks>
-        Public Overridable Sub CalculateMinimumThicknesses(ServiceType As String, TrafficPattern As CymeFenTrafficPattern, compactionTrafficUID As String, pavementtype As String, PavementUseCategory As CymeFenFeatureDataRecord.PavementUseCategories, Optional topLayerFlexStrength As Double = -1) Implements CymeFenDesignLayerset.CalculateMinimumThicknesses
+        Public Overridable Sub CalculateMinimumThicknesses(ServiceType As String, TrafficPattern As ITrafficPattern, compactionTrafficUID As String, pavementtype As String, PavementUseCategory As IFeatureDataRecord.PavementUseCategories, Optional topLayerFlexStrength As Double = -1) Implements IDesignLayerset.CalculateMinimumThicknesses
             ' Assigns minimum thicknesses for airfield or roadway use. A negative
             ' engMinimumThickness marks a user-entered minimum and is never touched. Computed
             ' minimums only ever raise engThickness, never lower it.
@@ -766,7 +766,7 @@ Namespace pc07.DS
             Dim mindepth As Double
             Dim depthComac As Integer
             Dim FDRType As Integer
-            Dim vehicle As CymeFenVehicle
+            Dim vehicle As IVehicle
             Dim esal As Double
             Dim subgradeStrength As Double
             Dim subgradeMaterialType As Integer
@@ -782,7 +782,7 @@ Namespace pc07.DS
             ' Every layer is visited, so the last base layer sets modBase and the last drainage
             ' layer sets modSubbase. The subgrade strength is CBR for flexible surfaces and k
             ' otherwise. It stays 0 when there is no subgrade layer.
-            For Each design_layer As CymeFenLayer In OrderedLayers
+            For Each design_layer As ILayer In OrderedLayers
                 If design_layer.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then
                     subgradeMaterialType = design_layer.MaterialTypeID
                     If subgradeIsLayeredElastic Then
@@ -824,7 +824,7 @@ Namespace pc07.DS
                 modBase = modSubbase
             End If
 
-            If PavementUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Airfield Then
+            If PavementUseCategory = IFeatureDataRecord.PavementUseCategories.Airfield Then
                 projectService = StaticLibraryTypes.pcStaticLibrary.Types.ServiceTypeConvert(ServiceType)
                 strPavemntType = StaticLibraryTypes.PavementStructureType.ConvertString2ID(pavementtype)
                 ' Composite and rigid overlay structures take the shoulder branch, which needs no
@@ -837,7 +837,7 @@ Namespace pc07.DS
                     depthComac = DepthOfCompactionIDForMinThickness(ServiceType, False, compactionTrafficUID, TrafficPattern)
                     ' Only computed minimums are zeroed, so that each is recalculated from scratch
                     ' below. Negative, user-entered minimums survive.
-                    For Each layer As CymeFenDesignLayer In Me.OrderedLayers
+                    For Each layer As IDesignLayer In Me.OrderedLayers
                         If layer.engMinimumThickness >= 0 Then
                             layer.engMinimumThickness = 0
                         End If
@@ -845,7 +845,7 @@ Namespace pc07.DS
                     FDRType = WelleRia.PCASE.Enumerations.GetTrafficAreaEnumeration(Me.UID_TrafficArea)
                     Dim trafficCompaction As pcToolsCore.OnTheFlyTrafficPatternResults = CalculateControllingVehicleForLayerSet()
                     vehicle = Me.Vehicles.Item(trafficCompaction.UID_VehicleId)
-                    For Each layer As CymeFenDesignLayer In Me.OrderedLayers
+                    For Each layer As IDesignLayer In Me.OrderedLayers
 
 
                         Dim depth As Double = layer.MinimumThicknessForAirfield( _
@@ -875,7 +875,7 @@ Namespace pc07.DS
                     ' Shoulders use traffic area 0 and no vehicle. Passing True makes the Air
                     ' Force compaction depth take its most severe case.
                     depthComac = DepthOfCompactionIDForMinThickness(ServiceType, True, compactionTrafficUID, Nothing)
-                    For Each layer As CymeFenDesignLayer In Me.OrderedLayers
+                    For Each layer As IDesignLayer In Me.OrderedLayers
 
                         Dim depth As Double = layer.MinimumThicknessForAirfield( _
                                                                                Me.PavementStructureType, _
@@ -919,13 +919,13 @@ Namespace pc07.DS
 
                 ' maxTirePress starts at 0 and ends as the highest tire pressure in psi over every
                 ' gear of every vehicle in the pattern.
-                For Each TItem As CymeFenTrafficItem In TrafficPattern.TrafficCollection.Members
-                    For Each GearTire As CymeFenGearTire In TItem.Vehicle.GearTireList
+                For Each TItem As ITrafficItem In TrafficPattern.TrafficCollection.Members
+                    For Each GearTire As IGearTire In TItem.Vehicle.GearTireList
                         If maxTirePress < GearTire.PressureForTire.PSI Then maxTirePress = GearTire.PressureForTire.PSI
                     Next
 
                 Next
-                For Each layer As CymeFenDesignLayer In Me.OrderedLayers
+                For Each layer As IDesignLayer In Me.OrderedLayers
                     mindepth = layer.MinimumThicknessForRoadway( _
                                                                Me.PavementStructureType, _
                                                                esal, _
@@ -951,15 +951,15 @@ Namespace pc07.DS
         ''' Drainage and separation layers live in pairs. Deleting either one also deletes every
         ''' layer in the partner category, mirroring AddNewLayer.
         ''' </summary>
-        Protected Overrides Sub DeleteThisLayer(Layer As CymeFenLayer)
+        Protected Overrides Sub DeleteThisLayer(Layer As ILayer)
             Dim maybeDeleteDrainage = Sub(categoryID As Integer)
-                                          Dim others = From dl As CymeFenDesignLayer In LayersCollection
+                                          Dim others = From dl As IDesignLayer In LayersCollection
                                                        Where dl.LayerType.Category.CategoryID = categoryID
                                           ' The query is lazy and reads LayersCollection. It is
                                           ' copied into a list first so that deleting does not
                                           ' modify the collection while it is still being
                                           ' enumerated.
-                                          Dim othersInALuckyList As IList(Of CymeFenDesignLayer) = New List(Of CymeFenDesignLayer)
+                                          Dim othersInALuckyList As IList(Of IDesignLayer) = New List(Of IDesignLayer)
                                           For Each oDl In others
                                               othersInALuckyList.Add(oDl)
                                           Next
@@ -983,10 +983,10 @@ Namespace pc07.DS
         Public Overrides Sub Delete()
             Owner.LayersetsCollection.Delete(Me, True)
         End Sub
-        Protected Overrides Sub PatternCalculation(Vehicles As IDictionary(Of String, CymeFenVehicle), Scenario As CymeFenLayerSet, Pattern As CymeFenTrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
+        Protected Overrides Sub PatternCalculation(Vehicles As IDictionary(Of String, IVehicle), Scenario As ILayerSet, Pattern As ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
             'NOP Do nothing
         End Sub
-        Public Overrides Function Copy() As CymeFenLayerSet
+        Public Overrides Function Copy() As ILayerSet
             Return Owner.LayersetsCollection.CopyAndAddNewItem(Name, Me)
         End Function
         Public Overrides Sub Layers_Clear()
@@ -994,13 +994,13 @@ Namespace pc07.DS
         End Sub
 
 
-        Default Protected Overrides ReadOnly Property Layer(UID_Layer As String) As CymeFenLayer
+        Default Protected Overrides ReadOnly Property Layer(UID_Layer As String) As ILayer
             Get
                 Return LayersCollection(UID_Layer)
             End Get
         End Property
 
-        Protected Overrides Sub RemoveItem(ByVal Layer As CymeFenLayer)
+        Protected Overrides Sub RemoveItem(ByVal Layer As ILayer)
             LayersCollection.Delete(Layer, True)
             MarkDesignLayersetDirty()
         End Sub
@@ -1037,9 +1037,9 @@ Namespace pc07.DS
         Protected Overrides Sub CopyPropertiesFromSource(srcDataRow As DataRow, srcObject As IHaveIdentity)
             MyBase.CopyPropertiesFromSource(srcDataRow, srcObject)
             SaveChanges()
-            Dim sourceDesignLayerSet As CymeFenDesignLayerset = srcObject
+            Dim sourceDesignLayerSet As IDesignLayerset = srcObject
             SYS_Dirty = True
-            For Each srcLayer As CymeFenDesignLayer In sourceDesignLayerSet.OrderedLayersList()
+            For Each srcLayer As IDesignLayer In sourceDesignLayerSet.OrderedLayersList()
                 LayersCollection.CopyAndAddNewItem("", srcLayer)
             Next
             SaveChanges()
@@ -1048,12 +1048,12 @@ Namespace pc07.DS
         ''' <summary>
         ''' Sets analyze field for layers.
         ''' </summary>
-        Public Sub SetAnalyze() Implements CymeFenDesignLayerset.SetAnalyze
+        Public Sub SetAnalyze() Implements IDesignLayerset.SetAnalyze
             ' Only overlay structures are changed. PCC over PCC, PCC over AC and
             ' AC over AC analyze only the overlay layers. AC over PCC analyzes
             ' only PCC layers. Every other type keeps its current Analyze flags.
             Dim PavementTypeDesignOrEvaluation = Me.PavementTypeDesignOrEvaluation
-            For Each layer As CymeFenDesignLayer In Me.OrderedLayers
+            For Each layer As IDesignLayer In Me.OrderedLayers
                 Select Case PavementTypeDesignOrEvaluation
                     Case StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC, _
                          StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC, _
@@ -1074,19 +1074,19 @@ Namespace pc07.DS
             Next
         End Sub
 
-        Public ReadOnly Property AllYear() As CymeFenSeasonSet Implements CymeFenDesignLayerset.AllYear
+        Public ReadOnly Property AllYear() As ISeasonSet Implements IDesignLayerset.AllYear
             Get
                 Return CType(Owner, IAmAnEvaluation).AllYear
             End Get
         End Property
 
-        Public ReadOnly Property SeasonUIDs() As HashSet(Of String) Implements CymeFenDesignLayerset.SeasonUIDs
+        Public ReadOnly Property SeasonUIDs() As HashSet(Of String) Implements IDesignLayerset.SeasonUIDs
             Get
                 Return CType(Owner, IAmAnEvaluation).SeasonUIDs
             End Get
         End Property
 
-        Public ReadOnly Property TrafficPattern As CymeFenTrafficPattern Implements CymeFenDesignLayerset.TrafficPattern
+        Public ReadOnly Property TrafficPattern As ITrafficPattern Implements IDesignLayerset.TrafficPattern
             Get
                 If UID_DSGNTPUniqueId = "" Then
                     'must return nothing when the layer set does not contain a traffic pattern
@@ -1101,12 +1101,12 @@ Namespace pc07.DS
         ''' Returns the subgrade strength in eng units: CBR or k depending on the model and pavement
         ''' type. It returns 0 when nothing matches.
         ''' </summary>
-        Public Function engGetSubgradeStrength() As Double Implements CymeFenDesignLayerset.engGetSubgradeStrength
+        Public Function engGetSubgradeStrength() As Double Implements IDesignLayerset.engGetSubgradeStrength
             Dim meng_SubgradeStrength As Double
 
             If UID_DSAnalysisTypeCode = "K_CalculationModel" Then
 
-                For Each design_layer As CymeFenDesignLayer In OrderedLayers
+                For Each design_layer As IDesignLayer In OrderedLayers
                     ' For the k model this takes the first layer in order with a usable k. An
                     ' engKValue of -1 disqualifies the layer even if its effective k is positive.
                     If design_layer.engKValue <> -1 AndAlso (design_layer.engKValue > 0 Or design_layer.engEffectiveK > 0) Then
@@ -1124,7 +1124,7 @@ Namespace pc07.DS
             Else
                 ' Non-k models read from the first subgrade layer, so one must exist. Pavement
                 ' types not listed below leave the strength at 0.
-                Dim subgrade As CymeFenDesignLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).FirstOrDefault
+                Dim subgrade As IDesignLayer = OrderedLayers.Where(Function(l) l.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).FirstOrDefault
 
                 Select Case Me.PavementTypeDesignOrEvaluation
                     Case StaticLibraryTypes.PavementStructureType.IDs.Flexible
@@ -1154,31 +1154,31 @@ Namespace pc07.DS
             engGetSubgradeStrength = meng_SubgradeStrength
         End Function
 
-        Public Function CalculateControllingVehicleForLayerSet() As pcToolsCore.OnTheFlyTrafficPatternResults Implements CymeFenDesignLayerset.CalculateControllingVehicleForLayerSet
+        Public Function CalculateControllingVehicleForLayerSet() As pcToolsCore.OnTheFlyTrafficPatternResults Implements IDesignLayerset.CalculateControllingVehicleForLayerSet
             Return CalculateControllingForDesignLayerSet(Owner, Me, Me.TrafficPattern, Me.Vehicles)
         End Function
 
-        Private Function CalculateControllingForDesignLayerSet(D As CymeFenDesign, L As CymeFenDesignLayerset, TrafficPattern As CymeFenTrafficPattern, Vehicles As IDictionary(Of String, CymeFenVehicle)) As OnTheFlyTrafficPatternResults
+        Private Function CalculateControllingForDesignLayerSet(D As IDesign, L As IDesignLayerset, TrafficPattern As ITrafficPattern, Vehicles As IDictionary(Of String, IVehicle)) As OnTheFlyTrafficPatternResults
             Return WelleRia.PCASE.TrafficPatterns.CalculateControllingForDesignLayerSet(D, L, TrafficPattern, Vehicles, "", "")
         End Function
 
-        Public Sub GetPCCJointAndDowelRequirements(ByRef minimumJointSpacing As Double, ByRef maximumJointSpacing As Double, ByRef minimumDowelLength As Double, ByRef maximumDowelSpacing As Double, ByRef minimumDowelDiameter As Double, ByRef maximumDowelDiameter As Double, ByRef chosenFrostSolution As CymeFenDesignLayerset.PossibleFrostSolutions) Implements CymeFenDesignLayerset.GetPCCJointAndDowelRequirements
+        Public Sub GetPCCJointAndDowelRequirements(ByRef minimumJointSpacing As Double, ByRef maximumJointSpacing As Double, ByRef minimumDowelLength As Double, ByRef maximumDowelSpacing As Double, ByRef minimumDowelDiameter As Double, ByRef maximumDowelDiameter As Double, ByRef chosenFrostSolution As IDesignLayerset.PossibleFrostSolutions) Implements IDesignLayerset.GetPCCJointAndDowelRequirements
             'threshold is the top layer thickness
-            Dim firstLayer As CymeFenDesignLayer = CType(Me.OrderedLayers.First, CymeFenDesignLayer)
+            Dim firstLayer As IDesignLayer = CType(Me.OrderedLayers.First, IDesignLayer)
             Dim layerType As StaticLibraryTypes.LayerTypes.TypeIDs = firstLayer.LayerTypeID
             Dim threshold As Double
             ' The threshold is the top layer's thickness under the preferred frost solution.
             ' NoSelectedFrostSolution falls to the Else branch, so it is reported back as
             ' NonFrost with the plain thickness.
-            If PreferredFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration Then
+            If PreferredFrostSolution = IDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration Then
                 threshold = firstLayer.engLimitedSubgradePenetrationThickness
-                chosenFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
-            ElseIf PreferredFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength Then
+                chosenFrostSolution = IDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
+            ElseIf PreferredFrostSolution = IDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength Then
                 threshold = firstLayer.engReducedSubgradeStrengthThickness
-                chosenFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
+                chosenFrostSolution = IDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
             Else
                 threshold = firstLayer.engThickness
-                chosenFrostSolution = CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost
+                chosenFrostSolution = IDesignLayerset.PossibleFrostSolutions.NonFrost
             End If
             ' The joint and dowel outputs are assigned only for these top-layer types. For any
             ' other top layer the ByRef limits keep whatever the caller passed in, while
@@ -1191,7 +1191,7 @@ Namespace pc07.DS
         ''' Subgrade preparation matters only with project frost evidence and a subgrade frost group
         ''' code of 4-F1, 5-F2 or 6-F3F4. The set must contain a subgrade layer.
         ''' </summary>
-        Public Function SubgradePreparationIsRelevant() As Boolean Implements CymeFenDesignLayerset.SubgradePreparationIsRelevant
+        Public Function SubgradePreparationIsRelevant() As Boolean Implements IDesignLayerset.SubgradePreparationIsRelevant
             If Not Me.EvidenceOfFrostProject Then
                 Return False
             Else
@@ -1209,7 +1209,7 @@ Namespace pc07.DS
         ''' <value></value>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public ReadOnly Property PreferredFrostSolution As CymeFenDesignLayerset.PossibleFrostSolutions Implements CymeFenDesignLayerset.PreferredFrostSolution
+        Public ReadOnly Property PreferredFrostSolution As IDesignLayerset.PossibleFrostSolutions Implements IDesignLayerset.PreferredFrostSolution
             Get
                 ' Compares the two frost methods by summing layer thicknesses above the subgrade.
                 ' The subgrade is skipped, and non-positive entries count as zero. No frost
@@ -1220,7 +1220,7 @@ Namespace pc07.DS
                     Dim limitedPenetrationSum As Double = 0
                     Dim designSum As Double = 0
 
-                    For Each design_layer As CymeFenDesignLayer In Me.OrderedLayers
+                    For Each design_layer As IDesignLayer In Me.OrderedLayers
                         If design_layer.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.SUBG Then
                             If design_layer.ReducedSubgradeStrengthThickness > 0 Then
                                 reducedStrengthSum += design_layer.ReducedSubgradeStrengthThickness
@@ -1244,28 +1244,28 @@ Namespace pc07.DS
                         ' thickness. This test must stay ahead of the comparison below, or the tie
                         ' would be reported as thickening.
                         If reducedStrengthSum = designSum And limitedPenetrationSum = designSum Then
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost
+                            Return IDesignLayerset.PossibleFrostSolutions.NonFrost
                         ElseIf reducedStrengthSum <= limitedPenetrationSum Then
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
+                            Return IDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
                         Else
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
+                            Return IDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
                         End If
                     ElseIf reducedStrengthSum >= designSum Then
-                        Return CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
+                        Return IDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
                     ElseIf limitedPenetrationSum >= designSum Then
-                        Return CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
+                        Return IDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
                     Else
                         ' Both sums are below the design total. If neither method produced any
                         ' thickness the result is Infeasible; otherwise the plain design thickness
                         ' is used.
                         If limitedPenetrationSum = 0 AndAlso reducedStrengthSum = 0 Then
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution
+                            Return IDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution
                         Else
-                            Return CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost
+                            Return IDesignLayerset.PossibleFrostSolutions.NonFrost
                         End If
                     End If
                 Else
-                    Return CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution
+                    Return IDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution
                 End If
             End Get
         End Property
@@ -1275,13 +1275,13 @@ Namespace pc07.DS
         ''' exactly once among its service's classes. An unrecognised service gets an empty list, so
         ''' it never matches.
         ''' </summary>
-        Public ReadOnly Property CompactionTrafficClassMatchesProjectService As Boolean Implements CymeFenDesignLayerset.CompactionTrafficClassMatchesProjectService
+        Public ReadOnly Property CompactionTrafficClassMatchesProjectService As Boolean Implements IDesignLayerset.CompactionTrafficClassMatchesProjectService
             Get
-                Dim oFDR As CymeFenDesign = Owner
-                If oFDR.FDR.SYS_FDRUseCategory = CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking Then
+                Dim oFDR As IDesign = Owner
+                If oFDR.FDR.SYS_FDRUseCategory = IFeatureDataRecord.PavementUseCategories.Roadway_Parking Then
                     Return True
                 Else
-                    Dim compactionClasses As IEnumerable(Of StaticLibraryTypes.CymeFenDepthOfCompactionType)
+                    Dim compactionClasses As IEnumerable(Of StaticLibraryTypes.IDepthOfCompactionType)
                     Select Case CType(oFDR, IAmAnEvaluation).UID_ServiceCode
                         Case "0 - Air Force"
                             compactionClasses = StaticLibraryTypes.pcStaticLibrary.Types.DepthOfCompactionTypes.CompactionClassAirforceClassTypes
@@ -1290,7 +1290,7 @@ Namespace pc07.DS
                         Case "2 - Navy"
                             compactionClasses = StaticLibraryTypes.pcStaticLibrary.Types.DepthOfCompactionTypes.CompactionClassNavyClassTypes
                         Case Else
-                            compactionClasses = New List(Of StaticLibraryTypes.CymeFenDepthOfCompactionType)
+                            compactionClasses = New List(Of StaticLibraryTypes.IDepthOfCompactionType)
                     End Select
                     Return compactionClasses.Where(Function(c) c.UniqueID = SYS_DepthOfCompactionClass).Count = 1
                 End If
@@ -1303,7 +1303,7 @@ Namespace pc07.DS
         ''' factor 1.8 converts a degree-day count from Celsius to Fahrenheit degrees, so 500
         ''' becomes 900. Temperature and season lengths pass through unscaled.
         ''' </summary>
-        Private Sub getEngFrostCalculationParameters(ownerDesign As CymeFenDesign, ByRef MeanAnnualTemperature As Double, ByRef StdDevMeanAnnualFreezingDegreeDay As Double, ByRef MeanAnnualFreezingDegreeDay As Double, _
+        Private Sub getEngFrostCalculationParameters(ownerDesign As IDesign, ByRef MeanAnnualTemperature As Double, ByRef StdDevMeanAnnualFreezingDegreeDay As Double, ByRef MeanAnnualFreezingDegreeDay As Double, _
                                                      ByRef MeanLengthFreezingSeason As Double, ByRef StdDevMeanLengthFreezingSeason As Double)
             Dim FS As StaticWeatherData.FrostStationInformation
             FS = CType(ownerDesign.ProjectProperties, IHaveFrostSatationInformation).Frost
@@ -1314,7 +1314,7 @@ Namespace pc07.DS
             StdDevMeanLengthFreezingSeason = FS.SDOfLengthOfFreezingSeason
             FS = Nothing
         End Sub
-        Private Function engCalculateDepthOfFrostFromFrostStationParameters(ownerDesign As CymeFenDesign, MeanAnnualTemperature As Double, StdDevMeanAnnualFreezingDegreeDay As Double, MeanAnnualFreezingDegreeDay As Double, _
+        Private Function engCalculateDepthOfFrostFromFrostStationParameters(ownerDesign As IDesign, MeanAnnualTemperature As Double, StdDevMeanAnnualFreezingDegreeDay As Double, MeanAnnualFreezingDegreeDay As Double, _
                                                      MeanLengthFreezingSeason As Double, StdDevMeanLengthFreezingSeason As Double) As Double
             ' The mean freezing degree-days come before their standard deviation here, the reverse
             ' of this method's parameter order. Keep the positional order when editing either
@@ -1325,7 +1325,7 @@ Namespace pc07.DS
         ''' Rigid overlay and composite are designed with the shoulder routine, which takes no
         ''' controlling vehicle or traffic pattern. Every other structure uses the CBR/k routine.
         ''' </summary>
-        Private Sub recalculateOnceCBRK(controllingVehicle As CymeFenVehicle, useFrost As Boolean, engFrostPenetration As Double, seasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue), trafficPattern As CymeFenTrafficPattern, _
+        Private Sub recalculateOnceCBRK(controllingVehicle As IVehicle, useFrost As Boolean, engFrostPenetration As Double, seasonalValues As List(Of pcToolsCore.ISeasonalValue), trafficPattern As ITrafficPattern, _
                                    meanAnnualTemperature As Double, stdDevMeanAnnualFreezingDegreeDay As Double, meanAnnualFreezingDegreeDay As Double, _
                                    meanLengthFreezingSeason As Double, stdDevMeanLengthFreezingSeason As Double)
             If Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible Then
@@ -1341,7 +1341,7 @@ Namespace pc07.DS
         ''' SYS_Dirty stays set and nothing is saved here, because the reset and the save sit after
         ''' the calculation inside the Try.
         ''' </summary>
-        Private Sub recalculateCBRKWithFrostLoop(progress As IProgress(Of Tuple(Of String, Integer)), controllingVehicle As CymeFenVehicle, useFrost As Boolean, engFrostPenetrationInitial As Double, seasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue), trafficPattern As CymeFenTrafficPattern, _
+        Private Sub recalculateCBRKWithFrostLoop(progress As IProgress(Of Tuple(Of String, Integer)), controllingVehicle As IVehicle, useFrost As Boolean, engFrostPenetrationInitial As Double, seasonalValues As List(Of pcToolsCore.ISeasonalValue), trafficPattern As ITrafficPattern, _
                                    meanAnnualTemperature As Double, stdDevMeanAnnualFreezingDegreeDay As Double, meanAnnualFreezingDegreeDay As Double, _
                                    meanLengthFreezingSeason As Double, stdDevMeanLengthFreezingSeason As Double, errorLoggingKey As Object)
             Try
@@ -1387,9 +1387,9 @@ Namespace pc07.DS
         ''' from the resulting layers. Rigid overlay and composite run without a traffic pattern;
         ''' every other type throws ArgumentException when the pattern is missing or empty.
         ''' </summary>
-        Public Sub Calculate(progress As IProgress(Of Tuple(Of String, Integer)), ErrorLoggingKey As Object) Implements CymeFenDesignLayerset.Calculate
-            Dim D As CymeFenDesign = Owner
-            Dim TrafficPattern As CymeFenTrafficPattern = Nothing
+        Public Sub Calculate(progress As IProgress(Of Tuple(Of String, Integer)), ErrorLoggingKey As Object) Implements IDesignLayerset.Calculate
+            Dim D As IDesign = Owner
+            Dim TrafficPattern As ITrafficPattern = Nothing
 
             Dim FrostEngAirTemp As Double = 0
             Dim FrostEngStdAirTemp As Double = 0
@@ -1424,8 +1424,8 @@ Namespace pc07.DS
             End If
 
             If Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.Rigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid Or Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC Then
-                Dim firstPCCLayer As CymeFenDesignLayer = (From layer As CymeFenDesignLayer In Me.OrderedLayersList _
-                                                       Where CType(layer, CymeFenLayer).IsPCC).FirstOrDefault
+                Dim firstPCCLayer As IDesignLayer = (From layer As IDesignLayer In Me.OrderedLayersList _
+                                                       Where CType(layer, ILayer).IsPCC).FirstOrDefault
                 If firstPCCLayer IsNot Nothing Then
                     ' Steel above 0.5 percent only adds an information message. Nothing in this
                     ' method caps the value.
@@ -1441,23 +1441,23 @@ Namespace pc07.DS
                 If TrafficPattern.TrafficCollection.Members.Count = 0 Then Throw New ArgumentException("Can't calculate because the traffic pattern for the layer model has no traffic")
             End If
 
-            Dim OrderedLayers As List(Of CymeFenDesignLayer) = Me.OrderedLayersList
+            Dim OrderedLayers As List(Of IDesignLayer) = Me.OrderedLayersList
 
             Select Case strDbFrostCalculationType
                 Case "CBR_CalculationModel", "K_CalculationModel"
-                    Dim seasonalValues As New List(Of CymeFenSeasonalValue)
+                    Dim seasonalValues As New List(Of ISeasonalValue)
                     ' The CBR and K models use only the first season of the all-year set. Seasonal
                     ' values from any other season are ignored.
                     Dim AllYearUID As String = AllYear.SeasonUIDs.First
-                    For Each layer As CymeFenDesignLayer In Me.OrderedLayers
-                        For Each value In CType(layer, CymeFenLayer).SeasonalValues
+                    For Each layer As IDesignLayer In Me.OrderedLayers
+                        For Each value In CType(layer, ILayer).SeasonalValues
                             If value.UID_SEASNVSEANSUniqueID = AllYearUID Then
                                 seasonalValues.Add(value)
                             End If
                         Next
                     Next
                     If Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid And Not Me.PavementStructureType = StaticLibraryTypes.PavementStructureType.IDs.ShouldersFlexible Then
-                        Dim controllingVehicle As CymeFenVehicle = Nothing
+                        Dim controllingVehicle As IVehicle = Nothing
                         If progress IsNot Nothing Then progress.Report(New Tuple(Of String, Integer)("Calculating controlling vehicle", 10))
                         Try
                             ' If the controlling vehicle cannot be found, the whole Calculate ends
@@ -1483,10 +1483,10 @@ Namespace pc07.DS
                     End If
                 Case "LE_CalculationModel"
                     Try
-                        Dim SeasonSet As CymeFenSeasonSet = Me.SeasonSet
+                        Dim SeasonSet As ISeasonSet = Me.SeasonSet
                         'if no layer is analyzable then don't perform a calculation
                         Dim bAtLeastOneLayerIsAnalyzable As Boolean = False
-                        For Each L As CymeFenDesignLayer In Me.LayersCollection
+                        For Each L As IDesignLayer In Me.LayersCollection
                             If L.Analyze = True Then
                                 bAtLeastOneLayerIsAnalyzable = True
                             End If
@@ -1528,10 +1528,10 @@ Namespace pc07.DS
             Dim LimitedSubgradePenetrationThickness As Double = 0
             Dim NumPVLayers As Integer = 0
             Dim SubgradePreparationIsRelevant As Boolean = Me.SubgradePreparationIsRelevant
-            Dim PreferredFrostSolution As CymeFenDesignLayerset.PossibleFrostSolutions = Me.PreferredFrostSolution
+            Dim PreferredFrostSolution As IDesignLayerset.PossibleFrostSolutions = Me.PreferredFrostSolution
             ' These sums include every layer, the subgrade too, unlike PreferredFrostSolution,
             ' which skips the subgrade.
-            For Each layer As CymeFenDesignLayer In Me.OrderedLayerMembers
+            For Each layer As IDesignLayer In Me.OrderedLayerMembers
                 ReducedSubgradeStrengthThickness += layer.engReducedSubgradeStrengthThickness
                 LimitedSubgradePenetrationThickness += layer.engLimitedSubgradePenetrationThickness
                 Dim pvdat_lyr As New WelleRia.Structures.strCompactionLayer
@@ -1543,11 +1543,11 @@ Namespace pc07.DS
                 ' preferred frost solution. Infeasible and any unlisted value use the plain
                 ' thickness.
                 Select Case PreferredFrostSolution
-                    Case CymeFenDesignLayerset.PossibleFrostSolutions.NonFrost, CymeFenDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution
+                    Case IDesignLayerset.PossibleFrostSolutions.NonFrost, IDesignLayerset.PossibleFrostSolutions.NoSelectedFrostSolution
                         pvdat_lyr.Thickness = layer.engThickness
-                    Case CymeFenDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
+                    Case IDesignLayerset.PossibleFrostSolutions.ReducedSubgradeStrength
                         pvdat_lyr.Thickness = layer.engReducedSubgradeStrengthThickness
-                    Case CymeFenDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
+                    Case IDesignLayerset.PossibleFrostSolutions.LimitedSubgradeFrostPenetration
                         pvdat_lyr.Thickness = layer.engLimitedSubgradePenetrationThickness
                     Case Else
                         pvdat_lyr.Thickness = layer.engThickness
@@ -1562,7 +1562,7 @@ Namespace pc07.DS
             If progress IsNot Nothing Then progress.Report(New Tuple(Of String, Integer)("Calculating compaction requirements", 70))
 
             Select Case D.FDR.SYS_FDRUseCategory
-                Case CymeFenFeatureDataRecord.PavementUseCategories.Airfield
+                Case IFeatureDataRecord.PavementUseCategories.Airfield
                     ' Airfield compaction runs only when the stored compaction class resolves to a
                     ' known type. Otherwise PercentCompaction and DepthOfCompaction stay 0 and
                     ' CompactionString stays empty for every layer.
@@ -1581,7 +1581,7 @@ Namespace pc07.DS
                         engFrostLimitedSubgradePrep = WelleRia.pcFORTRAN.RTNs.P7EMAIRFIELDFROSTSUBGRADEPREPARATIONDEPTH(CInt(Me.TrafficArea.Enumeration), engDepthOfFrostPenetration, LimitedSubgradePenetrationThickness)
                         engFrostReducedSubgradePrep = WelleRia.pcFORTRAN.RTNs.P7EMAIRFIELDFROSTSUBGRADEPREPARATIONDEPTH(CInt(Me.TrafficArea.Enumeration), engDepthOfFrostPenetration, ReducedSubgradeStrengthThickness)
                     End If
-                Case CymeFenFeatureDataRecord.PavementUseCategories.Roadway_Parking
+                Case IFeatureDataRecord.PavementUseCategories.Roadway_Parking
                     WelleRia.pcFORTRAN.RTNs.P7EMROADPAVEMENTLAYERSPERCENTCOMPACTION(engrESals, PVDAT)
 
                     If Owner.ProjectProperties.EvidenceOfFrost And SubgradePreparationIsRelevant Then
@@ -1605,9 +1605,9 @@ Namespace pc07.DS
 
         Private Sub RecalculateDesign_AirfieldShoulder(ByVal UseFrost As Boolean, _
                                                         ByVal FrostPenetration As Double, _
-                                                         ByVal Design As CymeFenDesign, _
-                                                         ByVal L As CymeFenDesignLayerset, _
-                                                         ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue), _
+                                                         ByVal Design As IDesign, _
+                                                         ByVal L As IDesignLayerset, _
+                                                         ByRef SeasonalValues As List(Of pcToolsCore.ISeasonalValue), _
                                                          ByVal MeanAnnualTemperature As Double, _
                                                          ByVal StdDevMeanAnnualFreezingDegreeDay As Double, _
                                                          ByVal MeanAnnualFreezingDegreeDay As Double, _
@@ -1615,12 +1615,12 @@ Namespace pc07.DS
                                                          ByVal StdDevMeanLengthFreezingSeason As Double)
             WelleRia.PCASE.Design.ReCalculateDesign_AirfieldShoulder(UseFrost, FrostPenetration, Design, L, SeasonalValues, MeanAnnualTemperature, StdDevMeanAnnualFreezingDegreeDay, MeanAnnualFreezingDegreeDay, MeanLengthFreezingSeason, StdDevMeanLengthFreezingSeason)
         End Sub
-        Private Sub ReCalculateDesign_CBR_k(ControllingVehicle As CymeFenVehicle, ByVal UseFrost As Boolean, _
+        Private Sub ReCalculateDesign_CBR_k(ControllingVehicle As IVehicle, ByVal UseFrost As Boolean, _
                                             ByVal FrostPenetration As Double, _
-                                            TrafficPattern As CymeFenTrafficPattern, _
-                                            ByVal Design As CymeFenDesign, _
-                                            ByVal L As CymeFenDesignLayerset, _
-                                            ByRef SeasonalValues As List(Of pcToolsCore.CymeFenSeasonalValue), _
+                                            TrafficPattern As ITrafficPattern, _
+                                            ByVal Design As IDesign, _
+                                            ByVal L As IDesignLayerset, _
+                                            ByRef SeasonalValues As List(Of pcToolsCore.ISeasonalValue), _
                                             ByVal MeanAnnualTemperature As Double, _
                                             ByVal StdDevMeanAnnualFreezingDegreeDay As Double, _
                                             ByVal MeanAnnualFreezingDegreeDay As Double, _
@@ -1629,11 +1629,11 @@ Namespace pc07.DS
             WelleRia.PCASE.Design.ReCalculateDesign_CBR_k(ControllingVehicle, UseFrost, FrostPenetration, TrafficPattern, Design, L, SeasonalValues, MeanAnnualTemperature, StdDevMeanAnnualFreezingDegreeDay, MeanAnnualFreezingDegreeDay, MeanLengthFreezingSeason, StdDevMeanLengthFreezingSeason)
         End Sub
 
-        Private Sub ReCalculateDesign_LayeredElastic(ByVal Service As Integer, ByVal Vehicles As IDictionary(Of String, CymeFenVehicle), TrafficPattern As CymeFenTrafficPattern, Design As CymeFenDesign, LyrSet As CymeFenDesignLayerset, SeasonSet As CymeFenSeasonSet)
+        Private Sub ReCalculateDesign_LayeredElastic(ByVal Service As Integer, ByVal Vehicles As IDictionary(Of String, IVehicle), TrafficPattern As ITrafficPattern, Design As IDesign, LyrSet As IDesignLayerset, SeasonSet As ISeasonSet)
             WelleRia.PCASE.Design.ReCalculateDesign_LayeredElastic(Service, Vehicles, TrafficPattern, Design, LyrSet, SeasonSet)
         End Sub
 
-        Public Property SYS_ControllingTrafficData As String Implements CymeFenDesignLayerset.SYS_ControllingTrafficData
+        Public Property SYS_ControllingTrafficData As String Implements IDesignLayerset.SYS_ControllingTrafficData
             Get
                 Return StringValue("SYS_ControllingTrafficData", "SYS_ControllingTrafficData")
             End Get
@@ -1646,13 +1646,13 @@ Namespace pc07.DS
         ''' Deserialized from SYS_ControllingTrafficData on each access. SetDesignControllingTraffic
         ''' is the method that writes it.
         ''' </summary>
-        Public ReadOnly Property DesignControllingTraffic As CymeFenTrafficPattern Implements CymeFenDesignLayerset.DesignControllingTraffic
+        Public ReadOnly Property DesignControllingTraffic As ITrafficPattern Implements IDesignLayerset.DesignControllingTraffic
             Get
                 Return pc07.DS.TrafficPattern.Deserialize(Me.SYS_ControllingTrafficData, Me.DataAdapter)
             End Get
         End Property
 
-        Public Sub SetDesignControllingTraffic(ByVal TP As CymeFenTrafficPattern, ByVal Results As OnTheFlyTrafficPatternResults) Implements CymeFenDesignLayerset.SetDesignControllingTraffic
+        Public Sub SetDesignControllingTraffic(ByVal TP As ITrafficPattern, ByVal Results As OnTheFlyTrafficPatternResults) Implements IDesignLayerset.SetDesignControllingTraffic
             Dim trafficData As String = TP.SerializeTraffic(Results)
             Me.SYS_ControllingTrafficData = trafficData
         End Sub
@@ -1661,7 +1661,7 @@ Namespace pc07.DS
         ''' Switches every layer to the season with this number and returns True if any layer
         ''' changed. An unknown number sets every layer's season UID to the empty string.
         ''' </summary>
-        Public Function SelectSeasonByNumber(ByVal WhichOne As Integer) As Boolean Implements CymeFenDesignLayerset.SelectSeasonByNumber
+        Public Function SelectSeasonByNumber(ByVal WhichOne As Integer) As Boolean Implements IDesignLayerset.SelectSeasonByNumber
             Dim Result As Boolean = False
             Dim uid_season As String = GetSeasonUIDByNumber(WhichOne)
 
@@ -1678,12 +1678,12 @@ Namespace pc07.DS
         ''' <summary>
         ''' Returns an empty string when there is no season set or no season has this number.
         ''' </summary>
-        Public Function GetSeasonUIDByNumber(ByVal Whichone As Integer) As String Implements CymeFenDesignLayerset.GetSeasonUIDByNumber
+        Public Function GetSeasonUIDByNumber(ByVal Whichone As Integer) As String Implements IDesignLayerset.GetSeasonUIDByNumber
             Dim NewUid As String = ""
 
-            Dim currentSeasonSet As CymeFenSeasonSet = Me.SeasonSet
+            Dim currentSeasonSet As ISeasonSet = Me.SeasonSet
             If currentSeasonSet IsNot Nothing Then
-                For Each season As CymeFenSeason In currentSeasonSet.SeasonItems
+                For Each season As ISeason In currentSeasonSet.SeasonItems
                     If (season.SeasonNumber = Whichone) Then
                         NewUid = season.UniqueID
                         Exit For
@@ -1700,7 +1700,7 @@ Namespace pc07.DS
         ''' Surface category enumerations above 1 are collapsed to 0, so the standard-category
         ''' routine only ever receives 0 or 1.
         ''' </summary>
-        Public Function UID_SubgradeCategory() As String Implements CymeFenDesignLayerset.UID_SubgradeCategory
+        Public Function UID_SubgradeCategory() As String Implements IDesignLayerset.UID_SubgradeCategory
             Dim pvth As Integer = WelleRia.PCASE.Enumerations.GetPavementSurfaceCategoryEnumeration(UID_SurfaceTypeCategory)
             If pvth > 1 Then pvth = 0
             Return WelleRia.PCASE.Enumerations.GetSubgradeCategoryText(WelleRia.pcFORTRAN.RTNs.P7EMGETSTANDARDSUBGRADESTRENGTHCATEGORY(pvth, engGetSubgradeStrength()))
@@ -1723,17 +1723,17 @@ Namespace pc07.DS
                 UID_SeasonSetUniqueID = SeasonSetUIDMapping.Item(UID_SeasonSetUniqueID)
             End If
             SaveChanges()
-            For Each layer As CymeFenDesignLayer In LayersCollection
+            For Each layer As IDesignLayer In LayersCollection
                 layer.ApplyUIDMappingsAfterCopy(FDRUIDMapping, TrafficPatternUIDMapping, SeasonSetUIDMapping, SeasonUIDMapping)
             Next
         End Sub
 
-        Private Sub CymeFenDesignLayerset_ApplyUIDMappingsAfterCopy(FDRUIDMapping As IDictionary(Of String, String), TrafficPatternUIDMapping As IDictionary(Of String, String), SeasonSetUIDMapping As IDictionary(Of String, String), SeasonUIDMapping As IDictionary(Of String, String)) Implements CymeFenDesignLayerset.ApplyUIDMappingsAfterCopy
+        Private Sub IDesignLayerset_ApplyUIDMappingsAfterCopy(FDRUIDMapping As IDictionary(Of String, String), TrafficPatternUIDMapping As IDictionary(Of String, String), SeasonSetUIDMapping As IDictionary(Of String, String), SeasonUIDMapping As IDictionary(Of String, String)) Implements IDesignLayerset.ApplyUIDMappingsAfterCopy
             ApplyUIDMappingsAfterCopy(FDRUIDMapping, TrafficPatternUIDMapping, SeasonSetUIDMapping, SeasonUIDMapping)
         End Sub
 
         Public Property PavementType() As String _
-        Implements CymeFenDesignLayerset.PavementType
+        Implements IDesignLayerset.PavementType
             Get
                 Return StringValue("PavementType", "PavementType")
             End Get
@@ -1743,7 +1743,7 @@ Namespace pc07.DS
         End Property
 
         Public Property PavementTypeCode() As Integer _
-        Implements CymeFenDesignLayerset.PavementTypeCode
+        Implements IDesignLayerset.PavementTypeCode
             Get
                 Return IntegerValue("PavementTypeCode", "PavementTypeCode")
             End Get
@@ -1754,7 +1754,7 @@ Namespace pc07.DS
 
 
         Public Property SortIndex() As Integer _
-           Implements CymeFenDesignLayerset.SortIndex
+           Implements IDesignLayerset.SortIndex
             Get
                 Return IntegerValue("SortIndex", "SortIndex")
             End Get
@@ -1767,13 +1767,13 @@ Namespace pc07.DS
         ''' Layers are ordered by RelativeLayerNumber. OrderedLayersList builds a new List on every
         ''' read.
         ''' </summary>
-        Protected Overrides ReadOnly Property OrderedLayerMembers() As IEnumerable(Of CymeFenDesignLayer)
+        Protected Overrides ReadOnly Property OrderedLayerMembers() As IEnumerable(Of IDesignLayer)
             Get
                 Return LayersCollection.Members.OrderBy(Function(x) x.RelativeLayerNumber)
             End Get
         End Property
 
-        Public ReadOnly Property OrderedLayersList As List(Of CymeFenDesignLayer) Implements CymeFenDesignLayerset.OrderedLayersList
+        Public ReadOnly Property OrderedLayersList As List(Of IDesignLayer) Implements IDesignLayerset.OrderedLayersList
             Get
                 Return LayersCollection.Members.OrderBy(Function(x) x.RelativeLayerNumber).ToList
             End Get
@@ -1782,7 +1782,7 @@ Namespace pc07.DS
         ''' <summary>
         ''' The layer collection is created on first use and reused for the life of this object.
         ''' </summary>
-        Friend ReadOnly Property LayersCollection As ICollectItems(Of CymeFenDesignLayer) Implements CymeFenDesignLayerset.LayersCollection
+        Friend ReadOnly Property LayersCollection As ICollectItems(Of IDesignLayer) Implements IDesignLayerset.LayersCollection
             Get
                 If mDesignLayers Is Nothing Then
                     mDesignLayers = New DesignLayers(Me, DataAdapter)
@@ -1791,7 +1791,7 @@ Namespace pc07.DS
             End Get
         End Property
 
-        Public Property DepthOfFrostPenetration As Double Implements CymeFenDesignLayerset.DepthOfFrostPenetration
+        Public Property DepthOfFrostPenetration As Double Implements IDesignLayerset.DepthOfFrostPenetration
             Get
                 Return DoubleValue("DepthOfFrostPenetration", "DepthOfFrostPenetration")
             End Get
@@ -1806,7 +1806,7 @@ Namespace pc07.DS
             End Set
         End Property
 
-        Public Property engDepthOfFrostPenetration As Double Implements CymeFenDesignLayerset.engDepthOfFrostPenetration
+        Public Property engDepthOfFrostPenetration As Double Implements IDesignLayerset.engDepthOfFrostPenetration
             Get
                 Return Main.Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Foot, Me.DepthOfFrostPenetration)
             End Get
@@ -1818,7 +1818,7 @@ Namespace pc07.DS
         ''' <summary>
         ''' Unlike the other u-properties, this one is not rounded for display.
         ''' </summary>
-        Public Property uDepthOfFrostPenetration As Double Implements CymeFenDesignLayerset.uDepthOfFrostPenetration
+        Public Property uDepthOfFrostPenetration As Double Implements IDesignLayerset.uDepthOfFrostPenetration
             Get
                 If DataAdapter.IsEnglishUnitsUser Then
                     Return engDepthOfFrostPenetration
@@ -1835,7 +1835,7 @@ Namespace pc07.DS
             End Set
         End Property
         'Implement IHaveMinimumAndMaximumFlexuralStrength
-        Public ReadOnly Property uMinFlexuralStrength As Double Implements CymeFenDesignLayerset.uMinFlexuralStrength
+        Public ReadOnly Property uMinFlexuralStrength As Double Implements IDesignLayerset.uMinFlexuralStrength
             Get
                 ' Limits are 300 and 1000 psi. For metric users they are shown in MPa to 2
                 ' decimals, about 2.07 and 6.89.
@@ -1847,7 +1847,7 @@ Namespace pc07.DS
                 End If
             End Get
         End Property
-        Public ReadOnly Property uMaxFlexuralStrength As Double Implements CymeFenDesignLayerset.uMaxFlexuralStrength
+        Public ReadOnly Property uMaxFlexuralStrength As Double Implements IDesignLayerset.uMaxFlexuralStrength
             Get
                 Dim maxStrength As Double = 1000
                 If DataAdapter.IsEnglishUnitsUser Then
@@ -1864,7 +1864,7 @@ Namespace pc07.DS
         ''' <value></value>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public ReadOnly Property uDryWeightMax As Double Implements CymeFenDesignLayerset.uDryWeightMax
+        Public ReadOnly Property uDryWeightMax As Double Implements IDesignLayerset.uDryWeightMax
             Get
                 ' 150 pcf is shown to metric users as about 2402.77 kg/m3.
                 Dim maxDryWeight As Double = 150
@@ -1882,13 +1882,13 @@ Namespace pc07.DS
         ''' <param name="subgradeSeasonalValues">The list of seasons for which the user wants to compare depend upon layer set usage</param>
         ''' <returns>The modulus of the most damaging seasonal value, or -1 if none is found</returns>
         ''' <remarks></remarks>
-        Private Function getMostDamagingSeasonalModulus(subgradeSeasonalValues As IEnumerable(Of pcToolsCore.CymeFenSeasonalValue)) As Double
+        Private Function getMostDamagingSeasonalModulus(subgradeSeasonalValues As IEnumerable(Of pcToolsCore.ISeasonalValue)) As Double
             ' Finds the subgrade modulus of the season the damage results mark as critical. It
             ' needs a traffic pattern and a season set, and the stored damage results must already
             ' be filled.
             Dim iVehicle As Integer
             Dim msgVehicles(Me.TrafficPattern.TrafficCollection.Members.Count - 1) As WelleRia.Structures.strVehicleData
-            For Each trafficItem As CymeFenTrafficItem In Me.TrafficPattern.TrafficCollection.Members
+            For Each trafficItem As ITrafficItem In Me.TrafficPattern.TrafficCollection.Members
                 msgVehicles(iVehicle) = WelleRia.Common.GetVehicleStructure(Me.Vehicles.Item(trafficItem.UID_Vehicle), Me.UID_VehicleCalculationOption = StaticLibraryTypes.EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactArea)
                 iVehicle += 1
             Next
@@ -1936,15 +1936,15 @@ Namespace pc07.DS
         ''' modulus is used. With several seasons, identical moduli are used directly and differing
         ''' ones defer to the most damaging season.
         ''' </summary>
-        Protected Overloads Overrides Function OnGetLESubgradeModulusForFFactor(subgradeLayer As CymeFenLayer) As Pressure
+        Protected Overloads Overrides Function OnGetLESubgradeModulusForFFactor(subgradeLayer As ILayer) As Pressure
             Dim result As Pressure
-            Dim subgrade As CymeFenDesignLayer = subgradeLayer
+            Dim subgrade As IDesignLayer = subgradeLayer
             ' verify that the subgrade layer set has the correct number and type of seasonal values given the layerset containing the subgrade
             subgrade.VerifySeasonalValues(SeasonSet.SeasonUIDs)
             'if there is only one season then get the first season and search for that uid and store it
             If SeasonSet.SeasonsCollection.Count = 1 Then
                 Dim uid_season As String = SeasonSet.SeasonsCollection.First.UID_SEASNUniqueID
-                For Each sv As CymeFenSeasonalValue In subgrade.SeasonalValues
+                For Each sv As ISeasonalValue In subgrade.SeasonalValues
                     If sv.UID_SEASNVSEANSUniqueID = uid_season Then
                         result = New Pressure(sv.Modulus, pcPressureUnits.MegaPascal)
                         Exit For
@@ -1968,7 +1968,7 @@ Namespace pc07.DS
                 Dim multipleDistinctModuli As Boolean = False
                 ' The scan stops at the first modulus that differs, so the damage-based search
                 ' runs only when the seasons actually differ.
-                For Each sv As CymeFenSeasonalValue In seasonalValues
+                For Each sv As ISeasonalValue In seasonalValues
                     If Double.IsNaN(modulus) Then
                         modulus = sv.Modulus
                     ElseIf sv.Modulus <> modulus Then
@@ -1990,7 +1990,7 @@ Namespace pc07.DS
 
         Public Function EstimateAASHTOESALsFlex(ByVal reliability As Double, ByVal standardDeviation As Double, ByVal presentServiceabilityIndexChange As Double, _
                                             ByVal layerCoeffAsphalt As Double, ByVal layerCoeffStabBase As Double, ByVal layerCoeffBase As Double, ByVal layerCoeffSubbase As Double, _
-                                            ByVal drainageCoeffAsphalt As Double, ByVal drainageCoeffStabBase As Double, ByVal drainageCoeffBase As Double, ByVal drainageCoeffSubbase As Double) As Double Implements CymeFenDesignLayerset.EstimateAASHTOESALsFlex
+                                            ByVal drainageCoeffAsphalt As Double, ByVal drainageCoeffStabBase As Double, ByVal drainageCoeffBase As Double, ByVal drainageCoeffSubbase As Double) As Double Implements IDesignLayerset.EstimateAASHTOESALsFlex
             Return WelleRia.PCASE.Design.EstimateAASHTOESALFlexible(Me, reliability, standardDeviation, presentServiceabilityIndexChange, layerCoeffAsphalt, layerCoeffStabBase, layerCoeffBase, layerCoeffSubbase, drainageCoeffAsphalt, drainageCoeffStabBase, drainageCoeffBase, drainageCoeffSubbase)
         End Function
 
@@ -1999,7 +1999,7 @@ Namespace pc07.DS
         ''' Keep that order when editing either one.
         ''' </summary>
         Public Function EstimateAASHTOESALsRigid(ByVal reliability As Double, ByVal overallStandardDevication As Double, ByVal designTerminalServiceabilityIndex As Double, ByVal presentServiceabilityIndexChange As Double, _
-                                                ByVal drainageCoeff As Double, ByVal loadTransferCoeff As Double, ByVal layerBelowPCCengEffectiveK As Double, ByVal engEffectivePCCThickness As Double, ByVal topPCCLayerengFlexStrength As Double, ByVal topPCCLayerengModulus As Double) As Double Implements CymeFenDesignLayerset.EstimateAASHTOESALsRigid
+                                                ByVal drainageCoeff As Double, ByVal loadTransferCoeff As Double, ByVal layerBelowPCCengEffectiveK As Double, ByVal engEffectivePCCThickness As Double, ByVal topPCCLayerengFlexStrength As Double, ByVal topPCCLayerengModulus As Double) As Double Implements IDesignLayerset.EstimateAASHTOESALsRigid
             Return WelleRia.PCASE.Design.EstimateAASHTOESALRigid(Me, presentServiceabilityIndexChange, designTerminalServiceabilityIndex, drainageCoeff, overallStandardDevication, reliability, loadTransferCoeff, layerBelowPCCengEffectiveK, engEffectivePCCThickness, topPCCLayerengFlexStrength, topPCCLayerengModulus)
         End Function
 
@@ -2014,7 +2014,7 @@ Namespace pc07.DS
         ''' </summary>
         Protected Overloads Overrides ReadOnly Property IsMat As Boolean
             Get
-                Dim firstLayer As CymeFenLayer = OrderedLayers.First
+                Dim firstLayer As ILayer = OrderedLayers.First
                 If firstLayer Is Nothing Then
                     Return False
                 Else
@@ -2027,7 +2027,7 @@ Namespace pc07.DS
         ''' A mat design with exactly two layers, select material over subgrade, needs no analyzable
         ''' layer.
         ''' </summary>
-        Public ReadOnly Property AnalyzeableLayerNeeded As Boolean Implements CymeFenDesignLayerset.AnalyzeableLayerNeeded
+        Public ReadOnly Property AnalyzeableLayerNeeded As Boolean Implements IDesignLayerset.AnalyzeableLayerNeeded
             Get
                 Dim anAnalyzableLayerIsNeeded As Boolean = True
                 If (UID_DesignType = "5 - mat" And OrderedLayers.Count = 2) AndAlso (OrderedLayers.FirstOrDefault.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.MAT And OrderedLayers.LastOrDefault.LayerTypeID = StaticLibraryTypes.LayerTypes.TypeIDs.SUBG) Then
@@ -2042,12 +2042,12 @@ Namespace pc07.DS
         ''' prevents changes and every layer other than geo, bedrock and subgrade has a positive
         ''' thickness.
         ''' </summary>
-        Public ReadOnly Property IsReportable As Boolean Implements CymeFenDesignLayerset.IsReportable
+        Public ReadOnly Property IsReportable As Boolean Implements IDesignLayerset.IsReportable
             Get
                 If Not SYS_Dirty Then
                     Return True
                 ElseIf Owner.ProjectProperties.PreventChanges Then
-                    For Each ldl As CymeFenDesignLayer In OrderedLayers
+                    For Each ldl As IDesignLayer In OrderedLayers
                         If Not StaticLibraryTypes.LayerTypes.IsGeoOrBedrock(ldl.LayerTypeID) AndAlso ldl.LayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.SUBG AndAlso ldl.Thickness <= 0 Then
                             Return False
                         End If

@@ -3,7 +3,7 @@ Namespace pc07.DS
 ''' Concrete Layerset Collection Class for items OF DesignLayerSet
 ''' </summary>
 Public Class DesignLayerSets
-    Inherits ORMappingLight.Layersets(Of DesignLayerSet, pcToolsCore.CymeFenDesignLayerset, pcToolsCore.CymeFenDesign)
+    Inherits ORMappingLight.Layersets(Of DesignLayerSet, pcToolsCore.IDesignLayerset, pcToolsCore.IDesign)
     ''' <summary>
     ''' Owner and data adapter pass straight to the base collection, unchanged.
     ''' </summary>

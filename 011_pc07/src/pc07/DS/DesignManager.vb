@@ -25,14 +25,14 @@ Partial Public Class DesignManager
 
 #End Region
 
-    Public ReadOnly Property Designs As IEnumerable(Of pcToolsCore.CymeFenDesign) Implements pc07.IManageDesigns.Designs
+    Public ReadOnly Property Designs As IEnumerable(Of pcToolsCore.IDesign) Implements pc07.IManageDesigns.Designs
         Get
             ' Reading this property triggers that first load.
             Return DesignsCollection.Members
         End Get
     End Property
 
-    Friend ReadOnly Property DesignsCollection As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.CymeFenDesign) Implements pc07.IManageDesigns.DesignsCollection
+    Friend ReadOnly Property DesignsCollection As SMS04AddIn.ORMapping.ICollectItems(Of pcToolsCore.IDesign) Implements pc07.IManageDesigns.DesignsCollection
         Get
             ' Built on first access and then reused, so the project's designs are loaded only when
             ' something first asks for them.

@@ -609,7 +609,7 @@ namespace obvoVan.TrafficForms
         /// <summary>
         /// Create a new default form.
         /// </summary>
-        public ACNACRCharts() : this((CymeFenTrafficItem)null, true)
+        public ACNACRCharts() : this((ITrafficItem)null, true)
         {
         }
         /// <summary>
@@ -629,7 +629,7 @@ namespace obvoVan.TrafficForms
         /// <param name="controllingTraffic">Traffic that is controlling the process -- can be null</param>
         /// <param name="surfaceTypeIsFlexible">Whether or not this defaults to a flexible (true) or rigid (false)
         /// display.</param>
-        public ACNACRCharts(CymeFenTrafficItem controllingTraffic, bool surfaceTypeIsFlexible=true)
+        public ACNACRCharts(ITrafficItem controllingTraffic, bool surfaceTypeIsFlexible=true)
         {
             this.InitializeComponent();
 

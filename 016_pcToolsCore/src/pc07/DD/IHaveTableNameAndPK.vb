@@ -56,16 +56,16 @@ Namespace pc07.DD.pcSchema
     ''' Describes a foreign key from the source table to the foreign table's primary key.
     ''' </summary>
     Friend MustInherit Class ForeignKeyConstraintBase
-        Implements CymeFenForeignKeyConstraint
+        Implements IForeignKeyConstraint
         Private sourceTable As IHaveTableNameAndPK
         Private foreignTable As IHaveTableNameAndPK
-        Public MustOverride ReadOnly Property IsOwnerRelationship As Boolean Implements CymeFenForeignKeyConstraint.IsOwnerRelationship
+        Public MustOverride ReadOnly Property IsOwnerRelationship As Boolean Implements IForeignKeyConstraint.IsOwnerRelationship
 
         Protected Sub New(source As IHaveTableNameAndPK, foreign As IHaveTableNameAndPK)
             sourceTable = source
             foreignTable = foreign
         End Sub
-        Public Overridable ReadOnly Property TableName As String Implements CymeFenForeignKeyConstraint.TableName
+        Public Overridable ReadOnly Property TableName As String Implements IForeignKeyConstraint.TableName
             Get
                 Return sourceTable.TableName
             End Get
@@ -74,17 +74,17 @@ Namespace pc07.DD.pcSchema
         ''' For a foreign table Evaluation this gives "FK_EvaluationUID". It reads the overridable
         ''' ForeignTableName, so overriding that also changes this column name.
         ''' </summary>
-        Public Overridable ReadOnly Property ColumnName As String Implements CymeFenForeignKeyConstraint.ColumnName
+        Public Overridable ReadOnly Property ColumnName As String Implements IForeignKeyConstraint.ColumnName
             Get
                 Return "FK_" + ForeignTableName + "UID"
             End Get
         End Property
-        Public Overridable ReadOnly Property ForeignTableName As String Implements CymeFenForeignKeyConstraint.ForeignTableName
+        Public Overridable ReadOnly Property ForeignTableName As String Implements IForeignKeyConstraint.ForeignTableName
             Get
                 Return foreignTable.TableName
             End Get
         End Property
-        Public Overridable ReadOnly Property ForeignColumnName As String Implements CymeFenForeignKeyConstraint.ForeignColumnName
+        Public Overridable ReadOnly Property ForeignColumnName As String Implements IForeignKeyConstraint.ForeignColumnName
             Get
                 Return foreignTable.PK
             End Get
@@ -92,7 +92,7 @@ Namespace pc07.DD.pcSchema
         ''' <summary>
         ''' Owner links are required and other links optional, unless a subclass overrides this.
         ''' </summary>
-        Public Overridable ReadOnly Property IsRequired As Boolean Implements CymeFenForeignKeyConstraint.IsRequired
+        Public Overridable ReadOnly Property IsRequired As Boolean Implements IForeignKeyConstraint.IsRequired
             Get
                 Return IsOwnerRelationship
             End Get
@@ -105,9 +105,9 @@ Namespace pc07.DD.pcSchema
     ''' </summary>
     Public MustInherit Class TableColumnsBase
         Implements IHaveTableColumns
-        Protected MustOverride ReadOnly Property Columns As IEnumerable(Of CymeFenTableColumn)
+        Protected MustOverride ReadOnly Property Columns As IEnumerable(Of ITableColumn)
 
-        Public Function GetEnumerator() As IEnumerator(Of CymeFenTableColumn) Implements IHaveTableColumns.GetEnumerator
+        Public Function GetEnumerator() As IEnumerator(Of ITableColumn) Implements IHaveTableColumns.GetEnumerator
             Return Columns.GetEnumerator()
         End Function
         Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
@@ -116,31 +116,31 @@ Namespace pc07.DD.pcSchema
     End Class
 
     Friend MustInherit Class TableColumnBase
-        Implements CymeFenTableColumn
+        Implements ITableColumn
         ''' <summary>
         ''' Defaults to the concrete class name, so a column class named Cb yields the column "Cb".
         ''' </summary>
-        Public Overridable ReadOnly Property ColumnName As String Implements CymeFenTableColumn.ColumnName
+        Public Overridable ReadOnly Property ColumnName As String Implements ITableColumn.ColumnName
             Get
                 Return Me.GetType().Name
             End Get
         End Property
-        Public MustOverride ReadOnly Property ColumnType As CymeFenTableColumn.SupportedColumnTypes Implements CymeFenTableColumn.ColumnType
+        Public MustOverride ReadOnly Property ColumnType As ITableColumn.SupportedColumnTypes Implements ITableColumn.ColumnType
         ''' <summary>
         ''' A new SupportedColumnTypes member needs its own case here, or reading this property
         ''' throws ArgumentOutOfRangeException.
         ''' </summary>
-        Public ReadOnly Property ColumnTypeName As String Implements CymeFenTableColumn.ColumnTypeName
+        Public ReadOnly Property ColumnTypeName As String Implements ITableColumn.ColumnTypeName
             Get
                 Select Case Me.ColumnType
-                    Case CymeFenTableColumn.SupportedColumnTypes.TypeString : Return "Text"
-                    Case CymeFenTableColumn.SupportedColumnTypes.TypeMemo : Return "Memo"
-                    Case CymeFenTableColumn.SupportedColumnTypes.TypeInteger : Return "Integer"
-                    Case CymeFenTableColumn.SupportedColumnTypes.TypeDouble : Return "Double"
-                    Case CymeFenTableColumn.SupportedColumnTypes.TypeCurrency : Return "Currency"
-                    Case CymeFenTableColumn.SupportedColumnTypes.TypeDateTime : Return "DateTime"
-                    Case CymeFenTableColumn.SupportedColumnTypes.TypeBoolean : Return "Boolean"
-                    Case CymeFenTableColumn.SupportedColumnTypes.TypeUID : Return "UIDString"
+                    Case ITableColumn.SupportedColumnTypes.TypeString : Return "Text"
+                    Case ITableColumn.SupportedColumnTypes.TypeMemo : Return "Memo"
+                    Case ITableColumn.SupportedColumnTypes.TypeInteger : Return "Integer"
+                    Case ITableColumn.SupportedColumnTypes.TypeDouble : Return "Double"
+                    Case ITableColumn.SupportedColumnTypes.TypeCurrency : Return "Currency"
+                    Case ITableColumn.SupportedColumnTypes.TypeDateTime : Return "DateTime"
+                    Case ITableColumn.SupportedColumnTypes.TypeBoolean : Return "Boolean"
+                    Case ITableColumn.SupportedColumnTypes.TypeUID : Return "UIDString"
                     Case Else
                         Throw New ArgumentOutOfRangeException("ColumnType")
                 End Select

@@ -8,18 +8,18 @@ Namespace DS.DataContracts.Vehicles
 
     ''' <summary>
     ''' Subclass implementing properties not present in the parent and also
-    ''' implementing the CymeFenTire interface.
+    ''' implementing the ITire interface.
     ''' </summary>
     Public Class GearTire
         Inherits ORMapping.GearTire
-        Implements EngineeringModule.Traffic.CymeFenTire
-#Region " CymeFenTire wrappers "
+        Implements EngineeringModule.Traffic.ITire
+#Region " ITire wrappers "
 
-        Public Sub New(Row As DataRow, V As ORMapping.CymeFenVehicle, Units As ORMapping.IManageUnitsUserSelection)
+        Public Sub New(Row As DataRow, V As ORMapping.IVehicle, Units As ORMapping.IManageUnitsUserSelection)
             MyBase.New(Row, V, Units)
         End Sub
 
-        Public Property ContactArea As Double Implements EngineeringModule.Traffic.CymeFenTire.ContactArea
+        Public Property ContactArea As Double Implements EngineeringModule.Traffic.ITire.ContactArea
             Get
                 ' The engine exchanges contact area as a plain Double taken from EnglishValue. The
                 ' setter replaces the whole Area object rather than changing the existing one.
@@ -30,7 +30,7 @@ Namespace DS.DataContracts.Vehicles
             End Set
         End Property
 
-        Public Property PctGW As Double Implements EngineeringModule.Traffic.CymeFenTire.PctGW
+        Public Property PctGW As Double Implements EngineeringModule.Traffic.ITire.PctGW
             Get
                 Return PercentLoad
             End Get
@@ -39,7 +39,7 @@ Namespace DS.DataContracts.Vehicles
             End Set
         End Property
 
-        Public Property Pressure As Double Implements EngineeringModule.Traffic.CymeFenTire.Pressure
+        Public Property Pressure As Double Implements EngineeringModule.Traffic.ITire.Pressure
             Get
                 ' The engine reads and writes pressure as a plain number in PSI.
                 Return PressureForTire.PSI
@@ -49,7 +49,7 @@ Namespace DS.DataContracts.Vehicles
             End Set
         End Property
 
-        Public Property ShapeRatio As Double Implements EngineeringModule.Traffic.CymeFenTire.ShapeRatio
+        Public Property ShapeRatio As Double Implements EngineeringModule.Traffic.ITire.ShapeRatio
             Get
                 Return ShapeRatioForTire
             End Get
@@ -58,7 +58,7 @@ Namespace DS.DataContracts.Vehicles
             End Set
         End Property
 
-        Public Property Shape As EngineeringModule.Traffic.Shape Implements EngineeringModule.Traffic.CymeFenTire.Shape
+        Public Property Shape As EngineeringModule.Traffic.Shape Implements EngineeringModule.Traffic.ITire.Shape
             Get
                 ' Relies on the Traffic.Shape enum sharing integer values with ShapeType. CType
                 ' does not check the value, so a stored integer with no matching member comes back
@@ -74,7 +74,7 @@ Namespace DS.DataContracts.Vehicles
         ''' Overloads hides any parent member named x. The tire position is read and written
         ''' straight from the xCoordinate column.
         ''' </summary>
-        Public Overloads Property x As Double Implements EngineeringModule.Traffic.CymeFenTire.x
+        Public Overloads Property x As Double Implements EngineeringModule.Traffic.ITire.x
             Get
                 Return DoubleValue("xCoordinate")
             End Get
@@ -86,7 +86,7 @@ Namespace DS.DataContracts.Vehicles
         ''' <summary>
         ''' Same as x, using the yCoordinate column.
         ''' </summary>
-        Public Overloads Property y As Double Implements EngineeringModule.Traffic.CymeFenTire.y
+        Public Overloads Property y As Double Implements EngineeringModule.Traffic.ITire.y
             Get
                 Return DoubleValue("yCoordinate")
             End Get
@@ -121,7 +121,7 @@ Namespace DS.DataContracts.Vehicles
             End If
         End Function
 
-        Public Property UsePCC As Boolean Implements EngineeringModule.Traffic.CymeFenTire.UsePCC
+        Public Property UsePCC As Boolean Implements EngineeringModule.Traffic.ITire.UsePCC
             Get
                 Throw New NotImplementedException
             End Get
@@ -130,7 +130,7 @@ Namespace DS.DataContracts.Vehicles
             End Set
         End Property
 
-        Public Property UseESWL As Boolean Implements EngineeringModule.Traffic.CymeFenTire.UseESWL
+        Public Property UseESWL As Boolean Implements EngineeringModule.Traffic.ITire.UseESWL
             Get
                 ' The five analysis flags pass straight through to the parent's UseIn* properties,
                 ' with no copy kept here.
@@ -141,7 +141,7 @@ Namespace DS.DataContracts.Vehicles
             End Set
         End Property
 
-        Public Property UseACN As Boolean Implements EngineeringModule.Traffic.CymeFenTire.UseACN
+        Public Property UseACN As Boolean Implements EngineeringModule.Traffic.ITire.UseACN
             Get
                 Return UseInAcn
             End Get
@@ -150,7 +150,7 @@ Namespace DS.DataContracts.Vehicles
             End Set
         End Property
 
-        Public Property UsePCR As Boolean Implements EngineeringModule.Traffic.CymeFenTire.UsePCR
+        Public Property UsePCR As Boolean Implements EngineeringModule.Traffic.ITire.UsePCR
             Get
                 Return UseInPcr
             End Get
@@ -159,7 +159,7 @@ Namespace DS.DataContracts.Vehicles
             End Set
         End Property
 
-        Public Property UseLED As Boolean Implements EngineeringModule.Traffic.CymeFenTire.UseLED
+        Public Property UseLED As Boolean Implements EngineeringModule.Traffic.ITire.UseLED
             Get
                 Return UseInLed
             End Get
@@ -168,7 +168,7 @@ Namespace DS.DataContracts.Vehicles
             End Set
         End Property
 
-        Public Property UseBETA As Boolean Implements EngineeringModule.Traffic.CymeFenTire.UseBETA
+        Public Property UseBETA As Boolean Implements EngineeringModule.Traffic.ITire.UseBETA
             Get
                 Return UseInBeta
             End Get
@@ -182,7 +182,7 @@ Namespace DS.DataContracts.Vehicles
         ''' In the legacy world of the FWD analysis, it really
         ''' doesn't make any sense to fix both pressure and contact area, at the same time.
         ''' </summary>
-        Public Property FixTire As EngineeringModule.Traffic.FixPressureOrContactArea Implements EngineeringModule.Traffic.CymeFenTire.FixTire
+        Public Property FixTire As EngineeringModule.Traffic.FixPressureOrContactArea Implements EngineeringModule.Traffic.ITire.FixTire
             Get
                 Throw New System.NotFiniteNumberException
             End Get
@@ -205,7 +205,7 @@ Namespace DS.DataContracts.Vehicles
         End Property
 
 
-        Public Property ID As String Implements EngineeringModule.Traffic.CymeFenTire.ID
+        Public Property ID As String Implements EngineeringModule.Traffic.ITire.ID
             Get
                 Throw New NotImplementedException()
             End Get

@@ -28,12 +28,12 @@ Namespace DS.DataContracts.Vehicles
 #Region " Object Factory "
 
 
-    Protected Overrides Function StandardVehicleCreate(ByVal Row As System.Data.DataRow) As SMS04AddIn.ORMapping.CymeFenVehicle
+    Protected Overrides Function StandardVehicleCreate(ByVal Row As System.Data.DataRow) As SMS04AddIn.ORMapping.IVehicle
       Return New pc07.DS.StandardVehicle(Row, UnitsProfile)
     End Function
 
 
-    Protected Overrides Function UserDefinedVehicleCreate(ByVal Row As System.Data.DataRow) As SMS04AddIn.ORMapping.CymeFenVehicle
+    Protected Overrides Function UserDefinedVehicleCreate(ByVal Row As System.Data.DataRow) As SMS04AddIn.ORMapping.IVehicle
       Return New pc07.DS.UserDefinedVehicle(Row, UnitsProfile)
     End Function
 
@@ -44,7 +44,7 @@ Namespace DS.DataContracts.Vehicles
 #Region " Evaluation Points "
 
 
-    Protected Overrides Sub CalculateEvaluationPoints(ByVal Vehicle As SMS04AddIn.ORMapping.CymeFenVehicle)
+    Protected Overrides Sub CalculateEvaluationPoints(ByVal Vehicle As SMS04AddIn.ORMapping.IVehicle)
       VehicleCalculateEvaluationPoints(Vehicle)
     End Sub
 
@@ -70,7 +70,7 @@ Namespace DS.DataContracts.Vehicles
       End Get
     End Property
 
-    Protected Overrides Sub VehicleCalculateACNSlopeIntercept(ByVal Vehicle As SMS04AddIn.ORMapping.CymeFenVehicle)
+    Protected Overrides Sub VehicleCalculateACNSlopeIntercept(ByVal Vehicle As SMS04AddIn.ORMapping.IVehicle)
       Dim VehicleData As strVehicleData = VehicleAddConvertToStruct(Vehicle)
 
       ' Existing rows are removed first, so a recalculation replaces the rows rather than adding
@@ -122,7 +122,7 @@ Namespace DS.DataContracts.Vehicles
 #Region " Evaluation Points "
 
 
-    Private Function VehicleAddConvertToStruct(ByVal Vehicle As SMS04AddIn.ORMapping.CymeFenVehicle) As strVehicleData
+    Private Function VehicleAddConvertToStruct(ByVal Vehicle As SMS04AddIn.ORMapping.IVehicle) As strVehicleData
       Dim V As New strVehicleData(1)
       Dim TireRow As DataRowView
       Dim pcprf_Cover As Boolean
@@ -189,7 +189,7 @@ Namespace DS.DataContracts.Vehicles
     End Function
 
 
-    Public Sub VehicleCalculateEvaluationPoints(ByVal Vehicle As SMS04AddIn.ORMapping.CymeFenVehicle)
+    Public Sub VehicleCalculateEvaluationPoints(ByVal Vehicle As SMS04AddIn.ORMapping.IVehicle)
       Dim idx As Integer
       Dim EM As strVehicleData = VehicleAddConvertToStruct(Vehicle)
       P7.RTNs.P7EMCALCULATEUPDATEVEHICLEEVALUATIONPOINTS(EM)

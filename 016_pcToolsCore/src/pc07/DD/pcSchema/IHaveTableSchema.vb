@@ -3,7 +3,7 @@ Public Interface IHaveTableNameAndPK
     ReadOnly Property TableName As String
     ReadOnly Property PK As String
 End Interface
-Public Interface CymeFenTableColumn
+Public Interface ITableColumn
     ''' <summary>
     ''' Explicit values, so reordering members leaves each number unchanged.
     ''' </summary>
@@ -22,14 +22,14 @@ Public Interface CymeFenTableColumn
 
     ReadOnly Property ColumnTypeName As String
 
-    ReadOnly Property ColumnType As CymeFenTableColumn.SupportedColumnTypes
+    ReadOnly Property ColumnType As ITableColumn.SupportedColumnTypes
 End Interface
 ''' <summary>
 ''' The columns of one table, in the order they are declared.
 ''' </summary>
-Public Interface IHaveTableColumns : Inherits IEnumerable(Of CymeFenTableColumn)
+Public Interface IHaveTableColumns : Inherits IEnumerable(Of ITableColumn)
 End Interface
-Public Interface CymeFenForeignKeyConstraint
+Public Interface IForeignKeyConstraint
     ReadOnly Property TableName As String
     ReadOnly Property ColumnName As String
 
@@ -45,9 +45,9 @@ End Interface
 ''' <summary>
 ''' A schema is its name and primary key, its foreign keys and its columns.
 ''' </summary>
-Public Interface CymeFenTableSchema
+Public Interface ITableSchema
     ReadOnly Property TableNameAndPK As IHaveTableNameAndPK
-    ReadOnly Property FKs As IEnumerable(Of CymeFenForeignKeyConstraint)
+    ReadOnly Property FKs As IEnumerable(Of IForeignKeyConstraint)
     ReadOnly Property ColumnCollection As IHaveTableColumns
 End Interface
 End Namespace

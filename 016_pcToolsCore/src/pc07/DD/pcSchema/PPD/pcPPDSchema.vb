@@ -12,9 +12,9 @@ Namespace pc07.DD.pcSchema.PPD
                 Return "Name"
             End Get
         End Property
-        Public Overrides ReadOnly Property ColumnType() As CymeFenTableColumn.SupportedColumnTypes
+        Public Overrides ReadOnly Property ColumnType() As ITableColumn.SupportedColumnTypes
             Get
-                Return CymeFenTableColumn.SupportedColumnTypes.TypeString
+                Return ITableColumn.SupportedColumnTypes.TypeString
             End Get
         End Property
     End Class
@@ -29,9 +29,9 @@ Namespace pc07.DD.pcSchema.PPD
                 Return "Comment"
             End Get
         End Property
-        Public Overrides ReadOnly Property ColumnType() As CymeFenTableColumn.SupportedColumnTypes
+        Public Overrides ReadOnly Property ColumnType() As ITableColumn.SupportedColumnTypes
             Get
-                Return CymeFenTableColumn.SupportedColumnTypes.TypeMemo
+                Return ITableColumn.SupportedColumnTypes.TypeMemo
             End Get
         End Property
     End Class
@@ -46,13 +46,13 @@ Namespace pc07.DD.pcSchema.PPD
         ''' <summary>
         ''' A new object is returned on every call, so two reads never give the same instance.
         ''' </summary>
-        Public ReadOnly Property NameColumn() As CymeFenTableColumn
+        Public ReadOnly Property NameColumn() As ITableColumn
             Get
                 Return New PPD_NameColumn
             End Get
         End Property
 
-        Public ReadOnly Property CommentColumn() As CymeFenTableColumn
+        Public ReadOnly Property CommentColumn() As ITableColumn
             Get
                 Return New PPD_CommentColumn
             End Get
@@ -61,9 +61,9 @@ Namespace pc07.DD.pcSchema.PPD
         ''' <summary>
         ''' The order is Name, then Comment, and subclasses build on it through MyBase.Columns.
         ''' </summary>
-        Protected Overrides ReadOnly Property Columns() As System.Collections.Generic.IEnumerable(Of CymeFenTableColumn)
+        Protected Overrides ReadOnly Property Columns() As System.Collections.Generic.IEnumerable(Of ITableColumn)
             Get
-                Return New System.Collections.Generic.List(Of CymeFenTableColumn) From {
+                Return New System.Collections.Generic.List(Of ITableColumn) From {
                     NameColumn,
                     CommentColumn
                 }
@@ -76,24 +76,24 @@ Namespace pc07.DD.pcSchema.PPD
     ''' is an owner link.
     ''' </summary>
     Public Class PPDReportSchema
-        Implements CymeFenTableSchema
+        Implements ITableSchema
 
-        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements CymeFenTableSchema.TableNameAndPK
+        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements ITableSchema.TableNameAndPK
             Get
                 Return New PPDReport
             End Get
         End Property
 
-        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of CymeFenForeignKeyConstraint) Implements CymeFenTableSchema.FKs
+        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of IForeignKeyConstraint) Implements ITableSchema.FKs
             Get
-                Return New System.Collections.Generic.List(Of CymeFenForeignKeyConstraint) From {
+                Return New System.Collections.Generic.List(Of IForeignKeyConstraint) From {
                     New PPDReport_To_Project_FK,
                     New PPDReport_To_PPDReportDefinition_FK
                  }
             End Get
         End Property
 
-        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements CymeFenTableSchema.ColumnCollection
+        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements ITableSchema.ColumnCollection
             Get
                 Return New PPDNameCommentColumns
             End Get
@@ -173,22 +173,22 @@ Namespace pc07.DD.pcSchema.PPD
     ''' This describes report definitions.
     ''' </summary>
     Public Class PPDReportDefinitionSchema
-        Implements CymeFenTableSchema
+        Implements ITableSchema
 
-        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements CymeFenTableSchema.TableNameAndPK
+        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements ITableSchema.TableNameAndPK
             Get
                 Return New PPDReportDefinition
             End Get
         End Property
 
-        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of CymeFenForeignKeyConstraint) Implements CymeFenTableSchema.FKs
+        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of IForeignKeyConstraint) Implements ITableSchema.FKs
             Get
                 ' Definitions have no foreign keys. An empty list is returned, not Nothing.
-                Return New System.Collections.Generic.List(Of CymeFenForeignKeyConstraint)
+                Return New System.Collections.Generic.List(Of IForeignKeyConstraint)
             End Get
         End Property
 
-        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements CymeFenTableSchema.ColumnCollection
+        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements ITableSchema.ColumnCollection
             Get
                 ' This forwards to the strongly typed collection, so both properties list the same
                 ' columns.
@@ -211,9 +211,9 @@ Namespace pc07.DD.pcSchema.PPD
         ''' </summary>
         Private Class SYS_IsDefaultDefinition
             Inherits TableColumnBase
-            Public Overrides ReadOnly Property ColumnType() As CymeFenTableColumn.SupportedColumnTypes
+            Public Overrides ReadOnly Property ColumnType() As ITableColumn.SupportedColumnTypes
                 Get
-                    Return CymeFenTableColumn.SupportedColumnTypes.TypeBoolean
+                    Return ITableColumn.SupportedColumnTypes.TypeBoolean
                 End Get
             End Property
         End Class
@@ -224,9 +224,9 @@ Namespace pc07.DD.pcSchema.PPD
         ''' </summary>
         Private Class SYS_DefaultDefinitionVersion
             Inherits TableColumnBase
-            Public Overrides ReadOnly Property ColumnType() As CymeFenTableColumn.SupportedColumnTypes
+            Public Overrides ReadOnly Property ColumnType() As ITableColumn.SupportedColumnTypes
                 Get
-                    Return CymeFenTableColumn.SupportedColumnTypes.TypeInteger
+                    Return ITableColumn.SupportedColumnTypes.TypeInteger
                 End Get
             End Property
         End Class
@@ -237,13 +237,13 @@ Namespace pc07.DD.pcSchema.PPD
         Public Class PPDReportDefinitionColumns
             Inherits PPDNameCommentColumns
 
-            Public ReadOnly Property SYS_IsDefaultDefinitionColumn() As CymeFenTableColumn
+            Public ReadOnly Property SYS_IsDefaultDefinitionColumn() As ITableColumn
                 Get
                     Return New SYS_IsDefaultDefinition
                 End Get
             End Property
 
-            Public ReadOnly Property SYS_DefaultDefinitionVersionColumn() As CymeFenTableColumn
+            Public ReadOnly Property SYS_DefaultDefinitionVersionColumn() As ITableColumn
                 Get
                     Return New SYS_DefaultDefinitionVersion
                 End Get
@@ -253,9 +253,9 @@ Namespace pc07.DD.pcSchema.PPD
             ''' The result is Name, Comment, SYS_IsDefaultDefinition, SYS_DefaultDefinitionVersion,
             ''' in that order. Concat is lazy, and a fresh list is built on each call.
             ''' </summary>
-            Protected Overrides ReadOnly Property Columns() As System.Collections.Generic.IEnumerable(Of CymeFenTableColumn)
+            Protected Overrides ReadOnly Property Columns() As System.Collections.Generic.IEnumerable(Of ITableColumn)
                 Get
-                    Dim one As New List(Of CymeFenTableColumn)
+                    Dim one As New List(Of ITableColumn)
                     one.Add(SYS_IsDefaultDefinitionColumn)
                     one.Add(SYS_DefaultDefinitionVersionColumn)
                     Return MyBase.Columns.Concat(one)
@@ -270,24 +270,24 @@ Namespace pc07.DD.pcSchema.PPD
     ''' same table.
     ''' </summary>
     Public Class PPDReportDefinitionColumnGroupSchema
-        Implements CymeFenTableSchema
+        Implements ITableSchema
 
-        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements CymeFenTableSchema.TableNameAndPK
+        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements ITableSchema.TableNameAndPK
             Get
                 Return New PPDReportDefinitionColumnGroup
             End Get
         End Property
 
-        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of CymeFenForeignKeyConstraint) Implements CymeFenTableSchema.FKs
+        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of IForeignKeyConstraint) Implements ITableSchema.FKs
             Get
-                Return New System.Collections.Generic.List(Of CymeFenForeignKeyConstraint) From {
+                Return New System.Collections.Generic.List(Of IForeignKeyConstraint) From {
                     New PPDReportDefinitionColumnGroup_To_PPDReportDefinition_FK,
                     New PPDReportDefinitionColumnGroup_To_PPDReportDefinitionColumnGroup_FK
                  }
             End Get
         End Property
 
-        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements CymeFenTableSchema.ColumnCollection
+        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements ITableSchema.ColumnCollection
             Get
                 Return Me.StronglyTypedColumnCollection
             End Get
@@ -362,23 +362,23 @@ Namespace pc07.DD.pcSchema.PPD
     ''' A report definition column belongs to a column group.
     ''' </summary>
     Public Class PPDReportDefinitionColumnSchema
-        Implements CymeFenTableSchema
+        Implements ITableSchema
 
-        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements CymeFenTableSchema.TableNameAndPK
+        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements ITableSchema.TableNameAndPK
             Get
                 Return New PPDReportDefinitionColumn
             End Get
         End Property
 
-        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of CymeFenForeignKeyConstraint) Implements CymeFenTableSchema.FKs
+        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of IForeignKeyConstraint) Implements ITableSchema.FKs
             Get
-                Return New System.Collections.Generic.List(Of CymeFenForeignKeyConstraint) From {
+                Return New System.Collections.Generic.List(Of IForeignKeyConstraint) From {
                     New PPDReportDefinitionColumn_To_PPDReportDefinitionColumnGroup_FK
                  }
             End Get
         End Property
 
-        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements CymeFenTableSchema.ColumnCollection
+        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements ITableSchema.ColumnCollection
             Get
                 Return Me.StronglyTypedColumnCollection
             End Get
@@ -396,7 +396,7 @@ Namespace pc07.DD.pcSchema.PPD
         Public Class PPDReportDefinitionColumnDBColumns
             Inherits PPDNameCommentColumns
 
-            Public ReadOnly Property SYS_SourceTableColumn() As CymeFenTableColumn
+            Public ReadOnly Property SYS_SourceTableColumn() As ITableColumn
                 Get
                     Return New SYS_SourceTable
                 End Get
@@ -407,14 +407,14 @@ Namespace pc07.DD.pcSchema.PPD
             ''' </summary>
             Private Class SYS_SourceTable
                 Inherits TableColumnBase
-                Public Overrides ReadOnly Property ColumnType() As CymeFenTableColumn.SupportedColumnTypes
+                Public Overrides ReadOnly Property ColumnType() As ITableColumn.SupportedColumnTypes
                     Get
-                        Return CymeFenTableColumn.SupportedColumnTypes.TypeString
+                        Return ITableColumn.SupportedColumnTypes.TypeString
                     End Get
                 End Property
             End Class
 
-            Public ReadOnly Property SYS_SourceFieldColumn() As CymeFenTableColumn
+            Public ReadOnly Property SYS_SourceFieldColumn() As ITableColumn
                 Get
                     Return New SYS_SourceField
                 End Get
@@ -422,9 +422,9 @@ Namespace pc07.DD.pcSchema.PPD
 
             Private Class SYS_SourceField
                 Inherits TableColumnBase
-                Public Overrides ReadOnly Property ColumnType() As CymeFenTableColumn.SupportedColumnTypes
+                Public Overrides ReadOnly Property ColumnType() As ITableColumn.SupportedColumnTypes
                     Get
-                        Return CymeFenTableColumn.SupportedColumnTypes.TypeString
+                        Return ITableColumn.SupportedColumnTypes.TypeString
                     End Get
                 End Property
             End Class
@@ -433,9 +433,9 @@ Namespace pc07.DD.pcSchema.PPD
             ''' The result is Name, Comment, SYS_SourceTable, SYS_SourceField, in that order. A
             ''' fresh list is built per call.
             ''' </summary>
-            Protected Overrides ReadOnly Property Columns() As System.Collections.Generic.IEnumerable(Of CymeFenTableColumn)
+            Protected Overrides ReadOnly Property Columns() As System.Collections.Generic.IEnumerable(Of ITableColumn)
                 Get
-                    Dim one As New List(Of CymeFenTableColumn)
+                    Dim one As New List(Of ITableColumn)
                     one.Add(SYS_SourceTableColumn)
                     one.Add(SYS_SourceFieldColumn)
                     Return MyBase.Columns.Concat(one)
@@ -473,17 +473,17 @@ Namespace pc07.DD.pcSchema.PPD
     ''' This is the link table between a report and an evaluation. The report owns each link row.
     ''' </summary>
     Public Class PPDReportToEvaluationSchema
-        Implements CymeFenTableSchema
+        Implements ITableSchema
 
-        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements CymeFenTableSchema.TableNameAndPK
+        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements ITableSchema.TableNameAndPK
             Get
                 Return New PPDReportToEvaluation
             End Get
         End Property
 
-        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of CymeFenForeignKeyConstraint) Implements CymeFenTableSchema.FKs
+        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of IForeignKeyConstraint) Implements ITableSchema.FKs
             Get
-                Return New System.Collections.Generic.List(Of CymeFenForeignKeyConstraint) From {
+                Return New System.Collections.Generic.List(Of IForeignKeyConstraint) From {
                     New PPDReportToEvaluation_To_PPDReport_FK,
                     New PPDReportToEvaluation_To_Evaluation_FK
                  }
@@ -494,7 +494,7 @@ Namespace pc07.DD.pcSchema.PPD
         ''' This returns Nothing, not an empty collection. Callers must allow for a table with only
         ''' its key and foreign-key columns.
         ''' </summary>
-        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements CymeFenTableSchema.ColumnCollection
+        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements ITableSchema.ColumnCollection
             Get
                 Return Nothing
             End Get
@@ -564,17 +564,17 @@ Namespace pc07.DD.pcSchema.PPD
     ''' Each report row is owned by one report-to-evaluation link.
     ''' </summary>
     Public Class PPDReportRowSchema
-        Implements CymeFenTableSchema
+        Implements ITableSchema
 
-        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements CymeFenTableSchema.TableNameAndPK
+        Public ReadOnly Property TableNameAndPK() As IHaveTableNameAndPK Implements ITableSchema.TableNameAndPK
             Get
                 Return New PPDReportRow
             End Get
         End Property
 
-        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of CymeFenForeignKeyConstraint) Implements CymeFenTableSchema.FKs
+        Public ReadOnly Property FKs() As System.Collections.Generic.IEnumerable(Of IForeignKeyConstraint) Implements ITableSchema.FKs
             Get
-                Return New System.Collections.Generic.List(Of CymeFenForeignKeyConstraint) From {
+                Return New System.Collections.Generic.List(Of IForeignKeyConstraint) From {
                     New PPDReportRow_To_PPDReportToEvaluation_FK
                  }
             End Get
@@ -583,7 +583,7 @@ Namespace pc07.DD.pcSchema.PPD
         ''' <summary>
         ''' This returns Nothing, the same as PPDReportToEvaluationSchema.
         ''' </summary>
-        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements CymeFenTableSchema.ColumnCollection
+        Public ReadOnly Property ColumnCollection() As IHaveTableColumns Implements ITableSchema.ColumnCollection
             Get
                 Return Nothing
             End Get
