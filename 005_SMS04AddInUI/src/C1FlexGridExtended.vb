@@ -50,7 +50,7 @@ Public Class C1FlexGridExtended
         CellBoldStyle.Font = New Font(Font, FontStyle.Bold)
 
         ' Initialize
-        HideGroupedColumns = True   ' till we found a better solution TFS 109128
+        HideGroupedColumns = True   ' till we found a better solution
         With Tree
             .Column = 0
             .Indent = 20

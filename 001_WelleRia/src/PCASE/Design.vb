@@ -148,7 +148,7 @@ Namespace PCASE
                             pcFORTRAN.RTNs.P7EMGETDEFAULTFLEXIBLESHOULDERPAVEMENTSTRUCTURE(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
                         Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverAC
                             pavementStructure.InType = 0
-                            ' To leverage the change made to address ticket 13556 the InType value of zero was used to indicate a flexible pavement in the dll
+                            ' The InType value of zero was used to indicate a flexible pavement in the dll
                             pcFORTRAN.RTNs.P7EMGETDEFAULTFLEXIBLEPAVEMENTSTRUCTUREACOVERAC(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
                         Case Else
                     End Select

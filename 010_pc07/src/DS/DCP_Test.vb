@@ -227,7 +227,6 @@ Public Class DCP_Test
             myDCPReading.CBR = DCP.CBR.CalculateReadingCBRFromDCPData(InHammer, InSoilCorrelation, PenetrationRate)
 
             Dim myVariable As Double = myDCPReading.CBR
-            'Issue 11588
             myDCPReading.engModulus = DCP.CBR.CalculateModulusFromDCPCBR(myVariable)
             myDCPReading.engBearingCapacity = DCP.CBR.CalculateBearingCapacityFromDCPCBR(myVariable)
             myDCPReading.engKValue = DCP.CBR.CalculateKValueFromDCPCBR(myVariable)
@@ -345,7 +344,7 @@ Public Class DCP_Test
 
     Public Property TestNumber As Integer Implements IAmADCPTest.TestNumber, DCP.IAmADCPTest.Number
         Get
-            'Issue 9663 - used to regex a test number based on the existing name or a starting number.
+            ' Used to regex a test number based on the existing name or a starting number.
             Dim iTestNumber As Integer = IntegerValue("TestNumber")
             ' A stored 0 means "not yet derived".
             If iTestNumber = 0 Then

@@ -255,7 +255,7 @@ namespace obvoVan
             else
             {
                 // doing locks off, so we want to CONFIRM, but if they really want changed data, bring
-                // them back    TFS831
+                // them back
                 res = MessageBox.Show(UnlockConfirmationMessage, UnlockConfirmationTitle, MessageBoxButtons.YesNo);
 
                 // Unlocking needs an explicit Yes. Answering No leaves the project locked and
