@@ -419,18 +419,10 @@ namespace obvoVan
         {
         }
 
-        private string _currentSubReportID;
-
-        internal override void AddSectionLevelColumnContent(LEEP_APETabularReportBase parent, int currentRow, LEEP_APETabularReportHelperBase helper, string subReportID)
-        {
-          _currentSubReportID = subReportID;
-          base.AddSectionLevelColumnContent(parent, currentRow, helper, subReportID);
-        }
-
-        private bool overlaysAreRelevant(LEEP_APETabularReportHelperBase helper)
+        private bool overlaysAreRelevant(LEEP_APETabularReportHelperBase helper, string subReportID)
         {
           IAmALEEP_or_APE_Result result = helper.ControllingResult;
-          double pcn = (_currentSubReportID == _subReportNormal) ? result.PCN : result.Frost_PCN;
+          double pcn = (subReportID == _subReportNormal) ? result.PCN : result.Frost_PCN;
           // Overlays count only when the ACN/PCN ratio, rounded to one decimal, exceeds 1.1; e.g.
           // ACN 45 over PCN 40 is 1.125, rounds to 1.1 and gives no overlay, while ACN 46 over PCN
           // 40 is 1.15, rounds to 1.2 and does. The PCN > 0 test short-circuits first so a zero
@@ -438,13 +430,13 @@ namespace obvoVan
           return (pcn > 0.0) && (Math.Round(result.ACN / pcn, 1) > 1.1);
         }
 
-        protected double OverlayColumnValue(LEEP_APETabularReportHelperBase helper, double engOverlayValue, double overlayValue)
+        protected double OverlayColumnValue(LEEP_APETabularReportHelperBase helper, string subReportID, double engOverlayValue, double overlayValue)
         {
           // An overlay value is exported only when the ratio test passes, the column applies to
           // this pavement type and the English-unit value is not the 9999.0 marker; otherwise the
           // cell gets 0.0. Only the English value is checked for the marker, so a marker held only
           // in the metric value is still exported.
-          if (overlaysAreRelevant(helper) && AppliesToCurrentLayerModel(helper) && (engOverlayValue != 9999.0))
+          if (overlaysAreRelevant(helper, subReportID) && AppliesToCurrentLayerModel(helper) && (engOverlayValue != 9999.0))
           {
             return helper.DataContext.EnglishUnitsSelected ? engOverlayValue : overlayValue;
           }
@@ -471,11 +463,11 @@ namespace obvoVan
           double exportValue = 0.0;
           if (subReportID == _subReportNormal)
           {
-            exportValue = OverlayColumnValue(helper, helper.ControllingResult.engAC_Overlay, helper.ControllingResult.AC_Overlay);
+            exportValue = OverlayColumnValue(helper, subReportID, helper.ControllingResult.engAC_Overlay, helper.ControllingResult.AC_Overlay);
           }
           else
           {
-            exportValue = OverlayColumnValue(helper, helper.ControllingResult.engFrost_AC_Overlay, helper.ControllingResult.Frost_AC_Overlay);
+            exportValue = OverlayColumnValue(helper, subReportID, helper.ControllingResult.engFrost_AC_Overlay, helper.ControllingResult.Frost_AC_Overlay);
           }
 
           // Overlay cells use "N1" for English units and "N0" for metric, i.e. tenths of an inch
@@ -501,11 +493,11 @@ namespace obvoVan
           double exportValue = 0.0;
           if (subReportID == _subReportNormal)
           {
-            exportValue = OverlayColumnValue(helper, helper.ControllingResult.engPCC_Unbonded_Overlay, helper.ControllingResult.PCC_Unbonded_Overlay);
+            exportValue = OverlayColumnValue(helper, subReportID, helper.ControllingResult.engPCC_Unbonded_Overlay, helper.ControllingResult.PCC_Unbonded_Overlay);
           }
           else
           {
-            exportValue = OverlayColumnValue(helper, helper.ControllingResult.engFrost_PCC_Unbonded_Overlay, helper.ControllingResult.Frost_PCC_Unbonded_Overlay);
+            exportValue = OverlayColumnValue(helper, subReportID, helper.ControllingResult.engFrost_PCC_Unbonded_Overlay, helper.ControllingResult.Frost_PCC_Unbonded_Overlay);
           }
 
           parent.AddBoxedMergedNumericColumn(currentRow, currentRow, this.StartCol, this.EndCol, exportValue, "N1", "N0", true);
@@ -529,11 +521,11 @@ namespace obvoVan
           double exportValue = 0.0;
           if (subReportID == _subReportNormal)
           {
-            exportValue = OverlayColumnValue(helper, helper.ControllingResult.engPCC_Partially_Bonded_Overlay, helper.ControllingResult.PCC_Partially_Bonded_Overlay);
+            exportValue = OverlayColumnValue(helper, subReportID, helper.ControllingResult.engPCC_Partially_Bonded_Overlay, helper.ControllingResult.PCC_Partially_Bonded_Overlay);
           }
           else
           {
-            exportValue = OverlayColumnValue(helper, helper.ControllingResult.engFrost_PCC_Partially_Bonded_Overlay, helper.ControllingResult.Frost_PCC_Partially_Bonded_Overlay);
+            exportValue = OverlayColumnValue(helper, subReportID, helper.ControllingResult.engFrost_PCC_Partially_Bonded_Overlay, helper.ControllingResult.Frost_PCC_Partially_Bonded_Overlay);
             
           }
 
