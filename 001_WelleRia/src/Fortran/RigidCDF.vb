@@ -194,9 +194,9 @@ Namespace Fortran
                 For ss As Integer = 0 To InNumberOfSeasons - 1
 
                     ' Each share is rounded to five decimals. If every pass count is zero the
-                    ' division gives NaN, which the check below does not replace, and NaN is
-                    ' carried into the native call.
-                    travesedPass(vc, ss) = Math.Round(InPasses(vc, ss) / inputPassTotalAll, 5)
+                    ' share is taken as zero, so the check below raises it like any other
+                    ' zero cell.
+                    travesedPass(vc, ss) = If(inputPassTotalAll = 0, 0.0, Math.Round(InPasses(vc, ss) / inputPassTotalAll, 5))
 
                     'TO AVOID THE WHOLE ROW OF ZEROS PUT THE MINIMUM IN THERE
                     If travesedPass(vc, ss) = 0 Then
