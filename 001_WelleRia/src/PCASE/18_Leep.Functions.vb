@@ -13,7 +13,7 @@ Public NotInheritable Class Leep
 
     ''' <summary>
     ''' Results are cleared before anything runs, so a failed run leaves the scenario without
-    ''' results. A SystemException is logged and swallowed, and the caller is not told.
+    ''' results. A SystemException is logged and then rethrown to the caller.
     ''' </summary>
     Public Shared Sub Calculation(Vehicles As IDictionary(Of String, ORM.IVehicle), Scenario As IAmALEEP_LayerSet, Pattern As ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
         Scenario.ClearResults()
@@ -32,14 +32,14 @@ Public NotInheritable Class Leep
             Scenario.SaveChanges()
         Catch ex As SystemException
             Logging.LogError(Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & Reflection.MethodBase.GetCurrentMethod().Name, ex)
+            Throw
         End Try
 
     End Sub
 
     ''' <summary>
     ''' Geo and bedrock layers are left out, so the solver sees only the layers above them. If the
-    ''' solver or the read-back throws, the error is logged and the results built so far are
-    ''' returned, which may be none.
+    ''' solver or the read-back throws, the error is logged and then rethrown to the caller.
     ''' </summary>
     Public Shared Function GetLayeredElasticSystem(vehicle As ORM.IVehicle, grossWeight As ORM.Mass, layerModel As ILayerSet, InDepths As ORM.Length(), calcMethod As EngineeringModule.LayeredElasticSystemImplementations) As LayeredElasticSystemResults
         Dim vehData As Structures.strVehicleData = Common.GetVehicleStructure(vehicle, layerModel.UID_VehicleCalculationOption = EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactArea)
@@ -93,6 +93,7 @@ Public NotInheritable Class Leep
             Next
         Catch ex As Exception
             Logging.LogError(Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & Reflection.MethodBase.GetCurrentMethod().Name, ex)
+            Throw
         Finally
             ' The unmanaged buffer is freed even when the solver or the read-back throws.
             Marshal.FreeHGlobal(UnmanagedCalcPoints)
