@@ -36,7 +36,7 @@ Namespace PCASE
             For Each layer As pcToolsCore.IAmAnAPE_Layer In LayerModel.OrderedLayers
                 ' A NaN CBR fails every comparison, so the < 0 test alone would not catch it. Both
                 ' NaN and negative values become 0 before the evaluation reads the layers.
-                If layer.CBR.ToString = "NaN" Or layer.CBR < 0 Then layer.CBR = 0
+                If Double.IsNaN(layer.CBR) Or layer.CBR < 0 Then layer.CBR = 0
             Next
 
             'determine if we can actually reproduce a frost case even though one was requested
