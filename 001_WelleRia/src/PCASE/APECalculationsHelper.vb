@@ -114,12 +114,13 @@ Namespace PCASE
 
       ' engEffectiveThickness grows only after a layer is looked up, so each layer's frost k uses
       ' the PCC and aggregate thickness above it. The top layer sees 0. If P7EMFAIRVALUE throws,
-      ' engEffectiveK keeps the previous layer's value.
+      ' engEffectiveK is set to 0 for that layer.
       For Each layer As IAmAnAPE_Layer In LayerModel.OrderedLayers
         Try
           engEffectiveK = pcFORTRAN.RTNs.P7EMFAIRVALUE(Enumerations.GetFrostCodeEnumeration(layer.UID_FrostCode), engEffectiveThickness)
         Catch ex As Exception
           Logging.LogError(System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & System.Reflection.MethodBase.GetCurrentMethod().Name, ex)
+          engEffectiveK = 0
         End Try
 
         ' A zero or negative frost k is stored as 0.
@@ -167,12 +168,13 @@ Namespace PCASE
       aircraftVehicle = Common.GetVehicleStructure(VehiclesDictionary(trafficItem.Item1), LayerModel.UID_VehicleCalculationOption = StaticLibraryTypes.EMVehicleCalculationOptions.UniqueIDs.ConstantTireContactArea)
       Dim dataAPE As Structures.strAPERigidResult = New Structures.strAPERigidResult()
 
-      ' If the native evaluation fails, the error is logged and dataAPE keeps its default values.
-      ' A result item is still added.
+      ' If the native evaluation fails, the error is logged and passed on to the caller.
+      ' No result item is added.
       Try
         pcFORTRAN.RTNs.P7EMAPERIGIDEVALUATION(aircraftVehicle, mPavementData, mAnalysisData, dataAPE)
       Catch ex As Exception
         Logging.LogError(System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & System.Reflection.MethodBase.GetCurrentMethod().Name, ex)
+        Throw
       End Try
 
       Dim rtResult As IAmAnAPE_Result
