@@ -71,9 +71,10 @@ Namespace PCASE
 
         Protected Overrides Sub AfterCalculation()
             Dim effK As Double = 0
-            ' effK is declared outside the loop. If the lookup throws, the error is logged and
-            ' effK keeps the previous layer's value, or 0 for the first layer.
+            ' effK is declared outside the loop and reset to 0 for each layer. If the lookup
+            ' throws, the error is logged and that layer gets 0.
             For Each layer As pcToolsCore.IAmAnAPE_Layer In LayerModel.OrderedLayers
+                effK = 0
                 Try
                     effK = RTNs.P7EMFASSIVALUE(GetFrostCodeEnumeration(layer.UID_FrostCode))
                 Catch ex As Exception
@@ -126,13 +127,13 @@ Namespace PCASE
             If LayerModel.UID_CBRCalculationOption = pcToolsCore.StaticLibraryTypes.EMCBRCalculationOptions.UniqueIDs.
                 AlphaCriteria Then mAnalysisData.CBRCRITERIA = 1
 
-            ' Exceptions are logged, not rethrown. resultData then keeps its new-structure values,
-            ' and a result is still added.
+            ' Exceptions are logged and rethrown, so no result is added for a failed evaluation.
             Try
                 RTNs.P7EMAPEFLEXIBLEEVALUATION(vehicleData, mPavementData, mAnalysisData,
                                                resultData)
             Catch ex As Exception
                 Logging.LogError(Reflection.MethodBase.GetCurrentMethod.ReflectedType.FullName & "." & Reflection.MethodBase.GetCurrentMethod.Name, ex)
+                Throw
             End Try
 
             Dim result As pcToolsCore.IAmAnAPE_Result =
