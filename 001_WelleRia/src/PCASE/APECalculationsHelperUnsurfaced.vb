@@ -88,6 +88,7 @@ Namespace PCASE
                 End If
             Catch ex As Exception
                 Logging.LogError(Reflection.MethodBase.GetCurrentMethod.ReflectedType.FullName & "." & Reflection.MethodBase.GetCurrentMethod.Name, ex)
+                Throw
             End Try
 
             Dim result As pcToolsCore.IAmAnAPE_Result =
