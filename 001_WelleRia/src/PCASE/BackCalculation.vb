@@ -34,7 +34,7 @@ Partial Public NotInheritable Class BackCalculation
             Dim pStationTemp As Double
             ' In this path every basin is solved with the temperature of the first basin only.
             ' -999 marks a missing temperature. If basins is empty, First throws, and the outer
-            ' Catch returns Nothing.
+            ' Catch logs it and rethrows.
             Dim stationTemp = basins.First.Drop.Station.engPavementTemp
             If stationTemp.HasValue Then
                 pStationTemp = stationTemp
@@ -122,7 +122,8 @@ Partial Public NotInheritable Class BackCalculation
             End If
 
         Catch ex As SystemException
-            Return Nothing
+            Logging.LogError(Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & Reflection.MethodBase.GetCurrentMethod.Name, ex)
+            Throw
         End Try
 
         Return results
@@ -152,7 +153,7 @@ Partial Public NotInheritable Class BackCalculation
         ' Each drop advances progress by an equal share of the remaining 80 points. With 4 NDTs
         ' the step is 20, so reports go 40, 60, 80, 100. The Double is rounded when it is passed
         ' as the Integer percent.
-        Dim percentStep As Double = (100 - currentPercent) / Scenario.NDTsCollection.Count
+        Dim percentStep As Double = (100 - currentPercent) / basins.Count
         Try
             If Progress IsNot Nothing Then
                 Progress.Report(New Tuple(Of String, Integer)("Prepare for Calculation", currentPercent))
@@ -231,7 +232,8 @@ Partial Public NotInheritable Class BackCalculation
 
 
         Catch ex As SystemException
-            Return Nothing
+            Logging.LogError(Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & Reflection.MethodBase.GetCurrentMethod.Name, ex)
+            Throw
         End Try
 
         Return results
@@ -504,9 +506,9 @@ Partial Public NotInheritable Class BackCalculation
         Next
 
         Dim dThicknessTotal As Double = 0.0
-        ' Only layers with the Bedrock material type add to this thickness.
+        ' Only asphalt layers add to this thickness, the asphalt layer thickness that the routine takes.
         For Each layer In scenario.OrderedLayers
-            If layer.MaterialTypeID = pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.Bedrock Then
+            If layer.IsAsphalt Then
                 dThicknessTotal += layer.engThickness
             End If
         Next
