@@ -118,7 +118,7 @@ Public NotInheritable Class TrafficPatterns
                   ByVal SubgradeStrength As Double, ByVal UID_RigidCriteria As String, ByVal Vehicles As System.Collections.Generic.IDictionary(Of String, IVehicle), ByVal Results As pcToolsCore.OnTheFlyTrafficPatternResults) As Double
         ' This is an upper bound, so each array gets one slot per traffic item. For example, 3
         ' items give arrays of length 3; 0 items give empty arrays. Slots left over after skipped
-        ' items keep zero or default values.
+        ' items are cut off before the calculation.
         Dim VehicleCount As Integer = TrafficPattern.TrafficCollection.Members.Count - 1
         Dim Index As Integer
         Dim GrossWeights() As Double = New Double(VehicleCount) {}
@@ -149,6 +149,7 @@ Public NotInheritable Class TrafficPatterns
 
         Dim trafficSurfaceCategoryEnum As Integer = Enumerations.GetPavementSurfaceCategoryEnumeration(trafficSurfaceCategoryUID)
         Try
+            ReDim Preserve GrossWeights(n - 1), Passes(n - 1), Thickness(n - 1), AllowablePasses(n - 1), EquivalentPasses(n - 1), PercentLife(n - 1), Vehicles2(n - 1)
             Dim tpTotalEquivPasses As Double
 
             ' Only exact "Rigid", "Unsurfaced" and "Mat" pick their routines; every other value is
@@ -227,9 +228,9 @@ Public NotInheritable Class TrafficPatterns
                                       ByVal TrafficArea As Integer, ByVal PavementSurfaceCategory As Integer, ByRef InPattern As pcToolsCore.ITrafficPattern,
                                       ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double, ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData) As Double
         Try
-            ' This is the count of all traffic items, including items skipped for an unknown
-            ' vehicle. It is not the number of slots actually filled.
-            Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count
+            ' This is the length of the vehicle array, which the caller sizes to the number of
+            ' slots actually filled.
+            Dim VehicleCount As Integer = Vehicles.Length
             ' The remapped value is used only by the subgrade lookups below; the flexible routine
             ' itself is not given the surface category.
             If PavementSurfaceCategory = 2 Then PavementSurfaceCategory = 0
@@ -257,7 +258,7 @@ Public NotInheritable Class TrafficPatterns
         ByRef InPattern As pcToolsCore.ITrafficPattern, ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double,
          ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData, ByVal isUnsurfacedMat As Boolean) As Double
         Try
-            Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count
+            Dim VehicleCount As Integer = Vehicles.Length
             Dim engSubgradeStrength As Double
             ' Unlike the flexible and rigid paths, a positive strength is passed through
             ' unconverted. The fallback lookup always uses surface category 0.
@@ -292,7 +293,7 @@ Public NotInheritable Class TrafficPatterns
                                                     ByRef InPattern As pcToolsCore.ITrafficPattern, ByRef InGrossWeights() As Double, ByRef InPasses() As Double, ByRef OutThickness() As Double,
                                                         ByRef OutAllowablePasses() As Double, ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData) As Double
         Try
-            Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count
+            Dim VehicleCount As Integer = Vehicles.Length
             Dim engSubgradeStrength As Double
             If SubgradeStrength > 0 Then
                 engSubgradeStrength = pcFORTRAN.RTNs.P7EMGETSTANDARDSUBGRADESTRENGTHCATEGORYVALUE(PavementSurfaceCategory, SubgradeStrength)
@@ -334,7 +335,7 @@ Public NotInheritable Class TrafficPatterns
                                                 ByVal WanderWidth As Double, ByVal SubgradeStrength As Double, ByVal PavementUseCategory As Integer, ByVal PavementSurfaceCategory As Integer, ByVal TrafficArea As Integer, ByVal UID_RigidCriteria As String, ByRef InPattern As pcToolsCore.ITrafficPattern, ByRef InGrossWeights() As Double,
                                                 ByRef InPasses() As Double, ByRef OutThickness() As Double, ByRef OutAllowablePasses() As Double,
                                                 ByRef OutEquivalentPasses() As Double, ByRef OutPercentLife() As Double, ByRef Vehicles() As Structures.strVehicleData) As Double
-        Dim VehicleCount As Integer = InPattern.TrafficCollection.Members.Count
+        Dim VehicleCount As Integer = Vehicles.Length
         Dim engThickness As Double
         Dim PCCModulus As Double = 4000000.0
         Dim PCCPoissons As Double = 0.15
