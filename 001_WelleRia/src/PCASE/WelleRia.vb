@@ -199,6 +199,7 @@ Public NotInheritable Class FlexibleCBR
                     End If
                 End If
             Next
+            Results = True
         End With
 
         Return Results
