@@ -448,7 +448,7 @@ Public NotInheritable Class AddInBindings
                 StartChanges()
                 If IsBound AndAlso mchk IsNot Nothing Then
                     ' CBool parses the text form that BoundValue returns, such as "True" or "0".
-                    mchk.Checked = CBool(BoundValue)
+                    mchk.Checked = (BoundValue.ToString <> "") AndAlso CBool(BoundValue)
                 End If
             Finally
                 StopChanges()
@@ -539,23 +539,31 @@ Public NotInheritable Class AddInBindings
             mPicker = Picker
         End Sub
         Protected Overrides Sub OnBindToDataRow()
-            Dim vl As Object = BoundValue
-            If IsDBNull(vl) Then
-                mPicker.Value = Now
-            Else
-                ' BoundValue returns "" for a null field, a missing field or no binding, so all of
-                ' these show the current time.
-                If vl.ToString = "" Then
+            Try
+                ' Keeps the ValueChanged handler from writing the loaded value back into the row.
+                StartChanges()
+                Dim vl As Object = BoundValue
+                If IsDBNull(vl) Then
                     mPicker.Value = Now
                 Else
-                    ' A non-empty value must be text that CDate can parse.
-                    mPicker.Value = CDate(vl)
-                End If
+                    ' BoundValue returns "" for a null field, a missing field or no binding, so all of
+                    ' these show the current time.
+                    If vl.ToString = "" Then
+                        mPicker.Value = Now
+                    Else
+                        ' A non-empty value must be text that CDate can parse.
+                        mPicker.Value = CDate(vl)
+                    End If
 
-            End If
+                End If
+            Finally
+                StopChanges()
+            End Try
         End Sub
         Private Sub mPicker_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mPicker.ValueChanged
-            BoundValue = mPicker.Value
+            If AllowChanges Then
+                BoundValue = mPicker.Value
+            End If
         End Sub
 
 
