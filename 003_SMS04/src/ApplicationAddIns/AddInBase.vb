@@ -396,6 +396,12 @@ Namespace ApplicationAddIns
             Dim inParms As New List(Of KeyValuePair(Of String, String))
             Dim outParms As IList(Of KeyValuePair(Of String, String)) = Nothing
 
+            'for SystemTables only
+            If SYS_IsTable Then
+                If SYS_UDFListFields = "" Then SYS_UDFListFields = "_EntityUniqueID|Identifier"
+                If SYS_UDFValidationString = "" Then SYS_UDFValidationString = "UserFieldLists WHERE [_ListUniqueID] = '" & UID_UFPUniqueID & "'"
+            End If
+
             With inParms
                 .Add(New KeyValuePair(Of String, String)("UID_UFPUniqueID", UID_UFPUniqueID))
                 .Add(New KeyValuePair(Of String, String)("DataFileSpecific", DataFileSpecific.ToString))
@@ -415,12 +421,6 @@ Namespace ApplicationAddIns
                 End If
 
             End With
-
-            'for SystemTables only
-            If SYS_IsTable Then
-                If SYS_UDFListFields = "" Then SYS_UDFListFields = "_EntityUniqueID|Identifier"
-                If SYS_UDFValidationString = "" Then SYS_UDFValidationString = "UserFieldLists WHERE [_ListUniqueID] = '" & UID_UFPUniqueID & "'"
-            End If
 
             Host.PerformAction("RegisterAdditionalUserDefinedField", inParms, outParms)
         End Sub
@@ -636,7 +636,7 @@ Namespace ApplicationAddIns
         Protected Sub HostThisView(View As Object, ViewUniqueID As String, _
                                     Optional StringDatasource As IHaveSMSData = Nothing, _
                                     Optional ApplyLanguageTranslation As Boolean = True)
-            Host.HostThisView(View, ViewUniqueID, DataPortal, ApplyLanguageTranslation)
+            Host.HostThisView(View, ViewUniqueID, If(StringDatasource, DataPortal), ApplyLanguageTranslation)
         End Sub
 
 
@@ -1365,37 +1365,40 @@ Namespace ApplicationAddIns
 
 
                 Dim stream As New System.IO.FileStream(Filename, IO.FileMode.Create, IO.FileAccess.Write)
+                Try
 
 
-                Dim writer = New ExcelWriter(stream)
-                writer.BeginWrite()
+                    Dim writer = New ExcelWriter(stream)
+                    writer.BeginWrite()
 
-                'load the data  - creates a sheet with the same name as the table
-                Dim row As Integer = 0
+                    'load the data  - creates a sheet with the same name as the table
+                    Dim row As Integer = 0
 
-                'write the column headers at row 0
-                Dim T As DataTable = DS.Tables(0)
-                Dim Col As Integer = 0
-                For Each C As DataColumn In T.Columns
-                    writer.WriteCell(row, Col, C.ColumnName)
-                    Col += 1
-                Next
-                row += 1
-
-                Dim DR As DataRow
-                Dim ic As Integer
-                For Each DR In T.Rows
-                    ic = 0
-                    For Each ColumnName As DataColumn In T.Columns
-                        'does not properly deal with dates
-                        writer.WriteCell(row, ic, DR(ColumnName.ColumnName.ToString).ToString)
-                        ic += 1
+                    'write the column headers at row 0
+                    Dim T As DataTable = DS.Tables(0)
+                    Dim Col As Integer = 0
+                    For Each C As DataColumn In T.Columns
+                        writer.WriteCell(row, Col, C.ColumnName)
+                        Col += 1
                     Next
                     row += 1
-                Next
-                writer.EndWrite()
-                stream.Close()
-                writer = Nothing
+
+                    Dim DR As DataRow
+                    Dim ic As Integer
+                    For Each DR In T.Rows
+                        ic = 0
+                        For Each ColumnName As DataColumn In T.Columns
+                            'does not properly deal with dates
+                            writer.WriteCell(row, ic, DR(ColumnName.ColumnName.ToString).ToString)
+                            ic += 1
+                        Next
+                        row += 1
+                    Next
+                    writer.EndWrite()
+                    writer = Nothing
+                Finally
+                    stream.Close()
+                End Try
             End Sub
 
 
@@ -1430,7 +1433,7 @@ Namespace ApplicationAddIns
                 prologue(3) = CType(col, UInt16)
                 WriteUshortArray(prologue)
 
-                Dim newvalue As Integer = (value + 2)
+                Dim newvalue As Integer = (value << 2)
                 newvalue = newvalue Or 2
                 writer.Write(newvalue)
             End Sub
