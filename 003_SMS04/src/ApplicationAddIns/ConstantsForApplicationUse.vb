@@ -61,13 +61,13 @@ End Class
 ''' <summary>
 ''' schema, storage and loading of the list of desktop add ins.
 '''   the list is an xml file (ClientAddInFileName) kept in the RelativePath folder under the user's
-'''   GetFolderPath(System.Environment.SpecialFolder.ApplicationData); AddInsFilePath returns its path and creates the folder when missing
+'''   GetFolderPath(RootPath), by default System.Environment.SpecialFolder.ApplicationData; AddInsFilePath returns its path and creates the folder when missing
 ''' </summary>
 ''' <remarks></remarks>
 Public Class AddInsSchema
     Public Shared Function AddInsFilePath(Optional ByVal RootPath As System.Environment.SpecialFolder = System.Environment.SpecialFolder.ApplicationData,
                                  Optional ByVal RelativePath As String = DefaultRelativePath) As String
-        Dim Result As String = System.IO.Path.Combine(System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData), RelativePath)
+        Dim Result As String = System.IO.Path.Combine(System.Environment.GetFolderPath(RootPath), RelativePath)
 
 
         If Not IO.Directory.Exists(Result) Then IO.Directory.CreateDirectory(Result)
@@ -280,7 +280,7 @@ Public Class AddInsSchema
                 dllPath = IO.Path.GetFullPath(dllPath)
                 If Not ExistingInList.Contains(dllPath) Then
                     Dim loaded As Boolean = False
-                    ApplicationAddinsRegister(Result, AddInsFilePath(System.Environment.SpecialFolder.ApplicationData, DefaultRelativePath), dllPath, loaded)
+                    ApplicationAddinsRegister(Result, AddInsFilePath(RootPath, RelativePath), dllPath, loaded)
                     If loaded Then
                         ExistingInList.Add(dllPath)
                         smsAddInFound = True
@@ -292,7 +292,7 @@ Public Class AddInsSchema
 
         If smsAddInFound Then
             Result.AcceptChanges()
-            SaveApplicationAddInsList(Result, System.Environment.SpecialFolder.ApplicationData, DefaultRelativePath)
+            SaveApplicationAddInsList(Result, RootPath, RelativePath)
         End If
 
         ' All columns except Selected are made read-only, so the manager can only toggle
@@ -328,6 +328,7 @@ Public Class AddInsSchema
             changesMade = False
         End Try
         If changesMade Then 'add ins were registered or renewed by this sub
+            AddInLoaded = True
             AddInsList.AcceptChanges()
             ' The inline schema lets ReadXml restore the column types without NewAddInsTable.
             AddInsList.WriteXml(AddInsFilePath, System.Data.XmlWriteMode.WriteSchema)
