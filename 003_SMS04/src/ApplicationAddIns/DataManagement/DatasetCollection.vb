@@ -291,11 +291,11 @@ Partial Public MustInherit Class DatasetCollection
                     Name1 = Owner_3
                     Name2 = Left(Name, 32)
                 Case IManageDatasetCollections.CollectionNameTypes.LongName
-                    ' LongName puts characters 1-32 in Name1 and the rest in Name2. A 40-character
-                    ' name gives Mid(Name, 33, 8), so 8 characters go to Name2. A 20-character
-                    ' name gives a length of 0, so Name2 is "".
+                    ' LongName puts characters 1-32 in Name1 and characters 33-64 in Name2. A
+                    ' 40-character name gives 8 characters to Name2. A 20-character name starts
+                    ' past its end, so Name2 is "".
                     Name1 = Left(Name, 32)
-                    Name2 = Mid(Name, 33, Name.Count - Name1.Count)
+                    Name2 = Mid(Name, 33, 32)
             End Select
         End If
     End Sub
