@@ -29,8 +29,6 @@ Namespace ApplicationAddIns.DataManagement
                 Try
                     stream = New IO.FileStream(Me.mFileName, System.IO.FileMode.Create)
                     formatter.Serialize(stream, DS)
-                Catch ex As System.Exception
-
                 Finally
                     If stream IsNot Nothing Then
                         stream.Flush()
@@ -53,8 +51,6 @@ Namespace ApplicationAddIns.DataManagement
                 Try
                     stream = New IO.FileStream(Me.mFileName, System.IO.FileMode.Open)
                     DS = DirectCast(formatter.Deserialize(stream), DataSet)
-                Catch ex As System.Exception
-
                 Finally
                     If stream IsNot Nothing Then
                         stream.Flush()
