@@ -242,7 +242,7 @@ Namespace ApplicationAddIns
                 '       If one is a string and the other is a number, the
                 '       number is less than the string.
                 If ((lOriginalSegmentType = SEG_TEXT) And (lAgainstSegmentType = SEG_TEXT)) Then
-                    CompareStrings(lOriginalStrings(lCurrentIndex), lAgainstStrings(lCurrentIndex))
+                    lReturnCheck = CompareStrings(lOriginalStrings(lCurrentIndex), lAgainstStrings(lCurrentIndex))
                 ElseIf ((lOriginalSegmentType = SEG_NUMBER) And (lAgainstSegmentType = SEG_NUMBER)) Then
                     lReturnCheck = CompareNumbers(lOriginalStrings(lCurrentIndex), lAgainstStrings(lCurrentIndex))
                 ElseIf ((lOriginalSegmentType = SEG_AMBIGUOUS) And (lAgainstSegmentType = SEG_AMBIGUOUS)) Then
@@ -267,7 +267,11 @@ Namespace ApplicationAddIns
                     '-Exit For the loop comparison if we've hit the end
                     '   of the shorter string.
                     lLimiter = lCurrentIndex + 1
-                    If lLimiter > lOriginalLength Then    ' We're at the end of the original string, but still equal; the longer is greater.
+                    If lLimiter > lOriginalLength AndAlso lLimiter > lAgainstLength Then
+                        ' Both strings ended together and all segments were equal.
+                        PartNumberStringSort = 0
+                        Exit Function
+                    ElseIf lLimiter > lOriginalLength Then    ' We're at the end of the original string, but still equal; the longer is greater.
                         'When original is equal, then original is less
                         'so return -1 because first string is always less
                         PartNumberStringSort = -1
@@ -335,7 +339,9 @@ Namespace ApplicationAddIns
         End Function
 
         Private Shared Function GetStringSegmentType(ByVal pstring As String, ByVal Index As Integer) As Integer
-            If System.Char.IsLetter(pstring, Index) Then
+            If Index >= pstring.Length Then
+                GetStringSegmentType = SEG_TEXT
+            ElseIf System.Char.IsLetter(pstring, Index) Then
                 GetStringSegmentType = 2
             ElseIf System.Char.IsDigit(pstring, Index) Then
                 GetStringSegmentType = 1
