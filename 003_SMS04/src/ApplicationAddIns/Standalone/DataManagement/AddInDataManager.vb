@@ -299,9 +299,8 @@ Public Class AddInDataManager
         ' the text is read. The merge in UpdateAddInTbl depends on the stored tables still having
         ' their keys.
         DS.WriteXml(M, XmlWriteMode.WriteSchema)
-        For Each B As Byte In M.GetBuffer
-            SB.Append(Chr(B))
-        Next
+        M.Position = 0
+        SB.Append(New System.IO.StreamReader(M).ReadToEnd)
         Return SB.ToString
     End Function
 
