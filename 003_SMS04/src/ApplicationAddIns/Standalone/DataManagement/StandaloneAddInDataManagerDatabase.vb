@@ -85,6 +85,7 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
                     adapter.Fill(ds)
                     Return ds
                 Catch ex As Exception
+                    System.Diagnostics.Trace.TraceError("OpenDataset failed: " & ex.ToString())
                     Return Nothing
                 Finally
                     connection.Close()
@@ -158,6 +159,7 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
                     adapter.Fill(ds)
                     Return ds
                 Catch ex As Exception
+                    System.Diagnostics.Trace.TraceError("OpenDataset failed: " & ex.ToString())
                     Return Nothing
                 Finally
                     connection.Close()
@@ -237,28 +239,28 @@ Public NotInheritable Class StandaloneAddInDataManagerDatabase
 
     Protected Property CurrentNetworkUniqueID() As String Implements IManageSelections.CurrentNetworkUniqueID
         Get
-            Return CurrentSelection("Network")
+            Return mSelectionManager.CurrentSelection("Network")
         End Get
         Set(ByVal value As String)
-            CurrentSelection("Network") = value
+            mSelectionManager.CurrentSelection("Network") = value
         End Set
     End Property
 
     Protected Property CurrentBranchUniqueID() As String Implements IManageSelections.CurrentBranchUniqueID
         Get
-            Return CurrentSelection("Branch")
+            Return mSelectionManager.CurrentSelection("Branch")
         End Get
         Set(ByVal value As String)
-            CurrentSelection("Branch") = value
+            mSelectionManager.CurrentSelection("Branch") = value
         End Set
     End Property
 
     Protected Property CurrentSectionUniqueID() As String Implements IManageSelections.CurrentSectionUniqueID
         Get
-            Return CurrentSelection("Section")
+            Return mSelectionManager.CurrentSelection("Section")
         End Get
         Set(ByVal value As String)
-            CurrentSelection("Section") = value
+            mSelectionManager.CurrentSelection("Section") = value
         End Set
     End Property
 
