@@ -222,6 +222,8 @@ Public Class pcLength
                 Return lcmBaseName
             Case pcLengthUnits.Millimeter
                 Return "milli" & lcmBaseName
+            Case pcLengthUnits.Micrometer
+                Return "micro" & lcmBaseName
             Case Else
                 Return ""
         End Select
