@@ -78,8 +78,8 @@ Public MustInherit Class SMSAddInBaseExended
 #Region "Monitoring Selections"
     ''' <summary>
     ''' Starts off, so RaiseOnUserFocusChange drops events until StartListeningToSelections is
-    ''' called. The OnUserFocusChanged override raises the event directly and does not check this
-    ''' flag.
+    ''' called. The OnUserFocusChanged override goes through RaiseOnUserFocusChange, so it also
+    ''' honours this flag.
     ''' </summary>
     Private mListenToSelections As Boolean = False
     Protected Sub OpenDefaultSelector()
@@ -131,7 +131,7 @@ Public MustInherit Class SMSAddInBaseExended
 
 #Region "AddInBase.IOwnAWindow implementations"
     Protected Overrides Sub OnUserFocusChanged(ClassUniqueID As String, ItemUniqueID As String, UserText As String)
-        RaiseEvent OnUserFocusChange(ClassUniqueID, ItemUniqueID, UserText)
+        RaiseOnUserFocusChange(ClassUniqueID, ItemUniqueID, UserText)
     End Sub
 
 #End Region
@@ -277,7 +277,7 @@ Public MustInherit Class SMSAddInBaseExended
     End Function
 
     Private Function Add(Optional NetworkID As String = "", Optional NetworkName As String = "") As String Implements IManageNetworks.Add
-        Return ExtendedInventoryMethods.CreateNewNetwork("", "", True)
+        Return ExtendedInventoryMethods.CreateNewNetwork(NetworkID, NetworkName, True)
     End Function
 
 
