@@ -109,10 +109,12 @@ Public Class pcPressure
                 RtnVal = FromPoundsForcePerSquareFoot(FromUnits, ToUnits, Value)
             Case pcPressureUnits.PoundForcePerSquareInch
                 RtnVal = FromPoundsForcePerSquareInch(FromUnits, ToUnits, Value)
+            Case pcPressureUnits.KiloPoundForcePerSquareFoot
+                RtnVal = PressureRawConversion(FromUnits, ToUnits, Value)
             Case pcPressureUnits.KiloPoundForcePerSquareInch
                 ' Kips are scaled to pounds first, so a ksi-to-psi request returns Value ×
                 ' 1000. For example, 2 ksi gives 2000 psi.
-                RtnVal = FromPoundsForcePerSquareInch(FromUnits, ToUnits, Value * pcPressure.conKiloPoundForceToPoundForce)
+                RtnVal = FromPoundsForcePerSquareInch(pcPressureUnits.PoundForcePerSquareInch, ToUnits, Value * pcPressure.conKiloPoundForceToPoundForce)
         End Select
 
         Return RtnVal
