@@ -245,7 +245,7 @@ Public Class pcArea
             Case pcAreaUnits.SquareFoot
                 Name = "square foot"
             Case pcAreaUnits.SquareInch
-                Name = "square inches)"
+                Name = "square inch(es)"
             Case pcAreaUnits.SquareYard
                 Name = "square yard(s)"
             Case pcAreaUnits.SquareMile
