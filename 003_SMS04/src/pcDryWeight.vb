@@ -17,9 +17,9 @@ Public Class pcDryWeight
     Public Const conPoundsPerCubicFootToKilogramsPerCubicMeter As Double _
                         = 16.01846 ' from pounds per cubic feet to kilograms per cubic meter
 
-    ''' <summary>Constant of converting between pound(s) per cubic inch(es) to kilogram(s) per cubic meter(s): 27579.9</summary>
+    ''' <summary>Constant of converting between pound(s) per cubic inch(es) to kilogram(s) per cubic meter(s): 27679.9</summary>
     Public Const conPoundsPerCubicInchToKilogramsPerCubicMeter As Double _
-                        = 27579.9 ' from pounds per cubic inch to kilograms per cubic meter
+                        = 27679.9 ' from pounds per cubic inch to kilograms per cubic meter
 
     ''' <summary>Constant of converting between pound(s) per cubic yard(s) to kilogram(s) per cubic meter(s): 0.5932764</summary>
     Public Const conPoundsPerCubicYardToKilogramsPerCubicMeter As Double _
