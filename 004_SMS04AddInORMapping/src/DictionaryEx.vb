@@ -67,7 +67,11 @@ Public Class DictionaryEx(Of TKey, TValue)
 
 	Public Overloads Sub Clear()
 		MyBase.Clear()
-		BindingListEx?.Clear()
+		If _bindingListInvokeHelper Is Nothing OrElse Not _bindingListInvokeHelper.InvokeRequired Then
+			BindingListEx?.Clear()
+		Else
+			_bindingListInvokeHelper.Invoke(Sub() BindingListEx?.Clear())
+		End If
 	End Sub
 
 	Default Public Overloads Property Item(Key As TKey) As TValue
