@@ -19,11 +19,11 @@ Public Class Frost_And_Drainage_Data
     Private mFrostData As DataSet = Nothing
     Private mFrostLocations As New ListItemMembers
     ''' <summary>
-    ''' Keyed by location name, not location UID, because GetFrostData groups rows by name.
+    ''' Keyed by location UID, because GetFrostData groups rows by UID.
     ''' </summary>
     Private mFrostStations As IDictionary(Of String, ListItemMembers) = New Dictionary(Of String, ListItemMembers)
     ''' <summary>
-    ''' Keyed by (location name, station UID). A later row with the same pair replaces the earlier
+    ''' Keyed by (location UID, station UID). A later row with the same pair replaces the earlier
     ''' one.
     ''' </summary>
     Private mFrostStationInformation As IDictionary(Of Tuple(Of String, String), DataRow) = New Dictionary(Of Tuple(Of String, String), DataRow)
@@ -237,7 +237,7 @@ Public Class Frost_And_Drainage_Data
     Private Function IManageDrainage_StationNames(DrainageStateUniqueID As String) As ListItemMembers Implements IManageDrainage.StationNames
         checkWeatherAndDrainageData()
         Dim ret As ListItemMembers
-        If DrainageStateUniqueID IsNot "" Then
+        If DrainageStateUniqueID <> "" Then
             If mDrainageStations.ContainsKey(DrainageStateUniqueID) Then
                 ret = mDrainageStations(DrainageStateUniqueID)
             Else
@@ -269,6 +269,9 @@ Public Class Frost_And_Drainage_Data
     ''' an empty list.
     ''' </summary>
     Friend Function DrainageStationLocations() As IList(Of StaticWeatherData.StationLocationInformation)
+        If mDrainageData IsNot Nothing AndAlso determineIsOldSchema(mDrainageData.Tables(0)) Then
+            Return createLocations(mDrainageStationInformation, "REGION", "STATION", "fracLat", "fracLon")
+        End If
         Return createLocations(mDrainageStationInformation, "CountryAndState", "STN_NAME", "fracLat", "fracLon")
     End Function
     Private Function GetDrainageStationLocations() As IList(Of StaticWeatherData.StationLocationInformation) Implements IManageDrainage.StationLocations
@@ -276,6 +279,9 @@ Public Class Frost_And_Drainage_Data
     End Function
 
     Friend Function FrostStationLocations() As IList(Of StaticWeatherData.StationLocationInformation)
+        If mFrostData IsNot Nothing AndAlso determineIsOldSchema(mFrostData.Tables(0)) Then
+            Return createLocations(mFrostStationInformation, "COUNTRY", "STN_NAME", "FRACLAT", "FRACLON")
+        End If
         Return createLocations(mFrostStationInformation, "CountryAndState", "STN_NAME", "FRACLAT", "FRACLON")
     End Function
 
@@ -286,7 +292,7 @@ Public Class Frost_And_Drainage_Data
 
     ''' <summary>
     ''' Produces one entry per cached station, in dictionary enumeration order, not sorted. Item1 is
-    ''' the location UID for drainage and the location name for frost.
+    ''' the location UID for both drainage and frost.
     ''' </summary>
     Friend Function createLocations(rowLookup As IDictionary(Of Tuple(Of String, String), DataRow), regionNameFieldName As String, stationNameFieldName As String, latitudeFieldName As String, longitudeFieldName As String) As IList(Of StaticWeatherData.StationLocationInformation)
         Dim ret As New List(Of StaticWeatherData.StationLocationInformation)
@@ -401,8 +407,7 @@ Public Class Frost_And_Drainage_Data
             dv = New DataView(StationTable, "", "CountryAndState ASC, STN_NAME ASC", DataViewRowState.CurrentRows)
         End If
 
-        ' Grouped by location name, while mFrostLocations maps UID to name. A UID matches the
-        ' station keys only when the name is 32 characters or fewer.
+        ' Grouped by location UID, the same key mFrostLocations maps to each name.
         Dim LocationLookup = New Dictionary(Of String, IList(Of DataRowView))
         mFrostLocations.Clear()
         With LocationLookup
@@ -417,11 +422,11 @@ Public Class Frost_And_Drainage_Data
                     Name = r.Item("CountryAndState").ToString
 
                 End If
-                If Not .ContainsKey(Name) Then
-                    .Add(Name, New List(Of DataRowView))
+                If Not .ContainsKey(UID) Then
+                    .Add(UID, New List(Of DataRowView))
                     mFrostLocations.Add(UID, Name)
                 End If
-                .Item(Name).Add(r)
+                .Item(UID).Add(r)
             Next
         End With
 
@@ -583,7 +588,7 @@ Public Class Frost_And_Drainage_Data
     End Function
 
     ''' <summary>
-    ''' Tries the key as given, then with " USA-" prefixed. RegionUID must be the location name,
+    ''' Tries the key as given, then with " USA-" prefixed. RegionUID must be the location UID,
     ''' because that is how frost rows are keyed.
     ''' </summary>
     Friend Function StationInformationFrostDataset(RegionUID As String, FrostStationUniqueID As String) As DataRow
