@@ -69,7 +69,7 @@ Namespace Global.SMS04AddIn.ORMapping
             Dim strWhere As String = ""
             ' Apostrophes are doubled so an owner UID containing a quote stays inside the SQL
             ' string literal.
-            If OwnerFieldName <> "" Then strWhere = " WHERE [" & OwnerFieldName & " ] = '" & Replace(ThisOwnerUIDValue, "'", "''") & "'"
+            If OwnerFieldName <> "" Then strWhere = " WHERE [" & OwnerFieldName & "] = '" & Replace(ThisOwnerUIDValue, "'", "''") & "'"
 
             If FilterFieldValue <> "" Then
                 ' The filter is joined with AND when an owner condition exists. Otherwise it
@@ -273,7 +273,7 @@ Namespace Global.SMS04AddIn.ORMapping
             ' When copying, the default-property initializer is not called. The source values take
             ' its place.
             If CopyFrom IsNot Nothing Then
-                CopyPropertiesFromSource(newMember, newRowObjectRow, CopyFrom, 50)
+                CopyPropertiesFromSource(newMember, newRowObjectRow, CopyFrom, NameFieldLength)
             ElseIf TypeOf newMember Is IInitializeOnCreateOrDeleteItem Then
                 DirectCast(newMember, IInitializeOnCreateOrDeleteItem).InitializeCreateNewItemDefaultProperties()
             End If
