@@ -204,10 +204,10 @@ Public Class GearTire
 
     Public ReadOnly Property UniqueID() As String Implements IHaveIdentity.UniqueID
         Get
-            ' Joins Owner with the first six characters of each English coordinate, e.g. "V1",
-            ' 12.3456789 and -4.5 give "V112.345-4.5". Tires whose coordinates agree in those
-            ' characters get the same ID.
-            Return Owner & Left(X.EnglishValue.ToString, 6) & Left(Y.EnglishValue.ToString, 6)
+            ' Joins Owner with the first six characters of each English coordinate, separated
+            ' by "|", e.g. "V1", 12.3456789 and -4.5 give "V1|12.345|-4.5". Tires whose
+            ' coordinates agree in those characters get the same ID.
+            Return Owner & "|" & Left(X.EnglishValue.ToString, 6) & "|" & Left(Y.EnglishValue.ToString, 6)
         End Get
     End Property
 
