@@ -243,7 +243,7 @@ Public MustInherit Class CollectionMemberWithoutOwner
         ' The id is read before the row is marked deleted, while the row still has current
         ' values to read from.
         Dim ExistingID As String = UniqueID
-        If (Not (ObjectRow.RowState = DataRowState.Detached)) Or (Not (ObjectRow.RowState = DataRowState.Deleted)) Then
+        If (Not (ObjectRow.RowState = DataRowState.Detached)) And (Not (ObjectRow.RowState = DataRowState.Deleted)) Then
             '
             ' This object is in a data set, so we can remove it directly
             '
