@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Globalization
 
 ''' <summary>
 ''' Base for objects that wrap one DataRow and move it to and from XML text.
@@ -40,9 +41,9 @@ Public MustInherit Class SerializableDatasetData
         ' fill the dataset with the specified row
         Dim R As DataRow = Nothing
         For Each row As DataRow In DS.Tables(0).Rows
-            ' Boxed Equals also compares type, so the ID column must hold Integer values. With
+            ' The ID is compared as invariant text, so Integer and String columns both match. With
             ' duplicate IDs the last matching row wins.
-            If row("ID").Equals(rowID) Then
+            If String.Equals(Convert.ToString(row("ID"), CultureInfo.InvariantCulture), rowID.ToString(CultureInfo.InvariantCulture)) Then
                 R = row
             End If
         Next
