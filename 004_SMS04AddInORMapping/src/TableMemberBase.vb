@@ -172,7 +172,9 @@ Public MustInherit Class TableMemberBase(Of OwnerType)
             End If
         End Get
         Set(value As String)
-            mRow(whichone) = value
+            If Not whichone = "" Then
+                mRow(whichone) = value
+            End If
         End Set
     End Property
     Protected Property IntegerValue(whichone As String) As Integer
