@@ -442,6 +442,7 @@ Public MustInherit Class VehiclePersistenceXML
         Dim zw As New C1.C1Zip.C1ZStreamWriter(fs)
 
         vehicleDataSet.WriteXml(zw)
+        zw.Close()
         fs.Close()
 
     End Sub
@@ -449,17 +450,20 @@ Public MustInherit Class VehiclePersistenceXML
     Public Function ImportFromCompressed(FilePath As String) As DataSet Implements IManageVehicles.ImportFromCompressed
 
         Dim fs As New FileStream(FilePath, FileMode.Open)
-        Dim zr As New C1.C1Zip.C1ZStreamReader(fs)
+        Try
+            Dim zr As New C1.C1Zip.C1ZStreamReader(fs)
 
-        Dim vehicleDataSet As DataSet = Me.VehicleSchemaClone
-        ' IgnoreSchema skips any schema written in the file, and data that doesn't fit the
-        ' cloned schema is discarded. The result is not added to the dictionary; each vehicle
-        ' goes in separately through ImportCustomVehicle.
-        vehicleDataSet.ReadXml(zr, XmlReadMode.IgnoreSchema)
-        fs.Close()
+            Dim vehicleDataSet As DataSet = Me.VehicleSchemaClone
+            ' IgnoreSchema skips any schema written in the file, and data that doesn't fit the
+            ' cloned schema is discarded. The result is not added to the dictionary; each vehicle
+            ' goes in separately through ImportCustomVehicle.
+            vehicleDataSet.ReadXml(zr, XmlReadMode.IgnoreSchema)
+            zr.Close()
 
-
-        Return vehicleDataSet
+            Return vehicleDataSet
+        Finally
+            fs.Close()
+        End Try
     End Function
 
     ''' <summary>

@@ -7,9 +7,8 @@ using System.IO.Compression;
 namespace C1.C1Zip
 {
     /// <summary>
-    /// Compresses what is written into the base stream. The callers write through it and close the
-    /// base stream without closing this one, so every Flush writes the whole compressed image of
-    /// what was written so far where the base stream stood at the start.
+    /// Compresses what is written into the base stream. Every Flush, and the Close, writes the whole
+    /// compressed image of what was written so far where the base stream stood at the start.
     /// </summary>
     public class C1ZStreamWriter : Stream
     {
