@@ -233,7 +233,7 @@ Public MustInherit Class NUD(Of ControllerType As FormControllerBase, Formtype A
         MyBase.OnValidated(sender, e)
         ' This has to be done in the beginning of the validated event, so that derived classes can 
         ' access the new bound value in their OnValidated.
-        Me.myStringValue = mNUPDN.Text
+        Me.myStringValue = mNUPDN.Value.ToString
     End Sub
 
     Protected Overrides Sub OnBindingCurrentChanged(sender As Object, e As EventArgs)
