@@ -591,11 +591,12 @@ Public MustInherit Class BindingBase
     ''' allows helpers to attempt turn down if necessary
 	''' </summary>
 	''' <remarks>
-	''' the base class does nothing
+	''' the base class releases its error provider and tooltip components
     ''' allows implemenation specific behavior MSMH25-1515
 	''' </remarks>
 	Public Overridable Sub OnShutDown()
-
+		mErrorProvider.Dispose()
+		mToolTip.Dispose()
 	End Sub
 
 End Class
