@@ -256,7 +256,7 @@ Public MustInherit Class C1FlexChartBase(Of ControllerType As FormControllerBase
             ctl.BeginUpdate()
 
             'Clamp
-            If AmountF * _currentUnitsPerPixel < _minUnitsPerPixel Then AmountF = AmountF * _minUnitsPerPixel / _currentUnitsPerPixel
+            If AmountF * _currentUnitsPerPixel < _minUnitsPerPixel Then AmountF = _minUnitsPerPixel / _currentUnitsPerPixel
             ' Exiting inside the Try still runs Finally, so EndUpdate always matches BeginUpdate.
             If AmountF = 0 Then Exit Sub
 
