@@ -225,7 +225,6 @@ Public Class C1FlexGridExtended
                         Do
                             idxNext = idxNext + 1
                             If Rows.Count <= idxNext Then
-                                BulkActionActive = False
                                 Exit Do
                             End If
                             Dim thisRow As C1.Win.C1FlexGrid.Row = Rows(idxNext)
@@ -311,6 +310,7 @@ Public Class C1FlexGridExtended
         Dim idxL As Integer = -1
 
         For Each R As C1.Win.C1FlexGrid.Row In Rows
+            If R.SafeIndex < Rows.Fixed Then Continue For
             If R.IsNode Then
                 idxL = R.Node.Level
                 F(R.Node.Level) = R.Node
@@ -440,7 +440,7 @@ Public Class C1FlexGridExtended
         Dim ir As Integer = r.Index
         While subItem Is Nothing
             ir += 1
-            If ir > Rows.Count Then Exit While
+            If ir >= Rows.Count Then Exit While
             If Rows(ir).IsNode = False Then subItem = Rows(ir)
         End While
 
@@ -455,7 +455,7 @@ Public Class C1FlexGridExtended
 
     Public Property IsNodesConfigured As Boolean
         Get
-            Return ControlModifiedList(ControlHash)
+            Return ControlModifiedList.ContainsKey(ControlHash) AndAlso ControlModifiedList(ControlHash)
         End Get
         Private Set(value As Boolean)
             ' Any assignment stores True for this control.
