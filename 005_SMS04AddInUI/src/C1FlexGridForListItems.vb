@@ -115,7 +115,7 @@ Public MustInherit Class C1FlexGridForListItems(Of ControllerType As FormControl
 
         rCol.Name = DataPropertyName
         rCol.Caption = HeaderText
-        rCol.AllowEditing = [ReadOnly]
+        rCol.AllowEditing = Not [ReadOnly]
 
         Return rCol
 
@@ -152,7 +152,7 @@ Public MustInherit Class C1FlexGridForListItems(Of ControllerType As FormControl
     Public Sub SelectLastItem()
         ' With a header and 4 items, Count is 5 and row 4 becomes current. An empty grid is
         ' left unchanged.
-        If mFlexGrid.Rows.Count > 0 Then
+        If mFlexGrid.Rows.Count > 1 Then
             mFlexGrid.Row = mFlexGrid.Rows.Count - 1
         End If
     End Sub
