@@ -183,6 +183,20 @@ Public MustInherit Class DataGridC1FlexGrid(Of ControllerType As FormControllerB
 
     End Sub
 
+    Private Sub mC1FlexGrid_AfterRowColChange(sender As Object, e As C1.Win.C1FlexGrid.RangeEventArgs) Handles mC1FlexGrid.AfterRowColChange
+
+        Try
+
+            OnAfterRowColChange(sender, e)
+
+        Catch ex As Exception
+
+            controller.AddInController.SMS.LogErrorToUser(UserVisibleErrorString, ErrorLoggingKey, ex)
+
+        End Try
+
+    End Sub
+
     ''' <summary> Overide this to change what happens after a RowCol changes </summary>
     ''' <param name="sender"> the object sender as passed in the Handles procedure</param>
     ''' <param name="e"> the eventargs as passed in the Handles procedure</param>
