@@ -100,10 +100,11 @@ Public MustInherit Class DataGridViewHelper(Of ControllerType As FormControllerB
 					' The text area is 20 pixels narrower than the cell so the text stops short of
 					' the error icon. A 100 px wide cell gives an 80 px text rectangle.
 					Dim rFull As New RectangleF(e.CellBounds.X, e.CellBounds.Y, e.CellBounds.Width - 20, e.CellBounds.Height)
-					Dim format As New StringFormat(StringFormat.GenericDefault)
-					ApplyStringAlignment(e.CellStyle.Alignment, format)
-					Using s As New SolidBrush(e.CellStyle.ForeColor)
-						e.Graphics.DrawString(e.FormattedValue.ToString(), e.CellStyle.Font, s, rFull, format)
+					Using format As New StringFormat(StringFormat.GenericDefault)
+						ApplyStringAlignment(e.CellStyle.Alignment, format)
+						Using s As New SolidBrush(e.CellStyle.ForeColor)
+							e.Graphics.DrawString(e.FormattedValue.ToString(), e.CellStyle.Font, s, rFull, format)
+						End Using
 					End Using
 					e.Paint(e.ClipBounds, DataGridViewPaintParts.ErrorIcon)
 					e.Handled = True
