@@ -96,6 +96,8 @@ Public MustInherit Class ListWithButtons(Of ControllerType As FormControllerBase
         mReportsButton = Nothing
         mCopyButton = Nothing
         mDeleteButton = Nothing
+        mAux1 = Nothing
+        mAux2 = Nothing
     End Sub
     Protected Overrides Sub OnNotificationOfChange(ItemChanged As BindingBase)
         MyBase.OnNotificationOfChange(ItemChanged)
@@ -120,7 +122,7 @@ Public MustInherit Class ListWithButtons(Of ControllerType As FormControllerBase
             mEditButton.Visible = ItemsExist()
         End If
         If mRenameButton IsNot Nothing Then
-            mRenameButton.Enabled = AllowEdit()
+            mRenameButton.Enabled = AllowRename()
             mRenameButton.Visible = ItemsExist()
         End If
         If mReportsButton IsNot Nothing Then
