@@ -122,6 +122,7 @@ Public Class SMS04ExcelReport
         Header = Header.Replace("/"c, "-"c)
         Header = Header.Replace("\", "")
         Header = Header.Replace("?", "")
+        Header = Header.Replace(":", "")
         ' Excel sheet names cannot hold these characters and are limited to 31 characters. Cutting
         ' to 27 leaves room for the three-digit suffix.
         If Header.Length > 27 Then Header = Header.Substring(0, 27)       'trim
