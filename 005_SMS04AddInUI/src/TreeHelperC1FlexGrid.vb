@@ -98,7 +98,9 @@ Public MustInherit Class TreeHelperC1FlexGrid(Of ControllerType As FormControlle
         Try
             ' Row 0 is kept and every row after it is removed.
             Me.ctl.Rows.RemoveRange(1, ctl.Rows.Count - 1)
-            Me.PopulateGridHelper(DataSource, 0)
+            If DataSource IsNot Nothing Then
+                Me.PopulateGridHelper(DataSource, 0)
+            End If
             ExpandNodes()
             Me.AutoSizeColumnsInternal()
         Finally
