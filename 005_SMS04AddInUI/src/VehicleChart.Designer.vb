@@ -107,7 +107,7 @@ Partial Class VehicleChart
 		'
 		'cmdLeft
 		'
-		Me.cmdLeft.Image = My.Resources.Resources.icons8_arrow_16
+		Me.cmdLeft.Image = My.Resources.Resources.icons8_arrow_pointing_left_16
 		Me.cmdLeft.Location = New System.Drawing.Point(67, 3)
 		Me.cmdLeft.Name = "cmdLeft"
 		Me.cmdLeft.Size = New System.Drawing.Size(26, 26)
@@ -116,7 +116,7 @@ Partial Class VehicleChart
 		'
 		'cmdRight
 		'
-		Me.cmdRight.Image = My.Resources.Resources.icons8_arrow_pointing_left_16
+		Me.cmdRight.Image = My.Resources.Resources.icons8_arrow_16
 		Me.cmdRight.Location = New System.Drawing.Point(99, 3)
 		Me.cmdRight.Name = "cmdRight"
 		Me.cmdRight.Size = New System.Drawing.Size(26, 26)
