@@ -210,8 +210,8 @@ Public MustInherit Class VehicleChartBase(Of ControllerType As FormControllerBas
         Dim tires = MyTires.ToList
 
         ' Despite the names, the TopLeft values collect the largest coordinates and the
-        ' BottomRight values the smallest. With no tires they keep these seed values, and the
-        ' bounds come out non-finite.
+        ' BottomRight values the smallest. With no tires they fall back to the origin, so the
+        ' bounds stay finite.
         Dim TopLeft_Y As Single = Single.MinValue
         Dim BottomRight_Y As Single = Single.MaxValue
         Dim TopLeft_X As Single = Single.MinValue
@@ -223,6 +223,10 @@ Public MustInherit Class VehicleChartBase(Of ControllerType As FormControllerBas
             TopLeft_Y = Math.Max(Tire.Location.Y, TopLeft_Y)
             BottomRight_Y = Math.Min(Tire.Location.Y, BottomRight_Y)
         Next
+        If tires.Count = 0 Then
+            TopLeft_X = 0 : BottomRight_X = 0
+            TopLeft_Y = 0 : BottomRight_Y = 0
+        End If
 
         Dim boundsMargin As Single = 100
 
