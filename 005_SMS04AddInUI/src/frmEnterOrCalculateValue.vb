@@ -5,19 +5,20 @@ Public Class frmEnterOrCalculateValue
     ''' the title bar leaves OkClicked False and sets ResultValue to "".
     ''' </summary>
     Public Shared Function GetValue(ByVal StartingValue As String, ByRef ResultValue As String) As Boolean
-        Dim dlg As New frmEnterOrCalculateValue
+        Using dlg As New frmEnterOrCalculateValue
 
-        dlg.txtValue.Text = StartingValue
+            dlg.txtValue.Text = StartingValue
 
-        dlg.ShowDialog()
+            dlg.ShowDialog()
 
-        If dlg.OkClicked Then
-            ResultValue = dlg.txtValue.Text
-            Return True
-        Else
-            ResultValue = ""
-            Return False
-        End If
+            If dlg.OkClicked Then
+                ResultValue = dlg.txtValue.Text
+                Return True
+            Else
+                ResultValue = ""
+                Return False
+            End If
+        End Using
 
     End Function
 
