@@ -7,13 +7,14 @@ Public Class frmPickDistress
 
 
     Public Shared Function PickDistress(ByVal Distress_Codes As SMS04AddIn.ORMapping.Distress_Codes, ByVal IsAirfield As Boolean, ByVal IsRigid As Boolean, ByVal IsFlexible As Boolean, ByRef ButtonCaption As String) As Integer
-        Dim x As New frmPickDistress
-        x.SetConstraints(Distress_Codes, IsAirfield, IsRigid, IsFlexible)
-        ' Only a distress click sets ID, so Cancel or closing the window returns 0 and an empty
-        ' caption.
-        x.ShowDialog()
-        ButtonCaption = x.mButtonCaption
-        Return x.ID
+        Using x As New frmPickDistress
+            x.SetConstraints(Distress_Codes, IsAirfield, IsRigid, IsFlexible)
+            ' Only a distress click sets ID, so Cancel or closing the window returns 0 and an empty
+            ' caption.
+            x.ShowDialog()
+            ButtonCaption = x.mButtonCaption
+            Return x.ID
+        End Using
 
     End Function
 
