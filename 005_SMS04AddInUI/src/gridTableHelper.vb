@@ -158,6 +158,7 @@ Public MustInherit Class gridTableHelper
 
     Private Sub ExportToExcel(ds As DataSet, Filename As String)
         SaveXLSXFile(ds, Filename)
+        If Not File.Exists(Filename) Then Return
         Try
             ' The quotes keep a path with spaces as one argument.
             Process.Start("EXCEL.EXE", """" & Filename & """")
@@ -216,6 +217,7 @@ Public MustInherit Class gridTableHelper
     Protected Sub OnSaveLayout()
         ' Save and delete use the same LayoutUID and context pair, so delete removes exactly what
         ' save wrote.
+        If Me.Layouts Is Nothing Then Return
         Me.Layouts.Item(Me.LayoutUID, Me.AdditionalLayoutContext) = GetLayout()
     End Sub
     Private Sub SaveLayout(sender As Object, e As EventArgs)
@@ -229,6 +231,7 @@ Public MustInherit Class gridTableHelper
     ''' Subclasses may override this to delete more than the entry keyed on LayoutUID and context.
     ''' </summary>
     Protected Overridable Sub OnDeletelayout()
+        If Me.Layouts Is Nothing Then Return
         Me.Layouts.Delete(Me.LayoutUID, Me.AdditionalLayoutContext)
     End Sub
     Private Sub DeleteSavedLayout(sender As Object, e As EventArgs)
@@ -263,13 +266,14 @@ Public MustInherit Class gridTableHelper
         End Try
     End Sub
     Private Function getExportFileName(filterstring As String) As String
-        Dim SFD As New SaveFileDialog
-        SFD.Filter = filterstring
-        If SFD.ShowDialog = Windows.Forms.DialogResult.OK Then
-            Return SFD.FileName
-        Else
-            Return ""
-        End If
+        Using SFD As New SaveFileDialog
+            SFD.Filter = filterstring
+            If SFD.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Return SFD.FileName
+            Else
+                Return ""
+            End If
+        End Using
     End Function
 
     ''' <summary>
@@ -334,6 +338,7 @@ Public Class gridTableHelperDataGridView : Inherits gridTableHelper
         End With
         ToRet.Tables.Add(t)
         For Each DGR As DataGridViewRow In Me.mGrid.Rows
+            If DGR.IsNewRow Then Continue For
             Dim DR As DataRow = t.NewRow
             For Each gcell As DataGridViewCell In DGR.Cells
                 Dim o = gcell.Value
@@ -362,6 +367,7 @@ Public Class gridTableHelperDataGridView : Inherits gridTableHelper
     End Function
     Private Sub mctl_DataSourceChanged(sender As Object, e As EventArgs) Handles mGrid.DataSourceChanged
         ' This runs on every data source change, so rebinding reapplies the saved layout.
+        If Layouts Is Nothing Then Return
         Dim tmplayout As IDescribeAGridLayout = Layouts.item(LayoutUID, AdditionalLayoutContext)
         If tmplayout IsNot Nothing Then
             Try
@@ -417,8 +423,9 @@ Public Class gridTableHelperDataGridView : Inherits gridTableHelper
 
     Public Overrides Sub ReviseLayout(sender As Object, e As EventArgs)
         ' The dialog edits mGrid directly. Changes are not saved until Save column layout is used.
-        Dim El As New EditGridLayoutDataGridView(Me.mGrid, mAllowVisibilityChanges)
-        El.ShowDialog()
+        Using El As New EditGridLayoutDataGridView(Me.mGrid, mAllowVisibilityChanges)
+            El.ShowDialog()
+        End Using
     End Sub
 
 #End Region
