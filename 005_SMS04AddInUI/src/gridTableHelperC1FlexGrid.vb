@@ -79,9 +79,16 @@ Public Class gridTableHelperC1FlexGrid
             If Not R.AllowMerging And Not firstrowdone Then
                 'this is a header row
                 For Each C As Column In mctl.Cols
-                    ' Two columns with the same header text make Columns.Add throw, because
-                    ' DataTable column names must be unique.
-                    dsT.Columns.Add(mctl.GetDataDisplay(R.Index, C.Index).ToString())
+                    ' DataTable column names must be unique, so a repeated header text gets
+                    ' a numeric suffix.
+                    Dim baseName = mctl.GetDataDisplay(R.Index, C.Index).ToString()
+                    Dim colName = baseName
+                    Dim n As Integer = 1
+                    Do While dsT.Columns.Contains(colName) AndAlso dsT.Columns(colName).ColumnName = colName
+                        colName = baseName & "_" & n
+                        n += 1
+                    Loop
+                    dsT.Columns.Add(colName)
                 Next
                 firstrowdone = True
             ElseIf firstrowdone Then
