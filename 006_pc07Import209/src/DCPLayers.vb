@@ -87,16 +87,16 @@ Friend Class DCPLayers
             layersetUID = rowView.Item("_StructUniqueID").ToString
             If firstRecord Then
                 rowView.Item("StartingDepth") = 0
-                cumulativeThickness += Convert.ToDouble(rowView.Item("Thickness"))
+                cumulativeThickness += AllowNull.DoubleValue(rowView.Item("Thickness"))
                 firstRecord = False
                 currentLayersetUID = layersetUID
             Else
                 If layersetUID = currentLayersetUID Then
                     rowView.Item("StartingDepth") = cumulativeThickness
-                    cumulativeThickness += Convert.ToDouble(rowView.Item("Thickness"))
+                    cumulativeThickness += AllowNull.DoubleValue(rowView.Item("Thickness"))
                 Else
                     rowView.Item("StartingDepth") = 0
-                    cumulativeThickness = Convert.ToDouble(rowView.Item("Thickness"))
+                    cumulativeThickness = AllowNull.DoubleValue(rowView.Item("Thickness"))
                     currentLayersetUID = layersetUID
                 End If
             End If
