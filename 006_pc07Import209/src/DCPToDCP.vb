@@ -141,7 +141,7 @@ Friend Class ImportDatabaseMapping_DCP
         ' Each test takes the hammer and soil correlation used by most of its readings, because
         ' the new test row holds a single value for each.
         For Each crow As DataRow In DCPTestsTable.Rows
-            Dim InUnits As Integer = crow.Item("InUnits")
+            Dim InUnits As Integer = AllowNull.IntegerValue(crow.Item("InUnits"))
             Dim DUnique As String = AllowNull.StringValue(crow.Item("_DUniqueID"))
             Dim SoilCorrelation As String
             Dim LargeHammers As Integer = 0
@@ -151,9 +151,9 @@ Friend Class ImportDatabaseMapping_DCP
             Dim LeanClay As Integer = 0
             For Each crow1 As DataRow In DCPReadings.Rows
                 Dim DUnique1 As String = AllowNull.StringValue(crow1.Item("_DUniqueID"))
-                ' This conversion depends on the test's units but runs for every reading row, not
-                ' only the readings of this test.
-                If InUnits = 1 Then
+                ' This conversion depends on the test's units and runs only for the readings of
+                ' this test.
+                If InUnits = 1 AndAlso DUnique = DUnique1 Then
                     crow1.Item("Penetration") = CDbl(crow1.Item("Penetration")) * 25.4
                 End If
                 If DUnique = DUnique1 Then
