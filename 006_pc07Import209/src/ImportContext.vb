@@ -38,6 +38,7 @@ Public Class ImportContext
                     If Progress IsNot Nothing Then
                         Progress.Report(New System.Tuple(Of String, Integer)(String.Format("Mapping tables {0}", ThisMap.UserFriendlyName), lclCount))
                     End If
+                    lclCount += 1
 
                     ' Dictionary.Add throws if two mappings share the same OldTableName.
                     ' Mappings lacking either table name are left out of the map.
