@@ -281,7 +281,6 @@ Public Class Inspections
             Next
             If WeNeedToAddThis Then
                 Dim ProjectUID As String = MakeProjectUID(item, NetworkUIDFromSUniqueID, InspectionsByDate)
-                mProjectUIDs.Add(ProjectUID)
                 Dim ProjectName As String = StemProjectName
                 'Create a project for each visit date represented in VisitDateList and put it in the DB
                 Call AddNonDesignProject(ProjectUID, ProjectName, item.AnchorDate)
@@ -343,9 +342,10 @@ Public Class Inspections
                 Next
             End If
         Next
-        BranchUIDs.ToList.Sort()
+        Dim SortedBranchUIDs As List(Of String) = BranchUIDs.ToList
+        SortedBranchUIDs.Sort()
         Dim S2 As String = ""
-        For Each s As String In BranchUIDs
+        For Each s As String In SortedBranchUIDs
             S2 += s
         Next
 
