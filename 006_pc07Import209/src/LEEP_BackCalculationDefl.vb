@@ -118,7 +118,7 @@ Friend Class LEEP_BackCalculationDefl
 
             Dim OldDt = helper.srcImportData.Tables(OldTableName)
 
-            For Each row As DataRow In OldDt.Rows
+            For Each row As DataRowView In New DataView(OldDt, "", "ComputedDeflection DESC", DataViewRowState.CurrentRows)
                 Dim _AUniqueId As String = AllowNull.StringValue(row.Item("_AuniqueID"))
                 Dim dropId As String = row.Item("DropID").ToString
                 Dim Index As Integer = AllowNull.IntegerValue(row.Item("Index"))
@@ -334,10 +334,11 @@ Friend Class LEEP_BackCalculationLayer
         Next
 
         Dim o = helper.srcImportData.Tables(OldTableName)
+        Dim processedAUniqueIDs As New HashSet(Of String)
         For Each drOld As DataRow In o.Rows
             Dim _StructUniqueID As String = AllowNull.StringValue(drOld.Item("_StructUniqueID"))
             Dim _AUniqueID As String = AllowNull.StringValue(drOld.Item("_AUniqueID"))
-            If StructureUIDToLayerDat.ContainsKey(_StructUniqueID) AndAlso AUniqueIDToSortIndices.ContainsKey(_AUniqueID) Then
+            If StructureUIDToLayerDat.ContainsKey(_StructUniqueID) AndAlso AUniqueIDToSortIndices.ContainsKey(_AUniqueID) AndAlso processedAUniqueIDs.Add(_AUniqueID) Then
                 Dim sortIndices As List(Of Integer) = AUniqueIDToSortIndices.Item(_AUniqueID)
                 For Each drLayer As DataRow In StructureUIDToLayerDat.Item(_StructUniqueID)
                     Dim sortIndex = AllowNull.IntegerValue(drLayer.Item("LayerNumber"))
@@ -347,7 +348,7 @@ Friend Class LEEP_BackCalculationLayer
                     If sortIndices.Contains(sortIndex) Then sortIndices.Remove(sortIndex)
                     Dim newkey As String = MakeKey(sortIndex, _AUniqueID)
                     ' A test has several result rows, but only the first row processed for a test
-                    ' adds its names, because later rows produce keys that already exist.
+                    ' adds its names, because later rows of the same test are skipped.
                     If Not r.ContainsKey(newkey) Then
                         r.Add(newkey, layerName)
                     Else
