@@ -332,7 +332,7 @@ Public Class evaluation_Structures
         Dim projectUID As String = helper.ProjectUID(INSPUniqueID)
         If EvaluationUID <> "" Then
             If Not existingLEEP.Contains(_StructUniqueID) Then
-                existingLEEP.Add(INSPUniqueID)
+                existingLEEP.Add(_StructUniqueID)
                 Dim newRow As DataRow = existingRows.Tables(0).NewRow
                 ' This runs first, so every assignment below overrides whatever it sets.
                 PreventNulls(newRow)
@@ -417,7 +417,7 @@ Public Class evaluation_Structures
 
         If EvaluationUID <> "" Then
             If Not existingAPE.Contains(_StructUniqueID) Then
-                existingAPE.Add(INSPUniqueID)
+                existingAPE.Add(_StructUniqueID)
                 Dim newRow As DataRow = existingRows.Tables(0).NewRow
                 PreventNulls(newRow)
 
