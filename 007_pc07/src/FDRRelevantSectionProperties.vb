@@ -130,8 +130,8 @@ Friend Class FDRRelevantSectionProperties
             mSYS_FDRSurfaceCategoryUID = AllowNull.StringValue(.Item("Surface Category"))
             mSurfaceTypeName = AllowNull.StringValue(.Item("Surface"))
 
-            mPCI = AllowNull.IntegerValue(CInt(.Item("Condition")))
-            mPercentLoad = AllowNull.IntegerValue(CInt(.Item("Pct Load")))
+            mPCI = AllowNull.IntegerValue(.Item("Condition"))
+            mPercentLoad = AllowNull.IntegerValue(.Item("Pct Load"))
 
         End With
 
