@@ -172,7 +172,7 @@ Namespace DS.DataContracts.Vehicles
           V.Tires(iRow).USE_PCR = Math.Abs(CInt(TireRow.Item("UseForPcr")))
           V.Tires(iRow).x = CDbl(TireRow.Item("xCoordinate"))
           V.Tires(iRow).y = CDbl(TireRow.Item("yCoordinate"))
-          V.Tires(iRow).Id = "Number"
+          V.Tires(iRow).Id = CStr(TireRow.Item("Number"))
           iRow += 1
         End If
       Next
