@@ -13,9 +13,10 @@ Namespace DS
             Try
                 WelleRia.pcFORTRAN.RTNs.P7EMCALCULATECBCRSCI(InPCI, InPercentLoadDistress, OutCb, OutCr, OutSCI)
             Catch e As Exception
-                ' Errors are logged and not rethrown. The caller gets whatever the ByRef outputs
-                ' held when the routine stopped.
+                ' Errors are logged and then rethrown, so the caller does not use the ByRef outputs
+                ' as valid results.
                 WelleRia.Logging.LogError(System.Reflection.MethodBase.GetCurrentMethod.ReflectedType.FullName & "." & System.Reflection.MethodBase.GetCurrentMethod.Name, e)
+                Throw
             End Try
         End Sub
         Public Sub CalculateCbCr(ByRef InSCI As Double, ByRef OutCb As Double, ByRef OutCr As Double) Implements pcToolsCore.IManageInspectionConditions.CalculateCbCr
@@ -23,6 +24,7 @@ Namespace DS
                 WelleRia.pcFORTRAN.RTNs.P7EMCALCULATECBCR(InSCI, OutCb, OutCr)
             Catch e As Exception
                 WelleRia.Logging.LogError(System.Reflection.MethodBase.GetCurrentMethod.ReflectedType.FullName & "." & System.Reflection.MethodBase.GetCurrentMethod.Name, e)
+                Throw
             End Try
         End Sub
 
@@ -56,9 +58,12 @@ Namespace DS
                     UpdateFDR(FDRObject, UID_INSPUniqueID)
                 End If
             Else
-                ' When an inspection already matches, ConditionValues are not written. Only the
+                ' When an inspection already matches, any ConditionValues are written and the
                 ' inspection's other-condition flag is set. The row lookup assumes the matched ID
                 ' still exists.
+                If ConditionValues IsNot Nothing AndAlso ConditionValues.Count > 0 Then
+                    mDataAdapter.CreateOrUpdateNonPCIInspection(UID_SUniqueID, InspectionDate, ConditionValues, 0, 0)
+                End If
                 Dim DS As System.Data.DataSet = mDataAdapter.OpenPAVERDataset("SELECT * FROM Inspections WHERE UID_INSPUniqueID = '" & Replace(UID_INSPUniqueID, "'", "''") & "'")
                 VerifyNonDistress(DS, DS.Tables(0).Rows(0))
             End If
