@@ -89,8 +89,8 @@ Namespace DS
         Return CType(AllowNull.IntegerValue(VehicleSubType), EngineeringModule.Traffic.VehicleType)
       End Get
       Set(ByVal Value As EngineeringModule.Traffic.VehicleType)
-        If VehicleSubType <> Value.ToString() Then
-          VehicleSubType = Value.ToString()
+        If VehicleSubType <> Value.ToString("D") Then
+          VehicleSubType = Value.ToString("D")
           SetDirty()
         End If
       End Set
