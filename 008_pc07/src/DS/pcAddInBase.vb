@@ -581,7 +581,7 @@ Public Class pcAddInBase
             Call Host.PerformAction("GET_FullPAVERorPCASEmode", Options, V, Nothing) '- V will contain the Result KeyValuePair
             If V IsNot Nothing AndAlso V.Count > 0 Then
                 Dim S As String = V.Item(0).Value
-                Return True
+                Return S <> "PCASE_Only"
             End If
             Return True
         End Get
