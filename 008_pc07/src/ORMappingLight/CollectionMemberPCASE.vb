@@ -295,12 +295,12 @@ Namespace ORMappingLight
 
         Protected Property engLayerResultExtraAsphaltValue() As Double
             Get
-                ' This value lives only on this object, starts at 0 and is never saved. A stored 2
-                ' reads back here as 50.8, and writing 50.8 stores 2.
-                Return _LayerResultExtraAsphaltValue * 25.4
+                ' This value lives only on this object, starts at 0 and is never saved. A stored 50.8
+                ' reads back here as 2, and writing 2 stores 50.8.
+                Return _LayerResultExtraAsphaltValue / 25.4
             End Get
             Set(ByVal value As Double)
-                _LayerResultExtraAsphaltValue = value / 25.4
+                _LayerResultExtraAsphaltValue = value * 25.4
             End Set
         End Property
 
@@ -586,7 +586,7 @@ Namespace ORMappingLight
                 Return DoubleValue(fieldName, "ThicknessLikeValue")
             End Get
             Set(ByVal value As Double)
-                DoubleValue("Thickness", "ThicknessLikeValue") = value
+                DoubleValue(fieldName, "ThicknessLikeValue") = value
             End Set
         End Property
 
@@ -1177,14 +1177,14 @@ Namespace ORMappingLight
                 ' The name is scanned from its last character backwards until an A, B, C or D is
                 ' found. For example, "RW12B" stops at once on "B" and gives
                 ' "1-B-ParkingAreasAprons". "RW12" never meets one of those letters, so the scan
-                ' runs until Buildpass reaches the name length and ProjDefault is returned.
+                ' runs until Buildpass passes the name length and ProjDefault is returned.
                 Dim One As String = SectionName.Substring(SectionName.Length - Buildpass, 1)
                 While Done
                     ' Only upper-case A to D stop the scan, so a lower-case "b" at the end of a
                     ' name is skipped over like any other character.
                     If One <> "A" And One <> "B" And One <> "C" And One <> "D" Then
                         Buildpass += 1
-                        If Buildpass <> SectionName.Length Then
+                        If Buildpass <= SectionName.Length Then
                             One = SectionName.Substring(SectionName.Length - Buildpass, 1)
                         Else
                             ProjAreaList = ProjDefault
