@@ -425,10 +425,9 @@ Namespace ORMappingLight
                 While stillDetermining
                     If possibleAreaChar <> "A" And possibleAreaChar <> "B" And possibleAreaChar <> "C" And possibleAreaChar <> "D" Then
                         possibleArea += 1
-                        ' The strict less-than means index 0 is only checked when the name is one
-                        ' character long. For "CX1" the 1 and X are checked, the loop then stops
-                        ' and ProjDefault is returned.
-                        If possibleArea < SectionName.Length Then
+                        ' The less-than-or-equal lets index 0 be checked as well. For "CX1" the 1,
+                        ' X and C are checked, and the C gives its traffic area.
+                        If possibleArea <= SectionName.Length Then
                             possibleAreaChar = SectionName.Substring(SectionName.Length - possibleArea, 1)
                         Else
                             determinedArea = ProjDefault
