@@ -186,6 +186,7 @@ Namespace ORMappingLight
             ' Deletions are collected first and applied after the loop, so the SeasonalValues
             ' enumeration is not changed while it runs.
             For Each sv In todelete
+                If sv Is mCurrentSeasonalValues Then mCurrentSeasonalValues = Nothing
                 SeasonalValuesCollection.Delete(sv, True)
                 Save = True
             Next
