@@ -992,9 +992,10 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
         Return DataAdapter.OpenDataset(sqlString2)
     End Function
     Public Function engMeanPavementTemp() As Double Implements ILayerSet.engMeanPavementTemp
-        ' Averages only stations that have a pavement temperature. It returns -99 when the
-        ' layerset has no NDTs.
-        If NDTs.Count > 0 Then Return (NDTs.Where(Function(ndt1) ndt1.Drop.Station.engPavementTemp.HasValue).Select(Function(ndt2) ndt2.Drop.Station.engPavementTemp.Value).Average(Function(dbl) dbl))
+        ' Averages only stations that have a pavement temperature. It returns -99 when no
+        ' station of the layerset's NDTs has a pavement temperature.
+        Dim temps = NDTs.Where(Function(ndt1) ndt1.Drop.Station.engPavementTemp.HasValue).Select(Function(ndt2) ndt2.Drop.Station.engPavementTemp.Value).ToList()
+        If temps.Count > 0 Then Return temps.Average(Function(dbl) dbl)
         Return -99
     End Function
     ''' <summary>
@@ -1575,7 +1576,7 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
             myOption = StringValue("UID_HistoryLECalculationOption", "BackCalcPreviousUseYULEA")
             If myOption = "" Then
                 myOption = UID_LECalculationOption
-                StringValue("UID_LECalculationOption", "BackCalcPreviousUseYULEA") = myOption
+                StringValue("UID_HistoryLECalculationOption", "BackCalcPreviousUseYULEA") = myOption
             End If
             Return (myOption = StaticLibraryTypes.EMLECalculationOptions.UniqueIDs.YULEAMethod)
         End Get
