@@ -79,7 +79,7 @@ Public Class DCP_DCPTestFlexReport
             .Item(3) = Test.Name
             .Item(4) = Test.FDR.LocationName
             Dim TestDate As DateTime = Project.DefaultDate
-            Date.TryParse(Test.TestDate, TestDate)
+            If Not Date.TryParse(Test.TestDate, TestDate) Then TestDate = Project.DefaultDate
             .Item(5) = TestDate
             .Item(6) = Test.uStartDepth
             .Item(7) = Test.UID_HammerSize
