@@ -213,7 +213,7 @@ Namespace DS
 		End Property
 		Private mDCPLayersets As DCPLayerSets = Nothing
 		Protected Overrides Function NewLayerset(Optional newName As String = "") As ILayerSet
-			Return DCP_LayersetsObject.AddNewItem("", True)
+			Return DCP_LayersetsObject.AddNewItem(newName, True)
 		End Function
 
 		#Region "IAmADCPLayerModelEvaluation"
