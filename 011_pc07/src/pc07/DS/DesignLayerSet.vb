@@ -1400,9 +1400,10 @@ Namespace pc07.DS
             Dim engFrostPenetration As Double = 0
 
             If D.EvidenceOfFrost = True Then
-                getEngFrostCalculationParameters(D, FrostEngAirTemp, FrostEngStdAirTemp, FrostEngAirThaw, FrostEngMean, FrostEngStdMean)
+                Dim hasFrostStation As Boolean = D.ProjectProperties.Frost IsNot Nothing
+                If hasFrostStation Then getEngFrostCalculationParameters(D, FrostEngAirTemp, FrostEngStdAirTemp, FrostEngAirThaw, FrostEngMean, FrostEngStdMean)
                 If Me.UserDefinedDepthOfFrost = False Then
-                    engFrostPenetration = engCalculateDepthOfFrostFromFrostStationParameters(D, FrostEngAirTemp, FrostEngStdAirTemp, FrostEngAirThaw, FrostEngMean, FrostEngStdMean)
+                    If hasFrostStation Then engFrostPenetration = engCalculateDepthOfFrostFromFrostStationParameters(D, FrostEngAirTemp, FrostEngStdAirTemp, FrostEngAirThaw, FrostEngMean, FrostEngStdMean)
                 Else
                     engFrostPenetration = Me.engDepthOfFrostPenetration
                 End If
