@@ -383,7 +383,7 @@ Public Class NDTTests
     ''' </summary>
     Protected Overrides Function XMLReadConsiderChildCollections(member As IAmAnNDTFWDTest, resultCollection As ICollectXMLReadResults) As Boolean
         'never read child collections
-        If CType(member, IHaveAnFDR).FDR.IsUnassigned = False Then
+        If CType(member, IHaveAnFDR).FDR IsNot Nothing AndAlso CType(member, IHaveAnFDR).FDR.IsUnassigned = False Then
             resultCollection.AddResult("NDT File Assignment", $"Section {CType(member, IHaveAnFDR).FDR.LocationName}", "Assignments not imported because they already exist in this database")
         End If
 
@@ -395,7 +395,7 @@ Public Class NDTTests
         ' The base handling runs before the success message, so the item is fully imported before
         ' it is reported.
         MyBase.XMLReadOnNewItemImported(newItem, resultCollection)
-        If CType(newItem, IHaveAnFDR).FDR.IsUnassigned = False Then
+        If CType(newItem, IHaveAnFDR).FDR IsNot Nothing AndAlso CType(newItem, IHaveAnFDR).FDR.IsUnassigned = False Then
             resultCollection.AddResult("NDT File Assignment", $"Section {CType(newItem, IHaveAnFDR).FDR.LocationName}", "Successfully imported")
         End If
     End Sub
