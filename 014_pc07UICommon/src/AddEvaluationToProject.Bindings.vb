@@ -304,9 +304,9 @@ Friend Class AddEvaluationToProjectGridHelper
                 dr.Cells("PID").ErrorText = ""
             End If
 
-            ' Only names in _FDRNames count as in use; grid rows are not compared with each other.
-            ' A Nothing list makes the condition Nothing, which If treats as False.
-            If controller._FDRNames?.Contains(PID) Then
+            ' A PID is in use if it is in _FDRNames or in another grid row.
+            ' A Nothing list makes the first part Nothing, which If treats as False.
+            If controller._FDRNames?.Contains(PID) OrElse (PID <> "" AndAlso Me.Form.dgvAdHocSections.Rows.Cast(Of Windows.Forms.DataGridViewRow).Any(Function(other) other IsNot dr AndAlso other.Cells("PID").Value?.ToString = PID)) Then
                 formError = "You cannot have multiple ad-hoc sections with the same PID"
                 dr.Cells("PID").ErrorText = DuplicateNameError
             ElseIf PID <> "" Then
