@@ -20,11 +20,12 @@ Public Class AddEvaluationToProject
     End Sub
 
     Private Shared Function GetResults(ByVal DataContext As pc07.DS.IAmDaldaraDataContext, ByVal AllowUnsurfaced As Boolean, ByVal FDRNames As IEnumerable(Of String)) As IEnumerable(Of AddEvaluationToProjectGridRowData)
-        Dim ui As New AddEvaluationToProject(DataContext, AllowUnsurfaced, FDRNames)
-        ui.ShowDialog()
-        ' The rows are returned whatever the dialog result was; Cancel does not by itself empty
-        ' them.
-        Return ui.controller.Rows
+        Using ui As New AddEvaluationToProject(DataContext, AllowUnsurfaced, FDRNames)
+            ui.ShowDialog()
+            ' The rows are returned whatever the dialog result was; Cancel does not by itself empty
+            ' them.
+            Return ui.controller.Rows
+        End Using
     End Function
     Public Shared Function AddAdHocLocationToProject(ProjectToModify As IAmDaldaraProject, DataContext As pc07.DS.IAmDaldaraDataContext, AllowUnsurfaced As Boolean) As List(Of IFeatureDataRecord)
         ' The project's existing location names go to the dialog along with the data context.
