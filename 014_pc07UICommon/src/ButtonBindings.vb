@@ -17,8 +17,9 @@ Class SurfaceThicknessHelp
 		' The awaited task is already complete, so the dialog opens modally on the calling
 		' thread without yielding first.
 		Await Task.CompletedTask
-		Dim x As New EditVehicles_SurfaceHelp()
-		x.ShowDialog()
+		Using x As New EditVehicles_SurfaceHelp()
+			x.ShowDialog()
+		End Using
 	End Function
 End Class
 
@@ -34,7 +35,8 @@ Class BaseThicknessHelp
 
 	Protected Overrides Async Function OnClickAsync(sender As Object, e As EventArgs) As Task
 		Await Task.CompletedTask
-		Dim x As New EditVehicles_BaseHelp()
-		x.ShowDialog()
+		Using x As New EditVehicles_BaseHelp()
+			x.ShowDialog()
+		End Using
 	End Function
 End Class
