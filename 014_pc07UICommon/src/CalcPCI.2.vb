@@ -126,7 +126,7 @@ Friend Class ProjectDates : Inherits SMS04AddIn.UI.ComboBox(Of CalcPCIController
         If Not IsNothing(controller.DataContext.Projects.SharedEvaluationProject) Then
             ctl.SelectedItem = controller.DataContext.Projects.SharedEvaluationProject
         Else
-            controller.Project = ctl.SelectedItem
+            If IsNothing(controller.Project) OrElse Not ctl.Items.Contains(controller.Project) Then controller.Project = ctl.SelectedItem
             If Not IsNothing(controller.Project) Then
                 ctl.SelectedItem = controller.Project
             Else
