@@ -48,6 +48,7 @@ Public Class CalcPCIAddDistress
                 D.Quantity = A.mQuantity
                 D.NoDistresses = False
             End If
+            A.Dispose()
             Return A.Ok
         End With
     End Function
@@ -72,6 +73,7 @@ Public Class CalcPCIAddDistress
                 D.Frame = A.F
                 D.NoDistresses = False
             End If
+            A.Dispose()
             Return A.Ok
         End With
     End Function
@@ -116,9 +118,10 @@ Public Class CalcPCIAddDistress
 #Region "Distress"
     Private Sub cmdDistress_Click(sender As Object, e As EventArgs) Handles cmdDistress.Click
         Dim temp As String = ""
-        mID = SMS04AddIn.UI.frmPickDistress.PickDistress(Evaluation.Distress_Codes, IsAirfield, IsRigid, IsFlexible, temp)
+        Dim picked As Double = SMS04AddIn.UI.frmPickDistress.PickDistress(Evaluation.Distress_Codes, IsAirfield, IsRigid, IsFlexible, temp)
         ' A cancelled or empty pick (0 or less) keeps the earlier choice and the button text.
-        If mID > 0 Then
+        If picked > 0 Then
+            mID = picked
             cmdDistress.Text = temp
             AllowOk()
             If IsNothing(Distress) Then 'only prompt for next field if we are working with an all new distress, not just editing
