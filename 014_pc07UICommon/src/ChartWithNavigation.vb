@@ -165,6 +165,8 @@ Public Class ChartWithNavigation
       mStartPoint = e.Location
       ' Sets the actuator's start point for the zoom that runs on release.
       mChartActuator.mStartPoint = e.Location
+      mEndPoint = e.Location
+      mChartActuator.mEndPoint = e.Location
       mDragBox.Location.LocationX = e.X + 5
       mDragBox.Location.LocationY = e.Y + 5
       mDragBox.Height = 5
@@ -175,6 +177,8 @@ Public Class ChartWithNavigation
 
       mIsRightMouseDrag = True
       mIsLeftMouseDrag = False
+      mDragBox.Visible = False
+      mDragBox.Invalidate()
       mStartPoint = e.Location
       mEndPoint = e.Location
     End If
@@ -183,10 +187,11 @@ Public Class ChartWithNavigation
   Private Sub ucChart_MouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles ucChart.MouseUp
     If e.Button = Windows.Forms.MouseButtons.Left Then
       ' Hides the zoom box before zooming to the dragged area.
+      Dim wasLeftDrag As Boolean = mIsLeftMouseDrag
       mIsLeftMouseDrag = False
       mDragBox.Visible = False
       mDragBox.Invalidate()
-      mChartActuator.Zoom()
+      If wasLeftDrag Then mChartActuator.Zoom()
     End If
     If e.Button = Windows.Forms.MouseButtons.Right Then
       mIsRightMouseDrag = False
