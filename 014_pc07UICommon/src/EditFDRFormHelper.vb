@@ -369,9 +369,10 @@ Class RefreshPropertiesButtonHelper
             MyBase.NotifyInterestedParties()
             MyBase.controller.PropertiesRefreshed = True
 
-            ' The PCI box is rewritten only when its number differs from the refreshed record
-            ' value.
-            If CDbl(Me.Form.txtPCI.Text) <> MyBase.controller.FDR.PCI Then
+            ' The PCI box is rewritten only when it holds no number or its number differs from the
+            ' refreshed record value.
+            Dim currentPCI As Double
+            If Not Double.TryParse(Me.Form.txtPCI.Text, currentPCI) OrElse currentPCI <> MyBase.controller.FDR.PCI Then
                 Me.Form.txtPCI.Text = MyBase.controller.FDR.PCI.ToString
             End If
 
