@@ -397,7 +397,7 @@ Namespace EditVehicles
             ' judged dirty below.
             MyBase.SavePendingChanges()
 
-            If Me.RevertChanges = True Then
+            If Me.RevertChanges = True AndAlso Not (Me.mSelectedVehicle Is Nothing) Then
 
                 SelectedUID = Me.mSelectedVehicle.UniqueID
                 ' Cleared before the revert, so after this SelectedVehicleUID returns "" until a
