@@ -441,11 +441,12 @@ Namespace EditVehicles
             ' Two rows are skipped, leaving a blank row between the gear tire table and the
             ' picture.
             currentRow = currentRow + 1
-            Dim image As Image = Image.FromFile(vehicleImagePath)
-            currentRow = currentRow + 1
-            CurrentSheet(currentRow, 0).Value = image
+            Using image As Image = Image.FromFile(vehicleImagePath)
+                currentRow = currentRow + 1
+                CurrentSheet(currentRow, 0).Value = image
 
-            SaveFileDialog("VehicleReport")
+                SaveFileDialog("VehicleReport")
+            End Using
         End Sub
     End Class
 End Namespace
