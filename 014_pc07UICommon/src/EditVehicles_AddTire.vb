@@ -56,7 +56,10 @@ Friend Class EditVehicles_AddTire
     IsNoseGear = F.chkNoseGear.Checked
     IsMirrored = If(F.chkMirrored.Checked And X <> 0, CanMirror, False) 'Why is 0 on the axis even considered mirrored?  Expecting user to remove that UI outlier from tire list, then mirror.
 
-    Return F.DialogResult = Windows.Forms.DialogResult.OK
+    Dim Result As Boolean = (F.DialogResult = Windows.Forms.DialogResult.OK)
+    F.mToolTip.Dispose()
+    F.Dispose()
+    Return Result
   End Function
 
   Private Sub ValidateXAndY()
