@@ -58,6 +58,7 @@ Public Class EditVehicles_PassToCoverage
         End With
 
         PassToCoverageForm.ShowDialog()
+        PassToCoverageForm.Dispose()
     End Sub
 
     'Pass/Coverage for ground vehicles
@@ -103,6 +104,7 @@ Public Class EditVehicles_PassToCoverage
         End With
 
         PassToCoverageForm.ShowDialog()
+        PassToCoverageForm.Dispose()
     End Sub
 
     ''' <summary>
