@@ -70,9 +70,12 @@ Public Class LayerModelSelector
 
             selector.ShowDialog()
 
-            Return selector.SelectedLayerset
+            Dim result As ILayerSet = selector.SelectedLayerset
+            selector.Dispose()
+            Return result
 
         Else
+            selector.Dispose()
             MessageBox.Show(NoneFoundMessage(SelectionType, Evaluation), "No Layer Models to Import", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
         End If
@@ -102,9 +105,9 @@ Public Class LayerModelSelector
             Case LayersetSelectionType.Design2APELEEP
                 Dim type As String
                 If Evaluation.EvaluationType = "APE" Then
-                    type = "CBR/K"
-                Else
                     type = "layered elastic"
+                Else
+                    type = "CBR/K"
                 End If
                 Dim EvaluationUseCategoryUID As String
                 ' The use and surface categories are converted to UIDs so the message shows the
@@ -126,7 +129,9 @@ Public Class LayerModelSelector
             ' Row 0 is the grid's header row, so a value of 0 or less means no data row is
             ' selected. Cancelling also yields Nothing.
             If grdItems.Row > 0 AndAlso DialogResult = DialogResult.OK Then
-                Dim dr As DataRow = CType(grdItems.Rows(grdItems.Row).DataSource, DataRowView).Row
+                Dim drv As DataRowView = TryCast(grdItems.Rows(grdItems.Row).DataSource, DataRowView)
+                If drv Is Nothing Then Return Nothing
+                Dim dr As DataRow = drv.Row
                 Dim type As String = dr("EvaluationType").ToString
                 Dim projuid As String = dr("ProjectUID").ToString
                 Dim evluid As String = dr("EvaluationUID").ToString
