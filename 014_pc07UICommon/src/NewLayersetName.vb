@@ -1,12 +1,13 @@
 Public Class NewLayersetName
 
     ''' <summary>
-    ''' Shared: keeps the last typed text after Cancel and across later dialogs.
+    ''' Shared: keeps the last typed text after Cancel until the dialog loads again.
     ''' </summary>
     Public Shared NewName As String = ""
     Public Shared LabelText As String = ""
 
     Private Sub onLoad() Handles Me.Load
+        NewName = txtNewName.Text
         If LabelText IsNot "" Then
             lblInstructions.Text = LabelText
         End If
