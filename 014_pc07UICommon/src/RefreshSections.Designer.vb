@@ -41,7 +41,7 @@ Partial Class RefreshSections
     Me.tlpAll.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle(System.Windows.Forms.SizeType.Percent, 100.0!))
     Me.tlpAll.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
     Me.tlpAll.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
-    Me.tlpAll.Controls.Add(Me.cmdCancel, 5, 1)
+    Me.tlpAll.Controls.Add(Me.cmdCancel, 4, 1)
     Me.tlpAll.Controls.Add(Me.c1gridDifferences, 0, 0)
     Me.tlpAll.Controls.Add(Me.cmdDeselectAll, 1, 1)
     Me.tlpAll.Controls.Add(Me.cmdSelectAll, 0, 1)
