@@ -80,33 +80,34 @@ Public Class Section_SelectForLayerset
                                                  AllowUnassigned As Boolean, AvoidthisItem As String, ShowNameField As Boolean, AllowUnsurfaced As Boolean,
                                                  IncludeAPE As Boolean, IncludeLEEP As Boolean) As IEnumerable(Of DataRow)
 
-        Dim frm As New Section_SelectForLayerset()
-        frm.mProject = Project
-        frm.mDataContext = DataContext
-        frm.mAllowDuplicates = AllowDuplicates
-        frm.mAvoidthisItem = AvoidthisItem
-        frm.mAllowUnsurfaced = AllowUnsurfaced
-        frm.mAllowUnassigned = AllowUnassigned
-        frm.IncludeAPE = IncludeAPE
-        frm.IncludeLEEP = IncludeLEEP
-        ' Conditional selection needs an integer count column, so the button is shown only when
-        ' APE or LEEP data is included.
-        frm.cmdSelectConditional.Visible = (IncludeAPE Or IncludeLEEP)
+        Using frm As New Section_SelectForLayerset()
+            frm.mProject = Project
+            frm.mDataContext = DataContext
+            frm.mAllowDuplicates = AllowDuplicates
+            frm.mAvoidthisItem = AvoidthisItem
+            frm.mAllowUnsurfaced = AllowUnsurfaced
+            frm.mAllowUnassigned = AllowUnassigned
+            frm.IncludeAPE = IncludeAPE
+            frm.IncludeLEEP = IncludeLEEP
+            ' Conditional selection needs an integer count column, so the button is shown only when
+            ' APE or LEEP data is included.
+            frm.cmdSelectConditional.Visible = (IncludeAPE Or IncludeLEEP)
 
-        frm.LoadFDRs()
-        frm.cmdNewAdHoc.Visible = True
-        frm.Text = "Select Section"
-        frm.grpLayerModelName.Visible = ShowNameField
-        frm.ShowDialog()
+            frm.LoadFDRs()
+            frm.cmdNewAdHoc.Visible = True
+            frm.Text = "Select Section"
+            frm.grpLayerModelName.Visible = ShowNameField
+            frm.ShowDialog()
 
-        ' On Cancel, LayersetName is left unchanged and no rows are returned.
-        If frm.DialogResult = DialogResult.Cancel Then
-            Return New List(Of DataRow)
-        End If
+            ' On Cancel, LayersetName is left unchanged and no rows are returned.
+            If frm.DialogResult = DialogResult.Cancel Then
+                Return New List(Of DataRow)
+            End If
 
-        ' May be empty; the group box tells the user that blank means the default name.
-        LayersetName = frm.txtNewName.Text
-        Return frm.SelectedRows
+            ' May be empty; the group box tells the user that blank means the default name.
+            LayersetName = frm.txtNewName.Text
+            Return frm.SelectedRows
+        End Using
 
     End Function
 
