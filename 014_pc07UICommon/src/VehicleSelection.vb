@@ -136,25 +136,27 @@ Friend Class VehicleSelection
 
     Protected Overrides Sub OnAux1_Click()
         ' Export lets the user pick any vehicles in the data context, not only the selected one.
-        Dim frm As New ChooseVehicles(controller.DataContext.Vehicles, False, True)
-        If frm.ShowDialog = DialogResult.OK Then
-            'Make a list of the selected vehicle UIDs and export those vehicles
-            Dim VehiclesToExport As New List(Of String)
-            For Each selectedVehicle As ApplicationAddIns.ListItem In frm.SelectedItems
-                VehiclesToExport.Add(selectedVehicle.UniqueID)
-            Next
-            'Give the user a dialog to get a destination to save the export file
-            Dim SaveFileDialog As New SaveFileDialog With {
-                .Filter = "Vehicle Export File (*.vehicles)|*.vehicles",
-                .Title = "Select Export Destination"}
+        Using frm As New ChooseVehicles(controller.DataContext.Vehicles, False, True)
+            If frm.ShowDialog = DialogResult.OK Then
+                'Make a list of the selected vehicle UIDs and export those vehicles
+                Dim VehiclesToExport As New List(Of String)
+                For Each selectedVehicle As ApplicationAddIns.ListItem In frm.SelectedItems
+                    VehiclesToExport.Add(selectedVehicle.UniqueID)
+                Next
+                'Give the user a dialog to get a destination to save the export file
+                Using SaveFileDialog As New SaveFileDialog With {
+                    .Filter = "Vehicle Export File (*.vehicles)|*.vehicles",
+                    .Title = "Select Export Destination"}
 
-            ' Cancelling either dialog exports nothing.
-            If SaveFileDialog.ShowDialog() = DialogResult.OK Then
-                'Export the vehicles, telling the user if it was successful
-                controller.DataContext.Vehicles.ExportToCompressed(VehiclesToExport, SaveFileDialog.FileName)
-                MessageBox.Show("Vehicles have been exported.", "Export Complete", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    ' Cancelling either dialog exports nothing.
+                    If SaveFileDialog.ShowDialog() = DialogResult.OK Then
+                        'Export the vehicles, telling the user if it was successful
+                        controller.DataContext.Vehicles.ExportToCompressed(VehiclesToExport, SaveFileDialog.FileName)
+                        MessageBox.Show("Vehicles have been exported.", "Export Complete", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    End If
+                End Using
             End If
-        End If
+        End Using
     End Sub
 
     Protected Overrides Sub OnAux2_Click()
