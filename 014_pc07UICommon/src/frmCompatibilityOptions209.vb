@@ -20,6 +20,7 @@ Public Class frmCompatibilityOptions209
 
         dlg = New DisplayHTMLContent("Layered Elastic", "pc07.UI.Common.Layered Elastic Model.htm")
         dlg.ShowDialog()
+        dlg.Dispose()
 
     End Sub
 
@@ -28,6 +29,7 @@ Public Class frmCompatibilityOptions209
 
         dlg = New DisplayHTMLContent("Tire Contact", "pc07.UI.Common.Tire Contact Option.htm")
         dlg.ShowDialog()
+        dlg.Dispose()
 
     End Sub
 
@@ -36,6 +38,7 @@ Public Class frmCompatibilityOptions209
 
         dlg = New DisplayHTMLContent("CBR", "pc07.UI.Common.CBR Criteria.htm")
         dlg.ShowDialog()
+        dlg.Dispose()
 
     End Sub
 End Class
