@@ -179,13 +179,13 @@ Partial Public Class pcFormControllerBase(Of DataContextType As {IDataContext}, 
                     ConnectionNames = {"Ad hoc", ConnectionNames(0)}
                 End If
                 Dim ParentNode As List(Of IAssignTree.IAssignmentNode) = rootNode
-                ' Every name except the last becomes a folder. An existing sibling with the same
+                ' Every name except the last becomes a folder. An existing folder with the same
                 ' name is reused, so records that share a path prefix merge into one branch.
                 While ConnectionNames.Count > 1
                     Dim NextName As String = ConnectionNames.First
                     ConnectionNames = ConnectionNames.Skip(1)
                     Dim newParent As IAssignTree.IAssignmentNode = _
-                        ParentNode.Where(Function(n) n.Name = NextName).FirstOrDefault
+                        ParentNode.Where(Function(n) n.Name = NextName AndAlso TypeOf n IsNot IAssignTree.InventoryLeafNode).FirstOrDefault
                     If newParent Is Nothing Then
                         newParent = New IAssignTree.InventoryNode(NextName)
                         ParentNode.Add(newParent)
