@@ -348,6 +348,10 @@ Public NotInheritable Class DepthOfCompactionTypes
         mNavyC5A = New NavyC5A
 
         Me.Add(mNavyC5A)
+        mNavyPrimary = New NavyPrimary
+        Me.Add(mNavyPrimary)
+        mNavySecondary = New NavySecondary
+        Me.Add(mNavySecondary)
 
 
         mRoadStructural = New RoadStructural
@@ -385,6 +389,7 @@ Public NotInheritable Class DepthOfCompactionTypes
                 Case "26 - RoadsStructural"
                     mRoadClassTypes.Add(i)
                 Case "27 - RoadsNonStructural"
+                    mRoadClassTypes.Add(i)
             End Select
         Next
 
