@@ -583,7 +583,7 @@ Public NotInheritable Class pcStaticLibrary
     Public ReadOnly Property LayerTypeCategoryNames() As ListItemMembers
         Get
             Dim res As New ListItemMembers
-            For Each layer As LayerType In LayerTypeCategories
+            For Each layer As ILayerTypeCategory In LayerTypeCategories
                 With res
                     .Add(New ListItem(layer.UniqueID, layer.Name, ""))
                 End With
