@@ -511,8 +511,9 @@ Public NotInheritable Class FlexibleBeta
         For lngVehicle = 0 To lngEnd_Vehicle
             For lngSeason = 0 To lngEnd_Season
                 ' Each vehicle-season pass count becomes a share of the total, rounded to 5
-                ' decimals. For example, passes of 1 and 2 give 0.33333 and 0.66667.
-                dblInPasses(lngVehicle, lngSeason) = Math.Round(InPasses(lngVehicle, lngSeason) / dblTotalPasses, 5)
+                ' decimals. For example, passes of 1 and 2 give 0.33333 and 0.66667. If every
+                ' count is zero, each share is taken as zero.
+                dblInPasses(lngVehicle, lngSeason) = If(dblTotalPasses = 0, 0.0, Math.Round(InPasses(lngVehicle, lngSeason) / dblTotalPasses, 5))
                 ' A zero share is raised to 0.00001, so every vehicle-season keeps a nonzero
                 ' weight in the native calculation and in the later split of allowable passes.
                 If dblInPasses(lngVehicle, lngSeason) = 0 Then
