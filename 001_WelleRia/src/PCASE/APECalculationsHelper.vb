@@ -287,7 +287,7 @@ Namespace PCASE
                                   Scenario As IAmAnAPE_LayerSet,
                                   Pattern As ITrafficPattern, Progress As IProgress(Of Tuple(Of String, Integer)))
       ' Old results are cleared before the try, so a failed run leaves none. SystemExceptions are
-      ' logged and not rethrown.
+      ' logged and then rethrown to the caller.
       Scenario.ClearResults()
       Try
         Dim calculator As IDoAPE_LEEPCalculations
@@ -307,6 +307,7 @@ Namespace PCASE
         calculator.AfterCalculation()
       Catch ex As SystemException
         Logging.LogError(System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName & "." & System.Reflection.MethodBase.GetCurrentMethod().Name, ex)
+        Throw
       End Try
     End Sub
 
