@@ -48,6 +48,21 @@ Public Class WelleRiaTests
     End Sub
 
     <Fact>
+    Public Sub ApeEvaluationTakesANaNCBRAsZeroInAnyCulture()
+        ' Russian writes NaN as "не число", so a test of the text misses it.
+        Dim layer = Fake.[New](Of IAmAnAPE_Layer)("CBR", Double.NaN)
+        Dim layerSet = Fake.[New](Of IAmAnAPE_LayerSet)("OrderedLayers", New List(Of ILayer) From {layer}, "FDR", Fake.[New](Of IFeatureDataRecord)())
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("ru-RU")
+        Try
+            DirectCast(New APECalucationsHelperRigid(layerSet, Fake.[New](Of ITrafficPattern)(), Nothing), IDoAPE_LEEPCalculations).BeforeCalculation()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal(0.0, layer.CBR)
+    End Sub
+
+    <Fact>
     Public Sub ThawWeakenedFractionCountsMonthsOverTheYearEnd()
         Assert.Equal(4 / 12.0, Utilities.ThawWeakenedYearFraction(Fake.[New](Of ILayerSet)("ThawSeasonStartMonth", 11, "ThawSeasonEndMonth", 2)), 9)
         Assert.Equal(3 / 12.0, Utilities.ThawWeakenedYearFraction(Fake.[New](Of ILayerSet)("ThawSeasonStartMonth", 3, "ThawSeasonEndMonth", 5)), 9)
