@@ -634,10 +634,7 @@ namespace peldeNia
 
 					if (l == 0 & m == 0) // We cannot match strings
 					{
-						// When both runs are of type 0 (spaces, punctuation), the result is not
-						// kept, so such runs always count as equal and the comparison goes on to
-						// the next pair.
-						CompareStrings(aOriginal[i], aAgainst[i]);
+						result = CompareStrings(aOriginal[i], aAgainst[i]);
 					}
 					else
 					{
@@ -710,8 +707,8 @@ namespace peldeNia
 						i += 1;
 						if ((i > iOriginalMax))
 						{
-							// the original is exhausted first, so it is the smaller one
-							return -1;
+							// the original is exhausted first, so it is the smaller one, unless both end together
+							return i > iAgainstMax ? 0 : -1;
 						}
 					}
 				} while (i <= iAgainstMax);
@@ -765,9 +762,7 @@ namespace peldeNia
 			{
 				end = pString.Length - 1;
 				int st;
-			    // pString[i] throws on an empty string, so a layer set with an empty name will
-			    // fail here.
-			    st = GetStringSegmentType(pString[i].ToString());
+				st = GetStringSegmentType(pString, i);
 				//** Separate out a unique number from the string incrementally (strings with more than two segments)
 				if ((l != st))
 				{
@@ -795,8 +790,8 @@ namespace peldeNia
 		/// <remarks></remarks>
 		private static int GetStringSegmentType(string pString, int index = 0)
 		{
-			// The index argument must lie inside the string, otherwise char.IsLetter throws. Every
-			// caller passes a string that is not empty and checks index 0.
+			// An index past the end, as in an empty name, counts as "other characters".
+			if (index >= pString.Length) return 0;
 			if (char.IsLetter(pString, index)) return 2;
 			if (char.IsDigit(pString, index)) return 1;
 			return 0;
