@@ -54,6 +54,18 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
+    Public Sub AddInDatasetIsStoredAndReadBack()
+        NewDesktopWithDatabase()
+        Dim Data = CType(DesktopController.DataManager.NewExternalPersistence("TestAddIn"), IHaveBasicSMSData).InventoryAndSeriesAddInData
+        Dim DS As New DataSet
+        Dim Readings As DataTable = DS.Tables.Add("Readings")
+        Readings.PrimaryKey = {Readings.Columns.Add("Station")}
+        Readings.Rows.Add("Zürich")
+        Dim RowUID As String = Data.CreateAddInData(New AddInPersistenceIndices("Site", "Class", "O1", "", "", ""), DS)
+        Assert.Equal("Zürich", Data.GetDatasetByRowUID(RowUID).Tables("Readings").Rows(0)("Station"))
+    End Sub
+
+    <Fact>
     Public Sub SqlErrorComesBackAsAnException()
         NewDesktopWithDatabase()
         Dim View = DesktopController.DataManager.UpdatableDatasource("SELECT * FROM [Network]", "Network", "", "")

@@ -26,6 +26,16 @@ Public Class SMS04Tests
     End Sub
 
     <Fact>
+    Public Sub PartNumberSortOrdersNumbersByValueAndTakesAnEmptyName()
+        Dim List As New ApplicationAddIns.ListItemMembers
+        For Each Name In {"B10", "", "B2"}
+            List.Add(Name, Name)
+        Next
+        Assert.Equal({"", "B2", "B10"}, List.PartNumberSort.Select(Function(Item) Item.Name))
+        Assert.Equal(0, ApplicationAddIns.ListItemMembers.PartNumberStringSort("B2", "b2"))
+    End Sub
+
+    <Fact>
     Public Sub PreferencesSavedAreReadBackAfterARestart()
         Dim uid = "VBTests-" & Guid.NewGuid.ToString("N")
         Try
