@@ -79,6 +79,15 @@ Public Class PcToolsCoreTests
     End Sub
 
     <Fact>
+    Public Sub NavyAndRoadCompactionClassesAreEachListedOnceForTheirService()
+        Dim navy = Library.DepthOfCompactionTypes.CompactionClassNavyClassTypes
+        For Each uid In {"20 - NavyP3", "24 - NavyPrimary", "25 - NavySecondary"}
+            Assert.Single(navy, Function(c) c.UniqueID = uid)
+        Next
+        Assert.Contains(Library.DepthOfCompactionTypes.CompactionClassRoadsNonStructural, Library.DepthOfCompactionTypes.CompactionClassRoadClassTypes)
+    End Sub
+
+    <Fact>
     Public Sub MaterialAndSubgradeDefaultsAreInMetricUnits()
         Dim sand = MaterialTypes.ItemByTypeID(MaterialTypes.TypeIDs.SAND)
         Assert.Equal(1922.2, sand.DefaultDryUnitWeight, 1)
