@@ -14,8 +14,9 @@ Public Class gridTableHelperC1FlexGrid
     End Sub
 
     Public Overrides Sub ReviseLayout(sender As Object, e As System.EventArgs)
-        Dim frm As New EditGridLayoutC1FlexGrid(mctl, mAllowVisibilityChanges)
-        Call frm.ShowDialog()
+        Using frm As New EditGridLayoutC1FlexGrid(mctl, mAllowVisibilityChanges)
+            Call frm.ShowDialog()
+        End Using
     End Sub
 
     ''' <summary>
@@ -23,6 +24,7 @@ Public Class gridTableHelperC1FlexGrid
     ''' Nothing is applied when no layout is stored for this UID and context.
     ''' </summary>
     Private Sub mctl_DataSourceChanged(sender As Object, e As System.EventArgs) Handles mctl.DataSourceChanged
+        If Layouts Is Nothing Then Return
         Dim L = Layouts(LayoutUID, AdditionalLayoutContext)
         If Not L Is Nothing Then
             Try
