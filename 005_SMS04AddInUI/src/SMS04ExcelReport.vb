@@ -324,26 +324,27 @@ Public Class SMS04ExcelReport
 
 
     Protected Sub SaveFileDialog(ToolID As String)
-        Dim sfd As New SaveFileDialog With {.Filter = "Excel Worksheets|*.xls", .FileName = ToolID & ".xls", .RestoreDirectory = True}
-        If sfd.ShowDialog() = DialogResult.OK Then
-            If Not String.IsNullOrEmpty(sfd.FileName) Then
-                Try
-                    ' If the save fails, the method returns without trying to open the file.
-                    XLBook.Save(sfd.FileName)
-                Catch ex As Exception
-                    MessageBox.Show("Is the selected file open or in use?", "Can't Save Report File", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    Return
-                End Try
-                Try
-                    ' this opens Excel with the saved file
-                    System.Diagnostics.Process.Start(sfd.FileName)
-                Catch ex As Exception
-                    MessageBox.Show("Excel was not found on your machine, so it could not be automatically opened.", "Cannot Open Excel", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                End Try
+        Using sfd As New SaveFileDialog With {.Filter = "Excel Worksheets|*.xls", .FileName = ToolID & ".xls", .RestoreDirectory = True}
+            If sfd.ShowDialog() = DialogResult.OK Then
+                If Not String.IsNullOrEmpty(sfd.FileName) Then
+                    Try
+                        ' If the save fails, the method returns without trying to open the file.
+                        XLBook.Save(sfd.FileName)
+                    Catch ex As Exception
+                        MessageBox.Show("Is the selected file open or in use?", "Can't Save Report File", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Return
+                    End Try
+                    Try
+                        ' this opens Excel with the saved file
+                        System.Diagnostics.Process.Start(sfd.FileName)
+                    Catch ex As Exception
+                        MessageBox.Show("Excel was not found on your machine, so it could not be automatically opened.", "Cannot Open Excel", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    End Try
+
+                End If
 
             End If
-
-        End If
+        End Using
     End Sub
 
 
