@@ -136,6 +136,35 @@ Public Class SMS04AddInUITests
     End Sub
 
     <Fact>
+    Public Sub FlexGridWithRepeatedCaptionsIsExported()
+        Dim dir = Directory.CreateDirectory(Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString)).FullName
+        Dim tools As New Tools
+        tools.Saved.ReadUserData(dir)
+        Dim t As New DataTable("Loads")
+        t.Columns.Add("LoadMain", GetType(Double))
+        t.Columns.Add("LoadNose", GetType(Double))
+        t.Rows.Add(20.5, 4.5)
+        Using frm As New Form, grid As New C1.Win.C1FlexGrid.C1FlexGrid With {.Dock = DockStyle.Fill}
+            frm.Controls.Add(grid)
+            frm.Show()
+            Dim helper As New gridTableHelperC1FlexGrid(grid, tools, "LoadGrid", True, Nothing)
+            grid.DataSource = t
+            grid.Cols("LoadMain").Caption = "Load (kN)"
+            grid.Cols("LoadNose").Caption = "Load (kN)"
+            Dim before = Directory.GetFiles(Path.GetTempPath, "*.xml")
+            CType(grid.ContextMenuStrip.Items.Find("ExportTo", False).First, ToolStripMenuItem).DropDownItems.Find("ExportToXML", False).First.PerformClick()
+            Assert.Empty(tools.Errors)
+            Dim xml = NewFiles(before, "*.xml").Single
+            Dim ds As New DataSet
+            ds.ReadXml(xml)
+            File.Delete(xml)
+            Assert.Equal({"Load (kN)", "Load (kN)_1"}, ds.Tables(0).Columns.Cast(Of DataColumn).Skip(1).Select(Function(c) c.ColumnName).ToArray)
+            Assert.Equal({"20.5", "4.5"}, ds.Tables(0).Rows(0).ItemArray.Skip(1).Select(Function(o) o.ToString).ToArray)
+        End Using
+        Directory.Delete(dir, True)
+    End Sub
+
+    <Fact>
     Public Sub PickDistressListsTheSurfacesCodesAndReturnsTheOneClicked()
         Dim t As New DataTable
         For Each c In {"Distress Code", "Short Description", "UID_Domain Unit", "UID_SurfaceCategory", "UID_UseCategory"}
@@ -259,6 +288,18 @@ Public Class SMS04AddInUITests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub VehicleChartWithoutTiresFramesTheOrigin()
+        Using frm As New Form With {.ClientSize = New Size(600, 500)}, chart As New VehicleChart With {.Dock = DockStyle.Fill}
+            frm.Controls.Add(chart)
+            frm.Show()
+            Dim gear As New GearChart(New ChartController, chart)
+            Assert.Equal({0, 0, 2}, gear.Reload())
+            Assert.Equal(New RectangleF(-2540, -2540, 5080, 5080), gear.Bounds)
+            Assert.True(chart.FlexChart.AxisX.Min <= -2540 AndAlso chart.FlexChart.AxisX.Max >= 2540)
+        End Using
+    End Sub
+
     ''' <summary>A report's data from the open database.</summary>
     Friend Class ReportData
         Implements IOpenExcelReportData
@@ -286,6 +327,10 @@ Public Class SMS04AddInUITests
             SheetAdd("Results/Layers")
             XLBook.Save(FileName)
         End Sub
+        Public Sub WriteSheet(Name As String, FileName As String)
+            SheetAdd(Name)
+            XLBook.Save(FileName)
+        End Sub
     End Class
 
     <Fact>
@@ -306,6 +351,16 @@ Public Class SMS04AddInUITests
             Assert.True(sheet.GetRow(2).GetCell(0).CellStyle.GetFont(book).IsBold)
             ' The long name widens its column past the default.
             Assert.True(sheet.GetColumnWidth(0) > sheet.GetColumnWidth(3))
+        End Using
+        File.Delete(fl)
+    End Sub
+
+    <Fact>
+    Public Sub ExcelSheetNameDropsTheColon()
+        Dim fl = Path.Combine(Path.GetTempPath, Guid.NewGuid.ToString & ".xls")
+        Call New Report().WriteSheet("Runway 10:28", fl)
+        Using fs = File.OpenRead(fl)
+            Assert.Equal("Runway 1028", New HSSFWorkbook(fs).GetSheetName(0))
         End Using
         File.Delete(fl)
     End Sub
