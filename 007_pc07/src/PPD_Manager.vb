@@ -96,7 +96,7 @@ Public Class PPDEvaluation
         'Adding Members to the collection automatically saves changes to the database.
         'The ID will be returned from the Database
         'merely the act of creating a layerset creates layers in PPD
-        Return Me.Layersets.AddNewItem("", True)
+        Return Me.Layersets.AddNewItem(newName, True)
     End Function
 
     Protected Overrides Sub InitializeCreateNewItemDefaultProperties()
