@@ -120,10 +120,10 @@ Public Class CoreLogEvaluation
 
 
     ''' <summary>
-    ''' Each new layer set is a new core log, added to this evaluation with an empty name.
+    ''' Each new layer set is a new core log, added to this evaluation with the given name.
     ''' </summary>
     Public Function NewLayerset(Optional newName As String = "") As ILayerSet Implements ICoreLogEvaluation.NewLayerset
-        Return CoreLogs.AddNewItem("", True)
+        Return CoreLogs.AddNewItem(newName, True)
     End Function
 
 
