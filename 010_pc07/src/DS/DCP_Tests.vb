@@ -29,7 +29,7 @@ Namespace DS
 		End Function
 
 		Protected Overrides Function XMLReadConsiderChildCollections(member As IAmADCPTestEvaluation, resultCollection As ICollectXMLReadResults) As Boolean
-			resultCollection.AddResult("DCP Tests", $"Section {member.FDR.LocationName}", "Not imported because a matching test exists in this database")
+			resultCollection.AddResult("DCP Tests", $"Section {member.FDR?.LocationName}", "Not imported because a matching test exists in this database")
 			Return False
 		End Function
 
