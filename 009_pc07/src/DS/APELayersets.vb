@@ -85,9 +85,8 @@ Namespace DS
 
         Protected Overrides Sub XMLReadOnNewItemImported(newItem As IAmAnAPE_LayerSet, resultCollection As ICollectXMLReadResults)
             MyBase.XMLReadOnNewItemImported(newItem, resultCollection)
-            ' Assumes newItem.FDR is set, because its LocationName is read without a check.
             resultCollection.AddResult("APE Layer Model",
-                                       String.Format("Section {0} Layer Model {1}", newItem.FDR.LocationName, newItem.Name),
+                                       String.Format("Section {0} Layer Model {1}", newItem.FDR?.LocationName, newItem.Name),
                                        "Successfully imported")
         End Sub
 
