@@ -73,7 +73,7 @@ Public Class LEEPLayerSets
 
         MyBase.XMLReadOnNewItemImported(newItem, resultCollection)
         newItem.SYS_Dirty = False
-        resultCollection.AddResult("LEEP Layer Model", String.Format("Section {0} Layer Model {1}", newItem.FDR.LocationName, newItem.Name), "Successfully imported")
+        resultCollection.AddResult("LEEP Layer Model", String.Format("Section {0} Layer Model {1}", newItem.FDR?.LocationName, newItem.Name), "Successfully imported")
 
     End Sub
 
