@@ -53,6 +53,16 @@ Public Class DesignTests
     End Sub
 
     <Fact>
+    Public Sub FrostDesignWithoutAFrostStationIsCalculated()
+        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As ITrafficPattern = Nothing, Project As IAmDaldaraProject = Nothing
+        Dim Design = NewDesign(Desk, Pattern, Project)
+        CType(Project, IHaveProjectProperties).EvidenceOfFrost = True
+        Dim LayeredElastic = NewLayerModel(Design, "LE", PavementStructureType.UniqueIDs.Flexible, "LE_CalculationModel", Pattern)
+        Assert.Empty(Dismissing(Sub() LayeredElastic.Calculate(Nothing, LayeredElastic)))
+        Assert.Equal({"False"}, AddInTests.Column("SELECT SYS_Dirty FROM Evaluation_LayerSet WHERE Name = 'LE'"))
+    End Sub
+
+    <Fact>
     Public Sub DesignNeedsTrafficAndAKnownModel()
         Dim Desk As Desktop.DesktopForm = Nothing, Pattern As ITrafficPattern = Nothing, Project As IAmDaldaraProject = Nothing
         Dim Design = NewDesign(Desk, Pattern, Project)
