@@ -65,6 +65,28 @@ Public Class ProjectsChecklistTests
     End Sub
 
     <Fact>
+    Public Sub AdHocSectionsOfOneDialogTakeNoSamePID()
+        Dim AddIn As pcAddIn = Nothing
+        Dim Desk = NewDesktop(AddIn)
+        Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Eval A", #1/2/2020#, Nothing)
+        Dim OkForTwins As Boolean = True
+        Dim Sections As List(Of pcToolsCore.IFeatureDataRecord)
+        Using Dialogs.Drive(New Dictionary(Of String, Action(Of Form)) From {{"AddEvaluationToProject", Sub(f)
+                                                                                                         Dim Grid = Dialogs.Find(Of DataGridView)(f, "dgvAdHocSections")
+                                                                                                         Grid.Rows(0).Cells("PID").Value = "RW-01"
+                                                                                                         Dialogs.Find(Of Button)(f, "cmdAddRow").PerformClick()
+                                                                                                         Grid.Rows(1).Cells("PID").Value = "RW-01"
+                                                                                                         OkForTwins = Dialogs.Find(Of Button)(f, "cmdOk").Enabled
+                                                                                                         Grid.Rows(1).Cells("PID").Value = "RW-02"
+                                                                                                         Dialogs.Find(Of Button)(f, "cmdOk").PerformClick()
+                                                                                                     End Sub}})
+            Sections = pc07.UI.Common.AddEvaluationToProject.AddAdHocLocationToProject(Project, AddIn, False)
+        End Using
+        Assert.False(OkForTwins)
+        Assert.Equal({"RW-01", "RW-02"}, Sections.Select(Function(f) f.LocationName))
+    End Sub
+
+    <Fact>
     Public Sub CopiedEvaluationKeepsItsSectionNamesAndEachProjectOneUnassignedRecord()
         Dim AddIn As pcAddIn = Nothing
         Dim Desk = NewDesktop(AddIn)

@@ -303,6 +303,28 @@ Public Class UICommonTests
     End Sub
 
     <Fact>
+    Public Sub OnTheFlyPCIKeepsItsProjectWhenTheProjectListIsReloaded()
+        Dim Desk = NewDesktop()
+        Try
+            Dim AddIn = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pc07.DS.pcAddIn)
+            AddIn.Projects.CreateNewBaseEvaluation("Older", #1/2/2019#, Nothing).SaveChanges()
+            Dim Newer = AddIn.Projects.CreateNewBaseEvaluation("Newer", #1/2/2020#, Nothing)
+            Newer.SaveChanges()
+            Dim PCI = Screen(Desk, "CalcPCI")
+            Dim Dates = Find(Of ComboBox)(PCI, "cmbEvaluationDates")
+            Dates.SelectedItem = Newer
+            AddIn.Projects.CreateNewBaseEvaluation("Latest", #1/2/2021#, Nothing).SaveChanges()
+            AddIn.RaiseEventProjectsListChanged(True, True)
+            Application.DoEvents()
+            Assert.Equal(3, Dates.Items.Count)
+            Assert.Same(Newer, Dates.SelectedItem)
+            PCI.Close()
+        Finally
+            Desk.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub LayerModelIsPickedFromTheOtherEvaluationOfTheSection()
         Dim Desk = NewDesktop()
         Try
