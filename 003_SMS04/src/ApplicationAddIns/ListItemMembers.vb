@@ -342,11 +342,11 @@ Namespace ApplicationAddIns
             If Index >= pstring.Length Then
                 GetStringSegmentType = SEG_TEXT
             ElseIf System.Char.IsLetter(pstring, Index) Then
-                GetStringSegmentType = 2
+                GetStringSegmentType = SEG_AMBIGUOUS
             ElseIf System.Char.IsDigit(pstring, Index) Then
-                GetStringSegmentType = 1
+                GetStringSegmentType = SEG_NUMBER
             Else
-                GetStringSegmentType = 0
+                GetStringSegmentType = SEG_TEXT
             End If
         End Function
 
