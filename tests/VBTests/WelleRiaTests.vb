@@ -28,6 +28,19 @@ Public Class WelleRiaTests
     End Sub
 
     <Fact>
+    Public Sub PCCOverlayDefaultStructuresComeFromTheirOwnRoutines()
+        Dim defaults = GetType(Design).GetMethod("DefaultLayerset_CBR_K", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim calls = EngineCalls(Sub()
+                                    For Each type In {PavementStructureType.IDs.PCCOverlayOverPCC, PavementStructureType.IDs.PCCOverlayOverAC}
+                                        Dim layerSet = Fake.[New](Of IDesignLayerset)("FDR", Fake.[New](Of IFeatureDataRecord)())
+                                        defaults.Invoke(Nothing, {layerSet, Nothing, type, 0, 1, New Byte(0) {}, 0, 0, 0, 0})
+                                    Next
+                                End Sub)
+        Assert.Equal({"P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTUREPCCOVERPCC", "P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTUREPCCOVERAC"},
+                     calls.Where(Function(c) c.StartsWith("P7EMGETDEFAULT")).Select(Function(c) c.Substring(0, c.IndexOf("("c))))
+    End Sub
+
+    <Fact>
     Public Sub CBRAndKFromModulus()
         ' Up to 15000 psi CBR = E / 1500; above, (E / 3214)^(1 / 0.669); always within 1 to 100.
         Assert.Equal(4.0, Utilities.CBRFromModulus(New SMS04AddIn.ORMapping.Pressure(6000, True)), 9)
@@ -111,6 +124,22 @@ Public Class WelleRiaTests
         Assert.Equal(0.0, Fortran.Frost.GetDepthOfFrostResults(50, 1000, 100, 3, 0.5, layerSet))
     End Sub
 
+    ''' <summary>
+    ''' Runs the code with a fake engine in place of the native one and gives back the engine's calls.
+    ''' </summary>
+    Private Shared Function EngineCalls(run As Action) As List(Of String)
+        Dim field = GetType(pcFORTRAN).GetField("mRTNs", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim native = field.GetValue(Nothing)
+        Dim engine = Fake.[New](Of IAmAFORTRANCalculator)()
+        field.SetValue(Nothing, engine)
+        Try
+            run()
+        Finally
+            field.SetValue(Nothing, native)
+        End Try
+        Return DirectCast(RemotingServices.GetRealProxy(engine), Fake).Calls
+    End Function
+
     Private Shared Function Layer(type As LayerTypes.TypeIDs, thickness As Double) As IAmALEEP_Layer
         Return Fake.[New](Of IAmALEEP_Layer)("LayerTypeID", type, "Thickness", thickness, "engThickness", thickness,
                                              "MaterialTypeID", MaterialTypes.TypeIDs.AC)
@@ -140,6 +169,8 @@ Public Class WelleRiaTests
         Implements IRemotingTypeInfo
 
         Private ReadOnly mValues As New Dictionary(Of String, Object)
+        ''' <summary>Every member called, with its arguments: "Name(a,b)".</summary>
+        Public ReadOnly Calls As New List(Of String)
 
         Private Sub New(t As Type)
             MyBase.New(t)
@@ -157,6 +188,7 @@ Public Class WelleRiaTests
             Dim c = DirectCast(msg, IMethodCallMessage)
             Dim returnType = DirectCast(c.MethodBase, Reflection.MethodInfo).ReturnType
             Dim name = c.MethodName
+            Calls.Add(name & "(" & String.Join(",", c.Args) & ")")
             Dim result As Object = Nothing
             If name.StartsWith("set_") Then
                 mValues(name.Substring(4)) = c.InArgs(c.InArgs.Length - 1)

@@ -163,9 +163,9 @@ Namespace PCASE
                         Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ShouldersRigid
                             pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDSHOULDERPAVEMENTSTRUCTURE(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
                         Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverPCC
-                            pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTUREPCCOVERAC(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
-                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC
                             pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTUREPCCOVERPCC(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
+                        Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.PCCOverlayOverAC
+                            pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTUREPCCOVERAC(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
                         Case pcToolsCore.StaticLibraryTypes.PavementStructureType.IDs.ACOverlayOverPCC
                             pcFORTRAN.RTNs.P7EMGETDEFAULTRIGIDPAVEMENTSTRUCTUREACOVERPCC(vehicleNumber, ByteArray(0), pavementStructure, FacilitytypeID, trafficAreaID, ConsiderDrainage, Service)
                     End Select
