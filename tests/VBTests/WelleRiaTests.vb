@@ -76,6 +76,16 @@ Public Class WelleRiaTests
     End Sub
 
     <Fact>
+    Public Sub LeepEvaluationEndsOnAFlexibleSetWithoutASubgrade()
+        Dim layers = New List(Of ILayer) From {
+            Fake.[New](Of IAmALEEP_Layer)("LayerType", LayerTypes.ItemByTypeID(LayerTypes.TypeIDs.AC), "CBR", 20.0),
+            Fake.[New](Of IAmALEEP_Layer)("LayerType", LayerTypes.ItemByTypeID(LayerTypes.TypeIDs.BASE), "CBR", 80.0)}
+        Dim layerSet = Fake.[New](Of ILayerSet)("IsFlexible", True, "OrderedLayers", layers)
+        DirectCast(New LEEPCalculationHelper(layerSet, Fake.[New](Of ITrafficPattern)(), Nothing), IDoAPE_LEEPCalculations).AfterCalculation()
+        Assert.Equal({20.0, 80.0}, layers.Select(Function(l) l.CBR))
+    End Sub
+
+    <Fact>
     Public Sub ThawWeakenedFractionCountsMonthsOverTheYearEnd()
         Assert.Equal(4 / 12.0, Utilities.ThawWeakenedYearFraction(Fake.[New](Of ILayerSet)("ThawSeasonStartMonth", 11, "ThawSeasonEndMonth", 2)), 9)
         Assert.Equal(3 / 12.0, Utilities.ThawWeakenedYearFraction(Fake.[New](Of ILayerSet)("ThawSeasonStartMonth", 3, "ThawSeasonEndMonth", 5)), 9)

@@ -472,7 +472,7 @@ Namespace PCASE
 		Protected Overrides Sub AfterCalculation()
 			MyBase.AfterCalculation()
 			If LayerModel.IsFlexible Then
-				Dim bottomLayer As pcToolsCore.ILayer = LayerModel.OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySubgrade.ID).Last
+				Dim bottomLayer As pcToolsCore.ILayer = LayerModel.OrderedLayers.Where(Function(l) l.LayerType.Category.CategoryID = pcToolsCore.StaticLibraryTypes.LayerTypeCategories.CategorySubgrade.ID).LastOrDefault
 				If Not bottomLayer Is Nothing Then
 					bottomLayer.CBR = EngineeringModule.MaterialRelationshipsFunctions.GetCBRFromModulus(bottomLayer.engModulus)
 				End If
