@@ -41,6 +41,20 @@ Public Class WelleRiaTests
     End Sub
 
     <Fact>
+    Public Sub FlexibleDesignThicknessTakesThePatternsTrafficAreaAndUse()
+        Dim pattern = Fake.[New](Of ITrafficPattern)("UID_TPTrafficArea", "1 - area parking", "UID_TPPavementUseCategory", "Roadway/Parking",
+            "TrafficCollection", Fake.[New](Of SMS04AddIn.ORMapping.ICollectItems(Of ITrafficItem))("Members", New List(Of ITrafficItem)))
+        Dim load = New SMS04AddIn.ORMapping.Mass(30000, True)
+        Dim truck = Fake.[New](Of SMS04AddIn.ORMapping.IVehicle)("MaximumLoadValue", load, "MinimumLoadValue", load, "StandardLoadValue", load,
+            "GearTireList", New List(Of SMS04AddIn.ORMapping.IGearTire), "EvaluationPointList", New List(Of SMS04AddIn.ORMapping.IAmAnEvaluationPoint))
+        Dim layers = New List(Of IDesignLayer) From {Fake.[New](Of IDesignLayer)("LayerType", LayerTypes.ItemByTypeID(LayerTypes.TypeIDs.AC))}
+        ' Roads are use 1 and parking is area 1.
+        Dim calls = EngineCalls(Sub() FlexibleCBR.GetFlexibleDesignThickness(pattern, New List(Of SMS04AddIn.ORMapping.IVehicle) From {truck}, layers,
+                                                                             New List(Of ISeason), New List(Of ISeasonalValue)))
+        Assert.Contains("P7EMGETSTANDARDWANDERWIDTH(1,1)", calls)
+    End Sub
+
+    <Fact>
     Public Sub CBRAndKFromModulus()
         ' Up to 15000 psi CBR = E / 1500; above, (E / 3214)^(1 / 0.669); always within 1 to 100.
         Assert.Equal(4.0, Utilities.CBRFromModulus(New SMS04AddIn.ORMapping.Pressure(6000, True)), 9)

@@ -120,6 +120,8 @@ Public NotInheritable Class FlexibleCBR
 
             '' Traffic Area enumeration
             N = GetTrafficAreaEnumeration(.UID_TPTrafficArea)
+            Parameters.InTrafficArea = N
+            Parameters.InPavementUse = GetPavementUseCategoryEnumeration(.UID_TPPavementUseCategory)
             '' Pull in traffic pattern
             CDF.InGrossWeight = InTrafficPattern.engLoad
             CDF.InPasses = InTrafficPattern.Passes
