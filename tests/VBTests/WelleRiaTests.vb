@@ -18,6 +18,8 @@ Public Class WelleRiaTests
         Assert.Equal(10.0, Utilities.PCCReinforcedThickness(1.0, 15.812), 9)
         Assert.Equal(15.812, Utilities.PCCPlainThickness(1.0, 10.0), 9)
         Assert.Equal(10.0, Utilities.PCCReinforcedThickness(0.05, 10.0))
+        Assert.Equal(10.0, Utilities.PCCPlainThickness(0.05, 10.0))
+        Assert.Equal(10.0, Utilities.PCCPlainThickness(0.001, 10.0))
         ' Unbonded: sqrt(10^2 - 1 * 6^2) = 8. Partially bonded: (10^1.4 - 5^1.4)^(1/1.4) = 7.116.
         Assert.Equal(8.0, Utilities.PCCUnbondedOverlay(10, 10, 6, 1), 9)
         Assert.Equal(7.116, Utilities.PCCPartiallyBondedOverlay(10, 10, 5, 1), 3)

@@ -53,13 +53,13 @@ Public NotInheritable Class Utilities
     End Function
 
     ''' <summary>
-    ''' The factor is applied at every steel level, so this reverses PCCReinforcedThickness only
-    ''' above 0.05. For example, steel 0.001 gives a factor of about 0.883, so a reinforced
-    ''' thickness of 10 becomes about 8.83.
+    ''' The reverse of PCCReinforcedThickness: steel at or below 0.05 leaves the thickness
+    ''' unchanged, and above it the same factor multiplies instead of divides.
     ''' </summary>
     Friend Shared Function PCCPlainThickness(ByVal PercentSteel As Double, ByVal ReinforcedThickness As Double) As Double
         'This function computes the equivalent plain slab Thickness from the Thickness of a reinforced slab.  (Uses MAT A chart).
         If PercentSteel < 0.001 Then PercentSteel = 0.001
+        If PercentSteel <= 0.05 Then Return ReinforcedThickness
         Dim lp As Double = Math.Log10(PercentSteel)
         Dim Thickeqv As Double = 1.5812 + (0.55082 * lp) + (0.106 * lp * lp)
         PCCPlainThickness = ReinforcedThickness * Thickeqv
