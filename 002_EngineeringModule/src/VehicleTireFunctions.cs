@@ -5,10 +5,10 @@ namespace EngineeringModule
 	public static class VehicleTireFunctions
 	{
 		/// <summary>
-		/// All parameters are passed by value, so the changes made to tpress and ifixpressure are
-		/// never seen by the caller.
+		/// Returns the tire pressure adjusted to the vehicle load; below the minimum load the
+		/// caller's ifixpressure is set to 1.
 		/// </summary>
-		internal static void AdjustTirePressureBasedonVehicleLoad(int ifixpressure, double Vehiclemaxload, Double Vehicleminload, double Vehicleload, double tpct, double tcarea, Double tpress)
+		internal static double AdjustTirePressureBasedonVehicleLoad(ref int ifixpressure, double Vehiclemaxload, Double Vehicleminload, double Vehicleload, double tpct, double tcarea, Double tpress)
 		{
 			if (Vehicleload > Vehiclemaxload)
 			{
@@ -27,6 +27,7 @@ namespace EngineeringModule
 				tpress = Vehicleminload * tpct / 100.0 / tcarea;
 				ifixpressure = 1;
 			}
+			return tpress;
 		}
 	}
 }

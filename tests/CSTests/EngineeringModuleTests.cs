@@ -81,6 +81,24 @@ namespace CSTests
             Assert.Equal(thickness * thickness / 1000 / (0.878 / 15 - 0.01249), Acns(Gear(0), 30000)[0], 6);
         }
 
+        [Theory]
+        // Above the maximum: 150 psi plus the added load over the fluid volume at the maximum times 1 + (30000 / 10000)^3.
+        [InlineData(20000, 0, 150 + 10000 / (20000 / 150.0 * 28))]
+        // Below the minimum: the minimum load over the contact area.
+        [InlineData(60000, 40000, 40000 / 200.0)]
+        public void FlexibleAcnOfALoadOutsideTheVehiclesRangeTakesTheAdjustedTirePressure(double maxLoad, double minLoad, double pressure)
+        {
+            Vehicle outside = Gear(0), adjusted = Gear(0);
+            outside.MaxLoad = maxLoad;
+            outside.MinLoad = minLoad;
+            outside.Tires[0].ContactArea = 200;
+            adjusted.Tires[0].Pressure = pressure;
+            double[] acns = Acns(outside, 30000), expected = Acns(adjusted, 30000);
+
+            for (int category = 0; category < 4; category++)
+                Assert.Equal(expected[category], acns[category], 6);
+        }
+
         [Fact]
         public void UnsurfacedPassesOfADualGearDoNotDependOnWhereItsCoordinatesStart()
         {
@@ -128,7 +146,7 @@ namespace CSTests
 
         private static Vehicle Gear(params double[] xs)
         {
-            Vehicle vehicle = new Vehicle();
+            Vehicle vehicle = new Vehicle { MaxLoad = 60000 };
             foreach (double x in xs)
                 vehicle.Tires.Add(new Tire { x = x, Pressure = 150, PctGW = 100.0 / xs.Length });
             return vehicle;

@@ -776,12 +776,12 @@ namespace EngineeringModule.Traffic
                     tl[j] = gw * atire.PctGW / 100;
 
                     fixTirePressTemp = (int) atire.FixTire;
-                    // FixTire 0 keeps the stored pressure. Any other value derives pressure from
-                    // load over contact area, so the area must be non-zero.
+                    // FixTire 0 takes the stored pressure, adjusted to a load out of range. Any other
+                    // value derives pressure from load over contact area, so the area must be non-zero.
                     if (fixTirePressTemp == 0)
                     {
                         tp[j] = atire.Pressure;
-                        VehicleTireFunctions.AdjustTirePressureBasedonVehicleLoad(fixTirePressTemp, myVehicle.MaxLoad,
+                        tp[j] = VehicleTireFunctions.AdjustTirePressureBasedonVehicleLoad(ref fixTirePressTemp, myVehicle.MaxLoad,
                             myVehicle.MinLoad, gw, atire.PctGW, atire.ContactArea, tp[j]);
                     }
                     else
@@ -849,7 +849,7 @@ namespace EngineeringModule.Traffic
                 if (fixTirePressTemp == 0)
                 {
                     tp[j] = atire.Pressure;
-                    VehicleTireFunctions.AdjustTirePressureBasedonVehicleLoad(fixTirePressTemp,myVehicle.MaxLoad, myVehicle.MinLoad, gw, atire.PctGW, atire.ContactArea, tp[j]);
+                    tp[j] = VehicleTireFunctions.AdjustTirePressureBasedonVehicleLoad(ref fixTirePressTemp,myVehicle.MaxLoad, myVehicle.MinLoad, gw, atire.PctGW, atire.ContactArea, tp[j]);
                 }
                 else
                     tp[j] = tl[j] / atire.ContactArea;
@@ -942,7 +942,7 @@ namespace EngineeringModule.Traffic
                     if (fixTirePressTemp == 0)
                     {
                         tp[j] = atire.Pressure;
-                        VehicleTireFunctions.AdjustTirePressureBasedonVehicleLoad(fixTirePressTemp, myVehicle.MaxLoad,
+                        tp[j] = VehicleTireFunctions.AdjustTirePressureBasedonVehicleLoad(ref fixTirePressTemp, myVehicle.MaxLoad,
                             myVehicle.MinLoad, gw, atire.PctGW, atire.ContactArea, tp[j]);
                     }
                     else
@@ -1006,7 +1006,7 @@ namespace EngineeringModule.Traffic
                 if (fixTirePressTemp == 0)
                 {
                     tp[j] = atire.Pressure;
-                    VehicleTireFunctions.AdjustTirePressureBasedonVehicleLoad(fixTirePressTemp, myVehicle.MaxLoad, myVehicle.MinLoad, gw, atire.PctGW, atire.ContactArea, tp[j]);
+                    tp[j] = VehicleTireFunctions.AdjustTirePressureBasedonVehicleLoad(ref fixTirePressTemp, myVehicle.MaxLoad, myVehicle.MinLoad, gw, atire.PctGW, atire.ContactArea, tp[j]);
                 }
                 else
                     tp[j] = tl[j] / atire.ContactArea;
