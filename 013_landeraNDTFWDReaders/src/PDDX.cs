@@ -213,9 +213,8 @@ namespace pc07.NDT_FWD_Readers
 
                     // BELOW THIS POINT WILL BE THE DROP DATA
                     IAmAnNDTFWDStationRaw station = newNDTStation();
-                    // The station number is the buffer position after the header lines, not a
-                    // value from the file.
-                    station.StationDMI = index;
+                    // The station number is the file's location id.
+                    station.StationDMI = Double.Parse(locationId, CultureInfo.InvariantCulture);
 
                     int i = 1;
                     // Blank lines do not count as drops.

@@ -114,6 +114,14 @@ namespace CSTests
             Assert.Equal(new double[] { 560, 350, 170 }, Deflections(station.Drops.Last()));
         }
 
+        [Fact]
+        public void PddxStationIsNumberedByItsLocationId()
+        {
+            NdtFile file = ReadText(File.ReadAllText(DataPath("pddx.txt")).Replace("LocationID=1", "LocationID=25"), "PDDX");
+
+            Assert.Equal(25, file.Stations.Single().StationDMI);
+        }
+
         [Theory]
         [InlineData("Deflections of runway 2", null)]
         [InlineData("Site 12", null)]
