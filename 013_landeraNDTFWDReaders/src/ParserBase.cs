@@ -74,15 +74,15 @@ namespace pc07.NDT_FWD_Readers
         }
 
         /// <summary>
-        /// Sensor index maps to sensors ordered by XOffset, cached on first use. Sensors added
-        /// after the first deflection are not seen, so all sensors must exist before any drop is
-        /// read.
+        /// Sensor index maps to sensors in the order the file lists them, cached on first use.
+        /// Sensors added after the first deflection are not seen, so all sensors must exist before
+        /// any drop is read.
         /// </summary>
         private string UID_DeflectionSensorID(int Index)
         {
             if (_sensors == null)
             {
-                _sensors = _ndtFile.Sensors.OrderBy(a => a.XOffset).ToList();
+                _sensors = _ndtFile.Sensors.ToList();
             }
             return _sensors[Index].UID_SensorID;
         }

@@ -122,6 +122,15 @@ namespace CSTests
             Assert.Equal(25, file.Stations.Single().StationDMI);
         }
 
+        [Fact]
+        public void PddxDeflectionsGoToTheSensorsInTheOrderTheFileListsThem()
+        {
+            NdtFile file = ReadText(File.ReadAllText(DataPath("pddx.txt")).Replace("=0,300,600", "=0,300,-300"), "PDDX");
+
+            // Drop2=70.0,560,350,170: the sensor behind the plate, listed last, reads 170.
+            Assert.Equal(new double[] { 0, 300, -300 }, file.Stations.Single().Drops.Last().DropDeflections.Select(d => d.Sensor.XOffset));
+        }
+
         [Theory]
         [InlineData("Deflections of runway 2", null)]
         [InlineData("Site 12", null)]
