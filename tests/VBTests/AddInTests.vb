@@ -97,6 +97,19 @@ Public Class AddInTests
     End Sub
 
     <Fact>
+    Public Sub SeasonSetIsCopiedIntoANewSetsManager()
+        Dim Desk As Desktop.DesktopForm = Nothing
+        Dim AddIn = NewAddIn(Desk)
+        Dim Source = AddIn.Projects.CreateNewBaseEvaluation("Source", #1/2/2020#, Nothing)
+        Dim TwoSeasons = Source.SeasonSets.SeasonSetsCollection.newSeasonSetObject("Two seasons", True, False, True)
+        Dim Target = AddIn.Projects.CreateNewBaseEvaluation("Target", #1/3/2020#, Nothing)
+        Dim Manager As New SeasonSetsManager(CType(Target, SMS04AddIn.ORMapping.ISaveChanges), AddIn)
+        Dim SetMap As New Dictionary(Of String, String), SeasonMap As New Dictionary(Of String, String)
+        Manager.CopyFromOtherCollection({TwoSeasons}, SetMap, SeasonMap)
+        Assert.Equal({"Two seasons"}, Column("SELECT SeasonSetName FROM SeasonSets WHERE UID_SEASNSETUniqueID = '" & SetMap(TwoSeasons.UniqueID) & "'"))
+    End Sub
+
+    <Fact>
     Public Sub FwdFileIsReadIntoAnNdtFileOfTheProject()
         Dim Desk As Desktop.DesktopForm = Nothing
         Dim Project = NewEvaluation(Desk)

@@ -63,7 +63,7 @@ Namespace DS
             End If
           Next
         Else
-          Dim newSS As pcToolsCore.ISeasonSet = mSeasonsets.CopyAndAddNewItem(ss.SeasonSetName, ss)
+          Dim newSS As pcToolsCore.ISeasonSet = Me.SeasonSetsCollection.CopyAndAddNewItem(ss.SeasonSetName, ss)
           newSS.SeasonSetName = ss.SeasonSetName
           SeasonSetUIDMapping.Add(ss.UniqueID, newSS.UniqueID)
           For Each s As pcToolsCore.ISeason In ss.SeasonsCollection
