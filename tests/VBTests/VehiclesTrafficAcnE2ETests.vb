@@ -30,4 +30,13 @@ Public Class VehiclesTrafficAcnE2ETests
         Assert.Empty(Desk.Log)
         Assert.Equal({"Rigid"}, AddInTests.Column("SELECT UID_TPPavementSurfaceCategory FROM TrafficPatterns WHERE PatternName = 'Apron-Editable Copy'"))
     End Sub
+
+    ''' <summary>The controlling traffic kept for a pattern without vehicles is read back.</summary>
+    <Fact>
+    Public Sub SerializedPatternWithoutTrafficIsReadBack()
+        Dim AddIn = AddInTests.NewAddIn(Desk)
+        Dim Pattern = AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing).Traffic.newTrafficPattern("Empty", "Airfield")
+        Dim Xml As String = Pattern.SerializeTraffic(New pcToolsCore.OnTheFlyTrafficPatternResults)
+        Assert.Equal(Pattern.UniqueID, pc07.DS.TrafficPattern.Deserialize(Xml, AddIn).UniqueID)
+    End Sub
 End Class

@@ -465,9 +465,9 @@ Public Class TrafficPattern
     End Function
     ''' <summary>
     ''' Every Traffic row is loaded as an item, including the pseudo-row with ID "controlling"
-    ''' written by SerializeTraffic. Only the first TrafficPatterns row is used. Both tables must be
-    ''' present, and the pattern table must hold a row. Nothing is saved, because items are added
-    ''' with False.
+    ''' written by SerializeTraffic. Only the first TrafficPatterns row is used. The pattern table
+    ''' must be present and hold a row; a missing Traffic table gives a pattern without items.
+    ''' Nothing is saved, because items are added with False.
     ''' </summary>
     Shared Function Deserialize(xml As String, DataAdapter As IUpdateData) As ITrafficPattern
         If xml = "" Then
@@ -485,13 +485,16 @@ Public Class TrafficPattern
                       "TrafficPatterns", "UID_PTRNUniqueID", "PatternName", False, "")
 
         dt = ds.Tables("Traffic")
-        For Each r As DataRow In dt.Rows
-            Dim ti As New TrafficItem
-            CType(ti, InstanceInterfaceTypeWithInitialize).Initialize(tp, DSU,
-                          r,
-                          "Traffic", "UID_TRFCUniqueID", "", False, "")
-            tp.TrafficCollection.AddItem(ti, False)
-        Next
+        ' A pattern without traffic items writes no Traffic rows, so the table is then missing.
+        If dt IsNot Nothing Then
+            For Each r As DataRow In dt.Rows
+                Dim ti As New TrafficItem
+                CType(ti, InstanceInterfaceTypeWithInitialize).Initialize(tp, DSU,
+                              r,
+                              "Traffic", "UID_TRFCUniqueID", "", False, "")
+                tp.TrafficCollection.AddItem(ti, False)
+            Next
+        End If
 
         Return tp
 
