@@ -165,8 +165,7 @@ Public Class LEEPBackCalculationDefl
 		Get
 			' English-units users see engOffset rounded to 2 places; others see Offset rounded to
 			' whole units. Math.Round rounds halves to even, so 2.5 shows as 2. The unset -1
-			' converts to -0.001 in and shows as 0 for English users, so only Offset still reveals
-			' it.
+			' converts to -0.04 in for English users.
 			If DataAdapter.IsEnglishUnitsUser Then
 				Return System.Math.Round(Me.engOffset, 2)
 			Else
@@ -174,7 +173,7 @@ Public Class LEEPBackCalculationDefl
 			End If
 		End Get
 		Set(ByVal value As Double)
-			' The setter does not round: 0.1234 in is stored as 123.4 mils but reads back as 0.12.
+			' The setter does not round: 0.1234 in is stored as 3.134 mm but reads back as 0.12.
 			If DataAdapter.IsEnglishUnitsUser Then
 				engOffset = value
 			Else
@@ -201,12 +200,12 @@ Public Class LEEPBackCalculationDefl
 
 	Public Property engOffset As Double Implements pcToolsCore.IAmALEEP_BackCalculationDefl.engOffset
 		Get
-			' _Offset is in mils, the unit converted from here; at 1000 mils per inch a stored
-			' 1500 reads as 1.5.
-			Return Measurements.Length.Convert(pcLengthUnits.Mil, pcLengthUnits.Inch, _Offset)
+			' _Offset is in millimetres, as the sensor's XOffset it is taken from; a stored 254
+			' reads as 10.
+			Return Measurements.Length.Convert(pcLengthUnits.Millimeter, pcLengthUnits.Inch, _Offset)
 		End Get
 		Set(ByVal value As Double)
-			_Offset = Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Mil, value)
+			_Offset = Measurements.Length.Convert(pcLengthUnits.Inch, pcLengthUnits.Millimeter, value)
 		End Set
 	End Property
 
