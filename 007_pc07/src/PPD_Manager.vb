@@ -253,7 +253,9 @@ Public Class PPDLayerset
     End Sub
 
     Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As ILayer
-        Return Me.LayersCollection.AddNewItem("", True)
+        Dim newLayer As ILayer = Me.LayersCollection.AddNewItem("", True)
+        If newLayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN Then newLayer.LayerTypeID = newLayerTypeID
+        Return newLayer
     End Function
 
 

@@ -155,6 +155,21 @@ Public Class AddInTests
         Assert.Equal({"APE", "LEEP"}, Column("SELECT SYS_EvaluationType FROM Evaluation WHERE UID_EvaluationFDR = '" & FDR.UniqueID & "' ORDER BY SYS_EvaluationType"))
     End Sub
 
+    <Fact>
+    Public Sub PlateDeflectionModelTurnedRigidGetsAConcreteSurface()
+        Dim Desk As Desktop.DesktopForm = Nothing
+        Dim Project = NewEvaluation(Desk)
+        Dim FDR = Project.FeatureDataRecords.AddNewFeatureDataRecord(NewSection(Desk))
+        Dim PPD = CType(Project, IHavePPD).PPD
+        PPD.AddEvaluationOrTestForFDR(Project.UniqueID, FDR.UniqueID)
+        Dim LayerSet = PPD.AllEvaluations.Single.NewLayerset("PPD")
+        LayerSet.Layers_Clear()
+        Dim Surface = CType(LayerSet, pcToolsCore.IHaveSurfaceCategory)
+        Surface.UID_SurfaceTypeCategory = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
+        Surface.UID_SurfaceTypeCategory = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
+        Assert.Equal(pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC, LayerSet.OrderedLayers.Single.LayerTypeID)
+    End Sub
+
     Private Class ReadResults
         Implements SMS04AddIn.ORMapping.ICollectXMLReadResults
         Public Sub AddResult(entityName As String, locationDescription As String, readResult As String) Implements SMS04AddIn.ORMapping.ICollectXMLReadResults.AddResult
