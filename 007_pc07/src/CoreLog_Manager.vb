@@ -262,7 +262,9 @@ Public Class CoreLogLayerset
     End Function
 
     Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As StaticLibraryTypes.LayerTypes.TypeIDs = StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN) As ILayer
-        Return Me.LayersCollection.AddNewItem("", True)
+        Dim newLayer As ILayer = Me.LayersCollection.AddNewItem("", True)
+        If newLayerTypeID <> StaticLibraryTypes.LayerTypes.TypeIDs.UNKNOWN Then newLayer.LayerTypeID = newLayerTypeID
+        Return newLayer
     End Function
 
 

@@ -170,6 +170,26 @@ Public Class AddInTests
         Assert.Equal(pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC, LayerSet.OrderedLayers.Single.LayerTypeID)
     End Sub
 
+    <Fact>
+    Public Sub ApeLeepCoreLogAndDcpModelsTurnedRigidGetAConcreteSurface()
+        Dim Desk As Desktop.DesktopForm = Nothing
+        Dim AddIn = NewAddIn(Desk)
+        Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
+        Dim FDR = Project.FeatureDataRecords.AddNewFeatureDataRecord(NewSection(Desk))
+        AddIn.AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.APE, FDR.UniqueID)
+        AddIn.AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.LEEP, FDR.UniqueID)
+        CType(Project, IHaveCoreLog).CoreLogs.AddEvaluationOrTestForFDR(Project.UniqueID, FDR.UniqueID)
+        Project.DCP.AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.DCPLayerSet, FDR.UniqueID)
+        For Each LayerSet As pcToolsCore.ILayerSet In {Project.APE_Leep.APEEvaluations.Single.NewLayerset("APE"), Project.APE_Leep.LEEPEvaluations.Single.NewLayerset("LEEP"),
+                                                       CType(Project, IHaveCoreLog).CoreLogs.All.Single.NewLayerset("Core"), Project.DCP.LayerModelEvaluations.Single.DCP_LayersetsCollection.AddNewItem("", True)}
+            LayerSet.Layers_Clear()
+            Dim Surface = CType(LayerSet, pcToolsCore.IHaveSurfaceCategory)
+            Surface.UID_SurfaceTypeCategory = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
+            Surface.UID_SurfaceTypeCategory = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
+            Assert.Equal(pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC, LayerSet.OrderedLayers.Single.LayerTypeID)
+        Next
+    End Sub
+
     Private Class ReadResults
         Implements SMS04AddIn.ORMapping.ICollectXMLReadResults
         Public Sub AddResult(entityName As String, locationDescription As String, readResult As String) Implements SMS04AddIn.ORMapping.ICollectXMLReadResults.AddResult

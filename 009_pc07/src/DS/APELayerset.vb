@@ -369,7 +369,9 @@ Public Class APELayerset
     End Property
 
     Protected Overrides Function AddNewItemLayersetSpecific(Optional ByVal newLayerTypeID As pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs = 99) As pcToolsCore.ILayer
-        Return LayersCollection.AddNewItem("", True)
+        Dim newLayer As pcToolsCore.ILayer = LayersCollection.AddNewItem("", True)
+        If newLayerTypeID <> 99 Then newLayer.LayerTypeID = newLayerTypeID
+        Return newLayer
     End Function
 
     Protected Overrides Sub RemoveItem(Layer As pcToolsCore.ILayer)

@@ -29,7 +29,9 @@ Public Class LEEPLayerSet
 
 #Region "ILayerSet"
     Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As TypeIDs = 99) As ILayer
-        Return Me.LayersCollection.AddNewItem("", True)
+        Dim newLayer As ILayer = Me.LayersCollection.AddNewItem("", True)
+        If newLayerTypeID <> 99 Then newLayer.LayerTypeID = newLayerTypeID
+        Return newLayer
     End Function
 
     Protected Overrides Sub DeleteThisLayer(Layer As ILayer)

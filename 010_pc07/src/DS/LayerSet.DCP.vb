@@ -36,6 +36,7 @@ Namespace DS
         Protected Overrides Function AddNewItemLayersetSpecific(Optional newLayerTypeID As LayerTypes.TypeIDs = 99) As pcToolsCore.ILayer
             Dim newLayer As IAmADCPLayer
             newLayer = LayersCollection.AddNewItem("", True)
+            If newLayerTypeID <> 99 Then newLayer.LayerTypeID = newLayerTypeID
             newLayer.CBR = -1.0#
             newLayer.engBackCalcModulus = -1.0#
             newLayer.engBearingCapacity = -1.0#
