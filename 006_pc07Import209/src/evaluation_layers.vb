@@ -86,7 +86,7 @@ Class evaluation_layers
 
             .Item("_LUniqueID") = Utilities.MakeUniqueID
 
-            .Item("UID_LayerType") = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG
+            .Item("UID_LayerType") = pcToolsCore.StaticLibraryTypes.LayerTypes.Id2DBUID(pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG)
             .Item("UID_MaterialType") = pcToolsCore.StaticLibraryTypes.MaterialTypes.TypeIDs.COHFILL
             .Item("UID_FrostCode") = "0-NFS"
 
