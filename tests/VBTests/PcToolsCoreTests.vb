@@ -23,6 +23,22 @@ Public Class PcToolsCoreTests
     End Sub
 
     <Fact>
+    Public Sub LayerTypeCategoryIsFoundBeforeTheCategoryMapIsRead()
+        ' A domain of its own, where nothing has read LayerTypeCategoryByUID yet.
+        Dim domain = AppDomain.CreateDomain("categories", Nothing, AppDomain.CurrentDomain.SetupInformation)
+        Try
+            domain.DoCallBack(AddressOf FindBaseCategory)
+            Assert.Equal("UID_Base_Category", domain.GetData("found"))
+        Finally
+            AppDomain.Unload(domain)
+        End Try
+    End Sub
+
+    Private Shared Sub FindBaseCategory()
+        AppDomain.CurrentDomain.SetData("found", LayerTypeCategories.Item("UID_Base_Category").UniqueID)
+    End Sub
+
+    <Fact>
     Public Sub PavementStructureTypeFromItsString()
         Assert.Equal(PavementStructureType.IDs.PCCOverlayOverAC, PavementStructureType.ConvertString2ID(" 7 - PCC Overlay Over AC "))
         Assert.Equal(PavementStructureType.IDs.Unknown, PavementStructureType.ConvertString2ID("7 - pcc overlay over ac"))

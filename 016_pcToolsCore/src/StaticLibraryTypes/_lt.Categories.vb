@@ -76,15 +76,15 @@ Public NotInheritable Class LayerTypeCategories
         End Get
     End Property
     ''' <summary>
-    ''' mCategories is filled only inside the LayerTypeCategoryByUID getter. Until that property has
-    ''' been read once, Categories returns Nothing and Item throws on its For Each.
+    ''' Both read the LayerTypeCategoryByUID map, so the categories are built on the first call
+    ''' whether or not that property has been read before.
     ''' </summary>
     Public Shared Function Categories() As IList(Of ILayerTypeCategory)
-        Return mCategories
+        Return LayerTypeCategoryByUID.Values.ToList
     End Function
 
     Public Shared Function Item(ByVal UID As String) As ILayerTypeCategory
-        For Each category As ILayerTypeCategory In mCategories
+        For Each category As ILayerTypeCategory In LayerTypeCategoryByUID.Values
             If (category.UniqueID = UID) Then Return category
         Next
         Return Nothing
