@@ -51,6 +51,16 @@ Public Class NdtDcpClimateTests
     End Sub
 
     <Fact>
+    Public Sub ApeLayerModelWithoutLayersIsNoMat()
+        Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
+        Dim Project = NewProject(Desk, FDR)
+        CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pcAddIn).AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.APE, FDR.UniqueID)
+        Dim LayerSet = Project.APE_Leep.APEEvaluations.Single.NewLayerset("APE")
+        Assert.Empty(LayerSet.OrderedLayers)
+        Assert.False(LayerSet.LayersetIsMat)
+    End Sub
+
+    <Fact>
     Public Sub DcpFileOfTheSmallHammerGetsItsCBRs()
         Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
         Dim Project = NewProject(Desk, FDR)

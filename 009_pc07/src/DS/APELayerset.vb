@@ -498,7 +498,7 @@ Public Class APELayerset
     End Property
     Protected Overrides ReadOnly Property IsMat As Boolean
         Get
-            Dim l As pcToolsCore.ILayer = MyBase.OrderedLayers.First
+            Dim l As pcToolsCore.ILayer = MyBase.OrderedLayers.FirstOrDefault
             ' Only the first layer decides whether the model counts as a mat.
             Return If(l Is Nothing, False, l.LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.MAT)
         End Get
