@@ -63,6 +63,14 @@ Public Class DesignTests
     End Sub
 
     <Fact>
+    Public Sub DesignLayerModelWithoutLayersIsNoMat()
+        Dim Desk As Desktop.DesktopForm = Nothing, Pattern As ITrafficPattern = Nothing
+        Dim LayerModel = NewDesign(Desk, Pattern).NewLayerset("Empty")
+        Assert.Empty(LayerModel.OrderedLayers)
+        Assert.False(LayerModel.LayersetIsMat)
+    End Sub
+
+    <Fact>
     Public Sub DesignNeedsTrafficAndAKnownModel()
         Dim Desk As Desktop.DesktopForm = Nothing, Pattern As ITrafficPattern = Nothing, Project As IAmDaldaraProject = Nothing
         Dim Design = NewDesign(Desk, Pattern, Project)

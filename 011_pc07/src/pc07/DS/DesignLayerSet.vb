@@ -2015,7 +2015,7 @@ Namespace pc07.DS
         ''' </summary>
         Protected Overloads Overrides ReadOnly Property IsMat As Boolean
             Get
-                Dim firstLayer As ILayer = OrderedLayers.First
+                Dim firstLayer As ILayer = OrderedLayers.FirstOrDefault
                 If firstLayer Is Nothing Then
                     Return False
                 Else
