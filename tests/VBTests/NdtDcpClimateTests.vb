@@ -61,6 +61,17 @@ Public Class NdtDcpClimateTests
     End Sub
 
     <Fact>
+    Public Sub ApeLayerModelWithoutResultsShowsNoAnalysisStructure()
+        Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
+        Dim Project = NewProject(Desk, FDR)
+        CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pcAddIn).AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.APE, FDR.UniqueID)
+        Dim LayerSet = CType(Project.APE_Leep.APEEvaluations.Single.NewLayerset("APE"), IAmAnAPE_LayerSet)
+        Dim Data As DataSet = Nothing, Message As String = ""
+        Assert.False(LayerSet.PseudoAnalysisStructureCalculationResults(Data, Message))
+        Assert.StartsWith("There are no results", Message)
+    End Sub
+
+    <Fact>
     Public Sub DcpFileOfTheSmallHammerGetsItsCBRs()
         Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
         Dim Project = NewProject(Desk, FDR)

@@ -539,7 +539,7 @@ Public Class APELayerset
     Public Function PseudoAnalysisStructureCalculationResults(ByRef resultData As DataSet, ByRef errorMessage As String) As Boolean Implements pcToolsCore.IAmAnAPE_LayerSet.PseudoAnalysisStructureCalculationResults
         ' The Nothing check covers a collection with no first result. The method then returns
         ' False with errorMessage set.
-        Dim mostRecentResult As pcToolsCore.IAmAnAPE_Result = ResultsCollection.First
+        Dim mostRecentResult As pcToolsCore.IAmAnAPE_Result = ResultsCollection.FirstOrDefault
 
         If mostRecentResult Is Nothing Then
             errorMessage = "There are no results, so PCASE cannot display the analysis structure"
