@@ -429,5 +429,31 @@ namespace CSTests
             }
             Assert.Empty(desk.Log);
         }
+
+        [Fact]
+        public void RepresentativeBasinOfANavyProjectIsWrittenBelowItsHeadings()
+        {
+            var addIn = NewAddIn(out var desk);
+            var project = NewProject(addIn, desk);
+            ((IHaveProjectProperties)project).UID_ServiceCode = "2 - Navy";
+            project.SaveChanges();
+            var fdr = project.FeatureDataRecords.Single(f => f.LocationName == "AIR::RW1::01");
+            var data = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "fwd18_3.txt");
+            project.NDTFWD.newFile("fwd18_3.txt", fdr.UniqueID, System.IO.File.ReadAllText(data));
+            NewLayerModels(desk, "OpenForm.LEEP").Close();
+            var model = project.APE_Leep.LEEPEvaluations.SelectMany(e => e.LayerSets).Single(l => l.FDR == fdr);
+            model.SaveLEEP_NDTs(project.NDTFWD.Files.Single().Stations.SelectMany(st => st.Drops).ToList());
+            // The first basin marked representative and given a back-calculated layer, as a back-calculation leaves it.
+            var ndt = model.NDTs.First();
+            ndt.RepBasin = true;
+            ndt.TotalIterations = 1;
+            ndt.LayersCollection.AddNewItem();
+            ndt.SaveChanges();
+
+            var rows = ReportRows(desk, "Representative Basins");
+            // The Navy headings are three rows deep (the deflections' heading over their two-row offsets): the basin's row follows them.
+            Assert.Equal(rows.FindIndex(r => r.StartsWith("Branch")) + 3, rows.FindIndex(r => r.StartsWith("RW1|01|")));
+            Assert.Empty(desk.Log);
+        }
     }
 }

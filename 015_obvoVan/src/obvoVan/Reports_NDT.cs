@@ -731,7 +731,7 @@ namespace obvoVan
                 }
 
             }
-            currentRow++;
+            currentRow += headerLevels;
         }
 
         private void generateRepBasinsReport(ProgressForAsync progressIndicator, IList<IAmALEEP_LayerSet> LEEPList, IAmDaldaraDataContext dataContext, IAmDaldaraProject proj)
