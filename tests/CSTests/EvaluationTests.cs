@@ -453,6 +453,9 @@ namespace CSTests
             var rows = ReportRows(desk, "Representative Basins");
             // The Navy headings are three rows deep (the deflections' heading over their two-row offsets): the basin's row follows them.
             Assert.Equal(rows.FindIndex(r => r.StartsWith("Branch")) + 3, rows.FindIndex(r => r.StartsWith("RW1|01|")));
+            // The file's three sensors give three deflection columns; the basin's ISM stands under its heading after them.
+            int ism = Array.FindIndex(rows.First(r => r.StartsWith("Branch")).Split('|'), c => c.StartsWith("ISM"));
+            Assert.NotEqual("", rows.First(r => r.StartsWith("RW1|01|")).Split('|')[ism]);
             Assert.Empty(desk.Log);
         }
     }

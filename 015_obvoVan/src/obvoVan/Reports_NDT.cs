@@ -815,9 +815,9 @@ namespace obvoVan
                 ismStyle.Format = XLStyle.FormatDotNetToXL(dataContext.EnglishUnitsSelected ? "N0" : "F4");
 
                 int firstDeflColIdx = loadColIdx + 1;
-                // The data rows always write exactly seven deflection cells, so the styled range
-                // is fixed at seven columns even when the header width came from the offsets.
-                int lastDeflColIdx = firstDeflColIdx + 6;
+                // The data rows write one deflection cell for each offset heading, so the columns
+                // after the deflections stay under their headings.
+                int lastDeflColIdx = firstDeflColIdx + uOffsets.Length - 1;
                 XLStyle deflStyle = _mediumBorderRightStyle.Clone();
                 deflStyle.Format = XLStyle.FormatDotNetToXL(dataContext.EnglishUnitsSelected ? "F2" : "F4");
 
@@ -902,7 +902,7 @@ namespace obvoVan
 
 
                 // test deflection points
-                for (int i = 0; i < 7; i++)
+                for (int i = 0; i <= lastDeflColIdx - firstDeflColIdx; i++)
                 {
                     if (uCompOffsetVals != null && i < uCompOffsetVals.Length)
                     {
