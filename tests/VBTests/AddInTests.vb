@@ -156,22 +156,7 @@ Public Class AddInTests
     End Sub
 
     <Fact>
-    Public Sub PlateDeflectionModelTurnedRigidGetsAConcreteSurface()
-        Dim Desk As Desktop.DesktopForm = Nothing
-        Dim Project = NewEvaluation(Desk)
-        Dim FDR = Project.FeatureDataRecords.AddNewFeatureDataRecord(NewSection(Desk))
-        Dim PPD = CType(Project, IHavePPD).PPD
-        PPD.AddEvaluationOrTestForFDR(Project.UniqueID, FDR.UniqueID)
-        Dim LayerSet = PPD.AllEvaluations.Single.NewLayerset("PPD")
-        LayerSet.Layers_Clear()
-        Dim Surface = CType(LayerSet, pcToolsCore.IHaveSurfaceCategory)
-        Surface.UID_SurfaceTypeCategory = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
-        Surface.UID_SurfaceTypeCategory = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.RigidSurfaceCategory
-        Assert.Equal(pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.PCC, LayerSet.OrderedLayers.Single.LayerTypeID)
-    End Sub
-
-    <Fact>
-    Public Sub ApeLeepCoreLogAndDcpModelsTurnedRigidGetAConcreteSurface()
+    Public Sub LayerModelsTurnedRigidGetAConcreteSurface()
         Dim Desk As Desktop.DesktopForm = Nothing
         Dim AddIn = NewAddIn(Desk)
         Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
@@ -179,9 +164,11 @@ Public Class AddInTests
         AddIn.AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.APE, FDR.UniqueID)
         AddIn.AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.LEEP, FDR.UniqueID)
         CType(Project, IHaveCoreLog).CoreLogs.AddEvaluationOrTestForFDR(Project.UniqueID, FDR.UniqueID)
+        CType(Project, IHavePPD).PPD.AddEvaluationOrTestForFDR(Project.UniqueID, FDR.UniqueID)
         Project.DCP.AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.DCPLayerSet, FDR.UniqueID)
         For Each LayerSet As pcToolsCore.ILayerSet In {Project.APE_Leep.APEEvaluations.Single.NewLayerset("APE"), Project.APE_Leep.LEEPEvaluations.Single.NewLayerset("LEEP"),
-                                                       CType(Project, IHaveCoreLog).CoreLogs.All.Single.NewLayerset("Core"), Project.DCP.LayerModelEvaluations.Single.DCP_LayersetsCollection.AddNewItem("", True)}
+                                                       CType(Project, IHaveCoreLog).CoreLogs.All.Single.NewLayerset("Core"), Project.DCP.LayerModelEvaluations.Single.DCP_LayersetsCollection.AddNewItem("", True),
+                                                       CType(Project, IHavePPD).PPD.AllEvaluations.Single.NewLayerset("PPD")}
             LayerSet.Layers_Clear()
             Dim Surface = CType(LayerSet, pcToolsCore.IHaveSurfaceCategory)
             Surface.UID_SurfaceTypeCategory = pcToolsCore.StaticLibraryTypes.SurfaceCategoryUIDs.FlexSurfaceCategory
