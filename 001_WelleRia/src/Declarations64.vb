@@ -70,7 +70,7 @@ Public Module Declarations64
     ''' <param name="iConsiderDrainage"></param>
     ''' <param name="iService"></param>
     <DllImport("x64\\EngMod2.DLL", EntryPoint:="P7EMGETDEFAULTLAYEREDELASTICPAVEMENTSTRUCTURE", CallingConvention:=CallingConvention.Cdecl)>
-    Friend Sub P7EMGETDEFAULTLAYEREDELASTICPAVEMENTSTRUCTURE_64(ByRef NumberVehicles As Integer, ByRef InVehicleByteArray As Byte, ByRef Pavement As strDesignLEDefaultPavement, ByRef FaciltyType As Integer, ByRef TrafficArea As Integer, ByRef pavementtype As Integer, ByRef iConsiderDrainage As Integer, ByRef iService As Integer)
+    Friend Sub P7EMGETDEFAULTLAYEREDELASTICPAVEMENTSTRUCTURE_64(ByRef NumberVehicles As Integer, ByRef InVehicleByteArray As Byte, ByRef Pavement As strDesignLEDefaultPavement, ByRef FaciltyType As Integer, ByRef TrafficArea As Integer, ByRef pavementtype As Integer, ByRef iConsiderDrainage As Integer, ByRef iService As Integer, ByRef iServicePavement As Integer)
     End Sub
 
 #End Region

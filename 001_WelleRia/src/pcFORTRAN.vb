@@ -351,7 +351,7 @@ Public NotInheritable Class pcFORTRAN
         ''' parameters are ByRef.
         ''' </summary>
         Public Sub P7EMGETDEFAULTLAYEREDELASTICPAVEMENTSTRUCTURE(ByRef NumberVehicles As Integer, ByRef InVehicleByteArray As Byte, ByRef Pavement As Structures.strDesignLEDefaultPavement, FacilityTypeID As Integer, ByRef TrafficAreaID As Integer, ByRef PavementTypeId As Integer, ByRef iConsiderDrainage As Integer, ByRef iService As Integer, ByRef iServicepavement As Integer) Implements IAmAFORTRANCalculator.P7EMGETDEFAULTLAYEREDELASTICPAVEMENTSTRUCTURE
-            P7EMGETDEFAULTLAYEREDELASTICPAVEMENTSTRUCTURE_64(NumberVehicles, InVehicleByteArray, Pavement, FacilityTypeID, TrafficAreaID, PavementTypeId, iConsiderDrainage, iService)
+            P7EMGETDEFAULTLAYEREDELASTICPAVEMENTSTRUCTURE_64(NumberVehicles, InVehicleByteArray, Pavement, FacilityTypeID, TrafficAreaID, PavementTypeId, iConsiderDrainage, iService, iServicepavement)
 
         End Sub
         ''' <summary>
