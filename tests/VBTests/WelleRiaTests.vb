@@ -23,8 +23,9 @@ Public Class WelleRiaTests
         ' Unbonded: sqrt(10^2 - 1 * 6^2) = 8. Partially bonded: (10^1.4 - 5^1.4)^(1/1.4) = 7.116.
         Assert.Equal(8.0, Utilities.PCCUnbondedOverlay(10, 10, 6, 1), 9)
         Assert.Equal(7.116, Utilities.PCCPartiallyBondedOverlay(10, 10, 5, 1), 3)
-        ' Modular ratio 0.125 has a cube root of 0.5: a 6 in. base counts as 3 in. of slab.
-        Assert.Equal(1.362, Utilities.PCCEquivalentThickness(10, 6, 4000000.0, 500000.0), 3)
+        ' Modular ratio 0.125 has a cube root of 0.5: a 6 in. base counts as 3 in. of slab,
+        ' and (10^1.4 + 3^1.4)^(1/1.4) = 11.291 is the one slab that the slab and base stand for.
+        Assert.Equal(11.291, Utilities.PCCEquivalentThickness(10, 6, 4000000.0, 500000.0), 3)
         Assert.Equal(7.809, Utilities.StabBaseThicknessRequired(10, 8, 500000.0, 4000000.0), 3)
         Assert.Equal(0.0, Utilities.PCCEquivalentThickness(10, 0, 4000000.0, 500000.0))
     End Sub

@@ -67,7 +67,8 @@ Public NotInheritable Class Utilities
 
     ''' <summary>
     ''' Example: PCC 10, base 6 and a modular ratio of 0.125 give a cube root of about 0.5, so the
-    ''' base term is 3. Then (10^1.4 - 3^1.4)^(1/1.4) is about 8.64, so the result is about 1.36.
+    ''' base term is 3. Then (10^1.4 + 3^1.4)^(1/1.4) is about 11.29: the single slab that the slab
+    ''' and base stand for in the dual slab relation, which StabBaseThicknessRequired solves for the base.
     ''' </summary>
     Friend Shared Function PCCEquivalentThickness(ByVal PCCLayerThickness As Double, ByVal StabBaseThickness As Double, ByVal PCCLayerModulus As Double, ByVal StabBaseModulus As Double) As Double
         'This function computes the equivalent thickness of portland cement concrete slabs over a
@@ -80,8 +81,8 @@ Public NotInheritable Class Utilities
         modularratio = StabBaseModulus / PCCLayerModulus
         ' Only a negative ratio is replaced; a zero ratio stays zero.
         If modularratio < 0 Then modularratio = 0.001
-        SubThick = ((PCCLayerThickness ^ 1.4) - ((modularratio ^ 0.3333) * StabBaseThickness) ^ 1.4) ^ (1 / 1.4)
-        PCCEquivalentThickness = PCCLayerThickness - SubThick
+        SubThick = ((PCCLayerThickness ^ 1.4) + ((modularratio ^ 0.3333) * StabBaseThickness) ^ 1.4) ^ (1 / 1.4)
+        PCCEquivalentThickness = SubThick
         If PCCEquivalentThickness < 0 Then PCCEquivalentThickness = 0.0#
     End Function
 
