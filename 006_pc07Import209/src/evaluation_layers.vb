@@ -95,7 +95,7 @@ Class evaluation_layers
 
             ' Gives every Double and Integer column zero rather than null. It has to come before
             ' the explicit values below, which would otherwise be overwritten. String and untyped
-            ' columns keep what was set above or stay null.
+            ' columns keep what is set here or stay null.
             For Each C As DataColumn In tblLayers.Columns
                 If C.DataType Is GetType(Double) Then
                     .Item(C.ColumnName) = 0.0
@@ -122,6 +122,12 @@ Class evaluation_layers
             .Item("Modulus") = 15000
             .Item("SetWD") = "Wesdef"
             .Item("SetWP") = "Wesdef"
+            ' The derivation steps have run before this row is added, so it takes their values here.
+            .Item("Analysis") = SetWP2Analysis("Wesdef")
+            .Item("BackCalc") = SetWD2BackCalc("Wesdef")
+            .Item("Bond") = 1.0
+            .Item("LayerModulusHitUpperLimit") = False
+            .Item("LayerModulusHitLowerLimit") = False
 
         End With
         tblLayers.Rows.Add(R)
@@ -522,9 +528,10 @@ Class evaluation_layers
         MaterialType(Helper:=helper)
 
         ' Runs after the derivation steps because addSubgradeLayer writes UID_LayerType,
-        ' UID_MaterialType, UID_FrostCode, MaterialTypeNew and LayerType, which exist only once
-        ' those steps have added them, and the subgrade test reads UID_LayerType. It runs before
-        ' FixEffectiveK so the added rows are zeroed too and can receive an effective K.
+        ' UID_MaterialType, UID_FrostCode, MaterialTypeNew, LayerType, Analysis, BackCalc, Bond and
+        ' the limit flags, which exist only once those steps have added them, and the subgrade test
+        ' reads UID_LayerType. It runs before FixEffectiveK so the added rows are zeroed too and
+        ' can receive an effective K.
         AddMissingSubgradeLayer(helper:=helper)
 
         FixEffectiveK(Helper:=helper)
