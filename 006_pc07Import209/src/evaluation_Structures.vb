@@ -378,9 +378,9 @@ Public Class evaluation_Structures
                     Integer.TryParse(helper("RMSEBasin"), .Item("RMSEDeflectionBasin"))
                     .Item("HistoryRMSEDeflectionBasin") = .Item("RMSEDeflectionBasin")
 
-                    .Item("RMSEDeflectionBasin") = 3
-                    Integer.TryParse(helper("RMSEModulus"), .Item("RMSEDeflectionBasin"))
-                    .Item("HistoryRMSEDeflectionBasin") = .Item("RMSEDeflectionBasin")
+                    .Item("RMSEModulusValues") = 3
+                    Integer.TryParse(helper("RMSEModulus"), .Item("RMSEModulusValues"))
+                    .Item("HistoryRMSEModulusValues") = .Item("RMSEModulusValues")
 
                     .Item("MaxIterationsIn") = 20
                     Integer.TryParse(helper("MaxIterations"), .Item("MaxIterationsIn"))
