@@ -467,7 +467,7 @@ Class evaluation_layers
         Dim d As New Dictionary(Of String, Tuple(Of Double, Double))
 
         For Each dr As DataRow In tlbEvaluationResults.Rows
-            If CDbl(dr("EffectiveK")) > 0.0 Then
+            If AllowNull.DoubleValue(dr("EffectiveK")) > 0.0 Then
                 Dim key As String = dr("_StructureUniqueID").ToString
                 ' Only the first result row per structure with EffectiveK above zero is used;
                 ' later rows for the same structure are ignored.
@@ -486,7 +486,7 @@ Class evaluation_layers
                 dv.Sort = "LayerNumber asc"
                 Dim SubGrade As Boolean = False
                 For Each drv As DataRowView In dv
-                    If CDbl(drv("Flex")) > 0 Then
+                    If AllowNull.DoubleValue(drv("Flex")) > 0 Then
                         SubGrade = True
                     Else
                         If SubGrade Then
