@@ -72,6 +72,21 @@ Public Class NdtDcpClimateTests
     End Sub
 
     <Fact>
+    Public Sub DailyHighsAndLowsInFahrenheitAreSavedInCelsius()
+        Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
+        Dim Project = NewProject(Desk, FDR)
+        Dim Readings = Project.TemperatureReadings
+        Readings.Rows.Add(Readings.NewRow())
+        Readings.Rows(0)("UID_DailyHighLowTemp") = "New"
+        Readings.Rows(0)("DateOfTemp") = #3/10/2024#
+        Readings.Rows(0)("High") = 50.0
+        Readings.Rows(0)("Low") = 32.0
+        Project.TemperatureReadings = Readings
+        Dim Saved = DesktopController.DataManager.OpenDataset("SELECT High, Low FROM DailyHighLowTemp", "", "").Tables(0).Rows.Cast(Of DataRow).Single
+        Assert.Equal({10.0, 0.0}, {Math.Round(CDbl(Saved("High")), 3), Math.Round(CDbl(Saved("Low")), 3)})
+    End Sub
+
+    <Fact>
     Public Sub DcpFileOfTheSmallHammerGetsItsCBRs()
         Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
         Dim Project = NewProject(Desk, FDR)

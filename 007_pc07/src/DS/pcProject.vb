@@ -805,7 +805,7 @@ Namespace DS
               Case DataRowState.Detached Or DataRowState.Unchanged
             End Select
           Next
-          DataAdapter.UpdateTableData(DBData, "", "FiveDayMean", "UID_DailyHighLowTemp")
+          DataAdapter.UpdateTableData(DBData, "", "DailyHighLowTemp", "UID_DailyHighLowTemp")
         End If
       End Set
     End Property
