@@ -103,4 +103,19 @@ Public Class StartE70UnitsE2ETests
             Desk.Close()
         End Try
     End Sub
+
+    ''' <summary>A drainage station gives the project its two-year daily storm, 60 mm (2.36 in), as design storm index.</summary>
+    <Fact>
+    Public Sub DesignStormIndexOfADrainageStationIsStoredInMillimeters()
+        Dim Desk As Desktop.DesktopForm = Nothing
+        Dim Project = CType(AddInTests.NewAddIn(Desk).Projects.CreateNewDesignProject("Design", #3/15/2024#, Nothing), pc07.IAmDaldaraProject)
+        Try
+            SpecialDatasetsTests.AddRow("DrainageData", "UID_STN_NAME", "D1", "COUNTRY", "USA", "STATE/PROVINCE", "OH", "STN_NAME", "DAYTON", "Dly_2yr", 60.0, "Metric", True, "ID", 0)
+            Project.UID_AnalysisDrainageStateCountryUniqueID = " USA-OH"
+            Project.UID_AnalysisDrainageStationUniqueID = "D1"
+            Assert.Equal({2.36, 60.0}, {Project.uDesignStormIndex, Math.Round(Project.DesignStormIndex)})
+        Finally
+            Desk.Close()
+        End Try
+    End Sub
 End Class

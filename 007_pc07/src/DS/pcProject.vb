@@ -1440,14 +1440,14 @@ Namespace DS
         If DirectCast(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
           ' English-unit users get two decimals and metric users a whole number. The setter
           ' converts back before storing.
-          Return Math.Round(SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Foot, SMS04.pcLengthUnits.Meter, DesignStormIndex), 2) 'retrieved value is always metric db value
+          Return Math.Round(SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Millimeter, SMS04.pcLengthUnits.Inch, DesignStormIndex), 2) 'retrieved value is always metric db value
         Else
           Return Math.Round(DesignStormIndex, 0)
         End If
       End Get
       Set(value As Double)
         If DirectCast(DataAdapter, IManageUnitsUserSelection).IsEnglishUnitsUser Then
-          DesignStormIndex = SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Meter, SMS04.pcLengthUnits.Foot, value) 'convert back to metric (storage) value
+          DesignStormIndex = SMS04.Main.Measurements().Length.Convert(SMS04.pcLengthUnits.Inch, SMS04.pcLengthUnits.Millimeter, value) 'convert back to metric (storage) value
         Else
           DesignStormIndex = value
         End If
