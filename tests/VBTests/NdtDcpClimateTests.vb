@@ -40,12 +40,15 @@ Public Class NdtDcpClimateTests
         Dim LayerSet = CType(Project.APE_Leep.LEEPEvaluations.Single.NewLayerset("LEEP"), ILayerSet)
         Assert.Null(LayerSet.RunBackCalculation(Nothing, Nothing))
         LayerSet.MaxIterationsIn = 15
+        LayerSet.BackCalcCurrentUseRMSE = True
         LayerSet.SaveLEEP_NDTs(Files.SelectMany(Function(f) f.Stations).SelectMany(Function(s) s.Drops).Cast(Of NDT_FWD_Readers.IAmAnNDTFWDDropRaw).ToList)
         ' One result a drop, the drops of each file with its own sensors (KUAB: 3 drops, PDDX: 2).
         Assert.Equal(5, LayerSet.RunBackCalculation(Nothing, Nothing).Count)
         ' The run is kept as the layer model's previous settings.
         LayerSet.MaxIterationsIn = 20
+        LayerSet.BackCalcCurrentUseRMSE = False
         Assert.Equal(15, LayerSet.BackCalcPreviousIterations)
+        Assert.True(LayerSet.BackCalcPreviousUseRMSE)
         Assert.Equal(5, Count("SELECT * FROM LEEP_NDT WHERE UID_LEEPNDTLayerset = '" & LayerSet.UniqueID & "'"))
         Assert.Empty(Desk.Log)
     End Sub

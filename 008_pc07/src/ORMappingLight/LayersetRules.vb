@@ -1591,10 +1591,10 @@ Partial Public MustInherit Class LayerSet(Of OwnerType As IAmAnEvaluation, Membe
 
     Public Property BackCalcPreviousUseRMSE As Boolean Implements ILayerSet.BackCalcPreviousUseRMSE
         Get
-            Return BackCalcPreviousUseYULEA And BooleanValue("SYS_UseRMSE", "BackCalcPreviousUseRMSE")
+            Return BackCalcPreviousUseYULEA And BooleanValue("SYS_HistoryUseRMSE", "BackCalcPreviousUseRMSE")
         End Get
         Set(ByVal value As Boolean)
-            BooleanValue("SYS_UseRMSE", "BackCalcPreviousUseRMSE") = value
+            BooleanValue("SYS_HistoryUseRMSE", "BackCalcPreviousUseRMSE") = value
         End Set
 
     End Property
