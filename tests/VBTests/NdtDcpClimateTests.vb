@@ -75,6 +75,17 @@ Public Class NdtDcpClimateTests
     End Sub
 
     <Fact>
+    Public Sub DcpLayerModelOfTwoIsRepresentativeOnlyWhenChosen()
+        Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
+        Dim Project = NewProject(Desk, FDR)
+        Project.DCP.AddEvaluationOrTestForFDR(Project.UniqueID, Evaluation_Test_Types.DCPLayerSet, FDR.UniqueID)
+        Dim Models = Project.DCP.LayerModelEvaluations.Single.DCP_LayersetsCollection
+        Dim First As IAmADCPLayerSet = Models.AddNewItem("", True), Second As IAmADCPLayerSet = Models.AddNewItem("", True)
+        Second.RepresentativeModel = True
+        Assert.Equal({False, True}, {First.RepresentativeModel, Second.RepresentativeModel})
+    End Sub
+
+    <Fact>
     Public Sub DailyHighsAndLowsInFahrenheitAreSavedInCelsius()
         Dim Desk As Desktop.DesktopForm = Nothing, FDR As IFeatureDataRecord = Nothing
         Dim Project = NewProject(Desk, FDR)

@@ -385,7 +385,7 @@ Namespace DS
         Public Property RepresentativeModel As Boolean Implements IAmADCPLayerSet.RepresentativeModel
             Get
                 'If it is a full normal ADCP project (i.e. a pcTools project with and evaluation) add additional scenarios. Otherwise, there can be only one layerset.
-                If Owner.Layersets.Skip(1).Any Then
+                If Not Owner.Layersets.Skip(1).Any Then
                     Return True
                 End If
                 Return Owner.UID_Final = UniqueID
