@@ -115,4 +115,27 @@ Public Class PcToolsCoreTests
         Assert.Equal(sand.DefaultDryUnitWeight, subgrade.DefDryWeight("SAND"))
     End Sub
 
+    <Fact>
+    Public Sub NewDesignSubgradeWithoutModifiedLayerMayChangeToCompacted()
+        Dim ssubg = LayerTypes.ItemByTypeID(LayerTypes.TypeIDs.SSUBG)
+        Dim offered As New List(Of LayerType)
+        ssubg.Category.AddMyLayerTypesThatCanBeChangedFor(ssubg, New SubgradeLayers With {.Types = {ssubg, LayerTypes.ItemByTypeID(LayerTypes.TypeIDs.SUBG)}}, True, PavementStructureType.IDs.Flexible, offered)
+        Assert.Equal({"26 - MSUBG", "29 - CSUBG"}, offered.Select(Function(t) t.UniqueID))
+    End Sub
+
+    Private Class SubgradeLayers
+        Implements IProvideLayersetSupportToCategoryRules
+        Public Types As LayerType()
+        Public Function NumberOfLayersInCategory(CategoryID As Integer) As Integer Implements IProvideLayersetSupportToCategoryRules.NumberOfLayersInCategory
+            Return Types.Length
+        End Function
+        Public Function LayerTypeList(Optional CategoryID As Integer = -1) As IList(Of LayerType) Implements IProvideLayersetSupportToCategoryRules.LayerTypeList
+            Return Types.ToList
+        End Function
+        Public ReadOnly Property LayersetIsRigid As Boolean Implements IProvideLayersetSupportToCategoryRules.LayersetIsRigid
+        Public ReadOnly Property LayersetIsUnsurOrfMat As Boolean Implements IProvideLayersetSupportToCategoryRules.LayersetIsUnsurOrfMat
+        Public ReadOnly Property LayersetIsMat As Boolean Implements IProvideLayersetSupportToCategoryRules.LayersetIsMat
+        Public ReadOnly Property LayersetSupportsBedrockLayer As Boolean Implements IProvideLayersetSupportToCategoryRules.LayersetSupportsBedrockLayer
+    End Class
+
 End Class

@@ -747,9 +747,8 @@ Public NotInheritable Class LayerTypeCategories
             ' later than an MSUBG keeps SSUBG out.
             If ssubgFound > idxCSUBG Or ssubgFound > idxMSUBG Then ideallyWeWouldAddMSUBG = True
             ' A changed layer earlier than an SSUBG or an MSUBG keeps CSUBG out. With no MSUBG in
-            ' the list, idxMSUBG stays Integer.MaxValue, so ssubgFound < idxMSUBG holds for every
-            ' position and CSUBG is never offered in that case.
-            If ssubgFound < idxSSUBG Or ssubgFound < idxMSUBG Then ideallyWeWouldAddCSUBG = True
+            ' the list, idxMSUBG keeps its Integer.MaxValue sentinel, which is not compared here.
+            If ssubgFound < idxSSUBG Or (idxMSUBG <> Integer.MaxValue And ssubgFound < idxMSUBG) Then ideallyWeWouldAddCSUBG = True
             ' Worked example: in the list [MSUBG, SUBG], changing the MSUBG gives ssubgFound = 0
             ' and idxMSUBG = 0. Only ideallyWeWouldAddSSUBG is set, so SSUBG and CSUBG are offered
             ' and MSUBG is not. No duplicate check is made on layerTypesThatCanBeSelected.
