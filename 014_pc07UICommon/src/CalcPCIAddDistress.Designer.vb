@@ -61,6 +61,7 @@ Partial Class CalcPCIAddDistress
         '
         'cmdOK
         '
+        Me.cmdOK.Enabled = False
         Me.cmdOK.Location = New System.Drawing.Point(379, 121)
         Me.cmdOK.Margin = New System.Windows.Forms.Padding(2)
         Me.cmdOK.Name = "cmdOK"

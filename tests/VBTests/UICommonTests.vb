@@ -303,6 +303,39 @@ Public Class UICommonTests
     End Sub
 
     <Fact>
+    Public Sub OnTheFlyPCINewDistressWithNothingPickedCannotBeAdded()
+        Dim Desk = NewDesktop()
+        Try
+            Dim AddIn = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pc07.DS.pcAddIn)
+            ' A host distress code of unsurfaced pavements, as the picker offers for a new location.
+            Dim Codes = DesktopController.DataManager.UpdatableDatasource("SELECT * FROM [Distress Codes] WHERE 1 = 0", "Distress Codes", "", "")
+            Dim Row = Codes.Datasource.AddNew
+            Row("Distress Code") = 85 : Row("Short Description") = "POTHOLES" : Row("UID_Domain Unit") = "Distress_Count"
+            Row("UID_SurfaceCategory") = "Unsurfaced" : Row("UID_UseCategory") = "Roadway/Parking"
+            Row.EndEdit()
+            Codes.Update()
+            Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
+            Dim PCI = Screen(Desk, "CalcPCI")
+            Find(Of ComboBox)(PCI, "cmbEvaluationDates").SelectedItem = Project
+            Application.DoEvents()
+            ' The distress picker is cancelled (closed), then OK is pressed at once.
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
+                        {"CalcPCINewFrame", Sub(d) Click(d, "cmdOK")},
+                        {"CalcPCIAddDistress", Sub(d)
+                                                   Click(d, "cmdDistress")
+                                                   Click(d, "cmdOK")
+                                                   If d.Visible Then Click(d, "cmdCancel")
+                                               End Sub}})
+                Click(PCI, "cmdNewPCI")
+            End Using
+            Assert.Empty(Desk.Log)
+            PCI.Close()
+        Finally
+            Desk.Close()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OnTheFlyPCIKeepsItsProjectWhenTheProjectListIsReloaded()
         Dim Desk = NewDesktop()
         Try
