@@ -430,6 +430,43 @@ namespace CSTests
             Assert.Empty(desk.Log);
         }
 
+        /// <summary>
+        /// The cells of the Modulus Tables row of section 01 from the Basin Error heading on, in a Navy project whose
+        /// section 01 has a back-calculated basin and a layer model changed as given.
+        /// </summary>
+        static string[] NavyModulusErrorCells(Action<ILayerSet> change)
+        {
+            var addIn = NewAddIn(out var desk);
+            var project = NewProject(addIn, desk);
+            ((IHaveProjectProperties)project).UID_ServiceCode = "2 - Navy";
+            project.SaveChanges();
+            var fdr = project.FeatureDataRecords.Single(f => f.LocationName == "AIR::RW1::01");
+            var data = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "fwd18_3.txt");
+            project.NDTFWD.newFile("fwd18_3.txt", fdr.UniqueID, System.IO.File.ReadAllText(data));
+            NewLayerModels(desk, "OpenForm.LEEP").Close();
+            var model = project.APE_Leep.LEEPEvaluations.SelectMany(e => e.LayerSets).Single(l => l.FDR == fdr);
+            model.SaveLEEP_NDTs(project.NDTFWD.Files.Single().Stations.SelectMany(st => st.Drops).ToList());
+            var ndt = model.NDTs.First();
+            ndt.TotalIterations = 1;
+            ndt.LayersCollection.AddNewItem();
+            ndt.SaveChanges();
+            change(model);
+            model.SaveChanges();
+
+            var rows = ReportRows(desk, "Modulus Tables");
+            Assert.Empty(desk.Log);
+            int basinError = Array.IndexOf(rows.First(r => r.StartsWith("Branch")).Split('|'), "Basin Error (%)");
+            return rows.First(r => r.StartsWith("RW1|01|")).Split('|').Skip(basinError).ToArray();
+        }
+
+        [Fact]
+        public void ModulusTableLeavesAUserDefinedLayerOutOfItsLayerColumns()
+        {
+            // A layer of a user-defined (unknown) type added to the AC, base and subgrade.
+            var errors = NavyModulusErrorCells(model => model.AddNewLayer("99 - UNKNOWN", "", false));
+            Assert.Equal(new[] { "0.00%", "0.00%" }, errors);
+        }
+
         [Fact]
         public void RepresentativeBasinOfANavyProjectIsWrittenBelowItsHeadings()
         {

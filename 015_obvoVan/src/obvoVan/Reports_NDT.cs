@@ -487,10 +487,9 @@ namespace obvoVan
             List<ILayer> layersNotUserDefinedLayer = new List<ILayer>();
             foreach(IAmALEEP_Layer curLayer in ls.OrderedLayers)
             {
-                // Only BEDROCK is dropped here, while maxLayers also drops
-                // UNKNOWN. Both filters decide how many cells a row fills, so they must
-                // be kept in step with each other.
-                if(curLayer.LayerTypeID != TypeIDs.BEDROCK) { layersNotUserDefinedLayer.Add(curLayer); }
+                // UNKNOWN and BEDROCK are dropped here as in maxLayers. Both filters decide how
+                // many cells a row fills, so they must be kept in step with each other.
+                if(curLayer.LayerTypeID != TypeIDs.UNKNOWN && curLayer.LayerTypeID != TypeIDs.BEDROCK) { layersNotUserDefinedLayer.Add(curLayer); }
             }
             int numLayers = layersNotUserDefinedLayer.Count();
             int numEmptyLayers = maxLayers - numLayers;
