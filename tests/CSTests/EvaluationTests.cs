@@ -468,6 +468,14 @@ namespace CSTests
         }
 
         [Fact]
+        public void ModulusTableOfTwoLayerModelsKeepsTheErrorsUnderTheirHeadings()
+        {
+            // AC over subgrade: the second layer is the last, with a Flex. Str. heading but no value.
+            var errors = NavyModulusErrorCells(model => model.DeleteLayer(model.OrderedLayers.Single(l => l.LayerTypeID == pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.BASE)));
+            Assert.Equal(new[] { "0.00%", "0.00%" }, errors);
+        }
+
+        [Fact]
         public void RepresentativeBasinOfANavyProjectIsWrittenBelowItsHeadings()
         {
             var addIn = NewAddIn(out var desk);

@@ -522,9 +522,11 @@ namespace obvoVan
                 theRow.Add(l.uThickness);
                 theRow.Add(l.LayerType.TypeID.ToString());
                 theRow.Add(l.uModulus);
-                // The Flex. Str. cell is written only for layers 1 and 2 and only when another
-                // layer lies below. A two-layer section therefore gets no Flex. Str. cell on its
-                // second layer, and the padding limit above makes up that cell.
+                // The Flex. Str. value is written only for layers 1 and 2 and only when another
+                // layer lies below. A two-layer section therefore gets no Flex. Str. value on its
+                // second layer: the padding limit above makes up that cell, or with no more than
+                // two layer blocks, where the last layer stands under a Flex. Str. heading, the
+                // empty cell below does.
                 if (numLayersAdded <= 1 && numLayersAdded < numLayers - 1)// can only have flexural strength for layers 1 and 2 and if there's another layer below (e.g. 1 only has 1 layer)
                 {
                     if (l.uFlexStrength > 0)
@@ -533,6 +535,7 @@ namespace obvoVan
                     }
                     else { theRow.Add(""); }
                 }
+                else if (maxLayers <= 2) { theRow.Add(""); }
                 numLayersAdded++;
             }
 
