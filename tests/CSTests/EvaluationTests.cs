@@ -475,6 +475,34 @@ namespace CSTests
             Assert.Equal(new[] { "0.00%", "0.00%" }, errors);
         }
 
+        /// <summary>The controller of a LEEP screen with new layer models, as its layer grid (the handler of Delete layer) holds it.</summary>
+        static peldeNia.EvaluationLEEP_APE_Controller NewLeepScreen(out peldeNia.EvaluationLEEP_APE form)
+        {
+            var addIn = NewAddIn(out var desk);
+            NewProject(addIn, desk);
+            form = NewLayerModels(desk, "OpenForm.LEEP");
+            var flags = System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance;
+            var clicks = (System.ComponentModel.EventHandlerList)typeof(System.ComponentModel.Component).GetProperty("Events", flags).GetValue(form.cmdDeleteLayer);
+            var grid = clicks[typeof(Control).GetField("ClickEvent", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).GetValue(null)].Target;
+            return (peldeNia.EvaluationLEEP_APE_Controller)grid.GetType().GetProperty("controller", flags).GetValue(grid);
+        }
+
+        [Fact]
+        public void RefusedTwentyFirstLayerKeepsEarlierChangesFlagged()
+        {
+            var controller = NewLeepScreen(out var form);
+            // Layers added to the model that the grid does not show yet, up to the 20 a layer set may hold.
+            while (controller.SelectedLayerset.OrderedLayers.Count() < 20)
+                controller.SelectedLayerset.AddNewLayer("10 - BASE", "", false);
+            controller.ChangesExist = true; // an earlier change, not saved yet
+            Answer(dialog => dialog.Close());
+            form.cmdAddLayer.PerformClick();
+            Pump(300);
+            Assert.Equal(20, controller.SelectedLayerset.OrderedLayers.Count());
+            Assert.True(controller.ChangesExist);
+            form.Close();
+        }
+
         [Fact]
         public void RepresentativeBasinOfANavyProjectIsWrittenBelowItsHeadings()
         {

@@ -702,8 +702,7 @@ namespace peldeNia
             else
             {
                 MessageBox.Show("Only a maximum of 20 layers can be added", "Add Layer", MessageBoxButtons.OK);
-                // Nothing was added, so no unsaved change is flagged.
-                controller.ChangesExist = false;
+                // Nothing was added, so any earlier unsaved change stays flagged.
             }
         }
 
