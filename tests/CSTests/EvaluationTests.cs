@@ -504,6 +504,24 @@ namespace CSTests
         }
 
         [Fact]
+        public void RefusedDeleteOfTheOnlySubgradeLayerKeepsEarlierChangesFlagged()
+        {
+            var controller = NewLeepScreen(out var form);
+            // The only subgrade layer is of a type that its own rule lets be deleted, as an imported one may be.
+            controller.SelectedLayerset.OrderedLayers.Single(l => l.LayerTypeID == pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.SUBG).LayerTypeID = pcToolsCore.StaticLibraryTypes.LayerTypes.TypeIDs.CSUBG;
+            SelectRow(form.grdLayersets, l => ((ILayerSet)l).FDR.LocationName == "AIR::RW1::01");
+            form.grdLayers.CurrentCell = form.grdLayers.Rows[2].Cells["UID_LayerType"];
+            Pump(300);
+            controller.ChangesExist = true; // an earlier change, not saved yet
+            Answer(dialog => dialog.Close());
+            form.cmdDeleteLayer.PerformClick();
+            Pump(300);
+            Assert.Equal(4, form.grdLayers.Rows.Count);
+            Assert.True(controller.ChangesExist);
+            form.Close();
+        }
+
+        [Fact]
         public void RepresentativeBasinOfANavyProjectIsWrittenBelowItsHeadings()
         {
             var addIn = NewAddIn(out var desk);

@@ -857,7 +857,6 @@ namespace peldeNia
                 if (the_layer.LayerType.Category.IsSubgrade && subgradeCount == 1)
                 {
                     MessageBox.Show("You cannot delete the last layer", "Delete", MessageBoxButtons.OK);
-                    controller.ChangesExist = false;
                     return;
                 }
 
