@@ -109,8 +109,10 @@ Public Class CalcPCIAddDistress
 #Region "Severity"
     Private Sub cmdSeverity_Click(sender As Object, e As EventArgs) Handles cmdSeverity.Click
         ' The severity choices depend on the distress code, so for a new distress it is asked
-        ' after the distress and the quantity.
-        mSeverity = SMS04AddIn.UI.Common.CalcPCISeverity.GetSeverity(mID)
+        ' after the distress and the quantity. A cancelled pick ("") keeps the earlier severity.
+        Dim picked As String = SMS04AddIn.UI.Common.CalcPCISeverity.GetSeverity(mID)
+        If picked = "" Then Exit Sub
+        mSeverity = picked
         cmdSeverity.Text = mSeverity
         AllowOk()
     End Sub

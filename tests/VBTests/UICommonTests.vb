@@ -302,18 +302,22 @@ Public Class UICommonTests
         End Try
     End Sub
 
+    ''' <summary>A host distress code of unsurfaced pavements, as the picker offers for a new location.</summary>
+    Private Shared Sub AddDistressCode()
+        Dim Codes = DesktopController.DataManager.UpdatableDatasource("SELECT * FROM [Distress Codes] WHERE 1 = 0", "Distress Codes", "", "")
+        Dim Row = Codes.Datasource.AddNew
+        Row("Distress Code") = 85 : Row("Short Description") = "POTHOLES" : Row("UID_Domain Unit") = "Distress_Count"
+        Row("UID_SurfaceCategory") = "Unsurfaced" : Row("UID_UseCategory") = "Roadway/Parking"
+        Row.EndEdit()
+        Codes.Update()
+    End Sub
+
     <Fact>
     Public Sub OnTheFlyPCINewDistressWithNothingPickedCannotBeAdded()
         Dim Desk = NewDesktop()
         Try
             Dim AddIn = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pc07.DS.pcAddIn)
-            ' A host distress code of unsurfaced pavements, as the picker offers for a new location.
-            Dim Codes = DesktopController.DataManager.UpdatableDatasource("SELECT * FROM [Distress Codes] WHERE 1 = 0", "Distress Codes", "", "")
-            Dim Row = Codes.Datasource.AddNew
-            Row("Distress Code") = 85 : Row("Short Description") = "POTHOLES" : Row("UID_Domain Unit") = "Distress_Count"
-            Row("UID_SurfaceCategory") = "Unsurfaced" : Row("UID_UseCategory") = "Roadway/Parking"
-            Row.EndEdit()
-            Codes.Update()
+            AddDistressCode()
             Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
             Dim PCI = Screen(Desk, "CalcPCI")
             Find(Of ComboBox)(PCI, "cmbEvaluationDates").SelectedItem = Project
@@ -328,6 +332,50 @@ Public Class UICommonTests
                                                End Sub}})
                 Click(PCI, "cmdNewPCI")
             End Using
+            Assert.Empty(Desk.Log)
+            PCI.Close()
+        Finally
+            Desk.Close()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OnTheFlyPCIEditedDistressKeepsItsSeverityWhenTheSeverityPickIsCancelled()
+        Dim Desk = NewDesktop()
+        Try
+            Dim AddIn = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pc07.DS.pcAddIn)
+            AddDistressCode()
+            Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
+            Dim PCI = Screen(Desk, "CalcPCI")
+            Find(Of ComboBox)(PCI, "cmbEvaluationDates").SelectedItem = Project
+            Application.DoEvents()
+            Dim Distresses = Find(Of DataGridView)(PCI, "grdDistresses")
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
+                        {"CalcPCINewFrame", Sub(d) Click(d, "cmdOK")},
+                        {"CalcPCIAddDistress", Sub(d)
+                                                   Click(d, "cmdDistress")
+                                                   Click(d, "cmdOK")
+                                               End Sub},
+                        {"frmPickDistress", Sub(d) Click(d, "cmdDist01")},
+                        {"frmEnterOrCalculateValue", Sub(d)
+                                                         Find(Of TextBox)(d, "txtValue").Text = "3"
+                                                         Click(d, "cmdOK")
+                                                     End Sub},
+                        {"CalcPCISeverity", Sub(d) Click(d, "cmdM")}})
+                Click(PCI, "cmdNewPCI")
+            End Using
+            Assert.Equal("M", Distresses.Rows(0).Cells("Severity").Value)
+            ' The distress is edited: the severity picker is closed without a pick, then OK is pressed.
+            Using Drive(New Dictionary(Of String, Action(Of Form)) From {
+                        {"CalcPCIAddDistress", Sub(d)
+                                                   Click(d, "cmdSeverity")
+                                                   Click(d, "cmdOK")
+                                                   If d.Visible Then Click(d, "cmdCancel")
+                                               End Sub}})
+                Distresses.CurrentCell = Distresses.Rows(0).Cells("Severity")
+                Click(PCI, "cmdEditDistress")
+            End Using
+            Assert.Equal("M", Distresses.Rows(0).Cells("Severity").Value)
             Assert.Empty(Desk.Log)
             PCI.Close()
         Finally
