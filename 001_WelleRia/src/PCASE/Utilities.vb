@@ -73,7 +73,6 @@ Public NotInheritable Class Utilities
     Friend Shared Function PCCEquivalentThickness(ByVal PCCLayerThickness As Double, ByVal StabBaseThickness As Double, ByVal PCCLayerModulus As Double, ByVal StabBaseModulus As Double) As Double
         'This function computes the equivalent thickness of portland cement concrete slabs over a
         'the stabilized base, it uses the older dual slab concept.
-        Dim SubThick As Double
         PCCEquivalentThickness = 0.0#
         ' A zero thickness for either layer returns 0.
         If PCCLayerThickness = 0 Or StabBaseThickness = 0 Then Exit Function
@@ -81,9 +80,7 @@ Public NotInheritable Class Utilities
         modularratio = StabBaseModulus / PCCLayerModulus
         ' Only a negative ratio is replaced; a zero ratio stays zero.
         If modularratio < 0 Then modularratio = 0.001
-        SubThick = ((PCCLayerThickness ^ 1.4) + ((modularratio ^ 0.3333) * StabBaseThickness) ^ 1.4) ^ (1 / 1.4)
-        PCCEquivalentThickness = SubThick
-        If PCCEquivalentThickness < 0 Then PCCEquivalentThickness = 0.0#
+        PCCEquivalentThickness = ((PCCLayerThickness ^ 1.4) + ((modularratio ^ 0.3333) * StabBaseThickness) ^ 1.4) ^ (1 / 1.4)
     End Function
 
     ''' <summary>
