@@ -431,12 +431,12 @@ namespace CSTests
         }
 
         /// <summary>
-        /// The cells of the Modulus Tables row of section 01 from the Basin Error heading on, in a Navy project whose
-        /// section 01 has a back-calculated basin and a layer model changed as given.
+        /// The LEEP layer model of section 01 in a Navy project, holding the basins of fwd18_3.txt. Its first basin is
+        /// given a back-calculated layer, as a back-calculation leaves it, and is marked representative where asked.
         /// </summary>
-        static string[] NavyModulusErrorCells(Action<ILayerSet> change)
+        static ILayerSet NavyLayerModelWithABackCalculatedBasin(out Desktop.DesktopForm desk, bool representative)
         {
-            var addIn = NewAddIn(out var desk);
+            var addIn = NewAddIn(out desk);
             var project = NewProject(addIn, desk);
             ((IHaveProjectProperties)project).UID_ServiceCode = "2 - Navy";
             project.SaveChanges();
@@ -447,9 +447,20 @@ namespace CSTests
             var model = project.APE_Leep.LEEPEvaluations.SelectMany(e => e.LayerSets).Single(l => l.FDR == fdr);
             model.SaveLEEP_NDTs(project.NDTFWD.Files.Single().Stations.SelectMany(st => st.Drops).ToList());
             var ndt = model.NDTs.First();
+            if (representative) ndt.RepBasin = true;
             ndt.TotalIterations = 1;
             ndt.LayersCollection.AddNewItem();
             ndt.SaveChanges();
+            return model;
+        }
+
+        /// <summary>
+        /// The cells of the Modulus Tables row of section 01 from the Basin Error heading on, in a Navy project whose
+        /// section 01 has a back-calculated basin and a layer model changed as given.
+        /// </summary>
+        static string[] NavyModulusErrorCells(Action<ILayerSet> change)
+        {
+            var model = NavyLayerModelWithABackCalculatedBasin(out var desk, false);
             change(model);
             model.SaveChanges();
 
@@ -524,23 +535,7 @@ namespace CSTests
         [Fact]
         public void RepresentativeBasinOfANavyProjectIsWrittenBelowItsHeadings()
         {
-            var addIn = NewAddIn(out var desk);
-            var project = NewProject(addIn, desk);
-            ((IHaveProjectProperties)project).UID_ServiceCode = "2 - Navy";
-            project.SaveChanges();
-            var fdr = project.FeatureDataRecords.Single(f => f.LocationName == "AIR::RW1::01");
-            var data = System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "fwd18_3.txt");
-            project.NDTFWD.newFile("fwd18_3.txt", fdr.UniqueID, System.IO.File.ReadAllText(data));
-            NewLayerModels(desk, "OpenForm.LEEP").Close();
-            var model = project.APE_Leep.LEEPEvaluations.SelectMany(e => e.LayerSets).Single(l => l.FDR == fdr);
-            model.SaveLEEP_NDTs(project.NDTFWD.Files.Single().Stations.SelectMany(st => st.Drops).ToList());
-            // The first basin marked representative and given a back-calculated layer, as a back-calculation leaves it.
-            var ndt = model.NDTs.First();
-            ndt.RepBasin = true;
-            ndt.TotalIterations = 1;
-            ndt.LayersCollection.AddNewItem();
-            ndt.SaveChanges();
-
+            NavyLayerModelWithABackCalculatedBasin(out var desk, true);
             var rows = ReportRows(desk, "Representative Basins");
             // The Navy headings are three rows deep (the deflections' heading over their two-row offsets): the basin's row follows them.
             Assert.Equal(rows.FindIndex(r => r.StartsWith("Branch")) + 3, rows.FindIndex(r => r.StartsWith("RW1|01|")));

@@ -312,16 +312,22 @@ Public Class UICommonTests
         Codes.Update()
     End Sub
 
+    ''' <summary>The on-the-fly PCI screen on a new evaluation, with a host distress code to pick.</summary>
+    Private Shared Function PCIOfANewEvaluation(Desk As Desktop.DesktopForm) As Form
+        Dim AddIn = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pc07.DS.pcAddIn)
+        AddDistressCode()
+        Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
+        Dim PCI = Screen(Desk, "CalcPCI")
+        Find(Of ComboBox)(PCI, "cmbEvaluationDates").SelectedItem = Project
+        Application.DoEvents()
+        Return PCI
+    End Function
+
     <Fact>
     Public Sub OnTheFlyPCINewDistressWithNothingPickedCannotBeAdded()
         Dim Desk = NewDesktop()
         Try
-            Dim AddIn = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pc07.DS.pcAddIn)
-            AddDistressCode()
-            Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
-            Dim PCI = Screen(Desk, "CalcPCI")
-            Find(Of ComboBox)(PCI, "cmbEvaluationDates").SelectedItem = Project
-            Application.DoEvents()
+            Dim PCI = PCIOfANewEvaluation(Desk)
             ' The distress picker is cancelled (closed), then OK is pressed at once.
             Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"CalcPCINewFrame", Sub(d) Click(d, "cmdOK")},
@@ -343,12 +349,7 @@ Public Class UICommonTests
     Public Sub OnTheFlyPCIEditedDistressKeepsItsSeverityWhenTheSeverityPickIsCancelled()
         Dim Desk = NewDesktop()
         Try
-            Dim AddIn = CType(Desk.GetAddInPointerByFullTypeName("pc07.DS.pcAddIn"), pc07.DS.pcAddIn)
-            AddDistressCode()
-            Dim Project = AddIn.Projects.CreateNewBaseEvaluation("Evaluation", #1/2/2020#, Nothing)
-            Dim PCI = Screen(Desk, "CalcPCI")
-            Find(Of ComboBox)(PCI, "cmbEvaluationDates").SelectedItem = Project
-            Application.DoEvents()
+            Dim PCI = PCIOfANewEvaluation(Desk)
             Dim Distresses = Find(Of DataGridView)(PCI, "grdDistresses")
             Using Drive(New Dictionary(Of String, Action(Of Form)) From {
                         {"CalcPCINewFrame", Sub(d) Click(d, "cmdOK")},
